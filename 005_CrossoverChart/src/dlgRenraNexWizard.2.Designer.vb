@@ -1,0 +1,66 @@
+Partial Class dlgRenraNexWizard
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents lblProjectPath As System.Windows.Forms.Label
+    Friend WithEvents txtRelativeProjectPath As System.Windows.Forms.TextBox
+    Friend WithEvents igUpwindReef As TenTec.Windows.iGridLib.iGrid
+    Friend WithEvents picLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents mnuMain As System.Windows.Forms.MainMenu
+    Friend WithEvents mnuFile As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNew As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOpen As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRenraNex_Save As System.Windows.Forms.MenuItem
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtPolar As System.Windows.Forms.TextBox
+    Friend WithEvents btnLoadPolar As System.Windows.Forms.Button
+    Friend WithEvents epErrorProvider As System.Windows.Forms.ErrorProvider
+    Friend WithEvents btnLoadProject As System.Windows.Forms.Button
+    Friend WithEvents ttToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents btnSaveProject As System.Windows.Forms.Button
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents imlImageList As System.Windows.Forms.ImageList
+    Friend WithEvents txtPolarType As System.Windows.Forms.TextBox
+    Friend WithEvents sfdSave As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ofdOpen As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents picNeedsApply As System.Windows.Forms.PictureBox
+    Friend WithEvents picNeedsSaving As System.Windows.Forms.PictureBox
+    Friend WithEvents picNeedsLoadPolar As System.Windows.Forms.PictureBox
+    Friend WithEvents mnuNew_Empty As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNew_FromTemplate As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNew_Default As System.Windows.Forms.MenuItem
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtRootDir As System.Windows.Forms.TextBox
+    Friend WithEvents btnSelectRootDir As System.Windows.Forms.Button
+    Friend WithEvents mnuClose As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_SelectAll As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEdit_SelectNone As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView_HideUnselectedSails As System.Windows.Forms.MenuItem
+    Friend WithEvents rdbWind_True As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbWind_App As System.Windows.Forms.RadioButton
+    Friend WithEvents mnuView_TrueWindValues As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView_AppWindValues As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAdd As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuNew_FromCrossover As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAdd_FromProject As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAdd_FromCrossover As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuView_SailMeasures As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools_EditCalcParams As System.Windows.Forms.MenuItem
+    Friend WithEvents ctxMenuGrid As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuRow_ComputeApparentWind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRow_ComputeTrueWind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRow_RecomputeMeasurements As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRow_Delete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTools_AddSail As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools_DeleteSail As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools_ComputeTrueWind As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools_ComputeAppWind As System.Windows.Forms.MenuItem
+End Class

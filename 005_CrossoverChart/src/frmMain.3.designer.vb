@@ -1,0 +1,52 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblOther As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblVMG As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnuViewNotesPanel2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp_WhatsNew As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuFile_Recent As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents pnlCheckNewVersion As System.Windows.Forms.Panel
+    Friend WithEvents lnkNewVersionURL As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblCheckNewVersionText As System.Windows.Forms.Label
+    Friend WithEvents btnCheckNewVersion_Ok As System.Windows.Forms.Button
+    Friend WithEvents mnuViewUserCursor As System.Windows.Forms.MenuItem
+    Friend WithEvents txtRecentXO As System.Windows.Forms.TextBox
+    Friend WithEvents chkGroupIcon As System.Windows.Forms.CheckBox
+    Friend WithEvents mnuHelp_ViewHelp As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuClearPolar As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTools_MastHeight As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImport As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportColourSchemes As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportAliasNames As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportApparentCrossover As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportApparentCrossover As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAddNewElement_FromCoord As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAddNewLine_FromCoord As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuViewApparentWindPanel As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuViewPolarValuesPanel As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExportAdrena As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuImportFromAdrena As System.Windows.Forms.MenuItem
+    Friend WithEvents lnkWhatsNewURL As System.Windows.Forms.LinkLabel
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents mnuPolarDisplayOptions As System.Windows.Forms.MenuItem
+    Friend WithEvents tmrBringToFront As System.Windows.Forms.Timer
+    Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
+    Friend WithEvents txtNSRootDir As System.Windows.Forms.TextBox
+    Friend WithEvents mnuRenraNex_OpenProject As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp_ViewAppLog As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRenraNex As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRenraNex_ProjectToExcel As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRenraNex_AutoConfigure As System.Windows.Forms.MenuItem
+    Friend WithEvents chkNS_AutoConfiguredOnce As System.Windows.Forms.CheckBox
+    Private WithEvents ChartControl As CrossoverChartUC.ucCrossoverChart
+End Class

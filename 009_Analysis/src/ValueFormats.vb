@@ -1,0 +1,32 @@
+Public Module ValueFormats
+
+'REM what do I need for time
+'  option, time range etc
+
+  Public Enum DisplayMode As Integer
+    ''' <summary>
+    ''' Stored as Integer and counted up from 0, so Angle180 is 1 and ExpTime is 4.
+    ''' </summary>
+    Number = 0 ' or space
+    Angle180
+    Angle360
+    Text
+    ExpTime
+  End Enum
+  Public Const TimestampFormat As String = "yyyy-MM-dd HH:mm:ss"
+  Public Enum Priority As Integer
+    Low
+    Medium
+    High
+  End Enum
+  Public Const DefaultId As Long = 0L
+  ''' <summary>
+  ''' Holds 64 characters: 26 upper case, 26 lower case, 10 digits, then _ and %.
+  ''' </summary>
+  Public Const Alphabet As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz0123456789_%"
+  ''' <summary>
+  ''' A time-only literal takes the default date, so this equals Date.MinValue.
+  ''' </summary>
+  Public Const MinDate As Date = #12:00:00 AM#
+  Public Const DefaultDate As Date = #1/1/2050 11:59:59 PM#
+End Module

@@ -1,0 +1,447 @@
+Partial Public Class WindSourceControl
+
+#Region "Properties"
+
+    Public IsReady As Boolean = True
+    Dim _isUpdating As Boolean = False
+
+#End Region
+
+#Region "Sources Contants"
+
+    Private Const msgKind8 As StatusReporter.MessageKind = CType(8, StatusReporter.MessageKind)
+    Private Const msgKind2 As StatusReporter.MessageKind = CType(2, StatusReporter.MessageKind)
+    Private Const msgKind16 As StatusReporter.MessageKind = CType(16, StatusReporter.MessageKind)
+    Private Const msgKind32 As StatusReporter.MessageKind = CType(32, StatusReporter.MessageKind)
+    Private Const msgKind64 As StatusReporter.MessageKind = CType(64, StatusReporter.MessageKind)
+    Private Const msgKind4 As StatusReporter.MessageKind = CType(4, StatusReporter.MessageKind)
+
+    Private Const msgKind128 As StatusReporter.MessageKind = CType(128, StatusReporter.MessageKind)
+    Private Const msgKind256 As StatusReporter.MessageKind = CType(256, StatusReporter.MessageKind)
+    Private Const msgKind512 As StatusReporter.MessageKind = CType(512, StatusReporter.MessageKind)
+
+#End Region
+
+#Region "Public Variables and Methods"
+
+    Private _controlsByName As Hashtable = New Hashtable
+
+    Public OutputFileName As String
+
+    Private _routeContext As RouteContext
+
+    Private _firstRefresh As Boolean = True
+
+#End Region
+
+    Public Sub New()
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Selected before the AddHandler calls below, so the SelectedIndexChanged handlers do not
+        ' run for this initial choice.
+        cboLog_TimestampFormat.SelectedIndex = 0
+
+
+        ' Keys are the control names. Hashtable.Add throws on a duplicate key, so every name added
+        ' here must be unique. The cboLog_ combo boxes are not registered; their txtLog_
+        ' counterparts are.
+        _controlsByName.Add(rdbSource_None.Name, rdbSource_None)
+
+        _controlsByName.Add(rdbSource_Constant.Name, rdbSource_Constant)
+
+        _controlsByName.Add(numConst_TWS.Name, numConst_TWS)
+
+        _controlsByName.Add(numConst_TWD.Name, numConst_TWD)
+
+
+        _controlsByName.Add(rdbSource_Grib.Name, rdbSource_Grib)
+        _controlsByName.Add(txtGribFile.Name, txtGribFile)
+
+        _controlsByName.Add(txtGrib_TimeShift.Name, txtGrib_TimeShift)
+
+        _controlsByName.Add(numGrib_TwsCorr.Name, numGrib_TwsCorr)
+        _controlsByName.Add(numGrib_TwdCorr.Name, numGrib_TwdCorr)
+        _controlsByName.Add(chkGribNullOutOfBounds.Name, chkGribNullOutOfBounds)
+
+        _controlsByName.Add(rdbSource_Log.Name, rdbSource_Log)
+        _controlsByName.Add(txtLogFile.Name, txtLogFile)
+
+        _controlsByName.Add(txtLog_DateLabel.Name, txtLog_DateLabel)
+
+        _controlsByName.Add(cboLog_TimestampFormat.Name, cboLog_TimestampFormat)
+
+        _controlsByName.Add(txtLog_TimeShift.Name, txtLog_TimeShift)
+
+        _controlsByName.Add(chkLog_TimeSeparateField.Name, chkLog_TimeSeparateField)
+
+        _controlsByName.Add(txtLog_TimeLabel.Name, txtLog_TimeLabel)
+
+        _controlsByName.Add(txtLog_TwsLabel.Name, txtLog_TwsLabel)
+
+        _controlsByName.Add(txtLog_TwdLabel.Name, txtLog_TwdLabel)
+
+
+        _controlsByName.Add(chkTWA.Name, chkTWA)
+
+        _controlsByName.Add(txtHeadingVar.Name, txtHeadingVar)
+
+        _controlsByName.Add(txtLabelTWS.Name, txtLabelTWS)
+        _controlsByName.Add(txtLabelTWD.Name, txtLabelTWD)
+        _controlsByName.Add(txtLabelTWA.Name, txtLabelTWA)
+
+        AddHandler btnTryReadLog.Click, AddressOf btnTryReadLog_Click
+        AddHandler btnReadVariablesFromLog.Click, AddressOf btnReadVariablesFromLog_Click
+        AddHandler btnLog_TimeShiftHelp.Click, AddressOf btnLog_TimeShiftHelp_Click
+        AddHandler btnLoadLog.Click, AddressOf btnLoadLog_Click
+        AddHandler cboLog_TwdLabel.SelectedIndexChanged, AddressOf LogLabels_SelectedIndexChanged
+        AddHandler cboLog_TwsLabel.SelectedIndexChanged, AddressOf LogLabels_SelectedIndexChanged
+        AddHandler cboLog_DateLabel.SelectedIndexChanged, AddressOf LogLabels_SelectedIndexChanged
+        AddHandler chkLog_TimeSeparateField.CheckedChanged, AddressOf Options_CheckedChanged
+        ' Handlers on one event run in the order they were added, so the format handler runs
+        ' before LogLabels_SelectedIndexChanged.
+        AddHandler cboLog_TimestampFormat.SelectedIndexChanged, AddressOf cboLog_TimestampFormat_SelectedIndexChanged
+        AddHandler cboLog_TimestampFormat.SelectedIndexChanged, AddressOf LogLabels_SelectedIndexChanged
+        AddHandler cboLog_TimeLabel.SelectedIndexChanged, AddressOf LogLabels_SelectedIndexChanged
+        AddHandler btnLog_TimeShift.Click, AddressOf TimeShift_Click
+        AddHandler txtLogFile.KeyDown, AddressOf txtLogFile_KeyDown
+        AddHandler txtLogFile.MouseDown, AddressOf txtLogFile_MouseDown
+        AddHandler numConst_TWD.ValueChanged, AddressOf numConst_TWD_ValueChanged
+        ' Options_CheckedChanged runs before chkTWA_CheckedChanged for the same click.
+        AddHandler chkTWA.CheckedChanged, AddressOf Options_CheckedChanged
+        AddHandler chkTWA.CheckedChanged, AddressOf chkTWA_CheckedChanged
+        AddHandler btnGribTimeShiftHelp.Click, AddressOf btnGribTimeShiftHelp_Click
+        AddHandler btnTestGribFile.Click, AddressOf btnTestGribFile_Click
+        AddHandler btnLoadGribFile.Click, AddressOf btnLoadGribFile_Click
+        AddHandler btnGribTimeShift.Click, AddressOf TimeShift_Click
+        AddHandler txtGribFile.KeyDown, AddressOf txtGribFile_KeyDown
+        AddHandler txtGribFile.MouseDown, AddressOf txtGribFile_MouseDown
+        AddHandler rdbSource_Log.CheckedChanged, AddressOf rdbSource_CheckedChanged
+        AddHandler rdbSource_None.CheckedChanged, AddressOf rdbSource_CheckedChanged
+        AddHandler rdbSource_None.CheckedChanged, AddressOf rdbSource_CheckedChanged
+        AddHandler rdbSource_Constant.CheckedChanged, AddressOf rdbSource_CheckedChanged
+        AddHandler rdbSource_Grib.CheckedChanged, AddressOf rdbSource_CheckedChanged
+        AddHandler btnGribNullOutOfBounds.Click, AddressOf btnGribNullOutOfBounds_Click
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Returns the live table rather than a copy, so changes made by a caller are seen here too.
+    ''' </summary>
+    Public ReadOnly Property ControlsByName() As System.Collections.Hashtable
+        Get
+
+
+            Return _controlsByName
+
+        End Get
+    End Property
+
+
+    Public Property SourceKind() As WindSourceSettings.WindSourceKind
+        Get
+            ' Constant, GRIB and Log are tested in that order. If none of them is checked, the
+            ' result is None.
+            If rdbSource_Constant.Checked = True Then
+                Return WindSourceSettings.WindSourceKind.Constant
+            ElseIf rdbSource_Grib.Checked = True Then
+                Return WindSourceSettings.WindSourceKind.GRIB
+
+            ElseIf rdbSource_Log.Checked = True Then
+                Return WindSourceSettings.WindSourceKind.Log
+
+            Else
+                Return WindSourceSettings.WindSourceKind.None
+
+            End If
+        End Get
+        Set(value As WindSourceSettings.WindSourceKind)
+
+            ' Raised only while the radio button and panels are changed in code, and cleared once
+            ' the update is done.
+            _isUpdating = True
+
+            Select Case value
+
+                Case Is = WindSourceSettings.WindSourceKind.Constant
+                    rdbSource_Constant.Checked = True
+
+                Case Is = WindSourceSettings.WindSourceKind.GRIB
+                    rdbSource_Grib.Checked = True
+
+                Case Is = WindSourceSettings.WindSourceKind.Log
+                    rdbSource_Log.Checked = True
+
+                ' Covers None as well as any value not listed above.
+                Case Else
+                    rdbSource_None.Checked = True
+
+            End Select
+
+            UpdateSourcePanels()
+
+            _isUpdating = False
+
+        End Set
+    End Property
+
+
+    Public ReadOnly Property SourceSettings() As WindSourceSettings
+
+        Get
+
+
+            Dim settings As WindSourceSettings = Nothing
+
+            ' None returns a settings object with only Kind set. The output labels below are
+            ' filled only for the other kinds.
+            If rdbSource_None.Checked = True Then
+                settings = New WindSourceSettings
+                settings.Kind = WindSourceSettings.WindSourceKind.None
+            Else
+
+                If rdbSource_Constant.Checked = True Then
+                    settings = New WindSourceSettings()
+                    settings.Kind = WindSourceSettings.WindSourceKind.Constant
+
+                    settings.ConstantTws = CDbl(numConst_TWS.Value)
+                    settings.ConstantTwd = CDbl(numConst_TWD.Value)
+
+                ElseIf rdbSource_Grib.Checked = True Then
+
+                    settings = New WindSourceSettings()
+                    settings.Kind = WindSourceSettings.WindSourceKind.GRIB
+                    settings.GribFile = txtGribFile.Text
+                    settings.GribTimeShift = GribTimeShiftSeconds
+                    ' The speed correction is entered as a percentage and stored as a fraction, so
+                    ' 15 becomes 0.15. The direction correction is stored as entered.
+                    settings.GribTwsCorrection = CDbl(numGrib_TwsCorr.Value / 100)
+                    settings.GribTwdCorrection = CDbl(numGrib_TwdCorr.Value)
+
+                    settings.GribNullOutOfBounds = chkGribNullOutOfBounds.Checked
+
+                ElseIf rdbSource_Log.Checked = True Then
+
+
+                    settings = New WindSourceSettings()
+                    settings.Kind = WindSourceSettings.WindSourceKind.Log
+                    settings.LogFile = txtLogFile.Text
+
+                    ' A shared date-time column is assumed unless time is a separate field. The
+                    ' date combo text is used for both the date-time label and the date label.
+                    settings.LogSharedDateTime = Not (chkLog_TimeSeparateField.Checked)
+                    settings.LogDateTimeLabel = cboLog_DateLabel.Text
+                    settings.LogDateLabel = cboLog_DateLabel.Text
+                    settings.LogTimeLabel = cboLog_TimeLabel.Text
+                    settings.LogTwsLabel = cboLog_TwsLabel.Text
+                    settings.LogTwdLabel = cboLog_TwdLabel.Text
+                    settings.LogTimeShift = LogTimeShiftSeconds
+
+                    ' timestamp format
+                    settings.LogTimestampOrder = ValueFormats.Priority.Auto
+                    ' Auto stays unless the lower-cased format text contains one of the two
+                    ' markers. Day-month-year is tested first, so it wins when both match.
+                    If cboLog_TimestampFormat.Text.ToLower.Contains(StringTable.GetString(65599)) Then settings.LogTimestampOrder = ValueFormats.Priority.DayMonthYear Else If cboLog_TimestampFormat.Text.ToLower.Contains(StringTable.GetString(65610)) Then settings.LogTimestampOrder = ValueFormats.Priority.MonthDayYear
+
+                End If
+
+
+                settings.OutputTwsLabel = txtLabelTWS.Text
+                settings.OutputTwdLabel = txtLabelTWD.Text
+
+                settings.IncludeTwa = chkTWA.Checked
+
+                ' The TWA label and heading variable are set only when TWA is included. Otherwise
+                ' they keep whatever the new settings object starts with.
+                If settings.IncludeTwa Then
+                    settings.OutputTwaLabel = txtLabelTWA.Text
+                    settings.HeadingVariable = cboHeadingVar.Text
+
+                End If
+
+            End If
+
+            Return settings
+        End Get
+
+
+    End Property
+
+    ' Grib time shift in seconds
+    Private Property GribTimeShiftSeconds() As Integer
+        Get
+            Try
+
+                ' The text is split on a separator token. Each part is either a sign token or a
+                ' number carrying a unit token. Empty text yields a single empty part, so the
+                ' result is 0.
+                Dim parts() As String = Strings.Split(txtGrib_TimeShift.Text, StringTable.GetString(1187))
+                If Not (IsNothing(parts)) AndAlso parts.Length <> 0 Then
+                    Dim seconds As Integer = 0
+                    Dim sign As Integer = 1
+
+                    For Each part As String In parts
+                        If Not (String.IsNullOrEmpty(part)) Then
+
+                            Do While part.Contains(StringTable.GetString(1187))
+                                part = part.Replace(StringTable.GetString(1187), "")
+                            Loop
+
+                            ' Sign tokens are tested before unit tokens, and units are tested from
+                            ' days down to seconds. A part matching several tokens takes only the
+                            ' first branch. The last sign seen applies to the whole total.
+                            If part.Contains(StringTable.GetString(34723)) Then
+                                sign = 1
+                            ElseIf part.Contains(StringTable.GetString(21251)) Then
+                                sign = -1
+                            ElseIf part.Contains(StringTable.GetString(33697)) Then
+                                part = part.Replace(StringTable.GetString(33697), "")
+                                ' Integer arithmetic overflows past Int32.MaxValue. For example,
+                                ' 24856 days is 2147558400 seconds, which throws here, so that
+                                ' part is skipped and the others still count. An overflowing
+                                ' running total is skipped the same way.
+                                If IsNumeric(part) Then Try : seconds += CInt(part) * 24 * 3600 : Catch ex As Exception : End Try
+                            ElseIf part.Contains(StringTable.GetString(33679)) Then
+                                part = part.Replace(StringTable.GetString(33679), "")
+                                If IsNumeric(part) Then Try : seconds += CInt(part) * 3600 : Catch ex As Exception : End Try
+                            ElseIf part.Contains(StringTable.GetString(33661)) Then
+                                part = part.Replace(StringTable.GetString(33661), "")
+                                If IsNumeric(part) Then Try : seconds += CInt(part) * 60 : Catch ex As Exception : End Try
+
+                            ElseIf part.Contains(StringTable.GetString(33643)) Then
+                                part = part.Replace(StringTable.GetString(33643), "")
+                                If IsNumeric(part) Then Try : seconds += CInt(part) : Catch ex As Exception : End Try
+
+                            End If
+                        End If
+                    Next
+
+                    ' The sign is applied once to the sum. For example, 2 days plus 3 hours gives
+                    ' 172800 + 10800 = 183600, or -183600 after a negative sign token.
+                    Return seconds * sign
+                End If
+
+                Return 0
+            Catch ex As Exception
+                Return 0
+
+            End Try
+        End Get
+        Set(value As Integer)
+
+            ' Only the magnitude is split. The sign is written back separately below.
+            Dim seconds As Integer() = ValueFormats.SplitSeconds(Math.Abs(value))
+
+
+            txtGrib_TimeShift.Text = ""
+
+            ' Zero components are left out of the text.
+            If seconds(0) > 0 Then txtGrib_TimeShift.Text &= CStr(seconds(0)) & StringTable.GetString(34830)
+            If seconds(1) > 0 Then txtGrib_TimeShift.Text &= CStr(seconds(1)) & StringTable.GetString(34835)
+            If seconds(2) > 0 Then txtGrib_TimeShift.Text &= CStr(seconds(2)) & StringTable.GetString(34840)
+            If seconds(3) > 0 Then txtGrib_TimeShift.Text &= CStr(seconds(3)) & StringTable.GetString(34845)
+
+            ' When every component is zero, the text becomes a fixed placeholder with no sign.
+            If txtGrib_TimeShift.Text = "" Then
+                txtGrib_TimeShift.Text = StringTable.GetString(44530)
+            Else
+
+                ' The prefix uses the same sign tokens and separator that the getter reads, so a
+                ' value's sign survives a set followed by a get.
+                txtGrib_TimeShift.Text = IIf(value >= 0, StringTable.GetString(34723), StringTable.GetString(21251)) & StringTable.GetString(1187) & txtGrib_TimeShift.Text
+
+            End If
+        End Set
+    End Property
+
+    ' Log time shift in seconds
+    Private Property LogTimeShiftSeconds() As Integer
+        Get
+            Try
+
+
+                ' Parsed the same way as the GRIB shift. Empty text gives 0, and any failure gives
+                ' 0.
+                Dim parts() As String = Strings.Split(txtLog_TimeShift.Text, StringTable.GetString(1187))
+                If IsNothing(parts) OrElse parts.Length = 0 Then Return 0
+
+                Dim seconds As Integer = 0
+                Dim sign As Integer = 1
+
+                For Each part As String In parts
+                    If Not (String.IsNullOrEmpty(part)) Then
+
+                        Do While part.Contains(StringTable.GetString(1187))
+                            part = part.Replace(StringTable.GetString(1187), "")
+                        Loop
+
+                        If part.Contains(StringTable.GetString(34723)) Then
+                            sign = 1
+                        ElseIf part.Contains(StringTable.GetString(21251)) Then
+                            sign = -1
+                        ElseIf part.Contains(StringTable.GetString(33697)) Then
+                            part = part.Replace(StringTable.GetString(33697), "")
+                            ' An overflowing part is skipped, as in the GRIB parser.
+                            If IsNumeric(part) Then Try : seconds += CInt(part) * 24 * 3600 : Catch ex As Exception : End Try
+                        ElseIf part.Contains(StringTable.GetString(33679)) Then
+                            part = part.Replace(StringTable.GetString(33679), "")
+                            If IsNumeric(part) Then Try : seconds += CInt(part) * 3600 : Catch ex As Exception : End Try
+                        ElseIf part.Contains(StringTable.GetString(33661)) Then
+                            part = part.Replace(StringTable.GetString(33661), "")
+                            If IsNumeric(part) Then Try : seconds += CInt(part) * 60 : Catch ex As Exception : End Try
+
+                        ElseIf part.Contains(StringTable.GetString(33643)) Then
+                            part = part.Replace(StringTable.GetString(33643), "")
+                            If IsNumeric(part) Then Try : seconds += CInt(part) : Catch ex As Exception : End Try
+                        End If
+                    End If
+                Next
+
+                ' The last sign token seen applies to the whole total.
+                Return seconds * sign
+
+            Catch ex As Exception
+                Return 0
+
+            End Try
+        End Get
+        Set(value As Integer)
+
+            ' Only the magnitude is split. The sign is added as a prefix below.
+            Dim seconds As Integer() = ValueFormats.SplitSeconds(Math.Abs(value))
+
+            txtLog_TimeShift.Text = ""
+
+            If seconds(0) > 0 Then txtLog_TimeShift.Text &= CStr(seconds(0)) & StringTable.GetString(34830)
+            If seconds(1) > 0 Then txtLog_TimeShift.Text &= CStr(seconds(1)) & StringTable.GetString(34835)
+            If seconds(2) > 0 Then txtLog_TimeShift.Text &= CStr(seconds(2)) & StringTable.GetString(34840)
+            If seconds(3) > 0 Then txtLog_TimeShift.Text &= CStr(seconds(3)) & StringTable.GetString(34845)
+
+
+            ' All-zero components give the fixed placeholder with no sign.
+            If txtLog_TimeShift.Text = "" Then
+                txtLog_TimeShift.Text = StringTable.GetString(44530)
+            Else
+
+                txtLog_TimeShift.Text = IIf(value >= 0, StringTable.GetString(34723), StringTable.GetString(21251)) & StringTable.GetString(1187) & txtLog_TimeShift.Text
+
+            End If
+
+        End Set
+    End Property
+
+#Region "Events"
+
+    Public Delegate Sub CompletedHandler()
+    Public Delegate Sub MessageHandler(msg As String, msgtype As Integer)
+    Public Delegate Sub ProgressHandler(current As Integer, total As Integer)
+
+    Public Event Completed As CompletedHandler
+    Public Event MessagePosted As MessageHandler
+    Public Event ProgressChanged As ProgressHandler
+
+#End Region
+
+
+End Class

@@ -1,0 +1,63 @@
+Imports System.IO
+Imports RBSP
+Imports System.Management
+Imports System.Text
+
+Partial Public Class frmAutoFileBackup
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+
+    '============================================================================
+    '=========================== Auto File Backup ===============================
+    '============================================================================
+    Private _initializing As Boolean = True
+    Dim _backupTable1 As New Hashtable
+    Dim _backupTable2 As New Hashtable
+    Dim _backupTable3 As New Hashtable
+    Dim _backupTable4 As New Hashtable
+    Dim _actionTable As New Hashtable
+    Dim _backupTable6 As New Hashtable
+    Dim _backupTable7 As New Hashtable
+    Dim _backupTable8 As New Hashtable
+    Dim _backupTable9 As New Hashtable
+    Dim _backupTable10 As New Hashtable
+    Dim _backupTable11 As New Hashtable
+    ''' <summary>
+    ''' Declared with an upper bound of 9, so each array holds ten slots, indexed 0 to 9. Unset
+    ''' entries read as Date.MinValue and 0 seconds.
+    ''' </summary>
+    Dim _nextBackupTimes(9) As Date
+    Dim _intervalSeconds(9) As Integer
+    Dim _backupTable12 As New Hashtable
+    Dim _backupTable13 As New Hashtable
+    Dim _backupTable14 As New Hashtable
+    Dim _backupTable15 As New Hashtable
+    Dim _backupTable16 As New Hashtable
+    ''' <summary>
+    ''' Field initializers run during construction, before InitializeComponent in New, so these
+    ''' lookups happen once, before any control exists.
+    ''' </summary>
+    Dim _backupDirectories As String() = {AppCore.StringTable.GetString(5440), AppCore.StringTable.GetString(11694), AppCore.StringTable.GetString(11699), AppCore.StringTable.GetString(11706), AppCore.StringTable.GetString(5453), AppCore.StringTable.GetString(5462), AppCore.StringTable.GetString(5471), AppCore.StringTable.GetString(5482), AppCore.StringTable.GetString(5493), AppCore.StringTable.GetString(5504), AppCore.StringTable.GetString(5509), AppCore.StringTable.GetString(5514), AppCore.StringTable.GetString(5519), AppCore.StringTable.GetString(5524), AppCore.StringTable.GetString(5531)}
+    Dim _isUpdating As Boolean = False
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' Runs only on explicit disposal. From a finalizer, the managed components may already
+            ' be gone.
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            ' Placed in Finally so the base form still releases its resources even if disposing
+            ' the components throws.
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+End Class
