@@ -701,7 +701,7 @@ Partial Public Class clDataPoints
         For I As Integer = 0 To UBound(bvu)
 
             'Loop over every manual entry var
-            For Each pv In dcManualEntryVars.Values
+            For Each pv As clPerfVariable In dcManualEntryVars.Values
 
                 'Check that this variable IS a manual entry variable
                 If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then
@@ -795,7 +795,7 @@ Partial Public Class clDataPoints
                 If bvu(I).dws > dtTo Then Continue For
 
                 'Loop over every manual entry var
-                For Each pv In dcManualEntryVars.Values
+                For Each pv As clPerfVariable In dcManualEntryVars.Values
 
                     'Check that this variable IS a manual entry variable
                     If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then
@@ -851,7 +851,7 @@ Partial Public Class clDataPoints
             If IsNothing(ptManEntVals) Then ptManEntVals = dfltManEntVals
 
             'Loop over all the manual entry perfvars
-            For Each pv In dcManualEntryVars.Values
+            For Each pv As clPerfVariable In dcManualEntryVars.Values
 
                 'Check that this variable IS a manual entry variable
                 If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then

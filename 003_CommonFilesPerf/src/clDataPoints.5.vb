@@ -138,8 +138,8 @@ Partial Public Class clDataPoints
 
       ' AWA and AWS are computed for any calculation type other than NoCalculation, whereas the
       ' later groups require exactly FromGPS or Formula.
-      AWACalc = bvq.ContainsKey(A.j.gc(15653)) AndAlso bvq.Item(A.j.gc(15653)).CalculationType <> CalculatedPerfVarType.NoCalculation
-      AWSCalc = bvq.ContainsKey(A.j.gc(24268)) AndAlso bvq.Item(A.j.gc(24268)).CalculationType <> CalculatedPerfVarType.NoCalculation
+      AWACalc = bvq.ContainsKey(A.j.gc(15653)) AndAlso bvq.Item(A.j.gc(15653)).CalculationType <> CalculatedPerfVarType.ReadInLog
+      AWSCalc = bvq.ContainsKey(A.j.gc(24268)) AndAlso bvq.Item(A.j.gc(24268)).CalculationType <> CalculatedPerfVarType.ReadInLog
 
       If AWACalc = True Or AWSCalc = True Then
         bvw.Message(A.j.gc(168931), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)

@@ -65,7 +65,7 @@ Partial Public Class clDataPoints
 
                     'IBS3
                     'Acousting Tracking Corr
-                    If (m_dictPerfVariables("AcTrkCorr").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("AcTrkCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If pointElev < 90 Then
                             If (objAcCaTrackDict.ContainsKey(pointAzim)) Then
                                 dblTrkCorr = objAcCaTrackDict(pointAzim)
@@ -106,7 +106,7 @@ Partial Public Class clDataPoints
                     Me(ii, "AcTrkUncert") = JalneRel.Misc.MathRound(Math.Abs(pointElev) - Math.Abs(dblTrkCorr), 1)
 
                     'Acousting Tracking Corr Slope
-                    If (m_dictPerfVariables("AcTrkCorrSlope").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("AcTrkCorrSlope").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If pointElev < 90 Then
                             If (objAcCaSlopeDict.ContainsKey(pointAzim)) Then
                                 dblTrkSlope = objAcCaSlopeDict(pointAzim)
@@ -144,7 +144,7 @@ Partial Public Class clDataPoints
 
 
                     'Calc uncorrected ratio
-                    If (m_dictPerfVariables("MeasEdgeclRad").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("MeasEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If (Double.IsNaN(dblTrkSlope)) Then
                             Me(ii, "MeasEdgeclRad") = Double.NaN
                         Else
@@ -159,7 +159,7 @@ Partial Public Class clDataPoints
 
                     'IBS16
                     'Corrected edge of overspread clutter ratio
-                    If (m_dictPerfVariables("CorrEdgeclRad").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("CorrEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' Uses the signed elevation converted from degrees to radians; the cosine
                         ' ignores the sign. Example: 2.0 at 60 degrees gives 1.0. Rounded to this
                         ' variable's own Decimals.
@@ -169,7 +169,7 @@ Partial Public Class clDataPoints
                         dblCorrEdge = Me(ii, "CorrEdgeclRad")
                     End If
 
-                    If (m_dictPerfVariables("AcTrkEdgeRef").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("AcTrkEdgeRef").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If Double.IsNaN(dblTrkSlope) OrElse Double.IsNaN(dblTrkCorr) Then
                             Me(ii, "AcTrkEdgeRef") = Double.NaN
                         Else
@@ -185,7 +185,7 @@ Partial Public Class clDataPoints
                     Me(ii, "CorrEdgeclRdUn") = JalneRel.Misc.MathRound(Math.Abs(dblCorrEdge) - Math.Abs(dblEdgeRef), 2)
 
                     'Back_Corr    
-                    If (m_dictPerfVariables("BackCorr").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("BackCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         'Do logic checks
                         If Double.IsNaN(dblCorrEdge) OrElse (Double.IsNaN(dblEdgeRef) OrElse Math.Abs(dblEdgeRef) < 0.00001) Then
                             ' The 0.00001 guard keeps the division off a zero or near-zero
@@ -201,7 +201,7 @@ Partial Public Class clDataPoints
                     Me(ii, "BackCorrUn") = JalneRel.Misc.MathRound(Me(ii, "BackCorr") - 100, 1)
 
                     'Uncorr Front/Back Ratio - PolarizCalcType.Azimuth and PolarizCalcType.Elevation
-                    If (m_dictPerfVariables("UncorrFrBackRad").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("UncorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' pointElev is already absolute, so any elevation under 1 degree, 0
                         ' included, becomes 1 here. This changed value is also the one used in the
                         ' polar cache key.
@@ -235,7 +235,7 @@ Partial Public Class clDataPoints
                     Me(ii, "UncorrFrBackUn") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblFrontBack, 2)
 
                     'Corr Front/Back Ratio     PolarizCalcType.FrontBackSlope
-                    If (m_dictPerfVariables("CorrFrBackRad").CalculationType <> CalculatedPerfVarType.NoCalculation) Then
+                    If (m_dictPerfVariables("CorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' Same near-zero guard as the back correction, so the division never runs
                         ' on zero.
                         If Double.IsNaN(dblFrontBack) OrElse Math.Abs(dblFrontBack) < 0.00001 Then

@@ -418,7 +418,7 @@ Partial Public Class clDataPoints
 
             If (Not Me.HasDataPoints) Then Return True
 
-            For Each pv In dcPerfVars.Values
+            For Each pv As clPerfVariable In dcPerfVars.Values
                 If pv.CalculationType = CalculatedPerfVarType.Crossover Then 'assign crossover value
                     If Not IsNothing(Me.eh) Then
                         eh.Message(eh.GetCodeExecutionMillisec(True) / 1000 & "s", clErrorHandling.MessageTypeEnum.Verbose)

@@ -299,7 +299,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             ' Only Polar maps to 91501. Every other type, including ones added to the enum later,
             ' falls to Case Else.
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(78695)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(78695)).Text = C.gc(51463)
@@ -325,7 +325,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(80274))
             get_cboKV_NameInLogFile(C.gc(80274)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(80274)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(80274)).Text = C.gc(51463)
@@ -351,7 +351,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(71461))
             get_cboKV_NameInLogFile(C.gc(71461)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(71461)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(71461)).Text = C.gc(91933)
@@ -389,7 +389,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(15691))
             get_cboKV_NameInLogFile(C.gc(15691)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(15691)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(15691)).Text = C.gc(51463)
@@ -414,7 +414,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(71691))
             get_cboKV_NameInLogFile(C.gc(71691)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(71691)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(71691)).Text = C.gc(91933)
@@ -450,7 +450,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(71902))
             get_cboKV_NameInLogFile(C.gc(71902)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(71902)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(71902)).Text = C.gc(91933)
@@ -485,7 +485,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(72165))
             get_cboKV_NameInLogFile(C.gc(72165)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(72165)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(72165)).Text = C.gc(91933)
@@ -558,7 +558,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(15707))
             get_cboKV_NameInLogFile(C.gc(15707)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(15707)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(15707)).Text = C.gc(51463)
@@ -583,7 +583,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(77660))
             get_cboKV_NameInLogFile(C.gc(77660)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(77660)).Text = C.gc(91501)
                 Case Else
                     get_cboKV_Options(C.gc(77660)).Text = C.gc(51463)
@@ -610,7 +610,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
             Dim oV As clPerfVariable = d.Item(C.gc(91954))
             get_cboKV_NameInLogFile(C.gc(91954)).Text = oV.LabelInLog
             Select Case oV.CalculationType
-                Case CalculatedPerfVarType.Polar
+                Case CalculatedPerfVarType.FromPolar
                     get_cboKV_Options(C.gc(91954)).Text = C.gc(91501)
                     chkKV_MagVar_InvertSign.Enabled = True
                     ' Checked is set True and then to InvertSign. When InvertSign is True the

@@ -35,7 +35,7 @@ Public Class cComputeCalculatedVariables_Thread
   Public bInterupt As Boolean
   Public IsRunning As Boolean
 
-  Private mDataPoints As CommonFilesUtil.clDataPoints
+  Private mDataPoints As clDataPoints
   Private mdcPerfVars As Dictionary(Of String, PerformanceObjects.clPerfVariable)
   Private mPerfPolar As JalneRel.clPolar
   Private mUpBSPTarget As JalneRel.clInterpLine
@@ -46,7 +46,7 @@ Public Class cComputeCalculatedVariables_Thread
   Private mDownwindTWATolerance As Double
   Private meh As CommonFilesUtil.clErrorHandling
 
-  Public Sub New(ByRef DataPoints_ As CommonFilesUtil.clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal PerfPolar_ As JalneRel.clPolar, ByVal UpBSPTarget_ As JalneRel.clInterpLine, ByVal UpTWATarget_ As JalneRel.clInterpLine, ByVal DnBSPTarget_ As JalneRel.clInterpLine, ByVal DnTWATarget_ As JalneRel.clInterpLine, ByVal UpwindTWATolerance_ As Double, ByVal DownwindTWATolerance_ As Double, ByVal eh_ As CommonFilesUtil.clErrorHandling)
+  Public Sub New(ByRef DataPoints_ As clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal PerfPolar_ As JalneRel.clPolar, ByVal UpBSPTarget_ As JalneRel.clInterpLine, ByVal UpTWATarget_ As JalneRel.clInterpLine, ByVal DnBSPTarget_ As JalneRel.clInterpLine, ByVal DnTWATarget_ As JalneRel.clInterpLine, ByVal UpwindTWATolerance_ As Double, ByVal DownwindTWATolerance_ As Double, ByVal eh_ As CommonFilesUtil.clErrorHandling)
     mDataPoints = DataPoints_
     mdcPerfVars = dcPerfVars_
     mPerfPolar = PerfPolar_

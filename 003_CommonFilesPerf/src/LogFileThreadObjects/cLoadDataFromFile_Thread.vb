@@ -134,7 +134,7 @@ Namespace LogFileThreadObjects
         ''' </summary>
         Private Sub doThread()	'Load Log File in background thread and return value when done
             If Not IsNothing(eh) Then
-                eh.Message("New Thread Started")
+                eh.Message("New Thread Started", clErrorHandling.MessageTypeEnum.Debug)
             End If
             If Not IsNothing(eh) Then eh.SetProgressBarValue(0, 10)
             Dim strErrMessage As String = ""
@@ -848,7 +848,7 @@ ContinueNextLine:
                 DataPoints.RedimDatapoints(NumPoints)
             End If
 
-            If Not IsNothing(eh) Then eh.Clear()
+            If Not IsNothing(eh) Then eh.Clear(clErrorHandling.MessageTypeEnum.TextBox)
 
             Dim intNumMissingLines As Integer = -1
             Dim NumInterpolated As Integer = 0
@@ -911,7 +911,7 @@ ContinueNextLine:
                 If intNumMissingLines > 0 Then
                     DataPoints.ReorderDatapointsFast()
                 End If
-                If Not IsNothing(eh) Then eh.Clear()
+                If Not IsNothing(eh) Then eh.Clear(clErrorHandling.MessageTypeEnum.TextBox)
             End If
 
             ' Countdown values are matched to points by exact time stamp. Interpolated points and

@@ -240,8 +240,8 @@ Public Class cTestLogFile_Thread
         ' This is the highest column used by any FromLoadedVariable variable. It stays -1 when
         ' there are none, and then no line is too short.
         Dim LastColPosInLog As Integer = -1
-        For Each pv In dcCalcTempVariables.Values
-            If pv.CalculationType = PerformanceObjects.clPerfVariable.CalculationTypeEnum.FromLoadedVariable Then
+        For Each pv As PerformanceObjects.clPerfVariable In dcCalcTempVariables.Values
+            If pv.CalculationType = PerformanceObjects.CalculatedPerfVarType.ReadInLog Then
                 If pv.PositionInLog > LastColPosInLog Then
                     LastColPosInLog = pv.PositionInLog  'last column 
                     Dim LastLabelInLog As String = pv.LabelInLog
@@ -680,7 +680,7 @@ ExitPoint:
                 End If
             End If
 
-            For Each pv In cLogConfig.dcPerfVars.Values
+            For Each pv As PerformanceObjects.clPerfVariable In cLogConfig.dcPerfVars.Values
                 If Not (pv.IsManualEntry Or pv.IsCalculated) Then
 
                     bFoundPV = False

@@ -14,5 +14,6 @@ Public Enum CalculatedPerfVarType As Integer
     Crossover = 8
     Aggregate = 9
     FromTable = 10
+    AllPerfVars = 11
 End Enum
 End Namespace

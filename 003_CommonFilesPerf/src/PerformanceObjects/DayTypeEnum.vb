@@ -9,5 +9,12 @@ Public Enum DayTypeEnum As Integer
     Offshore = 16
     Other = 32
     Coastal = 64
+    Invalid = -1
+    DayType_Null = 0
+    Coaching = 2
+    Experiment = 128
+    HeavyWeatherStarts = 256
+    HeavyAirDay = 512
+    Multi = 1024
 End Enum
 End Namespace

@@ -15,5 +15,15 @@ Public Enum PerfVarTypeEnum As Integer
     DiscreteInt = 9
     Other = 10
     FromList = 11
+    EventLogged_Slider = 12
+    EventLogged_SymmetricalSlider = 13
+    EventLogged_List = 14
+    EventLogged_Text = 15
+    DailyComment = 16
+    Selection = 17
+    Sequence = 18
+    TechnicalProblem = 19
+    [String] = 20
+    NULLSTRINGTYPE = 21
 End Enum
 End Namespace

@@ -31,5 +31,11 @@ Public Enum PhaseTypeEnum As Integer
     Prestart = 2097152
     AutopilotOn = 4194304
     PeakData = 8388608
+    Experimental = 16777216
+    Calibration = 33554432
+    HeavyWeatherStart = 67108864
+    HeavyAir = 134217728
+    SeparatePhaseWithinMulti = 268435456
+    JSON = 536870912
 End Enum
 End Namespace

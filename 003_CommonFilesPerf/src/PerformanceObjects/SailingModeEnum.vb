@@ -9,5 +9,7 @@ Public Enum SailingModeEnum As Integer
     ''' All (15) is Upwind Or Reaching Or BroadReaching Or Downwind.
     ''' </summary>
     All = 15
+    CloseHauled = 16
+    CloseReaching = 32
 End Enum
 End Namespace

@@ -6,5 +6,8 @@ Public Enum VSparsSailType
     Main = 0
     Jib = 1
     Spin = 2
+    Foresail = 3
+    Reacher = 4
+    Spinnaker = 5
 End Enum
 End Namespace

@@ -138,7 +138,7 @@ Public Class clCalibration
             For i As Integer = 0 To UBound(calib.calibs)
                 ' Each failed check appends to err and skips the step's remaining checks and its
                 ' summary line.
-                If Not dcPerfVars_.ContainsKey(calib.calibs(i).VarName) OrElse dcPerfVars_(calib.calibs(i).VarName).CalculationType <> clPerfVariable.enCalcType.export_ Then
+                If Not dcPerfVars_.ContainsKey(calib.calibs(i).VarName) OrElse dcPerfVars_(calib.calibs(i).VarName).CalculationType <> CalculatedPerfVarType.ReadInLog Then
                     'this calibration step is not valid
                     If Not bIgnoreUndeclaredVariables Then
                         err &= gc(117921) & calib.calibs(i).VarName & gc(117960) & calib.calibs(i).VarName & gc(117987)
@@ -332,7 +332,7 @@ Public Class clCalibrationStep
             If Double.IsNaN(fV) Then Return False
             bow.Value(bow.Variables(i)) = fV
         Next
-        Return bow.Evaluate()
+        Return bow.Evaluate("")
     End Function
 
     Function EqualTo(ByVal cal As clCalibrationStep) As Boolean

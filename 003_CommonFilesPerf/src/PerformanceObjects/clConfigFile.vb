@@ -961,7 +961,7 @@ Namespace PerformanceObjects
 
                     If Not IsNothing(PVS.dcPerfVars) Then
                         If PVS.dcPerfVars.Count <> 0 Then
-                            For Each pv In PVS.dcPerfVars.Values
+                            For Each pv As clPerfVariable In PVS.dcPerfVars.Values
                                 element = pv.ToXElement()
                                 listelement.Add(element)
                             Next
@@ -1174,7 +1174,7 @@ Namespace PerformanceObjects
                     dcPerfVars = PVS.GetPerfVars(CalculatedPerfVarType.ManualEntry)
                     If Not IsNothing(dcPerfVars) Then
                         If dcPerfVars.Count <> 0 Then
-                            For Each pv In dcPerfVars.Values
+                            For Each pv As clPerfVariable In dcPerfVars.Values
                                 element = pv.ToXElement()
                                 listelement.Add(element)
                             Next

@@ -40,7 +40,7 @@ Namespace PerformanceObjects
             b = (dtStart <> #12:00:00 AM#) And (dtStop <> #12:00:00 AM#)
 
             err = ""
-            RaiseMessage(gc("Computing sail performance stats..."))
+            RaiseMessage(gc("Computing sail performance stats..."), clErrorHandling.MessageTypeEnum.Messages_On_Screen)
 
             If bPerSailUp Then
                 If Not HasEvents(EventTypeEnum.SailsUp) Then

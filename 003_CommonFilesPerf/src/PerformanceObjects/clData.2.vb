@@ -32,7 +32,7 @@ Partial Public Class clData
         ErrMsg = ""
 
         If Not IsNothing(dcPerfVars_) Then
-            For Each PV In dcPerfVars_.Values
+            For Each PV As clPerfVariable In dcPerfVars_.Values
                 If PV.IsNumeric Then
                     ' Hashtable.Add throws on a duplicate name, and this loop is outside any Try.
                     htPerfVars_.Add(PV.Name, PV)

@@ -163,7 +163,7 @@ Partial Public Class clData
                 Else
                     ReDim Preserve ReadTackJibesFromXMLFile(UBound(ReadTackJibesFromXMLFile) + 1)
                 End If
-                ReadTackJibesFromXMLFile(UBound(ReadTackJibesFromXMLFile)) = iClTackJibe
+                ReadTackJibesFromXMLFile.SetValue(iClTackJibe, UBound(ReadTackJibesFromXMLFile))
             Catch ex As Exception
                 ' Messages are separated by a line feed only, with none before the first message.
                 ErrMsg = ErrMsg & IIf(ErrMsg <> "", ChrW(10), "") & "Error reading TackJibe: " & ex.Message
@@ -174,22 +174,23 @@ Partial Public Class clData
             ' returned without this rounding of its timing values and without sorting.
             If ReadTackJibesFromXMLFile.Length > 1 Then
                 Dim iClTackJibes As New clTackJibes
-                For ic = 0 To UBound(ReadTackJibesFromXMLFile)
+                Dim tjs() As clTackJibe = ReadTackJibesFromXMLFile
+                For ic = 0 To UBound(tjs)
                     If (rawDataFreq > 1) Then
-                        ReadTackJibesFromXMLFile(ic).DateTime = RoundSeconds(ReadTackJibesFromXMLFile(ic).DateTime, rawDataFreq)
+                        tjs(ic).DateTime = RoundSeconds(tjs(ic).DateTime, rawDataFreq)
                         ' Each timing value is rounded to a whole number of samples and scaled
                         ' back, e.g. TimeBefore 13 s at rawDataFreq 5 gives 13/5 = 2.6, rounded to
                         ' 3, times 5 = 15 s.
-                        ReadTackJibesFromXMLFile(ic).TimeBeforeSeconds = JalneRel.Misc.MathRound(ReadTackJibesFromXMLFile(ic).TimeBeforeSeconds / rawDataFreq, 0) * rawDataFreq
-                        ReadTackJibesFromXMLFile(ic).TimeAfterSeconds = JalneRel.Misc.MathRound(ReadTackJibesFromXMLFile(ic).TimeAfterSeconds / rawDataFreq, 0) * rawDataFreq
-                        ReadTackJibesFromXMLFile(ic).AvgTime = JalneRel.Misc.MathRound(ReadTackJibesFromXMLFile(ic).AvgTime / rawDataFreq, 0) * rawDataFreq
+                        tjs(ic).TimeBeforeSeconds = JalneRel.Misc.MathRound(tjs(ic).TimeBeforeSeconds / rawDataFreq, 0) * rawDataFreq
+                        tjs(ic).TimeAfterSeconds = JalneRel.Misc.MathRound(tjs(ic).TimeAfterSeconds / rawDataFreq, 0) * rawDataFreq
+                        tjs(ic).AvgTime = JalneRel.Misc.MathRound(tjs(ic).AvgTime / rawDataFreq, 0) * rawDataFreq
                         ' A short AvgTime can round to zero samples (2 s at rate 5 gives 0), so it
                         ' is raised to one sample interval, here 5 s.
-                        If ReadTackJibesFromXMLFile(ic).AvgTime < rawDataFreq Then
-                            ReadTackJibesFromXMLFile(ic).AvgTime = rawDataFreq
+                        If tjs(ic).AvgTime < rawDataFreq Then
+                            tjs(ic).AvgTime = rawDataFreq
                         End If
                     End If
-                    iClTackJibes.Add(ReadTackJibesFromXMLFile(ic))
+                    iClTackJibes.Add(tjs(ic))
                 Next
                 ' The result is replaced by the collection's TJ array, so the order returned is
                 ' whatever clTackJibes.Sort produces.
@@ -241,7 +242,7 @@ Partial Public Class clData
                 If (rawDataFreq > 1) Then
                     iDateTime = RoundSeconds(iDateTime, rawDataFreq)
                 End If
-                ReadDeletedTackJibesFromXMLFile(UBound(ReadDeletedTackJibesFromXMLFile)) = iDateTime
+                ReadDeletedTackJibesFromXMLFile.SetValue(iDateTime, UBound(ReadDeletedTackJibesFromXMLFile))
             Catch ex As Exception
                 ErrMsg = ErrMsg & IIf(ErrMsg <> "", ChrW(10), "") & "Error reading TackJibe: " & ex.Message
             End Try
@@ -375,7 +376,7 @@ Partial Public Class clData
                 Else
                     ReDim Preserve ReadMarkRoundingsFromXMLFile(UBound(ReadMarkRoundingsFromXMLFile) + 1)
                 End If
-                ReadMarkRoundingsFromXMLFile(UBound(ReadMarkRoundingsFromXMLFile)) = iClMarkRounding
+                ReadMarkRoundingsFromXMLFile.SetValue(iClMarkRounding, UBound(ReadMarkRoundingsFromXMLFile))
             Catch ex As Exception
                 ErrMsg = ErrMsg & IIf(ErrMsg <> "", ChrW(10), "") & "Error reading MarkRounding: " & ex.Message
             End Try
@@ -384,7 +385,7 @@ Partial Public Class clData
             If ReadMarkRoundingsFromXMLFile.Length > 1 Then
                 Dim iClMarkRoundings As New clMarkRoundings
                 For ic = 0 To UBound(ReadMarkRoundingsFromXMLFile)
-                    iClMarkRoundings.Add(ReadMarkRoundingsFromXMLFile(ic))
+                    iClMarkRoundings.Add(ReadMarkRoundingsFromXMLFile.ElementAt(ic))
                 Next
                 ' The result is replaced by the collection's MR array, so the order returned is
                 ' whatever clMarkRoundings.Sort produces.

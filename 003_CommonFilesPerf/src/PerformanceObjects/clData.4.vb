@@ -46,8 +46,7 @@ Partial Public Class clData
                     ' The array grows by one per item, so n items cost n copies.
                     ReDim Preserve ReadDeletedMarkRoundingsFromXMLFile(UBound(ReadDeletedMarkRoundingsFromXMLFile) + 1)
                 End If
-                ReadDeletedMarkRoundingsFromXMLFile(UBound(ReadDeletedMarkRoundingsFromXMLFile)) = D
-
+                ReadDeletedMarkRoundingsFromXMLFile.SetValue(D, UBound(ReadDeletedMarkRoundingsFromXMLFile))
             Catch ex As Exception
                 ' A bad date skips only that item. Later items are still read and messages
                 ' accumulate.

@@ -296,7 +296,7 @@ Namespace PerformanceObjects
                     strXMLArray = Split(xEl.Attribute(ATTR_VALUE).Value.ToString, ";")
                     If IsNothing(strXMLArray) = False Then
                         For i = 0 To UBound(strXMLArray) Step 1
-                            If IsNumeric(strXMLArray(i)) = True Then
+                            If modUtilities.IsNumeric(strXMLArray(i)) = True Then
                                 If lstXmlWindBins.Contains(CDbl(strXMLArray(i))) = False Then
                                     lstXmlWindBins.Add(CDbl(strXMLArray(i)))
                                 End If

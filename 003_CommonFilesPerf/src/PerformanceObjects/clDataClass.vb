@@ -212,8 +212,7 @@ Partial Public Class clData
                         End If
                     End If
                 End If
-                ReadEventsFromXMLFile(UBound(ReadEventsFromXMLFile)) = iEvent
-
+                ReadEventsFromXMLFile.SetValue(iEvent, UBound(ReadEventsFromXMLFile))
             Catch ex As Exception
                 ErrMsg = ErrMsg & IIf(ErrMsg <> "", ControlChars.NewLine, "") & Msg12 & ex.Message
             End Try
@@ -225,7 +224,7 @@ Partial Public Class clData
             If ReadEventsFromXMLFile.Length > 1 Then
                 Dim clevents As New clEvents
                 For ii As Integer = 0 To UBound(ReadEventsFromXMLFile)
-                    clevents.Add(ReadEventsFromXMLFile(ii))
+                    clevents.Add(ReadEventsFromXMLFile.ElementAt(ii))
                 Next
                 clevents.Sort()
                 ReadEventsFromXMLFile = clevents.Ev

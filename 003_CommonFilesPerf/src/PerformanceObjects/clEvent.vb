@@ -228,7 +228,7 @@ Public Class clEvent
           '1201 Changing a variable from Auto to FromList on the Perf Settings page
           If PV.VariableType = PerfVarTypeEnum.FromList Then
             Dim sOldVal As String = ""
-            If IsNothing(bpn.Item(vVar(iNdx))) = False Then sOldVal = bpn.Item(vVar(iNdx))
+            If IsNothing(bpn.Value(vVar(iNdx))) = False Then sOldVal = bpn.Value(vVar(iNdx))
 
             If bpn.IsNumericValue(vVar(iNdx)) Then
               bpn.RemoveVariable(vVar(iNdx))
@@ -237,17 +237,17 @@ Public Class clEvent
               ' A list value may be a label or an external ID; it is kept only if the formula text
               ' contains it, otherwise the default value is used.
               If PV.CalculationFormula.Contains(sOldVal) Then 'a ValueFromList variable can have a label or externalID as its value. Check whether the Formula has those labels or Ids and then set set the value. 
-                bpn.Item(vVar(iNdx)) = sOldVal
+                bpn.Value(vVar(iNdx)) = sOldVal
                 Continue For
               End If
             End If
-            bpn.Item(vVar(iNdx)) = PV.DefaultValue
+            bpn.Value(vVar(iNdx)) = PV.DefaultValue
 
           Else
             ' A numeric variable left holding text becomes NaN instead of being removed.
-            If IsNumeric(bpn.Item(vVar(iNdx))) = False Then
+            If IsNumeric(bpn.Value(vVar(iNdx))) = False Then
               'it should not be valuefromlist, because if it is, the value (if any) is supposed to be an ID number, which clEvent.bpr() will have naturally found as a name-value pair in the attribute when it extracted the values to bpn
-              bpn.Item(vVar(iNdx)) = Double.NaN
+              bpn.Value(vVar(iNdx)) = Double.NaN
             End If
           End If
         End If

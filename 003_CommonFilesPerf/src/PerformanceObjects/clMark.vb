@@ -139,12 +139,12 @@ Public Class clMark
                     dir = 1
                 End If
 
-                strGPS = RemoveIllegalCharacters(vals(0))
+                strGPS = RemoveIllegalCharacters(vals(0), "")
                 gps.Lat = dir * GPSPosToDeg(strGPS)
 
                 ' Drops the final character of the longitude text before it is parsed.
                 strGPS = Mid(vals(1), 1, Len(vals(1)) - 1)
-                strGPS = RemoveIllegalCharacters(strGPS)
+                strGPS = RemoveIllegalCharacters(strGPS, "")
                 'determain dierection (- = true)
                 If InStr(vals(1), gc(19791)) > 0 Then
                     dir = -1

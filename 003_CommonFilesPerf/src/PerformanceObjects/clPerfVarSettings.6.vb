@@ -196,7 +196,7 @@ Partial Public Class clPerfVarSettings
             End If
 
             For Each pv As clPerfVariable In dcPerfVars.Values
-                If pv.CalculationType = CalculatedPerfVarType.CalcPerfVarType_None Then
+                If pv.CalculationType = CalculatedPerfVarType.ReadInLog Then
                     bFound = False
                     For i = 0 To UBound(strColNames)
                         If LCase(strColNames(i)) = LCase(pv.LabelInLog) Then

@@ -305,7 +305,7 @@ Namespace PerformanceObjects
                         fields = sTmp
                     End If
                     For i As Integer = 0 To UBound(fields)
-                        fields(i) = modUtilities.RemoveIllegalCharacters(fields(i))
+                        fields(i) = modUtilities.RemoveIllegalCharacters(fields(i), "")
                     Next
                     fields = modUtilities.StringArray_RemoveDuplicates(fields)
                     fields = modUtilities.StringArray_RemoveEmptyString(fields)
@@ -601,7 +601,7 @@ ContinueTmpFields:
                         sFields = sTmp
                     End If
                     For i As Integer = 0 To UBound(sFields)
-                        sFields(i) = modUtilities.RemoveIllegalCharacters(sFields(i))
+                        sFields(i) = modUtilities.RemoveIllegalCharacters(sFields(i), "")
                     Next
                     sFields = modUtilities.StringArray_RemoveDuplicates(sFields)
                     sFields = modUtilities.StringArray_RemoveEmptyString(sFields)

@@ -1360,7 +1360,7 @@ Public Class clPhase
             ElseIf pv.VariableType = PerfVarTypeEnum.Angle360 Then
                 ptsPerfVar = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Angle360)
             ElseIf pv.VariableType = PerfVarTypeEnum.Scalar Or pv.VariableType = PerfVarTypeEnum.DiscreteInt Then
-                ptsPerfVar = New JalneRel.clAverage
+                ptsPerfVar = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Scalar)
             Else
                 Continue For
             End If
@@ -1592,7 +1592,7 @@ Public Class clPhase
                 ElseIf pv.VariableType = PerfVarTypeEnum.Angle360 Then
                     ptsPerfVar = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Angle360)
                 ElseIf pv.VariableType = PerfVarTypeEnum.Scalar Or pv.VariableType = PerfVarTypeEnum.DiscreteInt Then
-                    ptsPerfVar = New JalneRel.clAverage
+                    ptsPerfVar = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Scalar)
                 Else
                     Continue For
                 End If

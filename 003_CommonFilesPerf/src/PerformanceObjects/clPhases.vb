@@ -1320,7 +1320,7 @@ NextIteration:
 
             If dcPV.ContainsKey(cVarHDG) Then dcPV.Remove(cVarHDG)
 
-            For Each pv In dcPV.Values
+            For Each pv As clPerfVariable In dcPV.Values
 
                 If pv.IsTextValue Then
 
@@ -1394,7 +1394,7 @@ NextIteration:
                             splPh.SailsUp = Phases(i).SailsUp.Copy
                         End If
                         ' Initialize variable if computing min and max
-                        For Each pv In dcPV.Values
+                        For Each pv As clPerfVariable In dcPV.Values
                             ' FromTable variables start at the opposite extremes so that the first
                             ' real Min or Max replaces them.
                             If pv.CalculationType = CalculatedPerfVarType.FromTable Then
@@ -1440,7 +1440,7 @@ NextIteration:
 
                     Try
                         ' Add variables to their respective average class
-                        For Each fv In dcPV.Values
+                        For Each fv As clPerfVariable In dcPV.Values
                             ' Then add up numeric values
                             ' But if variables doesn't exist in phases, then JUST ignore
                             If fv.IsTextValue Then
@@ -1548,7 +1548,7 @@ NextIteration:
             Dim twabinbounds() As Double = modUtilities.GetTWABinBounds(TWA_BIN)
 
             ' Compute Average Values from Average Class and Assign to PhaseStats()
-            For Each pv In dcPV.Values
+            For Each pv As clPerfVariable In dcPV.Values
 
                 If pv.IsTextValue Then
 
@@ -1873,7 +1873,7 @@ NextIteration:
 
         If Not HasPhases Then Exit Sub
 
-        For Each pv In dcPerfVars.Values
+        For Each pv As clPerfVariable In dcPerfVars.Values
 
             If Not pv.IsCalculated Then Continue For
             If pv.CalculationType <> CalculatedPerfVarType.Discretize Then Continue For
@@ -1903,7 +1903,7 @@ NextIteration:
 
         If IsNothing(ph_) Then Exit Sub
 
-        For Each pv In dcPerfVars.Values
+        For Each pv As clPerfVariable In dcPerfVars.Values
 
             If Not pv.IsCalculated Then Continue For
             If pv.CalculationType <> CalculatedPerfVarType.Discretize Then Continue For

@@ -1,0 +1,33 @@
+' Constants of clPerfVarSettings that no file of the repository holds (the piece that kept them is lost).
+Namespace PerformanceObjects
+    Partial Class clPerfVarSettings
+        Private Const enumAmericanDate As String = "enumAmericanDate"
+        Private Const enumBravo As String = "enumBravo"
+        Private Const enumDateField As String = "enumDateField"
+        Private Const enumDateTimeBoth As String = "enumDateTimeBoth"
+        Private Const enumElapsedTime As String = "enumElapsedTime"
+        Private Const enumExpedition As String = "enumExpedition"
+        Private Const enumFieldLabel As String = "enumFieldLabel"
+        Private Const enumFieldSeparator As String = "enumFieldSeparator"
+        Private Const enumGPSFormat As String = "enumGPSFormat"
+        Private Const enumGPSLat As String = "enumGPSLat"
+        Private Const enumGPSLon As String = "enumGPSLon"
+        Private Const enumGPSPos As String = "enumGPSPos"
+        Private Const enumName As String = "enumName"
+        Private Const enumPerfVar As String = "enumPerfVar"
+        Private Const enumPerfVarList As String = "enumPerfVarList"
+        Private Const enumSettings As String = "enumSettings"
+        Private Const enumSpreadsheetoptions As String = "enumSpreadsheetoptions"
+        Private Const enumStarttime As String = "enumStarttime"
+        Private Const enumTab As String = "enumTab"
+        Private Const enumTimeField As String = "enumTimeField"
+        Private Const enumValue As String = "enumValue"
+        Private Const perfVarName_Frequency As String = "perfVarName_Frequency"
+        Private Const enumAWA As String = "enumAWA"
+        Private Const enumAppTrueWaterAngle As String = "enumAppTrueWaterAngle"
+        Private Const enumBsp2c_K As String = "enumBsp2c_K"
+        Private Const enumSOG_K As String = "enumSOG_K"
+        Private Const enumSTW_K As String = "enumSTW_K"
+        Private Const enumWD As String = "enumWD"
+    End Class
+End Namespace
