@@ -13,5 +13,10 @@ Public Enum CursorDisplayModeEnum
     Image_Image2OnMouseOver = 7
     Image2 = 8
     Image_BothOnMouseOver = 9
+    ' The names the crossover chart (006) uses, each given the mode it describes.
+    DisplayLabelOnHover = LabelOnMouseOver
+    AlwaysShowingDraggable = Image_LabelOnMouseOver
+    ShowingIfDragging = Both
+    NotMovableNotTagSensitive = Label
 End Enum
 End Namespace

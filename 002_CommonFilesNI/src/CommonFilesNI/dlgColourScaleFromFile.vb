@@ -52,9 +52,9 @@ Public Class dlgColourScaleFromFile
     End Function
 
     ''' <summary>
-    ''' Elements named "scales" or "binary" (case-sensitive), or "scale" whose name attribute is
-    ''' "twocolor" (any case), hold the scales as children; any other element is searched
-    ''' recursively. An element with no children gives Nothing.
+    ''' Elements named "scales", "binary" or "ColourSchemeFile" (the root Save to File writes)
+    ''' (case-sensitive), or "scale" whose name attribute is "twocolor" (any case), hold the scales
+    ''' as children; any other element is searched recursively. An element with no children gives Nothing.
     ''' </summary>
     Private Function FindColourScalesFromXML(ByVal e As XElement) As clNICustomColourScale()
 
@@ -65,7 +65,7 @@ Public Class dlgColourScaleFromFile
             Return Nothing
         ElseIf e.Name.ToString <> "scales" AndAlso
            (e.Name.ToString.ToLower <> "scale" OrElse Not e.HasAttributes OrElse (e.Attributes("name").Count <= 0 OrElse e.Attribute("name").Value.ToString.ToLower <> "twocolor")) AndAlso
-            e.Name.ToString <> "binary" Then
+            e.Name.ToString <> "binary" AndAlso e.Name.ToString <> "ColourSchemeFile" Then
             'recurse into children elements looking for the scales
             For Each child As XElement In e.Elements
 

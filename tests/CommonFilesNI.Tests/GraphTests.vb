@@ -1,0 +1,144 @@
+Imports CommonFilesNI
+Imports NationalInstruments.UI
+Imports NationalInstruments.UI.WindowsForms
+
+''' <summary>A graph whose mouse handlers a test can drive.</summary>
+Friend Class DraggableGraph
+    Inherits ScatterGraph
+
+    Public Sub Drag(cursor As XYCursor, ParamArray toData() As PointF)
+        Dim p = PixelOf(cursor.XPosition, cursor.YPosition)
+        OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        For Each d In toData
+            p = PixelOf(d.X, d.Y)
+            OnMouseMove(New MouseEventArgs(MouseButtons.Left, 0, p.X, p.Y, 0))
+        Next
+        OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+    End Sub
+
+    Public Function PixelOf(x As Double, y As Double) As Point
+        Dim rx = XAxes(0).Range, ry = YAxes(0).Range
+        Return VirtualToPoint(New PointF(CSng((x - rx.Minimum) / (rx.Maximum - rx.Minimum)), CSng((y - ry.Minimum) / (ry.Maximum - ry.Minimum))))
+    End Function
+End Class
+
+Public Class CursorTests
+    Private ReadOnly graph As New DraggableGraph With {.Size = New Size(450, 330)}
+    Private ReadOnly cursor As New clCustomCursor With {.SnapMode = CursorSnapMode.Floating}
+
+    Public Sub New()
+        graph.XAxes(0).Range = New Range(0, 40)
+        graph.YAxes(0).Range = New Range(0, 20)
+        graph.Cursors.Add(cursor)
+        cursor.PointStyle = PointStyle.SolidCircle
+        cursor.MoveCursor(10, 5)
+    End Sub
+
+    <Fact>
+    Public Sub DragRaisesOneDragStartAndCanBeUndone()
+        Dim starts As Integer = 0, lastMove As AfterMoveXYCursorEventArgs = Nothing
+        AddHandler cursor.BeforeDragDropCursor, Sub(s, e) starts += 1
+        AddHandler cursor.AfterMove, Sub(s, e) lastMove = e
+        graph.Drag(cursor, New PointF(15, 8), New PointF(20, 10))
+        Assert.Equal(1, starts)
+        Assert.True(cursor.DragDropping)
+        Assert.Equal(20.0, cursor.XPosition, 0)
+        Assert.Equal(10.0, lastMove.YPosition, 0)
+        Assert.Equal(Action.CursorMovePrimary, lastMove.Action)
+
+        ' Drop: the library hears the mouse up through MouseUpEvent.
+        Dim dropped As Boolean = False
+        AddHandler cursor.AfterDragDropCursor, Sub(s, e) dropped = True
+        cursor.MouseUpEvent(New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Assert.True(dropped)
+        Assert.False(cursor.DragDropping)
+
+        ' Undo goes back to where the first step of the drag asked to go (BeforeMove carries the
+        ' requested position).
+        cursor.UndoDragDrop()
+        Assert.Equal(15.0, cursor.XPosition, 0)
+        Assert.Equal(8.0, cursor.YPosition, 0)
+    End Sub
+
+    <Fact>
+    Public Sub LockedOrCancelledCursorStaysWhereItIs()
+        cursor.Locked = True
+        graph.Drag(cursor, New PointF(30, 15))
+        Assert.Equal(10.0, cursor.XPosition)
+        cursor.Locked = False
+
+        Dim cancelled As Action = Action.Undefined
+        AddHandler cursor.BeforeMove, Sub(s, e) e.Cancel = True
+        AddHandler cursor.AfterMove, Sub(s, e) cancelled = e.Action
+        graph.Drag(cursor, New PointF(30, 15))
+        Assert.Equal(5.0, cursor.YPosition)
+        Assert.Equal(Action.Canceled, cancelled)
+    End Sub
+
+    <Fact>
+    Public Sub DragRestrictedToALineEndsOnIt()
+        cursor.RestrictCursorDragDropToLine(New PointF(0, 0), New PointF(40, 20))
+        graph.Drag(cursor, New PointF(20, 0))
+        ' The nearest point of y = x / 2 to (20, 0) is (16, 8).
+        Assert.Equal(16.0, cursor.XPosition, 1)
+        Assert.Equal(8.0, cursor.YPosition, 1)
+    End Sub
+
+    <Fact>
+    Public Sub CursorOnAPlotSnapsAndMovesByIndex()
+        Dim plot As New clCustomScatterPlot_MouseOverPtLabels
+        graph.Plots.Add(plot)
+        plot.PlotXY(New Double() {0, 10, 20, 30}, New Double() {2, 4, 6, 8})
+        cursor.Plot = plot
+        cursor.SnapMode = CursorSnapMode.ToPlot
+        cursor.MoveCursor(19, 7)
+        Assert.Equal(2, cursor.GetCurrentIndex)
+        Assert.Equal(20.0, cursor.XPosition)
+        cursor.MoveCursor(3)
+        Assert.Equal(8.0, cursor.YPosition)
+        Assert.Equal(3, cursor.GetCurrentIndex)
+    End Sub
+
+    <Fact>
+    Public Sub HoverSwitchesTheDisplayMode()
+        cursor.Label = "Beat"
+        cursor.CursorDisplayMode = CursorDisplayModeEnum.DisplayLabelOnHover
+        Dim current As clCustomCursor = Nothing, overs As Integer = 0, leaves As Integer = 0
+        AddHandler cursor.MouseOver, Sub(s, e) overs += 1
+        AddHandler cursor.MouseLeave, Sub(s, e) leaves += 1
+        Dim p = graph.PixelOf(10, 5)
+        modNIUtils.SendMouseOverEventToCustomCursors(graph, current, New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+        Assert.Same(cursor, current)
+        modNIUtils.SendMouseOverEventToCustomCursors(graph, current, New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
+        Assert.Null(current)
+        Assert.Equal(1, overs)
+        Assert.Equal(1, leaves)
+    End Sub
+End Class
+
+Public Class ScatterGraphDisplayTests
+    <Fact>
+    Public Sub FormWithAGraphShowsItsPlotAndCursor()
+        Using f As New Form With {.ClientSize = New Size(400, 300)}
+            Dim graph As New DraggableGraph With {.Dock = DockStyle.Fill}
+            f.Controls.Add(graph)
+            graph.XAxes(0).Range = New Range(0, 10)
+            graph.YAxes(0).Range = New Range(0, 10)
+            Dim plot As New ScatterPlot With {.LineColor = Color.Red, .LineWidth = 3}
+            graph.Plots.Add(plot)
+            plot.PlotXY(New Double() {0, 10}, New Double() {5, 5})
+            Dim cursor As New clCustomCursor With {.PointStyle = PointStyle.SolidSquare, .Color = Color.Lime, .PointSize = New Size(11, 11)}
+            graph.Cursors.Add(cursor)
+            cursor.MoveCursor(8, 8)
+            f.Show()
+            Application.DoEvents()
+            Using bmp As New Bitmap(graph.Width, graph.Height)
+                graph.DrawToBitmap(bmp, New Rectangle(Point.Empty, graph.Size))
+                Dim onLine = graph.PixelOf(3, 5), onCursor = graph.PixelOf(8, 8), empty = graph.PixelOf(3, 2)
+                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(onLine.X, onLine.Y).ToArgb)
+                Assert.Equal(Color.Lime.ToArgb, bmp.GetPixel(onCursor.X, onCursor.Y).ToArgb)
+                Assert.Equal(graph.BackColor.ToArgb, bmp.GetPixel(empty.X, empty.Y).ToArgb)
+            End Using
+        End Using
+    End Sub
+End Class
