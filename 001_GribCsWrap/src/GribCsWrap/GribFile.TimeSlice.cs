@@ -1,0 +1,69 @@
+namespace GribCsWrap
+{
+  using System;
+  using Tortedex.GribCS;
+
+  public partial class GribFile
+  {
+    /// <summary>
+    /// The other half of a time slice: takes its U and V records and turns their components
+    /// (m/s) into wind speed (knots) and the direction the wind comes from (degrees).
+    /// </summary>
+    private partial class TimeSlice
+    {
+      private const double KnotsPerMeterPerSecond = 3600.0 / 1852.0;
+
+      public void SetU(GribRecord record)
+      {
+        wxParamU = record;
+        vU = vAux1 = vAux2 = null;
+      }
+
+      public void SetV(GribRecord record)
+      {
+        wxParamV = record;
+        vV = vAux1 = vAux2 = null;
+      }
+
+      private float[] thisV
+      {
+        get
+        {
+          if (vV == null)
+          {
+            if (wxParamV != null) vV = wxParamV.getValues();
+          }
+          return vV;
+        }
+      }
+
+      /// <summary>Wind speed per grid point, knots.</summary>
+      public float[] GetValuesU()
+      {
+        if (vAux1 == null) Convert();
+        return vAux1;
+      }
+
+      /// <summary>Wind direction (from) per grid point, degrees in [0, 360).</summary>
+      public float[] GetValuesV()
+      {
+        if (vAux2 == null) Convert();
+        return vAux2;
+      }
+
+      private void Convert()
+      {
+        float[] u = thisU, v = thisV;
+        float[] speed = new float[u.Length];
+        float[] direction = new float[u.Length];
+        for (int i = 0; i < u.Length; i++)
+        {
+          speed[i] = (float)(Math.Sqrt(u[i] * u[i] + v[i] * v[i]) * KnotsPerMeterPerSecond);
+          direction[i] = (float)Angles.NormalizeDirection(Math.Atan2(-u[i], -v[i]) * 180 / Math.PI);
+        }
+        vAux1 = speed;
+        vAux2 = direction;
+      }
+    }
+  }
+}
