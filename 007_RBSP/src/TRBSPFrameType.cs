@@ -136,6 +136,10 @@ namespace RBSP
         SV,
         RV,
         /// <summary>
+        /// The peer's reject of any request, "#NEGATIVE,reason,XX"; field 1 holds the reason.
+        /// </summary>
+        Negative,
+        /// <summary>
         /// Invalid and ListItem are set by the parser and are never sent as command names.
         /// </summary>
         Invalid,
