@@ -15,7 +15,7 @@ namespace NationalInstruments.UI.WindowsForms
 
         public ScatterGraph()
         {
-            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true);
             BackColor = Color.Black;
             ForeColor = Color.White;
             XAxes = new NICollection<XAxis>(Adopt, Release);

@@ -15,7 +15,7 @@ namespace NationalInstruments.UI.WindowsForms
 
         public Thermometer()
         {
-            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint | ControlStyles.SupportsTransparentBackColor, true);
             RangeFills = new NICollection<ScaleRangeFill>(f => Invalidate(), f => Invalidate());
             CustomDivisions = new NICollection<ScaleCustomDivision>(d => Invalidate(), d => Invalidate());
             MajorDivisions = new ScaleMajorDivisions();
