@@ -79,4 +79,143 @@ Partial Public Class ConcatForm
 
 #End Region
 
+#Region "Handler"
+
+    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
+        lblMessage.Text = text
+        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
+        txtMessage.AppendText(text & Environment.NewLine)
+    End Sub
+
+    Private Sub ConcatForm_Load(sender As Object, e As EventArgs)
+        lsvConcat.Items.Clear()
+    End Sub
+
+    Private Sub ConcatForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        '##   Ein laufender Auftrag wird zuerst gestoppt.
+        If gbolWorking Then e.Cancel = True
+    End Sub
+
+    Private Sub txtMessage_DoubleClick(sender As Object, e As EventArgs)
+        txtMessage.Clear()
+    End Sub
+
+    Private Sub MoveSelected(ByVal delta As Integer)
+        If lsvConcat.SelectedItems.Count = 0 Then Return
+        Dim item As ListViewItem = lsvConcat.SelectedItems(0)
+        Dim newIndex As Integer = item.Index + delta
+        If newIndex < 0 OrElse newIndex >= lsvConcat.Items.Count Then Return
+        lsvConcat.Items.Remove(item)
+        lsvConcat.Items.Insert(newIndex, item)
+        item.Selected = True
+    End Sub
+
+    Private Sub btnConcat_MoveUp_Click(sender As Object, e As EventArgs)
+        MoveSelected(-1)
+    End Sub
+
+    Private Sub btnConcat_MoveDown_Click(sender As Object, e As EventArgs)
+        MoveSelected(1)
+    End Sub
+
+    Private Sub lsvConcat_ItemDrag(sender As Object, e As ItemDragEventArgs)
+        lsvDragSource = lsvConcat
+        lsvConcat.DoDragDrop(e.Item, DragDropEffects.Move)
+    End Sub
+
+    Private Sub lsvConcat_DragEnter(sender As Object, e As DragEventArgs)
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        ElseIf e.Data.GetDataPresent(GetType(ListViewItem)) Then
+            e.Effect = DragDropEffects.Move
+        Else
+            e.Effect = DragDropEffects.None
+        End If
+    End Sub
+
+    '##   Dateien aus dem Explorer werden angehängt, ein gezogener Eintrag wird an die Zielstelle verschoben.
+    Private Sub lsvConcat_DragDrop(sender As Object, e As DragEventArgs)
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            For Each f As String In CType(e.Data.GetData(DataFormats.FileDrop), String())
+                lsvConcat.Items.Add(f)
+            Next
+        ElseIf e.Data.GetDataPresent(GetType(ListViewItem)) Then
+            Dim item As ListViewItem = CType(e.Data.GetData(GetType(ListViewItem)), ListViewItem)
+            Dim target As ListViewItem = lsvConcat.GetItemAt(lsvConcat.PointToClient(New Drawing.Point(e.X, e.Y)).X, lsvConcat.PointToClient(New Drawing.Point(e.X, e.Y)).Y)
+            Dim index As Integer = If(target Is Nothing, lsvConcat.Items.Count - 1, target.Index)
+            lsvConcat.Items.Remove(item)
+            lsvConcat.Items.Insert(Math.Min(index, lsvConcat.Items.Count), item)
+        End If
+        lsvDragSource = Nothing
+    End Sub
+
+    Private Sub btnConcat_Click(sender As Object, e As EventArgs)
+        Dim files As List(Of String) = Me.ConcatInputFiles
+        If files.Count < 2 Then
+            PostMessage("Add at least two existing files.", True)
+            Return
+        End If
+        Dim output As String = txtConcat_Files.Text
+        If output = "" Then output = IO.Path.Combine(IO.Path.GetDirectoryName(files(0)), IO.Path.GetFileNameWithoutExtension(files(0)) & "_concat" & IO.Path.GetExtension(files(0)))
+        gbolWorking = True
+        gobjCommon = New ConcatWorker(files, output, chkConcat_LineSkip.Checked, rdbSmartConcat.Checked)
+        AddHandler gobjCommon.ProgressChanged, Sub(p)
+                                                   prbProgressBar.Value = p
+                                                   Application.DoEvents()
+                                               End Sub
+        Try
+            gobjCommon.Run()
+            txtConcat_Files.Text = output
+            PostMessage(files.Count & " files written to " & output, False)
+            RaiseEvent Completed()
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        Finally
+            gbolWorking = False
+        End Try
+    End Sub
+
+    Private Sub btnConcat_ClearAll_Click(sender As Object, e As EventArgs)
+        lsvConcat.Items.Clear()
+    End Sub
+
+    Private Sub btnConcat_ClearSelected_Click(sender As Object, e As EventArgs)
+        For Each item As ListViewItem In lsvConcat.SelectedItems
+            lsvConcat.Items.Remove(item)
+        Next
+    End Sub
+
+    Private Sub btnConcat_AddFiles_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return
+        For Each f As String In ofdOpenFile.FileNames
+            lsvConcat.Items.Add(f)
+        Next
+    End Sub
+
+    Private Sub mnuReadMe_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, "Concatenates the listed logs, in the listed order, into one file. Blind: the lines are appended as they are. Smart: the columns of each following log are matched to the first log's labels.", Me.Text)
+    End Sub
+
+    Private Sub mnuClose_Click(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
+    Private Sub mnuViewApplicationLog_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, txtMessage.Text, mnuViewApplicationLog.Text)
+    End Sub
+
+    Private Sub btnStopThread_Click(sender As Object, e As EventArgs)
+        If gobjCommon IsNot Nothing Then gobjCommon.Cancel = True
+    End Sub
+
+    Private Sub btnM_OpenOutputFolder_Click(sender As Object, e As EventArgs)
+        Try
+            Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtConcat_Files.Text)))
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        End Try
+    End Sub
+
+#End Region
+
 End Class

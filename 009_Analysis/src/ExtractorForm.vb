@@ -34,5 +34,67 @@ Public Class ExtractorForm
 
     Public Delegate Sub CompletedHandler()
 
+    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
+        lblMessage.Text = text
+        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
+        txtMessage.AppendText(text & Environment.NewLine)
+    End Sub
+
+    Private Sub ExtractorForm_Load(sender As Object, e As EventArgs)
+        txtLog.Text = logPath
+    End Sub
+
+    Private Sub ExtractorForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        ' A running extraction is stopped first.
+        If isRunning OrElse Not canClose Then e.Cancel = True
+    End Sub
+
+    Private Sub mnuViewApplicationLog_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, txtMessage.Text, mnuViewApplicationLog.Text)
+    End Sub
+
+    Private Sub mnuClose_Click(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
+    Private Sub mnuReadMe_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, "Extracts a block of lines from a log: after the label lines, the skipped lines are passed over and the next lines are written, with the label lines in front when asked.", Me.Text)
+    End Sub
+
+    Private Sub btnStopThread_Click(sender As Object, e As EventArgs)
+        If worker IsNot Nothing Then worker.Cancel = True
+    End Sub
+
+    Private Sub txtMessage_DoubleClick(sender As Object, e As EventArgs)
+        txtMessage.Clear()
+    End Sub
+
+    Private Sub btnExtract_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtLog.Text) Then
+            PostMessage("No log file: " & txtLog.Text, True)
+            Return
+        End If
+        isRunning = True
+        worker = New ExtractionWorker(txtLog.Text, CInt(numLabelLines.Value), chkIncludeHeader.Checked, CInt(numSkipLines.Value), CInt(numLines.Value))
+        Try
+            worker.Run()
+            prbProgressBar.Value = 100
+            PostMessage(worker.LinesWritten & " lines written to " & worker.OutputFile, False)
+            RaiseEvent Completed()
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        Finally
+            isRunning = False
+        End Try
+    End Sub
+
+    Private Sub btnBrowse_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) = DialogResult.OK Then txtLog.Text = ofdOpenFile.FileName
+    End Sub
+
+    ''' <summary>The label lines are copied only with the box checked; their count still tells where the data starts.</summary>
+    Private Sub chkIncludeHeader_CheckedChanged(sender As Object, e As EventArgs)
+        ttToolTip.SetToolTip(numLabelLines, If(chkIncludeHeader.Checked, "Label lines, copied to the output", "Label lines, left out of the output"))
+    End Sub
 
 End Class

@@ -20,4 +20,16 @@ Public Class LicenseForm
         End Get
     End Property
 
+    Private Sub btnOk_Click(sender As Object, e As EventArgs)
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub lnkEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+        Try
+            Process.Start("mailto:" & lnkEmail.Text)
+        Catch ex As Exception
+        End Try
+    End Sub
+
 End Class

@@ -83,8 +83,8 @@ Partial Public Class MainForm
 	Private mclsDataSplitterSel As SplitterForm
 	Private mclsGPXDataSel As ExtractorForm
 	Private mclsNMEADataSel As LogSettingsForm
-    Private mclsSailmonDataSel As CleanupForm
-    Private mclsSailmonExtractSel As MainForm3
+    Private mclsSailmonDataSel As WindLogForm
+    Private mclsSailmonExtractSel As WindLogForm
     Private mclsKMLDataSel As UtcExportForm
     Private mclsELCDataSel As MainForm2
     Private mclsExpeditionDataSel As WindLogForm
@@ -161,6 +161,131 @@ Partial Public Class MainForm
 #End Region
 
 #Region "methods"
+
+	Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+		mclsAdrenaProcessor = New StatusReporter
+		tmrLicenseCheck.Start()
+	End Sub
+
+	''' <summary>
+	''' The key check: the dongle's DLL answers through KFUNC. Without the DLL the call throws and
+	''' the tools stay locked. What a key's answer unlocks is not in the repository, so nothing here
+	''' sets mblnAllowedToRun.
+	''' </summary>
+	Private Sub tmrLicenseCheck_Tick(sender As Object, e As EventArgs) Handles tmrLicenseCheck.Tick
+		mdateLastLicenseCheck = Now
+		Try
+			KFUNC(KEYLOCK_PCUSB, LOKEY_CONNECT, VENDOR_CODE_SAILMON_CLEANER, 0)
+		Catch ex As Exception
+			mblnAllowedToRun = False
+		End Try
+		mblnFirstLicenseCheck = False
+	End Sub
+
+	''' <summary>True when the licence lets the tools run; otherwise the key prompt is shown.</summary>
+	Private Function AllowedToRun() As Boolean
+		If mblnAllowedToRun Then Return True
+		mnuEnterNewLicense_Click(Nothing, Nothing)
+		Return False
+	End Function
+
+	Private Sub mnuEnterNewLicense_Click(sender As Object, e As EventArgs) Handles mnuEnterNewLicense.Click
+		Dim errorCode As String = ""
+		Try
+			errorCode = CStr(GETLASTKEYERROR())
+		Catch ex As Exception
+			errorCode = ex.GetType.Name
+		End Try
+		Using frm As New LicenseForm(Me.Text, mintLicenseRunLimitDays, errorCode, CStr(mlongLicenseKey), Me.Icon)
+			frm.ShowDialog(Me)
+		End Using
+	End Sub
+
+	Private Sub mnuExit_Click(sender As Object, e As EventArgs) Handles mnuExit.Click
+		Me.Close()
+	End Sub
+
+	Private Sub mnuAbout_Click(sender As Object, e As EventArgs) Handles mnuAbout.Click
+		Using frm As New AboutForm
+			frm.ShowDialog(Me)
+		End Using
+	End Sub
+
+	Private Sub mnuCheckForUpdates_Click(sender As Object, e As EventArgs) Handles mnuCheckForUpdates.Click
+		MessageBox.Show(Me, "Version " & g_stringVersion, Me.Text)
+	End Sub
+
+	Private Sub btnLogCleaner_Click(sender As Object, e As EventArgs) Handles btnLogCleaner.Click
+		If Not AllowedToRun() Then Return
+		mclsCSVDataSel = New CleanerForm(mclsAdrenaProcessor, "", "", "")
+		mclsCSVDataSel.Show()
+	End Sub
+
+	Private Sub btnLogConcat_Click(sender As Object, e As EventArgs) Handles btnLogConcat.Click
+		If Not AllowedToRun() Then Return
+		mclsDataMergerSel = New ConcatForm(mclsAdrenaProcessor, "")
+		mclsDataMergerSel.Show()
+	End Sub
+
+	Private Sub btnLogMerger_Click(sender As Object, e As EventArgs) Handles btnLogMerger.Click
+		If Not AllowedToRun() Then Return
+		mclsComboDataSel = New MergeProcessor()
+		mclsComboDataSel.Start(Me)
+	End Sub
+
+	Private Sub btnLogSplitter_Click(sender As Object, e As EventArgs) Handles btnLogSplitter.Click
+		If Not AllowedToRun() Then Return
+		mclsDataSplitterSel = New SplitterForm(mclsAdrenaProcessor, "")
+		mclsDataSplitterSel.Show()
+	End Sub
+
+	Private Sub btnLogExtract_Click(sender As Object, e As EventArgs) Handles btnLogExtract.Click
+		If Not AllowedToRun() Then Return
+		mclsGPXDataSel = New ExtractorForm(mclsAdrenaProcessor, "")
+		mclsGPXDataSel.Show()
+	End Sub
+
+	Private Sub btnNmeaToLog_Click(sender As Object, e As EventArgs) Handles btnNmeaToLog.Click
+		If Not AllowedToRun() Then Return
+		mclsNMEADataSel = New LogSettingsForm(mclsAdrenaProcessor, "")
+		mclsNMEADataSel.Show()
+	End Sub
+
+	Private Sub btnKmlToLog_Click(sender As Object, e As EventArgs) Handles btnKmlToLog.Click
+		If Not AllowedToRun() Then Return
+		mclsKMLDataSel = New UtcExportForm(mclsAdrenaProcessor, "")
+		mclsKMLDataSel.Show()
+	End Sub
+
+	Private Sub btnGpxToLog_Click(sender As Object, e As EventArgs) Handles btnGpxToLog.Click
+		If Not AllowedToRun() Then Return
+		mclsELCDataSel = New MainForm2(mclsAdrenaProcessor, "")
+		mclsELCDataSel.Show()
+	End Sub
+
+	Private Sub btnSailmonCleaner_Click(sender As Object, e As EventArgs) Handles btnSailmonCleaner.Click
+		If Not AllowedToRun() Then Return
+		mclsSailmonDataSel = New WindLogForm(mclsAdrenaProcessor, "")
+		mclsSailmonDataSel.Show()
+	End Sub
+
+	Private Sub btnExpeditionLogCleaner_Click(sender As Object, e As EventArgs) Handles btnExpeditionLogCleaner.Click
+		If Not AllowedToRun() Then Return
+		mclsExpeditionDataSel = New WindLogForm(mclsAdrenaProcessor, "")
+		mclsExpeditionDataSel.Show()
+	End Sub
+
+	''' <summary>Cleans a log the user picks into a file the user names, behind the splash.</summary>
+	Private Sub btnAdrenaLogCleaner_Click(sender As Object, e As EventArgs) Handles btnAdrenaLogCleaner.Click
+		If Not AllowedToRun() Then Return
+		Using ofd As New OpenFileDialog, sfd As New SaveFileDialog
+			If ofd.ShowDialog(Me) <> DialogResult.OK Then Return
+			sfd.FileName = IO.Path.GetFileNameWithoutExtension(ofd.FileName) & "_clean" & IO.Path.GetExtension(ofd.FileName)
+			If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
+			mclsADXDataSel = New ExportJob(ofd.FileName, ofd.FileName, sfd.FileName, Nothing)
+			mclsADXDataSel.Start()
+		End Using
+	End Sub
 
 #End Region
 

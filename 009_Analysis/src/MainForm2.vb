@@ -36,4 +36,60 @@ Public Class MainForm2
 
     Public Delegate Sub ProcessHandler()
 
+    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
+        lblMessage.Text = text
+        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
+        txtMessage.AppendText(text & Environment.NewLine)
+    End Sub
+
+    Private Sub MainForm2_Load(sender As Object, e As EventArgs)
+        txtFileName.Text = msTmpFile1
+        AddHandler btnVarMapping.Click, Sub()
+                                            If ofdOpenFile.ShowDialog(Me) = DialogResult.OK Then txtVarMapping.Text = ofdOpenFile.FileName
+                                        End Sub
+    End Sub
+
+    Private Sub MainForm2_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        If mbBusy Then e.Cancel = True
+    End Sub
+
+    Private Sub btnBrowse_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) = DialogResult.OK Then txtFileName.Text = ofdOpenFile.FileName
+    End Sub
+
+    ''' <summary>
+    ''' Writes name_boatN.ext: the columns the variable-mapping file names, under their mapped
+    ''' names. Each line of the mapping file holds a log label and its variable name, separated by
+    ''' a comma, semicolon, tab or "=".
+    ''' </summary>
+    Private Sub btnProcess_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtFileName.Text) OrElse Not IO.File.Exists(txtVarMapping.Text) Then
+            PostMessage("Choose the log and the variable-mapping file.", True)
+            Return
+        End If
+        Dim runner As New CleanerRunner
+        runner.InputFile = txtFileName.Text
+        runner.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFileName.Text)), IO.Path.GetFileNameWithoutExtension(txtFileName.Text) & "_boat" & numBoat.Value & IO.Path.GetExtension(txtFileName.Text))
+        runner.SelectedLabels = New List(Of String)
+        mlHash.Clear()
+        For Each line As String In IO.File.ReadAllLines(txtVarMapping.Text)
+            Dim parts() As String = line.Split(New Char() {","c, ";"c, ControlChars.Tab, "="c}, 2)
+            If parts.Length < 2 OrElse parts(0).Trim = "" OrElse mlHash.ContainsKey(parts(0).Trim) Then Continue For
+            mlHash.Add(parts(0).Trim, parts(1).Trim)
+            runner.SelectedLabels.Add(parts(0).Trim)
+            runner.Renames(parts(0).Trim) = parts(1).Trim
+        Next
+        mbBusy = True
+        AddHandler runner.ProgressChanged, Sub(p) prbProgressBar.Value = p
+        Try
+            runner.Run()
+            PostMessage(runner.RowsWritten & " rows written to " & runner.OutputFile, False)
+            RaiseEvent Processed()
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        Finally
+            mbBusy = False
+        End Try
+    End Sub
+
 End Class

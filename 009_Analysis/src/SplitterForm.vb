@@ -37,4 +37,74 @@ Public Class SplitterForm
         AddHandler btnM_OpenOutputFolder.Click, AddressOf btnM_OpenOutputFolder_Click
     End Sub
 
+    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
+        lblMessage.Text = text
+        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
+        txtMessage.AppendText(text & Environment.NewLine)
+    End Sub
+
+    Private Sub SplitterForm_Load(sender As Object, e As EventArgs)
+        txtLog.Text = M_Public_File_Name
+    End Sub
+
+    Private Sub SplitterForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        ' A running split is stopped first.
+        If m_frWaiting Then e.Cancel = True
+    End Sub
+
+    Private Sub mnuViewApplicationLog_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, txtMessage.Text, mnuViewApplicationLog.Text)
+    End Sub
+
+    Private Sub mnuClose_Click(sender As Object, e As EventArgs)
+        Me.Close()
+    End Sub
+
+    Private Sub mnuReadMe_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, "Splits a log into the given number of files. The label lines at its top are repeated at the top of every file.", Me.Text)
+    End Sub
+
+    Private Sub btnStopThread_Click(sender As Object, e As EventArgs)
+        If m_frmWaiting IsNot Nothing Then m_frmWaiting.Cancel = True
+    End Sub
+
+    Private Sub txtMessage_DoubleClick(sender As Object, e As EventArgs)
+        txtMessage.Clear()
+    End Sub
+
+    Private Sub btnSplit_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtLog.Text) Then
+            PostMessage("No log file: " & txtLog.Text, True)
+            Return
+        End If
+        m_frWaiting = True
+        prbProgressBar.Value = 0
+        m_frmWaiting = New SplitJob(txtLog.Text, CInt(numNumberOfFiles.Value), CInt(numLabelLines.Value))
+        AddHandler m_frmWaiting.ProgressChanged, Sub(p)
+                                                     prbProgressBar.Value = p
+                                                     RaiseEvent ProgressChanged()
+                                                     Application.DoEvents()
+                                                 End Sub
+        Try
+            m_frmWaiting.Run()
+            PostMessage(m_frmWaiting.OutputFiles.Count & " files written: " & String.Join(", ", m_frmWaiting.OutputFiles.Select(Function(f) IO.Path.GetFileName(f))), False)
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        Finally
+            m_frWaiting = False
+        End Try
+    End Sub
+
+    Private Sub btnBrowse_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) = DialogResult.OK Then txtLog.Text = ofdOpenFile.FileName
+    End Sub
+
+    Private Sub btnM_OpenOutputFolder_Click(sender As Object, e As EventArgs)
+        Try
+            Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtLog.Text)))
+        Catch ex As Exception
+            PostMessage(ex.Message, True)
+        End Try
+    End Sub
+
 End Class

@@ -118,4 +118,56 @@ Partial Public Class TimeOffsetDialog
             RefreshDisplay()
         End Set
     End Property
+
+    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A field run past its top carries into the next larger unit (60 s → 1 m), one run below
+    ''' zero borrows from it; the title shows the offset in seconds.
+    ''' </summary>
+    Private Sub Carry(ByVal small As NumericUpDown, ByVal large As NumericUpDown, ByVal size As Integer)
+        If small.Value >= size AndAlso large.Enabled AndAlso large.Value < large.Maximum Then
+            small.Value -= size
+            large.Value += 1
+        End If
+        RefreshDisplay()
+    End Sub
+
+    Private Sub num_s_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Carry(num_s, num_m, 60)
+    End Sub
+
+    Private Sub num_m_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Carry(num_m, num_h, 60)
+    End Sub
+
+    Private Sub num_h_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        If _daysEnabled Then Carry(num_h, num_d, 24) Else RefreshDisplay()
+    End Sub
+
+    Private Sub num_ms_ValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+        Carry(num_ms, num_s, 1000)
+    End Sub
+
+    Private Sub btnM_OffsetLogTimeSign_Click(ByVal sender As Object, ByVal e As EventArgs)
+        btnM_OffsetLogTimeSign.Text = If(btnM_OffsetLogTimeSign.Text = StringTable.jq(21251), StringTable.jq(34723), StringTable.jq(21251))
+        RefreshDisplay()
+    End Sub
+
+    Private Sub btnClear_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Me.OffsetSeconds = 0
+        num_d.Value = 0 : num_h.Value = 0 : num_m.Value = 0 : num_s.Value = 0 : num_ms.Value = 0
+    End Sub
+
+    Private Sub RefreshDisplay()
+        Me.Text = "Time Offset: " & Me.OffsetSeconds.ToString("0.###", Globalization.CultureInfo.InvariantCulture) & " s"
+    End Sub
 End Class

@@ -18,6 +18,10 @@ Public Module ValueFormats
     Low
     Medium
     High
+    ' Order of day and month in a timestamp (WindSourceControl)
+    Auto
+    DayMonthYear
+    MonthDayYear
   End Enum
   Public Const DefaultId As Long = 0L
   ''' <summary>
@@ -29,4 +33,19 @@ Public Module ValueFormats
   ''' </summary>
   Public Const MinDate As Date = #12:00:00 AM#
   Public Const DefaultDate As Date = #1/1/2050 11:59:59 PM#
+
+  ''' <summary>Value rounded to the nearest integer.</summary>
+  Public Function bmk(ByVal value As Double) As Integer
+    Return CInt(Math.Round(value))
+  End Function
+
+  ''' <summary>Whole seconds split into days, hours, minutes and seconds.</summary>
+  Public Function SplitSeconds(ByVal seconds As Integer) As Integer()
+    Return New Integer() {seconds \ 86400, (seconds Mod 86400) \ 3600, (seconds Mod 3600) \ 60, seconds Mod 60}
+  End Function
+
+  Public Function cdl(ByVal seconds As Double) As Integer()
+    Return SplitSeconds(CInt(Math.Floor(seconds)))
+  End Function
+
 End Module

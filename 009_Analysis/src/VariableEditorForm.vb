@@ -19,9 +19,9 @@ Public Class VariableEditorForm
             Dim frm As New DataSeries
             frm.Caption = txtName.Text
             frm.Unit = cboVariable.Text
-            ' Empty or non-numeric default text leaves DefaultValue unset on the new series.
+            ' Empty or non-numeric default text leaves BaseValue unset on the new series.
             If String.IsNullOrEmpty(txtDefaultValue.Text) = False AndAlso IsNumeric(txtDefaultValue.Text) Then
-                frm.DefaultValue = CDbl(txtDefaultValue.Text)
+                frm.BaseValue = CDbl(txtDefaultValue.Text)
             End If
             If igMap.Rows.Count > 0 Then
                 For x As Integer = 0 To igMap.Rows.Count - 1
@@ -54,7 +54,7 @@ Public Class VariableEditorForm
             Catch ex As Exception
             End Try
             txtName.Text = value.Caption
-            txtDefaultValue.Text = CStr(value.DefaultValue)
+            txtDefaultValue.Text = CStr(value.BaseValue)
             txtComments.Text = value.Note
             ' Clearing first makes the grid show only this series, with one row per key.
             igMap.Rows.Clear()

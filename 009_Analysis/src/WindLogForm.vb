@@ -30,8 +30,56 @@ Public Class WindLogForm
 
 #Region "CleanUp Existing Log File"
 
+    ''' <summary>
+    ''' Writes name_wind.ext: the log with the wind of the chosen source added. The log's time and
+    ''' position columns are found by their labels (Date, Time, Lat, Lon).
+    ''' </summary>
     Private Sub btnCleanUp_Click(sender As Object, e As EventArgs) Handles btnCleanUp.Click
+        lblMessage.Text = ""
+        If Not IO.File.Exists(txtFileName.Text) Then
+            PostMessage("No log file: " & txtFileName.Text, True)
+            Return
+        End If
+        Dim runner As New CleanerRunner
+        runner.InputFile = txtFileName.Text
+        runner.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFileName.Text)), IO.Path.GetFileNameWithoutExtension(txtFileName.Text) & "_wind" & IO.Path.GetExtension(txtFileName.Text))
+        Dim labels As List(Of String) = CleanerRunner.ReadLabels(txtFileName.Text)
+        runner.DateLabel = FindLabel(labels, "Date")
+        runner.TimeLabel = FindLabel(labels, "Time")
+        If runner.DateLabel = "" Then runner.DateLabel = runner.TimeLabel : runner.TimeLabel = ""
+        runner.LatLabel = FindLabel(labels, "Lat")
+        runner.LonLabel = FindLabel(labels, "Lon")
+        runner.Wind = ucWindLog.SourceSettings
+        AddHandler runner.ProgressChanged, Sub(p) prbProgressBar.Value = p
+        RaiseEvent CleanUpRequested()
+        Try
+            runner.Run()
+            PostMessage(runner.RowsWritten & " rows written to " & runner.OutputFile, False)
+            is_dirty = False
+        Catch ex As Exception
+            prbProgressBar.Value = 0
+            PostMessage(ex.Message, True)
+        End Try
+    End Sub
 
+    Private Shared Function FindLabel(ByVal labels As List(Of String), ByVal name As String) As String
+        For Each l As String In labels
+            If String.Equals(l, name, StringComparison.OrdinalIgnoreCase) Then Return l
+        Next
+        Return ""
+    End Function
+
+    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
+        lblMessage.Text = text
+        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
+    End Sub
+
+    Private Sub WindLogForm_Load(sender As Object, e As EventArgs)
+        txtFileName.Text = m_fn
+    End Sub
+
+    Private Sub WindLogForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
+        m_EO = False
     End Sub
 
 #End Region
@@ -61,6 +109,12 @@ Public Class WindLogForm
     ''' KeyEventArgs and MouseEventArgs as well.
     ''' </summary>
     Private Sub txtFileName_TextChanged(sender As Object, e As EventArgs) Handles txtFileName.TextChanged, txtFileName.KeyDown, txtFileName.MouseDown
+        is_dirty = True
+        ' The log's labels are offered as the heading variable of the TWA.
+        If e.GetType Is GetType(EventArgs) AndAlso IO.File.Exists(txtFileName.Text) Then
+            ucWindLog.cboHeadingVar.Items.Clear()
+            ucWindLog.cboHeadingVar.Items.AddRange(CleanerRunner.ReadLabels(txtFileName.Text).ToArray)
+        End If
     End Sub
 
 #End Region

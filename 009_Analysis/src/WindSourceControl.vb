@@ -444,4 +444,159 @@ Partial Public Class WindSourceControl
 #End Region
 
 
+#Region "Handlers"
+
+    ''' <summary>Shows the settings panel of the chosen source; the output labels need a source.</summary>
+    Private Sub UpdateSourcePanels()
+        pnlConstant.Visible = rdbSource_Constant.Checked
+        pnlGrib.Visible = rdbSource_Grib.Checked
+        pnlLog.Visible = rdbSource_Log.Checked
+        pnlOutputOptions.Enabled = Not rdbSource_None.Checked
+        chkLog_TimeSeparateField_Apply()
+    End Sub
+
+    Private Sub chkLog_TimeSeparateField_Apply()
+        cboLog_TimeLabel.Enabled = chkLog_TimeSeparateField.Checked
+        txtLog_TimeLabel.Enabled = chkLog_TimeSeparateField.Checked
+        txtLabelTWA.Enabled = chkTWA.Checked
+        cboHeadingVar.Enabled = chkTWA.Checked
+        txtHeadingVar.Enabled = chkTWA.Checked
+    End Sub
+
+    Private Sub PostMessage(ByVal msg As String, ByVal kind As StatusReporter.MessageKind)
+        RaiseEvent MessagePosted(msg, kind)
+    End Sub
+
+    Private Sub rdbSource_CheckedChanged(sender As Object, e As EventArgs)
+        If _isUpdating Then Return
+        UpdateSourcePanels()
+    End Sub
+
+    Private Sub Options_CheckedChanged(sender As Object, e As EventArgs)
+        chkLog_TimeSeparateField_Apply()
+    End Sub
+
+    Private Sub chkTWA_CheckedChanged(sender As Object, e As EventArgs)
+        If chkTWA.Checked AndAlso cboHeadingVar.Text = "" AndAlso cboHeadingVar.Items.Count > 0 Then cboHeadingVar.SelectedIndex = 0
+        txtHeadingVar.Text = cboHeadingVar.Text
+    End Sub
+
+    ''' <summary>360° is north again.</summary>
+    Private Sub numConst_TWD_ValueChanged(sender As Object, e As EventArgs)
+        If numConst_TWD.Value >= 360 Then numConst_TWD.Value = 0
+    End Sub
+
+    ''' <summary>Each label box is kept in its text box, which the settings files store.</summary>
+    Private Sub LogLabels_SelectedIndexChanged(sender As Object, e As EventArgs)
+        txtLog_DateLabel.Text = cboLog_DateLabel.Text
+        txtLog_TimeLabel.Text = cboLog_TimeLabel.Text
+        txtLog_TwsLabel.Text = cboLog_TwsLabel.Text
+        txtLog_TwdLabel.Text = cboLog_TwdLabel.Text
+    End Sub
+
+    Private Sub cboLog_TimestampFormat_SelectedIndexChanged(sender As Object, e As EventArgs)
+        If _routeContext IsNot Nothing Then btnTryReadLog_Click(sender, e)
+    End Sub
+
+    ''' <summary>Offers the wind log's labels in the label boxes, each set to the label its text box holds.</summary>
+    Private Sub btnReadVariablesFromLog_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtLogFile.Text) Then
+            epErrorProvider.SetError(txtLogFile, "No wind log")
+            Return
+        End If
+        epErrorProvider.SetError(txtLogFile, "")
+        _routeContext = New RouteContext
+        _routeContext.InputFile = txtLogFile.Text
+        _routeContext.Labels = CleanerRunner.ReadLabels(txtLogFile.Text)
+        For Each pair In New Object()() {New Object() {cboLog_DateLabel, txtLog_DateLabel}, New Object() {cboLog_TimeLabel, txtLog_TimeLabel}, New Object() {cboLog_TwsLabel, txtLog_TwsLabel}, New Object() {cboLog_TwdLabel, txtLog_TwdLabel}}
+            Dim cbo As ComboBox = CType(pair(0), ComboBox)
+            Dim txt As TextBox = CType(pair(1), TextBox)
+            Dim keep As String = txt.Text
+            cbo.Items.Clear()
+            cbo.Items.AddRange(_routeContext.Labels.ToArray)
+            cbo.SelectedIndex = cbo.Items.IndexOf(keep)
+        Next
+    End Sub
+
+    ''' <summary>Reads the wind log with the settings made and tells how many samples it gives.</summary>
+    Private Sub btnTryReadLog_Click(sender As Object, e As EventArgs)
+        Try
+            Dim runner As New CleanerRunner
+            runner.Wind = Me.SourceSettings
+            If runner.Wind.Kind <> WindSourceSettings.WindSourceKind.Log Then Return
+            Dim count As Integer = runner.LoadWindLog()
+            txtLogInfo.Text = count & " wind samples read"
+            PostMessage(txtLogInfo.Text, msgKind8)
+        Catch ex As Exception
+            txtLogInfo.Text = ex.Message
+            PostMessage(ex.Message, msgKind4)
+        End Try
+    End Sub
+
+    Private Sub btnLoadLog_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return
+        txtLogFile.Text = ofdOpenFile.FileName
+        btnReadVariablesFromLog_Click(sender, e)
+    End Sub
+
+    Private Sub txtLogFile_KeyDown(sender As Object, e As KeyEventArgs)
+        If e.KeyCode = Keys.Enter Then btnReadVariablesFromLog_Click(sender, e)
+    End Sub
+
+    Private Sub txtLogFile_MouseDown(sender As Object, e As MouseEventArgs)
+        If e.Clicks = 2 Then btnLoadLog_Click(sender, e)
+    End Sub
+
+    Private Sub btnTestGribFile_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtGribFile.Text) Then
+            epErrorProvider.SetError(txtGribFile, "No GRIB file")
+            Return
+        End If
+        epErrorProvider.SetError(txtGribFile, "")
+        txtGribInfo.Text = CleanerRunner.GribInfo(txtGribFile.Text)
+        PostMessage(txtGribInfo.Text, msgKind8)
+    End Sub
+
+    Private Sub btnLoadGribFile_Click(sender As Object, e As EventArgs)
+        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return
+        txtGribFile.Text = ofdOpenFile.FileName
+        btnTestGribFile_Click(sender, e)
+    End Sub
+
+    Private Sub txtGribFile_KeyDown(sender As Object, e As KeyEventArgs)
+        If e.KeyCode = Keys.Enter Then btnTestGribFile_Click(sender, e)
+    End Sub
+
+    Private Sub txtGribFile_MouseDown(sender As Object, e As MouseEventArgs)
+        If e.Clicks = 2 Then btnLoadGribFile_Click(sender, e)
+    End Sub
+
+    Private Sub btnGribNullOutOfBounds_Click(sender As Object, e As EventArgs)
+        MessageBox.Show(Me, "Checked: rows outside the GRIB file's time span or area get no wind. Unchecked: they get the wind of the nearest edge.", chkGribNullOutOfBounds.Text)
+    End Sub
+
+    ''' <summary>The time shift is entered in the offset dialog.</summary>
+    Private Sub TimeShift_Click(sender As Object, e As EventArgs)
+        Using dlg As New TimeOffsetDialog
+            dlg.OffsetSeconds = If(sender Is btnGribTimeShift, GribTimeShiftSeconds, LogTimeShiftSeconds)
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+            If sender Is btnGribTimeShift Then GribTimeShiftSeconds = CInt(dlg.OffsetSeconds) Else LogTimeShiftSeconds = CInt(dlg.OffsetSeconds)
+        End Using
+    End Sub
+
+    ''' <summary>The time shift is worked out from two clock readings of one moment.</summary>
+    Private Sub btnLog_TimeShiftHelp_Click(sender As Object, e As EventArgs)
+        Using dlg As New IntervalDialog
+            If dlg.ShowDialog(Me) = DialogResult.OK Then LogTimeShiftSeconds = CInt(dlg.DurationSeconds)
+        End Using
+    End Sub
+
+    Private Sub btnGribTimeShiftHelp_Click(sender As Object, e As EventArgs)
+        Using dlg As New IntervalDialog
+            If dlg.ShowDialog(Me) = DialogResult.OK Then GribTimeShiftSeconds = CInt(dlg.DurationSeconds)
+        End Using
+    End Sub
+
+#End Region
+
 End Class

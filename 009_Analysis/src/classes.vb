@@ -19,6 +19,40 @@ Public Class ExportJob
         Logo = LogoIn
     End Sub
 
+    ''' <summary>
+    ''' Shows the splash (AboutForm) and cleans ImportFilename into ExportFilename on Worker;
+    ''' the splash closes when the job ends.
+    ''' </summary>
+    Public Sub Start()
+        ProcessedFrm = New AboutForm
+        ProcessedFrm.Timer1.Enabled = False
+        If Logo IsNot Nothing Then ProcessedFrm.PictureBox1.Image = Logo
+        AddHandler ProcessedFrm.FormClosed, Sub() FrmIsClosed = True
+        ProcessedFrm.Show()
+        Worker = New System.Threading.Thread(AddressOf Run)
+        Worker.IsBackground = True
+        Worker.Start()
+    End Sub
+
+    Public ErrorMessage As String = ""
+
+    Public Sub Run()
+        Try
+            Dim runner As New CleanerRunner
+            runner.InputFile = ImportFilename
+            runner.OutputFile = ExportFilename
+            runner.Run()
+        Catch ex As Exception
+            ErrorMessage = ex.Message
+        End Try
+        If ProcessedFrm IsNot Nothing AndAlso Not FrmIsClosed Then
+            ProcessedFrm.BeginInvoke(Sub()
+                                         ProcessedFrm.Close()
+                                         If ErrorMessage <> "" Then MessageBox.Show(ErrorMessage)
+                                     End Sub)
+        End If
+    End Sub
+
 
 End Class
 #End Region
