@@ -184,7 +184,7 @@ Public Class ToolTests
             frm.chkXDR_Heel.Checked = True
             frm.btnProcess.PerformClick()
         End Using
-        Assert.Equal(New String() {"$GPZDA,100000.00,01,06,2023,00,00*4E", "$IIXDR,A,5.5,D,HEEL*3B", "$GPZDA,100001.00,01,06,2023,00,00*4F"},
+        Assert.Equal(New String() {"$GPZDA,100000.00,01,06,2023,00,00*63", "$IIXDR,A,5.5,D,HEEL*61", "$GPZDA,100001.00,01,06,2023,00,00*62"},
                      File.ReadAllLines(Path.Combine(dir, "nmea.nmea")))
     End Sub
 
