@@ -109,4 +109,55 @@ Public Class VesselInputForm
         End Get
     End Property
 
+    Private Sub VesselInputForm_Load(sender As Object, e As EventArgs)
+        If cboUnits.SelectedIndex < 0 Then cboUnits.SelectedIndex = 0
+        cboUnits_SelectedIndexChanged(cboUnits, EventArgs.Empty)
+        chkLWL_CheckedChanged(chkLWL, EventArgs.Empty)
+        chkSpin_CheckedChanged(chkSpin, EventArgs.Empty)
+        chkAsym_CheckedChanged(chkAsym, EventArgs.Empty)
+    End Sub
+
+    Private Sub OK_Button_Click(sender As Object, e As EventArgs)
+        ' A length and a sail area are needed before the values can be used.
+        epErrorProvider.Clear()
+        If numLOA.Value <= 0 Then epErrorProvider.SetError(numLOA, "Enter the length overall.") : Exit Sub
+        If MainJibArea <= 0 Then epErrorProvider.SetError(numSA_mn, "Enter the sail areas.") : Exit Sub
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    '* the unit labels follow the unit system: index 1 is feet, pounds and square feet
+    Private Sub cboUnits_SelectedIndexChanged(sender As Object, e As EventArgs)
+        Dim bImperial As Boolean = (cboUnits.SelectedIndex = 1)
+        lblLOAunits.Text = IIf(bImperial, "ft", "m")
+        lblLWLunits.Text = lblLOAunits.Text
+        lblDSPunits.Text = IIf(bImperial, "x 1000 lb", "x 1000 kg")
+        lblSAunits_mn.Text = IIf(bImperial, "ft²", "m²")
+        lblSAunits_jib.Text = lblSAunits_mn.Text
+        lblSAunits_spin.Text = lblSAunits_mn.Text
+        lblSAunits_asym.Text = lblSAunits_mn.Text
+        epErrorProvider.Clear()
+    End Sub
+
+    Private Sub numValues_ValueChanged(sender As Object, e As EventArgs)
+        epErrorProvider.SetError(CType(sender, Control), "")
+    End Sub
+
+    Private Sub chkLWL_CheckedChanged(sender As Object, e As EventArgs)
+        numLWL.Enabled = chkLWL.Checked
+    End Sub
+
+    Private Sub chkSpin_CheckedChanged(sender As Object, e As EventArgs)
+        numSA_spin.Enabled = chkSpin.Checked
+    End Sub
+
+    Private Sub chkAsym_CheckedChanged(sender As Object, e As EventArgs)
+        numSA_asym.Enabled = chkAsym.Checked
+    End Sub
+
 End Class
