@@ -3,7 +3,7 @@ namespace GribCsWrap
   /// <summary>
   /// Brings angles, longitudes and directions (degrees) into their usual ranges.
   /// </summary>
-  internal static class Angles
+  public static class Angles
   {
     /// <summary>An angle in (-180, 180].</summary>
     public static double NormalizeAngle(double angle)

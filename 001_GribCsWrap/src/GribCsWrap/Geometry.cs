@@ -2,7 +2,7 @@ namespace GribCsWrap
 {
   using System;
 
-  internal static class Geometry
+  public static class Geometry
   {
     /// <summary>
     /// Great-circle distance in nautical miles between two points (degrees).

@@ -7,7 +7,7 @@ namespace GribCsWrap
   /// way round). A span of zero (a point on a grid line, or one time slice) gives the first
   /// value. With clamp, x is kept inside [x1, x2] so nothing is extrapolated.
   /// </summary>
-  internal static class Interpolation
+  public static class Interpolation
   {
     private static double Fraction(double x, double x1, double x2, bool clamp)
     {

@@ -5,7 +5,7 @@ namespace GribCsWrap
   /// <summary>
   /// Converts between UTC times and time_t (seconds since 1970-01-01 UTC), the keys of the slices.
   /// </summary>
-  internal static class TimeConverter
+  public static class TimeConverter
   {
     private static readonly DateTime Epoch = new DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc);
 
