@@ -1005,8 +1005,7 @@ ExitSub:
                     matrix_(y, x) = 0
                     If BoundingBox(y, x) Then
                         nTotalNumInSail = nTotalNumInSail + 1
-                        ptsInSail(nTotalNumInSail).x = CDbl(y)
-                        ptsInSail(nTotalNumInSail).y = CDbl(x)
+                        ptsInSail(nTotalNumInSail) = New WebReport.WRPoint With {.x = CDbl(y), .y = CDbl(x)}
                     End If
                 Next
             Next

@@ -41,6 +41,204 @@ Public Class clErrorHandling
         Label = 128
 
         ProgressBar = 512
+
+        ' The names the other parts use. Each one is a flag above or a combination of them.
+
+        ' Shown in the message box of the form (TextBox)
+        Normal = TextBox
+        MSG_STANDARD = TextBox
+        Information = TextBox
+        Info = TextBox
+        Display = TextBox
+        WriteToScreen = TextBox
+        ObsScreen = TextBox
+        ToScreen = TextBox
+        Messages_On_Screen = TextBox
+        Status = TextBox
+        StatusUpdate = TextBox
+        UserStatus = TextBox
+        Message = TextBox
+        Standard = TextBox
+        USER_INFO = TextBox
+        emInfo = TextBox
+        vgInfo2 = TextBox
+        InfoKey = TextBox
+        AddInfo = TextBox
+        FinalAnswer = TextBox
+        EndOneStep = TextBox
+        Milestone = TextBox
+        NewSection = TextBox
+        StartAllSteps = TextBox
+        KeyStep = TextBox
+        EventTaskStarted = TextBox
+        EventSubTaskStart = TextBox
+        Success = TextBox
+        Comment = TextBox
+        Detail = TextBox
+        Data = TextBox
+        Highlight = TextBox
+        Notification = TextBox
+        Notification_ReloadingPerformancePolar = TextBox
+        Notification_LoadingPDF = TextBox
+        Notification_CurrentOnly = TextBox
+        ToUser = TextBox
+        Historical = TextBox
+        Managers = TextBox
+        RunningThreads = TextBox
+        Init = TextBox
+        ParameterExport = TextBox
+        PerformancePolarVersion = TextBox
+        CrossoverPointParam = TextBox
+        NormalNoLog = TextBox
+        Windows = TextBox
+        RichTextBox = TextBox
+        NoHeader = TextBox
+        Low = TextBox
+        LowImportance = TextBox
+        RestrictDups = TextBox
+        Executable = TextBox
+
+        ' Status line (Label, ToolStripLabel)
+        WriteStatusBar = Label
+        StatusStrip = Label
+        Hourglass = Label
+        Thread = Label
+        Progress = Label
+        StatusProgress = Label
+        ThreadProgress = Label
+        ProgBarInfo = Label
+        WorkInProgress = Label
+
+        ' Debug output
+        DebugInfo = Debug
+        Trace = Debug
+        TraceInfo = Debug
+        Verbose = Debug
+        DebugPurpose = Debug
+        Debuging = Debug
+        Debugging = Debug
+        DevInfo = Debug
+        ErreurDev = Debug
+        DebugVerbose = Debug
+        ExhaustivePerfModelInitialization = Debug
+        Technical = Debug
+
+        ' Debug output, logged
+        DebugLog = Debug Or ErrorLog
+
+        ' Debug output, logged and on the status line
+        DebugLogAndStatusBar = Debug Or ErrorLog Or Label
+
+        ' Error log only
+        WriteToErrorLog = ErrorLog
+        WriteToLog = ErrorLog
+        LogFile = ErrorLog
+        LogFileOnly = ErrorLog
+        Log = ErrorLog
+        OnlyLog = ErrorLog
+        ToLog = ErrorLog
+        ViaLogOnly = ErrorLog
+        tmeErrorLogOnly = ErrorLog
+        LOG_ONLY_ERROR = ErrorLog
+
+        ' Warnings and errors: shown in the message box of the form and logged
+        Warning = TextBox Or ErrorLog
+        WarningMessage = TextBox Or ErrorLog
+        mtWarning = TextBox Or ErrorLog
+        USER_WARNING = TextBox Or ErrorLog
+        Gen_Warning = TextBox Or ErrorLog
+        Alert = TextBox Or ErrorLog
+        Attention = TextBox Or ErrorLog
+        Key_TimeOut_Warning = TextBox Or ErrorLog
+        ErrorHandlingWarning = TextBox Or ErrorLog
+        StandardAlert = TextBox Or ErrorLog
+        ErrorWarning = TextBox Or ErrorLog
+        WarningError = TextBox Or ErrorLog
+        WarningsErrors = TextBox Or ErrorLog
+        ErrorsAndWarnings = TextBox Or ErrorLog
+        ErrorsOrWarning = TextBox Or ErrorLog
+        emErrWarn = TextBox Or ErrorLog
+        [Error] = TextBox Or ErrorLog
+        Errors = TextBox Or ErrorLog
+        ErrorMsg = TextBox Or ErrorLog
+        ErrorMessage = TextBox Or ErrorLog
+        VBError = TextBox Or ErrorLog
+        ErrorLevel2 = TextBox Or ErrorLog
+        ErrorLevel3 = TextBox Or ErrorLog
+        tmeError = TextBox Or ErrorLog
+        Error_ = TextBox Or ErrorLog
+        ErrorsOnly = TextBox Or ErrorLog
+        LargeErrorMessage = TextBox Or ErrorLog
+        ErrorException = TextBox Or ErrorLog
+        vgError = TextBox Or ErrorLog
+        vgErrorContinue = TextBox Or ErrorLog
+        emError = TextBox Or ErrorLog
+        UserErr = TextBox Or ErrorLog
+        Failure = TextBox Or ErrorLog
+        FAULT = TextBox Or ErrorLog
+        ErrorState = TextBox Or ErrorLog
+        ErrorStateFlash = TextBox Or ErrorLog
+        ErrorEncountered1 = TextBox Or ErrorLog
+        ErrorEncountered2 = TextBox Or ErrorLog
+        OtherError = TextBox Or ErrorLog
+        Serious = TextBox Or ErrorLog
+        RedX = TextBox Or ErrorLog
+        Input_Error = TextBox Or ErrorLog
+        ExpectedError = TextBox Or ErrorLog
+        msgERR = TextBox Or ErrorLog
+        MSG_ERROR = TextBox Or ErrorLog
+        Key_TimeOut_Error = TextBox Or ErrorLog
+        Key_Param_Error = TextBox Or ErrorLog
+        Key_ComPort_Error = TextBox Or ErrorLog
+        Key_BadData_Error = TextBox Or ErrorLog
+        Read_Error = TextBox Or ErrorLog
+        File_Error = TextBox Or ErrorLog
+        ReportError = TextBox Or ErrorLog
+        Problem = TextBox Or ErrorLog
+        ModelCreationFailed = TextBox Or ErrorLog
+        ErrorCheckSettings = TextBox Or ErrorLog
+        ErrorWarningMustFixe = TextBox Or ErrorLog
+        Exception = TextBox Or ErrorLog
+        ExceptionTrap = TextBox Or ErrorLog
+        ImproperConfigFile = TextBox Or ErrorLog
+        NO_ACTION_FILE_NOTFOUND = TextBox Or ErrorLog
+
+        ' Fatal errors: shown and logged
+        Critical = FatalError Or TextBox Or ErrorLog
+        CriticalError = FatalError Or TextBox Or ErrorLog
+        Crash = FatalError Or TextBox Or ErrorLog
+        Fatal = FatalError Or TextBox Or ErrorLog
+
+        ' Message boxes
+        MessageBox = MsgBxInfo
+        MsgBox = MsgBxInfo
+        Popup = MsgBxInfo
+        PopupMessage = MsgBxInfo
+        ViaBox = MsgBxInfo
+        ViaBoxNoLogNoCancel = MsgBxInfo
+        OKOnly = MsgBxInfo
+        IconInformation = MsgBxInfo
+        MSG_IMPORTANT = MsgBxInfo
+
+        ' Message box, logged
+        ViaBoxAndLogNoCancel = MsgBxInfo Or ErrorLog
+
+        ' Warning boxes
+        MsgBoxWarn = MsgBxWarning
+        Exclamation = MsgBxWarning
+        ExclamationMsg = MsgBxWarning
+        NonLicensedCopy = MsgBxWarning
+
+        ' Error boxes
+        MsgBoxError = MsgBxError
+        ErrorOKOnly = MsgBxError
+        ExclamationError = MsgBxError
+
+        ' Error box and status line
+        ErrMsgBoxAndStatus = MsgBxError Or Label
+
+        ' No output
+        Nothing_ = 0
     End Enum
 
     Public Const LOG As MessageTypeEnum = MessageTypeEnum.ErrorLog
@@ -83,7 +281,7 @@ Public Class clErrorHandling
         End Set
     End Property
 
-    Public Sub Initialize(ByVal ApplicationName As String, ByRef txtTextBox As TextBox, ByRef lblLabel As Label, ByRef pgbPrgB As ProgressBar, ByRef tsLabel As ToolStripLabel, ByRef tsPrgB As ToolStripProgressBar, ByVal AutoShowHide_ As Boolean, ByVal ErrorLogFilePath As String, ByVal Overwrite As Boolean)
+    Public Sub Initialize(ByVal ApplicationName As String, Optional ByRef txtTextBox As TextBox = Nothing, Optional ByRef lblLabel As Label = Nothing, Optional ByRef pgbPrgB As ProgressBar = Nothing, Optional ByRef tsLabel As ToolStripLabel = Nothing, Optional ByRef tsPrgB As ToolStripProgressBar = Nothing, Optional ByVal AutoShowHide_ As Boolean = False, Optional ByVal ErrorLogFilePath As String = "", Optional ByVal Overwrite As Boolean = False)
         mLabel = lblLabel
         mProgressBar = pgbPrgB
         mToolStripLabel = tsLabel

@@ -210,6 +210,10 @@ Public Class clErrorHandlingSimple
         MsgBxError = 64
         Label = 128
         ProgressBar = 512
+        ' The names the other parts use, as flags above.
+        Info = TextBox
+        Warning = TextBox Or ErrorLog
+        Problem = TextBox Or ErrorLog
     End Enum
     ''' <summary>
     ''' These are short aliases for the flags, for brief call sites.
@@ -265,7 +269,7 @@ Public Class clErrorHandlingSimple
     End Property
 
     ' initialize controls
-    Sub Initialize(ByVal ApplicationName As String, ByRef txtTextBox As System.Windows.Forms.TextBox, ByRef lblLabel As System.Windows.Forms.Label, ByRef pgbPrgB As System.Windows.Forms.ProgressBar, ByRef tsLabel As System.Windows.Forms.ToolStripLabel, ByRef tsPrgB As System.Windows.Forms.ToolStripProgressBar, ByVal AutoShowHide_ As Boolean, ByVal ErrorLogFilePath As String, ByVal Overwrite As Boolean)
+    Sub Initialize(ByVal ApplicationName As String, Optional ByRef txtTextBox As System.Windows.Forms.TextBox = Nothing, Optional ByRef lblLabel As System.Windows.Forms.Label = Nothing, Optional ByRef pgbPrgB As System.Windows.Forms.ProgressBar = Nothing, Optional ByRef tsLabel As System.Windows.Forms.ToolStripLabel = Nothing, Optional ByRef tsPrgB As System.Windows.Forms.ToolStripProgressBar = Nothing, Optional ByVal AutoShowHide_ As Boolean = False, Optional ByVal ErrorLogFilePath As String = "", Optional ByVal Overwrite As Boolean = False)
         'Set Progress bar and Label Object.
 
         objLabel = lblLabel

@@ -7,6 +7,20 @@ Public Class clShapeOrLineStyle
         bIsShape = bIsShape_
     End Sub
     Private bIsShape As Boolean = True
+
+    Public Const XmlTagName As String = "style"
+    Private Const xAttributeColour As String = "colour"
+    Private Const xAttributeLineWidth As String = "linewidth"
+    Private Const xAttributeLineStyle As String = "linestyle"
+    Private Const xAttributeShapeOpacity As String = "shapeopacity"
+    Private Const xAttributeLabelColour As String = "labelcolour"
+    Private Const xAttributeLabelFontBold As String = "labelfontbold"
+    Private Const xAttributeLabelFontUnderline As String = "labelfontunderline"
+    Private Const xAttributeLabelFontItalic As String = "labelfontitalic"
+    Private Const xAttributeLabelFontSize As String = "labelfontsize"
+    Public Const c_LabelSolid As String = "Solid"
+    Public Const c_LabelDash As String = "Dash"
+    Public Const c_LabelDot As String = "Dot"
     Public Property Colour As Color = System.Drawing.Color.Yellow
     Public Property LineWidth As Integer = 2
     Public Property LineStyle As String = "Solid"

@@ -5,6 +5,7 @@ Public Class dlgCalculationFormulaTester
 #Region "DECLARATIONS"
     Private dtVars As New DataTable("VARS")
     Private objParser As clMathFunctionParser
+    Private Const cINITIAL_DEFAULT_NUMBER_VALUE As String = "0"
 #End Region
 
 #Region "EXTERNAL ROUTINES"

@@ -16,8 +16,6 @@ Imports System.Drawing
 Partial Public Module modUtilities
     Public Const NULL_ID = 0
 
-    Public Declare Function GetUserName Lib "advapi32.dll" Alias _
-        "GetUserNameA" (ByVal lpBuffer As String, ByRef nSize As Integer) As Integer
 
     Public Const DATE_0 As Date = #12:00:00 AM#
     Public Const DATE_1 As Date = #1/1/2050 11:59:59 PM#

@@ -6,5 +6,9 @@ Namespace JalneRel
         Free
         Constant
         Linear
+
+        ' The names the other parts use for the same kinds.
+        LinExtrapolation = Linear
+        Undetermined = Free
     End Enum
 End Namespace

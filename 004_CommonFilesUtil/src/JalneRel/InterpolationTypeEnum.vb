@@ -7,5 +7,12 @@ Namespace JalneRel
         RadialBasis
         ConstrainedSpline
         Linear
+
+        ' The names the other parts use for the same methods.
+        InterpLinear = Linear
+        LinInterp = Linear
+        eLinear = Linear
+        Quadratic = Spline
+        LaGrade4 = Spline
     End Enum
 End Namespace

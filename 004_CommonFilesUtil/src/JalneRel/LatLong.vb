@@ -6,6 +6,8 @@ Namespace JalneRel
 ''' use the ddmm.mmm form.
 ''' </summary>
 Public Module LatLong
+    ''' <summary>The date part of the local times built from a date and an hour.</summary>
+    Private Const global_time_format As String = "yyyy-MM-dd"
 
     'Latitudes and longities in GPS Coordinates notation are entered in degrees and minutes, not degress and decimal degrees and hence cannot be fed directly into the "Angles.DegToRad" function and similar which assume degrees and fractions of a degree.
     Public Function GPSPosToDeg(ByVal GPSPos As Double) As Double

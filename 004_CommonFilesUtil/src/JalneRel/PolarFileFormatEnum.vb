@@ -9,5 +9,19 @@ Namespace JalneRel
         Adrena
         SailingPerformance
         Invalid
+
+        ' The names the other parts use for the same formats.
+        eDeckmanPolar = Deckman
+        eExpedition = Expedition
+        OCS = Expedition
+        eAdrena = Adrena
+        ePolarManager = SailingPerformance
+        GB3 = SailingPerformance
+        Orc = Csv
+        BandG = Csv
+        Enforcer = Invalid
+        Unknown = Invalid
+        None = Invalid
+        Na = Invalid
     End Enum
 End Namespace

@@ -305,6 +305,7 @@ Public Class clRadialBasisInterp
         Gaussian               '= Exp(-alambda^2*x^2)   Mean (a>0) Ranged(Strong decay)
         Biharmonic3D           '= Sqrt(x^2)             Not Ranged               
         Triharmonic3D          '= [Sqrt(x^2)]^3         Not Ranged (Strong growth)
+        r3_Cubic = Triharmonic3D
     End Enum
 End Class
 End Namespace

@@ -1,7 +1,7 @@
 Imports Newtonsoft.Json
 Imports CommonFilesUtil.JalneRel
 
-Public Module WebReport
+Public NotInheritable Class WebReport
 
 
     'Terminology:
@@ -223,7 +223,7 @@ Public Module WebReport
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Property boats As List(Of BoatData) = New List(Of BoatData)
+        Public Property boats As List(Of WRBoatData) = New List(Of WRBoatData)
 
 
         ''' <summary>
@@ -232,7 +232,7 @@ Public Module WebReport
         ''' <returns></returns>
         ''' <remarks></remarks>
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property marks As List(Of Point) = Nothing
+        Public Property marks As List(Of WRPoint) = Nothing
 
         ''' <summary>
         ''' Lines to draw on the map
@@ -240,7 +240,7 @@ Public Module WebReport
         ''' <returns></returns>
         ''' <remarks></remarks>
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property lines As List(Of Line) = Nothing
+        Public Property lines As List(Of WRLine) = Nothing
 
     End Class
 
@@ -270,7 +270,7 @@ Public Module WebReport
     ''' applies only when a caller sets them to Nothing. An empty perfdata is written as [].
     ''' timestamps, gpslat, gpslon, headingvariable and twdvariable are always written.
     ''' </summary>
-    Public Class BoatData
+    Public Class WRBoatData
 
         ''' <summary>
         ''' Display label on map?
@@ -401,7 +401,7 @@ Public Module WebReport
         ''' <returns></returns>
         ''' <remarks></remarks>
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property annotations As List(Of Label) = Nothing
+        Public Property annotations As List(Of WRPointLabel) = Nothing
     End Class
 
     ''' <summary>
@@ -445,13 +445,13 @@ Public Module WebReport
 
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property label As Label = Nothing
+        Public Property label As WRPointLabel = Nothing
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
         Public Property colour As String = ""
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property pointstyle As PointStyle = Nothing
+        Public Property pointstyle As WRPointStyle = Nothing
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
         Public Property hidden As Boolean? = Nothing
@@ -584,7 +584,7 @@ Public Module WebReport
     ''' size is a Double, so its NullValueHandling never applies and it is always written, as 0 when
     ''' unset. shape is always written. The other members appear only when set.
     ''' </summary>
-    Public Class PointStyle
+    Public Class WRPointStyle
 
         ''' <summary>
         ''' name to display when talking about the style
@@ -869,7 +869,7 @@ Public Module WebReport
         Public Property series As List(Of Series) = Nothing
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property lines As List(Of Line) = Nothing
+        Public Property lines As List(Of WRLine) = Nothing
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
         Public Property shapes As List(Of Shape) = Nothing
@@ -999,7 +999,7 @@ Public Module WebReport
                                             ' The new points carry coordinates only. The name,
                                             ' tag, label, colour, z_colour and style of the
                                             ' original points are not carried over.
-                                            Dim tnew As New List(Of WebReport.Point)
+                                            Dim tnew As New List(Of WebReport.WRPoint)
                                             For n = 0 To maxpts - 1
                                                 ' New points are spaced evenly in index units.
                                                 ' Example: 1000 kept points and maxpts 200 give a
@@ -1009,9 +1009,9 @@ Public Module WebReport
                                                 Dim xnew = xinterp.Eval(a)
                                                 Dim ynew = yinterp.Eval(a)
                                                 If isPolar Then
-                                                    tnew.Add(New Point With {.r = xnew, .theta = ynew})
+                                                    tnew.Add(New WRPoint With {.r = xnew, .theta = ynew})
                                                 Else
-                                                    tnew.Add(New Point With {.x = xnew, .y = ynew})
+                                                    tnew.Add(New WRPoint With {.x = xnew, .y = ynew})
                                                 End If
                                             Next
 
@@ -1214,7 +1214,7 @@ Public Module WebReport
     ''' text is always written. Every other member, including all coordinate fields, is written only
     ''' when set.
     ''' </summary>
-    Public Class Label
+    Public Class WRPointLabel
         ''' <summary>
         ''' name to display when talking about the label
         ''' </summary>
@@ -1368,10 +1368,10 @@ Public Module WebReport
         ''' Copies every property one by one. A property added to Label must be added here too, or
         ''' clones will silently lose it.
         ''' </summary>
-        Public Function Clone() As Label
+        Public Function Clone() As WRPointLabel
             ' Every copied value is a string or a nullable number or Boolean, so the clone shares
             ' no mutable object with the original.
-            Return New Label With {.name = Me.name, .tag = Me.tag, .text = Me.text, .fontsize = Me.fontsize, .bold = Me.bold, .colour = Me.colour,
+            Return New WRPointLabel With {.name = Me.name, .tag = Me.tag, .text = Me.text, .fontsize = Me.fontsize, .bold = Me.bold, .colour = Me.colour,
                                    .bgcolour = Me.bgcolour, .bgopacity = Me.bgopacity, .bordercolour = Me.bordercolour, .borderthickness = Me.borderthickness,
                                    .yaxis = Me.yaxis, .x = Me.x, .y = Me.y, .r = Me.r, .theta = Me.theta, .lat = Me.lat, .lon = Me.lon, .timestamp = Me.timestamp}
         End Function
@@ -1403,7 +1403,7 @@ Public Module WebReport
 
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property label As Label = Nothing
+        Public Property label As WRPointLabel = Nothing
 
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
@@ -1715,7 +1715,7 @@ Public Module WebReport
         ''' </summary>
         Public Property series As New List(Of Series)
 
-        Public Property lines As New List(Of Line)
+        Public Property lines As New List(Of WRLine)
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
         Public Property shapes As List(Of Shape) = Nothing
@@ -1830,7 +1830,7 @@ Public Module WebReport
                                             ' New points carry coordinates only. The name, tag,
                                             ' label, colour and style of the original points are
                                             ' lost.
-                                            Dim tnew As New List(Of WebReport.Point)
+                                            Dim tnew As New List(Of WebReport.WRPoint)
                                             For n = 0 To maxpts - 1
                                                 ' Example: 1000 kept points and a target of 200 give
                                                 ' a step of about 5.03 index units.
@@ -1838,9 +1838,9 @@ Public Module WebReport
                                                 Dim xnew = xinterp.Eval(a)
                                                 Dim ynew = yinterp.Eval(a)
                                                 If isPolar Then
-                                                    tnew.Add(New Point With {.r = xnew, .theta = ynew})
+                                                    tnew.Add(New WRPoint With {.r = xnew, .theta = ynew})
                                                 Else
-                                                    tnew.Add(New Point With {.x = xnew, .y = ynew})
+                                                    tnew.Add(New WRPoint With {.x = xnew, .y = ynew})
                                                 End If
 
                                             Next
@@ -2092,7 +2092,7 @@ Public Module WebReport
     ''' it belongs to. The downsampling code reads r on a line's first point to choose between polar
     ''' and x/y, so a polar line's first point needs r set.
     ''' </summary>
-    Public Class Point
+    Public Class WRPoint
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
         Public Property name As String = Nothing
 
@@ -2160,7 +2160,7 @@ Public Module WebReport
 
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property label As Label
+        Public Property label As WRPointLabel
 
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
@@ -2170,7 +2170,7 @@ Public Module WebReport
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)> Public Property z_colour As Single? = Nothing
 
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property style As PointStyle = Nothing
+        Public Property style As WRPointStyle = Nothing
 
     End Class
 
@@ -2179,7 +2179,7 @@ Public Module WebReport
     ''' Downsampling treats 0 as unset and moves the label to the middle. showLabelOnLine,
     ''' showLabelInLegend, interpolate, colour, pattern, linesize and data are always written.
     ''' </summary>
-    Public Class Line
+    Public Class WRLine
         ''' <summary>
         ''' name to display in combo box etc
         ''' </summary>
@@ -2202,7 +2202,7 @@ Public Module WebReport
         ''' <returns></returns>
         ''' <remarks></remarks>
         <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
-        Public Property label As Label = Nothing
+        Public Property label As WRPointLabel = Nothing
 
         ''' <summary>
         ''' Which point in the data will be labelled when displayed on a 2D chart, could use a length diminsion when we do a 3D chart
@@ -2279,7 +2279,7 @@ Public Module WebReport
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Property data As New List(Of Point)
+        Public Property data As New List(Of WRPoint)
 
 
     End Class
@@ -2545,7 +2545,7 @@ Public Module WebReport
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Property data As New List(Of Point)
+        Public Property data As New List(Of WRPoint)
 
 
         ''' <summary>
@@ -2562,6 +2562,35 @@ Public Module WebReport
         Public Property showLabelInLegend As Boolean = True
     End Class
 
+    ''' <summary>
+    ''' A colour scheme as the reports write it: numeric stops in mapping, or labelled colours in
+    ''' mapping_text (ColourSchemeFromList.ToJson/FromJson).
+    ''' </summary>
+    Public Class JsonColourScheme
+        <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
+        Public Property name As String
+        <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
+        Public Property variable As String
+        <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
+        Public Property filename As String
+        <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
+        Public Property enabled As Boolean?
+        Public Property interpolate As Boolean = True
+        Public Property mapping As New List(Of ColourScaleMapping)
+        <JsonProperty(NullValueHandling:=NullValueHandling.Ignore)>
+        Public Property mapping_text As List(Of ColourScaleMappingText) = Nothing
+    End Class
+
+    Public Class ColourScaleMapping
+        Public Property value As Double
+        Public Property colour As String
+    End Class
+
+    Public Class ColourScaleMappingText
+        Public Property label As String
+        Public Property colour As String
+    End Class
+
 #End Region
 
-End Module
+End Class
