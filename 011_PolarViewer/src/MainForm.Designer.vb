@@ -326,10 +326,6 @@ Partial Class MainForm
         Me.lblNumbers.Name = "lblNumbers"
         Me.lblNumbers.Text = ""
         '
-        'sdmSandDockManager
-        '
-        Me.sdmSandDockManager.OwnerForm = Me
-        '
         'DocumentContainer1
         '
         Me.DocumentContainer1.Controls.Add(Me.tabPolar)

@@ -231,6 +231,7 @@ Partial Public Class MainForm
             tab.Controls.Clear()
         End If
         tab.Text = Title
+        If tab.Parent Is Nothing Then DocumentContainer1.Controls.Add(tab)
 
         Dim doc As New PolarDocument
         Dim split As New SplitContainer
@@ -254,7 +255,6 @@ Partial Public Class MainForm
         _TabPolars.Add(tab, key)
         _ItemsTable.Add(key, doc)
 
-        tab.Open()
         tab.Activate()
         dckPreviousPolar = dckActivePolar
         dckActivePolar = tab
@@ -453,7 +453,7 @@ Partial Public Class MainForm
         End If
 
         If path = "" Then
-            sfdSaveFile.Title = "Save " & format.ToString & " polar"
+            sfdSaveFile.Title = "Save polar"
             sfdSaveFile.Filter = IIf(format = PolarFileFormatEnum.Csv, "CSV files (*.csv)|*.csv", "Polar files (*.pol;*.txt)|*.pol;*.txt") & "|All files (*.*)|*.*"
             sfdSaveFile.FileName = doc.Polar.PolarName
             If Not String.IsNullOrEmpty(sLastPolarDir) Then sfdSaveFile.InitialDirectory = sLastPolarDir
@@ -557,13 +557,13 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub mnuView_DropDownOpening(sender As Object, e As EventArgs)
-        mnuView_Info.Checked = dckInfo.IsOpen
-        mnuView_Options.Checked = dckPersistent.IsOpen
+        mnuView_Info.Checked = dckInfo.DockSituation <> DockSituation.None
+        mnuView_Options.Checked = dckPersistent.DockSituation <> DockSituation.None
         mnuView_Tools.Checked = ssStatusStrip.Visible
     End Sub
 
     Private Sub mnuView_Info_Click(sender As Object, e As EventArgs)
-        If dckInfo.IsOpen Then dckInfo.Close() Else dckInfo.Open()
+        If dckInfo.DockSituation <> DockSituation.None Then dckInfo.Close() Else dckInfo.Show()
     End Sub
 
     Private Sub mnuUndo_Click(sender As Object, e As EventArgs)
@@ -607,7 +607,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub mnuView_Options_Click(sender As Object, e As EventArgs)
-        If dckPersistent.IsOpen Then dckPersistent.Close() Else dckPersistent.Open()
+        If dckPersistent.DockSituation <> DockSituation.None Then dckPersistent.Close() Else dckPersistent.Show()
     End Sub
 
     Private Sub mnuFileSave_Click(sender As Object, e As EventArgs)
