@@ -211,4 +211,35 @@ Public Class ToolTests
         Assert.Equal(New String() {"Date,Time,BSP,TWS", "2023-06-01,12:00:00,6.5,12", "2023-06-01,12:00:01,6.6,", "2023-06-01,12:00:02,7,13"},
                      File.ReadAllLines(merge.OutputFile))
     End Sub
+    <Fact>
+    Public Sub CleanerKeepsRenamesFiltersAndResamplesTheChosenVariables()
+        Dim log As String = WriteLog("gen.csv", "Date,Time,Lat,Lon,BSP,HDG,Sail",
+                                     "2023-06-01,12:00:00,43.50000,7.10000,6.52,228,J2",
+                                     "2023-06-01,12:00:01,43.50002,7.09998,6.55,228,J2",
+                                     "2023-06-01,12:00:02,43.50004,7.09996,6.40,250,J1",
+                                     "2023-06-01,12:00:03,43.50006,7.09994,6.60,229,J1",
+                                     "2023-06-01,12:00:04,43.50008,7.09992,6.61,230,J3")
+        Using frm = Shown(New CleanerForm(New StatusReporter, "", log, dir))
+            ' buttons click only on the tab shown
+            frm.tbcMain.SelectedTab = frm.tabVariables
+            frm.btnAutoConfigure.PerformClick()
+            For Each row As TenTec.Windows.iGridLib.iGRow In frm.igVars.Rows
+                If CStr(row.Cells("Name").Value) = "Lat" OrElse CStr(row.Cells("Name").Value) = "Lon" Then row.Cells("Sel").Value = False
+                If CStr(row.Cells("Name").Value) = "BSP" Then row.Cells("Output").Value = "Boatspeed"
+            Next
+            ' drop the rows whose heading is off the course
+            frm.cboDF_var_0.SelectedItem = "HDG"
+            frm.cboDF_Action_0.SelectedIndex = 1
+            frm.numDF_Min_0.Value = 200
+            frm.numDF_Max_0.Value = 240
+            frm.numOutputFreq_s.Value = 2
+            Dim row2 = frm.igCalcVars.Rows.Add
+            row2.Cells("Name").Value = "BSP2" : row2.Cells("Type").Value = "Number" : row2.Cells("Decimals").Value = "1" : row2.Cells("Formula").Value = "[BSP] * 2"
+            frm.tbcMain.SelectedTab = frm.tabRunCleaner
+            frm.btnDoClean.PerformClick()
+            Assert.Contains("Rows written: 3", frm.txtStats.Text)
+        End Using
+        Assert.Equal(New String() {"Date,Time,Boatspeed,HDG,Sail,BSP2", "2023-06-01,12:00:00,6.52,228,J2,13.0", "2023-06-01,12:00:03,6.60,229,J1,13.2", "2023-06-01,12:00:04,6.61,230,J3,13.2"},
+                     File.ReadAllLines(Path.Combine(dir, "gen_clean.csv")))
+    End Sub
 End Class
