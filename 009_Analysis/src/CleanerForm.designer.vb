@@ -1292,9 +1292,7 @@ Partial Class CleanerForm
         Me.Label2.Size = New System.Drawing.Size(110, 20)
         Me.spltFile.Panel1.Controls.Add(Me.Label2)
         Me.txtDir.Location = New System.Drawing.Point(8, 40)
-        Me.txtDir.Size = New System.Drawing.Size(400, 80)
-        Me.txtDir.Multiline = True
-        Me.txtDir.ScrollBars = ScrollBars.Vertical
+        Me.txtDir.Size = New System.Drawing.Size(400, 22)
         Me.spltFile.Panel1.Controls.Add(Me.txtDir)
         Me.Label44.Location = New System.Drawing.Point(414, 40)
         Me.Label44.Size = New System.Drawing.Size(110, 20)
@@ -1899,7 +1897,7 @@ Partial Class CleanerForm
         Me.tabCalc_CalcVars.Controls.Add(Me.igCalcVars_TextToNum)
         Me.tbcCalc.TabPages.Add(Me.tabCalc_CalcVars)
         Me.ucWindLog.Location = New System.Drawing.Point(8, 8)
-        Me.ucWindLog.Size = New System.Drawing.Size(760, 560)
+        Me.ucWindLog.Size = New System.Drawing.Size(776, 420)
         Me.pnlCalc_Wind_Settings.Controls.Add(Me.ucWindLog)
         Me.pnlCalc_Wind_Settings.Location = New System.Drawing.Point(8, 8)
         Me.pnlCalc_Wind_Settings.Size = New System.Drawing.Size(774, 578)

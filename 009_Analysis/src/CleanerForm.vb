@@ -1115,6 +1115,7 @@ Partial Public Class CleanerForm
         Next
         gcrRunner.Wind = ucWindLog.SourceSettings
         gcrRunner.IntervalSeconds = OutputIntervalSeconds
+        If chkInterpolateData.Checked Then gcrRunner.InterpolateSeconds = CDbl(numInterpolateDataSeconds.Value)
         If cboO_DateTimeFormat.SelectedIndex > 0 OrElse ShiftOutputTimeBy_s <> 0 Then
             gcrRunner.OutputTimeFormat = cboO_DateTimeFormat.Text
             gcrRunner.OutputTimeSeparate = rdbO_DateTimeSeparate.Checked

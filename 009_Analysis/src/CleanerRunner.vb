@@ -2,10 +2,11 @@ Imports System.Globalization
 
 ''' <summary>
 ''' Cleans a delimited text log: a label line, then value lines. Keeps the chosen columns (under
-''' new labels where mapped), drops rows outside the filters or under a minimum speed, keeps one
-''' row per output interval and adds wind from a WindSourceSettings. An empty log, one without
-''' value lines, or a value line whose cell count differs from the labels' is refused with an
-''' InvalidDataException, and no file is written.
+''' new labels where mapped), trims a slow start and end, drops rows outside the filters or under
+''' a minimum speed, keeps one row per output interval, adds text → number and calculated
+''' variables and the wind of a WindSourceSettings, and writes the time and position as asked. An
+''' empty log, one without value lines, or a value line whose cell count differs from the labels'
+''' is refused with an InvalidDataException, and no file is written.
 ''' </summary>
 Partial Public Class CleanerRunner
     Public Class Filter
@@ -47,6 +48,8 @@ Partial Public Class CleanerRunner
     Public Renames As New Dictionary(Of String, String)
     ''' <summary>Seconds between output rows; 0 keeps every row.</summary>
     Public IntervalSeconds As Double = 0
+    ''' <summary>Gaps up to this many seconds are filled by interpolation; 0 fills none.</summary>
+    Public InterpolateSeconds As Double = 0
     Public SpeedLabel As String = ""
     Public MinSpeed As Double = 0
     ''' <summary>Rows at the start and the end with TrimSpeedLabel under TrimSpeed are left out.</summary>
@@ -243,6 +246,8 @@ Partial Public Class CleanerRunner
             kept.Add(r)
         Next
 
+        If InterpolateSeconds > 0 AndAlso IntervalSeconds > 0 Then kept = Interpolate(kept, labels, iDate, iTime)
+
         ' output columns: the kept ones, the time and position ones rewritten where asked
         Dim keep As List(Of String) = If(SelectedLabels, labels)
         Dim writeTime As Boolean = Known(OutputTimeFormat) OrElse ShiftSeconds <> 0
@@ -361,6 +366,44 @@ Partial Public Class CleanerRunner
         End Using
         RaiseEvent ProgressChanged(100)
     End Sub
+
+    ''' <summary>
+    ''' Fills a gap between two output rows of at most InterpolateSeconds with a row per interval:
+    ''' numbers linear between the two rows, text as in the first, the time written in the input's
+    ''' formats.
+    ''' </summary>
+    Private Function Interpolate(ByVal kept As List(Of Row), ByVal labels As List(Of String), ByVal iDate As Integer, ByVal iTime As Integer) As List(Of Row)
+        Dim result As New List(Of Row)
+        For n As Integer = 0 To kept.Count - 1
+            result.Add(kept(n))
+            If n = kept.Count - 1 Then Exit For
+            Dim a As Row = kept(n), b As Row = kept(n + 1)
+            If a.Time = Date.MinValue OrElse b.Time = Date.MinValue Then Continue For
+            Dim gap As Double = (b.Time - a.Time).TotalSeconds
+            If gap <= IntervalSeconds OrElse gap > InterpolateSeconds Then Continue For
+            Dim k As Integer = 1
+            Do While k * IntervalSeconds < gap - 0.0005
+                Dim f As Double = k * IntervalSeconds / gap
+                Dim r As New Row With {.Time = a.Time.AddSeconds(k * IntervalSeconds), .Cells = CType(a.Cells.Clone, String()),
+                                       .Lat = a.Lat + f * (b.Lat - a.Lat), .Lon = a.Lon + f * (b.Lon - a.Lon)}
+                For c As Integer = 0 To labels.Count - 1
+                    Dim va, vb As Double
+                    If c <> iDate AndAlso c <> iTime AndAlso ToNumber(a.Cells(c), va) AndAlso ToNumber(b.Cells(c), vb) Then r.Cells(c) = (va + f * (vb - va)).ToString(CultureInfo.InvariantCulture)
+                Next
+                If SecondsSince <> Date.MinValue Then
+                    r.Cells(iDate) = (r.Time - SecondsSince).TotalSeconds.ToString(CultureInfo.InvariantCulture)
+                ElseIf iTime >= 0 Then
+                    r.Cells(iDate) = r.Time.ToString(If(Known(DateFormat), DateFormat, "yyyy-MM-dd"), CultureInfo.InvariantCulture)
+                    r.Cells(iTime) = r.Time.ToString(If(Known(TimeFormat), TimeFormat, "HH:mm:ss.fff"), CultureInfo.InvariantCulture)
+                Else
+                    r.Cells(iDate) = r.Time.ToString(If(Known(DateFormat), DateFormat, "yyyy-MM-dd HH:mm:ss.fff"), CultureInfo.InvariantCulture)
+                End If
+                result.Add(r)
+                k += 1
+            Loop
+        Next
+        Return result
+    End Function
 
     Private Shared ReadOnly calculator As New DataTable
 

@@ -86,17 +86,17 @@ Partial Class ConcatForm
         Me.HelpToolStripMenuItem.DropDownItems.Add(Me.mnuReadMe)
         Me.txtMessage.Name = "txtMessage"
         Me.btnConcat_MoveUp.Name = "btnConcat_MoveUp"
-        Me.btnConcat_MoveUp.Text = "Concat Move Up"
+        Me.btnConcat_MoveUp.Text = "Move Up"
         Me.btnConcat_MoveDown.Name = "btnConcat_MoveDown"
-        Me.btnConcat_MoveDown.Text = "Concat Move Down"
+        Me.btnConcat_MoveDown.Text = "Move Down"
         Me.lsvConcat.Name = "lsvConcat"
         Me.txtConcat_Files.Name = "txtConcat_Files"
         Me.btnConcat.Name = "btnConcat"
         Me.btnConcat.Text = "Concat"
         Me.btnConcat_ClearAll.Name = "btnConcat_ClearAll"
-        Me.btnConcat_ClearAll.Text = "Concat Clear All"
+        Me.btnConcat_ClearAll.Text = "Clear All"
         Me.btnConcat_ClearSelected.Name = "btnConcat_ClearSelected"
-        Me.btnConcat_ClearSelected.Text = "Concat Clear Selected"
+        Me.btnConcat_ClearSelected.Text = "Clear Selected"
         Me.btnConcat_AddFiles.Name = "btnConcat_AddFiles"
         Me.btnConcat_AddFiles.Text = "Add Files..."
         Me.lblMessage.Name = "lblMessage"
@@ -151,9 +151,7 @@ Partial Class ConcatForm
         Me.lsvConcat.Size = New System.Drawing.Size(400, 150)
         Me.gpInput.Controls.Add(Me.lsvConcat)
         Me.txtConcat_Files.Location = New System.Drawing.Point(8, 196)
-        Me.txtConcat_Files.Size = New System.Drawing.Size(400, 80)
-        Me.txtConcat_Files.Multiline = True
-        Me.txtConcat_Files.ScrollBars = ScrollBars.Vertical
+        Me.txtConcat_Files.Size = New System.Drawing.Size(400, 22)
         Me.gpInput.Controls.Add(Me.txtConcat_Files)
         Me.chkConcat_LineSkip.Location = New System.Drawing.Point(414, 196)
         Me.chkConcat_LineSkip.Size = New System.Drawing.Size(180, 22)

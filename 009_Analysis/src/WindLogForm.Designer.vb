@@ -73,10 +73,10 @@ Partial Class WindLogForm
         Me.pnlTop.Size = New System.Drawing.Size(446, 44)
         Me.Controls.Add(Me.pnlTop)
         Me.ucWindLog.Location = New System.Drawing.Point(8, 8)
-        Me.ucWindLog.Size = New System.Drawing.Size(760, 560)
+        Me.ucWindLog.Size = New System.Drawing.Size(776, 420)
         Me.pnlWind.Controls.Add(Me.ucWindLog)
         Me.pnlWind.Location = New System.Drawing.Point(8, 58)
-        Me.pnlWind.Size = New System.Drawing.Size(774, 578)
+        Me.pnlWind.Size = New System.Drawing.Size(790, 436)
         Me.Controls.Add(Me.pnlWind)
         Me.btnCleanUp.Location = New System.Drawing.Point(8, 8)
         Me.btnCleanUp.Size = New System.Drawing.Size(110, 26)
@@ -87,10 +87,10 @@ Partial Class WindLogForm
         Me.lblMessage.Location = New System.Drawing.Point(430, 8)
         Me.lblMessage.Size = New System.Drawing.Size(110, 20)
         Me.Panel1.Controls.Add(Me.lblMessage)
-        Me.Panel1.Location = New System.Drawing.Point(8, 642)
+        Me.Panel1.Location = New System.Drawing.Point(8, 500)
         Me.Panel1.Size = New System.Drawing.Size(546, 44)
         Me.Controls.Add(Me.Panel1)
-        Me.ClientSize = New System.Drawing.Size(788, 696)
+        Me.ClientSize = New System.Drawing.Size(806, 552)
         Me.AutoScroll = True
         Me.Text = "Log Clean Up"
         Me.Name = "WindLogForm"

@@ -290,10 +290,10 @@ Partial Class WindSourceControl
         Me.rdbSource_Log.Text = "Log"
         Me.rdbSource_Log.AutoSize = True
         Me.rdbSource_None.Name = "rdbSource_None"
-        Me.rdbSource_None.Text = "Source None"
+        Me.rdbSource_None.Text = "None"
         Me.rdbSource_None.AutoSize = True
         Me.rdbSource_Constant.Name = "rdbSource_Constant"
-        Me.rdbSource_Constant.Text = "Source Constant"
+        Me.rdbSource_Constant.Text = "Constant"
         Me.rdbSource_Constant.AutoSize = True
         Me.rdbSource_Grib.Name = "rdbSource_Grib"
         Me.rdbSource_Grib.Text = "GRIB"
@@ -394,7 +394,7 @@ Partial Class WindSourceControl
         Me.txtGribInfo.Multiline = True
         Me.txtGribInfo.ScrollBars = ScrollBars.Vertical
         Me.pnlGrib.Controls.Add(Me.txtGribInfo)
-        Me.pnlGrib.Location = New System.Drawing.Point(8, 54)
+        Me.pnlGrib.Location = New System.Drawing.Point(8, 8)
         Me.pnlGrib.Size = New System.Drawing.Size(720, 190)
         Me.pnlSettings.Controls.Add(Me.pnlGrib)
         Me.Label90.Location = New System.Drawing.Point(8, 8)
@@ -474,11 +474,11 @@ Partial Class WindSourceControl
         Me.txtLogInfo.Multiline = True
         Me.txtLogInfo.ScrollBars = ScrollBars.Vertical
         Me.pnlLog.Controls.Add(Me.txtLogInfo)
-        Me.pnlLog.Location = New System.Drawing.Point(8, 250)
+        Me.pnlLog.Location = New System.Drawing.Point(8, 8)
         Me.pnlLog.Size = New System.Drawing.Size(748, 214)
         Me.pnlSettings.Controls.Add(Me.pnlLog)
         Me.pnlSettings.Location = New System.Drawing.Point(8, 82)
-        Me.pnlSettings.Size = New System.Drawing.Size(762, 474)
+        Me.pnlSettings.Size = New System.Drawing.Size(762, 230)
         Me.Controls.Add(Me.pnlSettings)
         Me.Label92.Location = New System.Drawing.Point(8, 8)
         Me.Label92.Size = New System.Drawing.Size(110, 20)
@@ -516,7 +516,7 @@ Partial Class WindSourceControl
         Me.Label101.Location = New System.Drawing.Point(396, 64)
         Me.Label101.Size = New System.Drawing.Size(110, 20)
         Me.pnlOutputOptions.Controls.Add(Me.Label101)
-        Me.pnlOutputOptions.Location = New System.Drawing.Point(8, 562)
+        Me.pnlOutputOptions.Location = New System.Drawing.Point(8, 318)
         Me.pnlOutputOptions.Size = New System.Drawing.Size(652, 96)
         Me.Controls.Add(Me.pnlOutputOptions)
         Me.rdbSource_None.Checked = True
@@ -535,7 +535,7 @@ Partial Class WindSourceControl
         Me.pnlGrib.Visible = False
         Me.pnlLog.Visible = False
         Me.pnlConstant.Visible = False
-        Me.Size = New System.Drawing.Size(776, 668)
+        Me.Size = New System.Drawing.Size(776, 420)
         Me.Name = "WindSourceControl"
         Me.ResumeLayout(False)
         Me.PerformLayout()

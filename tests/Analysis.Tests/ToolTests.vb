@@ -242,4 +242,22 @@ Public Class ToolTests
         Assert.Equal(New String() {"Date,Time,Boatspeed,HDG,Sail,BSP2", "2023-06-01,12:00:00,6.52,228,J2,13.0", "2023-06-01,12:00:03,6.60,229,J1,13.2", "2023-06-01,12:00:04,6.61,230,J3,13.2"},
                      File.ReadAllLines(Path.Combine(dir, "gen_clean.csv")))
     End Sub
+    <Fact>
+    Public Sub CleanerTrimsTheSlowStartFillsShortGapsAndMapsText()
+        Dim log As String = WriteLog("gaps.csv", "Date,Time,BSP,Sail",
+                                     "2023-06-01,12:00:00,0.2,J2",
+                                     "2023-06-01,12:00:01,6.0,J2",
+                                     "2023-06-01,12:00:03,7.0,J1",
+                                     "2023-06-01,12:00:10,8.0,J1",
+                                     "2023-06-01,12:00:11,0.3,J1")
+        Dim sail As New DataSeries With {.Caption = "SailNo", .Unit = "Sail", .BaseValue = -1}
+        sail.Values("J1") = 1
+        Dim runner As New CleanerRunner With {.InputFile = log, .OutputFile = Path.Combine(dir, "gaps_out.csv"), .DateLabel = "Date", .TimeLabel = "Time",
+            .IntervalSeconds = 1, .InterpolateSeconds = 3, .TrimSpeedLabel = "BSP", .TrimSpeed = 1}
+        runner.TextToNumber.Add(sail)
+        runner.Run()
+        ' the 2 s gap gets a row, the 7 s one none; the slow first and last rows go
+        Assert.Equal(New String() {"Date,Time,BSP,Sail,SailNo", "2023-06-01,12:00:01,6.0,J2,-1.0", "2023-06-01,12:00:02.000,6.5,J2,-1.0",
+                                   "2023-06-01,12:00:03,7.0,J1,1.0", "2023-06-01,12:00:10,8.0,J1,1.0"}, File.ReadAllLines(runner.OutputFile))
+    End Sub
 End Class
