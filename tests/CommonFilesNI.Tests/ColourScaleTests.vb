@@ -2,6 +2,10 @@ Imports CommonFilesNI
 Imports NationalInstruments.UI
 
 Public Class ColourScaleTests
+    Public Sub New()
+        XDisplay.Ready()
+    End Sub
+
     Private Shared Function Scale(min As Double, max As Double, low As Color, high As Color, interpolate As Boolean,
                                   ParamArray map() As Object) As clNICustomColourScale
         Dim cs As New clNICustomColourScale With {.Name = "Depth", .VariableName = "TWS|BSP", .Enabled = True}
@@ -84,6 +88,27 @@ Public Class ColourScaleTests
         Assert.Equal(New Double() {10, 20}, back.ColorMap.Select(Function(e) e.Value).ToArray)
         Assert.Equal(cs.GetColor(15).ToArgb, back.GetColor(15).ToArgb)
         Assert.Equal("Depth", back.Name)
+    End Sub
+
+    <Fact>
+    Public Sub NewSchemeWithAPlainNameIsAccepted()
+        Using dlg As New dlgEditColourScale
+            dlg.Initialize(Scale(0, 1, Color.Black, Color.White, True), Nothing, "", Nothing, Nothing, True, "", "")
+            dlg.Show()
+            AllControls(dlg).OfType(Of TextBox).First(Function(t) Not t.ReadOnly).Text = "Wind speed"
+            ' A refusal shows a message box: close it, so the test fails instead of waiting.
+            Dim closer As New Timer With {.Interval = 300}
+            AddHandler closer.Tick, Sub()
+                                        For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot dlg).ToList
+                                            f.Close()
+                                        Next
+                                    End Sub
+            closer.Start()
+            AllControls(dlg).OfType(Of Button).Single(Function(b) b.Text = "OK").PerformClick()
+            closer.Stop()
+            Assert.Equal(DialogResult.OK, dlg.DialogResult)
+            Assert.Equal("Wind speed", dlg.GetColourScheme.Name)
+        End Using
     End Sub
 
     <Fact>

@@ -23,10 +23,12 @@ Friend Class DraggableGraph
 End Class
 
 Public Class CursorTests
-    Private ReadOnly graph As New DraggableGraph With {.Size = New Size(450, 330)}
+    Private ReadOnly graph As DraggableGraph
     Private ReadOnly cursor As New clCustomCursor With {.SnapMode = CursorSnapMode.Floating}
 
     Public Sub New()
+        XDisplay.Ready()
+        graph = New DraggableGraph With {.Size = New Size(450, 330)}
         graph.XAxes(0).Range = New Range(0, 40)
         graph.YAxes(0).Range = New Range(0, 20)
         graph.Cursors.Add(cursor)
@@ -117,6 +119,10 @@ Public Class CursorTests
 End Class
 
 Public Class ScatterGraphDisplayTests
+    Public Sub New()
+        XDisplay.Ready()
+    End Sub
+
     <Fact>
     Public Sub FormWithAGraphShowsItsPlotAndCursor()
         Using f As New Form With {.ClientSize = New Size(400, 300)}

@@ -88,7 +88,7 @@ Public Class dlgEditColourScale
         If IsNothing(sTestString) OrElse sTestString.Length = 0 Then Return False
 
         For i = 1 To sTestString.Length
-            If sProhibitedChars.Contains(Mid(sTestString, i, 1)) = False Then Return True
+            If sProhibitedChars.Contains(Mid(sTestString, i, 1)) Then Return True
         Next
         Return False
     End Function
@@ -99,7 +99,7 @@ Public Class dlgEditColourScale
         If IsNothing(sTestString) OrElse sTestString.Length = 0 Then Return ""
         For i = 1 To sTestString.Length
             sChar = Mid(sTestString, i, 1)
-            If sProhibitedChars.Contains(sChar) = False Then
+            If sProhibitedChars.Contains(sChar) Then
                 If sChar = vbTab Then
                     sChar = "TAB"
                 ElseIf sChar = vbCr Then
