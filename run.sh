@@ -16,7 +16,7 @@ esac
 exe="$(dirname "$proj")/bin/Debug/$name.exe"
 [ -f "$exe" ] || dotnet build "$proj" -nologo -v q >&2 || exit 1
 if [ -z "${DISPLAY:-}" ] && [ "$name" != SplitVideo ]; then
-  Xvfb :98 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  Xvfb :98 -noreset -screen 0 1280x1024x24 >/dev/null 2>&1 &
   trap 'kill $! 2>/dev/null' EXIT
   export DISPLAY=:98
   sleep 1
