@@ -14,8 +14,9 @@ namespace Tortedex.GribCS
     class Jpeg2000Decoder
     {
         /// <summary>
-        /// This class holds the external definitions to the C-language
-        /// JPEG 2000 decoder.  
+        /// The C-language decoder (jpcdecoder.dll, a Windows DLL that is not here) is handed on to
+        /// the managed OpenJPEG port of the PdfPig.Filters.Jpx.OpenJpeg package, behind the same
+        /// entry point.
         /// </summary>
         public class JpcDecoder
         {
@@ -24,10 +25,24 @@ namespace Tortedex.GribCS
             /// </summary>
             /// <param name="injpc">The jpeg bitstream</param>
             /// <param name="bufsize">The size of the bitstream</param>
-            /// <param name="outfld">Returning int array of the decoded values</param>
+            /// <param name="outfld">Returning int array of the decoded values: the decoder puts
+            /// them in a buffer of its own, which replaces the one passed in</param>
             /// <returns>An error of 0 means no errors</returns>
-            [DllImport("jpcdecoder.dll", EntryPoint = "dec_jpeg2000")]
-            public static extern int dec_jpeg2000(byte[] injpc, int bufsize, ref IntPtr outfld);
+            public static int dec_jpeg2000(byte[] injpc, int bufsize, ref IntPtr outfld)
+            {
+                OpenJpeg.CompressionInfo codec = new OpenJpeg.CompressionInfo(true, OpenJpeg.CodecFormat.Jpeg2K);
+                OpenJpeg.JPXImage image;
+                if (!codec.SetupDecoder(codec.OpenCIO(new System.IO.MemoryStream(injpc, 0, bufsize), true), new OpenJpeg.DecompressionParameters())
+                    || !codec.ReadHeader(out image) || !codec.Decode(image))
+                    return -3;
+                codec.EndDecompress();
+                int[] samples = image.Components[0].Data;
+                IntPtr buffer = Marshal.AllocCoTaskMem(checked(Marshal.SizeOf(typeof(int)) * samples.Length));
+                Marshal.Copy(samples, 0, buffer, samples.Length);
+                Marshal.FreeCoTaskMem(outfld);
+                outfld = buffer;
+                return 0;
+            }
         }
 
 

@@ -65,6 +65,14 @@ namespace TortedexGribCS.Tests
             Assert.Equal(new float[20], grib.GetRecord(3).getValues());
         }
 
+        [Fact]
+        public void Jpeg2000FieldDecodes()
+        {
+            float[] values = Open("jpeg.grb2").GetRecord(0).getValues();
+
+            Assert.Equal(Enumerable.Range(1, 20).Select(x => (float)x), values);
+        }
+
         [Theory]
         [InlineData("bitmap.grb2")]
         [InlineData("bitmap.grb")]
