@@ -8,9 +8,9 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
 
 #Region "Members"
 
-    ' FL_CHAR goes around each condition the dialog adds, so AND and OR typed next to it stay
-    ' separate words. The other marks are the unit signs a typed value may carry.
-    Private Const FL_CHAR As String = " "
+    ' FL_CHAR goes around each condition the dialog adds; clBoolFunctionParser drops every "/"
+    ' when the formula is set. The other marks are the unit signs a typed value may carry.
+    Private Const FL_CHAR As String = "/"
     Private Const FT_CHAR As String = "'"
     Private Const HR_CHAR As String = "h"
     Private Const D_CHAR As String = "°"

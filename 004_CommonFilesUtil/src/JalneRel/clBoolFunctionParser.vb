@@ -4,6 +4,10 @@ Namespace JalneRel
 
     ''' <summary>Parser em linguagem alegre de funçoes booleanas</summary>
     Public Class clBoolFunctionParser
+        ' The characters of one comparison once its names are replaced by numbers ("12.5>10"), and
+        ' of a chain of results joined by AND ("&") and OR ("|").
+        Private Const COMPARISON_CHARS As String = "0123456789.-<>="
+        Private Const LOGICAL_CHARS As String = "()10|&"
 
         ' Dictionary to store 'variable name / double value' data.
         Private memValues As New Dictionary(Of String, Double)
@@ -76,6 +80,8 @@ Namespace JalneRel
 
                 ' Example: "(A>2)&B" becomes "/A/2//B", which splits into "", "A", "2", "", "B".
                 ' The empty pieces and the number are skipped, which leaves A and B.
+                tempFormula = tempFormula.Replace("<=", "/")
+                tempFormula = tempFormula.Replace(">=", "/")
                 tempFormula = tempFormula.Replace(">", "/")
                 tempFormula = tempFormula.Replace("<", "/")
                 tempFormula = tempFormula.Replace("==", "/")
@@ -85,8 +91,6 @@ Namespace JalneRel
                 tempFormula = tempFormula.Replace("&", "/")
                 tempFormula = tempFormula.Replace("1", "/")
                 tempFormula = tempFormula.Replace("0", "/")
-                tempFormula = tempFormula.Replace("<=", "/")
-                tempFormula = tempFormula.Replace(">=", "/")
                 tempFormula = tempFormula.Replace("(", "/")
                 tempFormula = tempFormula.Replace(")", "/")
 
@@ -322,7 +326,7 @@ Namespace JalneRel
                 Return ""
             End If
 
-            If isBalancedSequence(auxFormula, "!()and or xor") Then
+            If isBalancedSequence(auxFormula, COMPARISON_CHARS) Then
                 If CheckLogicalSequence(auxFormula) Then
                     Return ""
                 Else
@@ -332,13 +336,13 @@ Namespace JalneRel
 
             ' Tests for balanced logical expression            
             If auxFormula.Contains("(") = False Then
-                If areCharsContained(auxFormula, "()") And areCharsContained(auxFormula, "!()and or xor") Then
+                If areCharsContained(auxFormula, "|&") And areCharsContained(auxFormula, "<>=") Then
                     Return "Invalid logical expression"
                 End If
             End If
 
             ' Verifica itens dentro de parenteses
-            If isBalancedSequence(auxFormula, "()!and NOt or xor") Then
+            If isBalancedSequence(auxFormula, LOGICAL_CHARS) Then
                 If isValid(auxFormula) Then
                     Return ""
                 Else
@@ -389,16 +393,6 @@ Namespace JalneRel
                 If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
                     Return True
                 End If
-            ElseIf text.Contains(">") Then
-                retValues = Split(text, ">")
-                If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
-                    Return True
-                End If
-            ElseIf text.Contains("<") Then
-                retValues = Split(text, "<")
-                If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
-                    Return True
-                End If
             ElseIf text.Contains(">=") Then
                 retValues = Split(text, ">=")
                 If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
@@ -406,6 +400,16 @@ Namespace JalneRel
                 End If
             ElseIf text.Contains("<=") Then
                 retValues = Split(text, "<=")
+                If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
+                    Return True
+                End If
+            ElseIf text.Contains(">") Then
+                retValues = Split(text, ">")
+                If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
+                    Return True
+                End If
+            ElseIf text.Contains("<") Then
+                retValues = Split(text, "<")
                 If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
                     Return True
                 End If
@@ -565,24 +569,6 @@ Namespace JalneRel
                         Return CDbl(retValues(0)) = CDbl(retValues(1))
 
                     End If
-                ElseIf text.Contains(">") Then
-
-                    Dim retValues() As String = Split(text, ">")
-                    If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) Then
-                        If modUtilities.IsNumeric(retValues(1)) Then
-
-                            Return CDbl(retValues(0)) > CDbl(retValues(1))
-
-                        End If
-                    End If
-                ElseIf text.Contains("<") Then
-
-                    Dim retValues() As String = Split(text, "<")
-                    If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
-
-                        Return CDbl(retValues(0)) < CDbl(retValues(1))
-
-                    End If
                 ElseIf text.Contains(">=") Then
 
                     Dim retValues() As String = Split(text, ">=")
@@ -604,6 +590,24 @@ Namespace JalneRel
                         End If
                     End If
 
+                ElseIf text.Contains(">") Then
+
+                    Dim retValues() As String = Split(text, ">")
+                    If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) Then
+                        If modUtilities.IsNumeric(retValues(1)) Then
+
+                            Return CDbl(retValues(0)) > CDbl(retValues(1))
+
+                        End If
+                    End If
+                ElseIf text.Contains("<") Then
+
+                    Dim retValues() As String = Split(text, "<")
+                    If retValues.Length = 2 AndAlso modUtilities.IsNumeric(retValues(0)) AndAlso modUtilities.IsNumeric(retValues(1)) Then
+
+                        Return CDbl(retValues(0)) < CDbl(retValues(1))
+
+                    End If
                 End If
 
                 ' Reached when no branch returned a value; the Catch turns it into err and False.
@@ -684,13 +688,13 @@ Namespace JalneRel
                     Case "0" : Return False
                 End Select
 
-                If isBalancedSequence(text, "()!and NOt or xor") Then
+                If isBalancedSequence(text, LOGICAL_CHARS) Then
 
                     Return LogicalEval(text, err)
 
                 End If
 
-                If isBalancedSequence(text, "!ornoandxor") Then
+                If isBalancedSequence(text, COMPARISON_CHARS) Then
 
                     retValue = BoolEval(text, err)
                     If err <> "" Then Throw New Exception("invalid logical expression")
