@@ -141,7 +141,7 @@ namespace Tortedex.GribCS
             get
             {
                 // Edition 1 resolution is cast down to float, so it can lose precision.
-                return (_grib2Input != null) ? _grib2Input.GetRecord(0).GDS.Dx : (float)_grib1Input.GetRecord(0).GDS.Dx;
+                return (_grib2Input != null) ? _grib2Input.GetRecord(0).GDS.Dy : (float)_grib1Input.GetRecord(0).GDS.Dy;
             }
         }
 
@@ -153,7 +153,7 @@ namespace Tortedex.GribCS
         {
             get
             {
-                return (_grib2Input != null) ? _grib2Input.GetRecord(0).GDS.Dy : (float)_grib1Input.GetRecord(0).GDS.Dy;
+                return (_grib2Input != null) ? _grib2Input.GetRecord(0).GDS.Dx : (float)_grib1Input.GetRecord(0).GDS.Dx;
             }
         }
 

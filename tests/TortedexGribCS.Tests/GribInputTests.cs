@@ -97,7 +97,9 @@ namespace TortedexGribCS.Tests
             Assert.Equal(30, grib.DataMatrixXSize);
             Assert.Equal(20, grib.DataMatrixYSize);
             Assert.Equal(330, grib.West, 3);
-            Assert.Equal(41, grib.South, 3);
+            Assert.Equal(50.5, grib.South, 3);
+            Assert.Equal(0.5, grib.LatitudeResolution, 3);
+            Assert.Equal(1, grib.LongitudeResolution, 3);
             for (int r = 0; r < 5; r++)
             {
                 GribRecord record = grib.GetRecord(r);

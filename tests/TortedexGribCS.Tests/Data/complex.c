@@ -1,6 +1,6 @@
 /* Writes complex.grb2 with Debian's NCEP g2c library (apt-get install -y libg2c-dev):
  *   gcc complex.c -lg2c -lm -o /tmp/complex_grb2_writer && /tmp/complex_grb2_writer
- * One GRIB2 message, a 30 x 20 grid of 1 degree (lat 60..41, lon 330..359), run 2024-06-01 00Z,
+ * One GRIB2 message, a 30 x 20 grid, 1 degree of longitude by 0.5 of latitude (lat 60..50.5, lon 330..359), run 2024-06-01 00Z,
  * 10 m U at +6 h, with five fields of f(i, j) = 10 sin(i / 4) + 5 cos(j / 3) + ((7 i + 13 j) mod 10) / 4
  * (i = column from the west, j = row from the north), decimal scale 2:
  *   1: complex packing (5.2)      2: spatial differencing of order 2 (5.3)
@@ -24,7 +24,7 @@ int main(void)
     g2int sec0[2] = {0, 2};
     g2int sec1[13] = {7, 0, 2, 1, 1, 2024, 6, 1, 0, 0, 0, 0, 1};
     g2int gds[5] = {0, N, 0, 0, 0};
-    g2int gdt[19] = {6, 0, 0, 0, 0, 0, 0, NI, NJ, 0, 0, 60000000, 330000000, 48, 41000000, 359000000, 1000000, 1000000, 0};
+    g2int gdt[19] = {6, 0, 0, 0, 0, 0, 0, NI, NJ, 0, 0, 60000000, 330000000, 48, 50500000, 359000000, 1000000, 500000, 0};
     g2int pdt[15] = {2, 2, 2, 0, 96, 0, 0, 1, 6, 103, 0, 10, 255, 0, 0};
     g2int drt2[16] = {0, 0, 2, 0, 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0};
     g2int drt3[18] = {0, 0, 2, 0, 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 2, 0};
