@@ -322,9 +322,9 @@ Public Module modExcelUtilities
 
         Try
 
-            Dim shp As OfficeOpenXml.Drawing.ExcelShape = ws.Drawings.AddShape(name, OfficeOpenXml.Drawing.eShapeStyle.Rect)
+            Dim shp As OfficeOpenXml.Drawing.ExcelShape = ws.Drawings.AddShape(name, eShapeStyle.Rect)
 
-            shp.Fill.Style = OfficeOpenXml.Drawing.eFillStyle.SolidFill
+            shp.Fill.Style = eFillStyle.SolidFill
             shp.Fill.Color = colour
             shp.SetSize(width_, height_)
             ' SetPosition takes zero-based row and column, so the 1-based inputs are reduced by 1.
