@@ -191,6 +191,11 @@ namespace TenTec.Windows.iGridLib
         public string ColKey { get { return _col.Key; } }
         public int RowIndex { get { return _row.Index; } }
 
+        internal Font Font
+        {
+            get { return (_style != null ? _style.Font : null) ?? _col.CellStyle.Font; }
+        }
+
         internal bool IsEditable
         {
             get { return ReadOnly == iGBool.False && Enabled != iGBool.False; }
@@ -827,8 +832,7 @@ namespace TenTec.Windows.iGridLib
             iGCell cell = CellAt(e.RowIndex, e.ColumnIndex);
             if (cell == null) return;
             if (!cell.BackColor.IsEmpty) e.CellStyle.BackColor = cell.BackColor;
-            Font font = cell.Style.Font ?? cell.Col.CellStyle.Font;
-            if (font != null) e.CellStyle.Font = font;
+            if (cell.Font != null) e.CellStyle.Font = cell.Font;
             if (cell.Enabled == iGBool.False) e.CellStyle.ForeColor = SystemColors.GrayText;
         }
 
