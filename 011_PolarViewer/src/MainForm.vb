@@ -255,9 +255,9 @@ Partial Public Class MainForm
         _TabPolars.Add(tab, key)
         _ItemsTable.Add(key, doc)
 
-        tab.Activate()
         dckPreviousPolar = dckActivePolar
         dckActivePolar = tab
+        tab.Activate()
         Return doc
     End Function
 
