@@ -307,3 +307,25 @@ End Class
 Friend NotInheritable Class modPerformanceClasses
     Public Const ERR_CANCELLED As String = "ERR_CANCELLED"
 End Class
+Partial Friend NotInheritable Class A
+    Friend NotInheritable Class VariableName
+        Public Const AWA_ As String = "AWA"
+        Public Const AWS_ As String = "AWS"
+        Public Const BSP_ As String = "BSP"
+    End Class
+End Class
+
+Namespace PerformanceObjects
+    Friend NotInheritable Class clCappaFormula
+        Public Const DISCRETIZE As String = "Discretize"
+        Public Const ABS_DISCRETIZE As String = "ABS"
+    End Class
+End Namespace
+
+''' <summary>
+''' The instrument system a data point comes from, as clBoatDay compares it with the point's
+''' DatapointType: System1 is the plain value 0 that a point outside a manoeuvre holds.
+''' </summary>
+Friend Enum PerfSystemEnum
+    System1 = 0
+End Enum

@@ -3,7 +3,7 @@
 ' table is not in the repository. Every accessor gives a token made from its key alone, "s" & key,
 ' the same on every call (POLICY.md, hidden strings).
 
-Friend NotInheritable Class A
+Partial Friend NotInheritable Class A
     Friend NotInheritable Class j
         Public Shared Function gc(ByVal key As Object) As String
             Return "s" & CStr(key)

@@ -10,15 +10,8 @@ Imports CommonFilesUtil.JalneRel.LatLong
 Imports CommonFilesUtil.JalneRel
 
 Partial Public Class clDataPoints
-    Private _intNumTextValues As Integer
-    Private _dicTextValues As Dictionary(Of Integer, String)
-    Private _dicTextStr As Dictionary(Of String, Integer)
     Private _intNumSailsup As Integer
-    Private _dicSailsup As Dictionary(Of String, Integer)
-    Private _dicSailsUpdc As Dictionary(Of Integer, clSailsUp)
-    Private _dicPerfVar As Dictionary(Of String, clPerfVariable)
-    Private _dicPerfVarPos As Dictionary(Of String, Integer)
-    Private _dtPt As structDataPoint()
+    Private _dicSailsup As New Dictionary(Of String, Integer)
     Private _strCountdown As String()
 
 #Region "Point values and properties"

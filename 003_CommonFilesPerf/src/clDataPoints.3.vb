@@ -9,16 +9,13 @@ Imports CommonFilesUtil.JalneRel.LatLong
 Partial Public Class clDataPoints
 
     'Variable definitions
-    Private bvq As Dictionary(Of String, clPerfVariable)
     ''' <summary>
     ''' Several loops stop at the first point after the end time, so points are expected in
     ''' ascending time order.
     ''' </summary>
-    Private bvu() As fb
     ''' <summary>
     ''' Reports progress during long updates.
     ''' </summary>
-    Private bvw As CommonFilesUtil.clErrorHandling
 
 
 #Region "Test if Datatype Exists"
@@ -701,7 +698,7 @@ Partial Public Class clDataPoints
         For I As Integer = 0 To UBound(bvu)
 
             'Loop over every manual entry var
-            For Each pv As clPerfVariable In dcManualEntryVars.Values
+            For Each pv In dcManualEntryVars.Values
 
                 'Check that this variable IS a manual entry variable
                 If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then
@@ -795,7 +792,7 @@ Partial Public Class clDataPoints
                 If bvu(I).dws > dtTo Then Continue For
 
                 'Loop over every manual entry var
-                For Each pv As clPerfVariable In dcManualEntryVars.Values
+                For Each pv In dcManualEntryVars.Values
 
                     'Check that this variable IS a manual entry variable
                     If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then
@@ -851,7 +848,7 @@ Partial Public Class clDataPoints
             If IsNothing(ptManEntVals) Then ptManEntVals = dfltManEntVals
 
             'Loop over all the manual entry perfvars
-            For Each pv As clPerfVariable In dcManualEntryVars.Values
+            For Each pv In dcManualEntryVars.Values
 
                 'Check that this variable IS a manual entry variable
                 If pv.CalculationType = CalculatedPerfVarType.ManualEntry Then
@@ -860,7 +857,7 @@ Partial Public Class clDataPoints
                     If pv.VariableType = PerfVarTypeEnum.FromList Then
                         ' FromList variables store their text, not a number.
                         Value(I, pv.Name) = CType(ptManEntVals(pv.Name), String)
-                    ElseIf CType(ptManEntVals(pv.Name), String) = CommonFilesUtil.JalneRel.MissingSym Then
+                    ElseIf CType(ptManEntVals(pv.Name), String) = MissingSym Then
                         ' A stored missing symbol becomes NaN rather than a conversion error, and
                         ' GetAverage skips NaN values.
                         Value(I, pv.Name) = Double.NaN

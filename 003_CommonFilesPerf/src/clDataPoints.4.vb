@@ -14,13 +14,10 @@ Partial Public Class clDataPoints
     Private _iPhaseIndx As Integer
     Private _dcPhaseCount As Dictionary(Of String, Integer)
     Private _dcSailUpIntToValue As Dictionary(Of Integer, At.clSailsUp)
-    Private _dcPerfVariables As Dictionary(Of String, At.clPerfVariable)
 
     Private _dcSourceIntegerToString As Dictionary(Of Integer, String)
     Private _dcSourceStringToInteger As Dictionary(Of String, Integer)
-    Private _DataPoints() As DataPoint
     Private _arrStartEvent() As String
-    Private ErrHandler As CommonFilesUtil.clErrorHandling
     Private thLogFileRead As LogFileThreadObjects.cLoadDataFromFile_Thread
     Private Thread_LoadVSpars As LogFileThreadObjects.cLoadVSparsDataFromFile_Thread
     Private Thread_ComputeCalculatedVars As LogFileThreadObjects.cComputeCalculatedVariables_Thread
@@ -94,7 +91,7 @@ Partial Public Class clDataPoints
             newEv = New At.clEvent
             newEv.EventType = At.EventTypeEnum.RaceFinish
             newEv.Attribute = ""
-            newEv.DateTime = _DataPoints(0).Timestamp
+            newEv.DateTime = _DataPoints(0).Utc
             raceEvs.Add(newEv)
         End If
 
@@ -458,7 +455,7 @@ Partial Public Class clDataPoints
             _DataPoints(i).DataPointIndx = i
             ' Keys are whole seconds from _dtOrigin, so a point 90 s after the origin maps to key
             ' 90. When several points share a second, the first index wins.
-            Dindx = (DateDiff(DateInterval.Second, _dtOrigin, _DataPoints(i).Timestamp))
+            Dindx = (DateDiff(DateInterval.Second, _dtOrigin, _DataPoints(i).Utc))
             If Not _dcDatapoints_DateTimeMap.ContainsKey(Dindx) Then _dcDatapoints_DateTimeMap.Add(Dindx, i)
         Next i
     End Sub
@@ -587,8 +584,8 @@ Partial Public Class clDataPoints
         ' Only the day and month of the first and last points are compared. This assumes the
         ' points are in time order, and the year is not checked.
         If IsNothing(_DataPoints) OrElse _DataPoints.Length = 0 Then Return False
-        Return _DataPoints(0).Timestamp.Day <> _DataPoints(UBound(_DataPoints)).Timestamp.Day OrElse
-               _DataPoints(0).Timestamp.Month <> _DataPoints(UBound(_DataPoints)).Timestamp.Month
+        Return _DataPoints(0).Utc.Day <> _DataPoints(UBound(_DataPoints)).Utc.Day OrElse
+               _DataPoints(0).Utc.Month <> _DataPoints(UBound(_DataPoints)).Utc.Month
     End Function
 
 #End Region
@@ -605,7 +602,7 @@ Partial Public Class clDataPoints
         If HasDataPoints = False OrElse NumDataPoints = 1 Then Exit Sub
         ' Array.Sort is not stable, so points with equal timestamps may change order. The map is
         ' rebuilt because indices move.
-        Array.Sort(Of DataPoint)(_DataPoints, Function(dp1 As DataPoint, dp2 As DataPoint) Date.Compare(dp1.Timestamp, dp2.Timestamp))
+        Array.Sort(Of fb)(_DataPoints, Function(dp1 As fb, dp2 As fb) Date.Compare(dp1.Utc, dp2.Utc))
         MapDataPointsToTimestamps()
     End Sub
 
@@ -636,7 +633,7 @@ Partial Public Class clDataPoints
             Exit Sub
         End If
 
-        Dim dp(UBound(i)) As DataPoint
+        Dim dp(UBound(i)) As fb
         Dim k As Integer
         For k = 0 To UBound(i)
             dp(k) = _DataPoints(i(k))

@@ -182,7 +182,7 @@ Partial Public Class clDataPoints
       ' then do SailingMode
       bvw.Message(A.j.gc(169155), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       ' Sailing mode always runs, whether or not any other group was computed.
-      Error_Count = bwh(PolarFromFile, InterpBSPTargetLineUp, InterpTWATargetLineUp, InterpBSPTargetLineDn, InterpTWATargetLineDn, UpwindTWATolerance_, DownwindTWATolerance_)
+      Error_Count = bwg(PolarFromFile, InterpBSPTargetLineUp, InterpTWATargetLineUp, InterpBSPTargetLineDn, InterpTWATargetLineDn, UpwindTWATolerance_, DownwindTWATolerance_)
       If Error_Count > 0 Then
         bvw.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       Else

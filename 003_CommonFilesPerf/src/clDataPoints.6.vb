@@ -4,9 +4,7 @@ Imports CommonFilesUtil
 Partial Public Class clDataPoints
 
 #Region "Member Variables"
-    Private m_dictPerfVariables As Dictionary(Of String, clPerfVariable)
 
-    Private m_ErrorHandling As CommonFilesUtil.clErrorHandling
     Private m_CancelFlag As Boolean
 #End Region
 
@@ -59,9 +57,9 @@ Partial Public Class clDataPoints
 
                     ' Rounding to 0.1 keeps cache keys few and repeatable. The absolute value
                     ' makes negative elevations use the same tables and keys as positive ones.
-                    pointElev = Math.Round(Math.Abs(Me(ii, "ElevAngl")), 1)
-                    pointAzim = Math.Round(Me(ii, "Azimuth"), 1)
-                    dblMeasAddAtt = Me(ii, "MeasAddAtt")
+                    pointElev = Math.Round(Math.Abs(Me.Value(ii, "ElevAngl")), 1)
+                    pointAzim = Math.Round(Me.Value(ii, "Azimuth"), 1)
+                    dblMeasAddAtt = Me.Value(ii, "MeasAddAtt")
 
                     'IBS3
                     'Acousting Tracking Corr
@@ -96,14 +94,14 @@ Partial Public Class clDataPoints
 
                         ' The uncertainty below is the rounded elevation minus the magnitude of
                         ' this correction, e.g. 45.3 - 45.1 = 0.2.
-                        Me(ii, "AcTrkCorr") = dblTrkCorr
+                        Me.Value(ii, "AcTrkCorr") = dblTrkCorr
                     Else
                         ' When not calculated, the stored correction is read as an absolute value.
-                        dblTrkCorr = Math.Abs(Me(ii, "AcTrkCorr"))
+                        dblTrkCorr = Math.Abs(Me.Value(ii, "AcTrkCorr"))
                     End If
 
                     'Acousting Tracking Uncertainty
-                    Me(ii, "AcTrkUncert") = JalneRel.Misc.MathRound(Math.Abs(pointElev) - Math.Abs(dblTrkCorr), 1)
+                    Me.Value(ii, "AcTrkUncert") = JalneRel.Misc.MathRound(Math.Abs(pointElev) - Math.Abs(dblTrkCorr), 1)
 
                     'Acousting Tracking Corr Slope
                     If (m_dictPerfVariables("AcTrkCorrSlope").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
@@ -132,30 +130,30 @@ Partial Public Class clDataPoints
                                 objAcCaMilkSlopeDict.Add(pointAzim, dblTrkSlope)
                             End If
                         End If
-                        Me(ii, "AcTrkCorrSlope") = dblTrkSlope
+                        Me.Value(ii, "AcTrkCorrSlope") = dblTrkSlope
                     Else
                         ' A stored slope is used as it is, NaN included, so every ratio built on
                         ' it can come out NaN.
-                        dblTrkSlope = Me(ii, "AcTrkCorrSlope")
+                        dblTrkSlope = Me.Value(ii, "AcTrkCorrSlope")
                     End If
 
                     'Acoustic Tracking Slope Uncertainty
-                    Me(ii, "AcTrkSlUncer") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblTrkSlope, 2)
+                    Me.Value(ii, "AcTrkSlUncer") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblTrkSlope, 2)
 
 
                     'Calc uncorrected ratio
                     If (m_dictPerfVariables("MeasEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If (Double.IsNaN(dblTrkSlope)) Then
-                            Me(ii, "MeasEdgeclRad") = Double.NaN
+                            Me.Value(ii, "MeasEdgeclRad") = Double.NaN
                         Else
                             ' Ratio in percent, e.g. MeasAddAtt 2.5 with slope 2.0 gives 125.0,
                             ' and the uncertainty below then gives 25.0.
-                            Me(ii, "MeasEdgeclRad") = JalneRel.Misc.MathRound(Math.Abs(100 * Me(ii, "MeasAddAtt") / dblTrkSlope), 1)
+                            Me.Value(ii, "MeasEdgeclRad") = JalneRel.Misc.MathRound(Math.Abs(100 * Me.Value(ii, "MeasAddAtt") / dblTrkSlope), 1)
                         End If
                     End If
 
                     'Calc uncorrected ratio uncertainty
-                    Me(ii, "MeasEdgeclRdUn") = JalneRel.Misc.MathRound(Me(ii, "MeasEdgeclRad") - 100, 1)
+                    Me.Value(ii, "MeasEdgeclRdUn") = JalneRel.Misc.MathRound(Me.Value(ii, "MeasEdgeclRad") - 100, 1)
 
                     'IBS16
                     'Corrected edge of overspread clutter ratio
@@ -163,26 +161,26 @@ Partial Public Class clDataPoints
                         ' Uses the signed elevation converted from degrees to radians; the cosine
                         ' ignores the sign. Example: 2.0 at 60 degrees gives 1.0. Rounded to this
                         ' variable's own Decimals.
-                        dblCorrEdge = JalneRel.Misc.MathRound(Me(ii, "MeasAddAtt") * Math.Cos(Me(ii, "ElevAngl") * Math.PI / 180), m_dictPerfVariables("CorrEdgeclRad").Decimals)
-                        Me(ii, "CorrEdgeclRad") = dblCorrEdge
+                        dblCorrEdge = JalneRel.Misc.MathRound(Me.Value(ii, "MeasAddAtt") * Math.Cos(Me.Value(ii, "ElevAngl") * Math.PI / 180), m_dictPerfVariables("CorrEdgeclRad").Decimals)
+                        Me.Value(ii, "CorrEdgeclRad") = dblCorrEdge
                     Else
-                        dblCorrEdge = Me(ii, "CorrEdgeclRad")
+                        dblCorrEdge = Me.Value(ii, "CorrEdgeclRad")
                     End If
 
                     If (m_dictPerfVariables("AcTrkEdgeRef").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If Double.IsNaN(dblTrkSlope) OrElse Double.IsNaN(dblTrkCorr) Then
-                            Me(ii, "AcTrkEdgeRef") = Double.NaN
+                            Me.Value(ii, "AcTrkEdgeRef") = Double.NaN
                         Else
                             ' dblTrkCorr is in degrees and is converted to radians for the cosine.
-                            Me(ii, "AcTrkEdgeRef") = JalneRel.Misc.MathRound(dblTrkSlope * Math.Cos(dblTrkCorr * Math.PI / 180), 2)
+                            Me.Value(ii, "AcTrkEdgeRef") = JalneRel.Misc.MathRound(dblTrkSlope * Math.Cos(dblTrkCorr * Math.PI / 180), 2)
                         End If
                     End If
                     ' Read back after the optional calculation, so a stored reference is used when
                     ' this variable is not calculated.
-                    dblEdgeRef = Me(ii, "AcTrkEdgeRef")
+                    dblEdgeRef = Me.Value(ii, "AcTrkEdgeRef")
 
                     'Corrected Edge of OS Clutter Ratio Uncertainty
-                    Me(ii, "CorrEdgeclRdUn") = JalneRel.Misc.MathRound(Math.Abs(dblCorrEdge) - Math.Abs(dblEdgeRef), 2)
+                    Me.Value(ii, "CorrEdgeclRdUn") = JalneRel.Misc.MathRound(Math.Abs(dblCorrEdge) - Math.Abs(dblEdgeRef), 2)
 
                     'Back_Corr    
                     If (m_dictPerfVariables("BackCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
@@ -191,14 +189,14 @@ Partial Public Class clDataPoints
                             ' The 0.00001 guard keeps the division off a zero or near-zero
                             ' reference. Example: corrected edge 1.0 over reference 0.8 gives
                             ' 125.0.
-                            Me(ii, "BackCorr") = Double.NaN
+                            Me.Value(ii, "BackCorr") = Double.NaN
                         Else
-                            Me(ii, "BackCorr") = JalneRel.Misc.MathRound(Math.Abs(100 * dblCorrEdge / dblEdgeRef), 1)
+                            Me.Value(ii, "BackCorr") = JalneRel.Misc.MathRound(Math.Abs(100 * dblCorrEdge / dblEdgeRef), 1)
                         End If
                     End If
 
                     'Back Corr Uncertainty
-                    Me(ii, "BackCorrUn") = JalneRel.Misc.MathRound(Me(ii, "BackCorr") - 100, 1)
+                    Me.Value(ii, "BackCorrUn") = JalneRel.Misc.MathRound(Me.Value(ii, "BackCorr") - 100, 1)
 
                     'Uncorr Front/Back Ratio - PolarizCalcType.Azimuth and PolarizCalcType.Elevation
                     If (m_dictPerfVariables("UncorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
@@ -225,28 +223,28 @@ Partial Public Class clDataPoints
                             dictEval_polar.Add(pointAzim & "-" & pointElev, dblFrontBack)
                         End If
 
-                        Me(ii, "UncorrFrBackRad") = dblFrontBack
+                        Me.Value(ii, "UncorrFrBackRad") = dblFrontBack
                     End If
                     ' Always read back, so the uncertainty and corrected ratio below use the
                     ' stored value when this variable is not calculated.
-                    dblFrontBack = Me(ii, "UncorrFrBackRad")
+                    dblFrontBack = Me.Value(ii, "UncorrFrBackRad")
 
                     'Uncorr Front/Back Ratio Uncertainty
-                    Me(ii, "UncorrFrBackUn") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblFrontBack, 2)
+                    Me.Value(ii, "UncorrFrBackUn") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblFrontBack, 2)
 
                     'Corr Front/Back Ratio     PolarizCalcType.FrontBackSlope
                     If (m_dictPerfVariables("CorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' Same near-zero guard as the back correction, so the division never runs
                         ' on zero.
                         If Double.IsNaN(dblFrontBack) OrElse Math.Abs(dblFrontBack) < 0.00001 Then
-                            Me(ii, "CorrFrBackRad") = Double.NaN
+                            Me.Value(ii, "CorrFrBackRad") = Double.NaN
                         Else
-                            Me(ii, "CorrFrBackRad") = JalneRel.Misc.MathRound(Math.Abs(100 * Me(ii, "MeasAddAtt") / dblFrontBack), 1)
+                            Me.Value(ii, "CorrFrBackRad") = JalneRel.Misc.MathRound(Math.Abs(100 * Me.Value(ii, "MeasAddAtt") / dblFrontBack), 1)
                         End If
                     End If
 
                     'Corr Front/Back Ratio Uncertainty
-                    Me(ii, "CorrFrBackUn") = JalneRel.Misc.MathRound(Me(ii, "CorrFrBackRad") - 100, 1)
+                    Me.Value(ii, "CorrFrBackUn") = JalneRel.Misc.MathRound(Me.Value(ii, "CorrFrBackRad") - 100, 1)
 
 
                 Catch ex As Exception
@@ -321,12 +319,12 @@ Partial Public Class clDataPoints
                     'Set variables
                     If (arrAllPerfVars.Count > 0) Then
                         For Each perfVar In arrAllPerfVars
-                            dblPerfVal = Me(ii, perfVar)
+                            dblPerfVal = Me.Value(ii, perfVar)
                             ' A NaN or infinite input gives a NaN result without running the
                             ' parser, and it is not counted as an error. Exit Try skips the rest
                             ' of this point.
                             If (Double.IsNaN(dblPerfVal) OrElse Double.IsInfinity(dblPerfVal)) Then
-                                Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                                Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                                 Exit Try
                             Else
                                 MathParser.Value(perfVar) = dblPerfVal
@@ -341,12 +339,12 @@ Partial Public Class clDataPoints
                         ' counts the point.
                         Throw New Exception(strErrormathparser)
                     ElseIf (Double.IsNaN(dblPerfVal) OrElse Double.IsInfinity(dblPerfVal)) Then
-                        Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                        Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                     Else
-                        Me(ii, PerfVarToCalculate.Name) = JalneRel.Misc.MathRound(dblPerfVal, PerfVarToCalculate.Decimals)
+                        Me.Value(ii, PerfVarToCalculate.Name) = JalneRel.Misc.MathRound(dblPerfVal, PerfVarToCalculate.Decimals)
                     End If
                 Catch ex As Exception
-                    Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                    Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                     If (numErrors < 100) Then
                         m_ErrorHandling.Message(String.Format("Error in CalculateVariable_Formula ii={0}: {1}", ii, ex.Message),
                                                                            CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
@@ -404,10 +402,10 @@ Partial Public Class clDataPoints
                     'Set variables
                     For j As Integer = 0 To UBound(CalcdPerfVar.PredictVarNames)
                         If Me.IsNan(ii, CalcdPerfVar.PredictVarNames(j)) Then
-                            Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                            Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                             Exit Try
                         Else
-                            objVals(j) = Me(ii, CalcdPerfVar.PredictVarNames(j))
+                            objVals(j) = Me.Value(ii, CalcdPerfVar.PredictVarNames(j))
                             ' PredictVarAbs is set per predictor, so only the flagged inputs lose
                             ' their sign.
                             If (CalcdPerfVar.PredictVarAbs(j)) Then objVals(j) = Math.Abs(objVals(j))
@@ -417,18 +415,18 @@ Partial Public Class clDataPoints
 
                     'Calculate
                     If (CalcdPerfVar.TableType = PerformanceObjects.clPerfVarFromTable.TableTypeEnum.Table1D) Then
-                        Me(ii, PerfVarToCalculate.Name) = CalcdPerfVar.Eval1D(objVals(0))
+                        Me.Value(ii, PerfVarToCalculate.Name) = CalcdPerfVar.Eval1D(objVals(0))
                     ElseIf (CalcdPerfVar.TableType = clPerfVarFromTable.TableTypeEnum.Table2D) Then
-                        Me(ii, PerfVarToCalculate.Name) = CalcdPerfVar.Eval2D(objVals(0), objVals(1))
+                        Me.Value(ii, PerfVarToCalculate.Name) = CalcdPerfVar.Eval2D(objVals(0), objVals(1))
                     ElseIf (CalcdPerfVar.TableType = clPerfVarFromTable.TableTypeEnum.MultiLin) Then
-                        Me(ii, PerfVarToCalculate.Name) = CalcdPerfVar.EvalMultilin(objVals)
+                        Me.Value(ii, PerfVarToCalculate.Name) = CalcdPerfVar.EvalMultilin(objVals)
                     End If
                     If (Not Me.IsNan(ii, PerfVarToCalculate.Name)) Then
-                        Me(ii, PerfVarToCalculate.Name) = Math.Round(Me(ii, PerfVarToCalculate.Name), PerfVarToCalculate.Decimals)
+                        Me.Value(ii, PerfVarToCalculate.Name) = Math.Round(Me.Value(ii, PerfVarToCalculate.Name), PerfVarToCalculate.Decimals)
                     End If
 
                 Catch ex As Exception
-                    Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                    Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                     If (numErrors < 100) Then
                         m_ErrorHandling.Message(String.Format("Error in CalculateVariable_FromTable ii={0}: {1}", ii, ex.Message),
                                                     CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
@@ -518,7 +516,7 @@ Partial Public Class clDataPoints
                         m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
                     End If
                     If (Not Me.IsNan(ii, strPredictVar)) Then
-                        timeAverager.AddValue(Me(ii, strPredictVar), Me.DateTime(ii))
+                        timeAverager.AddValue(Me.Value(ii, strPredictVar), Me.DateTime(ii))
                     End If
                 Next
 
@@ -541,14 +539,14 @@ Partial Public Class clDataPoints
                             dblVal = JalneRel.Misc.MathRound(dblVal, PerfVarToCalculate.Decimals)
                         End If
 
-                        Me(ii, PerfVarToCalculate.Name) = dblVal
+                        Me.Value(ii, PerfVarToCalculate.Name) = dblVal
                         ' Pruning runs only every 100th point to keep the averager small. It drops
                         ' values older than the window plus 1 s before the current point, so it
                         ' relies on DateTime rising with the index; otherwise later points would
                         ' lose values they still need.
                         If (ii Mod 100 = 0) Then timeAverager.RemovePointsBefore(Me.DateTime(ii).AddSeconds(-numSeconds - 1))
                     Catch ex As Exception
-                        Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                        Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                         If (numErrors < 100) Then
                             m_ErrorHandling.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
                                                    CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
@@ -573,7 +571,7 @@ Partial Public Class clDataPoints
 
                     Try
                         If (Not Me.IsNan(ii, strPredictVar)) Then
-                            timeAverager.AddValue(Me(ii, strPredictVar), Me.DateTime(ii))
+                            timeAverager.AddValue(Me.Value(ii, strPredictVar), Me.DateTime(ii))
                         End If
 
                         ' The current point is added before the average is taken, so it is part of
@@ -584,10 +582,10 @@ Partial Public Class clDataPoints
                             dblVal = JalneRel.Misc.MathRound(dblVal, PerfVarToCalculate.Decimals)
                         End If
 
-                        Me(ii, PerfVarToCalculate.Name) = dblVal
+                        Me.Value(ii, PerfVarToCalculate.Name) = dblVal
                         If (ii Mod 100 = 0) Then timeAverager.RemovePointsBefore(Me.DateTime(ii).AddSeconds(-numSeconds - 1))
                     Catch ex As Exception
-                        Me(ii, PerfVarToCalculate.Name) = Double.NaN
+                        Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                         If (numErrors < 100) Then
                             m_ErrorHandling.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
                                                                CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)

@@ -9,7 +9,6 @@ Imports System.Threading
 
 Partial Public Class clDataPoints
 
-    Dim dcCalculatedPerfVariables As Dictionary(Of String, clPerfVariable)
     Dim LogFileThread As cComputeCrossoverVariables_Thread
     ''' <summary>
     ''' Reset to False at the start of each run. The per-point loops test it and stop with
@@ -195,7 +194,7 @@ Partial Public Class clDataPoints
             eh.Message("Computing day-night variable...", clErrorHandling.MessageTypeEnum.ParameterExport)
 
             ErrMsg = ""
-            NumComputedInvalid = ComputeDay_Night(PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_)
+            NumComputedInvalid = IIf(ComputeDay_Night(0, ErrMsg), 0, Me.NumDataPoints)
 
             eh.SetProgressBarValue(0)
 
@@ -206,7 +205,7 @@ Partial Public Class clDataPoints
             ErrMsg = ""
             eh.Message("Computing performance variables - boat speed and VMG...", clErrorHandling.MessageTypeEnum.ParameterExport)
 
-            BoatPolarComputed = ComputeBoatPolarVariables_Thread(PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_)
+            BoatPolarComputed = ebu(PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_)
 
             eh.Message(String.Format("Computing performance variables - boat speed and VMG {0}", IIf(BoatPolarComputed, "", "(see error message above)")), clErrorHandling.MessageTypeEnum.FinalAnswer)
 
@@ -216,7 +215,7 @@ Partial Public Class clDataPoints
                 If Me.dcCalculatedPerfVariables.ContainsKey(s) Then
                     If Me.dcCalculatedPerfVariables(s).CalculationType = CalculatedPerfVarType.Formula Then
                         eh.Message(String.Format("Computing variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
-                        NumComputedInvalid = ComputeVariableFromFormula(Me.dcCalculatedPerfVariables(s), ErrMsg)
+                        NumComputedInvalid = CalculateVariable_Formula(Me.dcCalculatedPerfVariables(s), ErrMsg)
                         eh.Message(String.Format("Finished computing variable '{0}' - Num invalid computed values = {1}", s, NumComputedInvalid), clErrorHandling.MessageTypeEnum.FinalAnswer)
                     End If
                 End If
@@ -224,14 +223,14 @@ Partial Public Class clDataPoints
 
             'compute all user-defined calculated variables in their calculation sort order, except crossovers
             '------------------------------------------------------------------
-            Dim SortedVarNames As List(Of String) = (From c In Me.dcCalculatedPerfVariables Order By c.Value.SortOrderCalc Where Not c.Value.CalculationType = CalculatedPerfVarType.Crossover Select c.Key).ToList
+            Dim SortedVarNames As List(Of String) = (From c In Me.dcCalculatedPerfVariables Order By c.Value.CalculationOrder Where Not c.Value.CalculationType = CalculatedPerfVarType.Crossover Select c.Key).ToList
             For Each s In SortedVarNames
                 Dim dgVar As clPerfVariable = dcCalculatedPerfVariables(s)
                 Select Case dgVar.CalculationType
                     Case CalculatedPerfVarType.Formula
                         eh.Message(String.Format("Computing 'Formula' variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
                         ErrMsg = ""
-                        NumComputedInvalid = ComputeVariableFromFormula(dgVar, ErrMsg)
+                        NumComputedInvalid = CalculateVariable_Formula(dgVar, ErrMsg)
                         eh.Message(String.Format("Finished computing calculated variable '{0}' - Num invalid computed values = {1}", s, NumComputedInvalid), clErrorHandling.MessageTypeEnum.FinalAnswer)
                         ' A failed variable is reported and the run moves on to the next one. Only
                         ' cancellation ends the run with False.
@@ -242,7 +241,7 @@ Partial Public Class clDataPoints
                     Case CalculatedPerfVarType.FromTable
                         eh.Message(String.Format("Computing 'FromTable' variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
                         ErrMsg = ""
-                        NumComputedInvalid = ComputeVariableFromTable(dgVar, ErrMsg)
+                        NumComputedInvalid = CalculateVariable_FromTable(dgVar, ErrMsg)
                         eh.Message(String.Format("Finished computing calculated variable '{0}' - Num invalid computed values = {1}", s, NumComputedInvalid), clErrorHandling.MessageTypeEnum.FinalAnswer)
                         If Not String.IsNullOrEmpty(ErrMsg) Then
                             eh.Message(String.Format("Error '{0}': {1}", ErrMsg, REMOVE_VARIABLE_FROM_PARAM_FILE), clErrorHandling.MessageTypeEnum.FinalAnswer)
@@ -251,7 +250,7 @@ Partial Public Class clDataPoints
                     Case CalculatedPerfVarType.Average
                         eh.Message(String.Format("Computing 'Average' variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
                         ErrMsg = ""
-                        NumComputedInvalid = ComputeVariableAverage(dgVar, ErrMsg)
+                        NumComputedInvalid = CalculateVariable_Average(dgVar, ErrMsg)
                         eh.Message(String.Format("Finished computing calculated variable '{0}' - Num invalid computed values = {1}", s, NumComputedInvalid), clErrorHandling.MessageTypeEnum.FinalAnswer)
                         If Not String.IsNullOrEmpty(ErrMsg) Then
                             eh.Message(String.Format("Error '{0}': {1}", ErrMsg, REMOVE_VARIABLE_FROM_PARAM_FILE), clErrorHandling.MessageTypeEnum.FinalAnswer)

@@ -9,9 +9,6 @@ Imports CommonFilesUtil.JalneRel
 
 Partial Public Class clDataPoints
 
-    Private dcPerfVariables As Dictionary(Of String, clPerfVariable)
-	Private prPointXY() As PointXY
-    Private errorHandler As clErrorHandling
 
 
 #Region "Process Data to add caluclated variables based on formulas"

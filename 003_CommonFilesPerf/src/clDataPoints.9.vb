@@ -11,9 +11,7 @@ Partial Public Class clDataPoints
     ''' <summary>
     ''' List of performance variables that may exist for each datapoint
     ''' </summary>
-    Private _perfVariables As Dictionary(Of String, clPerfVariable)
 
-    Private _data As fb()
 
     Private _phase_all_min As Dictionary(Of String, List(Of Double))
     Private _phase_all_max As Dictionary(Of String, List(Of Double))

@@ -508,7 +508,7 @@ Partial Public Class clDataPoints
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                arrPoints(i).dxd.Lat = value
+                arrPoints(i).eau = value
             End If
         End Set
     End Property
@@ -523,7 +523,7 @@ Partial Public Class clDataPoints
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                arrPoints(i).dxd.Lon = value
+                arrPoints(i).eav = value
             End If
         End Set
     End Property

@@ -164,7 +164,7 @@ skip1:
                 vSpars_file_dataIdx(j) = -1
             Next
 
-            s = Split(headerLine, modUtilities.sDLMTR)
+            s = Split(headerLine, sDLMTR)
 
             Dim idxTime, idxStripes, idxStripesSail, idxStripesHghtPct As Integer
 
@@ -212,7 +212,7 @@ skip1:
                     s0 = modUtilities.RemoveIllegalCharacters(s0, "No need for a file name here.")
                     If s0 <> "" Then
                         Try
-                            s = Split(s0, modUtilities.sDLMTR)
+                            s = Split(s0, sDLMTR)
 
                             ' A time-only value converts to a DateTime on 0001-01-01. The next
                             ' line then dates it on dtDayStart_, so "14:03:22" becomes that day at

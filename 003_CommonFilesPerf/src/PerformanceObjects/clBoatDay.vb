@@ -155,7 +155,7 @@ Namespace PerformanceObjects
                     Catch ex As Exception
                     End Try
 
-                    If PTS.DatapointType(i) = CommonFilesUtil.PerfSystemEnum.System1 Then
+                    If PTS.DatapointType(i) = PerfSystemEnum.System1 Then
                         With PTS
                             Try
                                 avgT.AddValue(PTS.Value(i, "TWS"))

@@ -120,12 +120,12 @@ Public Class clMark
                 End If
 
                 Temp = Temp.Replace(",", "")
-                Temp = Temp.Replace(CommonFilesUtil.modUtilities.gc(19773), CommonFilesUtil.modUtilities.gc(19772))
-                Temp = Temp.Replace(CommonFilesUtil.modUtilities.gc(19774), CommonFilesUtil.modUtilities.gc(19788))
-                Temp = Temp.Replace(CommonFilesUtil.modUtilities.gc(19789), CommonFilesUtil.modUtilities.gc(19790))
-                Temp = Temp.Replace(CommonFilesUtil.modUtilities.gc(19791), CommonFilesUtil.modUtilities.gc(19792))
-                Do While Temp.Contains(CommonFilesUtil.modUtilities.gc(19827))
-                    Temp = Temp.Replace(CommonFilesUtil.modUtilities.gc(19827), ",")
+                Temp = Temp.Replace(gc(19773), gc(19772))
+                Temp = Temp.Replace(gc(19774), gc(19788))
+                Temp = Temp.Replace(gc(19789), gc(19790))
+                Temp = Temp.Replace(gc(19791), gc(19792))
+                Do While Temp.Contains(gc(19827))
+                    Temp = Temp.Replace(gc(19827), ",")
                 Loop
                 Temp = RemoveFirstLastSpecialCharacter(Temp, ",")
 
@@ -213,10 +213,10 @@ Public Class clMark
         ' The time attributes are written only when both ends are set. When they are absent,
         ' FromXML clears both ends.
         If HasTimeFilter Then
-            xAtt = New XAttribute("TIME_FROM", DisplayFromTime.ToString(CommonFilesUtil.modUtilities.gc(32850)))
+            xAtt = New XAttribute("TIME_FROM", DisplayFromTime.ToString(gc(32850)))
             xMrk.Add(xAtt)
 
-            xAtt = New XAttribute("TIME_TO", DisplayToTime.ToString(CommonFilesUtil.modUtilities.gc(32850)))
+            xAtt = New XAttribute("TIME_TO", DisplayToTime.ToString(gc(32850)))
             xMrk.Add(xAtt)
 
         End If

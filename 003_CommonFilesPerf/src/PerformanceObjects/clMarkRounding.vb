@@ -21,7 +21,7 @@ Public Class clMarkRounding
     Public IsTopMark As Boolean
     Public HasTack As Boolean = False
     Public HasJibe As Boolean = False
-    Public RoundingType As TackEnum = clDataPoints.TackEnum.NotDefined
+    Public RoundingType As TackEnum = TackEnum.NotDefined
     Public AddedByUser As Boolean = False 'had to be manually added
     Public TackBefore As TackEnum 'tack before mark rounding
     Public TackAfter As TackEnum ' tack after mark rounding

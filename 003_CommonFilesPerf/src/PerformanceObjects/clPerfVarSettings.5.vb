@@ -1,8 +1,3 @@
-Imports CommonFilesUtil.A
-Imports CommonFilesUtil.D
-Imports CommonFilesUtil.E
-Imports CommonFilesUtil.F
-Imports CommonFilesUtil.T
 
 Namespace PerformanceObjects
     Partial Public Class clPerfVarSettings
