@@ -202,7 +202,7 @@ Partial Public Module modUtilities
 
     Public Function ToDateTime(ByVal dtDate As DateTime, ByVal dtTime As DateTime) As DateTime
         ' Only as much of the time as the long time pattern shows survives the round trip.
-        Return CDate(dtDate.ToString("yyyy-MM-dd") & "·" & dtTime.ToLongTimeString)
+        Return CDate(dtDate.ToString("yyyy-MM-dd") & " " & dtTime.ToLongTimeString)
     End Function
 
     Public Function DateToString(ByVal dt As DateTime) As String
