@@ -55,7 +55,7 @@ Partial Public Class clData
 					"BoatName", "ConfigNum", "Date", "BoatDayDate", "BoatDayDescription",
 					"Description", "Location", "BoatDayType", "BoatDayTypeStr", "Comments",
 					"CrewWeight", "ExtraWeight", "PolarScale", "SyncPhases", "Events",
-					"DailyComments", "ActivityPhases", "ListOfSailsUsed", "VideoAudioSynch",
+					g_DailyCommentsSchema.DailyCommentsElementName, "ActivityPhases", "ListOfSailsUsed", "VideoAudioSynch",
 					"TackJibes", "DeletedTackJibes", "MarkRoundings", "DeletedMarkRoundings",
 					"SailChanges", "ChartFocus", "OtherBoatsDefault"
 				}
@@ -711,7 +711,7 @@ Partial Public Class clData
 
 			'Remove all specific elements
 			Try
-				Elem = rootElement.Elements("DailyComments").First
+				Elem = rootElement.Elements(g_DailyCommentsSchema.DailyCommentsElementName).First
 				If Not IsNothing(Elem) Then
 					Elem.Remove()
 				End If
