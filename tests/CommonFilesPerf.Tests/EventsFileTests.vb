@@ -1,42 +1,188 @@
 Imports System.IO
 Imports CommonFilesPerf.PerformanceObjects
+Imports CommonFilesUtil
 
+''' <summary>
+''' The boat-day events file as clData writes and reads it, and the rules of the event list.
+''' </summary>
 Public Class EventsFileTests
+    Private Shared Function TempFile(name As String) As String
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_" & name)
+        If File.Exists(p) Then File.Delete(p)
+        Return p
+    End Function
+
+    Private Shared Function Ev(t As Date, et As EventTypeEnum, attr As String, Optional comments As String = "") As clEvent
+        Dim e As New clEvent With {.DateTime = t, .EventType = et}
+        e.Attribute = attr
+        e.Comments = comments
+        Return e
+    End Function
+
+    ''' <summary>
+    ''' Events given out of time order, two phases and the daily comments are saved and read back
+    ''' equal, the events in time order.
+    ''' </summary>
     <Fact>
-    Public Sub Explore()
-        Dim eh As New CommonFilesUtil.clErrorHandling
-        Dim d As New clData(eh)
+    Public Sub EventsPhasesAndCommentsRoundTrip()
+        Dim d As New clData(New clErrorHandling)
         d.BoatDay.BoatName = "Boat1"
         d.BoatDay.dtDate = #6/15/2024#
-        d.BoatDay.DailyComments = New clDailyComments
-        d.BoatDay.DailyComments.DayGoals = "goals"
-        d.BoatDay.DailyComments.WeatherComments = "wind & rain"
-        For Each t In {(#6/15/2024 11:00:00 AM#, EventTypeEnum.RaceStartGun, "1"), (#6/15/2024 10:00:00 AM#, EventTypeEnum.DayStart, ""), (#6/15/2024 10:05:00 AM#, EventTypeEnum.SailsUp, "M1:2R,J2,,"),
-                       (#6/15/2024 10:20:00 AM#, EventTypeEnum.ManualEntry, "TWS:12.5,"), (#6/15/2024 11:20:00 AM#, EventTypeEnum.RaceMark, "1"), (#6/15/2024 12:00:00 PM#, EventTypeEnum.RaceFinish, "1"), (#6/15/2024 5:00:00 PM#, EventTypeEnum.DayStop, "")}
-            Dim e As New clEvent With {.DateTime = t.Item1, .EventType = t.Item2}
-            e.Attribute = t.Item3
-            e.Comments = "c " & t.Item2.ToString
+        d.BoatDay.DailyComments = New clDailyComments With {.DayGoals = "upwind modes", .WeatherComments = "wind & rain", .TechnicalProblems = "log <stuck>"}
+        Dim evs = {Ev(#6/15/2024 11:00:00 AM#, EventTypeEnum.RaceStartGun, "1", "gun"),
+                   Ev(#6/15/2024 10:00:00 AM#, EventTypeEnum.DayStart, ""),
+                   Ev(#6/15/2024 10:05:00 AM#, EventTypeEnum.SailsUp, "M1:2R,J2,,"),
+                   Ev(#6/15/2024 10:20:00 AM#, EventTypeEnum.ManualEntry, "TWS:12.5,"),
+                   Ev(#6/15/2024 11:20:00 AM#, EventTypeEnum.RaceMark, "1", "top mark"),
+                   Ev(#6/15/2024 12:00:00 PM#, EventTypeEnum.RaceFinish, "1"),
+                   Ev(#6/15/2024 12:30:00 PM#, EventTypeEnum.TechnicalProblem, "log", "log stuck"),
+                   Ev(#6/15/2024 5:00:00 PM#, EventTypeEnum.DayStop, "")}
+        For Each e In evs
             d.Events.Add(e)
         Next
-        Dim ph As New clPhase(#6/15/2024 10:10:00 AM#, #6/15/2024 10:12:00 AM#, Nothing)
-        ph.Comments = "first"
-        d.Phases.Add(ph)
-        Dim p = Path.Combine(Path.GetTempPath(), "ev_explore.xml")
-        If File.Exists(p) Then File.Delete(p)
-        Dim ok = d.SaveEventsFileXML(p)
-        Console.WriteLine("save " & ok)
-        Console.WriteLine(File.ReadAllText(p))
-        Dim d2 As New clData(eh)
-        d2.BoatDay.dtDate = #6/15/2024#
+        Dim ph1 As New clPhase(#6/15/2024 10:10:00 AM#, #6/15/2024 10:12:00 AM#, Nothing) With {.Comments = "first", .SailingMode = SailingModeEnum.Upwind}
+        Dim ph2 As New clPhase(#6/15/2024 11:05:00 AM#, #6/15/2024 11:06:30 AM#, Nothing) With {.Comments = "second", .SailingMode = SailingModeEnum.Downwind}
+        ph2.SetPhaseType(PhaseTypeEnum.Racing)
+        d.Phases.Add(ph2)
+        d.Phases.Add(ph1)
+        Dim p = TempFile("events.xml")
+        Assert.True(d.SaveEventsFileXML(p))
+
+        Dim r As New clData(New clErrorHandling)
+        r.BoatDay.dtDate = #6/15/2024#
         Dim err As String = ""
-        Dim evs = d2.ReadEventsFromXMLFile(p, Nothing, err)
-        Console.WriteLine("err=" & err & " n=" & If(evs Is Nothing, -1, evs.Length))
-        For Each e In evs : Console.WriteLine(e.LabelWithAttr & " | " & e.Comments) : Next
-        Dim phs = d2.ReadPhasesFromXMLFile(p, err)
-        Console.WriteLine("err=" & err & " n=" & If(phs Is Nothing, -1, phs.Length))
-        Dim dc = d2.ReadDailyCommentsFromXMLFile(p, err)
-        Console.WriteLine("err=" & err & " goals=" & dc.DayGoals & " w=" & dc.WeatherComments)
-        Dim bd = d2.ReadBoatDayParametersFromXMLFile(p, err)
-        Console.WriteLine("err=" & err & " bd=" & If(bd Is Nothing, "-", bd.BoatName & " " & bd.DayStart & " " & bd.DayStop))
+        Dim read = r.ReadEventsFromXMLFile(p, Nothing, err)
+        Assert.Equal("", err)
+        Dim expected = evs.OrderBy(Function(x) x.DateTime).ToArray
+        Assert.Equal(expected.Length, read.Length)
+        For i = 0 To expected.Length - 1
+            Assert.True(expected(i).isEqualTo(read(i)), expected(i).LabelWithAttr & " <> " & read(i).LabelWithAttr)
+        Next
+        Assert.Equal(2, read(1).SailsUp.MainsailReef)
+        Assert.Equal(12.5, CDbl(read(2).ManualEntryVars("TWS")))
+
+        Dim phs = r.ReadPhasesFromXMLFile(p, err)
+        Assert.Equal("", err)
+        Assert.Equal(2, phs.Length)
+        Assert.Equal({ph1.StartTime, ph2.StartTime}, phs.Select(Function(x) x.StartTime).ToArray)
+        Assert.Equal({ph1.StopTime, ph2.StopTime}, phs.Select(Function(x) x.StopTime).ToArray)
+        Assert.Equal({"first", "second"}, phs.Select(Function(x) x.Comments).ToArray)
+        Assert.Equal({SailingModeEnum.Upwind, SailingModeEnum.Downwind}, phs.Select(Function(x) x.SailingMode).ToArray)
+        Assert.True(phs(1).HasPhaseType(PhaseTypeEnum.Racing))
+        Assert.False(phs(0).HasPhaseType(PhaseTypeEnum.Racing))
+
+        Dim dc = r.ReadDailyCommentsFromXMLFile(p, err)
+        Assert.Equal("", err)
+        Assert.Equal("upwind modes", dc.DayGoals)
+        Assert.Equal("wind & rain", dc.WeatherComments)
+        Assert.Equal("log <stuck>", dc.TechnicalProblems)
+
+        ' A second save replaces the comments instead of adding a second copy.
+        d.BoatDay.DailyComments.DayGoals = "downwind modes"
+        Assert.True(d.SaveEventsFileXML(p))
+        Assert.Equal("downwind modes", r.ReadDailyCommentsFromXMLFile(p, err).DayGoals)
+    End Sub
+
+    ''' <summary>
+    ''' Race, leg and dog leg at a time follow the race events up to that time; sails and manual
+    ''' entry values are those in force at the time.
+    ''' </summary>
+    <Fact>
+    Public Sub LookupsFollowTheEventsUpToATime()
+        Dim e As New clEvents
+        e.Add({Ev(#6/15/2024 10:05:00 AM#, EventTypeEnum.SailsUp, "M1,J2,,"),
+               Ev(#6/15/2024 10:20:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,Crew:Bob,"),
+               Ev(#6/15/2024 11:00:00 AM#, EventTypeEnum.RaceStartGun, "3"),
+               Ev(#6/15/2024 11:20:00 AM#, EventTypeEnum.RaceMark, "1"),
+               Ev(#6/15/2024 11:25:00 AM#, EventTypeEnum.RaceMark, "1D"),
+               Ev(#6/15/2024 11:30:00 AM#, EventTypeEnum.ManualEntry, "TWS:14,"),
+               Ev(#6/15/2024 11:40:00 AM#, EventTypeEnum.SailsUp, "M1,,J2,A2"),
+               Ev(#6/15/2024 12:00:00 PM#, EventTypeEnum.RaceFinish, "3")})
+
+        Assert.Equal(-1, e.GetRaceNumAtTime(#6/15/2024 10:59:00 AM#))
+        Assert.Equal(3, e.GetRaceNumAtTime(#6/15/2024 11:10:00 AM#))
+        Assert.Equal(1, e.GetLegAtTime(#6/15/2024 11:10:00 AM#))
+        Assert.Equal(1, e.GetLegAtTime(#6/15/2024 11:21:00 AM#))
+        Assert.True(e.IsDogLegAtTime(#6/15/2024 11:21:00 AM#))
+        Assert.Equal(2, e.GetLegAtTime(#6/15/2024 11:26:00 AM#))
+        Assert.False(e.IsDogLegAtTime(#6/15/2024 11:26:00 AM#))
+        Assert.Equal(-1, e.GetRaceNumAtTime(#6/15/2024 12:01:00 PM#))
+
+        ' A phase takes the same race and leg from the same events.
+        Dim ph As New clPhase(#6/15/2024 11:22:00 AM#, #6/15/2024 11:23:00 AM#, Nothing)
+        ph.UpdateRaceAndLegNum(e)
+        Assert.Equal(e.GetRaceNumAtTime(ph.StartTime), ph.RaceNum)
+        Assert.Equal(e.GetLegAtTime(ph.StartTime), ph.LegNum)
+
+        Assert.True(e.GetSailsUpAtTime(#6/15/2024 10:00:00 AM#).IsEmpty)
+        Assert.Equal("J2", e.GetSailsUpAtTime(#6/15/2024 11:00:00 AM#).Headsail)
+        Assert.Equal("A2", e.GetSailsUpAtTime(#6/15/2024 11:50:00 AM#).Spinnaker)
+        Assert.Equal({"M1", "J2", "A2"}, e.GetAllSailsUpNames())
+
+        Assert.Null(e.GetManualEntryValuesAtDateTime(#6/15/2024 10:00:00 AM#))
+        Dim mev = e.GetManualEntryValuesAtDateTime(#6/15/2024 11:35:00 AM#)
+        Assert.Equal(14.0, CDbl(mev("TWS")))
+        Assert.Equal("Bob", mev("Crew"))
+
+        ' Without DayStart and DayStop events the day limits cannot be read.
+        Assert.ThrowsAny(Of Exception)(Function() e.GetDayStartTime())
+        e.Add(Ev(#6/15/2024 9:00:00 AM#, EventTypeEnum.DayStart, ""))
+        e.Sort()
+        Assert.Equal(#6/15/2024 9:00:00 AM#, e.Ev(0).DateTime)
+        Assert.Equal(#6/15/2024 9:00:00 AM#, e.GetDayStartTime())
+        e.RemoveEvent(#6/15/2024 9:00:00 AM#, EventTypeEnum.DayStart)
+        Assert.False(e.HasDayStartEvent)
+    End Sub
+
+    ''' <summary>
+    ''' Phases group by tack, then by sailing mode under each tack.
+    ''' </summary>
+    <Fact>
+    Public Sub PhasesGroupByTackThenSailingMode()
+        Dim phs As New clPhases(Nothing)
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim specs = {(TackEnum.Port, SailingModeEnum.Reaching), (TackEnum.Stbd, SailingModeEnum.Reaching), (TackEnum.Port, SailingModeEnum.Reaching),
+                     (TackEnum.Port, SailingModeEnum.BroadReaching), (TackEnum.NotDefined, SailingModeEnum.Reaching)}
+        For i = 0 To specs.Length - 1
+            Dim ph As New clPhase(t0.AddMinutes(5 * i), t0.AddMinutes(5 * i + 2), Nothing)
+            ph.PhaseTack = specs(i).Item1
+            ph.SailingMode = specs(i).Item2
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim g = phs.GetGroupedPhases(PhasesGroupByEnum.Tack, PhasesGroupByEnum.SailingMode, PhasesGroupByEnum.None, err)
+        Assert.Equal("", err)
+        Assert.Equal(2, g("Port - Reaching").Length)
+        Assert.Single(g("Port - BroadReaching"))
+        Assert.Single(g("Stbd - Reaching"))
+        Assert.Equal(4, g.Count)
+        Assert.Equal(5, g.Values.Sum(Function(x) x.Length))
+
+        ' No grouping gives every phase in one group.
+        Dim all = phs.GetGroupedPhases(PhasesGroupByEnum.None, PhasesGroupByEnum.None, PhasesGroupByEnum.None, err)
+        Assert.Single(all)
+        Assert.Equal(5, all.Values.First.Length)
+    End Sub
+
+    ''' <summary>
+    ''' A damaged events file gives no events and the loading message; a missing one the
+    ''' file-not-found message.
+    ''' </summary>
+    <Fact>
+    Public Sub MalformedEventsFileIsReported()
+        Dim p = TempFile("bad.xml")
+        File.WriteAllText(p, "<PerformanceData><Events><Ev Date=""15-Jun-24""")
+        Dim d As New clData(New clErrorHandling)
+        Dim err As String = ""
+        Assert.Null(d.ReadEventsFromXMLFile(p, Nothing, err))
+        Assert.StartsWith("Error loading the events file: ", err)
+        Assert.Null(d.ReadEventsFromXMLFile(TempFile("none.xml"), Nothing, err))
+        Assert.StartsWith("File not found: ", err)
+
+        ' An event with a time that does not parse is left out and named in the message.
+        File.WriteAllText(p, "<PerformanceData><Events><Ev Date=""15-Jun-24"" Time=""10:00:00.0"" Type=""DayStart"" Value="""" /><Ev Date=""15-Jun-24"" Time=""xx"" Type=""SailsUp"" Value=""M1"" /></Events></PerformanceData>")
+        Dim evs = d.ReadEventsFromXMLFile(p, Nothing, err)
+        Assert.Single(evs)
+        Assert.StartsWith("Error reading an event: ", err)
     End Sub
 End Class

@@ -340,7 +340,7 @@ Partial Public Class clPerfVarSettings
                     ElseIf pv.CalculationType = CalculatedPerfVarType.FromTable And bSaveCalcVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.FromGPS And bSaveCalcVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.FromPolar And bSaveCalcVars = False Then
-                    ElseIf pv.CalculationType = CalculatedPerfVarType.ReadInLog And bSaveKnownVars = False And bSaveKnownVars = False Then
+                    ElseIf pv.CalculationType = CalculatedPerfVarType.ReadInLog And bSavePerfVars = False And bSaveKnownVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ManualEntry And bSaveManualEntryVars = False Then
                     Else
                         'these are out of order so should be performed later in issue 1357

@@ -1,0 +1,97 @@
+Imports System.IO
+Imports CommonFilesPerf.PerformanceObjects
+
+''' <summary>
+''' The performance configuration file: log-file layout and variables (clPerfVarSettings), test
+''' subjects and technical-problem types (clConfigFile).
+''' </summary>
+Public Class ConfigFileTests
+    Private Shared Function TempFile(name As String) As String
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_" & name)
+        If File.Exists(p) Then File.Delete(p)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' The separator, the separate date and time columns, the latitude and longitude columns with
+    ''' their format and the logged variables are saved and read back.
+    ''' </summary>
+    <Fact>
+    Public Sub LogLayoutAndVariablesRoundTrip()
+        Dim s As New clPerfVarSettings
+        s.FieldSeparator = ";"
+        s.bDateTimeInSameField = False
+        s.bAmericanDate = True
+        s.pvDate.LabelInLog = "Log Date"
+        s.pvTime.LabelInLog = "Log Time"
+        s.bGPSLatLonInSameField = False
+        s.pvGPSLat.LabelInLog = "Lat"
+        s.pvGPSLon.LabelInLog = "Lon"
+        s.pvGPSLat.GPSFormat = "Decimal Degrees (DD)"
+        s.pvGPSLon.GPSFormat = "Decimal Degrees (DD)"
+        s.dcPerfVars.Add("Heel", New clPerfVariable With {.Name = "Heel", .LabelInLog = "Heel Angle", .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2, .Units = "deg"})
+        s.dcPerfVars.Add("TWA", New clPerfVariable With {.Name = "TWA", .LabelInLog = "True Wind Angle", .VariableType = PerfVarTypeEnum.Angle180, .Decimals = 1})
+        Dim p = TempFile("settings.xml")
+        s.SavePerfVarSettingsConfigFile(p, True, True, True, False, False, True, False, False, False, True)
+
+        Dim r As New clPerfVarSettings
+        Dim warn As String = "", err As String = ""
+        Assert.True(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err), err)
+        Assert.Equal(";", r.FieldSeparator)
+        Assert.False(r.bDateTimeInSameField)
+        Assert.True(r.bAmericanDate)
+        Assert.Equal("Log Date", r.pvDate.LabelInLog)
+        Assert.Equal("Log Time", r.pvTime.LabelInLog)
+        Assert.False(r.bGPSLatLonInSameField)
+        Assert.Equal("Lat", r.pvGPSLat.LabelInLog)
+        Assert.Equal("Lon", r.pvGPSLon.LabelInLog)
+        Assert.Equal("Decimal Degrees (DD)", r.pvGPSLat.GPSFormat)
+        Assert.Equal("", warn)
+        Assert.Equal("Heel Angle", r.dcPerfVars("Heel").LabelInLog)
+        Assert.Equal(2, r.dcPerfVars("Heel").Decimals)
+        Assert.Equal("deg", r.dcPerfVars("Heel").Units)
+        Assert.Equal(PerfVarTypeEnum.Angle180, r.dcPerfVars("TWA").VariableType)
+        Assert.Equal("True Wind Angle", r.dcPerfVars("TWA").LabelInLog)
+    End Sub
+
+    ''' <summary>
+    ''' A file without the date and time section is refused with the message that says so; a
+    ''' missing file with the not-found message and its path.
+    ''' </summary>
+    <Fact>
+    Public Sub IncompleteSettingsAreReported()
+        Dim p = TempFile("nodate.xml")
+        File.WriteAllText(p, "<Settings><FieldSeparator Value="";"" /></Settings>")
+        Dim r As New clPerfVarSettings
+        Dim warn As String = "", err As String = ""
+        Assert.False(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err))
+        Assert.Equal(PerfConstants.MSG_CAN_NOT_DETERMINE_DATETIME, err)
+        Assert.Equal(";", r.FieldSeparator)
+
+        Dim missing = TempFile("missing.xml")
+        Assert.False(r.ReadPerfVarSettingsFromConfigFile(missing, True, True, True, False, False, warn, err))
+        Assert.Contains(PerfConstants.MSG_PERF_SETTINGS_FILE_NOT_FOUND & missing, err)
+    End Sub
+
+    ''' <summary>
+    ''' Test subjects and technical-problem types are saved beside the settings and read back,
+    ''' each cut to 45 characters; the problem types come after a leading empty entry.
+    ''' </summary>
+    <Fact>
+    Public Sub TestSubjectsAndProblemTypesRoundTrip()
+        Dim p = TempFile("lists.xml")
+        Dim c As New clConfigFile
+        Dim longSubject = New String("x"c, 50)
+        c.SaveTestPhaseSubjectsX(p, {"Jib lead", "Mast rake & bend", longSubject})
+        c.SaveTechnicalProblemTypes(p, {"Wind sensor", "Autopilot"})
+        Dim err As String = ""
+        Assert.Equal({"Jib lead", "Mast rake & bend", New String("x"c, 45)}, c.ReadTestPhaseSubjectsFromConfigFileX(p, err))
+        Assert.Equal("", err)
+        Assert.Equal({"", "Wind sensor", "Autopilot"}, c.ReadTechnicalProblemTypesFromConfigFile(p, err))
+        Assert.Equal("", err)
+
+        File.WriteAllText(p, "<configuration><Test-Performed-In>")
+        Assert.Null(c.ReadTestPhaseSubjectsFromConfigFileX(p, err))
+        Assert.StartsWith("Error reading data from configuration XML file: ", err)
+    End Sub
+End Class
