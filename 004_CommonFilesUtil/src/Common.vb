@@ -215,9 +215,9 @@ Public Class clCustOpenFolderDialog
     End Property
 
     Public Function ShowDialog(ByVal owner As IWin32Window) As DialogResult
-        ' Major version 6 and above covers Vista and later. Anything older uses the SaveFileDialog
-        ' fallback.
-        If Environment.OSVersion.Version.Major >= 6 Then
+        ' Major version 6 and above covers Vista and later. Anything older, and any system other
+        ' than Windows (whose version numbers mean something else), uses the SaveFileDialog fallback.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version.Major >= 6 Then
             Return RenderOpenFolderDialogWin7Up(owner)
         Else
             Return RenderOpenFolderDialogXp(owner)

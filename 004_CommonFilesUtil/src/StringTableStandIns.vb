@@ -47,3 +47,9 @@ Friend NotInheritable Class API
         End Function
     End Class
 End Class
+
+Partial Public Module modUtilities
+    Public Function gc(ByVal key As Integer) As String
+        Return "s" & key
+    End Function
+End Module

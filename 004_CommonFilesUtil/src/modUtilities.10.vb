@@ -30,6 +30,24 @@ Partial Public Module modUtilities
     Public Const cTRUE As String = "true"
     Public Const cGET_FORMAT As String = "yyyy-MM-dd HH:mm:ss"
 
+    ''' <summary>Field separator of the VSpars log lines.</summary>
+    Public Const sDLMTR As String = ","
+
+    ' Messages of the start-up checks.
+    Public Const msDpi_Not_100_Per As String = "The display scaling is not 100 %: some windows may not show correctly."
+    Public Const mMsgRU_Current As String = "This is the current version."
+    Public Const msFailed_check_for_update As String = "The check for a new version failed: "
+
+    ''' <summary>
+    ''' Character sets for the entry checks: pAlphaNumeric holds the characters an entry may not
+    ''' hold (passed as illegal characters), pAlphaNumeric_RestrictedNames the only characters a
+    ''' variable name may hold (passed as valid characters).
+    ''' </summary>
+    Public NotInheritable Class AllowableCharacterType
+        Public Const pAlphaNumeric As String = "\/:*?""<>|;=&%#@!$^~`'{}[]+"
+        Public Const pAlphaNumeric_RestrictedNames As String = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789_"
+    End Class
+
     ''' <summary>Separator of the node names in an XML path such as "settings/frmMain".</summary>
     Public NotInheritable Class c_delim
         Public Const PATH As String = "/"

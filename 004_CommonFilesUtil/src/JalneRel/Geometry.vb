@@ -2,8 +2,8 @@ Imports System.Drawing
 
 Namespace JalneRel
     ''' <summary>
-    ''' Polygon tests of the crossover elements. PointIsInsidePolygon is the one of
-    ''' CommonFilesNI's modNIUtils, which this library can't reference.
+    ''' Plane geometry of the crossover elements and the web report. PointIsInsidePolygon is the
+    ''' one of CommonFilesNI's modNIUtils, which this library can't reference.
     ''' </summary>
     Public Module Geometry
         ''' <summary>
@@ -152,6 +152,23 @@ Namespace JalneRel
             End While
 
             Angolo_ = dtheta
+        End Function
+
+        ''' <summary>
+        ''' Signed angle in radians from vector p1 to vector p2 (both from 0,0), in -PI to PI.
+        ''' </summary>
+        Public Function AngleRad(ByVal p1 As PointF, ByVal p2 As PointF) As Double
+            Return Angolo_(p1, p2)
+        End Function
+
+        ''' <summary>
+        ''' Perpendicular distance from (px, py) to the line through (x1, y1) and (x2, y2); the
+        ''' distance to (x1, y1) when the two line points coincide.
+        ''' </summary>
+        Public Function DistToLine(ByVal px As Double, ByVal py As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Double
+            Dim len As Double = Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
+            If len = 0 Then Return Math.Sqrt((px - x1) ^ 2 + (py - y1) ^ 2)
+            Return Math.Abs((x2 - x1) * (y1 - py) - (x1 - px) * (y2 - y1)) / len
         End Function
 
         ''' <summary>
