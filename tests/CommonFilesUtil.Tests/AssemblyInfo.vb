@@ -1,2 +1,2 @@
-' Windows Forms and GDI+ under Mono are not safe across threads: the tests run one at a time.
+' Windows Forms wants one UI thread: the test classes run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
