@@ -63,7 +63,6 @@ Partial Friend Class clCrossoverLineGr : Inherits clCrossoverLine
     Private pltBezierPlot_P As clCustomScatterPlot_MouseOverPtLabels
     Private pltBezierPlot_A As clCustomScatterPlot_MouseOverPtLabels
     Private pltBezierShadowPlot_T As clCustomScatterPlot_MouseOverPtLabels
-    Private Const SHAPE_OPACITY As Integer = 100
     '**************END control points for Bezier curve and associated plot*************
     Private WithEvents curLabel_T As clCustomCursor
     Private WithEvents curLabel_P As clCustomCursor

@@ -314,7 +314,7 @@ Partial Public Class clCrossydaRenementGr
             ' Fewer than three TWS points gives an information message and False, not an error.
             ' Only the TWS array length is checked here.
             If IsNothing(BezierCtrlTWS_) = True OrElse BezierCtrlTWS_.Length < 3 Then
-                If IsNothing(eh) = False Then eh.Message("Not enough points to create a new element.", MessageTypeEnum.INFORMATION)
+                If IsNothing(eh) = False Then eh.Message("Not enough points to create a new element.", CommonFilesUtil.clErrorHandling.MessageTypeEnum.INFORMATION)
                 Return False
             End If
 
@@ -335,7 +335,7 @@ Partial Public Class clCrossydaRenementGr
             RaiseEvent ShapeChanged(Me)
             Return True
         Catch ex As Exception
-            If IsNothing(eh) = False Then eh.Message("Error in CreateNewElement: " & Chr(13) & Chr(10) & ex.Message, MessageTypeEnum.ERROR)
+            If IsNothing(eh) = False Then eh.Message("Error in CreateNewElement: " & Chr(13) & Chr(10) & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ERROR)
             Return False
         End Try
 
@@ -411,7 +411,7 @@ Partial Public Class clCrossydaRenementGr
         res.ShapePattern = ShapePattern
         res.LinePattern = LinePattern
         res.ShapeOpacity = Me.ShapeOpacity
-        res.LineWidth = MyBase.LineWidth
+        res.LineWidth = LineWidth
         res.Visible = Me.Visible
         ' GetState requires the true-wind label to exist. Its position and font are what the state
         ' records.

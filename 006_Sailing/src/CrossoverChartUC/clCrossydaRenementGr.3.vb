@@ -479,6 +479,7 @@ Partial Public Class clCrossydaRenementGr
 
 
         Dim CtrlPt_rw(), CtrlPt_tw() As Double
+        Dim CtrlPt_X(), CtrlPt_Y() As Double
         Dim plotptidx() As Integer = Nothing
 
         'here we actually calculate the bezier curve and store it in the curve vectors

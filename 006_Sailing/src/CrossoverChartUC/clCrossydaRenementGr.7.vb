@@ -107,7 +107,7 @@ Partial Public Class clCrossydaRenementGr
 
     Private Sub BezierPointAfterMove(ByVal sender As Object, ByVal e As AfterMoveXYCursorEventArgs)
         ' A cancelled drag leaves the points unchanged.
-        If (CType(e, ActionEventArgs).Action = Action.Cancel) Then Exit Sub
+        If (CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel) Then Exit Sub
         If IsNothing(CtrlPt_tws) Then Exit Sub
         If IsNothing(curCtrlPt_T) Then Exit Sub
         Dim curCP As clCustomCursor
@@ -347,7 +347,7 @@ Partial Public Class clCrossydaRenementGr
 
     Private Sub curLabel_AfterMove(ByVal sender As Object, ByVal e As NationalInstruments.UI.AfterMoveXYCursorEventArgs) Handles curLabel_T.AfterMove
         ' Also exits when grPolar is not set, even though this is the true-wind label.
-        If CType(e, ActionEventArgs).Action = Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
+        If CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
 
         If bXisTWA = True Then
             ' SetLabelPosition takes TWA first, then TWS, whichever way the axes run.
@@ -367,7 +367,7 @@ Partial Public Class clCrossydaRenementGr
     End Sub
 
     Private Sub curLabel_P_AfterMove(ByVal sender As Object, ByVal e As NationalInstruments.UI.AfterMoveXYCursorEventArgs) Handles curLabel_P.AfterMove
-        If CType(e, ActionEventArgs).Action = Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
+        If CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
         Dim dGrPos As PointF
 
         dGrPos = PolarToTWS_TWA(curLabel_P.XPosition, curLabel_P.YPosition)

@@ -724,7 +724,7 @@ Partial Public Class frmOptions
 
     ' 2. private
     ' 2.D. Events 
-    Private Sub frmOptions_Load(sender As Object, e As EventArgs)
+    Private Sub frmOptions_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' 4. BACKGROUND IMAGE
         '------ transparent form
         Me.TransparencyKey = Color.FromArgb(&HFF, &H80, &H80)
@@ -733,7 +733,7 @@ Partial Public Class frmOptions
         imgBi_TransparentBox.BackColor = Color.FromArgb(&HFF, &H80, &H80)
 
     End Sub
-    Private Sub frmOptions_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmOptions_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' A locked form is hidden rather than closed, so the same instance stays alive for reuse.
         If Locked Then
             e.Cancel = True
@@ -744,7 +744,7 @@ Partial Public Class frmOptions
         btnP_TestRead.BackColor = SystemColors.Control
         epErrorProvider.Clear()
     End Sub
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim tabWithError As TabEnum
         ' If validation fails, the dialog stays open on the tab that failed last. An unknown tab
         ' falls back to the chart tab.
@@ -772,7 +772,7 @@ Partial Public Class frmOptions
         Cancel = False
         Me.Close()
     End Sub
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Cancel = True
         Me.Close()
     End Sub

@@ -62,7 +62,7 @@ Partial Public Class frmOptions
         btnB_Apply.BackColor = System.Drawing.SystemColors.Control
 
     End Sub
-    Private Sub btnB_BrowseImage_Click(sender As Object, e As EventArgs)
+    Private Sub btnB_BrowseImage_Click(sender As Object, e As EventArgs) Handles btnB_BrowseImage.Click
 
         Dim Tab As frmOptions.TabEnum
         Dim res As Boolean
@@ -157,7 +157,7 @@ Partial Public Class frmOptions
         RaiseEvent LoadBackgroundImage()
 
     End Sub
-    Private Sub btnClearImage_Click(sender As Object, e As EventArgs)
+    Private Sub btnClearImage_Click(sender As Object, e As EventArgs) Handles btnB_ClearImage.Click
 
         RaiseEvent ClearBackgroundImage()
         Exit Sub
@@ -194,7 +194,7 @@ Partial Public Class frmOptions
         epErrorProvider.Clear()
         LiveSourceSettingsChanged = True
     End Sub
-    Private Sub chkP_PolarData_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkP_PolarData_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkP_PolarData.CheckedChanged
 
         ' While bInit is set, programmatic changes to the checkbox leave all flags untouched.
         If bInit Then Exit Sub
@@ -217,7 +217,7 @@ Partial Public Class frmOptions
         End If
 
     End Sub
-    Private Sub btnP_BrowsePolar_Click(sender As Object, e As EventArgs)
+    Private Sub btnP_BrowsePolar_Click(sender As Object, e As EventArgs) Handles btnP_BrowsePolar.Click
 
         ' Passing the button height as Y makes the menu open just below the button.
         ctxMenuPolar.Show(sender, New Point(0, btnP_BrowsePolar.Height))
@@ -460,7 +460,7 @@ Partial Public Class frmOptions
 
 
     End Sub
-    Private Sub btnP_TestRead_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnP_TestRead_Click(sender As System.Object, e As System.EventArgs) Handles btnP_TestRead.Click
 
         Dim pol As New CommonFilesUtil.JalneRel.clPolar(CommonFilesUtil.JalneRel.InterpolationTypeEnum.Quadratic)
         Dim res As Boolean
@@ -593,7 +593,7 @@ Partial Public Class frmOptions
         If bInit Then Exit Sub
         DisplayPolarAwaLinesChanged = True
     End Sub
-    Private Sub chkOV_OtherVariable_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkOV_OtherVariable_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkOV_HasOtherVariable.CheckedChanged
 
         If bInit Then Exit Sub
 
@@ -609,7 +609,7 @@ Partial Public Class frmOptions
         End If
 
     End Sub
-    Private Sub btnOV_BrowseFile_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnOV_BrowseFile_Click(sender As System.Object, e As System.EventArgs) Handles btnOV_BrowseFile.Click
 
         ofdOpenFile.Filter = "(*.csv;*.txt)|*.csv;*.txt"
         ofdOpenFile.Title = "Open Other Variable Table"
@@ -639,7 +639,7 @@ Partial Public Class frmOptions
         OtherVariableSettingsChanged = True
 
     End Sub
-    Private Sub btnOV_TestRead_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btnOV_TestRead_Click(sender As System.Object, e As System.EventArgs) Handles btnOV_TestRead.Click
 
         Dim Polar As New CommonFilesUtil.JalneRel.clPolar(CommonFilesUtil.JalneRel.InterpolationTypeEnum.Quadratic)
         Dim res As Boolean
@@ -656,7 +656,7 @@ Partial Public Class frmOptions
         End If
 
     End Sub
-    Private Sub numC_TWSMinMax_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub numC_TWSMinMax_ValueChanged(sender As Object, e As EventArgs) Handles numC_TWSMin.ValueChanged, numC_TWSMax.ValueChanged
         ' The event fires only when min is strictly below max. With Min = 10 and Max = 10 nothing
         ' is raised, and the chart keeps its last range.
         If numC_TWSMin.Value >= numC_TWSMax.Value Then Exit Sub
@@ -664,7 +664,7 @@ Partial Public Class frmOptions
         ' 12.5D arrives as 12.5.
         RaiseEvent TWSRangeChanged(numC_TWSMin.Value, numC_TWSMax.Value)
     End Sub
-    Private Sub numC_TWAMinMax_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub numC_TWAMinMax_ValueChanged(sender As Object, e As EventArgs) Handles numC_TWAMin.ValueChanged, numC_TWAMax.ValueChanged
         If numC_TWAMin.Value >= numC_TWAMax.Value Then Exit Sub
         RaiseEvent TWARangeChanged(numC_TWAMin.Value, numC_TWAMax.Value)
     End Sub
@@ -672,11 +672,11 @@ Partial Public Class frmOptions
         If numC_AWSMin.Value >= numC_AWSMax.Value Then Exit Sub
         RaiseEvent AWSRangeChanged(numC_AWSMin.Value, numC_AWSMax.Value)
     End Sub
-    Private Sub numC_AWAMinMax_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub numC_AWAMinMax_ValueChanged(sender As Object, e As EventArgs) Handles numC_AWAMin.ValueChanged, numC_AWAMax.ValueChanged
         If numC_AWAMin.Value >= numC_AWAMax.Value Then Exit Sub
         RaiseEvent AWARangeChanged(numC_AWAMin.Value, numC_AWAMax.Value)
     End Sub
-    Private Sub numC_PolarTWSRange_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub numC_PolarTWSRange_ValueChanged(sender As Object, e As EventArgs) Handles numC_PolarTWSRange.ValueChanged
         ' Unlike the min/max pairs, this value is passed on without any range check.
         RaiseEvent PolarTWSRangeChanged(numC_PolarTWSRange.Value)
     End Sub

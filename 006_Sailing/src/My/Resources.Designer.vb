@@ -1,7 +1,7 @@
-Namespace Sailing
+Namespace My
 <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0"),
  System.Diagnostics.DebuggerNonUserCodeAttribute()>
-Friend Class AppResources
+Friend Class Resources
 
     Private Shared resourceMan As Global.System.Resources.ResourceManager
 
@@ -19,7 +19,7 @@ Friend Class AppResources
         Get
             If Object.ReferenceEquals(resourceMan, Nothing) Then
                 Dim temp As Global.System.Resources.ResourceManager =
-                        New Global.System.Resources.ResourceManager(ResourceLoader.GetString(73195), GetType(AppResources).Assembly)
+                        New Global.System.Resources.ResourceManager(ResourceLoader.GetString(73195), GetType(Resources).Assembly)
                 resourceMan = temp
             End If
             Return resourceMan
