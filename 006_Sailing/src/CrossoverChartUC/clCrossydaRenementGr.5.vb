@@ -125,9 +125,9 @@ Partial Public Class clCrossydaRenementGr
             Dim xeEl As XElement
             Dim xe_v As XElement
 
-            ' A file with no elements/element entries returns False before any display setting is
-            ' touched.
-            If Not (xe.Elements("elements").Any AndAlso xe.Element("elements").Elements("element").Any) Then
+            ' A file with no crossoverobjects/savedelement entries (the layout ToXml writes and the
+            ' base class reads) returns False before any display setting is touched.
+            If Not (xe.Elements("crossoverobjects").Any AndAlso xe.Element("crossoverobjects").Elements("savedelement").Any) Then
                 Return False
             End If
 
@@ -143,7 +143,7 @@ Partial Public Class clCrossydaRenementGr
             Dim I_ As Double
             Dim J_ As Double
 
-            For Each xeEl In xe.Element("elements").Elements("element")
+            For Each xeEl In xe.Element("crossoverobjects").Elements("savedelement")
 
                 ' Every entry with a matching name is applied in turn, so with duplicate names the
                 ' last entry's settings win.

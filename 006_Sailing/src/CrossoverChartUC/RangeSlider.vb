@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 
-Namespace Sailing
-    Partial Public Class RangeTrackBar
+Namespace CrossoverChartUC
+    Partial Public Class RangeSlider
         Inherits Control
 
 #Region "Declares"

@@ -3,8 +3,8 @@ Imports NationalInstruments.UI
 Imports NationalInstruments.UI.WindowsForms
 Imports TenTec.Windows
 
-Namespace Sailing
-Partial Public Class DataPointsControl
+Namespace CrossoverChartUC
+Partial Public Class ucCrossoverChart
     Inherits System.Windows.Forms.UserControl
 
     Friend WithEvents pdPrintAppWind As System.Drawing.Printing.PrintDocument

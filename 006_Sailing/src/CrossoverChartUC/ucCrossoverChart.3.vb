@@ -12,8 +12,8 @@ Imports TD.SandDock
 Imports TenTec.Windows.iGridLib
 Imports System.Xml.Serialization
 
-Namespace Sailing
-Partial Public Class DataPointsControl
+Namespace CrossoverChartUC
+Partial Public Class ucCrossoverChart
     Inherits System.Windows.Forms.UserControl
 
 #Region "  Class Variables  "
@@ -76,7 +76,7 @@ Partial Public Class DataPointsControl
         End Set
     End Property
 
-    Public ReadOnly Property OptionsForm() As OptionsDialog
+    Public ReadOnly Property OptionsForm() As frmOptions
         Get
             ' Can be Nothing; members that reach into the dialog check for that first.
             Return _optionsForm

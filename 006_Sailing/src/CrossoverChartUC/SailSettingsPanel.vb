@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class SailSettingsPanel
 
     Private Delegate Sub TotalValueHandler(ByVal val As Integer, ByVal total As Integer)
@@ -27,7 +27,7 @@ Partial Public Class SailSettingsPanel
     ''' n is the sail slot, 1 to 3, and s one of the orientation strings in _orientations; anything
     ''' else returns Nothing, so callers must check the result.
     ''' </summary>
-    Public Function GetSeries(ByVal n As Integer, ByVal s As String) As SailSeries
+    Public Function GetSeries(ByVal n As Integer, ByVal s As String) As NationalInstruments.UI.ScatterPlot
         Select Case s
             Case ResourceLoader.GetString(21192)
                 Select Case n
@@ -72,7 +72,7 @@ Partial Public Class SailSettingsPanel
     ''' water or true wind angle stores into the boat speed series, and any n other than 2 or 3
     ''' stores into series 1.
     ''' </summary>
-    Public Sub SetSeries(ByVal n As Integer, ByVal s As String, ByVal series As SailSeries)
+    Public Sub SetSeries(ByVal n As Integer, ByVal s As String, ByVal series As NationalInstruments.UI.ScatterPlot)
         Select Case s
             Case ResourceLoader.GetString(21300)
                 Select Case n

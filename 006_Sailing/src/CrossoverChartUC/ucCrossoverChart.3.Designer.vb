@@ -1,5 +1,5 @@
-Namespace Sailing
-Partial Class DataPointsControl
+Namespace CrossoverChartUC
+Partial Class ucCrossoverChart
     Inherits System.Windows.Forms.UserControl
 
     Friend WithEvents gpDTP_Filter As System.Windows.Forms.GroupBox

@@ -1,8 +1,8 @@
 Imports System.Runtime.InteropServices
 
-Namespace Sailing
+Namespace CrossoverChartUC
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
-    Partial Public Class DataPointsControl
+    Partial Public Class ucCrossoverChart
         Inherits System.Windows.Forms.UserControl
 
         'Required by the Windows Form Designer
@@ -244,7 +244,7 @@ Namespace Sailing
         Private trueWindCursorPlot As NationalInstruments.UI.ScatterPlot
         Private appWindCursorPlot As NationalInstruments.UI.ScatterPlot
         Private selectedIndex As Integer
-        Private _optionsForm As OptionsDialog
+        Private _optionsForm As frmOptions
         ''' <summary>
         ''' A VB Collection indexes from 1, not 0. Its string keys ignore case, so adding "Main"
         ''' after "main" throws ArgumentException. Removing an item shifts every later index down by
@@ -266,12 +266,12 @@ Namespace Sailing
         ''' <summary>
         ''' The indexer throws KeyNotFoundException for an id that was never added.
         ''' </summary>
-        Private elementsById As System.Collections.Generic.Dictionary(Of Integer, ElementGroup)
+        Private elementsById As System.Collections.Generic.Dictionary(Of Integer, System.Windows.Forms.TreeNode)
         Private sortColumn As Integer
         Private sortColumnHeader As System.Windows.Forms.ColumnHeader
         Private isInitialised As Boolean
         Private isConnected As Boolean
-        Private currentGroup As ElementGroup
+        Private currentGroup As System.Windows.Forms.TreeNode
         Private isAutoScale As Boolean
         Private customDivision1 As NationalInstruments.UI.AxisCustomDivision
         Private customDivision2 As NationalInstruments.UI.AxisCustomDivision
@@ -279,7 +279,7 @@ Namespace Sailing
         Private customDivision4 As NationalInstruments.UI.AxisCustomDivision
         Private minAngle As Double
         Private maxAngle As Double
-        Private windMode As ViewSettingsState
+        Private windMode As frmOptions.LiveDataSourceEnum
         ''' <summary>
         ''' Pop or Peek on an empty Stack throws InvalidOperationException, so check Count first.
         ''' Items come back last-in, first-out.
@@ -339,7 +339,7 @@ Namespace Sailing
         ''' </summary>
         Private fullCircleDegrees As Double
         Private Const MaxElements As Integer = 120
-        Private elementsList As System.Collections.Generic.List(Of Element)
+        Private elementsList As System.Collections.Generic.List(Of clCrossydaRenementGr)
         Private selectedElement As Integer
         Private Const MaxDataPoints As Integer = 10000
         Public isOverlayVisible As Boolean

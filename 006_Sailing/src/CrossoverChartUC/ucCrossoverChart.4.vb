@@ -1,0 +1,1053 @@
+Imports System.IO
+Imports CommonFilesUtil
+Imports CommonFilesUtil.JalneRel
+Imports CommonFilesUtil.modCrossoverUtilities
+Imports CrossoverChartUC.modCrossoverChartUtilities
+Imports NationalInstruments.UI
+Imports NationalInstruments.UI.WindowsForms
+
+Namespace CrossoverChartUC
+Partial Public Class ucCrossoverChart
+
+#Region "Members the constructor sets"
+    ''' <summary>The elements (closed shapes) of the chart by name, and its lines by name.</summary>
+    Private seriesByName As Dictionary(Of String, clCrossydaRenementGr)
+    Private polarMarkers As Dictionary(Of String, clCrossoverLineGr)
+    Private trueWindMarkers, markersByKey, markerLookup As Dictionary(Of String, clCrossoverLineGr)
+    ''' <summary>The notes of the chart by id.</summary>
+    Private markerByName As Dictionary(Of String, clCrossoverNote)
+    Private elementCache() As CommonFilesNI.clCustomCursor
+    Private windSource, selectionHandler, lastSample, lastPoint, lastMark, currentSeries, hoverElement, polarSource As Object
+#End Region
+
+#Region "Settings given by InitializeUserControl"
+    Private eh As clErrorHandling
+    Private strCrossoverDirName As String = ""
+    Private strAppDataFolder As String = ""
+    Private strInitFilePath As String = ""
+    Private strDefaultPolarDir As String = ""
+    Private bDEBUG, bDEMO, bPRO, bRenraNexEnabled As Boolean
+    Private strUserName As String = ""
+    Private bXisTWA As Boolean = True
+    Private Const NUM_PTS_IN_CURVE As Integer = 100
+    Private Const CURVE_TENSION As Double = 0.5
+    Private strPolarFilePath As String = ""
+    Private tpPolarType As PolarFileFormatEnum = PolarFileFormatEnum.Invalid
+    Private newShapeIsElement As Boolean
+    Private newShapeName As String = ""
+    Private newShapeType As ElementOrLineType
+    Private newShapeStraight As Boolean
+    Private newShapePoints As New List(Of PointF)
+    Private nextNoteId As Integer = 1
+    Public bRenraNexProjectOpenedOnce As Boolean
+#End Region
+
+    ''' <summary>
+    ''' Called once by the host after it docks the control: where the chart keeps its files, the
+    ''' error handler, the init file, the default polar folder and the licence-dependent flags.
+    ''' </summary>
+    Public Sub InitializeUserControl(ByVal CrossoverDirName As String, ByVal eh_ As clErrorHandling, ByVal AppDataFolder As String,
+                                     ByVal InitFilePath As String, ByVal DefaultPolarDir As String, ByVal bDEBUG_ As Boolean,
+                                     ByVal bIsDirty As Boolean, ByVal bIsUpdating As Boolean, ByVal bRenraNexAutotrim As Boolean,
+                                     ByVal bShowElements As Boolean, ByVal bShowLines As Boolean, ByVal bShowInfo As Boolean,
+                                     ByVal arg13 As Object, ByVal arg14 As Object, ByVal arg15 As Object, ByVal arg16 As Object,
+                                     ByVal arg17 As Object, ByVal arg18 As Object, ByVal arg19 As Object, ByVal bDEMO_ As Boolean,
+                                     ByVal UserName As String, ByVal bPRO_ As Boolean, ByVal bRenraNex As Boolean)
+        eh = eh_
+        strCrossoverDirName = CrossoverDirName
+        strAppDataFolder = AppDataFolder
+        strInitFilePath = InitFilePath
+        strDefaultPolarDir = DefaultPolarDir
+        bDEBUG = bDEBUG_
+        bDEMO = bDEMO_
+        bPRO = bPRO_
+        bRenraNexEnabled = bRenraNex
+        strUserName = If(UserName = "", Environment.UserName, UserName)
+        txtUserName.Text = strUserName
+
+        _optionsForm = New frmOptions
+        _optionsForm.Initialize(strCrossoverDirName, strAppDataFolder, bPRO, bDEBUG, bDEMO, bRenraNex, eh)
+        _optionsForm.Locked = True
+        AddHandler _optionsForm.TWSRangeChanged, AddressOf Options_TWSRangeChanged
+        AddHandler _optionsForm.TWARangeChanged, AddressOf Options_TWARangeChanged
+        AddHandler _optionsForm.AWSRangeChanged, AddressOf Options_AWSRangeChanged
+        AddHandler _optionsForm.AWARangeChanged, AddressOf Options_AWARangeChanged
+        AddHandler _optionsForm.PolarTWSRangeChanged, AddressOf Options_PolarTWSRangeChanged
+        AddHandler _optionsForm.FormClosed, Sub() RaiseEvent OptionsWindowClosed()
+        AddHandler _optionsForm.VisibleChanged, AddressOf OptionsForm_VisibleChanged
+        ApplyOptions()
+
+        ElementsPanelVisible = bShowElements
+        LinesPanelVisible = bShowLines
+        InfoPanelVisible = bShowInfo
+        tsRenraNex.Visible = bRenraNex
+        RaiseEvent evAllowCreateNew(True)
+    End Sub
+
+#Region "Options"
+    Public ReadOnly Property Options As frmOptions
+        Get
+            Return _optionsForm
+        End Get
+    End Property
+
+    ''' <summary>Opens the Options dialog on tab; its values are applied when it closes with OK.</summary>
+    Public Sub ShowOptionsWindow(ByVal tab As frmOptions.TabEnum)
+        If IsNothing(_optionsForm) Then Exit Sub
+        Select Case tab
+            Case frmOptions.TabEnum.Live : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabLive
+            Case frmOptions.TabEnum.BackgroundImage : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabBackgroundImage
+            Case frmOptions.TabEnum.Polar : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabPolar
+            Case frmOptions.TabEnum.OtherVariable : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabOtherVariable
+            Case Else : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabGraph
+        End Select
+        _optionsForm.Show(Me.ParentForm)
+    End Sub
+
+    Private Sub OptionsForm_VisibleChanged(sender As Object, e As EventArgs)
+        If _optionsForm.Visible Then Exit Sub
+        If Not _optionsForm.Cancel Then ApplyOptions()
+        RaiseEvent OptionsWindowClosed()
+    End Sub
+
+    ''' <summary>Puts the Options values on the chart: axis ranges and orientation, and the polar.</summary>
+    Public Sub ApplyOptions()
+        With _optionsForm
+            SetAxisRange(grTrueWind, CDbl(.numC_TWAMin.Value), CDbl(.numC_TWAMax.Value), CDbl(.numC_TWSMin.Value), CDbl(.numC_TWSMax.Value))
+            SetAxisRange(grAppWind, CDbl(.numC_AWAMin.Value), CDbl(.numC_AWAMax.Value), CDbl(.numC_AWSMin.Value), CDbl(.numC_AWSMax.Value))
+            Options_PolarTWSRangeChanged(CDbl(.numC_PolarTWSRange.Value))
+            If .PolarSettingsChanged Then
+                .PolarSettingsChanged = False
+                If .chkP_PolarData.Checked AndAlso .txtP_PolarFilePath.Text <> "" Then
+                    LoadPolarFromFile(.txtP_PolarFilePath.Text, .PolarFileType)
+                ElseIf Not .chkP_PolarData.Checked Then
+                    ClearPolar()
+                End If
+            End If
+        End With
+    End Sub
+
+    Private Sub SetAxisRange(gr As ScatterGraph, angleMin As Double, angleMax As Double, speedMin As Double, speedMax As Double)
+        If angleMin >= angleMax OrElse speedMin >= speedMax Then Exit Sub
+        If bXisTWA Then
+            gr.XAxes(0).Range = New Range(angleMin, angleMax)
+            gr.YAxes(0).Range = New Range(speedMin, speedMax)
+        Else
+            gr.XAxes(0).Range = New Range(speedMin, speedMax)
+            gr.YAxes(0).Range = New Range(angleMin, angleMax)
+        End If
+    End Sub
+
+    Private Sub Options_TWSRangeChanged(TWSMin As Double, TWSMax As Double)
+        If bXisTWA Then grTrueWind.YAxes(0).Range = New Range(TWSMin, TWSMax) Else grTrueWind.XAxes(0).Range = New Range(TWSMin, TWSMax)
+    End Sub
+    Private Sub Options_TWARangeChanged(TWAMin As Double, TWAMax As Double)
+        If bXisTWA Then grTrueWind.XAxes(0).Range = New Range(TWAMin, TWAMax) Else grTrueWind.YAxes(0).Range = New Range(TWAMin, TWAMax)
+    End Sub
+    Private Sub Options_AWSRangeChanged(AWSMin As Double, AWSMax As Double)
+        If bXisTWA Then grAppWind.YAxes(0).Range = New Range(AWSMin, AWSMax) Else grAppWind.XAxes(0).Range = New Range(AWSMin, AWSMax)
+    End Sub
+    Private Sub Options_AWARangeChanged(AWAMin As Double, AWAMax As Double)
+        If bXisTWA Then grAppWind.XAxes(0).Range = New Range(AWAMin, AWAMax) Else grAppWind.YAxes(0).Range = New Range(AWAMin, AWAMax)
+    End Sub
+    Private Sub Options_PolarTWSRangeChanged(TWSMax As Double)
+        If TWSMax <= 0 Then Exit Sub
+        grPolar.XAxes(0).Range = New Range(0, TWSMax)
+        grPolar.YAxes(0).Range = New Range(-TWSMax, TWSMax)
+    End Sub
+#End Region
+
+#Region "Polar"
+    Public Property Polar As clPolar
+        Get
+            Return cBSPPolar
+        End Get
+        Set(value As clPolar)
+            cBSPPolar = value
+        End Set
+    End Property
+    Public ReadOnly Property HasPolar As Boolean
+        Get
+            Return Not IsNothing(cBSPPolar) AndAlso cBSPPolar.bPolarInitialized
+        End Get
+    End Property
+    Public ReadOnly Property PolarFilePath As String
+        Get
+            Return strPolarFilePath
+        End Get
+    End Property
+    Public ReadOnly Property PolarType As PolarFileFormatEnum
+        Get
+            Return tpPolarType
+        End Get
+    End Property
+
+    ''' <summary>Reads the polar file; the chart's shapes then get their apparent-wind curves from it.</summary>
+    Public Function LoadPolarFromFile(ByVal FilePath As String, ByVal PolarType_ As PolarFileFormatEnum) As Boolean
+        Dim pol As New clPolar(InterpolationTypeEnum.Quadratic)
+        Dim strError As String = "", strWarning As String = ""
+        Dim bRead As Boolean
+        Select Case PolarType_
+            Case PolarFileFormatEnum.Deckman : bRead = pol.ReadFileDeckman(FilePath, strWarning, strError)
+            Case PolarFileFormatEnum.Expedition : bRead = pol.ReadFileExpedition(FilePath, "", strError)
+            Case PolarFileFormatEnum.Adrena : bRead = pol.ReadFileAdrena(FilePath, strError)
+            Case PolarFileFormatEnum.SailingPerformance : bRead = pol.ReadFileSailingPerformance(FilePath, strWarning, strError)
+            Case Else : bRead = pol.ReadPolarFile(FilePath, strError)
+        End Select
+        If bRead Then bRead = pol.Initialize(pol.bTargetsInPolar, False, 0, False, strError)
+        If Not bRead Then
+            If Not IsNothing(eh) Then eh.Message("Error while reading the polar " & FilePath & ": " & strError, clErrorHandling.MessageTypeEnum.ErrorMsg)
+            Return False
+        End If
+        cBSPPolar = pol
+        strPolarFilePath = FilePath
+        tpPolarType = PolarType_
+        For Each el In seriesByName.Values
+            el.Polar = cBSPPolar
+        Next
+        For Each ln In polarMarkers.Values
+            ln.Polar = cBSPPolar
+        Next
+        RefreshPolarLinesAndLabels()
+        RaiseEvent PolarLoaded(FilePath, PolarType_)
+        Return True
+    End Function
+
+    Public Sub ClearPolar()
+        cBSPPolar = Nothing
+        strPolarFilePath = ""
+        tpPolarType = PolarFileFormatEnum.Invalid
+        For Each el In seriesByName.Values
+            el.Polar = Nothing
+        Next
+        For Each ln In polarMarkers.Values
+            ln.Polar = Nothing
+        Next
+        igPolarNumbers.Rows.Clear()
+        RaiseEvent PolarCleared()
+    End Sub
+
+    ''' <summary>Redraws the apparent-wind curves of every shape from the current polar.</summary>
+    Public Sub RefreshPolarLinesAndLabels()
+        If Not HasPolar Then Exit Sub
+        For Each el In seriesByName.Values
+            el.RedrawBezierApparent()
+        Next
+        For Each ln In polarMarkers.Values
+            ln.RedrawBezierApparent()
+        Next
+        UpdatePolarNumbersTable()
+    End Sub
+
+    ''' <summary>Fills the polar values panel: one row per TWA, one column per TWS, boat speed in the cells.</summary>
+    Public Sub UpdatePolarNumbersTable()
+        igPolarNumbers.Rows.Clear()
+        igPolarNumbers.Cols.Clear()
+        If Not HasPolar Then Exit Sub
+        igPolarNumbers.Cols.Add("TWA", "TWA")
+        For Each tws As Double In cBSPPolar.TWS
+            igPolarNumbers.Cols.Add("tws" & tws, CStr(tws))
+        Next
+        For Each twa As Double In cBSPPolar.TWAi(0)
+            Dim row = igPolarNumbers.Rows.Add()
+            row.Cells("TWA").Value = twa
+            For Each tws As Double In cBSPPolar.TWS
+                row.Cells("tws" & tws).Value = Misc.MathRound(cBSPPolar.Eval(tws, twa), 2)
+            Next
+        Next
+    End Sub
+
+    Public Sub ShowPolarValuesPanel(ByVal bShow As Boolean)
+        If bShow Then
+            UpdatePolarNumbersTable()
+            ShowDockIfHidden(dckPolarNumbers)
+            dckPolarNumbers.Show()
+        Else
+            dckPolarNumbers.Close()
+        End If
+    End Sub
+    Public Sub ClosePolarNumbersPanel()
+        ShowPolarValuesPanel(False)
+    End Sub
+
+    ''' <summary>TWS and TWA (in that order) that give the apparent wind aws/awa with the polar's boat speed.</summary>
+    Public Function ComputeTwsTwaFromApparentWind(ByVal aws As Double, ByVal awa As Double) As Double()
+        If Not HasPolar Then Return Nothing
+        Dim tws As Double = aws, twa As Double = awa
+        For i As Integer = 1 To 50
+            Dim bsp As Double = cBSPPolar.Eval(tws, twa)
+            tws = WindCalculation.GetTWS(awa, aws, bsp)
+            twa = WindCalculation.GetTWA(awa, aws, bsp)
+        Next
+        Return New Double() {tws, twa}
+    End Function
+#End Region
+
+#Region "Elements and lines"
+    Public ReadOnly Property HasElements As Boolean
+        Get
+            Return seriesByName.Count > 0
+        End Get
+    End Property
+    Public ReadOnly Property HasLines As Boolean
+        Get
+            Return polarMarkers.Count > 0
+        End Get
+    End Property
+    Public Property NeedsSaving As Boolean
+        Get
+            Return HasPendingChanges
+        End Get
+        Set(value As Boolean)
+            HasPendingChanges = value
+        End Set
+    End Property
+    Public Property CurrentXMLFilePath As String
+        Get
+            Return XmlFilePath
+        End Get
+        Set(value As String)
+            XmlFilePath = value
+            RaiseEvent evUpdateTitle(value)
+        End Set
+    End Property
+    Public Property DefaultDrawStraightLine As Boolean
+
+    ''' <summary>Starts drawing a new element: each click on the true-wind graph adds a control point, Done ends it.</summary>
+    Public Sub MenuAddNewElement(ByVal ElementName As String, ByVal ElementType As ElementOrLineType, ByVal bFromCoordinates As Boolean, ByVal bStraightLine As Boolean)
+        StartNewShape(True, ElementName, ElementType, bStraightLine)
+    End Sub
+    Public Sub MenuAddNewLine(ByVal LineName As String, ByVal LineType As ElementOrLineType, ByVal bFromCoordinates As Boolean, ByVal bStraightLine As Boolean)
+        StartNewShape(False, LineName, LineType, bStraightLine)
+    End Sub
+    Public Sub mnuAddNewElementGroup_Click()
+        AddGroupNode(tvElements, InputBox("Group name", "New element group", "Group" & (tvElements.Nodes.Count + 1)))
+    End Sub
+    Public Sub mnuAddNewLineGroup_Click()
+        AddGroupNode(tvLines, InputBox("Group name", "New line group", "Group" & (tvLines.Nodes.Count + 1)))
+    End Sub
+
+    Private Sub StartNewShape(isElement As Boolean, name As String, type As ElementOrLineType, straight As Boolean)
+        newShapeIsElement = isElement
+        newShapeName = UniqueName(If(name = "", If(isElement, "Element", "Line"), name))
+        newShapeType = type
+        newShapeStraight = straight
+        newShapePoints.Clear()
+        bNewShapeDrawingEnabled = True
+        pnlNewShape.Visible = True
+        RaiseEvent evDisableAllMenus()
+    End Sub
+
+    Private Function UniqueName(name As String) As String
+        Dim res As String = name, i As Integer = 1
+        Do While seriesByName.ContainsKey(res) OrElse polarMarkers.ContainsKey(res)
+            i += 1
+            res = name & i
+        Loop
+        Return res
+    End Function
+
+    Private Sub grTrueWind_MouseDown(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseDown
+        If Not bNewShapeDrawingEnabled OrElse e.Button <> MouseButtons.Left Then Exit Sub
+        Dim v As PointF = grTrueWind.PointToVirtual(e.Location)
+        Dim x As Range = grTrueWind.XAxes(0).Range, y As Range = grTrueWind.YAxes(0).Range
+        Dim px As Double = x.Minimum + v.X * (x.Maximum - x.Minimum), py As Double = y.Minimum + v.Y * (y.Maximum - y.Minimum)
+        ' Kept as (TWA, TWS).
+        newShapePoints.Add(If(bXisTWA, New PointF(CSng(px), CSng(py)), New PointF(CSng(py), CSng(px))))
+    End Sub
+
+    Private Sub btnNewShape_Undo_Click(sender As Object, e As EventArgs) Handles btnNewShape_Undo.Click
+        If newShapePoints.Count > 0 Then newShapePoints.RemoveAt(newShapePoints.Count - 1)
+    End Sub
+    Private Sub btnNewShape_Cancel_Click(sender As Object, e As EventArgs) Handles btnNewShape_Cancel.Click
+        EndNewShape()
+    End Sub
+    Private Sub btnNewShape_Done_Click(sender As Object, e As EventArgs) Handles btnNewShape_Done.Click
+        Dim tws() As Double = newShapePoints.Select(Function(p) CDbl(p.Y)).ToArray()
+        Dim twa() As Double = newShapePoints.Select(Function(p) CDbl(p.X)).ToArray()
+        If newShapeIsElement Then
+            AddNewElement(newShapeName, "", newShapeType, SailNameToColour(newShapeName), newShapeStraight, tws, twa)
+        Else
+            AddNewLine(newShapeName, "", newShapeType, Color.Blue, newShapeStraight, tws, twa)
+        End If
+        EndNewShape()
+    End Sub
+    Private Sub EndNewShape()
+        bNewShapeDrawingEnabled = False
+        pnlNewShape.Visible = False
+        newShapePoints.Clear()
+        RaiseEvent evEnableAllMenus()
+    End Sub
+
+    ''' <summary>Adds an element with control points (tws, twa) to the three graphs and the elements tree.</summary>
+    Friend Function AddNewElement(ByVal name As String, ByVal group As String, ByVal type As ElementOrLineType, ByVal colour As Color,
+                                  ByVal bStraight As Boolean, ByVal tws() As Double, ByVal twa() As Double) As clCrossydaRenementGr
+        Dim el As clCrossydaRenementGr = CreateElement(name, group, type, colour, bStraight, "")
+        If Not el.CreateNewElement(tws, twa) Then
+            el.Delete()
+            Return Nothing
+        End If
+        RegisterElement(el)
+        AddToUndo(Nothing, el.ElementName, True)
+        HasPendingChanges = True
+        Return el
+    End Function
+
+    ''' <summary>Adds a line with control points (tws, twa) to the three graphs and the lines tree.</summary>
+    Friend Function AddNewLine(ByVal name As String, ByVal group As String, ByVal type As ElementOrLineType, ByVal colour As Color,
+                               ByVal bStraight As Boolean, ByVal tws() As Double, ByVal twa() As Double) As clCrossoverLineGr
+        Dim ln As clCrossoverLineGr = CreateLine(name, group, type, colour, bStraight, "")
+        If Not ln.CreateNewLine(tws, twa) Then
+            ln.Delete()
+            Return Nothing
+        End If
+        RegisterLine(ln)
+        AddToUndo(Nothing, ln.LineName, False)
+        HasPendingChanges = True
+        Return ln
+    End Function
+
+    Private Function CreateElement(name As String, group As String, type As ElementOrLineType, colour As Color, bStraight As Boolean, xmlPath As String) As clCrossydaRenementGr
+        Return New clCrossydaRenementGr(name, If(group = "", strDefaultGroupName, group), type, colour, bStraight, strUserName, Now, grTrueWind, grPolar, grAppWind,
+                                        cBSPPolar, NUM_PTS_IN_CURVE, CURVE_TENSION, eh, xmlPath, bXisTWA, "", 0, strSqUnits_Metric, False, 0, "", True, bRenraNexEnabled)
+    End Function
+
+    Private Function CreateLine(name As String, group As String, type As ElementOrLineType, colour As Color, bStraight As Boolean, xmlPath As String) As clCrossoverLineGr
+        Dim bApparentOrTarget As Boolean = name.ToLower Like "aw[as]#*" OrElse name.ToLower = "uptrg" OrElse name.ToLower = "dntrg"
+        Return New clCrossoverLineGr(name, group, type, colour, bStraight, strUserName, Now, "", grTrueWind, grPolar, grAppWind, cBSPPolar,
+                                     NUM_PTS_IN_CURVE, CURVE_TENSION, eh, xmlPath, bXisTWA, bApparentOrTarget, bRenraNexEnabled)
+    End Function
+
+    Private Sub RegisterElement(el As clCrossydaRenementGr)
+        seriesByName(el.ElementName) = el
+        AddHandler el.NeedsSaving, AddressOf Shape_NeedsSaving
+        AddHandler el.AddToUndoActionStack, AddressOf Shape_AddToUndoActionStack
+        AddHandler el.RequestDelete, AddressOf Element_RequestDelete
+        AddHandler el.RequestRename, AddressOf Element_RequestRename
+        AddHandler el.RequestDuplicateElement, AddressOf Element_RequestDuplicate
+        AddHandler el.RequestResetLabel, Sub(s) s.ResetLabelPosition()
+        AddHandler el.AddUpdateInRenraNexProject, Sub(s) RaiseEvent RenraNexProjectShapeOrLineStyleChanged(s.ElementName, Nothing)
+        AddTreeNode(tvElements, el.GroupName, el.ElementName, el.Visible)
+    End Sub
+
+    Private Sub RegisterLine(ln As clCrossoverLineGr)
+        polarMarkers(ln.LineName) = ln
+        AddHandler ln.NeedsSaving, AddressOf Shape_NeedsSaving
+        AddHandler ln.AddToUndoActionStack, AddressOf Shape_AddToUndoActionStack
+        AddHandler ln.RequestDelete, AddressOf Line_RequestDelete
+        AddHandler ln.RequestRename, AddressOf Line_RequestRename
+        AddHandler ln.RequestDuplicateLine, AddressOf Line_RequestDuplicate
+        AddHandler ln.RequestResetLabel, Sub(s) s.ResetLabelPosition()
+        AddHandler ln.UpdateInRenraNexProject, Sub(s) RaiseEvent RenraNexProjectShapeOrLineStyleChanged(s.LineName, Nothing)
+        AddTreeNode(tvLines, ln.GroupName, ln.LineName, ln.Visible)
+    End Sub
+
+    Private Function AddGroupNode(tv As TreeView, group As String) As TreeNode
+        If group = "" Then group = strDefaultGroupName
+        If tv.Nodes.ContainsKey(group) Then Return tv.Nodes(group)
+        Return tv.Nodes.Add(group, group)
+    End Function
+    Private Sub AddTreeNode(tv As TreeView, group As String, name As String, bVisible As Boolean)
+        Dim node As TreeNode = AddGroupNode(tv, group).Nodes.Add(name, name)
+        node.Checked = bVisible
+        node.Parent.Expand()
+    End Sub
+    Private Sub RemoveTreeNode(tv As TreeView, name As String)
+        For Each n In tv.Nodes.Find(name, True)
+            If Not IsNothing(n.Parent) Then n.Remove()
+        Next
+    End Sub
+
+    Private Sub Shape_NeedsSaving()
+        HasPendingChanges = True
+        RaiseEvent evUpdateTitle(CurrentXMLFilePath)
+    End Sub
+
+    Private Sub Element_RequestDelete(sender As clCrossydaRenementGr)
+        AddToUndo(sender.GetState(), sender.ElementName, True)
+        RemoveElement(sender)
+    End Sub
+    Private Sub RemoveElement(el As clCrossydaRenementGr)
+        el.Delete()
+        seriesByName.Remove(el.ElementName)
+        RemoveTreeNode(tvElements, el.ElementName)
+        HasPendingChanges = True
+    End Sub
+    Private Sub Line_RequestDelete(sender As clCrossoverLineGr)
+        AddToUndo(sender.GetState(), sender.LineName, False)
+        RemoveLine(sender)
+    End Sub
+    Private Sub RemoveLine(ln As clCrossoverLineGr)
+        ln.Delete()
+        polarMarkers.Remove(ln.LineName)
+        RemoveTreeNode(tvLines, ln.LineName)
+        HasPendingChanges = True
+    End Sub
+    Private Sub Element_RequestRename(sender As clCrossydaRenementGr)
+        Dim newName As String = InputBox("New name", "Rename", sender.ElementName)
+        If newName = "" OrElse seriesByName.ContainsKey(newName) Then Exit Sub
+        seriesByName.Remove(sender.ElementName)
+        RemoveTreeNode(tvElements, sender.ElementName)
+        sender.RenameElement(newName)
+        seriesByName(newName) = sender
+        AddTreeNode(tvElements, sender.GroupName, newName, sender.Visible)
+    End Sub
+    Private Sub Line_RequestRename(sender As clCrossoverLineGr)
+        Dim newName As String = InputBox("New name", "Rename", sender.LineName)
+        If newName = "" OrElse polarMarkers.ContainsKey(newName) Then Exit Sub
+        polarMarkers.Remove(sender.LineName)
+        RemoveTreeNode(tvLines, sender.LineName)
+        sender.RenameLine(newName)
+        polarMarkers(newName) = sender
+        AddTreeNode(tvLines, sender.GroupName, newName, sender.Visible)
+    End Sub
+    Private Sub Element_RequestDuplicate(sender As clCrossydaRenementGr)
+        AddNewElement(UniqueName(sender.ElementName), sender.GroupName, sender.Type, sender.Colour, sender.StraightLine,
+                      CType(sender.CtrlPt_tws.Clone(), Double()), CType(sender.CtrlPt_twa.Clone(), Double()))
+    End Sub
+    Private Sub Line_RequestDuplicate(sender As clCrossoverLineGr)
+        AddNewLine(UniqueName(sender.LineName), sender.GroupName, sender.Type, sender.Colour, sender.StraightLine,
+                   CType(sender.CtrlPt_tws.Clone(), Double()), CType(sender.CtrlPt_twa.Clone(), Double()))
+    End Sub
+
+    Private Sub tvElements_AfterCheck(sender As Object, e As TreeViewEventArgs) Handles tvElements.AfterCheck
+        If e.Action = TreeViewAction.Unknown Then Exit Sub
+        If seriesByName.ContainsKey(e.Node.Name) AndAlso IsNothing(e.Node.Nodes.Count = 0) = False Then seriesByName(e.Node.Name).Visible = e.Node.Checked
+    End Sub
+    Private Sub tvLines_AfterCheck(sender As Object, e As TreeViewEventArgs) Handles tvLines.AfterCheck
+        If e.Action = TreeViewAction.Unknown Then Exit Sub
+        If polarMarkers.ContainsKey(e.Node.Name) Then polarMarkers(e.Node.Name).Visible = e.Node.Checked
+    End Sub
+
+    ''' <summary>The control points of the element named name (or whose alias it is), as (TWS, TWA); Nothing when none.</summary>
+    Public Function GetElementControlPoints(ByVal name As String) As List(Of PointF)
+        Dim el As clCrossydaRenementGr = seriesByName.Values.FirstOrDefault(Function(x) x.ElementName = name OrElse x.HasAlias(name))
+        If IsNothing(el) OrElse IsNothing(el.CtrlPt_tws) Then Return Nothing
+        Return el.CtrlPt_tws.Select(Function(tws, i) New PointF(CSng(tws), CSng(el.CtrlPt_twa(i)))).ToList()
+    End Function
+
+    Public Sub ShowHideAllControlPoints(ByVal bShow As Boolean)
+        For Each el In seriesByName.Values
+            el.BezierControlPointsVisible = bShow
+        Next
+        For Each ln In polarMarkers.Values
+            ln.BezierControlPointsVisible = bShow
+        Next
+    End Sub
+    Public Sub ResetAllLabelPositions()
+        For Each el In seriesByName.Values
+            el.ResetLabelPosition()
+        Next
+        For Each ln In polarMarkers.Values
+            ln.ResetLabelPosition()
+        Next
+    End Sub
+    ''' <summary>Multiplies the TWS of every control point by coeff (mast-height correction).</summary>
+    Public Sub ApplyTwsCorrection(ByVal coeff As Double)
+        For Each el In seriesByName.Values
+            el.ApplyTwsCorrection(coeff)
+        Next
+        For Each ln In polarMarkers.Values
+            ln.ApplyTwsCorrection(coeff)
+        Next
+        HasPendingChanges = True
+    End Sub
+#End Region
+
+#Region "Undo and redo"
+    ''' <summary>
+    ''' One undo step: the shape's state before a change, or Nothing for a shape that did not exist
+    ''' before it (undoing it deletes the shape).
+    ''' </summary>
+    Private Class UndoStep
+        Public Name As String
+        Public IsElement As Boolean
+        Public State As clCrossoverObjectState
+    End Class
+
+    Private Sub Shape_AddToUndoActionStack(stateBeforeChange As clCrossoverObjectState)
+        AddToUndo(stateBeforeChange, stateBeforeChange.ObjectName, stateBeforeChange.IsElement)
+    End Sub
+    Private Sub AddToUndo(state As clCrossoverObjectState, name As String, isElement As Boolean)
+        If isUndoing Then Exit Sub
+        _undoStack.Push(New UndoStep With {.Name = name, .IsElement = isElement, .State = state})
+        _redoStack.Clear()
+    End Sub
+
+    Public ReadOnly Property HasUndoStack As Boolean
+        Get
+            Return CanUndo
+        End Get
+    End Property
+    Public ReadOnly Property HasRedoStack As Boolean
+        Get
+            Return CanRedo
+        End Get
+    End Property
+    Public Sub mnuUndo_Click()
+        If CanUndo Then _redoStack.Push(ApplyUndoStep(CType(_undoStack.Pop(), UndoStep)))
+    End Sub
+    Public Sub mnuRedo_Click()
+        If CanRedo Then _undoStack.Push(ApplyUndoStep(CType(_redoStack.Pop(), UndoStep)))
+    End Sub
+
+    ''' <summary>Puts the shape back in the step's state and returns the step that reverses it.</summary>
+    Private Function ApplyUndoStep(st As UndoStep) As UndoStep
+        isUndoing = True
+        Try
+            Dim current As clCrossoverObjectState = Nothing
+            If st.IsElement Then
+                If seriesByName.ContainsKey(st.Name) Then current = seriesByName(st.Name).GetState()
+                If IsNothing(st.State) Then
+                    RemoveElement(seriesByName(st.Name))
+                ElseIf IsNothing(current) Then
+                    Dim el = CreateElement(st.Name, "", ElementOrLineType.NewElement, st.State.colour, False, "")
+                    el.CreateNewElement(st.State.BezierTWS, st.State.BezierTWA)
+                    RegisterElement(el)
+                    el.ApplyState(st.State)
+                Else
+                    seriesByName(st.Name).ApplyState(st.State)
+                End If
+            Else
+                If polarMarkers.ContainsKey(st.Name) Then current = polarMarkers(st.Name).GetState()
+                If IsNothing(st.State) Then
+                    RemoveLine(polarMarkers(st.Name))
+                ElseIf IsNothing(current) Then
+                    Dim ln = CreateLine(st.Name, "", ElementOrLineType.NewLine, st.State.colour, False, "")
+                    ln.CreateNewLine(st.State.BezierTWS, st.State.BezierTWA)
+                    RegisterLine(ln)
+                    ln.ApplyState(st.State)
+                Else
+                    polarMarkers(st.Name).ApplyState(st.State)
+                End If
+            End If
+            HasPendingChanges = True
+            Return New UndoStep With {.Name = st.Name, .IsElement = st.IsElement, .State = current}
+        Finally
+            isUndoing = False
+        End Try
+    End Function
+#End Region
+
+#Region "Chart files (.xo)"
+    ''' <summary>The whole chart as XML: its elements, lines and notes.</summary>
+    Friend Function GetChartXML() As XDocument
+        Dim root As New XElement("crossoverchart")
+        root.Add(New XElement("crossoverobjects", seriesByName.Values.Select(Function(el) el.ToXml())))
+        root.Add(New XElement("lines", polarMarkers.Values.Select(Function(ln) ln.GetXMLElement())))
+        root.Add(New XElement("notes", markerByName.Values.Select(Function(n) n.GetXMLElement())))
+        Return New XDocument(root)
+    End Function
+
+    ''' <summary>Writes the chart to FilePath; with bOverwrite False an existing file is kept.</summary>
+    Public Function SaveAll_XMLFile(ByVal FilePath As String, ByVal bOverwrite As Boolean) As Boolean
+        Try
+            If FilePath = "" Then Return False
+            If File.Exists(FilePath) AndAlso Not bOverwrite Then Return False
+            GetChartXML().Save(FilePath)
+            For Each el In seriesByName.Values
+                el.XMLFilePath = FilePath
+            Next
+            CurrentXMLFilePath = FilePath
+            HasPendingChanges = False
+            RaiseEvent evAddToRecentFiles(FilePath)
+            Return True
+        Catch ex As Exception
+            If Not IsNothing(eh) Then eh.Message("Error while saving " & FilePath & ": " & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMsg)
+            Return False
+        End Try
+    End Function
+
+    Public Sub mnuSaveXML_Click(ByVal bSaveAs As Boolean)
+        Dim path As String = CurrentXMLFilePath
+        If bSaveAs OrElse path = "" Then
+            sfdSaveFile.Filter = "Crossover chart (*.xo)|*.xo"
+            sfdSaveFile.FileName = IO.Path.GetFileName(path)
+            If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+            path = sfdSaveFile.FileName
+        End If
+        SaveAll_XMLFile(path, True)
+    End Sub
+
+    ''' <summary>Reads the chart file; with bAdd its shapes join those on the chart, else they replace them.</summary>
+    Public Function ProcessNewXMLFile(ByVal FilePath As String, ByVal bAdd As Boolean) As Boolean
+        Try
+            If Not bAdd Then CloseCurrentCrossover(False)
+            Dim root As XElement = XDocument.Load(FilePath).Root
+            Dim err As String = ""
+            If root.Elements("crossoverobjects").Any Then
+                For Each x In root.Element("crossoverobjects").Elements("savedelement")
+                    Dim name As String = UniqueName(x.Attribute("name").Value)
+                    If name <> x.Attribute("name").Value Then Continue For
+                    Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
+                    If el.ReadElementFromXMLFile(name, FilePath, err) Then
+                        el.DrawBezierCurve(el.StraightLine)
+                        el.DrawBezierControlPoints()
+                        el.BezierControlPointsVisible = False
+                        RegisterElement(el)
+                    Else
+                        el.Delete()
+                    End If
+                Next
+            End If
+            If root.Elements("lines").Any Then
+                For Each x In root.Element("lines").Elements("line")
+                    Dim name As String = x.Attribute("name").Value
+                    If polarMarkers.ContainsKey(name) Then Continue For
+                    Dim ln = CreateLine(name, "", ElementOrLineType.NewLine, Color.Black, False, FilePath)
+                    If ln.ReadLineFromXMLFile(name, FilePath, False) Then RegisterLine(ln) Else ln.Delete()
+                Next
+            End If
+            If root.Elements("notes").Any Then
+                For Each x In root.Element("notes").Elements("note")
+                    Dim n As New clCrossoverNote(nextNoteId, "", Now, imlNoteImages, 0)
+                    If n.FromXElement(x) Then AddNote(n)
+                Next
+            End If
+            CurrentXMLFilePath = FilePath
+            HasPendingChanges = bAdd
+            RaiseEvent evAddToRecentFiles(FilePath)
+            RaiseEvent evAllowViewElementsLinesMenu(True)
+            Return True
+        Catch ex As Exception
+            If Not IsNothing(eh) Then eh.Message("Error while reading " & FilePath & ": " & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMsg)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Opens the chart files: the first replaces the chart unless bAdd, the others are added.</summary>
+    Public Sub OpenAddCrossover(ByVal files() As String, ByVal bReplace As Boolean, ByVal bAddToRecent As Boolean)
+        For i As Integer = 0 To files.Length - 1
+            ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0))
+        Next
+        If files.Length > 0 Then CurrentXMLFilePath = files(0)
+    End Sub
+
+    ''' <summary>Removes every shape and note; with bAsk the user may first save the changes.</summary>
+    Public Sub CloseCurrentCrossover(ByVal bAsk As Boolean)
+        If bAsk AndAlso NeedsSaving Then
+            Select Case MsgBox("Save the changes to the chart?", MsgBoxStyle.YesNoCancel)
+                Case MsgBoxResult.Cancel : Exit Sub
+                Case MsgBoxResult.Yes : mnuSaveXML_Click(False)
+            End Select
+        End If
+        For Each el In seriesByName.Values.ToList
+            el.Delete()
+        Next
+        For Each ln In polarMarkers.Values.ToList
+            ln.Delete()
+        Next
+        For Each n In markerByName.Values.ToList
+            n.RemoveCursors()
+        Next
+        seriesByName.Clear()
+        polarMarkers.Clear()
+        markerByName.Clear()
+        lvNotes.Items.Clear()
+        tvElements.Nodes.Clear()
+        tvLines.Nodes.Clear()
+        _undoStack.Clear()
+        _redoStack.Clear()
+        HasPendingChanges = False
+        CurrentXMLFilePath = ""
+    End Sub
+
+    ''' <summary>Writes the chart with its control points in apparent wind (AWS/AWA from the polar).</summary>
+    Public Function SaveAllApparentWindCrossoverFile(ByVal FilePath As String, ByRef err As String) As Boolean
+        Try
+            If Not HasPolar Then err = "No polar loaded." : Return False
+            Dim root As New XElement("crossoverchart")
+            root.Add(New XElement("elements", seriesByName.Values.Select(Function(el) el.GetXMLElement_AppWind(cBSPPolar))))
+            root.Add(New XElement("lines", polarMarkers.Values.Select(Function(ln) ln.GetXMLElement_AppWind(cBSPPolar))))
+            root.Save(FilePath)
+            Return True
+        Catch ex As Exception
+            err = ex.Message
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>Reads an apparent-wind chart file, turning its AWS/AWA control points into TWS/TWA with the polar.</summary>
+    Public Function ImportApparentWindCrossoverFile(ByVal FilePath As String, ByRef err As String) As Boolean
+        Try
+            If Not HasPolar Then err = "No polar loaded." : Return False
+            Dim root As XElement = XDocument.Load(FilePath).Root
+            Dim interp As New clRadialBasisInterp2D
+            For Each x In root.Element("elements").Elements("element")
+                Dim name As String = x.Attribute("name").Value
+                If seriesByName.ContainsKey(name) Then Continue For
+                Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
+                If el.ReadElementFromApparentWindXMLFile(name, FilePath, interp) Then RegisterElement(el) Else el.Delete()
+            Next
+            HasPendingChanges = True
+            Return True
+        Catch ex As Exception
+            err = ex.Message
+            Return False
+        End Try
+    End Function
+#End Region
+
+#Region "Notes"
+    Private Sub AddNote(n As clCrossoverNote)
+        n.idNote = nextNoteId
+        nextNoteId += 1
+        n.Polar = cBSPPolar
+        n.AddToGraphs(grTrueWind, grPolar, grAppWind, bXisTWA)
+        markerByName(CStr(n.idNote)) = n
+        lvNotes.Items.Add(n.ListViewItem)
+        AddHandler n.RequestDelete, AddressOf Note_RequestDelete
+        AddHandler n.NeedsSaving, AddressOf Shape_NeedsSaving
+    End Sub
+    Private Sub Note_RequestDelete(sender As clCrossoverNote)
+        sender.RemoveCursors()
+        markerByName.Remove(CStr(sender.idNote))
+        lvNotes.Items.Remove(sender.ListViewItem)
+        HasPendingChanges = True
+    End Sub
+    Public Sub mnuAddNewNote_Click(sender As Object, e As EventArgs)
+        Dim comments As String = InputBox("Note", "New note")
+        If comments = "" Then Exit Sub
+        Dim x As Range = grTrueWind.XAxes(0).Range, y As Range = grTrueWind.YAxes(0).Range
+        Dim n As New clCrossoverNote(nextNoteId, comments, Now, imlNoteImages, 0)
+        n.TWA = If(bXisTWA, (x.Minimum + x.Maximum) / 2, (y.Minimum + y.Maximum) / 2)
+        n.TWS = If(bXisTWA, (y.Minimum + y.Maximum) / 2, (x.Minimum + x.Maximum) / 2)
+        AddNote(n)
+        HasPendingChanges = True
+    End Sub
+    Public Sub ShowAllNotes()
+        For Each n In markerByName.Values
+            n.Visible = True
+        Next
+    End Sub
+    Public Sub HideAllNotes()
+        For Each n In markerByName.Values
+            n.Visible = False
+        Next
+    End Sub
+#End Region
+
+#Region "Panels"
+    Public Property ElementsPanelVisible As Boolean
+        Get
+            Return ElementsVisible
+        End Get
+        Set(value As Boolean)
+            ElementsVisible = value
+        End Set
+    End Property
+    Public Property LinesPanelVisible As Boolean
+        Get
+            Return LinesVisible
+        End Get
+        Set(value As Boolean)
+            LinesVisible = value
+        End Set
+    End Property
+    Public Property NotesPanelVisible As Boolean
+        Get
+            Return NotesVisible
+        End Get
+        Set(value As Boolean)
+            NotesVisible = value
+        End Set
+    End Property
+    Public ReadOnly Property ApparentWindPanelIsOpen As Boolean
+        Get
+            Return tabAppWind.DockSituation <> TD.SandDock.DockSituation.None
+        End Get
+    End Property
+    Public Sub ShowApparentWindPanel()
+        ShowDockIfHidden(tabAppWind)
+        tabAppWind.Show()
+    End Sub
+    Public Sub HideApparentWindPanel()
+        tabAppWind.Close()
+    End Sub
+    Public Sub mnuDataAnalysis_Click()
+        ShowDockIfHidden(dckDataAnalysis)
+        dckDataAnalysis.Show()
+    End Sub
+    ''' <summary>Puts a closed dock window back in the container it belongs to.</summary>
+    Private Sub ShowDockIfHidden(dck As TD.SandDock.DockControl)
+        If dck.DockSituation <> TD.SandDock.DockSituation.None Then Exit Sub
+        Dim container As TD.SandDock.DockContainer = If(TypeOf dck Is TD.SandDock.TabbedDocument, sndDocumentContainer,
+                                                       If(dck Is dckInfoPanel OrElse dck Is dckManualCurosr, DockContainer2, DockContainer1))
+        container.TabPages.Add(dck)
+    End Sub
+
+    Public Property UserCursorVisible As Boolean
+        Get
+            Return tsbManualCursorVisible.Checked
+        End Get
+        Set(value As Boolean)
+            tsbManualCursorVisible.Checked = value
+            If value Then
+                ShowDockIfHidden(dckManualCurosr)
+                dckManualCurosr.Show()
+            Else
+                dckManualCurosr.Close()
+            End If
+            RaiseEvent evUserCursorVisibleChanged(value)
+        End Set
+    End Property
+#End Region
+
+#Region "Live data"
+    Public Property Live_ViewCurrent As Boolean
+        Get
+            Return chkLiveViewCurrent.Checked
+        End Get
+        Set(value As Boolean)
+            chkLiveViewCurrent.Checked = value
+            RaiseEvent evLiveViewCurrentChanged(value)
+        End Set
+    End Property
+    Public Property Live_ViewNextMark As Boolean
+        Get
+            Return chkLiveViewNextMark.Checked
+        End Get
+        Set(value As Boolean)
+            chkLiveViewNextMark.Checked = value
+            RaiseEvent evLiveViewNextMarkChanged(value)
+        End Set
+    End Property
+    Public Property Live_ViewWhatIf As Boolean
+        Get
+            Return chkLiveViewWhatIf.Checked
+        End Get
+        Set(value As Boolean)
+            chkLiveViewWhatIf.Checked = value
+            RaiseEvent evLiveViewWhatIfChanged(value)
+        End Set
+    End Property
+    ''' <summary>Asks for the what-if wind (TWS, TWD) and heading.</summary>
+    Public Sub Live_SetWhatIf()
+        txtWhatIfTWS.Text = InputBox("TWS", "What-If", txtWhatIfTWS.Text)
+        txtWhatIfTWD.Text = InputBox("TWD", "What-If", txtWhatIfTWD.Text)
+        txtWhatIfHDG.Text = InputBox("HDG", "What-If", txtWhatIfHDG.Text)
+    End Sub
+    Public Sub Live_StopDataTimer()
+        tmrLiveData.Enabled = False
+    End Sub
+#End Region
+
+#Region "Import, export, print"
+    ''' <summary>Reads "name;r;g;b" lines and gives each named element that colour.</summary>
+    Public Sub ImportColourScheme()
+        ofdOpenFile.Filter = "Colour scheme (*.txt;*.csv)|*.txt;*.csv"
+        If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+        For Each ln In File.ReadAllLines(ofdOpenFile.FileName)
+            Dim f() As String = ln.Split(";"c, ","c, vbTab(0))
+            If f.Length >= 4 AndAlso seriesByName.ContainsKey(f(0)) Then seriesByName(f(0)).Colour = Color.FromArgb(CInt(f(1)), CInt(f(2)), CInt(f(3)))
+        Next
+    End Sub
+    ''' <summary>Reads "name;alias1;alias2..." lines and adds the aliases to the named elements.</summary>
+    Public Sub ImportAliasNames()
+        ofdOpenFile.Filter = "Alias names (*.txt;*.csv)|*.txt;*.csv"
+        If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+        For Each ln In File.ReadAllLines(ofdOpenFile.FileName)
+            Dim f() As String = ln.Split(";"c, ","c, vbTab(0))
+            If f.Length >= 2 AndAlso seriesByName.ContainsKey(f(0)) Then seriesByName(f(0)).AddAliasNamesString(String.Join(chDelimeter2, f.Skip(1)))
+        Next
+    End Sub
+    ''' <summary>The control points of every element and line, one "name;tws;twa" row each.</summary>
+    Private Function ControlPointsTable(separator As String) As List(Of String)
+        Dim rows As New List(Of String) From {"name" & separator & "tws" & separator & "twa"}
+        For Each el In seriesByName.Values
+            For i As Integer = 0 To el.CtrlPt_tws.Length - 1
+                rows.Add(el.ElementName & separator & el.CtrlPt_tws(i) & separator & el.CtrlPt_twa(i))
+            Next
+        Next
+        For Each ln In polarMarkers.Values
+            For i As Integer = 0 To ln.CtrlPt_tws.Length - 1
+                rows.Add(ln.LineName & separator & ln.CtrlPt_tws(i) & separator & ln.CtrlPt_twa(i))
+            Next
+        Next
+        Return rows
+    End Function
+    Public Sub ExportAsTextFile()
+        sfdSaveFile.Filter = "Text file (*.txt)|*.txt"
+        If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+        File.WriteAllLines(sfdSaveFile.FileName, ControlPointsTable(vbTab))
+    End Sub
+    Public Sub ExportAsExcelFile()
+        sfdSaveFile.Filter = "CSV file (*.csv)|*.csv"
+        If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+        File.WriteAllLines(sfdSaveFile.FileName, ControlPointsTable(","))
+        OpenExcel(sfdSaveFile.FileName)
+    End Sub
+    Public Sub ExportToAdrena()
+        sfdSaveFile.Filter = "Adrena crossover (*.txt)|*.txt"
+        If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+        File.WriteAllLines(sfdSaveFile.FileName, ControlPointsTable(vbTab))
+    End Sub
+
+    ''' <summary>The three graphs side by side, as drawn on screen.</summary>
+    Public Function GetScreenShot() As Bitmap
+        Dim graphs() As ScatterGraph = {grTrueWind, grPolar, grAppWind}
+        Dim w As Integer = graphs.Sum(Function(g) Math.Max(1, g.Width)), h As Integer = graphs.Max(Function(g) Math.Max(1, g.Height))
+        Dim bm As New Bitmap(w, h)
+        Dim x As Integer = 0
+        For Each g In graphs
+            If g.Width > 0 AndAlso g.Height > 0 Then g.DrawToBitmap(bm, New Rectangle(x, 0, g.Width, g.Height))
+            x += Math.Max(1, g.Width)
+        Next
+        Return bm
+    End Function
+    Private Sub pdPrint_PrintPage(sender As Object, e As Printing.PrintPageEventArgs) Handles pdPrintTrueWind.PrintPage
+        Using bm As Bitmap = GetScreenShot()
+            Dim r As Rectangle = e.MarginBounds
+            Dim scale As Double = Math.Min(r.Width / bm.Width, r.Height / bm.Height)
+            e.Graphics.DrawImage(bm, r.Left, r.Top, CInt(bm.Width * scale), CInt(bm.Height * scale))
+        End Using
+    End Sub
+    Public Sub mnuPrint_Click()
+        prdPrintDialog.Document = pdPrintTrueWind
+        If prdPrintDialog.ShowDialog() = DialogResult.OK Then pdPrintTrueWind.Print()
+    End Sub
+    Public Sub mnuPrintPreview_Click()
+        ppdPrintPreviewDialog.Document = pdPrintTrueWind
+        ppdPrintPreviewDialog.ShowDialog()
+    End Sub
+    Public Sub mnuPageSetup_Click()
+        psdPageSetupDialog.Document = pdPrintTrueWind
+        psdPageSetupDialog.ShowDialog()
+    End Sub
+#End Region
+
+#Region "Settings and RenraNex"
+    ''' <summary>Saves the panel and option settings to the init file.</summary>
+    Public Sub WriteInitFile()
+        If strInitFilePath = "" Then Exit Sub
+        Try
+            Dim root As New XElement("crossoverchartsettings",
+                                     New XElement("elementspanel", ElementsPanelVisible), New XElement("linespanel", LinesPanelVisible),
+                                     New XElement("infopanel", InfoPanelVisible), New XElement("polar", strPolarFilePath, New XAttribute("type", tpPolarType.ToString)))
+            root.Save(strInitFilePath)
+        Catch ex As Exception
+            If Not IsNothing(eh) Then eh.Message("Error while writing " & strInitFilePath & ": " & ex.Message, clErrorHandling.MessageTypeEnum.LogFileOnly)
+        End Try
+    End Sub
+    Public Sub ucCrossoverChart_Finalize()
+        Live_StopDataTimer()
+        WriteInitFile()
+        If Not IsNothing(_optionsForm) Then
+            _optionsForm.Locked = False
+            _optionsForm.Close()
+        End If
+    End Sub
+    Public Sub EnableRenraNexProject()
+        bRenraNexEnabled = True
+        tsRenraNex.Visible = True
+    End Sub
+    Public Sub AutoConfigureRenraNex()
+        RaiseEvent RenraNexProject()
+    End Sub
+    Private Sub tsRenraNex_Click(sender As Object, e As EventArgs) Handles tsRenraNex.Click
+        RaiseEvent RenraNexProject()
+    End Sub
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,132 @@
+Imports CommonFilesUtil
+Imports CommonFilesUtil.modCrossoverUtilities
+Imports CrossoverChartUC
+
+''' <summary>The chart control as the host window uses it: docked in a form and initialised.</summary>
+Public Class ChartTests
+    Implements IDisposable
+
+    Private ReadOnly host As New Form With {.Size = New Size(1100, 750)}
+    Private ReadOnly chart As New ucCrossoverChart
+    Private ReadOnly folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "xochart" & Guid.NewGuid.ToString("N"))
+
+    Private Shared ReadOnly TWS() As Double = {8, 12, 16, 12}
+    Private Shared ReadOnly TWA() As Double = {50, 40, 60, 80}
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(folder)
+        chart.Dock = DockStyle.Fill
+        host.Controls.Add(chart)
+        Dim eh As New clErrorHandling
+        eh.Initialize("CrossoverChartUC.Tests", ErrorLogFilePath:=IO.Path.Combine(folder, "log.txt"))
+        chart.InitializeUserControl("", eh, folder, IO.Path.Combine(folder, "global.xod"), folder, False, False, False, False,
+                                    True, True, True, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False, "tester", True, False)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        chart.ucCrossoverChart_Finalize()
+        host.Dispose()
+        IO.Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub HostShowsTheChartWithAnElement()
+        host.Show()
+        Dim el = chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Application.DoEvents()
+        Assert.True(chart.HasElements)
+        Using bm As Bitmap = chart.GetScreenShot()
+            Dim red As Integer = 0
+            For x As Integer = 0 To bm.Width - 1 Step 2
+                For y As Integer = 0 To bm.Height - 1 Step 2
+                    Dim c = bm.GetPixel(x, y)
+                    If c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80 Then red += 1
+                Next
+            Next
+            Assert.True(red > 20, "the element's curve is not drawn")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddsAnElementAndALine()
+        Dim el = chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Dim ln = chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 20}, {40, 120})
+        Assert.True(chart.HasElements AndAlso chart.HasLines AndAlso chart.NeedsSaving)
+        Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
+        Assert.Equal("J1", chart.tvElements.Nodes("Jibs").Nodes(0).Text)
+        Assert.Equal("Reef", chart.tvLines.Nodes(0).Nodes(0).Text)
+        ' Too few points: nothing is added.
+        Assert.Null(chart.AddNewElement("X", "", ElementOrLineType.NewElement, Color.Red, False, {8, 9}, {40, 50}))
+        Assert.False(chart.GetElementControlPoints("X") IsNot Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub SavedChartLoadsBackEqual()
+        chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Green, True, {10, 14, 18}, {100, 120, 140})
+        chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 15, 20}, {40, 80, 120})
+        Dim path As String = IO.Path.Combine(folder, "chart.xo")
+        Assert.True(chart.SaveAll_XMLFile(path, True))
+        Assert.False(chart.NeedsSaving)
+        Dim saved As String = chart.GetChartXML().ToString()
+
+        chart.CloseCurrentCrossover(False)
+        Assert.False(chart.HasElements OrElse chart.HasLines)
+        Assert.True(chart.ProcessNewXMLFile(path, False))
+
+        Assert.Equal(path, chart.CurrentXMLFilePath)
+        Assert.Equal(saved, chart.GetChartXML().ToString())
+    End Sub
+
+    <Fact>
+    Public Sub UndoAndRedoAnAddedElement()
+        chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Assert.True(chart.HasUndoStack)
+        chart.mnuUndo_Click()
+        Assert.False(chart.HasElements)
+        Assert.True(chart.HasRedoStack)
+        chart.mnuRedo_Click()
+        Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
+    End Sub
+
+    <Fact>
+    Public Sub UndoPutsBackTheStateBeforeAMenuChange()
+        Dim el = chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Assert.True(el.Visible)
+        ' The element's own menu (ticked as it shows) hides it and hands the state before the change
+        ' to the chart.
+        el.mnuVisible.Checked = el.Visible
+        el.mnuVisible.PerformClick()
+        Assert.False(el.Visible)
+        chart.mnuUndo_Click()
+        Assert.True(el.Visible)
+        chart.mnuRedo_Click()
+        Assert.False(el.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsApplyTheirRangesToTheGraphs()
+        Dim opts As frmOptions = chart.Options
+        opts.numC_TWSMax.Value = 25
+        opts.numC_TWAMin.Value = 20
+        ' The range boxes act at once.
+        Assert.Equal(25.0, chart.grTrueWind.YAxes(0).Range.Maximum)
+        Assert.Equal(20.0, chart.grTrueWind.XAxes(0).Range.Minimum)
+        ' An empty range is not applied.
+        opts.numC_TWSMin.Value = 25
+        Assert.Equal(25.0, chart.grTrueWind.YAxes(0).Range.Maximum)
+        Assert.NotEqual(25.0, chart.grTrueWind.YAxes(0).Range.Minimum)
+
+        Dim closed As Boolean = False
+        AddHandler chart.OptionsWindowClosed, Sub() closed = True
+        opts.numC_TWSMin.Value = 4
+        opts.numC_AWSMax.Value = 33
+        chart.ShowOptionsWindow(frmOptions.TabEnum.Chart)
+        opts.OK_Button.PerformClick()
+        Assert.True(closed)
+        Assert.False(opts.Cancel)
+        Assert.Equal(4.0, chart.grTrueWind.YAxes(0).Range.Minimum)
+        Dim grAppWind = CType(GetType(ucCrossoverChart).GetProperty("grAppWind", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), NationalInstruments.UI.WindowsForms.ScatterGraph)
+        Assert.Equal(33.0, grAppWind.YAxes(0).Range.Maximum)
+    End Sub
+End Class
