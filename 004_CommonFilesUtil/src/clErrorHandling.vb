@@ -426,7 +426,7 @@ Public Class clErrorHandling
         End Try
     End Sub
 
-    Public Sub Clear(ByVal messageType As MessageTypeEnum)
+    Public Sub Clear(Optional ByVal messageType As MessageTypeEnum = MessageTypeEnum.TextBox Or MessageTypeEnum.Label Or MessageTypeEnum.ProgressBar)
         ' Invoke runs Clear again on the owning UI thread with the same flags; there
         ' InvokeRequired is false and the work is done directly.
         If ((messageType And MessageTypeEnum.TextBox) > 0) AndAlso (Not IsNothing(mTextBox)) AndAlso mTextBox.InvokeRequired Then

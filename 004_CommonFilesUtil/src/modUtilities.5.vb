@@ -635,6 +635,7 @@ Partial Public Module modUtilities
         End If
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function ToUnixEpoch(ByVal dt As Date) As Double
         ' The epoch literal has equal day and month, so it reads the same whichever comes first.
         ' No time-zone conversion is applied to dt.

@@ -727,6 +727,7 @@ Partial Public Module modUtilities
     End Function
 
     'Convert a Color object to a string of red, green and blue as hex digits
+    <System.Runtime.CompilerServices.Extension>
     Public Function ToHtmlColour(ByVal col As Color) As String
         ' Rebuilding from ToArgb drops the colour's name, so a hex string is returned instead of a
         ' name like "Red". Alpha is not included.

@@ -373,6 +373,12 @@ Partial Public Module modUtilities
         Nm = 1
         ft = 2
         BL = 3
+
+        ' The names the other parts use for the same units.
+        NauticalMiles = Nm
+        Nautical = Nm
+        WholeNM = Nm
+        Feet = ft
     End Enum
 
 #Region "InternetAvailability"

@@ -1,5 +1,7 @@
 Namespace JalneRel
 Public Module Misc
+    ''' <summary>The text a manual entry holds for a missing value.</summary>
+    Public Const MissingSym As String = "-"
 
     ''' <summary>
     ''' equivalente a MathRound della stat3dc.dll !!!

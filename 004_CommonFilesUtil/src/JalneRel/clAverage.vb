@@ -12,6 +12,10 @@ Namespace JalneRel
             _VariableType = VariableType
         End Sub
 
+        Public Sub New()
+            Me.New(VariableTypeEnum.vtScalar)
+        End Sub
+
         Public ReadOnly Property VariableType As VariableTypeEnum
             Get
                 Return _VariableType
