@@ -306,17 +306,22 @@ Partial Public Class MainForm
     Private Sub ImportPolar(pol As clPolar, Format As PolarFileFormatEnum)
         If IsNothing(pol) Then Exit Sub
         Dim doc As PolarDocument = ActiveDocument()
-        If IsNothing(doc) Then
-            doc = NewDocument(pol.PolarName, pol.FilePath, Format)
-        Else
-            Dim key As DocumentKey = _TabPolars(CType(dckActivePolar, TabbedDocument))
-            key.Path = pol.FilePath
-            key.Format = Format
-            dckActivePolar.Text = pol.PolarName
-        End If
+        If IsNothing(doc) Then doc = NewDocument(pol.PolarName, pol.FilePath, Format)
         doc.SetPolar(pol)
+        FollowPolar(doc)
         _HasChanged = True
         ShowPolar(doc)
+    End Sub
+
+    ''' <summary>
+    ''' The active tab's title and key follow the polar it shows, so Save writes where that polar
+    ''' came from.
+    ''' </summary>
+    Private Sub FollowPolar(doc As PolarDocument)
+        Dim key As DocumentKey = _TabPolars(CType(dckActivePolar, TabbedDocument))
+        key.Path = doc.Polar.FilePath
+        key.Format = doc.Polar.PolarType
+        dckActivePolar.Text = doc.Polar.PolarName
     End Sub
 
     Private Sub ShowPolar(doc As PolarDocument)
@@ -569,6 +574,7 @@ Partial Public Class MainForm
     Private Sub mnuUndo_Click(sender As Object, e As EventArgs)
         Dim doc As PolarDocument = ActiveDocument()
         If IsNothing(doc) OrElse Not doc.Undo() Then ShowMessage("Nothing to undo.") : Exit Sub
+        FollowPolar(doc)
         _HasChanged = True
         ShowPolar(doc)
     End Sub
@@ -576,6 +582,7 @@ Partial Public Class MainForm
     Private Sub mnuRedo_Click(sender As Object, e As EventArgs)
         Dim doc As PolarDocument = ActiveDocument()
         If IsNothing(doc) OrElse Not doc.Redo() Then ShowMessage("Nothing to redo.") : Exit Sub
+        FollowPolar(doc)
         _HasChanged = True
         ShowPolar(doc)
     End Sub
