@@ -29,6 +29,13 @@ Partial Public Class frmOptions
         BackgroundImage
         Polar
         OtherVariable
+        Options
+        ' The names the host window (005) opens the tabs by: the polar tab (also to load the boat's
+        ' polar), the live-source tab and the misc options tab.
+        eTab_Polars = Polar
+        Boat = Polar
+        eTab_LiveSource = Live
+        eTab_Options = Options
     End Enum
 
     ''' <summary>

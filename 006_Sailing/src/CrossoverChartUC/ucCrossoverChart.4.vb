@@ -99,6 +99,7 @@ Partial Public Class ucCrossoverChart
             Case frmOptions.TabEnum.BackgroundImage : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabBackgroundImage
             Case frmOptions.TabEnum.Polar : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabPolar
             Case frmOptions.TabEnum.OtherVariable : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabOtherVariable
+            Case frmOptions.TabEnum.Options : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabOptions
             Case Else : _optionsForm.tbcTabControl.SelectedTab = _optionsForm.tabGraph
         End Select
         _optionsForm.Show(Me.ParentForm)
