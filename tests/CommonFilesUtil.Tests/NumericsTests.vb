@@ -45,6 +45,23 @@ Public Class WindTests
     End Sub
 End Class
 
+Public Class LatLongTests
+    <Fact>
+    Public Sub RangeBearingAndSunTimes()
+        ' One degree of latitude northwards is 60 NM on bearing 0.
+        Dim rb = LatLong.RangeBearingRadBetweenPoints(50, -1, 51, -1)
+        Assert.Equal(60.0, rb(0), 0)
+        Assert.Equal(0.0, rb(1), 6)
+        Dim pos = LatLong.AddRangeBearingRadToPoint(50, -1, rb(0), rb(1))
+        Assert.Equal(51.0, pos(0), 3)
+        ' Midsummer in London: sunrise about 03:43 and sunset about 20:21 UTC.
+        Dim rise = LatLong.GetSunriseSunsetTime(51.5, 0, New Date(2024, 6, 21), True, 0)
+        Dim setting = LatLong.GetSunriseSunsetTime(51.5, 0, New Date(2024, 6, 21), False, 0)
+        Assert.InRange(rise, New Date(2024, 6, 21, 3, 35, 0), New Date(2024, 6, 21, 3, 50, 0))
+        Assert.InRange(setting, New Date(2024, 6, 21, 20, 15, 0), New Date(2024, 6, 21, 20, 30, 0))
+    End Sub
+End Class
+
 Public Class AverageTests
     <Fact>
     Public Sub AnglesAverageAcrossNorthAndNaNIsSkipped()
