@@ -63,6 +63,33 @@ Public Class CrossoverFileTests
     End Sub
 End Class
 
+Public Class FormStateTests
+    <Fact>
+    Public Sub ControlsComeBackFromTheSettingsFile()
+        Dim settings As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xml")
+        Try
+            Using f As New Form With {.Name = "frmX"}
+                Dim chk As New CheckBox With {.Name = "chkA"}
+                Dim txt As New TextBox With {.Name = "txtB"}
+                Dim cbo As New ComboBox With {.Name = "cboC", .DropDownStyle = ComboBoxStyle.DropDownList}
+                cbo.Items.AddRange({"one", "two"})
+                f.Controls.AddRange({chk, txt, cbo})
+                chk.Checked = True : txt.Text = "hello <x>" : cbo.SelectedIndex = 1
+                Dim ctrls = modUtilities.GetAllControls(f)
+                Dim err As String = ""
+                Assert.True(modUtilities.WriteFormControlsToXML(settings, ctrls, "settings/frmX", err), err)
+                chk.Checked = False : txt.Text = "" : cbo.SelectedIndex = 0
+                Assert.True(modUtilities.ReadFormControlsFromXML(settings, ctrls, "settings/frmX", err), err)
+                Assert.True(chk.Checked)
+                Assert.Equal("hello <x>", txt.Text)
+                Assert.Equal("two", cbo.Text)
+            End Using
+        Finally
+            File.Delete(settings)
+        End Try
+    End Sub
+End Class
+
 Public Class FormTests
     <Fact>
     Public Sub SharedDialogsOpenWithTheirResources()
