@@ -491,7 +491,7 @@ Public Class clErrorHandling
         End If
     End Sub
 
-    Public Sub Message(ByVal strMessageString As String, ByVal messageType As MessageTypeEnum)
+    Public Sub Message(ByVal strMessageString As String, Optional ByVal messageType As MessageTypeEnum = MessageTypeEnum.TextBox)
         DisplayMessage(strMessageString, messageType, True)
     End Sub
 
@@ -603,7 +603,7 @@ Public Class clErrorHandling
     ''' <summary>
     ''' Values are clamped to 0..100 and treated as percentages of the bars.
     ''' </summary>
-    Public Sub SetProgressBarValue(ByVal pctg As Integer)
+    Public Sub SetProgressBarValue(Optional ByVal pctg As Integer = 0)
         If (pctg < 0) Then pctg = 0
         If (pctg > 100) Then pctg = 100
 

@@ -663,7 +663,7 @@ Partial Public Module modUtilities
         Return RemoveIllegalCharacters(str, validChars, "")
     End Function
 
-    Public Function RemoveIllegalCharacters(str As String, validChars As String, invalidChars As String) As String
+    Public Function RemoveIllegalCharacters(str As String, Optional validChars As String = "", Optional invalidChars As String = "") As String
         '------------------------------------------------------------------------------------------------
         '
         'Removes all illegal characters from the string str. If validChars is populated it is an

@@ -21,7 +21,7 @@ Partial Public Module modUtilities
     Public Const DATE_1 As Date = #1/1/2050 11:59:59 PM#
 
 #Region "Form XML"
-    Public Function ReadFormControlsFromXML(ByVal XMLFilePath As String, ByVal hshControls As Hashtable, ByVal XMLPath As String, ByRef err As String) As Boolean
+    Public Function ReadFormControlsFromXML(ByVal XMLFilePath As String, ByVal hshControls As Hashtable, ByVal XMLPath As String, Optional ByRef err As String = "") As Boolean
         Dim xDoc As XDocument
         Dim xRoot As XElement
         Dim arrPath() As String
@@ -241,7 +241,7 @@ Partial Public Module modUtilities
             ApplyFormControlsXMLElement = False
         End Try
     End Function
-    Public Function WriteFormControlsToXML(ByVal XMLFilePath As String, ByVal hshControls As Hashtable, ByVal XMLTag As String, ByRef err As String) As Boolean
+    Public Function WriteFormControlsToXML(ByVal XMLFilePath As String, ByVal hshControls As Hashtable, ByVal XMLTag As String, Optional ByRef err As String = "") As Boolean
         Dim xmlDoc As XDocument
         Dim xNew As XElement
         Dim xRoot As XElement

@@ -239,7 +239,7 @@ Namespace JalneRel
         End Function
 
         ''' <summary>Returns the result of the evaluation of the formula with the current variables values; err receives the error description</summary>
-        Public Function Evaluate(ByRef err As String) As Boolean
+        Public Function Evaluate(Optional ByRef err As String = "") As Boolean
 
             Const HasError As Boolean = True
             Dim auxFormula As String
