@@ -34,16 +34,16 @@ Partial Public Class dlgRenraNexWizard
 
       Dim currTab = Me.SelectedTab
       ' An empty grid has nothing to change, so no save or apply is flagged.
-      If Me.Grid(currTab).Rows.Count = 0 Then Exit Sub
+      If Me(currTab).Rows.Count = 0 Then Exit Sub
 
-      For i = 0 To Me.Grid(currTab).Rows.Count - 1
+      For i = 0 To Me(currTab).Rows.Count - 1
 
          ' Rows for which HasSelection is False are left untouched.
-         If Not (Me.HasSelection(currTab, i)) Then Continue For
+         If Not (Me(currTab, i)) Then Continue For
 
          ' Select All and Select None share this handler. The clicked item decides whether rows
          ' are checked (True) or unchecked (False).
-         Me.Grid(currTab).Rows(i).Cells(Column.Selected.Tag).Value = (sender Is mnuEdit_SelectAll)
+         Me(currTab).Rows(i).Cells(iColSelected).Value = (sender Is mnuEdit_SelectAll)
 
          Me.UpdateRowEditState(currTab, i)
 
@@ -128,12 +128,12 @@ Partial Public Class dlgRenraNexWizard
 
       AddSailRow(lNewSail.type, lNewSail)
       SortSailRows(lNewSail.type)
-      Grid(lNewSail.type).PerformAction(iGActions.iGaClearSortOrder)
+      Me(lNewSail.type).PerformAction(iGActions.iGaClearSortOrder)
 
       ' Scrolling to the new row is best effort. Any failure here is ignored and the sail stays
       ' added.
       Try
-         Grid(lNewSail.type).Rows(FindRowIndexByName(lNewSail.type, lNewSail.name)).EnsureVisible()
+         Me(lNewSail.type).Rows(FindRowIndexByName(lNewSail.type, lNewSail.name)).EnsureVisible()
       Catch ex As Exception
 
       End Try
@@ -211,9 +211,9 @@ Partial Public Class dlgRenraNexWizard
 
       For Each lSwTp As NSSailType In NSSailTypes
 
-         For i = 0 To Me.Grid(lSwTp).Rows.Count - 1
+         For i = 0 To Me(lSwTp).Rows.Count - 1
 
-            If Not Me.HasSelection(lSwTp, i) Then Continue For
+            If Not Me(lSwTp, i) Then Continue For
 
             Dim lSail As clNSSail = ReadSailRow(lSwTp, i)
 
@@ -222,15 +222,15 @@ Partial Public Class dlgRenraNexWizard
             Dim lErrMessage = ""
 
             If lComputeFromApparent Then
-               lSail = GetTrueWindFromAppWind(lSail, lErrMessage)
+               lSail = SaveSailVPDAwaRow(lSail, lErrMessage)
             Else
-               lSail = GetTAWAfromS(lSail, lErrMessage)
+               lSail = SaveSailVPDRow(lSail, lErrMessage)
             End If
 
             ' A Nothing result or any error text counts as a failure. The row keeps its old
             ' values, and the tab of the last failing type is shown afterwards.
             If IsNothing(lSail) OrElse Not String.IsNullOrEmpty(lErrMessage) Then
-               lFailedComputationList.Add(CStr("  -'" & Me.Grid(lSwTp).Rows(i).Cells(Column.Name.Tag).Value & "' Failed: " & lErrMessage))
+               lFailedComputationList.Add(CStr("  -'" & Me(lSwTp).Rows(i).Cells(iColName).Value & "' Failed: " & lErrMessage))
                lCurrentSailType = lSwTp
             Else
                FillSailRow(lSwTp, lSail)
@@ -282,12 +282,12 @@ Partial Public Class dlgRenraNexWizard
       Dim currTab = Me.SelectedTab
 
       For Each lSwTp As NSSailType In NSSailTypes
-         For i = 0 To Me.Grid(lSwTp).Rows.Count - 1
-            If Not Me.HasSelection(lSwTp, i) Then Continue For
+         For i = 0 To Me(lSwTp).Rows.Count - 1
+            If Not Me(lSwTp, i) Then Continue For
 
             Dim MissingLines As New List(Of String)
 
-            Dim vRes As Boolean = RecomputeMeasures(lSwTp, i, MissingLines)
+            Dim vRes As Boolean = UpdateSailTypeVPDRowWithComputedFigures(lSwTp, i, MissingLines)
 
             If Not vRes Then
                lFailedRowList.AddRange(MissingLines.ToArray)
@@ -312,7 +312,7 @@ Partial Public Class dlgRenraNexWizard
    Private Sub OpenPolarInNotepad(sender As Object, e As EventArgs) Handles mnuTools_EditCalcParams.Click
       ' The parameters file is written first when it is missing, so Notepad opens a file that
       ' exists.
-      If Not IO.File.Exists(_configFilePath) Then WriteCalcParameters()
+      If Not IO.File.Exists(_configFilePath) Then HandleNew()
 
       OpenNotepad(Me._configFilePath)
    End Sub
@@ -327,7 +327,7 @@ Partial Public Class dlgRenraNexWizard
       Dim vLocalSailTypeIndex As Integer = _pendingRowIndex
       _pendingRowIndex = -1
 
-      If Not Me.HasSelection(_currentSailType, vLocalSailTypeIndex) Then
+      If Not Me(_currentSailType, vLocalSailTypeIndex) Then
          Exit Sub
       End If
 
@@ -351,9 +351,9 @@ Partial Public Class dlgRenraNexWizard
       Dim vErrMessages = ""
 
       If lComputeFromApparent Then
-         vSail = GetTrueWindFromAppWind(vSail, vErrMessages)
+         vSail = SaveSailVPDAwaRow(vSail, vErrMessages)
       Else
-         vSail = GetTAWAfromS(vSail, vErrMessages)
+         vSail = SaveSailVPDRow(vSail, vErrMessages)
       End If
 
       If IsNothing(vSail) OrElse Not String.IsNullOrEmpty(vErrMessages) Then
@@ -382,7 +382,7 @@ Partial Public Class dlgRenraNexWizard
       Dim vLocalSailTypeIndex As Integer = _pendingRowIndex
       _pendingRowIndex = -1
 
-      If Not Me.HasSelection(_currentSailType, vLocalSailTypeIndex) Then
+      If Not Me(_currentSailType, vLocalSailTypeIndex) Then
          Exit Sub
       End If
 
@@ -395,7 +395,7 @@ Partial Public Class dlgRenraNexWizard
       End If
 
       Dim lFailedRowList As New List(Of String)
-      Dim vRes As Boolean = RecomputeMeasures(_currentSailType, vLocalSailTypeIndex, lFailedRowList)
+      Dim vRes As Boolean = UpdateSailTypeVPDRowWithComputedFigures(_currentSailType, vLocalSailTypeIndex, lFailedRowList)
       Me.SortSailRows(_currentSailType)
 
       If Not vRes Then
@@ -413,9 +413,9 @@ Partial Public Class dlgRenraNexWizard
       Dim vLocalSailTypeIndex As Integer = _pendingRowIndex
       _pendingRowIndex = -1
 
-      If Not Me.HasSelection(_currentSailType, vLocalSailTypeIndex) Then Exit Sub
+      If Not Me(_currentSailType, vLocalSailTypeIndex) Then Exit Sub
 
-      Dim vSailName As String = Grid(_currentSailType, vLocalSailTypeIndex)
+      Dim vSailName As String = RowName(_currentSailType, vLocalSailTypeIndex)
 
       If MsgBox("Are you sure you want to delete Sail '" & vSailName & "'?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Information, "Deletion Confirmation") = MsgBoxResult.Cancel Then
 
@@ -506,7 +506,7 @@ Partial Public Class dlgRenraNexWizard
       ' Hull type only affects Upwind rows, and only checked rows are restyled.
       If Not HasSelectedSail(NSSailType.Upwind) Then Return
 
-      For i = 0 To Me.Grid(NSSailType.Upwind).Rows.Count - 1
+      For i = 0 To Me(NSSailType.Upwind).Rows.Count - 1
          If Not IsRowChecked(NSSailType.Upwind, i) Then Continue For
 
          UpdateRowFonts(NSSailType.Upwind, i)

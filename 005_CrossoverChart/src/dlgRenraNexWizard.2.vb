@@ -328,7 +328,7 @@ Partial Class dlgRenraNexWizard
     End Property
 
     ''' <summary>
-    ''' A row counts as defined once the cell keyed sk(5513) holds a value. Out-of-range indexes
+    ''' A row counts as defined once the cell keyed sk(5522) (the name, as AddSailRow writes it) holds a value. Out-of-range indexes
     ''' return False instead of throwing.
     ''' </summary>
     Private ReadOnly Property IsRowDefined(sailType As modRenraNexModels.NSSailType, rowIndex As Integer) As Boolean
@@ -339,7 +339,7 @@ Partial Class dlgRenraNexWizard
                 Return False
             ElseIf Not (rowIndex < GridOf(sailType).Rows.Count) Then
                 Return False
-            ElseIf IsNothing(GridOf(sailType).Rows(rowIndex).Cells(Embedded.ResourceHolder.sk(5513)).Value) Then
+            ElseIf IsNothing(GridOf(sailType).Rows(rowIndex).Cells(Embedded.ResourceHolder.sk(5522)).Value) Then
                 Return False
             Else
                 Return True

@@ -26,7 +26,7 @@ Partial Public Class dlgRenraNexWizard
       Exit Sub
     End If
 
-    If Not (Me.NeedsTabForm(NSSailType.Upwind) Or Me.NeedsTabForm(NSSailType.Reaching) Or Me.NeedsTabForm(NSSailType.Downwind)) Then
+    If Not (Me.TypeHasCheckedRow(NSSailType.Upwind) Or Me.TypeHasCheckedRow(NSSailType.Reaching) Or Me.TypeHasCheckedRow(NSSailType.Downwind)) Then
       _errorHandler.Message("All three sets of sail data forms are currently not displayed.", clErrorHandling.MessageTypeEnum.mtWarning)
       Exit Sub
     End If
@@ -38,11 +38,11 @@ Partial Public Class dlgRenraNexWizard
     For Each sail In [Enum].GetValues(GetType(NSSailType))
       If sail = NSSailType.UpwindReef Then Continue For
 
-      For c As Integer = 0 To Me.NSSailVPDTable(sail).Rows.Count
+      For c As Integer = 0 To Me(sail).Rows.Count
         If Not IsRowChecked(sail, c) Then Continue For
 
-        Dim sails As String = CStr(Me.NSSailVPDTable(sail).Rows(c).Cells(Me.Main).Value)
-        Dim toppingliftSails As String = CStr(Me.NSSailVPDTable(sail).Rows(c).Cells(Me.Topping).Value)
+        Dim sails As String = CStr(Me(sail).Rows(c).Cells(Me.Main).Value)
+        Dim toppingliftSails As String = CStr(Me(sail).Rows(c).Cells(Me.Topping).Value)
         ' Builds the display name: the topping sail on its own, or "topping/main" when the two
         ' differ. Example: topping A2 and main MH1 give "A2/MH1". An empty topping falls back to
         ' the main name.
@@ -81,11 +81,11 @@ Partial Public Class dlgRenraNexWizard
     For Each sail In [Enum].GetValues(GetType(NSSailType))
       If sail = NSSailType.UpwindReef Then Continue For
 
-      For c As Integer = 0 To Me.NSSailVPDTable(sail).Rows.Count
+      For c As Integer = 0 To Me(sail).Rows.Count
         If Not IsRowChecked(sail, c) Then Continue For
 
-        Dim sails As String = CStr(Me.NSSailVPDTable(sail).Rows(c).Cells(Me.Main).Value)
-        Dim toppingliftSails As String = CStr(Me.NSSailVPDTable(sail).Rows(c).Cells(Me.Topping).Value)
+        Dim sails As String = CStr(Me(sail).Rows(c).Cells(Me.Main).Value)
+        Dim toppingliftSails As String = CStr(Me(sail).Rows(c).Cells(Me.Topping).Value)
 
         ' A row matches if the selection equals its topping name, its main name, or
         ' "topping/main". Enum order decides the winner, so a duplicate combination resolves to
@@ -109,8 +109,8 @@ Partial Public Class dlgRenraNexWizard
     Try
       ' A value is written only if that table has the column. Values are rounded to one decimal,
       ' e.g. 12.347 becomes 12.3.
-      If Me.NSSailVPDTable(sailIn).Cols.KeyExists(C_nsAws) Then Me.NSSailVPDTable(sailIn).Rows(sailOut).Cells(C_nsAws).Value = Math.Round(targAws, 1)
-      If Me.NSSailVPDTable(sailIn).Cols.KeyExists(C_nsAwa) Then Me.NSSailVPDTable(sailIn).Rows(sailOut).Cells(C_nsAwa).Value = Math.Round(targAwa, 1)
+      If Me(sailIn).Cols.KeyExists(C_nsAws) Then Me(sailIn).Rows(sailOut).Cells(C_nsAws).Value = Math.Round(targAws, 1)
+      If Me(sailIn).Cols.KeyExists(C_nsAwa) Then Me(sailIn).Rows(sailOut).Cells(C_nsAwa).Value = Math.Round(targAwa, 1)
       ' Both targets are written before validation runs, so the row is validated with the new AWS
       ' and AWA together. Fonts are refreshed afterwards.
       Call Me.UpdateRowEditState(sailIn, sailOut)
@@ -137,7 +137,7 @@ Partial Public Class dlgRenraNexWizard
     ' Downwind is shown even if the check below then exits.
     Me.SelectedTab = NSSailType.Downwind       'Change the displayed tab control.
 
-    If Not (Me.NeedsTabForm(NSSailType.Reaching) Or Me.NeedsTabForm(NSSailType.Downwind)) Then
+    If Not (Me.TypeHasCheckedRow(NSSailType.Reaching) Or Me.TypeHasCheckedRow(NSSailType.Downwind)) Then
       _errorHandler.Message("There is no active reaching or downwind table of sails.", clErrorHandling.MessageTypeEnum.mtWarning)
       Exit Sub
     End If
@@ -146,11 +146,11 @@ Partial Public Class dlgRenraNexWizard
     ' combination found in both tables resolves to Reaching.
     Dim lists As New Dictionary(Of String, NSSailType)
     Dim sailIn As NSSailType
-    For c As Integer = 0 To Me.NSSailVPDTable(NSSailType.Reaching).Rows.Count
+    For c As Integer = 0 To Me(NSSailType.Reaching).Rows.Count
       If Not IsRowChecked(NSSailType.Reaching, c) Then Continue For
 
-      Dim sails As String = CStr(Me.NSSailVPDTable(NSSailType.Reaching).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me.NSSailVPDTable(NSSailType.Reaching).Rows(c).Cells(Me.Topping).Value)
+      Dim sails As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(Me.Main).Value)
+      Dim toppingliftSails As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(Me.Topping).Value)
       Dim combination As String = toppingliftSails
       If String.IsNullOrEmpty(combination) Then
         combination = sails
@@ -162,11 +162,11 @@ Partial Public Class dlgRenraNexWizard
       lists.Add(combination, NSSailType.Reaching)
     Next
 
-    For c As Integer = 0 To Me.NSSailVPDTable(NSSailType.Downwind).Rows.Count
+    For c As Integer = 0 To Me(NSSailType.Downwind).Rows.Count
       If Not IsRowChecked(NSSailType.Downwind, c) Then Continue For
 
-      Dim sails As String = CStr(Me.NSSailVPDTable(NSSailType.Downwind).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me.NSSailVPDTable(NSSailType.Downwind).Rows(c).Cells(Me.Topping).Value)
+      Dim sails As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(Me.Main).Value)
+      Dim toppingliftSails As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(Me.Topping).Value)
       Dim combination As String = toppingliftSails
       If String.IsNullOrEmpty(combination) Then
         combination = sails
@@ -198,11 +198,11 @@ Partial Public Class dlgRenraNexWizard
     SelectedTab = sailIn
 
     Dim sailOut As Int32 = -1
-    For c As Integer = 0 To Me.NSSailVPDTable(sailIn).Rows.Count
+    For c As Integer = 0 To Me(sailIn).Rows.Count
       If Not IsRowChecked(sailIn, c) Then Continue For
 
-      Dim sails As String = CStr(Me.NSSailVPDTable(sailIn).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me.NSSailVPDTable(sailIn).Rows(c).Cells(Me.Topping).Value)
+      Dim sails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Main).Value)
+      Dim toppingliftSails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Topping).Value)
 
       If (dlg.SelectedSingleItem = toppingliftSails) Or (dlg.SelectedSingleItem = sails) _
           Or (dlg.SelectedSingleItem = String.Format("{0}/{1}", toppingliftSails, sails)) Then
@@ -213,7 +213,7 @@ Partial Public Class dlgRenraNexWizard
     If sailOut = -1 Then Exit Sub
 
     Try
-      Me.NSSailVPDTable(sailIn).Rows(sailOut).Cells(C_nsAwa).Value = Math.Round(targAwa, 1)
+      Me(sailIn).Rows(sailOut).Cells(C_nsAwa).Value = Math.Round(targAwa, 1)
       Call Me.UpdateRowEditState(sailIn, sailOut)
 
       Call Me.ValidateRow(sailIn, sailOut, Nothing)
@@ -241,10 +241,10 @@ Partial Public Class dlgRenraNexWizard
       ' Tables without a tab form are not searched.
       For Each nsType As NSSailType In NSSailTypes
         If recFound Then Exit For
-        If Not Me.NeedsTabForm(nsType) Then Continue For
-        For r As Integer = 0 To (Me.NSSailVPDTable(nsType).Rows.Count - 1)
-          If (Me.NSSailVPDTable(nsType).Rows(r).Cells(Me.Main).Value = shapeOrLineName) _
-              Or (Me.NSSailVPDTable(nsType).Rows(r).Cells(Me.Topping).Value = shapeOrLineName) Then
+        If Not Me.TypeHasCheckedRow(nsType) Then Continue For
+        For r As Integer = 0 To (Me(nsType).Rows.Count - 1)
+          If (Me(nsType).Rows(r).Cells(Me.Main).Value = shapeOrLineName) _
+              Or (Me(nsType).Rows(r).Cells(Me.Topping).Value = shapeOrLineName) Then
             sailType = nsType
             rowIdx = r
             recFound = True
@@ -257,10 +257,10 @@ Partial Public Class dlgRenraNexWizard
       If Not recFound Then Throw New Exception(String.Format("This line series ({0}) was not found in the RenraNex spreadsheets.", shapeOrLineName))
 
       ' The colour cell mirrors the plotted line colour so the grid row and the chart line match.
-      Me.NSSailVPDTable(sailType).Rows(rowIdx).Cells(Me.VPPColumns).BackColor = newStyle.Colour
+      Me(sailType).Rows(rowIdx).Cells(Me.VPPColumns).BackColor = newStyle.Colour
 
       '....and store the xml description of the line style in the associated spreadsheet cell (invisible to user)...
-      Me.NSSailVPDTable(sailType).Rows(rowIdx).Cells(Me.ShapeOrLineStyle).Value = newStyle.ToXml.ToString
+      Me(sailType).Rows(rowIdx).Cells(Me.ShapeOrLineStyle).Value = newStyle.ToXml.ToString
 
       'We don't need to automatically set the form to 'dirty' because a line style change doesn't affect the csv data.
       Me._isPolarLoaded = True
@@ -480,7 +480,7 @@ Partial Public Class dlgRenraNexWizard
       listOfErrs = New List(Of String)
 
       ' Rows for which this indexer returns False are skipped and count as success.
-      If Not Me.NSSailVPDTable(sailtype, row) Then Return True
+      If Not Me(sailtype, row) Then Return True
       '-------------------------------
       'Load these dynamic fields...
       Dim sail As clNSSail = ReadSailRow(sailtype, row)

@@ -82,7 +82,7 @@ Partial Public Class dlgRenraNexWizard
             If importProject.WindMode <> WindMode Then
                 If WindMode = modRenraNexModels.NSWindMode.ApparentWind Then
                     'The import project is true wind mode, calculate apparent wind factors from the current polar
-                    sail = ToApparentWindSail(sail, message)
+                    sail = SaveSailVPDRow(sail, message)
                     ' A failed conversion is recorded and skipped, and the remaining sails are
                     ' still imported. All failures are reported together at the end.
                     If IsNothing(sail) OrElse message <> "" Then
@@ -91,7 +91,7 @@ Partial Public Class dlgRenraNexWizard
                     End If
                 Else
                     'The import project is apparent wind mode, calculate true wind factors from the current polar
-                    sail = ToTrueWindSail(sail, message)
+                    sail = SaveSailVPDAwaRow(sail, message)
                     If IsNothing(sail) OrElse message <> "" Then
                         fails.Add(Localization.ResourceHolder.sk(11682) & sail.name & Localization.ResourceHolder.sk(11695) & message)
                         Continue For

@@ -73,8 +73,6 @@ Partial Public Class dlgRenraNexWizard
     Private _hideUnselected As Boolean = False
     Private _isLoadingData As Boolean = False
 
-    Public Property RootDir() As String
-
     Public Sub New(ByVal ucXO_ As CrossoverChartUC.ucCrossoverChart, ByVal rootDir_ As String, ByVal appDataFolder_ As String, ByVal eh_ As CommonFilesUtil.clErrorHandling)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -159,12 +159,12 @@ Partial Public Class frmMain
             ws = xlEngine.Worksheets.Add(ResourceHolder.sk(21480))
 
             ' The filtered list is assigned back to pr.Sails, so every count and loop below runs
-            ' on the list without Polar sails.
-            pr.Sails = pr.Sails.Where(Function(s As clNSSail) (s.type <> NSSailType.Polar)).ToList
+            ' on the upwind (polar tab) sails only.
+            pr.Sails = pr.Sails.Where(Function(s As clNSSail) (s.type = NSSailType.Upwind)).ToList
 
             ' The sheet keeps only the A27 message when there is no project, no sails, or no Polar
             ' sail in pr.Sails as it stands after the filter above.
-            If IsNothing(pr) OrElse pr.Sails.Count() = 0 OrElse pr.Sails.Where(Function(s As clNSSail) (s.type = NSSailType.Polar)).Count() = 0 Then
+            If IsNothing(pr) OrElse pr.Sails.Count() = 0 OrElse pr.Sails.Where(Function(s As clNSSail) (s.type = NSSailType.Upwind)).Count() = 0 Then
                 ws.Cells("A27").Value = "No Sails defined on Polar tab"
                 ws.Cells("A27").Style.Font.Bold = True
                 ws.Cells("A27").Style.Font.Size = 14
@@ -227,7 +227,7 @@ Partial Public Class frmMain
                 ws.Cells("J11").Style.VerticalAlignment = ExcelVerticalAlignment.Center
                 ws.Cells(ResourceHolder.sk(21895)).Style.Font.Bold = True
 
-                Dim sailCnt As Boolean = pr.Sails.Where(Function(s As clNSSail) (s.type = NSSailType.Polar)).Count > 0
+                Dim sailCnt As Boolean = pr.Sails.Where(Function(s As clNSSail) (s.type = NSSailType.Upwind)).Count > 0
 
                 ' Section layout relative to hdrRow: the title goes on hdrRow - 2, group labels on
                 ' hdrRow - 1, column headers on hdrRow, and data from hdrRow + 1. With 7, that is
@@ -274,7 +274,7 @@ Partial Public Class frmMain
                     ws.Cells(String.Format(ResourceHolder.sk(22511), hdrRow)).Value = ResourceHolder.sk(22520)
 
                     For Each s As clNSSail In pr.Sails
-                        If s.type <> NSSailType.Polar Then
+                        If s.type <> NSSailType.Upwind Then
                             Continue For
                         End If
 

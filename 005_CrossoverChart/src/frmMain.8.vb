@@ -16,20 +16,6 @@ Imports Embedded
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents sfdSaveFile As SaveFileDialog
-    Friend WithEvents chkNS_AutoConfiguredOnce As CheckBox
-    Private WithEvents ChartControl As CrossoverChartUC.ucCrossoverChart
-
-    Dim _errorHandler As clErrorHandling
-    ' License related
-    Dim IsRegistered As Boolean
-    Dim HasLicenseDetails As Boolean
-    Dim LicenseExpiry As Date
-    Dim LicenseCount As Integer
-    Dim LicenseOwner As String
-
-    Dim WizardDialog As dlgRenraNexWizard
-    Dim LastExportPath As String
 #If Not PERFPORTAL Then
     ''' <summary>
     ''' These handlers exist only when PERFPORTAL is not defined. An unregistered copy passes a
@@ -278,6 +264,13 @@ Partial Public Class frmMain
         Public Name As String = ""
         Public Description As String = ""
         Public Rows As New List(Of ChartRow)
+
+        ''' <summary>Takes the name, the description and each cell (as a row of its values) of the read key.</summary>
+        Public Sub CopySimpleJsonObject(ByVal source As ChartGroupData)
+            Name = source.Name
+            Description = source.Description
+            Rows = source.Cells.Select(Function(c) New ChartRow With {.Key = c.Name, .Values = c.Values}).ToList
+        End Sub
     End Class
 
     Private Class ChartGroupData

@@ -127,7 +127,7 @@ Public Module modRenraNexModels
         ''' The path is stored relative to rootDir. The getter returns "" when nothing is stored or
         ''' conversion fails. The setter keeps the previous value if conversion fails.
         ''' </summary>
-        Public Property AbsolutePolarFilePath(ByVal rootDir As String) As String
+        Default Public Property AbsolutePolarFilePath(ByVal rootDir As String) As String
             Get
                 If String.IsNullOrEmpty(RelativePolarFilePath) Then Return ""
                 Try
@@ -549,7 +549,7 @@ Public Module modRenraNexModels
         ''' Only the eight min/max names in WIND_VARS are reachable. Target values and unknown names
         ''' return NaN on get and are ignored on set.
         ''' </summary>
-        Public Property WindValue(ByVal var As String) As Double
+        Default Public Property WindValue(ByVal var As String) As Double
             Get
                 If Not WIND_VARS.Contains(var) Then Return Double.NaN
 
