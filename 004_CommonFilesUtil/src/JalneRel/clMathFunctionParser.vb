@@ -14,6 +14,7 @@ Namespace JalneRel
         Private _tokenError As String = ""
         Private _values As New Dictionary(Of String, Double)
         Private _pos As Integer
+        Private _checking As Boolean = False
 
         Public Property Formula As String
             Get
@@ -74,14 +75,7 @@ Namespace JalneRel
                         Return False
                     End If
                 Next
-                ' A trial run with 1 for every variable finds wrong argument counts.
-                Dim trial As New clMathFunctionParser
-                trial.Formula = _formula
-                For Each v In vars
-                    trial(v) = 1.0
-                Next
-                trial.Calculate(msg)
-                Return msg = ""
+                Return True
             Catch ex As Exception
                 msg = ex.Message
                 Return False
@@ -112,13 +106,16 @@ Namespace JalneRel
                 _tokenError = ""
                 _tokens = Tokenize(_formula, _tokenError)
                 If _tokenError = "" Then
-                    ' A dry run checks the syntax once, with no variable values.
+                    ' A dry run, with 1 for every name, checks the syntax and the function calls once.
+                    _checking = True
                     _pos = 0
                     Try
-                        CheckSum()
+                        ParseSum()
                         If _pos < _tokens.Count Then Throw New Exception("Unexpected '" & _tokens(_pos) & "' in formula.")
                     Catch ex As Exception
                         _tokenError = ex.Message
+                    Finally
+                        _checking = False
                     End Try
                 End If
             End If
@@ -191,58 +188,6 @@ Namespace JalneRel
             _pos += 1
         End Sub
 
-        ' The Check* functions walk the same grammar as the Parse* ones without computing.
-        Private Sub CheckSum()
-            CheckProduct()
-            While Peek() = "+" OrElse Peek() = "-"
-                _pos += 1
-                CheckProduct()
-            End While
-        End Sub
-
-        Private Sub CheckProduct()
-            CheckPower()
-            While Peek() = "*" OrElse Peek() = "/"
-                _pos += 1
-                CheckPower()
-            End While
-        End Sub
-
-        Private Sub CheckPower()
-            CheckUnary()
-            If Peek() = "^" Then
-                _pos += 1
-                CheckPower()
-            End If
-        End Sub
-
-        Private Sub CheckUnary()
-            If Peek() = "-" OrElse Peek() = "+" Then
-                _pos += 1
-                CheckUnary()
-                Return
-            End If
-            Dim tk As String = Peek()
-            If tk = "" Then Throw New Exception("The formula ends too early.")
-            _pos += 1
-            If tk = "(" Then
-                CheckSum()
-                Expect(")")
-            ElseIf IsName(tk) AndAlso Peek() = "(" Then
-                If Not clEvalFunctions.IsFunction(tk) Then Throw New Exception("Unknown function '" & tk & "'.")
-                _pos += 1
-                If Peek() <> ")" Then
-                    CheckSum()
-                    While Peek() = ","
-                        _pos += 1
-                        CheckSum()
-                    End While
-                End If
-                Expect(")")
-            ElseIf Not IsName(tk) AndAlso Not Double.TryParse(tk, NumberStyles.Float, CultureInfo.InvariantCulture, Nothing) Then
-                Throw New Exception("Unexpected '" & tk & "' in formula.")
-            End If
-        End Sub
 #End Region
 
 #Region "Computing"
@@ -284,6 +229,7 @@ Namespace JalneRel
                 Return ParseUnary()
             End If
             Dim tk As String = Peek()
+            If tk = "" Then Throw New Exception("The formula ends too early.")
             _pos += 1
             If tk = "(" Then
                 Dim v As Double = ParseSum()
@@ -302,12 +248,15 @@ Namespace JalneRel
                 Expect(")")
                 Return clEvalFunctions.Evaluate(tk, args.ToArray)
             ElseIf IsName(tk) Then
+                If _checking Then Return 1.0
                 If _values.ContainsKey(tk) Then Return _values(tk)
                 If tk.ToUpper = "PI" Then Return Math.PI
                 If tk.ToUpper = "E" Then Return Math.E
                 Throw New Exception("The variable '" & tk & "' has no value.")
             End If
-            Return Double.Parse(tk, NumberStyles.Float, CultureInfo.InvariantCulture)
+            Dim num As Double
+            If Not Double.TryParse(tk, NumberStyles.Float, CultureInfo.InvariantCulture, num) Then Throw New Exception("Unexpected '" & tk & "' in formula.")
+            Return num
         End Function
 #End Region
 
@@ -353,15 +302,6 @@ Namespace JalneRel
                 End Get
             End Property
 
-            Friend Shared Function IsFunction(ByVal name As String) As Boolean
-                Select Case name.ToLower
-                    Case "deg2rad", "rad2deg" : Return True
-                End Select
-                For i As Integer = 0 To _functions.GetLength(0) - 1
-                    If String.Equals(_functions(i, 0), name, StringComparison.OrdinalIgnoreCase) Then Return True
-                Next
-                Return False
-            End Function
 
             Friend Shared Function Evaluate(ByVal name As String, ByVal args() As Double) As Double
                 Dim n As Integer = 1
