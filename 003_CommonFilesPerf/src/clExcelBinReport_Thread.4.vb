@@ -160,6 +160,14 @@ Partial Public Class clExcelBinReport_Thread
         ColumnNumberToLetter = modExcelUtilities.XLNumberToLetter(lngColumnNum)
     End Function
 
+    Private Function bcol2A1(ByVal lngColumnNum As Integer) As String
+        Return modExcelUtilities.XLNumberToLetter(lngColumnNum)
+    End Function
+
+    Private Function ExcelColumnName(ByVal lngColumnNum As Integer) As String
+        Return modExcelUtilities.XLNumberToLetter(lngColumnNum)
+    End Function
+
 
     Private Sub WriteSailsBinTable(ByVal theExcelbook As ExcelWorkbook, ByVal exWS As ExcelWorksheet, ByVal BinLow() As Double, ByVal BinHigh() As Double, ByVal gridElement(,)() As clPhase, ByVal criteria As PerfCriteriaEnum, ByVal criteriaPerBin(,) As PerfConstants.PerfCriteriaEnum, ByVal ValueFieldName As String, ByVal BaseOnSailsUp As Boolean, ByVal RemoveSingleSails As Boolean, ByVal RemoveMultipleSails As Boolean, ByVal SelectedMaxScale As Dictionary(Of String, Color), ByVal DecPlace As Integer, ByVal HighlightMultiPhases As Boolean, ByVal OnlyMultiPhaseBins As Boolean, ByVal MarkMultiPhaseBins As Boolean, ByVal noResults_UseLineBorders As Boolean, ByVal noResults_UseInsideBorders As Boolean, ByVal noResults_UseAutoFit As Boolean)
 

@@ -14,7 +14,11 @@ Imports CommonFilesUtil.clErrorHandling
 
 Partial Public Class clExcelPerfReport
 #Region "Members"
-  Dim m_eh As CommonFilesUtil.clErrorHandling
+  Private ReadOnly Property m_eh As CommonFilesUtil.clErrorHandling
+    Get
+      Return bwr
+    End Get
+  End Property
   Dim m_iReportMode As Integer
 #End Region
 
@@ -53,7 +57,7 @@ Partial Public Class clExcelPerfReport
       System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
       '//*** init
       err = ""
-      m_eh.Message("Creating Wind Speed v Wind Angle report Excel file", clErrorHandling.MessageTypeEnum.Info)
+      m_eh.Message("Creating Wind Speed v Wind Angle report Excel file", MessageTypeEnum.Info)
       m_eh.SetProgressBarValue(0)
 
       ReDim strValue(0 To UBound(TWS_Bin), 0 To UBound(TWA_Bin))
@@ -120,7 +124,7 @@ Partial Public Class clExcelPerfReport
             previousTitle = "Number of hours In stbd tack in TWA sectors (zones): " & units & ")"
             valueToFormat = sValueS
         End Select
-        m_eh.Message("Creating report inner table for:" & previousTitle & "...", clErrorHandling.MessageTypeEnum.Debug)
+        m_eh.Message("Creating report inner table for:" & previousTitle & "...", MessageTypeEnum.Debug)
         m_eh.IncrementProgressBarValue(10)
         ' The table title goes one row above and one column right of the table's start column.
         ws.Cells(ColIndexToName(k + 1) & (rowOffset - 1)).Value = previousTitle

@@ -8,7 +8,6 @@ Imports CommonFilesUtil
 Imports CommonFilesUtil.clErrorHandling
 Imports CommonFilesUtil.JalneRel
 Imports OfficeOpenXml
-Imports OfficeOpenXml.ExcelRangeBase
 Imports OfficeOpenXml.Drawing.Chart
 Imports OfficeOpenXml.Drawing
 Imports OfficeOpenXml.Style

@@ -10,7 +10,11 @@ Imports System.Threading
 
 Partial Public Class clExcelPerfReport
 
-    Private erh As clErrorHandling
+    Private ReadOnly Property erh As clErrorHandling
+        Get
+            Return bwr
+        End Get
+    End Property
 
 
     ''' <summary>

@@ -153,7 +153,7 @@ Partial Public Class clExcelPerfReport
 
 
     Public Function CreateCloseUpNumbersReport(strLabel As String, dtCloseUpTime As DateTime, sails As String, TWS As Double, TWD As Double,
-                                               labels() As String, value(,) As Object, numRows As Integer, colour(,) As Drawing.Color,
+                                               labels() As String, value(,) As Object, numRows As Integer, colour(,) As System.Drawing.Color,
                                                outputFile As String, ByRef err As String) As Boolean
 
         Dim pkg As ExcelPackage
@@ -380,7 +380,7 @@ Partial Public Class clExcelPerfReport
 
         Public ShowGrafanaLink As Boolean = False
 
-        Public dcSailToColour As New Dictionary(Of String, Drawing.Color)
+        Public dcSailToColour As New Dictionary(Of String, System.Drawing.Color)
 
         Public dcColourSchemes_Numeric As New Dictionary(Of String, ColourSchemeNumeric)
         Public dcColourSchemes_Text As New Dictionary(Of String, ColourSchemeFromList)

@@ -387,7 +387,7 @@ Partial Public Class clExcelPerfReport
                         ' A failure in one group is swallowed so the remaining groups are still
                         ' written. RowIndex and that group's intRowStart keep their previous
                         ' values.
-                        RowIndex = CreatePhaseSummary(ws, opt.dcPhGroup(opt.arrGroupLabels(intGroupLbl)), RowIndex, opt.arrGroupLabels(intGroupLbl), opt, False, bGarvaTecReport)
+                        RowIndex = WritePhaseReportVariables_v2(ws, opt.dcPhGroup(opt.arrGroupLabels(intGroupLbl)), RowIndex, opt.arrGroupLabels(intGroupLbl), opt, False, bGarvaTecReport)
                         ' The call returns the next free row. Three rows before it are stored, so
                         ' a return of 40 stores 37.
                         intRowStart(intGroupIdx) = RowIndex - 3
@@ -399,7 +399,7 @@ Partial Public Class clExcelPerfReport
                 ' in the loop above.
                 If opt.bShowGroupStatistics And opt.bShowOverallStatistics Then
                     Try
-                        Dim exCrap5 As Integer = CreatePhaseSummary(ws, intRowGroupStats, intRowStart, opt.arrGroupLabels, lsPhaseCount, opt)
+                        Dim exCrap5 As Integer = SummaryStats_2x2(ws, intRowGroupStats, intRowStart, opt.arrGroupLabels, lsPhaseCount, opt)
                     Catch ex As Exception
 
                     End Try

@@ -18,7 +18,7 @@ Partial Public Class clExcelPerfReport
         ''' worked out are reported through gErrorHandler, and the row reached so far is still
         ''' returned.
         ''' </summary>
-        Private Function WritePhaseReportVariables_v2(ByVal oSheet As ExcelWorksheet, ByVal phases() As clPhase,
+        Friend Function WritePhaseReportVariables_v2(ByVal oSheet As ExcelWorksheet, ByVal phases() As clPhase,
                                                       ByVal iRow As Integer, ByVal sSheetTitle As String,
                                                       ByVal opts As clPhaseReportOptions,
                                                       ByVal bUpdateProgressBar As Boolean,

@@ -13,7 +13,11 @@ Partial Public Class clExcelPerfReport
         ''' Used on both the success and the error path without a check, so it must be assigned
         ''' before SummaryStats_2x2 runs.
         ''' </summary>
-        Private perrh As clErrorHandling
+        Private ReadOnly Property perrh As clErrorHandling
+            Get
+                Return eh
+            End Get
+        End Property
 
         ''' <summary>
         ''' Writes the summary block under row iRow: the title on iRow, labels and boat name on iRow

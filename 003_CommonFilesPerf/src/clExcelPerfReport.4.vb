@@ -98,7 +98,7 @@ Partial Public Class clExcelPerfReport
             End If
             ' When the description is skipped, rowTop is still 3 and rowNo is 7, so this frame
             ' goes around the header rows 3 to 7 out to column D.
-            ws.Cells(rowTop, 1, rowNo, ColIdx("D")).Style.Border.BorderAround(Excel.ExcelBorderStyle.Thick)
+            ws.Cells(rowTop, 1, rowNo, XLLetterToNumber("D")).Style.Border.BorderAround(Excel.ExcelBorderStyle.Thick)
             rowNo = rowNo + 2
             rowTop = rowNo
 
@@ -117,14 +117,14 @@ Partial Public Class clExcelPerfReport
                     Next
                 End If
             End If
-            DrawXLFrame(ws, rowTop, 1, rowNo - 1, ColIdx("C"), Excel.ExcelBorderStyle.Thick, Drawing.Color.Black)
+            DrawXLFrame(ws, rowTop, 1, rowNo - 1, XLLetterToNumber("C"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
             ' After written properties this leaves one blank row. When none were written, rowTop's
             ' own row is empty and the step is 2.
             rowNo = rowNo + 1 + IIf(rowTop = rowNo, 1, 0)
 
             ws.Cells("A" & rowNo).Value = "Sails used"
             ws.Cells("B" & rowNo).Value = d.BoatDay.DailyComments.SailsUsed.Replace("*Pre-Reg", ".. PreRegular")
-            DrawXLFrame(ws, rowNo, 1, rowNo, ColIdx("D"), Excel.ExcelBorderStyle.Thick, Drawing.Color.Black)
+            DrawXLFrame(ws, rowNo, 1, rowNo, XLLetterToNumber("D"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
 
             If (d.CrewList.TotalCrewWeight + d.CrewList.ExtraCrewWeight + d.BoatDay.ExtraWeight + d.SailList.TotalWeight) > 0 Then
                 rowNo = rowNo + 2
@@ -159,8 +159,8 @@ Partial Public Class clExcelPerfReport
                 ' The range covers every weight row written above, whichever optional rows appear.
                 ws.Cells("B" & rowNo).Formula = "=SUM(B" & rowTop & ":B" & (rowNo - 1) & ")"
                 ws.Cells("B" & rowNo).Style.Fill.PatternType = Excel.ExcelFillStyle.Solid
-                ws.Cells("B" & rowNo).Style.Fill.BackgroundColor.SetColor(Drawing.Color.MistyRose)
-                DrawXLFrame(ws, rowTop, 1, rowNo, ColIdx("B"), Excel.ExcelBorderStyle.Thick, Drawing.Color.Black)
+                ws.Cells("B" & rowNo).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.MistyRose)
+                DrawXLFrame(ws, rowTop, 1, rowNo, XLLetterToNumber("B"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
             End If
             ' This runs whether or not the weight block was written. rowNo is on the last filled
             ' row either way, so one blank row follows.
@@ -280,7 +280,7 @@ Partial Public Class clExcelPerfReport
 
                 ' The comment frame stops at the last comment row. The weather rows below get no
                 ' frame of their own.
-                DrawXLFrame(ws, rowTop, 1, rowNo - 1, ColIdx("D"), Excel.ExcelBorderStyle.Thick, Drawing.Color.Black)
+                DrawXLFrame(ws, rowTop, 1, rowNo - 1, XLLetterToNumber("D"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
                 rowNo = rowNo + 1
                 rowTop = rowNo
 
@@ -495,7 +495,7 @@ Partial Public Class clExcelPerfReport
             ws.Cells("B" & rowNo).Value = Math.Round(totalMeters, 2) & " m"
             ws.Cells("B" & rowNo).Style.HorizontalAlignment = Excel.ExcelHorizontalAlignment.Center
 
-            DrawXLFrame(ws, rowTop, 1, rowNo, ColIdx("E"), Excel.ExcelBorderStyle.Thick, Drawing.Color.Black)
+            DrawXLFrame(ws, rowTop, 1, rowNo, XLLetterToNumber("E"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
 
             ws.Column(1).AutoFit()
             ws.Column(3).AutoFit()
@@ -506,7 +506,7 @@ Partial Public Class clExcelPerfReport
         Catch ex As Exception
             ' The error is logged as Information. Rows written before the failure stay on the
             ' sheet.
-            LogMessage.Message("Error outputting DAY REPORT: " & ex.Message, clErrorHandling.MessageTypeEnum.Information)
+            bwr.Message("Error outputting DAY REPORT: " & ex.Message, clErrorHandling.MessageTypeEnum.Information)
             Return False
         End Try
     End Function

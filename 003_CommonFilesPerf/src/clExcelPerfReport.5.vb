@@ -9,7 +9,11 @@ Partial Public Class clExcelPerfReport
 
 #Region " Class Level Variables "
 #Region " Error Handling "
-    Dim mcEH As clErrorHandling
+    Private ReadOnly Property mcEH As clErrorHandling
+        Get
+            Return bwr
+        End Get
+    End Property
 #End Region ' Error Handling 
 #End Region ' Class Level Variables
 
@@ -36,10 +40,10 @@ Partial Public Class clExcelPerfReport
                         ' Leaving the loop here assumes TJ is in ascending time order.
                         If oTJ.DateTime > dtTo Then Exit For
                         ' Only tacks and jibes with none of these four errors are listed.
-                        If Not oTJ.ErrorRaised(TackJibeErrorEnum.NotATackOrJibe) And
-                            Not oTJ.ErrorRaised(TackJibeErrorEnum.NoSailsUp) And
-                            Not oTJ.ErrorRaised(TackJibeErrorEnum.TooCloseToNextTJ) And
-                            Not oTJ.ErrorRaised(TackJibeErrorEnum.TooCloseToPreviousTJ) Then
+                        If Not oTJ.HasErrCode(TackJibeErrorEnum.NotATackOrJibe) And
+                            Not oTJ.HasErrCode(TackJibeErrorEnum.NoSailsUp) And
+                            Not oTJ.HasErrCode(TackJibeErrorEnum.TooCloseToNextTJ) And
+                            Not oTJ.HasErrCode(TackJibeErrorEnum.TooCloseToPreviousTJ) Then
                             ev = New clEvent
                             ev.EventType = EventTypeEnum.MiscEvent
                             ev.Attribute = IIf(oTJ.IsTack, "Tack", "Jibe")

@@ -149,7 +149,7 @@ Partial Public Class clExcelPerfReport
                         ' Each variable takes exactly one row, even when reading it fails, so the
                         ' rows keep the order of PerfVarOrder. A name missing from dcPerfVars
                         ' leaves its row blank.
-                        For pv = 0 To UBound(PerfVarOrder)
+                        For pv As Integer = 0 To UBound(PerfVarOrder)
                             Try
                                 Dim var As clPerfVariable = CType(dcPerfVars(PerfVarOrder(pv)), clPerfVariable)
                                 Try
@@ -242,7 +242,7 @@ Partial Public Class clExcelPerfReport
                             ws.Cells(colIndexToColumn(i + 1) & CStr(rw)).Value = headers(i)
                         Next
                         Dim perfStart As Integer = 5
-                        For pv = 0 To UBound(PerfVarOrder)
+                        For pv As Integer = 0 To UBound(PerfVarOrder)
                             ws.Cells(colIndexToColumn(perfStart + pv) & CStr(rw)).Value = PerfVarOrder(pv)
                         Next
                         ws.Cells(colIndexToColumn(1) & CStr(rw) & ":" & colIndexToColumn(PerfVarOrder.Length + perfStart) & CStr(rw)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center

@@ -13,7 +13,11 @@ imports CommonFilesPerf.PerformanceObjects
 Imports CommonFilesPerf.modExcelPerfReportTools
 
 Partial Public Class clExcelPerfReport
-    Private cEH As CommonFilesUtil.clErrorHandling
+    Private ReadOnly Property cEH As CommonFilesUtil.clErrorHandling
+        Get
+            Return bwr
+        End Get
+    End Property
     Private mnErrTabsCreated As Integer
 
 #Region "Methods to create bearing, sail, coefficient and performance reports."

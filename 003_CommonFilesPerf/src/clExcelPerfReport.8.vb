@@ -138,13 +138,13 @@ Partial Public Class clExcelPerfReport
             stlCol.Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
             stlCol.Style.Font.Bold = True
             stlCol.Style.Fill.PatternType = ExcelFillStyle.Solid
-            stlCol.Style.Fill.BackgroundColor.SetColor(Drawing.SystemColors.ControlLight)
+            stlCol.Style.Fill.BackgroundColor.SetColor(System.Drawing.SystemColors.ControlLight)
 
             Dim stlTitle As ExcelNamedStyleXml = wbExcel.Styles.CreateNamedStyle(UniqueStyleName("RaceStyle"))
             stlTitle.Style.HorizontalAlignment = ExcelHorizontalAlignment.Right
             stlTitle.Style.Font.Bold = True
             stlTitle.Style.Fill.PatternType = ExcelFillStyle.Solid
-            stlTitle.Style.Fill.BackgroundColor.SetColor(Drawing.SystemColors.ControlLight)
+            stlTitle.Style.Fill.BackgroundColor.SetColor(System.Drawing.SystemColors.ControlLight)
 
             Dim stlContent As ExcelNamedStyleXml = wbExcel.Styles.CreateNamedStyle(UniqueStyleName("RaceStyle"))
             stlContent.Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
@@ -311,9 +311,9 @@ Partial Public Class clExcelPerfReport
                             .Cells(AdrX(curRaceIdx) & curIdx).Style.Border.BorderAround(ExcelBorderStyle.Medium)
                             .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.PatternType = ExcelFillStyle.Solid
                             If curIsTack Then
-                                .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(Drawing.Color.Orange)
+                                .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.Orange)
                             Else
-                                .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(Drawing.Color.Gold)
+                                .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.Gold)
                             End If
 
                         Next
@@ -369,9 +369,9 @@ Partial Public Class clExcelPerfReport
                         .Cells(AdrX(curRaceIdx) & curIdx).Style.Border.BorderAround(ExcelBorderStyle.Medium)
                         .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.PatternType = ExcelFillStyle.Solid
                         If curIsTopMark Then
-                            .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(Drawing.Color.Blue)
+                            .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.Blue)
                         Else
-                            .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(Drawing.Color.Cyan)
+                            .Cells(AdrX(curRaceIdx) & curIdx).Style.Fill.BackgroundColor.SetColor(System.Drawing.Color.Cyan)
                         End If
 
                         ' move to the next line

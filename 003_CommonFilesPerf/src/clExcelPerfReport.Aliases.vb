@@ -1,0 +1,112 @@
+' The report pieces call the same members under names of their own: the column number/letter
+' conversion of modExcelUtilities, the tack and sailing-mode colours of clExcelPerfReport.9 and the
+' unique-name counter of clExcelPerfReport.vb. These names hand on to them.
+Imports CommonFilesPerf.PerformanceObjects
+Imports CommonFilesUtil
+
+Partial Public Class clExcelPerfReport
+
+    Private Function AlphabetOnly(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function colIndexToColumn(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function ColumnIndexFromName(s As String) As Integer
+        Return XLLetterToNumber(s)
+    End Function
+
+    Private Function ColumnLetter(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function AdrX(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function bwt(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function bGetExcelColumnName(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function ColLetter(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function ColumnIndexToColumnLetter(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function GetColChar(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function ColIndexToName(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function ExcelColName(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Shared Function AToZ(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Shared Function GetColumnName(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function cnt(i As Integer) As String
+        Return XLNumberToLetter(i)
+    End Function
+
+    Private Function bwt(tack As TackEnum) As Color
+        Return GetTackColor(tack)
+    End Function
+
+    Private Function bwt(mode As SailingModeEnum) As Color
+        Return GetSailingModeColor(mode)
+    End Function
+
+    Private Function bwt(lastLetter As String) As String
+        Return GetXLLetterO(lastLetter)
+    End Function
+
+    Private Function dcCol(s As String) As Integer
+        Return XLLetterToNumber(s)
+    End Function
+
+    Private Function AdrX(tack As TackEnum) As Color
+        Return GetTackColor(tack)
+    End Function
+
+    ' CreateRaceLegReport writes its race-analysis block with the phase-report writer of
+    ' clCreatePhasesReport_Thread.
+    Private Function CreateRaceAnalysisSheet(ws As OfficeOpenXml.ExcelWorksheet, phases() As clPhase, iRow As Integer, title As String,
+                                             opt As clPhaseReportOptions, bUpdateProgressBar As Boolean, ByRef err As String) As Boolean
+        Try
+            Dim writer As New clCreatePhasesReport_Thread(opt, ws.Name, False, bwr)
+            writer.WritePhaseReportVariables_v2(ws, phases, iRow, title, opt, bUpdateProgressBar, opt.bShowGroupStatistics)
+            Return True
+        Catch ex As Exception
+            err = ex.Message
+            Return False
+        End Try
+    End Function
+
+    Partial Public Class clCreatePhasesReport_Thread
+        ' clExcelPerfReport.21 names the thread's error handler so.
+        Private ReadOnly Property gErrorHandler As clErrorHandling
+            Get
+                Return eh
+            End Get
+        End Property
+    End Class
+
+End Class
