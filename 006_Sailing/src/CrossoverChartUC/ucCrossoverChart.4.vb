@@ -316,10 +316,46 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Starts drawing a new element: each click on the true-wind graph adds a control point, Done ends it.</summary>
     Public Sub MenuAddNewElement(ByVal ElementName As String, ByVal ElementType As ElementOrLineType, ByVal bFromCoordinates As Boolean, ByVal bStraightLine As Boolean)
-        StartNewShape(True, ElementName, ElementType, bStraightLine)
+        If bFromCoordinates Then
+            AddNewShapeFromCoordinates(True, ElementName, ElementType, bStraightLine)
+        Else
+            StartNewShape(True, ElementName, ElementType, bStraightLine)
+        End If
     End Sub
     Public Sub MenuAddNewLine(ByVal LineName As String, ByVal LineType As ElementOrLineType, ByVal bFromCoordinates As Boolean, ByVal bStraightLine As Boolean)
-        StartNewShape(False, LineName, LineType, bStraightLine)
+        If bFromCoordinates Then
+            AddNewShapeFromCoordinates(False, LineName, LineType, bStraightLine)
+        Else
+            StartNewShape(False, LineName, LineType, bStraightLine)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A new shape from typed or pasted points (PointsEntryForm); apparent-wind points (AWS, AWA)
+    ''' are turned into true wind with the polar.
+    ''' </summary>
+    Private Sub AddNewShapeFromCoordinates(isElement As Boolean, name As String, type As ElementOrLineType, straight As Boolean)
+        Using dlg As New PointsEntryForm(If(isElement, 4, 2), HasPolar)
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim pts() As PointF = dlg.GetPoints
+            If IsNothing(pts) Then Exit Sub
+            Dim tws(pts.Length - 1), twa(pts.Length - 1) As Double
+            For i As Integer = 0 To pts.Length - 1
+                tws(i) = pts(i).X
+                twa(i) = pts(i).Y
+                If dlg.IsApparentWind Then
+                    Dim tw() As Double = ComputeTwsTwaFromApparentWind(pts(i).X, pts(i).Y)
+                    tws(i) = tw(0)
+                    twa(i) = tw(1)
+                End If
+            Next
+            name = UniqueName(If(name = "", If(isElement, "Element", "Line"), name))
+            If isElement Then
+                AddNewElement(name, "", type, SailNameToColour(name), straight, tws, twa)
+            Else
+                AddNewLine(name, "", type, Color.Blue, straight, tws, twa)
+            End If
+        End Using
     End Sub
     Public Sub mnuAddNewElementGroup_Click()
         AddGroupNode(tvElements, InputBox("Group name", "New element group", "Group" & (tvElements.Nodes.Count + 1)))
@@ -427,6 +463,8 @@ Partial Public Class ucCrossoverChart
         AddHandler el.RequestRename, AddressOf Element_RequestRename
         AddHandler el.RequestDuplicateElement, AddressOf Element_RequestDuplicate
         AddHandler el.RequestResetLabel, Sub(s) s.ResetLabelPosition()
+        AddHandler el.RequestMoveLabelHere, Sub(s) s.SetLabelPosition(ptLastRightClick.X, ptLastRightClick.Y)
+        AddHandler el.RequestProperties, AddressOf Shape_RequestProperties
         AddHandler el.AddUpdateInRenraNexProject, Sub(s) RaiseEvent RenraNexProjectShapeOrLineStyleChanged(s.ElementName, Nothing)
         AddTreeNode(tvElements, el.GroupName, el.ElementName, el.Visible)
     End Sub
@@ -439,6 +477,8 @@ Partial Public Class ucCrossoverChart
         AddHandler ln.RequestRename, AddressOf Line_RequestRename
         AddHandler ln.RequestDuplicateLine, AddressOf Line_RequestDuplicate
         AddHandler ln.RequestResetLabel, Sub(s) s.ResetLabelPosition()
+        AddHandler ln.RequestMoveLabelHere, Sub(s) s.SetLabelPosition(ptLastRightClick.X, ptLastRightClick.Y)
+        AddHandler ln.RequestProperties, AddressOf Shape_RequestProperties
         AddHandler ln.UpdateInRenraNexProject, Sub(s) RaiseEvent RenraNexProjectShapeOrLineStyleChanged(s.LineName, Nothing)
         AddTreeNode(tvLines, ln.GroupName, ln.LineName, ln.Visible)
     End Sub
@@ -552,6 +592,115 @@ Partial Public Class ucCrossoverChart
             ln.ApplyTwsCorrection(coeff)
         Next
         HasPendingChanges = True
+    End Sub
+#End Region
+
+#Region "Mouse on the true-wind graph"
+    ''' <summary>The graph point (TWA, TWS) of the last right click: where "Move label here" puts a label.</summary>
+    Private ptLastRightClick As PointF
+
+    ''' <summary>The element, line or note a cursor of the true-wind graph belongs to, from its tag ("Element;...;name").</summary>
+    Private Function CursorOwner(cur As XYCursor) As Object
+        If IsNothing(cur) OrElse IsNothing(cur.Tag) Then Return Nothing
+        Dim f() As String = cur.Tag.ToString.Split(";"c)
+        If f.Length < 3 Then Return Nothing
+        Select Case f(0)
+            Case "Element" : If seriesByName.ContainsKey(f(2)) Then Return seriesByName(f(2))
+            Case "Line" : If polarMarkers.ContainsKey(f(2)) Then Return polarMarkers(f(2))
+            Case "Note" : If markerByName.ContainsKey(f(2)) Then Return markerByName(f(2))
+        End Select
+        Return Nothing
+    End Function
+
+    Private Function GraphPoint(gr As ScatterGraph, location As Point) As PointF
+        Dim v As PointF = gr.PointToVirtual(location)
+        Dim x As Range = gr.XAxes(0).Range, y As Range = gr.YAxes(0).Range
+        Return New PointF(CSng(x.Minimum + v.X * (x.Maximum - x.Minimum)), CSng(y.Minimum + v.Y * (y.Maximum - y.Minimum)))
+    End Function
+
+    ''' <summary>A right click on a label or control point opens its owner's menu.</summary>
+    Private Sub grTrueWind_MouseUp(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseUp
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim p As PointF = GraphPoint(grTrueWind, e.Location)
+        ptLastRightClick = If(bXisTWA, p, New PointF(p.Y, p.X))
+        Dim cur As XYCursor = grTrueWind.GetCursorAt(e.X, e.Y)
+        Dim owner As Object = CursorOwner(cur)
+        If TypeOf owner Is clCrossydaRenementGr Then
+            CType(owner, clCrossydaRenementGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        ElseIf TypeOf owner Is clCrossoverLineGr Then
+            CType(owner, clCrossoverLineGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        ElseIf TypeOf owner Is clCrossoverNote Then
+            CType(owner, clCrossoverNote).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        End If
+    End Sub
+
+    Private Sub grTrueWind_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseDoubleClick
+        Dim cur As XYCursor = grTrueWind.GetCursorAt(e.X, e.Y)
+        Dim owner As Object = CursorOwner(cur)
+        If TypeOf owner Is clCrossydaRenementGr Then
+            CType(owner, clCrossydaRenementGr).Cursor_DoubleClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        ElseIf TypeOf owner Is clCrossoverLineGr Then
+            CType(owner, clCrossoverLineGr).Cursor_DoubleClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        End If
+    End Sub
+
+    ''' <summary>Properties of an element or line: its colour.</summary>
+    Private Sub Shape_RequestProperties(sender As Object)
+        Dim state As clCrossoverObjectState = If(TypeOf sender Is clCrossydaRenementGr, CType(sender, clCrossydaRenementGr).GetState(), CType(sender, clCrossoverLineGr).GetState())
+        dlgPickColour.Color = state.colour
+        If dlgPickColour.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Shape_AddToUndoActionStack(state)
+        If TypeOf sender Is clCrossydaRenementGr Then CType(sender, clCrossydaRenementGr).Colour = dlgPickColour.Color Else CType(sender, clCrossoverLineGr).Colour = dlgPickColour.Color
+    End Sub
+#End Region
+
+#Region "Toolbar"
+    Private Sub btnPan_Click(sender As Object, e As EventArgs) Handles btnPanUp.Click, btnPanDown.Click, btnPanLeft.Click, btnPanRight.Click
+        Dim gr As ScatterGraph = ActiveGraph()
+        Dim x As Range = gr.XAxes(0).Range, y As Range = gr.YAxes(0).Range
+        Dim dx As Double = (x.Maximum - x.Minimum) / 10, dy As Double = (y.Maximum - y.Minimum) / 10
+        If sender Is btnPanLeft Then dx = -dx
+        If sender Is btnPanUp OrElse sender Is btnPanDown Then dx = 0
+        If sender Is btnPanDown Then dy = -dy
+        If sender Is btnPanLeft OrElse sender Is btnPanRight Then dy = 0
+        gr.XAxes(0).Range = New Range(x.Minimum + dx, x.Maximum + dx)
+        gr.YAxes(0).Range = New Range(y.Minimum + dy, y.Maximum + dy)
+    End Sub
+    Private Sub btnZoom_Click(sender As Object, e As EventArgs) Handles btnZoomIn.Click, btnZoomOut.Click
+        Dim gr As ScatterGraph = ActiveGraph()
+        Dim f As Double = If(sender Is btnZoomIn, 0.8, 1.25)
+        Dim x As Range = gr.XAxes(0).Range, y As Range = gr.YAxes(0).Range
+        Dim cx As Double = (x.Minimum + x.Maximum) / 2, cy As Double = (y.Minimum + y.Maximum) / 2
+        gr.XAxes(0).Range = New Range(cx - (cx - x.Minimum) * f, cx + (x.Maximum - cx) * f)
+        gr.YAxes(0).Range = New Range(cy - (cy - y.Minimum) * f, cy + (y.Maximum - cy) * f)
+    End Sub
+    Private Sub btnResetScale_Click(sender As Object, e As EventArgs) Handles btnResetScale.Click
+        ApplyOptions()
+    End Sub
+    ''' <summary>The graph of the document tab in front.</summary>
+    Private Function ActiveGraph() As ScatterGraph
+        If sndDocumentContainer.SelectedTab Is tabPolar Then Return grPolar
+        If sndDocumentContainer.SelectedTab Is tabAppWind Then Return grAppWind
+        Return grTrueWind
+    End Function
+    Private Sub tsbShowControlPoints_Click(sender As Object, e As EventArgs) Handles tsbShowControlPoints.Click
+        ShowHideAllControlPoints(tsbShowControlPoints.Checked)
+    End Sub
+    Private Sub tsbManualCursorVisible_Click(sender As Object, e As EventArgs) Handles tsbManualCursorVisible.Click
+        UserCursorVisible = tsbManualCursorVisible.Checked
+    End Sub
+    ''' <summary>Sets the axis ranges of the graph in front (NumericInputForm: min and max across, min and max up).</summary>
+    Private Sub tsbScale_Click(sender As Object, e As EventArgs) Handles tsbScale.Click
+        Dim gr As ScatterGraph = ActiveGraph()
+        Using dlg As New NumericInputForm
+            dlg.NumericEdit1.Value = gr.XAxes(0).Range.Minimum
+            dlg.NumericEdit2.Value = gr.XAxes(0).Range.Maximum
+            dlg.NumericEdit3.Value = gr.YAxes(0).Range.Minimum
+            dlg.NumericEdit4.Value = gr.YAxes(0).Range.Maximum
+            dlg.ShowDialog(Me)
+            If dlg.NumericEdit1.Value < dlg.NumericEdit2.Value Then gr.XAxes(0).Range = New Range(dlg.NumericEdit1.Value, dlg.NumericEdit2.Value)
+            If dlg.NumericEdit3.Value < dlg.NumericEdit4.Value Then gr.YAxes(0).Range = New Range(dlg.NumericEdit3.Value, dlg.NumericEdit4.Value)
+        End Using
     End Sub
 #End Region
 
@@ -798,6 +947,7 @@ Partial Public Class ucCrossoverChart
         markerByName(CStr(n.idNote)) = n
         lvNotes.Items.Add(n.ListViewItem)
         AddHandler n.RequestDelete, AddressOf Note_RequestDelete
+        AddHandler n.RequestProperties, AddressOf Note_RequestProperties
         AddHandler n.NeedsSaving, AddressOf Shape_NeedsSaving
     End Sub
     Private Sub Note_RequestDelete(sender As clCrossoverNote)
@@ -806,15 +956,42 @@ Partial Public Class ucCrossoverChart
         lvNotes.Items.Remove(sender.ListViewItem)
         HasPendingChanges = True
     End Sub
+    ''' <summary>A new note in the middle of the true-wind graph, its text and place from the note dialog.</summary>
     Public Sub mnuAddNewNote_Click(sender As Object, e As EventArgs)
-        Dim comments As String = InputBox("Note", "New note")
-        If comments = "" Then Exit Sub
         Dim x As Range = grTrueWind.XAxes(0).Range, y As Range = grTrueWind.YAxes(0).Range
-        Dim n As New clCrossoverNote(nextNoteId, comments, Now, imlNoteImages, 0)
+        Dim n As New clCrossoverNote(nextNoteId, "", Now, imlNoteImages, 0)
         n.TWA = If(bXisTWA, (x.Minimum + x.Maximum) / 2, (y.Minimum + y.Maximum) / 2)
         n.TWS = If(bXisTWA, (y.Minimum + y.Maximum) / 2, (x.Minimum + x.Maximum) / 2)
+        If Not EditNote(n) Then Exit Sub
         AddNote(n)
         HasPendingChanges = True
+    End Sub
+
+    ''' <summary>Shows the note in ObservationForm and takes back what was changed; False on Cancel.</summary>
+    Private Function EditNote(n As clCrossoverNote) As Boolean
+        Using dlg As New ObservationForm
+            dlg.lvImages.LargeImageList = imlNoteImages
+            For i As Integer = 0 To imlNoteImages.Images.Count - 1
+                dlg.lvImages.Items.Add("", i)
+            Next
+            dlg.SetComments(n.Comments)
+            dlg.SetDate(n.DateCreated)
+            dlg.SetWindSpeed(Math.Max(0, Math.Min(80, n.TWS)))
+            dlg.SetWindAngle(Math.Max(0, Math.Min(360, n.TWA)))
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return False
+            n.Comments = dlg.GetComments()
+            n.DateCreated = dlg.GetDate()
+            n.TWS = dlg.GetWindSpeed()
+            n.TWA = dlg.GetWindAngle()
+            n.ImageIndex = dlg.GetEntryCount()
+            Return True
+        End Using
+    End Function
+    Private Sub Note_RequestProperties(sender As clCrossoverNote)
+        If EditNote(sender) Then
+            sender.UpdateCursorPositions()
+            HasPendingChanges = True
+        End If
     End Sub
     Public Sub ShowAllNotes()
         For Each n In markerByName.Values
@@ -922,11 +1099,24 @@ Partial Public Class ucCrossoverChart
             RaiseEvent evLiveViewWhatIfChanged(value)
         End Set
     End Property
-    ''' <summary>Asks for the what-if wind (TWS, TWD) and heading.</summary>
+    ''' <summary>Asks for the what-if wind (TWS, TWD) and heading (WhatIfDialog).</summary>
     Public Sub Live_SetWhatIf()
-        txtWhatIfTWS.Text = InputBox("TWS", "What-If", txtWhatIfTWS.Text)
-        txtWhatIfTWD.Text = InputBox("TWD", "What-If", txtWhatIfTWD.Text)
-        txtWhatIfHDG.Text = InputBox("HDG", "What-If", txtWhatIfHDG.Text)
+        Using dlg As New WhatIfDialog
+            dlg._windSpeedValue = Val(txtWhatIfTWS.Text)
+            dlg._windDirectionValue = Val(txtWhatIfTWD.Text)
+            dlg.chkWhatIfTWS.Checked = chkWhatIfTWS.Checked
+            dlg.chkWhatIfTWD.Checked = chkWhatIfTWD.Checked
+            dlg.numWhatIfTWS.Value = CDec(Math.Min(dlg.numWhatIfTWS.Maximum, Math.Max(0, Val(txtWhatIfTWS.Text))))
+            dlg.numWhatIfTWD.Value = CDec(Math.Min(360, Math.Max(0, Val(txtWhatIfTWD.Text))))
+            dlg.numWhatIfHDG.Value = CDec(Math.Min(360, Math.Max(0, Val(txtWhatIfHDG.Text))))
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            chkWhatIfTWS.Checked = dlg.chkWhatIfTWS.Checked
+            chkWhatIfTWD.Checked = dlg.chkWhatIfTWD.Checked
+            txtWhatIfTWS.Text = CStr(dlg.numWhatIfTWS.Value)
+            txtWhatIfTWD.Text = CStr(dlg.numWhatIfTWD.Value)
+            txtWhatIfHDG.Text = CStr(dlg.numWhatIfHDG.Value)
+        End Using
+        Live_ViewWhatIf = True
     End Sub
     Public Sub Live_StopDataTimer()
         tmrLiveData.Enabled = False
@@ -967,16 +1157,133 @@ Partial Public Class ucCrossoverChart
         Next
         Return rows
     End Function
+    ''' <summary>
+    ''' The crossover table: for each TWS bin (row) and TWA bin (column), the elements covering at
+    ''' least minPct percent of the bin, largest share first; only the largest one without crossover.
+    ''' </summary>
+    Friend Function CrossoverTable(ByVal twsBins() As Double, ByVal twaBins() As Double, ByVal minPct As Double,
+                                   ByVal bAllowCrossover As Boolean) As List(Of clCrossydaRenementGr)(,)
+        Dim twsB() As Double = GetTWSBinBounds(twsBins), twaB() As Double = GetTWABinBounds(twaBins)
+        Dim res(twsBins.Length - 1, twaBins.Length - 1) As List(Of clCrossydaRenementGr)
+        For i As Integer = 0 To twsBins.Length - 1
+            For j As Integer = 0 To twaBins.Length - 1
+                Dim shares = seriesByName.Values.Where(Function(el) el.Visible).
+                    Select(Function(el) New With {.el = el, .pct = el.GetAreaPctgInRange(twsB(i), twsB(i + 1), twaB(j), twaB(j + 1), NUM_PTS_IN_CURVE)}).
+                    Where(Function(x) x.pct >= minPct).OrderByDescending(Function(x) x.pct).Select(Function(x) x.el)
+                res(i, j) = If(bAllowCrossover, shares.ToList(), shares.Take(1).ToList())
+            Next
+        Next
+        Return res
+    End Function
+
+    ''' <summary>The table as rows of text cells: TWA across the first row (or down the first column), in the orders asked for.</summary>
+    Private Function CrossoverTableRows(twsBins() As Double, twaBins() As Double, table As List(Of clCrossydaRenementGr)(,), bFirstRowTWA As Boolean,
+                                        bTWSAsc As Boolean, bTWAAsc As Boolean, sailsSeparator As String) As List(Of String())
+        Dim iTws = Enumerable.Range(0, twsBins.Length).OrderBy(Function(i) If(bTWSAsc, twsBins(i), -twsBins(i))).ToArray()
+        Dim iTwa = Enumerable.Range(0, twaBins.Length).OrderBy(Function(j) If(bTWAAsc, twaBins(j), -twaBins(j))).ToArray()
+        Dim cell = Function(i As Integer, j As Integer) String.Join(sailsSeparator, table(i, j).Select(Function(el) el.ElementName))
+        Dim rows As New List(Of String())
+        If bFirstRowTWA Then
+            rows.Add({"TWS\TWA"}.Concat(iTwa.Select(Function(j) CStr(twaBins(j)))).ToArray())
+            For Each i In iTws
+                rows.Add({CStr(twsBins(i))}.Concat(iTwa.Select(Function(j) cell(i, j))).ToArray())
+            Next
+        Else
+            rows.Add({"TWA\TWS"}.Concat(iTws.Select(Function(i) CStr(twsBins(i)))).ToArray())
+            For Each j In iTwa
+                rows.Add({CStr(twaBins(j))}.Concat(iTws.Select(Function(i) cell(i, j))).ToArray())
+            Next
+        End If
+        Return rows
+    End Function
+
+    ''' <summary>The crossover table as a text file, its bins and layout from BinSettingsForm.</summary>
     Public Sub ExportAsTextFile()
-        sfdSaveFile.Filter = "Text file (*.txt)|*.txt"
-        If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
-        File.WriteAllLines(sfdSaveFile.FileName, ControlPointsTable(vbTab))
+        Using dlg As New BinSettingsForm
+            If HasPolar Then
+                dlg._twsBinValues = cBSPPolar.TWS
+                dlg._twaBinValues = cBSPPolar.TWAi(0)
+            End If
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            sfdSaveFile.Filter = "Text file (*.txt)|*.txt|CSV file (*.csv)|*.csv"
+            If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+            Dim table = CrossoverTable(dlg._twsBinValues, dlg._twaBinValues, dlg.GetBinTolerance(), dlg.chkAllowCrossover.Checked)
+            Dim rows = CrossoverTableRows(dlg._twsBinValues, dlg._twaBinValues, table, dlg.GetFirstRowTwa(), dlg.GetTwsAsc(), dlg.GetTwaAsc(), dlg.GetSailsSeparator())
+            File.WriteAllLines(sfdSaveFile.FileName, rows.Select(Function(r) String.Join(dlg.GetFieldSeparator(), r)))
+            If dlg.chkOpenFile.Checked Then OpenNotepad(sfdSaveFile.FileName)
+        End Using
     End Sub
+
+    ''' <summary>
+    ''' The crossover table as an Excel workbook, its bins and look from WindBinsForm: sail names
+    ''' and/or colours in the cells, a legend, a note in the cells of the polar's targets, comments.
+    ''' </summary>
     Public Sub ExportAsExcelFile()
-        sfdSaveFile.Filter = "CSV file (*.csv)|*.csv"
-        If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
-        File.WriteAllLines(sfdSaveFile.FileName, ControlPointsTable(","))
-        OpenExcel(sfdSaveFile.FileName)
+        Using dlg As New WindBinsForm
+            If HasPolar Then
+                dlg.BinValues = cBSPPolar.TWS
+                dlg.BinLimits = cBSPPolar.TWAi(0)
+            End If
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            sfdSaveFile.Filter = "Excel workbook (*.xlsx)|*.xlsx"
+            If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+            WriteCrossoverWorkbook(sfdSaveFile.FileName, dlg)
+            OpenExcel(sfdSaveFile.FileName)
+        End Using
+    End Sub
+
+    Friend Sub WriteCrossoverWorkbook(ByVal FilePath As String, ByVal dlg As WindBinsForm)
+        Dim tws() As Double = dlg.BinValues, twa() As Double = dlg.BinLimits
+        Dim table = CrossoverTable(tws, twa, dlg.GetBinPercentage(), dlg.GetAllowCrossoverChecked())
+        Dim rows = CrossoverTableRows(tws, twa, table, dlg.GetFirstRowTwaChecked(), dlg.GetTwsAscChecked(), dlg.GetTwaAscChecked(), dlg.GetSailsSeparator())
+        Using pck As New OfficeOpenXml.ExcelPackage()
+            Dim ws = pck.Workbook.Worksheets.Add("Crossover")
+            For r As Integer = 0 To rows.Count - 1
+                For c As Integer = 0 To rows(r).Length - 1
+                    Dim cellText As String = rows(r)(c)
+                    Dim xl = ws.Cells(r + 1, c + 1)
+                    If r = 0 OrElse c = 0 OrElse dlg.GetDisplayNameChecked() Then xl.Value = cellText
+                    If r = 0 OrElse c = 0 OrElse cellText = "" OrElse Not dlg.GetDisplayColourChecked() Then Continue For
+                    Dim first As String = cellText.Split({dlg.GetSailsSeparator()}, StringSplitOptions.None)(0)
+                    xl.Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
+                    xl.Style.Fill.BackgroundColor.SetColor(seriesByName(first).Colour)
+                Next
+            Next
+            If dlg.GetAddNoteChecked() AndAlso HasPolar AndAlso Not IsNothing(cBSPPolar.UpTWATarget) Then
+                For Each t In tws
+                    AddTargetNote(ws, rows, t, cBSPPolar.UpTWATarget.Eval(t), twa, dlg.GetFirstRowTwaChecked(), "Upwind target")
+                    If Not IsNothing(cBSPPolar.DnTWATarget) Then AddTargetNote(ws, rows, t, cBSPPolar.DnTWATarget.Eval(t), twa, dlg.GetFirstRowTwaChecked(), "Downwind target")
+                Next
+            End If
+            Dim col As Integer = rows(0).Length + 2
+            If dlg.GetDisplayLegendChecked() AndAlso dlg.GetDisplayColourChecked() Then
+                Dim r As Integer = 1
+                For Each el In seriesByName.Values
+                    ws.Cells(r, col).Value = el.ElementName
+                    ws.Cells(r, col).Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
+                    ws.Cells(r, col).Style.Fill.BackgroundColor.SetColor(el.Colour)
+                    r += 1
+                Next
+            End If
+            If dlg.GetComments() <> "" Then ws.Cells(rows.Count + 2, 1).Value = dlg.GetComments()
+            pck.SaveAs(New FileInfo(FilePath))
+        End Using
+    End Sub
+
+    ''' <summary>A note in the cell of TWS bin tws holding the target angle targetTwa.</summary>
+    Private Sub AddTargetNote(ws As OfficeOpenXml.ExcelWorksheet, rows As List(Of String()), tws As Double, targetTwa As Double, twaBins() As Double,
+                              bFirstRowTWA As Boolean, text As String)
+        Dim bounds() As Double = GetTWABinBounds(twaBins)
+        Dim j As Integer = Enumerable.Range(0, twaBins.Length).FirstOrDefault(Function(k) targetTwa >= bounds(k) AndAlso targetTwa < bounds(k + 1))
+        Dim sTws As String = CStr(tws), sTwa As String = CStr(twaBins(j))
+        For r As Integer = 1 To rows.Count - 1
+            For c As Integer = 1 To rows(0).Length - 1
+                Dim rowKey As String = rows(r)(0), colKey As String = rows(0)(c)
+                If (bFirstRowTWA AndAlso rowKey = sTws AndAlso colKey = sTwa) OrElse (Not bFirstRowTWA AndAlso rowKey = sTwa AndAlso colKey = sTws) Then
+                    If IsNothing(ws.Cells(r + 1, c + 1).Comment) Then ws.Cells(r + 1, c + 1).AddComment(text, strUserName)
+                End If
+            Next
+        Next
     End Sub
     Public Sub ExportToAdrena()
         sfdSaveFile.Filter = "Adrena crossover (*.txt)|*.txt"

@@ -445,5 +445,23 @@ Friend Class Resources
             Return CType(obj, System.Drawing.Bitmap)
         End Get
     End Property
+    ''' <summary>
+    '''   The heading of the first (speed) column of the points grid.
+    ''' </summary>
+    Friend Shared ReadOnly Property PASTEPTS_XCOL() As String
+        Get
+            Return ResourceManager.GetString("PASTEPTS_XCOL", resourceCulture)
+        End Get
+    End Property
+
+    ''' <summary>
+    '''   The heading of the second (angle) column of the points grid.
+    ''' </summary>
+    Friend Shared ReadOnly Property PASTEPTS_YCOL() As String
+        Get
+            Return ResourceManager.GetString("PASTEPTS_YCOL", resourceCulture)
+        End Get
+    End Property
+
 End Class
 End Namespace

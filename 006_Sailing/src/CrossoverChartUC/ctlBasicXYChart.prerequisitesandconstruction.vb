@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Friend Class SharedState
 #Region "Constructors, Singleton Handlers, Statics"
     Private Shared ReadOnly fLock As Object

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class ObservationForm
     Dim intSelectedImageID As Integer = 0
 
@@ -56,6 +56,23 @@ Partial Public Class ObservationForm
 
     Public Sub SetWindAngle(ByVal value As Double)
         numTWA.Value = CDec(value)
+    End Sub
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>The chosen image becomes the note's image and is shown beside the list.</summary>
+    Private Sub lvImages_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs)
+        If Not e.IsSelected Then Exit Sub
+        intSelectedImageID = e.ItemIndex
+        If Not IsNothing(lvImages.LargeImageList) AndAlso e.Item.ImageIndex >= 0 Then picIcon.Image = lvImages.LargeImageList.Images(e.Item.ImageIndex)
     End Sub
 
 End Class

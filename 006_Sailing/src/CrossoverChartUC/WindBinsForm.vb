@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class WindBinsForm
 
     Public Function GetFirstRowTwaChecked() As Boolean
@@ -117,6 +117,80 @@ Partial Public Class WindBinsForm
         AddHandler rdbDisplayNameAndColour.CheckedChanged, AddressOf rdbDisplay_CheckedChanged
         AddHandler btnAutoGenerateBins.Click, AddressOf btnAutoGenerateBins_Click
         AddHandler btnMinBinPctgHelp.Click, AddressOf btnMinBinPctgHelp_Click
+    End Sub
+
+
+    ''' <summary>Bin boxes take digits, a decimal point, commas, spaces and editing keys only.</summary>
+    Private Sub txtTWABin_KeyPress(sender As Object, e As KeyPressEventArgs)
+        If Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) OrElse ".,- ".Contains(e.KeyChar)) Then e.Handled = True
+    End Sub
+
+    Private Sub txtTWSBin_KeyPress(sender As Object, e As KeyPressEventArgs)
+        txtTWABin_KeyPress(sender, e)
+    End Sub
+
+    Private Sub chkAllowCrossover_CheckedChanged(sender As Object, e As EventArgs)
+        cboSailsSeparator.Enabled = chkAllowCrossover.Checked
+    End Sub
+
+    Private Sub btnGetDefaultBins_Click(sender As Object, e As EventArgs)
+        txtTWSBin.Text = txtTWSBin_Default.Text
+        txtTWABin.Text = txtTWABin_Default.Text
+    End Sub
+
+    Private Sub btnSaveDefaultBins_Click(sender As Object, e As EventArgs)
+        txtTWSBin_Default.Text = txtTWSBin.Text
+        txtTWABin_Default.Text = txtTWABin.Text
+    End Sub
+
+    Private Sub btnMinBinPctgHelp_Click(sender As Object, e As EventArgs)
+        MsgBox("A sail is written in a bin when its shape covers at least 100% less the tolerance of the bin." & vbCrLf &
+               "With a tolerance of 50, a sail must cover half the bin.", MsgBoxStyle.Information, "Bin tolerance")
+    End Sub
+
+    ''' <summary>The bin centres typed in box, or Nothing (and the error shown on the box) when one is no number.</summary>
+    Private Function ParseBins(box As TextBox) As Double()
+        Dim res As New List(Of Double)
+        For Each f As String In box.Text.Split({","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim v As Double
+            If Not Double.TryParse(f, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then
+                epErrorProvider.SetError(box, "Not a number: " & f)
+                Return Nothing
+            End If
+            res.Add(v)
+        Next
+        If res.Count = 0 Then epErrorProvider.SetError(box, "No bins.") : Return Nothing
+        epErrorProvider.SetError(box, "")
+        Return res.ToArray()
+    End Function
+
+    Private Function BinsText(bins() As Double) As String
+        Return String.Join(",", bins.Select(Function(b) b.ToString(Globalization.CultureInfo.InvariantCulture)))
+    End Function
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>The caller's bins (BinValues for TWS, BinLimits for TWA), when it gave any.</summary>
+    Private Sub btnAutoGenerateBins_Click(sender As Object, e As EventArgs)
+        If Not IsNothing(BinValues) Then txtTWSBin.Text = BinsText(BinValues)
+        If Not IsNothing(BinLimits) Then txtTWABin.Text = BinsText(BinLimits)
+    End Sub
+
+    Private Sub rdbDisplay_CheckedChanged(sender As Object, e As EventArgs)
+        chkDisplayLegend.Enabled = GetDisplayColourChecked()
+    End Sub
+
+    ''' <summary>Closes with the bins read into BinValues (TWS) and BinLimits (TWA); stays open on a bad bin.</summary>
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim tws() As Double = ParseBins(txtTWSBin), twa() As Double = ParseBins(txtTWABin)
+        If IsNothing(tws) OrElse IsNothing(twa) Then Exit Sub
+        BinValues = tws
+        BinLimits = twa
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
     End Sub
 
 End Class

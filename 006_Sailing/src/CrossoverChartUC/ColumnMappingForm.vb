@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Public Class ColumnMappingForm
     Private mbInitComplete As Boolean = True
     Private mbUseDefault As Boolean = False
@@ -82,6 +82,57 @@ Public Class ColumnMappingForm
         propObj.DefaultDepth = CInt(Me.numSailNameCol.Value)
         propObj.DefaultLimit = CInt(Me.numPerfCol.Value)
         Return propObj
+    End Function
+
+
+    Private Sub Cancel_Click(sender As Object, e As EventArgs)
+        Me.DialogResult = DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>Closes with OK unless two variables share a column.</summary>
+    Private Sub OK_Button_Click(sender As Object, e As EventArgs)
+        If Not CheckColumns() Then Exit Sub
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub CommandButton1_Click(sender As Object, e As EventArgs)
+        ofdOpenFile.FileName = ""
+        If IO.Directory.Exists(moTempDir) Then ofdOpenFile.InitialDirectory = moTempDir
+        If ofdOpenFile.ShowDialog() = DialogResult.OK Then txtDataFilePath.Text = ofdOpenFile.FileName
+    End Sub
+
+    Private Sub numValue_ValueChanged(sender As Object, e As EventArgs)
+        If mbInitComplete Then Exit Sub
+        CheckColumns()
+    End Sub
+
+    Private Sub chkHasSailCombo_CheckedChanged(sender As Object, e As EventArgs)
+        numSailNameCol.Enabled = chkHasSailCombo.Checked
+        CheckColumns()
+    End Sub
+
+    ''' <summary>Shows the first line of the data file, each field with its column number.</summary>
+    Private Sub btnFileExtract_Click(sender As Object, e As EventArgs)
+        If Not IO.File.Exists(txtDataFilePath.Text) Then Exit Sub
+        Dim first As String = IO.File.ReadLines(txtDataFilePath.Text).FirstOrDefault()
+        If IsNothing(first) Then Exit Sub
+        Dim fields() As String = first.Split({vbTab, ",", ";"}, StringSplitOptions.None)
+        MsgBox(String.Join(vbCrLf, fields.Select(Function(f, i) (i + 1) & ": " & f)), MsgBoxStyle.Information, "Columns")
+    End Sub
+
+    ''' <summary>Marks every column used by two variables; True when there is none.</summary>
+    Private Function CheckColumns() As Boolean
+        Dim boxes As New List(Of NumericUpDown) From {numTWScol, numTWAcol, numPerfCol}
+        If chkHasSailCombo.Checked Then boxes.Add(numSailNameCol)
+        Dim ok As Boolean = True
+        For Each b In boxes
+            Dim shared_ As Boolean = boxes.Any(Function(o) o IsNot b AndAlso o.Value = b.Value)
+            epErrorProvider.SetError(b, If(shared_, "Column used twice.", ""))
+            If shared_ Then ok = False
+        Next
+        Return ok
     End Function
 
 End Class

@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 ''' <summary>
 ''' Barebones form, will be exactly as it is designed. We'll do the mundane stuff in the controller code
 ''' </summary>
@@ -21,6 +21,16 @@ Partial Public Class WorksheetPickerForm
         End Get
     End Property
 
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
 
 End Class
 End Namespace

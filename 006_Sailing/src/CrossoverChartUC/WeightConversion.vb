@@ -1,5 +1,5 @@
 Imports System.Windows.Forms
-Namespace Sailing
+Namespace CrossoverChartUC
 Public Module WeightConversion
     '-----------------------------------------------------
     Public Const PoundsPerKilogram As Double = 2.20462 ' weight lbs/kg

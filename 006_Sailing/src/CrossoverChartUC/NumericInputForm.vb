@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 ''' <summary>
 ''' Barebones form, will be exactly as it is designed. We'll do the mundane stuff in the controller code
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class ProgressLogForm
     Public _allowClose As Boolean = True
 

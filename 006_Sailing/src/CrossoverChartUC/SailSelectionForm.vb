@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Public Class SailSelectionForm
 
     Dim listBoxes As ListBox() = Nothing
@@ -133,5 +133,12 @@ Public Class SailSelectionForm
         End If
 
     End Sub
+
+    Private Sub btnUnselectAll_Click(sender As Object, e As EventArgs) Handles btnUnselectAll.Click
+        For Each lb As ListBox In {lsbMain, JibList, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
+            lb.ClearSelected()
+        Next
+    End Sub
+
 End Class
 End Namespace

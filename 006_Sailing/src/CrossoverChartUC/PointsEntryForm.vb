@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class PointsEntryForm
     Inherits Form
 
@@ -110,6 +110,61 @@ Partial Public Class PointsEntryForm
             Return Not rdbTrueWind.Checked
         End Get
     End Property
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    ''' <summary>More points: rows of zeros are added up to the new count.</summary>
+    Private Sub numPoints_ValueChanged(sender As Object, e As EventArgs)
+        If fPreReqUpdateFromNumPoints Then Exit Sub
+        Do While pts.Rows.Count < CInt(numPoints.Value)
+            pts.Rows.Add(0, 0)
+        Loop
+    End Sub
+
+    Private Sub rdbTrueWind_CheckedChanged(sender As Object, e As EventArgs)
+        dgPoints.Columns.Item(Global.My.Resources.PASTEPTS_XCOL).HeaderText = If(rdbTrueWind.Checked, "TWS", "AWS")
+        dgPoints.Columns.Item(Global.My.Resources.PASTEPTS_YCOL).HeaderText = If(rdbTrueWind.Checked, "TWA", "AWA")
+    End Sub
+
+    ''' <summary>
+    ''' Fills the grid from the clipboard: one point a line, its two values separated by a tab, a
+    ''' semicolon or spaces (as copied from a spreadsheet). More lines than rows add rows.
+    ''' </summary>
+    Private Sub btnPaste_Click(sender As Object, e As EventArgs)
+        Dim lines() As String = Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim i As Integer = 0
+        For Each ln As String In lines
+            Dim f() As String = ln.Split({vbTab, ";", " "}, StringSplitOptions.RemoveEmptyEntries)
+            If f.Length < 2 OrElse Not IsNumeric(f(0)) OrElse Not IsNumeric(f(1)) Then Continue For
+            If i >= pts.Rows.Count Then numPoints.Value = i + 1
+            pts.Rows(i).Item(Global.My.Resources.PASTEPTS_XCOL) = f(0)
+            pts.Rows(i).Item(Global.My.Resources.PASTEPTS_YCOL) = f(1)
+            i += 1
+        Next
+    End Sub
+
+    Private Sub btnClear_Click(sender As Object, e As EventArgs)
+        For Each row As DataRow In pts.Rows
+            row.Item(Global.My.Resources.PASTEPTS_XCOL) = 0
+            row.Item(Global.My.Resources.PASTEPTS_YCOL) = 0
+        Next
+    End Sub
+
+    Private Sub btnSwap_Click(sender As Object, e As EventArgs)
+        For Each row As DataRow In pts.Rows
+            Dim x As Object = row.Item(Global.My.Resources.PASTEPTS_XCOL)
+            row.Item(Global.My.Resources.PASTEPTS_XCOL) = row.Item(Global.My.Resources.PASTEPTS_YCOL)
+            row.Item(Global.My.Resources.PASTEPTS_YCOL) = x
+        Next
+    End Sub
 
 End Class
 End Namespace

@@ -1,4 +1,4 @@
-Namespace Sailing
+Namespace CrossoverChartUC
 Partial Public Class AutoBinsDialog
     ''' <summary>
     ''' Both bin arrays are Nothing until a caller assigns them; check before indexing.
