@@ -86,6 +86,13 @@ Partial Public Class clExcelPerfReport
         Return GetTackColor(tack)
     End Function
 
+    ' clExcelPerfReport.17 names the report's error handler so.
+    Private ReadOnly Property ErrHandler As clErrorHandling
+        Get
+            Return bwr
+        End Get
+    End Property
+
     ' CreateRaceLegReport writes its race-analysis block with the phase-report writer of
     ' clCreatePhasesReport_Thread.
     Private Function CreateRaceAnalysisSheet(ws As OfficeOpenXml.ExcelWorksheet, phases() As clPhase, iRow As Integer, title As String,

@@ -31,6 +31,25 @@ Partial Public Class clExcelPerfReport
     Private Const UnitDegrees As String = "deg"
     Private Const UnitSqM As String = "m²"
 
+    ' Tack/jibe report (clExcelPerfReports.vb): first column, the before/after headers and the
+    ' variables read from each tack or jibe by name.
+    Private Const rnt As String = "A"
+    Private Const Yr70s As String = "Before"
+    Private Const YrTime As String = "After"
+
+    Private NotInheritable Class AllPerfColumns
+        Public Const BSP_kts As String = "BSP"
+        Public Const TWS_kts As String = "TWS"
+        Public Const TWAAvg_deg As String = "TWA"
+        Public Const TWADir_deg As String = "TWD"
+        Public Const AWS_kts As String = "AWS"
+        Public Const AWAAvg_deg As String = "AWA"
+        Public Const Heading_deg As String = "HDG"
+        Public Const CourseGPS_T As String = "COG"
+        Public Const SOG_kts As String = "SOG"
+        Public Const HeelPerManeuver_deg As String = "Heel"
+    End Class
+
     ' Names and labels of the phase-report summary (clExcelPerfReport.22).
     Private Const gccMsCultureString As String = "en-US"
     Private Const gccTWA As String = "TWA"
