@@ -174,7 +174,7 @@ Partial Public Module modUtilities
         ' 5, 36007 / 5 = 7201.4, which gives 36005.
         Dim sec = CInt(JalneRel.Misc.MathRound((dt.Second + dt.Minute * 60 + dt.Hour * 3600) / roundToSeconds, 0) * roundToSeconds)
 
-        Return CDate(dt.ToString("yyyy-MM-dd HH:mm:00")).AddSeconds(sec)
+        Return CDate(dt.ToString("yyyy-MM-dd")).AddSeconds(sec)
     End Function
 
     Public Function RoundMinutes(ByVal dt As DateTime, ByVal roundToMinutes As Integer) As DateTime
@@ -202,7 +202,7 @@ Partial Public Module modUtilities
 
     Public Function ToDateTime(ByVal dtDate As DateTime, ByVal dtTime As DateTime) As DateTime
         ' Only as much of the time as the long time pattern shows survives the round trip.
-        Return CDate(dtDate.ToString("yyyy-MM-dd") & "·" & dtTime.ToLongTimeString)
+        Return CDate(dtDate.ToString("yyyy-MM-dd") & " " & dtTime.ToLongTimeString)
     End Function
 
     Public Function DateToString(ByVal dt As DateTime) As String
@@ -291,8 +291,8 @@ Partial Public Module modUtilities
         strDate = strDate.Replace("Δ", "·")
         strDate = strDate.TrimStart(" "c)
         strDate = strDate.TrimEnd(" "c)
-        ' Only digits, '-', ':', '·' and space are kept.
-        strDate = RemoveIllegalCharacters(strDate, "0123456789-:· ")
+        ' Only digits, '-', '/', ':', '·' and space are kept.
+        strDate = RemoveIllegalCharacters(strDate, "0123456789-/:· ")
         ' Runs of "·" are collapsed to one so that Split(…)(1) yields the time part rather than an
         ' empty string.
         Do Until Not (strDate.Contains("··"))

@@ -63,6 +63,20 @@ Public Class CrossoverFileTests
     End Sub
 End Class
 
+Public Class DateTests
+    <Fact>
+    Public Sub RoundsCombinesAndRecognisesDates()
+        Assert.Equal(New Date(2024, 5, 1, 12, 0, 5), modUtilities.RoundSeconds(New Date(2024, 5, 1, 12, 0, 7), 5))
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 0), modUtilities.RoundMinutes(New Date(2024, 5, 1, 12, 37, 10), 15))
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 45), modUtilities.ToDateTime(New Date(2024, 5, 1), New Date(1, 1, 1, 12, 30, 45)))
+        Assert.Equal("dd/mm/yyyy", modUtilities.DetectDateFormat("01/05/2024", False, False, False, False))
+        Assert.Equal("yyyy-MM-dd", modUtilities.DetectDateFormat("2024-05-01", False, False, False, False))
+        Dim err As String = ""
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 45), modUtilities.GetFormattedDateTime("2024-05-01 12:30:45", "yyyy-mm-dd", err))
+        Assert.Equal("", err)
+    End Sub
+End Class
+
 Public Class FormStateTests
     <Fact>
     Public Sub ControlsComeBackFromTheSettingsFile()
