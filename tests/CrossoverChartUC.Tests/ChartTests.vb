@@ -55,6 +55,8 @@ Public Class ChartTests
         Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
         Assert.Equal("J1", chart.tvElements.Nodes("Jibs").Nodes(0).Text)
         Assert.Equal("Reef", chart.tvLines.Nodes(0).Nodes(0).Text)
+        ' A new line is shown, and ticked in the lines panel.
+        Assert.True(ln.Visible AndAlso chart.tvLines.Nodes(0).Nodes(0).Checked)
         ' Too few points: nothing is added.
         Assert.Null(chart.AddNewElement("X", "", ElementOrLineType.NewElement, Color.Red, False, {8, 9}, {40, 50}))
         Assert.False(chart.GetElementControlPoints("X") IsNot Nothing)
@@ -128,5 +130,29 @@ Public Class ChartTests
         Assert.Equal(4.0, chart.grTrueWind.YAxes(0).Range.Minimum)
         Dim grAppWind = CType(GetType(ucCrossoverChart).GetProperty("grAppWind", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), NationalInstruments.UI.WindowsForms.ScatterGraph)
         Assert.Equal(33.0, grAppWind.YAxes(0).Range.Maximum)
+    End Sub
+    <Fact>
+    Public Sub LoadsAPolarAndTurnsApparentWindBack()
+        Dim path As String = IO.Path.Combine(folder, "boat.txt")
+        IO.File.WriteAllText(path, "!Expedition polar" & vbLf &
+            "6" & vbTab & "40" & vbTab & "4.5" & vbTab & "52" & vbTab & "5.3" & vbTab & "90" & vbTab & "6.0" & vbTab & "120" & vbTab & "5.6" & vbTab & "150" & vbTab & "4.2" & vbLf &
+            "10" & vbTab & "38" & vbTab & "6.0" & vbTab & "50" & vbTab & "6.8" & vbTab & "90" & vbTab & "7.6" & vbTab & "120" & vbTab & "7.5" & vbTab & "150" & vbTab & "6.4" & vbLf &
+            "14" & vbTab & "36" & vbTab & "6.6" & vbTab & "48" & vbTab & "7.2" & vbTab & "90" & vbTab & "8.2" & vbTab & "120" & vbTab & "8.4" & vbTab & "150" & vbTab & "7.8" & vbLf)
+        Dim loaded As String = ""
+        AddHandler chart.PolarLoaded, Sub(p, t) loaded = p
+        Assert.True(chart.LoadPolarFromFile(path, JalneRel.PolarFileFormatEnum.Expedition))
+        Assert.True(chart.HasPolar)
+        Assert.Equal(path, loaded)
+
+        ' The apparent wind of TWS 10 / TWA 90 at the polar's speed leads back to TWS 10 / TWA 90.
+        Dim bsp As Double = chart.Polar.Eval(10, 90)
+        Dim aws As Double = JalneRel.WindCalculation.GetAWS(90, 10, bsp), awa As Double = JalneRel.WindCalculation.GetAWA(90, 10, bsp)
+        Dim tw() As Double = chart.ComputeTwsTwaFromApparentWind(aws, awa)
+        Assert.Equal(10, tw(0), 2)
+        Assert.Equal(90, tw(1), 2)
+
+        chart.ClearPolar()
+        Assert.False(chart.HasPolar)
+        Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))
     End Sub
 End Class

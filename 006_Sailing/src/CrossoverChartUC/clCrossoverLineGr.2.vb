@@ -299,7 +299,6 @@ Partial Friend Class clCrossoverLineGr
         End If
     End Sub
 
-    Private bVisible As Boolean
     Public Property Visible As Boolean
         Get
             Return bVisible

@@ -77,8 +77,8 @@ Partial Public Class ucCrossoverChart
         AddHandler _optionsForm.VisibleChanged, AddressOf OptionsForm_VisibleChanged
         ApplyOptions()
 
-        ElementsPanelVisible = bShowElements
         LinesPanelVisible = bShowLines
+        ElementsPanelVisible = bShowElements
         InfoPanelVisible = bShowInfo
         tsRenraNex.Visible = bRenraNex
         RaiseEvent evAllowCreateNew(True)
@@ -188,6 +188,10 @@ Partial Public Class ucCrossoverChart
         Dim pol As New clPolar(InterpolationTypeEnum.Quadratic)
         Dim strError As String = "", strWarning As String = ""
         Dim bRead As Boolean
+        ' -1: no upwind or downwind target column found yet (as the Options dialog's test read).
+        pol.iUp = -1
+        pol.iDn = -1
+        pol.iNumTWA = -1
         Select Case PolarType_
             Case PolarFileFormatEnum.Deckman : bRead = pol.ReadFileDeckman(FilePath, strWarning, strError)
             Case PolarFileFormatEnum.Expedition : bRead = pol.ReadFileExpedition(FilePath, "", strError)
@@ -195,7 +199,7 @@ Partial Public Class ucCrossoverChart
             Case PolarFileFormatEnum.SailingPerformance : bRead = pol.ReadFileSailingPerformance(FilePath, strWarning, strError)
             Case Else : bRead = pol.ReadPolarFile(FilePath, strError)
         End Select
-        If bRead Then bRead = pol.Initialize(pol.bTargetsInPolar, False, 0, False, strError)
+        If bRead Then bRead = pol.Initialize(Not (pol.iUp = -1 And pol.iDn = -1), False, 0, False, strError)
         If Not bRead Then
             If Not IsNothing(eh) Then eh.Message("Error while reading the polar " & FilePath & ": " & strError, clErrorHandling.MessageTypeEnum.ErrorMsg)
             Return False
