@@ -800,7 +800,7 @@ Public Class clCustomCursor
 
                 ' Polygon coordinates are compared against the data-space XPosition/YPosition of
                 ' the requested move.
-                If Not modNIUtils.PointIsInsidePolygon(poly_Outside, P) Then
+                If Not CommonFilesUtil.JalneRel.Geometry.PointIsInsidePolygon(poly_Outside, P) Then
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -809,7 +809,7 @@ Public Class clCustomCursor
             If Not IsNothing(poly_Inside) Then
                 Dim P As PointF = New PointF(CType(e.XPosition, Single), CType(e.YPosition, Single))
 
-                If modNIUtils.PointIsInsidePolygon(poly_Inside, P) Then
+                If CommonFilesUtil.JalneRel.Geometry.PointIsInsidePolygon(poly_Inside, P) Then
                     e.Cancel = True
                     Exit Sub
                 End If

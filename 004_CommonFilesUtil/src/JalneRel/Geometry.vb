@@ -2,8 +2,7 @@ Imports System.Drawing
 
 Namespace JalneRel
     ''' <summary>
-    ''' Plane geometry of the crossover elements and the web report. PointIsInsidePolygon is the
-    ''' one of CommonFilesNI's modNIUtils, which this library can't reference.
+    ''' Plane geometry of the crossover elements, the web report and CommonFilesNI's cursors.
     ''' </summary>
     Public Module Geometry
         ''' <summary>
