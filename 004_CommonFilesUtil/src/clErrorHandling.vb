@@ -426,7 +426,7 @@ Public Class clErrorHandling
         End Try
     End Sub
 
-    Public Sub Clear(ByVal messageType As MessageTypeEnum)
+    Public Sub Clear(Optional ByVal messageType As MessageTypeEnum = MessageTypeEnum.TextBox Or MessageTypeEnum.Label Or MessageTypeEnum.ProgressBar)
         ' Invoke runs Clear again on the owning UI thread with the same flags; there
         ' InvokeRequired is false and the work is done directly.
         If ((messageType And MessageTypeEnum.TextBox) > 0) AndAlso (Not IsNothing(mTextBox)) AndAlso mTextBox.InvokeRequired Then
@@ -491,7 +491,7 @@ Public Class clErrorHandling
         End If
     End Sub
 
-    Public Sub Message(ByVal strMessageString As String, ByVal messageType As MessageTypeEnum)
+    Public Sub Message(ByVal strMessageString As String, Optional ByVal messageType As MessageTypeEnum = MessageTypeEnum.TextBox)
         DisplayMessage(strMessageString, messageType, True)
     End Sub
 
@@ -603,7 +603,7 @@ Public Class clErrorHandling
     ''' <summary>
     ''' Values are clamped to 0..100 and treated as percentages of the bars.
     ''' </summary>
-    Public Sub SetProgressBarValue(ByVal pctg As Integer)
+    Public Sub SetProgressBarValue(Optional ByVal pctg As Integer = 0)
         If (pctg < 0) Then pctg = 0
         If (pctg > 100) Then pctg = 100
 
