@@ -155,4 +155,24 @@ Public Class ChartTests
         Assert.False(chart.HasPolar)
         Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))
     End Sub
+    <Fact>
+    Public Sub LinesOfAVariableFromATable()
+        ' Heel in degrees at TWS 6-18 and TWA 40-150 (an Expedition table: TWS, then TWA/value pairs).
+        Dim path As String = IO.Path.Combine(folder, "heel.txt")
+        Dim rows As New List(Of String) From {"!Expedition polar"}
+        For Each speed In {6, 10, 14, 18}
+            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 100))))
+        Next
+        IO.File.WriteAllLines(path, rows)
+        Dim n As Integer = chart.AddLinesFromTable(path, JalneRel.PolarFileFormatEnum.eExpedition, "heel", 5, 15, 5, 10, False)
+        Assert.Equal(3, n)
+        Assert.True(chart.HasLines)
+        Dim line = chart.tvLines.Nodes("heel").Nodes.Cast(Of TreeNode).Select(Function(nd) nd.Text).OrderBy(Function(t) t).ToArray()
+        Assert.Equal({"heel_10", "heel_15", "heel_5"}, line)
+        ' Along the 10-degree line TWS * (180 - TWA) / 100 stays about 10.
+        Dim heel10 = chart.GetChartXML().Root.Element("lines").Elements("line").First(Function(x) x.Attribute("name").Value = "heel_10")
+        For Each pt In heel10.Element("bezierpoints").Elements("point")
+            Assert.InRange(CDbl(pt.Attribute("tws").Value) * (180 - CDbl(pt.Attribute("twa").Value)) / 100, 9, 11)
+        Next
+    End Sub
 End Class

@@ -708,6 +708,48 @@ Partial Public Class ucCrossoverChart
     End Sub
 #End Region
 
+#Region "Lines from a table"
+    ''' <summary>The toolbar button that starts the lines-of-a-variable job.</summary>
+    Private WithEvents tsbLinesFromTable As ToolStripButton
+
+    ''' <summary>
+    ''' Lines of equal value of a variable given as a TWS x TWA table (VariableOptionsForm: the
+    ''' variable, its levels and points per line, the table's format), one chart line per level.
+    ''' </summary>
+    Public Sub CreateLinesFromTableFile()
+        Using dlg As New VariableOptionsForm
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            ofdOpenFile.Filter = "Table (*.txt;*.csv;*.pol)|*.txt;*.csv;*.pol|All files|*.*"
+            If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+            Dim fileType As PolarFileFormatEnum = If(dlg.rdbDeckman.Checked, PolarFileFormatEnum.eDeckmanPolar,
+                                                     If(dlg.rdbExpedition.Checked, PolarFileFormatEnum.eExpedition, PolarFileFormatEnum.Csv))
+            AddLinesFromTable(ofdOpenFile.FileName, fileType, dlg.txtVarName.Text, CDbl(dlg.numMin.Value), CDbl(dlg.numMax.Value),
+                              CDbl(dlg.numStep.Value), CInt(dlg.numPointsPerLine.Value), dlg.rdbVariableTypeDiscrete.Checked)
+        End Using
+    End Sub
+
+    ''' <summary>Adds a line per level found in the table (named variable_level, in the group variable); returns how many.</summary>
+    Friend Function AddLinesFromTable(ByVal FilePath As String, ByVal fileType As PolarFileFormatEnum, ByVal varName As String, ByVal min As Double,
+                                      ByVal max As Double, ByVal stepSize As Double, ByVal numPointsPerLine As Integer, ByVal bDiscrete As Boolean) As Integer
+        Dim res As Hashtable = New clCreateLinesFromTable().CreateLinesFromTable(varName, min, max, stepSize, numPointsPerLine, bDiscrete, FilePath, fileType,
+                                                                                 False, False, eh, If(bXisTWA, 1, 0))
+        If IsNothing(res) OrElse Not CBool(res("NoErrors")) Then Return 0
+        Dim count As Integer = 0
+        For Each de As DictionaryEntry In CType(res("Lines"), Hashtable)
+            ' Points come as (TWA, TWS) when TWA is across, else (TWS, TWA).
+            Dim pts() As PointF = CType(de.Value, PointF())
+            Dim tws() As Double = pts.Select(Function(p) CDbl(If(bXisTWA, p.Y, p.X))).ToArray()
+            Dim twa() As Double = pts.Select(Function(p) CDbl(If(bXisTWA, p.X, p.Y))).ToArray()
+            If Not IsNothing(AddNewLine(UniqueName(CStr(de.Key)), varName, ElementOrLineType.NewLine, Color.Gray, False, tws, twa)) Then count += 1
+        Next
+        Return count
+    End Function
+
+    Private Sub tsbLinesFromTable_Click(sender As Object, e As EventArgs) Handles tsbLinesFromTable.Click
+        CreateLinesFromTableFile()
+    End Sub
+#End Region
+
 #Region "Undo and redo"
     ''' <summary>
     ''' One undo step: the shape's state before a change, or Nothing for a shape that did not exist

@@ -310,6 +310,7 @@ Partial Class ucCrossoverChart
         Me.btnZoomOut = New System.Windows.Forms.ToolStripButton("Zoom out")
         Me.btnResetScale = New System.Windows.Forms.ToolStripButton("Reset scale")
         Me.tsbScale = New System.Windows.Forms.ToolStripButton("Scale")
+        Me.tsbLinesFromTable = New System.Windows.Forms.ToolStripButton("Lines from table")
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsbShowControlPoints = New System.Windows.Forms.ToolStripButton("Control points")
         Me.tsbShowControlPoints.CheckOnClick = True
@@ -319,7 +320,7 @@ Partial Class ucCrossoverChart
         Me.tsRenraNex = New System.Windows.Forms.ToolStripButton("RenraNex")
         Me.tsRenraNex.Visible = False
         Me.tsTopToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnPanUp, Me.btnPanDown, Me.btnPanLeft, Me.btnPanRight,
-            Me.btnZoomIn, Me.btnZoomOut, Me.btnResetScale, Me.tsbScale, Me.ToolStripSeparator1, Me.tsbShowControlPoints, Me.tsbManualCursorVisible,
+            Me.btnZoomIn, Me.btnZoomOut, Me.btnResetScale, Me.tsbScale, Me.ToolStripSeparator1, Me.tsbShowControlPoints, Me.tsbManualCursorVisible, Me.tsbLinesFromTable,
             Me.tsSepRenraNex, Me.tsRenraNex})
         Me.tscToolStripContainer.TopToolStripPanel.Controls.Add(Me.tsTopToolStrip)
         Me.tscToolStripContainer.ContentPanel.Controls.Add(Me.sndDocumentContainer)
