@@ -40,9 +40,9 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub RefreshSailsStatus()
         If lblSailsUp.InvokeRequired Then
-            lblSailsUp.Invoke(New RefreshCallback(AddressOf ReinitializeView))
+            lblSailsUp.Invoke(New RefreshCallback(AddressOf UpdateSailsStatus))
         ElseIf txtPefValues.InvokeRequired Then
-            txtPefValues.Invoke(New RefreshCallback(AddressOf ResetView))
+            txtPefValues.Invoke(New RefreshCallback(AddressOf UpdateSailsStatus))
         Else
             UpdateSailsStatus()
         End If
@@ -494,7 +494,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub UpdateStatusTime()
         If ssStatusStrip.InvokeRequired Then
-            ssStatusStrip.Invoke(New RefreshCallback(AddressOf ApplyViewReset))
+            ssStatusStrip.Invoke(New RefreshCallback(AddressOf UpdateStatusTime))
         Else
             statusLabelTime.Text = Now.ToString(StringTable.fv(10731))
         End If

@@ -393,12 +393,12 @@ Partial Public Class frmMain
                 ' Detaching before attaching keeps each handler attached once. RemoveHandler does
                 ' nothing if the handler was not attached.
                 RemoveHandler AppState.frmUDP_BRAVO.BravoPerfDataArrived, AddressOf OnWindDataReceived
-                RemoveHandler AppState.frmUDP_BRAVO.NewSailsUpEvent, AddressOf RecordEvent
+                RemoveHandler AppState.frmUDP_BRAVO.NewSailsUpEvent, AddressOf RecordEventDetailed
 
                 RemoveHandler AppState.frmUDP_BRAVO.evBringMainToFront, AddressOf evBringMainToFront
 
                 AddHandler AppState.frmUDP_BRAVO.BravoPerfDataArrived, AddressOf OnWindDataReceived
-                AddHandler AppState.frmUDP_BRAVO.NewSailsUpEvent, AddressOf RecordEvent
+                AddHandler AppState.frmUDP_BRAVO.NewSailsUpEvent, AddressOf RecordEventDetailed
 
                 AddHandler AppState.frmUDP_BRAVO.evBringMainToFront, AddressOf evBringMainToFront
 

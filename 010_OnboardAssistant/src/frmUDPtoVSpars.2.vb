@@ -44,11 +44,6 @@ Partial Public Class frmUDPtoVSpars
     Private _frameCount As Integer = 0
     Private _configLoaded As Boolean = False
 
-    ''' <summary>
-    ''' value and errorcode are ByRef so the DLL call can write them back. ExpDLL.dll is loaded only
-    ''' on the first call, so a missing DLL fails there rather than at startup.
-    ''' </summary>
-    Private Declare Sub GetExpVar Lib "ExpDLL.dll" (ByVal varnum As Short, ByRef value As Double, ByVal realtimeflag As Short, ByRef errorcode As Short)
 
     Public Sub New()
         InitializeComponent()

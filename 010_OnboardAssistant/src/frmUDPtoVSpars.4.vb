@@ -182,7 +182,7 @@ Partial Public Class frmUDPtoVSpars
 
     End Sub
 
-    Private Sub BuildTriggerMessage() Handles btnClose.Click
+    Private Sub BuildTriggerMessage()
         _counts(Array.IndexOf(_labels, "")) = 2
         _counts(Array.IndexOf(_labels, "")) = 3
         _counts(Array.IndexOf(_labels, "")) = 8
@@ -448,7 +448,7 @@ Partial Public Class frmUDPtoVSpars
         Return True
     End Function
 
-    Private Sub WriteLogFile() Handles btnShowHideMessage.Click
+    Private Sub WriteLogFile()
         _logFilePath = System.IO.Path.GetDirectoryName(AppState.Data.EventsFilePath) & "" & Now.ToString("") & ""
         ' Appends to the file instead of overwriting it.
         My.Computer.FileSystem.WriteAllText(_logFilePath, _configFilePath & ASCII_13, True)
@@ -543,7 +543,7 @@ Partial Public Class frmUDPtoVSpars
 
     End Sub
 
-    Private Sub UpdateVarMappingGrid() Handles btnApplyChanges.Click
+    Private Sub UpdateVarMappingGrid()
         Try
             If IsNothing(_labels) Then
 #If DEBUG Then

@@ -484,18 +484,18 @@ Partial Public Class frmUDPtoVSpars
             StripeCheckBox(i).Enabled = Not _isConnected 'enable all if no data stream is in progress
 
             SailTypeComboBox(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
-            StripeNumberComboBox(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
-            StripeLabelComboBox(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
-            StripeValueUpDown(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
+            fStripeNumCombobox(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
+            fStripeDataCombobox(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
+            fStripeDataNumUpDown(i).Enabled = StripeCheckBox(i).Checked And Not _isConnected
 
-            IDataStripeCheckBox(i).Enabled = Not _isConnected
+            fStripeToDfWCheckBox(i).Enabled = Not _isConnected
 
-            IDataSailTypeComboBox(i).Enabled = IDataStripeCheckBox(i).Checked And Not _isConnected
+            fStripeVariableDfWCombobox(i).Enabled = fStripeToDfWCheckBox(i).Checked And Not _isConnected
             ' These reuse the combo box's Enabled value computed on the line above, so that
             ' line must stay first.
-            IDataStripeNumberComboBox(i).Enabled = IDataSailTypeComboBox(i).Enabled
-            IDataStripeUpDown(i).Enabled = IDataSailTypeComboBox(i).Enabled
-            IDataStripeLabelComboBox(i).Enabled = IDataSailTypeComboBox(i).Enabled
+            fStripeToiDataNetCheckBox(i).Enabled = fStripeVariableDfWCombobox(i).Enabled
+            fStripeHeightToiDataNetNumericUpDown(i).Enabled = fStripeVariableDfWCombobox(i).Enabled
+            fStripeVariableiDataNetTextBox(i).Enabled = fStripeVariableDfWCombobox(i).Enabled
 
         Next
 
@@ -589,13 +589,13 @@ Partial Public Class frmUDPtoVSpars
                 StripeCheckBox(idx).Text = StringTable.GetString(1311)
                 navailable = navailable Or StripeCheckBox(idx).Checked
                 If StripeCheckBox(idx).Checked Then
-                    nCheckFlag = SailTypeComboBox(idx).Text & StringTable.GetString(11150) & StripeNumberComboBox(idx).Text & StringTable.GetString(11150) & StripeLabelComboBox(idx).Text
+                    nCheckFlag = SailTypeComboBox(idx).Text & StringTable.GetString(11150) & fStripeNumCombobox(idx).Text & StringTable.GetString(11150) & fStripeDataCombobox(idx).Text
                     ' The VB Collection matches keys without regard to case. When a row
                     ' repeats the sail type/number/label combination of an earlier row, it is
                     ' unchecked without a message and the first row wins.
                     If nChkList.Contains(nCheckFlag) Then StripeCheckBox(idx).Checked = False Else nChkList.Add(nCheckFlag, nCheckFlag)
                     'each value may be used only once
-                    nCheckFlag = StripeValueUpDown(idx).Value
+                    nCheckFlag = fStripeDataNumUpDown(idx).Value
                     ' A repeated value aborts the whole apply. Rows before it may already have
                     ' been unchecked and had their Text reset, and the stream is not started.
                     If nTextList.Contains(nCheckFlag) Then
@@ -625,7 +625,7 @@ Partial Public Class frmUDPtoVSpars
                     Else
                         ReDim Preserve _primaryStripes(_primaryStripes.Length)
                     End If
-                    _primaryStripes(UBound(_primaryStripes)) = New cStripeData(idx, SailTypeComboBox(idx).Text, StripeNumberComboBox(idx).Text, "", StripeLabelComboBox(idx).Text, Convert.ToInt32(StripeValueUpDown(idx).Value))
+                    _primaryStripes(UBound(_primaryStripes)) = New cStripeData(idx, SailTypeComboBox(idx).Text, fStripeNumCombobox(idx).Text, "", fStripeDataCombobox(idx).Text, Convert.ToInt32(fStripeDataNumUpDown(idx).Value))
                 End If
             Next
 
@@ -640,13 +640,13 @@ Partial Public Class frmUDPtoVSpars
             nChkList = New Collection
 
             For idx As Integer = 1 To 10 'Check all CheckBoxes for the correct selection
-                IDataStripeCheckBox(idx).Text = StringTable.GetString(1311)
-                navailable = navailable Or IDataStripeCheckBox(idx).Checked
-                If IDataStripeCheckBox(idx).Checked Then
-                    nCheckFlag = IDataSailTypeComboBox(idx).Text & StringTable.GetString(11150) & IDataStripeNumberComboBox(idx).Text & StringTable.GetString(11150) & IDataStripeLabelComboBox(idx).Text
+                fStripeToDfWCheckBox(idx).Text = StringTable.GetString(1311)
+                navailable = navailable Or fStripeToDfWCheckBox(idx).Checked
+                If fStripeToDfWCheckBox(idx).Checked Then
+                    nCheckFlag = fStripeVariableDfWCombobox(idx).Text & StringTable.GetString(11150) & fStripeToiDataNetCheckBox(idx).Text & StringTable.GetString(11150) & fStripeVariableiDataNetTextBox(idx).Text
                     ' iData rows are deduplicated on sail type, number and label only.
                     ' Repeated values are not rejected here.
-                    If nChkList.Contains(nCheckFlag) Then IDataStripeCheckBox(idx).Checked = False Else nChkList.Add(nCheckFlag, nCheckFlag)
+                    If nChkList.Contains(nCheckFlag) Then fStripeToDfWCheckBox(idx).Checked = False Else nChkList.Add(nCheckFlag, nCheckFlag)
                 End If
             Next
 
@@ -658,13 +658,13 @@ Partial Public Class frmUDPtoVSpars
 
             _previousStripeDataSet = Nothing 'delete the variable
             For idx As Integer = 1 To 10
-                If IDataStripeCheckBox(idx).Checked Then
+                If fStripeToDfWCheckBox(idx).Checked Then
                     If IsNothing(_previousStripeDataSet) Then 'define it or enlarge it
                         ReDim _previousStripeDataSet(0)
                     Else
                         ReDim Preserve _previousStripeDataSet(_previousStripeDataSet.Length)
                     End If
-                    _previousStripeDataSet(UBound(_previousStripeDataSet)) = New cStripeData(idx, IDataSailTypeComboBox(idx).Text, IDataStripeNumberComboBox(idx).Text, IDataStripeUpDown(idx).Value & StringTable.GetString(85400), IDataStripeLabelComboBox(idx).Text, Convert.ToInt32(StripeValueUpDown(idx).Value))
+                    _previousStripeDataSet(UBound(_previousStripeDataSet)) = New cStripeData(idx, fStripeVariableDfWCombobox(idx).Text, fStripeToiDataNetCheckBox(idx).Text, fStripeHeightToiDataNetNumericUpDown(idx).Value & StringTable.GetString(85400), fStripeVariableiDataNetTextBox(idx).Text, Convert.ToInt32(fStripeDataNumUpDown(idx).Value))
                 End If
             Next
 
@@ -708,29 +708,29 @@ Partial Public Class frmUDPtoVSpars
 
             SailTypeComboBox(i).SelectedIndex = 0
 
-            StripeNumberComboBox(i).Enabled = False
-            StripeNumberComboBox(i).Items.Clear()
+            fStripeNumCombobox(i).Enabled = False
+            fStripeNumCombobox(i).Items.Clear()
 
             ' Stripe numbers are stored as the strings "1" to "5", and these texts flow into
             ' the duplicate keys and cStripeData.
             For j As Integer = 1 To 5
-                StripeNumberComboBox(i).Items.Add(CStr(j))
+                fStripeNumCombobox(i).Items.Add(CStr(j))
             Next
-            StripeNumberComboBox(i).SelectedIndex = 0
-            StripeLabelComboBox(i).Enabled = False
-            StripeLabelComboBox(i).Items.Clear()
+            fStripeNumCombobox(i).SelectedIndex = 0
+            fStripeDataCombobox(i).Enabled = False
+            fStripeDataCombobox(i).Items.Clear()
             For j As Integer = 0 To UBound(_stripeLabels)
                 Dim tmpVar4 As Integer
-                tmpVar4 = StripeLabelComboBox(i).Items.Add(_stripeLabels(j))
+                tmpVar4 = fStripeDataCombobox(i).Items.Add(_stripeLabels(j))
             Next
-            StripeLabelComboBox(i).SelectedIndex = 0
+            fStripeDataCombobox(i).SelectedIndex = 0
 
             _lookupTable.Add(StripeCheckBox(i).Name, StripeCheckBox(i))
 
             _lookupTable.Add(SailTypeComboBox(i).Name, SailTypeComboBox(i))
-            _lookupTable.Add(StripeNumberComboBox(i).Name, StripeNumberComboBox(i))
-            _lookupTable.Add(StripeLabelComboBox(i).Name, StripeLabelComboBox(i))
-            _lookupTable.Add(StripeValueUpDown(i).Name, StripeValueUpDown(i))
+            _lookupTable.Add(fStripeNumCombobox(i).Name, fStripeNumCombobox(i))
+            _lookupTable.Add(fStripeDataCombobox(i).Name, fStripeDataCombobox(i))
+            _lookupTable.Add(fStripeDataNumUpDown(i).Name, fStripeDataNumUpDown(i))
 
         Next
 

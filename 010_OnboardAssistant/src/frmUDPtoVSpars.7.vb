@@ -6,20 +6,12 @@ Imports AppCore
 Partial Public Class frmUDPtoVSpars
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Short arguments marshal as 16-bit integers; the value and the status come back through the
-    ''' ByRef parameters.
-    ''' </summary>
-    <DllImport("ExpDLL.dll", EntryPoint:="GetExpVar", CallingConvention:=CallingConvention.StdCall)>
-    Private Shared Sub GetExpVar(ByVal Var As Short, ByRef Value As Double, ByVal Boat As Short, ByRef Status As Short)
-    End Sub
-
     Private Sub OnEnterRakeManuallyChanged(sender As Object, e As EventArgs) Handles chkEnterRakeManually.CheckedChanged
         If _autoRefresh Then Return
         numSailingRake.Enabled = chkEnterRakeManually.Checked
         ' Toggling manual rake applies at once, with no click on the apply button; Nothing stands
         ' in for the event arguments.
-        OnApplyChangesClick(btnApplyChanges, Nothing)
+        btnApplyChanges_Click(btnApplyChanges, Nothing)
     End Sub
 
     ''' <summary>
@@ -76,10 +68,10 @@ Partial Public Class frmUDPtoVSpars
         ' The checkbox Tag must hold a value CInt accepts; it selects which row of controls to
         ' enable.
         Dim o As Integer = CInt(CType(sender, CheckBox).Tag)
-        Me(o).Enabled = CType(sender, CheckBox).Checked
+        SailTypeComboBox(o).Enabled = CType(sender, CheckBox).Checked
         GetValueLabel(o).Enabled = CType(sender, CheckBox).Checked
         GetMinControl(o).Enabled = CType(sender, CheckBox).Checked
-        Me(o).Enabled = CType(sender, CheckBox).Checked
+        fStripeDataCombobox(o).Enabled = CType(sender, CheckBox).Checked
     End Sub
 
     Private Sub OnAutoTriggerSailChecked(sender As Object, e As EventArgs)

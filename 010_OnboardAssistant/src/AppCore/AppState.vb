@@ -169,6 +169,176 @@ Friend Module AppState
     Public Declare Function Wow64EnableWow64FsRedirection Lib "kernel32" (ByRef OldValue As Long) As Boolean
 #End Region
 
+#Region "Licence state"
+    ''' <summary>
+    ''' The serial of the licence dongle read at start (1..5000), and the registration number shown
+    ''' in the About box; both stay 0 until a dongle answers.
+    ''' </summary>
+    Public GbSerial As Integer = 0
+    Public gRNum As Integer = 0
+    Public ReadOnly Property nBoatNum As Integer
+        Get
+            Return GbSerial
+        End Get
+    End Property
+#End Region
+
+#Region "Expedition and AIS"
+    ''' <summary>
+    ''' Expedition is running when it is wanted and its link form exists.
+    ''' </summary>
+    Public ReadOnly Property ExpRunning As Boolean
+        Get
+            Return ExpeditionEnabled AndAlso Not IsNothing(frmUDP_EXP)
+        End Get
+    End Property
+
+    Public ReadOnly Property bExpeditionActive As Boolean
+        Get
+            Return ExpRunning
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The last position report the tracker link wrote (a .rep file for Adrena).
+    ''' </summary>
+    Public Class clVesselReports
+        Public LastReportFile As String = ""
+        Public Function GetVesselReports() As String
+            Return LastReportFile
+        End Function
+    End Class
+    Public gFClsMarineTraffic As New clVesselReports
+
+    ''' <summary>
+    ''' Fetches the boats' positions through the tracker link and shows the outcome in the box.
+    ''' </summary>
+    Public Async Function GetVesselPositionsAndDisplayThem(ByVal frm As OnboardAssistant.frmAIS_Sat, ByVal txt As TextBox) As Task
+        Dim res As OnboardAssistant.modModels.Result = Await frm.GetBoatData(False)
+        If res.Success Then
+            If res.Message <> "" Then gFClsMarineTraffic.LastReportFile = res.Message
+            txt.AppendText("Positions: " & res.Message & vbCrLf)
+        Else
+            txt.AppendText("Positions failed: " & res.Message & vbCrLf)
+        End If
+    End Function
+#End Region
+
+#Region "Main form and messages"
+    Public Logger As CommonFilesUtil.clErrorHandling = ErrorHandler
+
+    ''' <summary>
+    ''' Creates the main form, joins its links, tables and timers, starts the licence check and
+    ''' shows it.
+    ''' </summary>
+    Public Sub ShowEVMainForm(ByVal owner As Form, ByVal bModal As Boolean)
+        If IsNothing(frmMain) OrElse frmMain.IsDisposed Then
+            frmMain = New OnboardAssistant.frmMain
+            frmMain.InitializeMainForm()
+        End If
+        frmMain.tmrLicenseCheck.Start()
+        If bModal Then
+            frmMain.ShowDialog(owner)
+        Else
+            frmMain.Show(owner)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes the events and phases of Data into the events file; with bShowMessage a note over
+    ''' the form says so. Called under the names bvq, SaveFormState and
+    ''' SetFormControlsAndMyVariablesFromXML too; with a text in place of the flag, it shows that
+    ''' text.
+    ''' </summary>
+    Public Function bWriteDataToXML(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
+        If IsNothing(Data) OrElse String.IsNullOrEmpty(Data.EventsFilePath) Then Return False
+        Dim bSaved As Boolean = Data.SaveEventsFileXML(Data.EventsFilePath)
+        If Not bSaved Then
+            ErrorHandler.Message("The events file could not be written: " & Data.EventsFilePath, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorMessage)
+        ElseIf bShowMessage Then
+            ShowFormMessage(frm, "Saved " & Data.EventsFilePath)
+        End If
+        Return bSaved
+    End Function
+    Public Sub bWriteDataToXML(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+    Public Function bvq(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
+        Return bWriteDataToXML(frm, bShowMessage)
+    End Function
+    Public Sub bvq(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+    Public Function SaveFormState(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
+        Return bWriteDataToXML(frm, bShowMessage)
+    End Function
+    Public Sub SaveFormState(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+    Public Function SetFormControlsAndMyVariablesFromXML(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
+        Return bWriteDataToXML(frm, bShowMessage)
+    End Function
+    Public Sub SetFormControlsAndMyVariablesFromXML(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+
+    ''' <summary>
+    ''' Logs the text and shows it over the form in frmMessage, which closes itself after 1.5 s.
+    ''' Called as ShowInformationMessage and BringMsgToFront too.
+    ''' </summary>
+    Public Sub ShowFormMessage(ByVal frm As Form, ByVal msg As String)
+        ErrorHandler.Message(msg, CommonFilesUtil.clErrorHandling.MessageTypeEnum.normal)
+        Dim owner As Form = If(Not IsNothing(frm) AndAlso frm.Visible, frm, If(Not IsNothing(frmMain) AndAlso frmMain.Visible, CType(frmMain, Form), Nothing))
+        If IsNothing(owner) Then Exit Sub
+        Dim f As New OnboardAssistant.frmMessage
+        f.lblMessage.Text = msg
+        f.StartPosition = FormStartPosition.CenterParent
+        f.Show(owner)
+    End Sub
+    Public Sub ShowInformationMessage(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+    Public Sub BringMsgToFront(ByVal frm As Form, ByVal msg As String)
+        ShowFormMessage(frm, msg)
+    End Sub
+
+    ''' <summary>
+    ''' Closes the Bravo link before the program ends for a missing licence dongle.
+    ''' </summary>
+    Public Sub Com_DisconnectCom(ByVal frm As Form, ByVal bAll As Boolean)
+        Try
+            If Not IsNothing(frmUDP_BRAVO) Then frmUDP_BRAVO.CloseConx()
+        Catch ex As Exception
+        End Try
+    End Sub
+#End Region
+
+#Region "On-screen keyboard"
+    ''' <summary>
+    ''' Starts the system's on-screen keyboard for the touch screens on board; where there is
+    ''' none, the failure is logged. Called under six other names too.
+    ''' </summary>
+    Public Sub ShowOnScreenKeyboard()
+        Try
+            Process.Start("osk.exe")
+        Catch ex As Exception
+            ErrorHandler.Message("The on-screen keyboard could not be started: " & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.normal)
+        End Try
+    End Sub
+    Public Sub OnScreenKeyboard()
+        ShowOnScreenKeyboard()
+    End Sub
+    Public Sub RunOnScreenKeyboard()
+        ShowOnScreenKeyboard()
+    End Sub
+    Public Sub LaunchOnscreenKeyboard()
+        ShowOnScreenKeyboard()
+    End Sub
+    Public Sub ShowGPOSK()
+        ShowOnScreenKeyboard()
+    End Sub
+#End Region
+
     Public LastSentMessage As String = ""
     Public LastSentStatus As String = ""
 
