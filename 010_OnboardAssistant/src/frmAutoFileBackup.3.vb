@@ -205,60 +205,60 @@ Partial Public Class frmAutoFileBackup
         For i = 0 To 9
             ' Controls are found by name with the slot number appended. The Tag on each holds that
             ' number, so one handler serves all ten slots.
-            Dim txtItem As TextBox = DirectCast(Me.Controls("txtSourcePath" & CStr(i)), TextBox)
+            Dim txtItem As TextBox = DirectCast(Me.Controls("txtFileName" & CStr(i)), TextBox)
             txtItem.Tag = i
             _backupTable1.Add(i, txtItem)
-            txtItem = DirectCast(Me.Controls("txtAdjustedLabel" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtFilePath" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Visible = False
             _backupTable2.Add(i, txtItem)
             _backupTable16.Add(txtItem.Name, txtItem)
 
-            txtItem = DirectCast(Me.Controls("txtDestinationPath" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtToDirShort" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Text = DefaultFrequency
             _backupTable6.Add(i, txtItem)
-            txtItem = DirectCast(Me.Controls("" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtToDir" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Visible = False
             _backupTable7.Add(i, txtItem)
             _backupTable16.Add(txtItem.Name, txtItem)
-            txtItem = DirectCast(Me.Controls("txtFileCreateDate" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtLastModified" & CStr(i)), TextBox)
             txtItem.Tag = i
             _backupTable12.Add(i, txtItem)
             _backupTable16.Add(txtItem.Name, txtItem)
-            txtItem = DirectCast(Me.Controls("txtSize" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtLastFileSize" & CStr(i)), TextBox)
             txtItem.Tag = i
             _backupTable13.Add(i, txtItem)
             _backupTable16.Add(txtItem.Name, txtItem)
-            txtItem = DirectCast(Me.Controls("txtLastIncrement" & CStr(i)), TextBox)
+            txtItem = DirectCast(Me.Controls("txtFileCount" & CStr(i)), TextBox)
             txtItem.Tag = i
             _backupTable14.Add(i, txtItem)
-            Dim lblItem As Label = DirectCast(Me.Controls("lblIncrement" & CStr(i)), Label)
+            Dim lblItem As Label = DirectCast(Me.Controls("lblNextBackup" & CStr(i)), Label)
             lblItem.Tag = i
             _backupTable15.Add(i, lblItem)
             _backupTable16.Add(lblItem.Name, lblItem)
 
-            Dim btnItem As Button = DirectCast(Me.Controls("btnGotoSource" & CStr(i)), Button)
+            Dim btnItem As Button = DirectCast(Me.Controls("btnBrowseFile" & CStr(i)), Button)
             btnItem.Tag = i
             _backupTable3.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf BrowseFileClick
-            btnItem = DirectCast(Me.Controls("btnGotoDestination" & CStr(i)), Button)
+            btnItem = DirectCast(Me.Controls("btnClearFile" & CStr(i)), Button)
             btnItem.Tag = i
             _backupTable4.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf ClearFileClick
-            btnItem = DirectCast(Me.Controls("btnAssignDestination" & CStr(i)), Button)
+            btnItem = DirectCast(Me.Controls("btnBrowseDir" & CStr(i)), Button)
             btnItem.Tag = i
             btnItem.Enabled = False
             _backupTable8.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf BrowseDirClick
-            btnItem = DirectCast(Me.Controls("" & CStr(i)), Button)
+            btnItem = DirectCast(Me.Controls("btnBackup" & CStr(i)), Button)
             btnItem.Tag = i
             btnItem.Enabled = False
             _backupTable11.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf RunNowClick
 
-            Dim cboItem As ComboBox = DirectCast(Me.Controls("cboFileIncrement" & CStr(i)), ComboBox)
+            Dim cboItem As ComboBox = DirectCast(Me.Controls("cboAction" & CStr(i)), ComboBox)
             cboItem.Items.Clear()
             cboItem.Items.Add("")
             cboItem.Items.Add(OverwriteNONE)
@@ -269,7 +269,7 @@ Partial Public Class frmAutoFileBackup
             _actionTable.Add(i, cboItem)
             _backupTable16.Add(cboItem.Name, cboItem)
 
-            cboItem = DirectCast(Me.Controls("cboOverwrite" & CStr(i)), ComboBox)
+            cboItem = DirectCast(Me.Controls("cboSuffix" & CStr(i)), ComboBox)
             cboItem.Items.Clear()
             cboItem.Items.Add(OverwriteALL)
             cboItem.Items.Add(OverwriteHOURLY)
@@ -283,7 +283,7 @@ Partial Public Class frmAutoFileBackup
             _backupTable9.Add(i, cboItem)
             _backupTable16.Add(cboItem.Name, cboItem)
 
-            cboItem = DirectCast(Me.Controls("cboSweepFrequency" & CStr(i)), ComboBox)
+            cboItem = DirectCast(Me.Controls("cboFreq" & CStr(i)), ComboBox)
             cboItem.Items.Clear()
             ' Entry 0 of this list is treated as no interval, because ValidControlSet rejects a
             ' slot left on it.
@@ -439,9 +439,10 @@ Partial Public Class frmAutoFileBackup
 
             Select Case NamingCombo(idx).Text
                 Case OverwriteALL
-                    ' The label holds the source file name with extension, set by RefreshSlot, so
-                    ' every copy lands on the same name and replaces the last one.
-                    strLastname = FileNameLabel(idx).Text
+                    ' The copy takes the source file name with extension, so every copy lands on
+                    ' the same name and replaces the last one. (The slot's label shows the
+                    ' countdown once the timer runs, so the name is taken from the source path.)
+                    strLastname = IO.Path.GetFileName(SourcePathBox(idx).Text)
 
                 Case OverwriteMONTHLY
                     Dim adjust As Integer = 1

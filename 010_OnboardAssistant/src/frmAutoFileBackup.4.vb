@@ -47,13 +47,13 @@ Partial Public Class frmAutoFileBackup
         Try
             'Loop through each backup slot and do any backup that is due
             For iIndex = 0 To 9
-                If BackupEnabled(iIndex) Then
+                If ValidControlSet(iIndex) Then
                     If (dtNow.Ticks - _nextBackupTimes(iIndex).Ticks) >= 0 Then
                         RetMessage = ""
-                        If BackupHave(iIndex) Then ' Only process if we actually have at least one file to backup
+                        If FileIsNew(iIndex) Then ' Only process if we actually have at least one file to backup
                             retb = BackupFile(iIndex, RetMessage)
                             If Not retb Then
-                                AppCore.AppState.Logger.Message($"There was a problem performing a backup to {CountdownLabel(iIndex).Text}.  " &
+                                AppCore.AppState.Logger.Message($"There was a problem performing a backup to {FileNameLabel(iIndex).Text}.  " &
                                      $" The error message was:  {RetMessage}",
                                      CommonFilesUtil.clErrorHandling.MessageTypeEnum.msgERR)
                             End If
@@ -67,9 +67,9 @@ Partial Public Class frmAutoFileBackup
                     Try
                         ' If the seconds difference cannot be converted or formatted, the label
                         ' shows "---" and the remaining slots still update.
-                        CountdownLabel(iIndex).Text = CommonFilesUtil.modUtilities.SecondsToHourMinuteSeconds(CInt(DateDiff(Microsoft.VisualBasic.DateInterval.Second, dtNow, _nextBackupTimes(iIndex))))
+                        FileNameLabel(iIndex).Text = CommonFilesUtil.modUtilities.SecondsToHourMinuteSeconds(CInt(DateDiff(Microsoft.VisualBasic.DateInterval.Second, dtNow, _nextBackupTimes(iIndex))))
                     Catch ex As Exception
-                        CountdownLabel(iIndex).Text = "---"
+                        FileNameLabel(iIndex).Text = "---"
                     End Try
                 End If
             Next

@@ -27,6 +27,13 @@ Partial Public Class frmMain
         _formControlValues.Add(txtExportEventsDir.Name, txtExportEventsDir)
         _formControlValues.Add(chkAutoRunAis.Name, chkAutoRunAis)
         If IO.File.Exists(strConfigFile) Then CommonFilesUtil.modUtilities.ReadFormControlsFromXML(strConfigFile, _formControlValues, gstrSTARTUP, "")
+        If txtSailsUpFavourites.Text <> "" Then
+            Try
+                AppState.SailsUpQuickAccessList = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of modModels.clSailsUpQuickAccess))(txtSailsUpFavourites.Text)
+            Catch ex As Exception
+                AppState.ErrorHandler.Message("The sails-up favourites could not be read: " & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorMessage)
+            End Try
+        End If
 
         ' Event forms and tables
         frmManEntryEv.Initialize(AppState.Data.dcPerfVars)
@@ -73,14 +80,16 @@ Partial Public Class frmMain
             AddHandler AppState.frmUDP_VSP.GoldenMoments, AddressOf SetPhotoColumns
             AddHandler AppState.frmUDP_VSP.BringMainToFront, AddressOf evBringMainToFront
         End If
-        If AppState.TcpWtpEnabled Then
+        ' The wind tables of the WTP go with AisEnabled, and the tracker poll with TcpWtpEnabled,
+        ' as the main form tests them.
+        If AppState.AisEnabled Then
             AppState.frmTCP_WTP = New frmTCPtoWTP
             AppState.frmTCP_WTP.InitializeForm(strConfigFile)
             AddHandler AppState.frmTCP_WTP.WindSpeedTableFileChanged, AddressOf ShowWindSpeedTableFile
             AddHandler AppState.frmTCP_WTP.WindAngleTableFileChanged, AddressOf ShowWindAngleTableFile
             AddHandler AppState.frmTCP_WTP.WindAngleDisplayChanged, AddressOf RefreshWindAngleDisplay
         End If
-        If AppState.AisEnabled Then
+        If AppState.TcpWtpEnabled Then
             AppState.frmAis = New frmAIS_Sat(New List(Of modModels.PosReportBoat), "", AppState.LastSentMessage, chkAutoRunAis.Checked, 10)
         End If
         UpdateWindTableLayout()
@@ -88,5 +97,14 @@ Partial Public Class frmMain
         tmrStatusLabel.Interval = 1000
         tmrStatusLabel.Start()
     End Sub
+
+    ''' <summary>
+    ''' The sails-up favourites as the text kept in txtSailsUpFavourites (JSON); the start reads
+    ''' it back into AppState.SailsUpQuickAccessList.
+    ''' </summary>
+    Private Function SailsUpFavouritesToString(ByVal favourites As List(Of modModels.clSailsUpQuickAccess)) As String
+        If IsNothing(favourites) Then Return ""
+        Return Newtonsoft.Json.JsonConvert.SerializeObject(favourites)
+    End Function
 
 End Class

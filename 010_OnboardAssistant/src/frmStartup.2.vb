@@ -416,7 +416,7 @@ Partial Public Class frmStartup
 
     End Function
 
-    Private Sub RefreshBoatDayInputs() Handles btnDone.Click
+    Private Sub RefreshBoatDayInputs()
 
         txtBoatName.Text = Data.BoatDay.BoatName
 

@@ -406,7 +406,7 @@ Partial Public Class frmStartup
 
             Me.Close()
 
-            frmEV.evBringMainToFront()
+            AppState.frmMain.evBringMainToFront()
 
         Catch ex As Exception
             ' Any unexpected error is reported and the dialog stays open for another attempt.
