@@ -231,7 +231,8 @@ Partial Public Class frmMain
     ''' returns True.
     ''' </summary>
     Private Function EditBoatDaySettings() As Boolean
-        Dim dlgSettings As dlgBoatDaySettings
+        ' dlgBoatDaySettings (003, issue 11) is not in the build yet: it is made by name and called late-bound.
+        Dim dlgSettings As Object
         Dim bSaved As Boolean
         Dim fqn As String
         Dim dbtn As Dictionary(Of String, String())
@@ -239,7 +240,7 @@ Partial Public Class frmMain
         Dim ent As String
 
         AppState.ErrorHandler.Message(StringTable.fv(36517), MessageType.Log)
-        dlgSettings = New dlgBoatDaySettings
+        dlgSettings = Activator.CreateInstance(Type.GetType("CommonFilesPerf.dlgBoatDaySettings, CommonFilesPerf", True))
         fqn = ""
         ' The daily comments are brought up to date before the dialog opens, so it shows the
         ' current boat, date and sails used.
@@ -278,7 +279,7 @@ Partial Public Class frmMain
             ' replaced.
             If Not AppState.Data.BoatDayConfig.EqualTo_BoatDayConfigInventory(dbtn) Then
                 AppState.Data.BoatDayConfig.dcBoatDayConfigInventory = dbtn
-                AppState.Data.DeleteBoatDayConfigFromXMLFile(AppState.SharedText)
+                AppState.Data.DeleteBoatDayConfigFromXMLFile(AppState.SharedText, fqn)
                 bSaved = AppState.Data.SaveBoatDayConfigToConfigFile(AppState.SharedText, AppState.Data.BoatDayConfig.dcBoatDayConfigInventory, fqn)
                 If Not bSaved Then
                     AppState.ErrorHandler.Message(StringTable.fv(36587) & fqn, MessageType.Log Or MessageType.Status Or MessageType.Popup)
@@ -482,7 +483,7 @@ Partial Public Class frmMain
                 End If
             End If
             AppState.bvq(Me, False)
-            AppState.Data.SaveBoatDayConfigToEventFile(AppState.Data.EventsFilePath, AppState.Data.BoatDayConfig.dcBoatDayConfig)
+            AppState.Data.SaveBoatDayConfigToEventFile(AppState.Data.EventsFilePath, AppState.Data.BoatDayConfig.dcBoatDayConfig, "")
             Text = StringTable.fv(37713) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(34202) & AppState.Data.BoatDay.ConfigNum
             AppState.bvq(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & AppState.Data.BoatDay.ConfigNum)
             AppState.ErrorHandler.Message(StringTable.fv(37815), MessageType.Log)

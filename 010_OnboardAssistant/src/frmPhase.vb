@@ -107,7 +107,7 @@ Public Class frmPhase
         bPhaseNeedsSaving = False
 
         txtComments.Text = ""
-        dtpDuration.Value = CDate(Now.ToString("H:mm:ss") & "       ")
+        dtpDuration.Value = CDate(Now.ToString("d") & "       ")
         dtpStartDateTime.Value = Now
         cboTestSubject.Items.Clear()
 
@@ -232,7 +232,7 @@ Public Class frmPhase
 
         dtpStartDateTime.Value = oldPh.StartTime
 
-        dtpDuration.Value = CDate(Now.ToString("H:mm:ss") &
+        dtpDuration.Value = CDate(Now.ToString("d") &
                                        "       " & SecondsToHourMinuteSecondsString(oldPh.Duration))
 
         txtComments.Text = oldPh.Comments
@@ -855,7 +855,7 @@ Public Class frmPhase
         End If
 
 
-        dtpDuration.Value = CDate(Now.ToString("H:mm:ss") & "       " & SecondsToHourMinuteSeconds(mintSecondsElapsed))
+        dtpDuration.Value = CDate(Now.ToString("d") & "       " & SecondsToHourMinuteSeconds(mintSecondsElapsed))
         lblDuration.Text = SecondsToHourMinuteSeconds(mintSecondsElapsed)
 
         If chkAutoTerminate.Checked Then
@@ -909,11 +909,11 @@ Public Class frmPhase
                 ' duration.
                 If lngSecondsElapsed > 0 Then
                     mintSecondsElapsed = lngSecondsElapsed
-                    dtpDuration.Value = CDate(Now.ToString("H:mm:ss") & "       " &
+                    dtpDuration.Value = CDate(Now.ToString("d") & "       " &
                                               SecondsToHourMinuteSeconds(mintSecondsElapsed))
                     mdtLastValueForStartDateTimePicker = dtpStartDateTime.Value
                 Else
-                    dtpDuration.Value = CDate(Now.ToString("H:mm:ss") & "       ")
+                    dtpDuration.Value = CDate(Now.ToString("d") & "       ")
                 End If
 
                 lblDuration.Text = dtpDuration.Value.ToString("H:mm:ss   ")

@@ -278,7 +278,7 @@ Public Class frmSailsUpFromUDP
             End If
 
             'Compare only the numeric values (drop out anything with an asterisk or $ sign
-            Dim sNc As String = RemoveIllegalCharacters(M(1))
+            Dim sNc As String = RemoveIllegalCharacters(M(1), "0123456789")
             If String.IsNullOrEmpty(sNc) Then
                 Throw New Exception("frmSailsUpFromUDP: Malformed data (doesn't start with #) - check access code/live checkbox")
             End If

@@ -104,7 +104,7 @@ Partial Public Class frmStartup
         ' ---------------------------------------------------------------------------------------
         ' Notify the user - Record changes take place the next time the app is run
         ' ---------------------------------------------------------------------------------------
-        eh.Message("The license number has been updated. The next time you run this application it will use the new license password.")
+        eh.Message("The license number has been updated. The next time you run this application it will use the new license password.", clErrorHandling.MessageTypeEnum.OKOnly)
         End
 
     End Sub

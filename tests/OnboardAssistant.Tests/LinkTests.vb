@@ -1,0 +1,65 @@
+Imports AppCore
+Imports CommonFilesPerf.PerformanceObjects
+Imports OnboardAssistant
+
+''' <summary>
+''' The links of the main form against their stand-in peers on 127.0.0.1.
+''' </summary>
+Public Class LinkTests
+
+    ' The link forms take ports from 1000 to 10000, so the peers listen on fixed ones.
+    <Fact>
+    Public Sub TheAdrenaLinkAnswersTheConnectionTestAndSendsTheSailsUp()
+        Using peer As New AdrenaPeer.AdrenaPeer(7410), day As New OnboardDay()
+            Dim sails As New clEvent With {.DateTime = Now.AddMinutes(-5), .EventType = EventTypeEnum.SailsUp}
+            sails.SailsUp = New clSailsUp With {.Mainsail = "M1", .Headsail = "J2"}
+            AppState.Data.Events.Add(sails)
+
+            Dim adrena As frmUDPtoAdrena = AppState.frmUDP_ADRN
+            Dim h As IntPtr = adrena.Handle
+            adrena.chkEnabled.Checked = True
+            adrena.SendIP = "127.0.0.1"
+            adrena.SendPort = peer.Port
+            adrena.txtRcvIP.Text = "127.0.0.1"
+            Dim err As String = ""
+            Assert.True(adrena.ResetUDP(err), err)
+            SailingDayTests.Click(adrena.btnTestConx)
+            Assert.True(OnboardDay.WaitFor(Function() adrena.txtMessage.Text.Contains("RESET SUCCESSFUL"), 5000), adrena.txtMessage.Text)
+            Assert.Contains("Test Connection: Please Send 127.0.0.1:" & adrena.RcvPort, peer.Received)
+
+            ' The main form's Adrena timer sends the sails up now.
+            day.Main.tmrAdrena.Interval = 50
+            day.Main.tmrAdrena.Start()
+            Assert.True(OnboardDay.WaitFor(Function() peer.Received.Any(Function(m) m.StartsWith(gstrAdrenaUDP_Prefix)), 5000))
+            Assert.Contains(gstrAdrenaUDP_Prefix & "M1,0,J2,,", peer.Received)
+            adrena.CloseConx()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheBravoLinkDeliversItsPerformanceValues()
+        Dim vars As New Dictionary(Of String, Double) From {{"AWA", 31.5}, {"HEEL", 18.2}, {"BSP", 7.4}}
+        Using peer As New BravoPeer.BravoPeer(False, 7420, vars), day As New OnboardDay()
+            ' As the main form's Bravo menu does.
+            Dim bravo As New frmUDPtoBravo
+            AppState.frmUDP_BRAVO = bravo
+            bravo.Locked = True
+            bravo.InitializeForm(AppState.LastSentMessage & StringTable.fv(34211))
+            Dim got As Double() = Nothing
+            AddHandler bravo.BravoPerfDataArrived, Sub(awa As Double, heel As Double, bsp As Double) got = {awa, heel, bsp}
+            Dim h As IntPtr = bravo.Handle
+            bravo.SendIP = "127.0.0.1"
+            bravo.SendPort = peer.Port
+            bravo.chkPerfDataVspars.Checked = True
+            bravo.chkAWA.Checked = True
+            bravo.chkHEEL.Checked = True
+            bravo.chkBSP.Checked = True
+            Dim err As String = ""
+            Assert.True(bravo.ResetUDP(err), err)
+            Assert.True(OnboardDay.WaitFor(Function() got IsNot Nothing, 8000))
+            Assert.Equal({31.5, 18.2, 7.4}, got)
+            bravo.CloseConx()
+        End Using
+    End Sub
+
+End Class
