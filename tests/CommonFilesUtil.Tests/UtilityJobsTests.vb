@@ -63,6 +63,47 @@ Public Class CrossoverFileTests
     End Sub
 End Class
 
+Public Class DateTests
+    <Fact>
+    Public Sub RoundsCombinesAndRecognisesDates()
+        Assert.Equal(New Date(2024, 5, 1, 12, 0, 5), modUtilities.RoundSeconds(New Date(2024, 5, 1, 12, 0, 7), 5))
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 0), modUtilities.RoundMinutes(New Date(2024, 5, 1, 12, 37, 10), 15))
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 45), modUtilities.ToDateTime(New Date(2024, 5, 1), New Date(1, 1, 1, 12, 30, 45)))
+        Assert.Equal("dd/mm/yyyy", modUtilities.DetectDateFormat("01/05/2024", False, False, False, False))
+        Assert.Equal("yyyy-MM-dd", modUtilities.DetectDateFormat("2024-05-01", False, False, False, False))
+        Dim err As String = ""
+        Assert.Equal(New Date(2024, 5, 1, 12, 30, 45), modUtilities.GetFormattedDateTime("2024-05-01 12:30:45", "yyyy-mm-dd", err))
+        Assert.Equal("", err)
+    End Sub
+End Class
+
+Public Class FormStateTests
+    <Fact>
+    Public Sub ControlsComeBackFromTheSettingsFile()
+        Dim settings As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xml")
+        Try
+            Using f As New Form With {.Name = "frmX"}
+                Dim chk As New CheckBox With {.Name = "chkA"}
+                Dim txt As New TextBox With {.Name = "txtB"}
+                Dim cbo As New ComboBox With {.Name = "cboC", .DropDownStyle = ComboBoxStyle.DropDownList}
+                cbo.Items.AddRange({"one", "two"})
+                f.Controls.AddRange({chk, txt, cbo})
+                chk.Checked = True : txt.Text = "hello <x>" : cbo.SelectedIndex = 1
+                Dim ctrls = modUtilities.GetAllControls(f)
+                Dim err As String = ""
+                Assert.True(modUtilities.WriteFormControlsToXML(settings, ctrls, "settings/frmX", err), err)
+                chk.Checked = False : txt.Text = "" : cbo.SelectedIndex = 0
+                Assert.True(modUtilities.ReadFormControlsFromXML(settings, ctrls, "settings/frmX", err), err)
+                Assert.True(chk.Checked)
+                Assert.Equal("hello <x>", txt.Text)
+                Assert.Equal("two", cbo.Text)
+            End Using
+        Finally
+            File.Delete(settings)
+        End Try
+    End Sub
+End Class
+
 Public Class FormTests
     <Fact>
     Public Sub SharedDialogsOpenWithTheirResources()
