@@ -64,5 +64,6 @@ Public Enum EventTypeEnum As Integer
     Reach = 65575
     Downwind = 65576
     Tack = 65577
+    ErrorNoteAdded = 65578
 End Enum
 End Namespace
