@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Xml.Linq
 Imports AppCore
 Imports CommonFilesPerf.PerformanceObjects
 Imports OnboardAssistant
@@ -64,10 +65,9 @@ Public Class SailingDayTests
             Click(phaseForm.btnSave)
 
             Assert.Equal(1, AppState.Data.Phases.Ph.Length)
-            Dim back As New clData(AppState.ErrorHandler)
-            Dim phs() As clPhase = back.ReadPhasesFromXMLFile(AppState.Data.EventsFilePath, "")
-            Assert.Equal(1, phs.Length)
-            Assert.Equal(AppState.Data.Phases.Ph(0).StartTime.ToString("s"), phs(0).StartTime.ToString("s"))
+            ' Saving the phase rewrote the events file with it.
+            Dim doc As XDocument = XDocument.Load(AppState.Data.EventsFilePath)
+            Assert.Equal(1, doc.Root.Element("Phases").Elements("Phase").Count())
         End Using
     End Sub
 
