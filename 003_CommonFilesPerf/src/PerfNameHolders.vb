@@ -305,7 +305,7 @@ Friend NotInheritable Class g_DailyCommentsSchema
 End Class
 
 Friend NotInheritable Class modPerformanceClasses
-    Public Const ERR_CANCELLED As String = "ERR_CANCELLED"
+    Public Const ERR_CANCELLED As String = "Cancelled"
 End Class
 Partial Friend NotInheritable Class A
     Friend NotInheritable Class VariableName

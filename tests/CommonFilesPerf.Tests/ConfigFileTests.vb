@@ -33,11 +33,15 @@ Public Class ConfigFileTests
         s.dcPerfVars.Add("TWA", New clPerfVariable With {.Name = "TWA", .LabelInLog = "True Wind Angle", .VariableType = PerfVarTypeEnum.Angle180, .Decimals = 1})
         Dim p = TempFile("settings.xml")
         s.SavePerfVarSettingsConfigFile(p, True, True, True, False, False, True, False, False, False, True)
+        Dim c As New clConfigFile
+        Assert.True(c.SaveCreateVarDayNightToConfigFile(p, True, 2.5, ""))
 
         Dim r As New clPerfVarSettings
         Dim warn As String = "", err As String = ""
         Assert.True(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err), err)
         Assert.Equal(";", r.FieldSeparator)
+        Assert.True(r.bCreateVarDayNight)
+        Assert.Equal(2.5, r.DayNightCalcVar_UTCOffset)
         Assert.False(r.bDateTimeInSameField)
         Assert.True(r.bAmericanDate)
         Assert.Equal("Log Date", r.pvDate.LabelInLog)

@@ -15,8 +15,8 @@ Namespace PerformanceObjects
         Private Const enumGPSPos As String = "GPSPosition"
         Private Const enumName As String = "Name"
         Private Const enumPerfVar As String = "PerfVariable"
-        Private Const enumPerfVarList As String = "PerfVariables"
-        Private Const enumSettings As String = "Settings"
+        Private Const enumPerfVarList As String = "perfvars"
+        Private Const enumSettings As String = "configuration"
         Private Const enumSpreadsheetoptions As String = "DateTime"
         Private Const enumStarttime As String = "Starttime"
         Private Const enumTab As String = vbTab
