@@ -151,6 +151,19 @@ Public Class ChartTests
         Assert.Equal(10, tw(0), 2)
         Assert.Equal(90, tw(1), 2)
 
+        ' The status strip's figures under the mouse at TWA 90 / TWS 10.
+        Dim figures() As String = Nothing
+        AddHandler chart.evUpdateNumbersLabelStrip, Sub(a1, a2, a3, a4, a5, a6, a7) figures = {a1, a2, a3, a4, a5, a6, a7}
+        chart.grTrueWind.Size = New Size(500, 400)
+        Dim x = chart.grTrueWind.XAxes(0).Range, y = chart.grTrueWind.YAxes(0).Range
+        Dim px As Point = chart.grTrueWind.VirtualToPoint(New PointF(CSng((90 - x.Minimum) / (x.Maximum - x.Minimum)), CSng((10 - y.Minimum) / (y.Maximum - y.Minimum))))
+        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(chart.grTrueWind, {New MouseEventArgs(MouseButtons.None, 0, px.X, px.Y, 0)})
+        Assert.Equal(10, Val(figures(0)), 0)
+        Assert.Equal(90, Val(figures(1)), 0)
+        Assert.Equal(7.6, Val(figures(2)), 1)
+        Assert.Equal(0, Val(figures(3)), 1)
+
         chart.ClearPolar()
         Assert.False(chart.HasPolar)
         Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))

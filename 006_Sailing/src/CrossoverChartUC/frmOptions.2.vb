@@ -712,7 +712,7 @@ Partial Public Class frmOptions
             Return chkOV_AutoLoadOtherVariable.Checked
         End Get
         Set(value As Boolean)
-            chkOV_AutoLoadOtherVariable.Checked = Not value
+            chkOV_AutoLoadOtherVariable.Checked = value
         End Set
     End Property
     Public ReadOnly Property OtherVariableDecimals As Integer

@@ -117,6 +117,12 @@ Partial Public Class ucCrossoverChart
             SetAxisRange(grTrueWind, CDbl(.numC_TWAMin.Value), CDbl(.numC_TWAMax.Value), CDbl(.numC_TWSMin.Value), CDbl(.numC_TWSMax.Value))
             SetAxisRange(grAppWind, CDbl(.numC_AWAMin.Value), CDbl(.numC_AWAMax.Value), CDbl(.numC_AWSMin.Value), CDbl(.numC_AWSMax.Value))
             Options_PolarTWSRangeChanged(CDbl(.numC_PolarTWSRange.Value))
+            If .OtherVariableSettingsChanged Then
+                .OtherVariableSettingsChanged = False
+                cPolar_OV = Nothing
+                txtOtherVarFileName.Text = ""
+                If .HasOtherVariable AndAlso .OtherVariableFilePath <> "" Then LoadOtherVariable(.OtherVariableFilePath)
+            End If
             If .PolarSettingsChanged Then
                 .PolarSettingsChanged = False
                 If .chkP_PolarData.Checked AndAlso .txtP_PolarFilePath.Text <> "" Then
@@ -217,6 +223,18 @@ Partial Public Class ucCrossoverChart
         RaiseEvent PolarLoaded(FilePath, PolarType_)
         Return True
     End Function
+
+    ''' <summary>The other variable's TWS x TWA table (the Options dialog's Reference variable tab), read as the dialog's test read does.</summary>
+    Private Sub LoadOtherVariable(FilePath As String)
+        Dim pol As New clPolar(InterpolationTypeEnum.Quadratic)
+        Dim strError As String = ""
+        If pol.ReadPolarFile(FilePath, strError) AndAlso pol.Initialize(False, False, 0, False, strError) Then
+            cPolar_OV = pol
+            txtOtherVarFileName.Text = FilePath
+        ElseIf Not IsNothing(eh) Then
+            eh.Message("Error while reading " & FilePath & ": " & strError, clErrorHandling.MessageTypeEnum.ErrorMsg)
+        End If
+    End Sub
 
     Public Sub ClearPolar()
         cBSPPolar = Nothing
@@ -395,6 +413,30 @@ Partial Public Class ucCrossoverChart
         Dim px As Double = x.Minimum + v.X * (x.Maximum - x.Minimum), py As Double = y.Minimum + v.Y * (y.Maximum - y.Minimum)
         ' Kept as (TWA, TWS).
         newShapePoints.Add(If(bXisTWA, New PointF(CSng(px), CSng(py)), New PointF(CSng(py), CSng(px))))
+    End Sub
+
+    ''' <summary>
+    ''' The figures under the mouse for the host's status strip: TWS and TWA, and with a polar the
+    ''' boat speed, VMG and apparent wind there, and the other variable when one is loaded.
+    ''' </summary>
+    Private Sub grTrueWind_MouseMove(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseMove
+        Dim p As PointF = GraphPoint(grTrueWind, e.Location)
+        Dim twa As Double = If(bXisTWA, p.X, p.Y), tws As Double = If(bXisTWA, p.Y, p.X)
+        Dim sBSP As String = "n/a", sVMG As String = "n/a", sAWA As String = "n/a", sAWS As String = "n/a", sOther As String = ""
+        Try
+            If HasPolar Then
+                Dim bsp As Double = cBSPPolar.Eval(tws, twa)
+                sBSP = Format(bsp, "0.00") & " kn"
+                sVMG = Format(bsp * Math.Cos(twa * Math.PI / 180), "0.00") & " kn"
+                sAWA = Format(WindCalculation.GetAWA(twa, tws, bsp), "0.0") & "°"
+                sAWS = Format(WindCalculation.GetAWS(twa, tws, bsp), "0.0") & " kn"
+            End If
+            If Not IsNothing(cPolar_OV) Then
+                sOther = _optionsForm.OtherVariableName & " " & Math.Round(cPolar_OV.Eval(tws, twa), _optionsForm.OtherVariableDecimals)
+            End If
+        Catch ex As Exception
+        End Try
+        RaiseEvent evUpdateNumbersLabelStrip(Format(tws, "0.0") & " kn", Format(twa, "0") & "°", sBSP, sVMG, sAWA, sAWS, sOther)
     End Sub
 
     Private Sub btnNewShape_Undo_Click(sender As Object, e As EventArgs) Handles btnNewShape_Undo.Click

@@ -248,6 +248,7 @@ Partial Class ucCrossoverChart
         Me.txtMessage = New System.Windows.Forms.TextBox()
         Me.txtElements = New System.Windows.Forms.TextBox()
         Me.txtTrackHistory = New System.Windows.Forms.TextBox()
+        Me.txtOtherVarFileName = New System.Windows.Forms.TextBox()
         Me.chkLiveViewCurrent = New System.Windows.Forms.CheckBox()
         Me.chkLiveViewCurrent.Text = "Current"
         Me.chkLiveViewNextMark = New System.Windows.Forms.CheckBox()
@@ -262,7 +263,7 @@ Partial Class ucCrossoverChart
         Me.txtWhatIfTWD = New System.Windows.Forms.TextBox()
         Me.txtWhatIfHDG = New System.Windows.Forms.TextBox()
         Me.chkTV = New System.Windows.Forms.CheckBox()
-        Dim infoControls() As System.Windows.Forms.Control = {Me.txtXML_XOFilePath, Me.txtCurFolder, Me.txtUserName, Me.txtMessage, Me.chkLiveViewCurrent,
+        Dim infoControls() As System.Windows.Forms.Control = {Me.txtXML_XOFilePath, Me.txtCurFolder, Me.txtUserName, Me.txtOtherVarFileName, Me.txtMessage, Me.chkLiveViewCurrent,
             Me.chkLiveViewNextMark, Me.chkLiveViewWhatIf, Me.chkWhatIfTWS, Me.txtWhatIfTWS, Me.chkWhatIfTWD, Me.txtWhatIfTWD, Me.txtWhatIfHDG}
         For i As Integer = 0 To infoControls.Length - 1
             infoControls(i).Location = New System.Drawing.Point(5, 5 + i * 26)
@@ -271,6 +272,7 @@ Partial Class ucCrossoverChart
         Next
         Me.txtXML_XOFilePath.ReadOnly = True
         Me.txtCurFolder.ReadOnly = True
+        Me.txtOtherVarFileName.ReadOnly = True
         Me.dckManualCurosr = New TD.SandDock.DockableWindow()
         Me.dckManualCurosr.Text = "Cursor"
         Me.numCursorTWS = New NationalInstruments.UI.WindowsForms.NumericEdit()
