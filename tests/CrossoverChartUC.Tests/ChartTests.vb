@@ -151,8 +151,41 @@ Public Class ChartTests
         Assert.Equal(10, tw(0), 2)
         Assert.Equal(90, tw(1), 2)
 
+        ' The status strip's figures under the mouse at TWA 90 / TWS 10.
+        Dim figures() As String = Nothing
+        AddHandler chart.evUpdateNumbersLabelStrip, Sub(a1, a2, a3, a4, a5, a6, a7) figures = {a1, a2, a3, a4, a5, a6, a7}
+        chart.grTrueWind.Size = New Size(500, 400)
+        Dim x = chart.grTrueWind.XAxes(0).Range, y = chart.grTrueWind.YAxes(0).Range
+        Dim px As Point = chart.grTrueWind.VirtualToPoint(New PointF(CSng((90 - x.Minimum) / (x.Maximum - x.Minimum)), CSng((10 - y.Minimum) / (y.Maximum - y.Minimum))))
+        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(chart.grTrueWind, {New MouseEventArgs(MouseButtons.None, 0, px.X, px.Y, 0)})
+        Assert.Equal(10, Val(figures(0)), 0)
+        Assert.Equal(90, Val(figures(1)), 0)
+        Assert.Equal(7.6, Val(figures(2)), 1)
+        Assert.Equal(0, Val(figures(3)), 1)
+
         chart.ClearPolar()
         Assert.False(chart.HasPolar)
         Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))
+    End Sub
+    <Fact>
+    Public Sub LinesOfAVariableFromATable()
+        ' Heel in degrees at TWS 6-18 and TWA 40-150 (an Expedition table: TWS, then TWA/value pairs).
+        Dim path As String = IO.Path.Combine(folder, "heel.txt")
+        Dim rows As New List(Of String) From {"!Expedition polar"}
+        For Each speed In {6, 10, 14, 18}
+            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 100))))
+        Next
+        IO.File.WriteAllLines(path, rows)
+        Dim n As Integer = chart.AddLinesFromTable(path, JalneRel.PolarFileFormatEnum.eExpedition, "heel", 5, 15, 5, 10, False)
+        Assert.Equal(3, n)
+        Assert.True(chart.HasLines)
+        Dim line = chart.tvLines.Nodes("heel").Nodes.Cast(Of TreeNode).Select(Function(nd) nd.Text).OrderBy(Function(t) t).ToArray()
+        Assert.Equal({"heel_10", "heel_15", "heel_5"}, line)
+        ' Along the 10-degree line TWS * (180 - TWA) / 100 stays about 10.
+        Dim heel10 = chart.GetChartXML().Root.Element("lines").Elements("line").First(Function(x) x.Attribute("name").Value = "heel_10")
+        For Each pt In heel10.Element("bezierpoints").Elements("point")
+            Assert.InRange(CDbl(pt.Attribute("tws").Value) * (180 - CDbl(pt.Attribute("twa").Value)) / 100, 9, 11)
+        Next
     End Sub
 End Class

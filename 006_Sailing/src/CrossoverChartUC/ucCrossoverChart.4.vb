@@ -117,6 +117,12 @@ Partial Public Class ucCrossoverChart
             SetAxisRange(grTrueWind, CDbl(.numC_TWAMin.Value), CDbl(.numC_TWAMax.Value), CDbl(.numC_TWSMin.Value), CDbl(.numC_TWSMax.Value))
             SetAxisRange(grAppWind, CDbl(.numC_AWAMin.Value), CDbl(.numC_AWAMax.Value), CDbl(.numC_AWSMin.Value), CDbl(.numC_AWSMax.Value))
             Options_PolarTWSRangeChanged(CDbl(.numC_PolarTWSRange.Value))
+            If .OtherVariableSettingsChanged Then
+                .OtherVariableSettingsChanged = False
+                cPolar_OV = Nothing
+                txtOtherVarFileName.Text = ""
+                If .HasOtherVariable AndAlso .OtherVariableFilePath <> "" Then LoadOtherVariable(.OtherVariableFilePath)
+            End If
             If .PolarSettingsChanged Then
                 .PolarSettingsChanged = False
                 If .chkP_PolarData.Checked AndAlso .txtP_PolarFilePath.Text <> "" Then
@@ -217,6 +223,18 @@ Partial Public Class ucCrossoverChart
         RaiseEvent PolarLoaded(FilePath, PolarType_)
         Return True
     End Function
+
+    ''' <summary>The other variable's TWS x TWA table (the Options dialog's Reference variable tab), read as the dialog's test read does.</summary>
+    Private Sub LoadOtherVariable(FilePath As String)
+        Dim pol As New clPolar(InterpolationTypeEnum.Quadratic)
+        Dim strError As String = ""
+        If pol.ReadPolarFile(FilePath, strError) AndAlso pol.Initialize(False, False, 0, False, strError) Then
+            cPolar_OV = pol
+            txtOtherVarFileName.Text = FilePath
+        ElseIf Not IsNothing(eh) Then
+            eh.Message("Error while reading " & FilePath & ": " & strError, clErrorHandling.MessageTypeEnum.ErrorMsg)
+        End If
+    End Sub
 
     Public Sub ClearPolar()
         cBSPPolar = Nothing
@@ -395,6 +413,30 @@ Partial Public Class ucCrossoverChart
         Dim px As Double = x.Minimum + v.X * (x.Maximum - x.Minimum), py As Double = y.Minimum + v.Y * (y.Maximum - y.Minimum)
         ' Kept as (TWA, TWS).
         newShapePoints.Add(If(bXisTWA, New PointF(CSng(px), CSng(py)), New PointF(CSng(py), CSng(px))))
+    End Sub
+
+    ''' <summary>
+    ''' The figures under the mouse for the host's status strip: TWS and TWA, and with a polar the
+    ''' boat speed, VMG and apparent wind there, and the other variable when one is loaded.
+    ''' </summary>
+    Private Sub grTrueWind_MouseMove(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseMove
+        Dim p As PointF = GraphPoint(grTrueWind, e.Location)
+        Dim twa As Double = If(bXisTWA, p.X, p.Y), tws As Double = If(bXisTWA, p.Y, p.X)
+        Dim sBSP As String = "n/a", sVMG As String = "n/a", sAWA As String = "n/a", sAWS As String = "n/a", sOther As String = ""
+        Try
+            If HasPolar Then
+                Dim bsp As Double = cBSPPolar.Eval(tws, twa)
+                sBSP = Format(bsp, "0.00") & " kn"
+                sVMG = Format(bsp * Math.Cos(twa * Math.PI / 180), "0.00") & " kn"
+                sAWA = Format(WindCalculation.GetAWA(twa, tws, bsp), "0.0") & "°"
+                sAWS = Format(WindCalculation.GetAWS(twa, tws, bsp), "0.0") & " kn"
+            End If
+            If Not IsNothing(cPolar_OV) Then
+                sOther = _optionsForm.OtherVariableName & " " & Math.Round(cPolar_OV.Eval(tws, twa), _optionsForm.OtherVariableDecimals)
+            End If
+        Catch ex As Exception
+        End Try
+        RaiseEvent evUpdateNumbersLabelStrip(Format(tws, "0.0") & " kn", Format(twa, "0") & "°", sBSP, sVMG, sAWA, sAWS, sOther)
     End Sub
 
     Private Sub btnNewShape_Undo_Click(sender As Object, e As EventArgs) Handles btnNewShape_Undo.Click
@@ -705,6 +747,48 @@ Partial Public Class ucCrossoverChart
             If dlg.NumericEdit1.Value < dlg.NumericEdit2.Value Then gr.XAxes(0).Range = New Range(dlg.NumericEdit1.Value, dlg.NumericEdit2.Value)
             If dlg.NumericEdit3.Value < dlg.NumericEdit4.Value Then gr.YAxes(0).Range = New Range(dlg.NumericEdit3.Value, dlg.NumericEdit4.Value)
         End Using
+    End Sub
+#End Region
+
+#Region "Lines from a table"
+    ''' <summary>The toolbar button that starts the lines-of-a-variable job.</summary>
+    Private WithEvents tsbLinesFromTable As ToolStripButton
+
+    ''' <summary>
+    ''' Lines of equal value of a variable given as a TWS x TWA table (VariableOptionsForm: the
+    ''' variable, its levels and points per line, the table's format), one chart line per level.
+    ''' </summary>
+    Public Sub CreateLinesFromTableFile()
+        Using dlg As New VariableOptionsForm
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            ofdOpenFile.Filter = "Table (*.txt;*.csv;*.pol)|*.txt;*.csv;*.pol|All files|*.*"
+            If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
+            Dim fileType As PolarFileFormatEnum = If(dlg.rdbDeckman.Checked, PolarFileFormatEnum.eDeckmanPolar,
+                                                     If(dlg.rdbExpedition.Checked, PolarFileFormatEnum.eExpedition, PolarFileFormatEnum.Csv))
+            AddLinesFromTable(ofdOpenFile.FileName, fileType, dlg.txtVarName.Text, CDbl(dlg.numMin.Value), CDbl(dlg.numMax.Value),
+                              CDbl(dlg.numStep.Value), CInt(dlg.numPointsPerLine.Value), dlg.rdbVariableTypeDiscrete.Checked)
+        End Using
+    End Sub
+
+    ''' <summary>Adds a line per level found in the table (named variable_level, in the group variable); returns how many.</summary>
+    Friend Function AddLinesFromTable(ByVal FilePath As String, ByVal fileType As PolarFileFormatEnum, ByVal varName As String, ByVal min As Double,
+                                      ByVal max As Double, ByVal stepSize As Double, ByVal numPointsPerLine As Integer, ByVal bDiscrete As Boolean) As Integer
+        Dim res As Hashtable = New clCreateLinesFromTable().CreateLinesFromTable(varName, min, max, stepSize, numPointsPerLine, bDiscrete, FilePath, fileType,
+                                                                                 False, False, eh, If(bXisTWA, 1, 0))
+        If IsNothing(res) OrElse Not CBool(res("NoErrors")) Then Return 0
+        Dim count As Integer = 0
+        For Each de As DictionaryEntry In CType(res("Lines"), Hashtable)
+            ' Points come as (TWA, TWS) when TWA is across, else (TWS, TWA).
+            Dim pts() As PointF = CType(de.Value, PointF())
+            Dim tws() As Double = pts.Select(Function(p) CDbl(If(bXisTWA, p.Y, p.X))).ToArray()
+            Dim twa() As Double = pts.Select(Function(p) CDbl(If(bXisTWA, p.X, p.Y))).ToArray()
+            If Not IsNothing(AddNewLine(UniqueName(CStr(de.Key)), varName, ElementOrLineType.NewLine, Color.Gray, False, tws, twa)) Then count += 1
+        Next
+        Return count
+    End Function
+
+    Private Sub tsbLinesFromTable_Click(sender As Object, e As EventArgs) Handles tsbLinesFromTable.Click
+        CreateLinesFromTableFile()
     End Sub
 #End Region
 

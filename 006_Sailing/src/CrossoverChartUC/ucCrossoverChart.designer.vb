@@ -248,6 +248,7 @@ Partial Class ucCrossoverChart
         Me.txtMessage = New System.Windows.Forms.TextBox()
         Me.txtElements = New System.Windows.Forms.TextBox()
         Me.txtTrackHistory = New System.Windows.Forms.TextBox()
+        Me.txtOtherVarFileName = New System.Windows.Forms.TextBox()
         Me.chkLiveViewCurrent = New System.Windows.Forms.CheckBox()
         Me.chkLiveViewCurrent.Text = "Current"
         Me.chkLiveViewNextMark = New System.Windows.Forms.CheckBox()
@@ -262,7 +263,7 @@ Partial Class ucCrossoverChart
         Me.txtWhatIfTWD = New System.Windows.Forms.TextBox()
         Me.txtWhatIfHDG = New System.Windows.Forms.TextBox()
         Me.chkTV = New System.Windows.Forms.CheckBox()
-        Dim infoControls() As System.Windows.Forms.Control = {Me.txtXML_XOFilePath, Me.txtCurFolder, Me.txtUserName, Me.txtMessage, Me.chkLiveViewCurrent,
+        Dim infoControls() As System.Windows.Forms.Control = {Me.txtXML_XOFilePath, Me.txtCurFolder, Me.txtUserName, Me.txtOtherVarFileName, Me.txtMessage, Me.chkLiveViewCurrent,
             Me.chkLiveViewNextMark, Me.chkLiveViewWhatIf, Me.chkWhatIfTWS, Me.txtWhatIfTWS, Me.chkWhatIfTWD, Me.txtWhatIfTWD, Me.txtWhatIfHDG}
         For i As Integer = 0 To infoControls.Length - 1
             infoControls(i).Location = New System.Drawing.Point(5, 5 + i * 26)
@@ -271,6 +272,7 @@ Partial Class ucCrossoverChart
         Next
         Me.txtXML_XOFilePath.ReadOnly = True
         Me.txtCurFolder.ReadOnly = True
+        Me.txtOtherVarFileName.ReadOnly = True
         Me.dckManualCurosr = New TD.SandDock.DockableWindow()
         Me.dckManualCurosr.Text = "Cursor"
         Me.numCursorTWS = New NationalInstruments.UI.WindowsForms.NumericEdit()
@@ -310,6 +312,7 @@ Partial Class ucCrossoverChart
         Me.btnZoomOut = New System.Windows.Forms.ToolStripButton("Zoom out")
         Me.btnResetScale = New System.Windows.Forms.ToolStripButton("Reset scale")
         Me.tsbScale = New System.Windows.Forms.ToolStripButton("Scale")
+        Me.tsbLinesFromTable = New System.Windows.Forms.ToolStripButton("Lines from table")
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsbShowControlPoints = New System.Windows.Forms.ToolStripButton("Control points")
         Me.tsbShowControlPoints.CheckOnClick = True
@@ -319,7 +322,7 @@ Partial Class ucCrossoverChart
         Me.tsRenraNex = New System.Windows.Forms.ToolStripButton("RenraNex")
         Me.tsRenraNex.Visible = False
         Me.tsTopToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnPanUp, Me.btnPanDown, Me.btnPanLeft, Me.btnPanRight,
-            Me.btnZoomIn, Me.btnZoomOut, Me.btnResetScale, Me.tsbScale, Me.ToolStripSeparator1, Me.tsbShowControlPoints, Me.tsbManualCursorVisible,
+            Me.btnZoomIn, Me.btnZoomOut, Me.btnResetScale, Me.tsbScale, Me.ToolStripSeparator1, Me.tsbShowControlPoints, Me.tsbManualCursorVisible, Me.tsbLinesFromTable,
             Me.tsSepRenraNex, Me.tsRenraNex})
         Me.tscToolStripContainer.TopToolStripPanel.Controls.Add(Me.tsTopToolStrip)
         Me.tscToolStripContainer.ContentPanel.Controls.Add(Me.sndDocumentContainer)
