@@ -98,4 +98,32 @@ Public Class ConfigFileTests
         Assert.Null(c.ReadTestPhaseSubjectsFromConfigFileX(p, err))
         Assert.StartsWith("Error reading data from configuration XML file: ", err)
     End Sub
+    ''' <summary>
+    ''' The sail inventory saved in the configuration file is read back by name, type and weight; with
+    ''' the type check on, a sail of a type not in the list is left out and named.
+    ''' </summary>
+    <Fact>
+    Public Sub SailInventoryRoundTrip()
+        Dim types = PerfUtilities.GetSailTypes()
+        Dim main As New clSail With {.SailName = "M1", .SailType = types.First(Function(t) t.Name = "Main"), .Weight = 80}
+        Dim jib As New clSail With {.SailName = "J2", .SailType = types.First(Function(t) t.Name = "Jib"), .Weight = 30, .WeightWhenOnboard = 35}
+        Dim odd As New clSail With {.SailName = "X9", .SailType = New clSailType With {.Name = "Kite"}}
+        Dim p = TempFile("sails.xml")
+        Dim err As String = ""
+        Assert.True(New clConfigFile().SaveSailInventoryToConfigFile(p, {main, jib, odd}, err), err)
+
+        Dim inv As New clSailList
+        Assert.True(inv.ReadSailInventoryFromXMLFile(p, True, types, err))
+        Assert.Equal({"M1", "J2"}, inv.AllSailNames)
+        Assert.Contains("X9", err)
+        Assert.Equal("Jib", inv.GetSailType("j2").Name)
+        Assert.Equal(35.0, inv.GetSail("J2").Weight)
+        Assert.Equal({"M1"}, inv.MainsailNames)
+        Assert.Equal(115.0, inv.TotalWeight)
+
+        ' Without the check the unknown type is kept under its own name.
+        err = ""
+        Assert.True(inv.ReadSailInventoryFromXMLFile(p, False, types, err))
+        Assert.Equal("Kite", inv.GetSailType("X9").Name)
+    End Sub
 End Class
