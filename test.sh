@@ -30,7 +30,7 @@ passed=0 failed=0 status=0
 for p in tests/*/*.??proj; do
   name=$(basename "${p%.*}")
   dll="$(dirname "$p")/bin/Debug/$name.dll"
-  out=$(mono "$runner" "$dll" -noshadow 2>&1); rc=$?
+  out=$(timeout -s KILL 900 mono "$runner" "$dll" -noshadow -parallel none 2>&1); rc=$?
   echo "$out" | grep -vE '^\s*$'
   line=$(echo "$out" | grep -E "^\s+$name\s+Total:" | tail -1)
   total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
