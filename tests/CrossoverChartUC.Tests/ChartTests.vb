@@ -188,4 +188,35 @@ Public Class ChartTests
             Assert.InRange(CDbl(pt.Attribute("tws").Value) * (180 - CDbl(pt.Attribute("twa").Value)) / 100, 9, 11)
         Next
     End Sub
+    <Fact>
+    Public Sub LiveViewShowsTheBoatFromTheBravoLink()
+        Dim instruments As New Dictionary(Of String, Double) From {{"TWS", 12}, {"TWA", -45}, {"BSP", 6.5}, {"AWS", 17}, {"AWA", -30}, {"TWD", 200}, {"HDG", 245}}
+        Dim peer As BravoPeer.BravoPeer = Nothing
+        Dim rnd As New Random
+        Do While peer Is Nothing
+            Try
+                peer = New BravoPeer.BravoPeer(False, rnd.Next(6000, 10000), instruments)
+            Catch ex As Net.Sockets.SocketException
+            End Try
+        Loop
+        Using peer
+            chart.Options.LiveDataSource = frmOptions.LiveDataSourceEnum.Bravo
+            chart.Options.BravoIP = "127.0.0.1"
+            chart.Options.BravoPort = peer.Port
+            chart.Options.LiveDataPointFrequency = 1
+            chart.Live_ViewCurrent = True
+            Dim boat = Function() chart.grTrueWind.Cursors.FirstOrDefault(Function(c) CStr(c.Tag) = "curTrack_C0")
+            Dim until As Date = Now.AddSeconds(8)
+            Do While boat() Is Nothing AndAlso Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            ' Port and starboard alike: the point sits at TWA 45, TWS 12.
+            Assert.NotNull(boat())
+            Assert.Equal(45.0, boat().XPosition)
+            Assert.Equal(12.0, boat().YPosition)
+            chart.Live_StopDataTimer()
+            Assert.Null(boat())
+        End Using
+    End Sub
 End Class

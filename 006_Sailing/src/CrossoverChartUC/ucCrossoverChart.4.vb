@@ -123,6 +123,11 @@ Partial Public Class ucCrossoverChart
                 txtOtherVarFileName.Text = ""
                 If .HasOtherVariable AndAlso .OtherVariableFilePath <> "" Then LoadOtherVariable(.OtherVariableFilePath)
             End If
+            If .LiveSourceSettingsChanged Then
+                .LiveSourceSettingsChanged = False
+                Live_StopDataTimer()
+                UpdateLiveView()
+            End If
             If .PolarSettingsChanged Then
                 .PolarSettingsChanged = False
                 If .chkP_PolarData.Checked AndAlso .txtP_PolarFilePath.Text <> "" Then
@@ -1160,12 +1165,21 @@ Partial Public Class ucCrossoverChart
 #End Region
 
 #Region "Live data"
+    ''' <summary>The instrument values the live view reads, in the order of their channels (1, 2, ...).</summary>
+    Private Shared ReadOnly LiveVariableNames() As String = {"TWS", "TWA", "BSP", "AWS", "AWA", "TWD", "HDG"}
+    ''' <summary>The latest value of each variable, written by the Bravo link's thread.</summary>
+    Private ReadOnly liveValues As New Dictionary(Of String, Double)
+    ''' <summary>The boat's track: the newest live point last, at most the Options' number of points.</summary>
+    Private ReadOnly liveTrack As New List(Of clLiveDataPoint)
+    Private liveWhatIf As clLiveDataPoint
+
     Public Property Live_ViewCurrent As Boolean
         Get
             Return chkLiveViewCurrent.Checked
         End Get
         Set(value As Boolean)
             chkLiveViewCurrent.Checked = value
+            UpdateLiveView()
             RaiseEvent evLiveViewCurrentChanged(value)
         End Set
     End Property
@@ -1175,6 +1189,7 @@ Partial Public Class ucCrossoverChart
         End Get
         Set(value As Boolean)
             chkLiveViewNextMark.Checked = value
+            UpdateLiveView()
             RaiseEvent evLiveViewNextMarkChanged(value)
         End Set
     End Property
@@ -1184,14 +1199,15 @@ Partial Public Class ucCrossoverChart
         End Get
         Set(value As Boolean)
             chkLiveViewWhatIf.Checked = value
+            UpdateLiveView()
             RaiseEvent evLiveViewWhatIfChanged(value)
         End Set
     End Property
     ''' <summary>Asks for the what-if wind (TWS, TWD) and heading (WhatIfDialog).</summary>
     Public Sub Live_SetWhatIf()
         Using dlg As New WhatIfDialog
-            dlg._windSpeedValue = Val(txtWhatIfTWS.Text)
-            dlg._windDirectionValue = Val(txtWhatIfTWD.Text)
+            dlg._windSpeedValue = LiveValue("TWS")
+            dlg._windDirectionValue = LiveValue("TWD")
             dlg.chkWhatIfTWS.Checked = chkWhatIfTWS.Checked
             dlg.chkWhatIfTWD.Checked = chkWhatIfTWD.Checked
             dlg.numWhatIfTWS.Value = CDec(Math.Min(dlg.numWhatIfTWS.Maximum, Math.Max(0, Val(txtWhatIfTWS.Text))))
@@ -1206,8 +1222,132 @@ Partial Public Class ucCrossoverChart
         End Using
         Live_ViewWhatIf = True
     End Sub
+
+    ''' <summary>Starts the live data when a view is on and the Options name a source; stops it otherwise.</summary>
+    Private Sub UpdateLiveView()
+        If IsNothing(_optionsForm) OrElse Not (Live_ViewCurrent OrElse Live_ViewWhatIf) OrElse Not _optionsForm.HasLiveDataSource Then
+            Live_StopDataTimer()
+            Exit Sub
+        End If
+        If tmrLiveData.Enabled Then Exit Sub
+        Try
+            If _optionsForm.LiveDataSource = frmOptions.LiveDataSourceEnum.Bravo Then ConnectBravo()
+        Catch ex As Exception
+            If Not IsNothing(eh) Then eh.Message("Live data: " & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMsg)
+            Live_StopDataTimer()
+            Exit Sub
+        End Try
+        tmrLiveData.Interval = Math.Max(1, _optionsForm.LiveDataPointFrequency) * 1000
+        tmrLiveData.Start()
+    End Sub
+
+    ''' <summary>The Bravo link (the Options' address and port): each live variable on its channel, refreshed every second.</summary>
+    Private Sub ConnectBravo()
+        If Not IsNothing(udpClient) AndAlso udpClient.IsConnected() Then Exit Sub
+        udpClient = New RBSP.RBSPUdpClient(Net.IPAddress.Parse(_optionsForm.BravoIP), CUShort(_optionsForm.BravoPort), 2000)
+        AddHandler udpClient.RefreshedVarsChanged, AddressOf Bravo_RefreshedVarsChanged
+        udpClient.Connect()
+        udpClient.DisableRefreshedVars()
+        udpClient.ClearRefreshedVars()
+        For i As Integer = 0 To LiveVariableNames.Length - 1
+            udpClient.SetRefreshedVar(CByte(i + 1), LiveVariableNames(i), LiveVariableNames(i), 2)
+        Next
+        udpClient.EnableRefreshedVars(1.0)
+    End Sub
+
+    Private Sub Bravo_RefreshedVarsChanged(sender As Object, e As RBSP.SVEventArgs)
+        SyncLock liveValues
+            For Each kv In e.Data
+                Dim v As Double
+                If kv.Key >= 1 AndAlso kv.Key <= LiveVariableNames.Length AndAlso
+                   Double.TryParse(kv.Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then liveValues(LiveVariableNames(kv.Key - 1)) = v
+            Next
+        End SyncLock
+    End Sub
+
+    Private Function LiveValue(name As String) As Double
+        SyncLock liveValues
+            Return If(liveValues.ContainsKey(name), liveValues(name), 0)
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Every Options' frequency seconds: the boat's point (live TWS, TWA, BSP, AWS, AWA) joins the
+    ''' track, the oldest going when the track is full; the what-if point is where the what-if wind
+    ''' (or the live one) and heading put the boat.
+    ''' </summary>
+    Private Sub tmrLiveData_Tick(sender As Object, e As EventArgs) Handles tmrLiveData.Tick
+        SyncLock liveValues
+            If liveValues.Count = 0 Then Exit Sub
+        End SyncLock
+        Dim tws As Double = LiveValue("TWS"), twa As Double = Math.Abs(LiveValue("TWA"))
+        If Live_ViewCurrent Then
+            Dim pt As New clLiveDataPoint(grTrueWind, grPolar, grAppWind, _optionsForm.LiveDataPointSize, liveTrack.Count)
+            pt.TWS = tws : pt.TWA = twa : pt.BSP = LiveValue("BSP") : pt.AWS = LiveValue("AWS") : pt.AWA = Math.Abs(LiveValue("AWA"))
+            pt.timestamp = Now
+            PlaceLivePoint(pt)
+            liveTrack.Add(pt)
+            Do While liveTrack.Count > _optionsForm.LiveMaxNumPoints
+                RemoveLivePoint(liveTrack(0))
+                liveTrack.RemoveAt(0)
+            Loop
+            For i As Integer = 0 To liveTrack.Count - 1
+                liveTrack(i).SetPointOpacity(CInt(100 * (i + 1) / liveTrack.Count))
+            Next
+            RaiseEvent evUpdateNumbersLabelStrip(Format(tws, "0.0") & " kn", Format(twa, "0") & "°", Format(pt.BSP, "0.00") & " kn",
+                                                 Format(pt.BSP * Math.Cos(twa * Math.PI / 180), "0.00") & " kn", Format(pt.AWA, "0.0") & "°", Format(pt.AWS, "0.0") & " kn", "")
+        End If
+        If Live_ViewWhatIf Then
+            If IsNothing(liveWhatIf) Then liveWhatIf = New clLiveDataPoint(grTrueWind, grPolar, grAppWind, _optionsForm.LiveDataPointSize + 4, -1)
+            Dim wTws As Double = If(chkWhatIfTWS.Checked, Val(txtWhatIfTWS.Text), tws)
+            Dim wTwd As Double = If(chkWhatIfTWD.Checked, Val(txtWhatIfTWD.Text), LiveValue("TWD"))
+            Dim wTwa As Double = Math.Abs(((Val(txtWhatIfHDG.Text) - wTwd) Mod 360 + 540) Mod 360 - 180)
+            liveWhatIf.TWS = wTws : liveWhatIf.TWA = wTwa
+            liveWhatIf.BSP = If(HasPolar, cBSPPolar.Eval(wTws, wTwa), 0)
+            liveWhatIf.AWS = WindCalculation.GetAWS(wTwa, wTws, liveWhatIf.BSP) : liveWhatIf.AWA = WindCalculation.GetAWA(wTwa, wTws, liveWhatIf.BSP)
+            PlaceLivePoint(liveWhatIf)
+        End If
+    End Sub
+
+    Private Sub PlaceLivePoint(pt As clLiveDataPoint)
+        If bXisTWA Then
+            pt.pt_C.XPosition = pt.TWA : pt.pt_C.YPosition = pt.TWS
+            pt.pt_A.XPosition = pt.AWA : pt.pt_A.YPosition = pt.AWS
+        Else
+            pt.pt_C.XPosition = pt.TWS : pt.pt_C.YPosition = pt.TWA
+            pt.pt_A.XPosition = pt.AWS : pt.pt_A.YPosition = pt.AWA
+        End If
+        pt.pt_P.XPosition = pt.TWS * Math.Sin(pt.TWA * Math.PI / 180)
+        pt.pt_P.YPosition = pt.TWS * Math.Cos(pt.TWA * Math.PI / 180)
+        pt.Visible = True
+    End Sub
+
+    Private Sub RemoveLivePoint(pt As clLiveDataPoint)
+        grTrueWind.Cursors.Remove(pt.pt_C)
+        grPolar.Cursors.Remove(pt.pt_P)
+        grAppWind.Cursors.Remove(pt.pt_A)
+    End Sub
+
+    ''' <summary>Stops the live data: the timer, the Bravo link, and the live points.</summary>
     Public Sub Live_StopDataTimer()
         tmrLiveData.Enabled = False
+        If Not IsNothing(udpClient) Then
+            RemoveHandler udpClient.RefreshedVarsChanged, AddressOf Bravo_RefreshedVarsChanged
+            Try
+                udpClient.Disconnect()
+            Catch ex As Exception
+            End Try
+            udpClient = Nothing
+        End If
+        For Each pt In liveTrack
+            RemoveLivePoint(pt)
+        Next
+        liveTrack.Clear()
+        If Not IsNothing(liveWhatIf) Then RemoveLivePoint(liveWhatIf)
+        liveWhatIf = Nothing
+        SyncLock liveValues
+            liveValues.Clear()
+        End SyncLock
     End Sub
 #End Region
 
