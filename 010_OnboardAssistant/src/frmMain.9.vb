@@ -71,6 +71,10 @@ Partial Public Class frmMain
             AppState.frmUDP_SailsUp.InitializeForm(strConfigFile)
             AddHandler AppState.frmUDP_SailsUp.NewSailsUpEvent, AddressOf RecordEventDetailed
             AddHandler AppState.frmUDP_SailsUp.evBringMainToFront, AddressOf evBringMainToFront
+            Dim strError As String = ""
+            If AppState.frmUDP_SailsUp.AutoStart AndAlso Not AppState.frmUDP_SailsUp.ResetUDP(strError) Then
+                AppState.ErrorHandler.Message("Sails up from UDP did not start: " & strError, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorMessage)
+            End If
         End If
         If AppState.VSparsEnabled Then
             AppState.frmUDP_VSP = New frmUDPtoVSpars

@@ -211,8 +211,7 @@ Partial Public Class frmStartup
 
 
         End If
-        ' This copies BoatDay back into the boat name box and date picker. The same routine
-        ' handles btnDone.
+        ' This copies BoatDay back into the boat name box and date picker.
         Call RefreshBoatDayInputs()
 
         ' Clearing sError here stops messages from the boat-day reads from being shown against the
