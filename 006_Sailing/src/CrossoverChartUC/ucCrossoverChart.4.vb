@@ -1025,7 +1025,15 @@ Partial Public Class ucCrossoverChart
             Dim root As New XElement("crossoverchartsettings",
                                      New XElement("elementspanel", ElementsPanelVisible), New XElement("linespanel", LinesPanelVisible),
                                      New XElement("infopanel", InfoPanelVisible), New XElement("polar", strPolarFilePath, New XAttribute("type", tpPolarType.ToString)))
-            root.Save(strInitFilePath)
+            ' The host keeps its own settings in the same file: only this element is replaced.
+            Dim doc As XDocument = If(File.Exists(strInitFilePath), XDocument.Load(strInitFilePath), Nothing)
+            If doc Is Nothing OrElse doc.Root.Name = root.Name Then
+                root.Save(strInitFilePath)
+            Else
+                doc.Root.Elements(root.Name).Remove()
+                doc.Root.Add(root)
+                doc.Save(strInitFilePath)
+            End If
         Catch ex As Exception
             If Not IsNothing(eh) Then eh.Message("Error while writing " & strInitFilePath & ": " & ex.Message, clErrorHandling.MessageTypeEnum.LogFileOnly)
         End Try
