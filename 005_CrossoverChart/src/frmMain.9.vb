@@ -1,13 +1,14 @@
 ''' <summary>
-''' The window's constants: log indentation, the recent-files separator, the chart's work folder
-''' and settings path, and the texts of the title bar and the polar label.
+''' The window's constants: log indentation, the recent-files separator, the settings path, and
+''' the texts of the title bar and the polar label.
 ''' </summary>
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
     Private Const sTab As String = vbTab
     Private Const cRecentStringSeparator As String = "|"
-    Private Shared ReadOnly sCrossoverDirName As String = "Crossover" & IO.Path.DirectorySeparatorChar
+    ''' <summary>Joins the work folder and the settings file (global.xod), which sits in the work folder.</summary>
+    Private Shared ReadOnly sCrossoverDirName As String = IO.Path.DirectorySeparatorChar
     Private Const sXMLFormControlsList As String = "global/formcontrols"
     Private Const sAppFriendlyName As String = "Crossover Chart"
     Private Const sDefaultPolarDir As String = ""
