@@ -1,0 +1,178 @@
+Imports CommonFilesUtil
+Imports CommonFilesUtil.modCrossoverUtilities
+Imports CrossoverChartUC
+
+''' <summary>The chart control as the host window uses it: docked in a form and initialised.</summary>
+Public Class ChartTests
+    Implements IDisposable
+
+    Private ReadOnly host As New Form With {.Size = New Size(1100, 750)}
+    Private ReadOnly chart As New ucCrossoverChart
+    Private ReadOnly folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "xochart" & Guid.NewGuid.ToString("N"))
+
+    Private Shared ReadOnly TWS() As Double = {8, 12, 16, 12}
+    Private Shared ReadOnly TWA() As Double = {50, 40, 60, 80}
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(folder)
+        chart.Dock = DockStyle.Fill
+        host.Controls.Add(chart)
+        Dim eh As New clErrorHandling
+        eh.Initialize("CrossoverChartUC.Tests", ErrorLogFilePath:=IO.Path.Combine(folder, "log.txt"))
+        chart.InitializeUserControl("", eh, folder, IO.Path.Combine(folder, "global.xod"), folder, False, False, False, False,
+                                    True, True, True, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, False, "tester", True, False)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        chart.ucCrossoverChart_Finalize()
+        host.Dispose()
+        IO.Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub HostShowsTheChartWithAnElement()
+        host.Show()
+        Dim el = chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Application.DoEvents()
+        Assert.True(chart.HasElements)
+        Using bm As Bitmap = chart.GetScreenShot()
+            Dim red As Integer = 0
+            For x As Integer = 0 To bm.Width - 1 Step 2
+                For y As Integer = 0 To bm.Height - 1 Step 2
+                    Dim c = bm.GetPixel(x, y)
+                    If c.R > 200 AndAlso c.G < 80 AndAlso c.B < 80 Then red += 1
+                Next
+            Next
+            Assert.True(red > 20, "the element's curve is not drawn")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddsAnElementAndALine()
+        Dim el = chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Dim ln = chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 20}, {40, 120})
+        Assert.True(chart.HasElements AndAlso chart.HasLines AndAlso chart.NeedsSaving)
+        Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
+        Assert.Equal("J1", chart.tvElements.Nodes("Jibs").Nodes(0).Text)
+        Assert.Equal("Reef", chart.tvLines.Nodes(0).Nodes(0).Text)
+        ' A new line is shown, and ticked in the lines panel.
+        Assert.True(ln.Visible AndAlso chart.tvLines.Nodes(0).Nodes(0).Checked)
+        ' Too few points: nothing is added.
+        Assert.Null(chart.AddNewElement("X", "", ElementOrLineType.NewElement, Color.Red, False, {8, 9}, {40, 50}))
+        Assert.False(chart.GetElementControlPoints("X") IsNot Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub SavedChartLoadsBackEqual()
+        chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Green, True, {10, 14, 18}, {100, 120, 140})
+        chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 15, 20}, {40, 80, 120})
+        Dim path As String = IO.Path.Combine(folder, "chart.xo")
+        Assert.True(chart.SaveAll_XMLFile(path, True))
+        Assert.False(chart.NeedsSaving)
+        Dim saved As String = chart.GetChartXML().ToString()
+
+        chart.CloseCurrentCrossover(False)
+        Assert.False(chart.HasElements OrElse chart.HasLines)
+        Assert.True(chart.ProcessNewXMLFile(path, False))
+
+        Assert.Equal(path, chart.CurrentXMLFilePath)
+        Assert.Equal(saved, chart.GetChartXML().ToString())
+    End Sub
+
+    <Fact>
+    Public Sub UndoAndRedoAnAddedElement()
+        chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Assert.True(chart.HasUndoStack)
+        chart.mnuUndo_Click()
+        Assert.False(chart.HasElements)
+        Assert.True(chart.HasRedoStack)
+        chart.mnuRedo_Click()
+        Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
+    End Sub
+
+    <Fact>
+    Public Sub UndoPutsBackTheStateBeforeAMenuChange()
+        Dim el = chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        Assert.True(el.Visible)
+        ' The element's own menu (ticked as it shows) hides it and hands the state before the change
+        ' to the chart.
+        el.mnuVisible.Checked = el.Visible
+        el.mnuVisible.PerformClick()
+        Assert.False(el.Visible)
+        chart.mnuUndo_Click()
+        Assert.True(el.Visible)
+        chart.mnuRedo_Click()
+        Assert.False(el.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsApplyTheirRangesToTheGraphs()
+        Dim opts As frmOptions = chart.Options
+        opts.numC_TWSMax.Value = 25
+        opts.numC_TWAMin.Value = 20
+        ' The range boxes act at once.
+        Assert.Equal(25.0, chart.grTrueWind.YAxes(0).Range.Maximum)
+        Assert.Equal(20.0, chart.grTrueWind.XAxes(0).Range.Minimum)
+        ' An empty range is not applied.
+        opts.numC_TWSMin.Value = 25
+        Assert.Equal(25.0, chart.grTrueWind.YAxes(0).Range.Maximum)
+        Assert.NotEqual(25.0, chart.grTrueWind.YAxes(0).Range.Minimum)
+
+        Dim closed As Boolean = False
+        AddHandler chart.OptionsWindowClosed, Sub() closed = True
+        opts.numC_TWSMin.Value = 4
+        opts.numC_AWSMax.Value = 33
+        chart.ShowOptionsWindow(frmOptions.TabEnum.Chart)
+        opts.OK_Button.PerformClick()
+        Assert.True(closed)
+        Assert.False(opts.Cancel)
+        Assert.Equal(4.0, chart.grTrueWind.YAxes(0).Range.Minimum)
+        Dim grAppWind = CType(GetType(ucCrossoverChart).GetProperty("grAppWind", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), NationalInstruments.UI.WindowsForms.ScatterGraph)
+        Assert.Equal(33.0, grAppWind.YAxes(0).Range.Maximum)
+    End Sub
+    <Fact>
+    Public Sub LoadsAPolarAndTurnsApparentWindBack()
+        Dim path As String = IO.Path.Combine(folder, "boat.txt")
+        IO.File.WriteAllText(path, "!Expedition polar" & vbLf &
+            "6" & vbTab & "40" & vbTab & "4.5" & vbTab & "52" & vbTab & "5.3" & vbTab & "90" & vbTab & "6.0" & vbTab & "120" & vbTab & "5.6" & vbTab & "150" & vbTab & "4.2" & vbLf &
+            "10" & vbTab & "38" & vbTab & "6.0" & vbTab & "50" & vbTab & "6.8" & vbTab & "90" & vbTab & "7.6" & vbTab & "120" & vbTab & "7.5" & vbTab & "150" & vbTab & "6.4" & vbLf &
+            "14" & vbTab & "36" & vbTab & "6.6" & vbTab & "48" & vbTab & "7.2" & vbTab & "90" & vbTab & "8.2" & vbTab & "120" & vbTab & "8.4" & vbTab & "150" & vbTab & "7.8" & vbLf)
+        Dim loaded As String = ""
+        AddHandler chart.PolarLoaded, Sub(p, t) loaded = p
+        Assert.True(chart.LoadPolarFromFile(path, JalneRel.PolarFileFormatEnum.Expedition))
+        Assert.True(chart.HasPolar)
+        Assert.Equal(path, loaded)
+
+        ' The apparent wind of TWS 10 / TWA 90 at the polar's speed leads back to TWS 10 / TWA 90.
+        Dim bsp As Double = chart.Polar.Eval(10, 90)
+        Dim aws As Double = JalneRel.WindCalculation.GetAWS(90, 10, bsp), awa As Double = JalneRel.WindCalculation.GetAWA(90, 10, bsp)
+        Dim tw() As Double = chart.ComputeTwsTwaFromApparentWind(aws, awa)
+        Assert.Equal(10, tw(0), 2)
+        Assert.Equal(90, tw(1), 2)
+
+        chart.ClearPolar()
+        Assert.False(chart.HasPolar)
+        Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))
+    End Sub
+    <Fact>
+    Public Sub LinesOfAVariableFromATable()
+        ' Heel in degrees at TWS 6-18 and TWA 40-150 (an Expedition table: TWS, then TWA/value pairs).
+        Dim path As String = IO.Path.Combine(folder, "heel.txt")
+        Dim rows As New List(Of String) From {"!Expedition polar"}
+        For Each speed In {6, 10, 14, 18}
+            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 100))))
+        Next
+        IO.File.WriteAllLines(path, rows)
+        Dim n As Integer = chart.AddLinesFromTable(path, JalneRel.PolarFileFormatEnum.eExpedition, "heel", 5, 15, 5, 10, False)
+        Assert.Equal(3, n)
+        Assert.True(chart.HasLines)
+        Dim line = chart.tvLines.Nodes("heel").Nodes.Cast(Of TreeNode).Select(Function(nd) nd.Text).OrderBy(Function(t) t).ToArray()
+        Assert.Equal({"heel_10", "heel_15", "heel_5"}, line)
+        ' Along the 10-degree line TWS * (180 - TWA) / 100 stays about 10.
+        Dim heel10 = chart.GetChartXML().Root.Element("lines").Elements("line").First(Function(x) x.Attribute("name").Value = "heel_10")
+        For Each pt In heel10.Element("bezierpoints").Elements("point")
+            Assert.InRange(CDbl(pt.Attribute("tws").Value) * (180 - CDbl(pt.Attribute("twa").Value)) / 100, 9, 11)
+        Next
+    End Sub
+End Class
