@@ -40,7 +40,7 @@ Public Class dlgAddDiscretizedVariable
         ' The names are copied into their own list, so removing from it while looping over
         ' PV_dict.Keys does not change the collection being enumerated.
         Dim PVnames = (From itm In PV_dict Select itm.Key).ToList
-        For Each nm In PV_dict.Keys
+        For Each nm As String In PV_dict.Keys
             If PV_dict(nm).IsNumeric = False Then PVnames.Remove(nm)
         Next
         PVnames.Sort()
