@@ -9,16 +9,13 @@ Imports CommonFilesUtil.JalneRel.LatLong
 Partial Public Class clDataPoints
 
     'Variable definitions
-    Private bvq As Dictionary(Of String, clPerfVariable)
     ''' <summary>
     ''' Several loops stop at the first point after the end time, so points are expected in
     ''' ascending time order.
     ''' </summary>
-    Private bvu() As fb
     ''' <summary>
     ''' Reports progress during long updates.
     ''' </summary>
-    Private bvw As CommonFilesUtil.clErrorHandling
 
 
 #Region "Test if Datatype Exists"
@@ -860,7 +857,7 @@ Partial Public Class clDataPoints
                     If pv.VariableType = PerfVarTypeEnum.FromList Then
                         ' FromList variables store their text, not a number.
                         Value(I, pv.Name) = CType(ptManEntVals(pv.Name), String)
-                    ElseIf CType(ptManEntVals(pv.Name), String) = CommonFilesUtil.JalneRel.MissingSym Then
+                    ElseIf CType(ptManEntVals(pv.Name), String) = MissingSym Then
                         ' A stored missing symbol becomes NaN rather than a conversion error, and
                         ' GetAverage skips NaN values.
                         Value(I, pv.Name) = Double.NaN
