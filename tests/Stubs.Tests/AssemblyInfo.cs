@@ -1,2 +1,0 @@
-// Windows Forms under Mono: one test at a time.
-[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
