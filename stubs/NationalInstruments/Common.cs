@@ -20,8 +20,6 @@ namespace NationalInstruments
         /// member of an ordinary enum.</summary>
         public static object Parse(Type t, string s)
         {
-            if (t == null) throw new ArgumentNullException("t");
-            if (s == null) throw new ArgumentNullException("s");
             if (t.IsEnum) return Enum.Parse(t, s);
             const BindingFlags flags = BindingFlags.Public | BindingFlags.Static | BindingFlags.IgnoreCase;
             PropertyInfo p = t.GetProperty(s.Trim(), flags);

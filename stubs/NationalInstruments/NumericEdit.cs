@@ -10,9 +10,7 @@ namespace NationalInstruments.UI
 {
     public class AfterChangeNumericValueEventArgs : ActionEventArgs
     {
-        public AfterChangeNumericValueEventArgs(double oldValue, double newValue, Action action) : base(action) { OldValue = oldValue; NewValue = newValue; }
-        public double OldValue { get; private set; }
-        public double NewValue { get; private set; }
+        public AfterChangeNumericValueEventArgs(Action action) : base(action) { }
     }
 
     public delegate void AfterChangeNumericValueEventHandler(object sender, AfterChangeNumericValueEventArgs e);
@@ -59,7 +57,7 @@ namespace NationalInstruments.UI.WindowsForms
             if (old != v)
             {
                 AfterChangeNumericValueEventHandler h = AfterChangeValue;
-                if (h != null) h(this, new AfterChangeNumericValueEventArgs(old, v, action));
+                if (h != null) h(this, new AfterChangeNumericValueEventArgs(action));
             }
         }
 

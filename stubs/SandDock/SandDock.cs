@@ -8,7 +8,7 @@ using System.Windows.Forms;
 
 namespace TD.SandDock
 {
-    public enum DockSituation { None, Docked, Document }
+    public enum DockSituation { None, Docked }
 
     public class DockControlEventArgs : EventArgs
     {
@@ -69,7 +69,6 @@ namespace TD.SandDock
         {
             get
             {
-                if (Parent is DocumentContainer) return DockSituation.Document;
                 if (Parent is DockContainer) return DockSituation.Docked;
                 return DockSituation.None;
             }
