@@ -247,15 +247,7 @@ namespace TenTec.Windows.iGridLib
 
         public iGCell this[int index] { get { return _row.CellList[index]; } }
 
-        public iGCell this[string key]
-        {
-            get
-            {
-                int index = _row.Grid.Cols.IndexOfKey(key);
-                if (index < 0) throw new ArgumentException("No column has the key '" + key + "'.");
-                return _row.CellList[index];
-            }
-        }
+        public iGCell this[string key] { get { return _row.CellList[_row.Grid.Cols[key].Index]; } }
 
         public int Count { get { return _row.CellList.Count; } }
 
