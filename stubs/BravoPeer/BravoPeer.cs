@@ -63,15 +63,6 @@ namespace BravoPeer
 
         public int Port { get; private set; }
 
-        /// <summary>
-        /// Sets a monitoring variable, as the instruments would; the next SV frame carries it.
-        /// </summary>
-        public void SetVariable(string name, double value)
-        {
-            lock (sync)
-                variables[name] = value;
-        }
-
         public void Dispose()
         {
             lock (sync)

@@ -1,7 +1,6 @@
 // Stand-in for the Bravo instrument server (a device): starts the loopback peer of BravoPeer.cs
 // over UDP and TCP. Usage: BravoPeer [port] [NAME=value ...]; the port defaults to 5242, the one
-// 010's Bravo link and 005's live data use. While it runs, a line "NAME=value" on the console sets
-// a variable; an empty line ends it (the end of the input leaves it running until it is killed).
+// 010's Bravo link and 005's live data use.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -28,19 +27,9 @@ namespace BravoPeer
             using (BravoPeer tcp = new BravoPeer(true, port, vars))
             {
                 Console.WriteLine("Bravo stand-in peer on 127.0.0.1:" + port + " (UDP and TCP)");
-                string line;
-                while ((line = Console.ReadLine()) != "")
-                {
-                    if (line == null)
-                        System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
-                    string[] nv = line.Split('=');
-                    double v;
-                    if (nv.Length == 2 && double.TryParse(nv[1], NumberStyles.Float, CultureInfo.InvariantCulture, out v))
-                    {
-                        udp.SetVariable(nv[0].Trim(), v);
-                        tcp.SetVariable(nv[0].Trim(), v);
-                    }
-                }
+                // Enter ends it; with no console input it runs until it is killed.
+                if (Console.ReadLine() == null)
+                    System.Threading.Thread.Sleep(System.Threading.Timeout.Infinite);
             }
         }
     }
