@@ -751,21 +751,18 @@ Partial Public Class MainForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The code holds no mast-height formula, so the vessel's values are shown as the dialog gives them
+    ''' in metric units.
+    ''' </summary>
     Private Sub mnuTools_MastHeight_Click(sender As Object, e As EventArgs)
         Using frm As New VesselInputForm
             If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            ShowMessage("Mast height: " & Math.Round(MastHeight(frm), 2) & " m (LWL " & Math.Round(frm.WaterlineLength, 2) & " m, displacement " &
-                        Math.Round(frm.Displacement) & " kg, main + jib " & Math.Round(frm.MainJibArea, 1) & " m²)")
+            ShowMessage("LWL " & Math.Round(frm.WaterlineLength, 2) & " m, displacement " & Math.Round(frm.Displacement) & " kg, main + jib " &
+                        Math.Round(frm.MainJibArea, 1) & " m², main + spinnaker " & Math.Round(frm.SpinnakerArea, 1) & " m², main + asymmetric " &
+                        Math.Round(frm.AsymmetricArea, 1) & " m²")
         End Using
     End Sub
-
-    ''' <summary>
-    ''' Estimated from the vessel's metric values: main and jib as triangles on a base as long as
-    ''' the waterline, so height = 2 · area / LWL.
-    ''' </summary>
-    Friend Shared Function MastHeight(frm As VesselInputForm) As Double
-        Return 2 * frm.MainJibArea / frm.WaterlineLength
-    End Function
 
     Private Sub lnkWhatsNewURL_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
         If lnkWhatsNewURL.Text <> "" Then Process.Start(lnkWhatsNewURL.Text)

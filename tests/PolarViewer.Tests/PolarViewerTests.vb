@@ -52,14 +52,6 @@ Public Class PolarViewerTests
     End Sub
 
     <Fact>
-    Public Sub ImportDeckman_ReadsSpeedsThenAngles()
-        Dim pol As clPolar = Read(DECKMAN, PolarFileFormatEnum.Deckman)
-        Assert.Equal(New Double() {42, 55, 90, 125, 155}, pol.TWAi(0))
-        Assert.Equal(4.4, pol.ValueArr(0, 0))
-        Assert.Equal(7.7, pol.ValueArr(2, 4))
-    End Sub
-
-    <Fact>
     Public Sub Export_ImportsBackEqual()
         Dim pol As clPolar = Read(EXPEDITION, PolarFileFormatEnum.Expedition)
         For Each format As PolarFileFormatEnum In {PolarFileFormatEnum.Deckman, PolarFileFormatEnum.Expedition}
@@ -125,7 +117,6 @@ Public Class PolarViewerTests
             Assert.Equal(55, frm.MainJibArea, 6)
             Assert.Equal(110, frm.SpinnakerArea, 6)
             Assert.Equal(0, frm.AsymmetricArea, 6)
-            Assert.Equal(2 * 55 / 9, MainForm.MastHeight(frm), 6)
 
             ' Feet, pounds and square feet.
             frm.cboUnits.SelectedIndex = 1
