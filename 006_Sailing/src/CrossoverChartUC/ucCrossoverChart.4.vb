@@ -682,7 +682,35 @@ Partial Public Class ucCrossoverChart
             CType(owner, clCrossoverLineGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
         ElseIf TypeOf owner Is clCrossoverNote Then
             CType(owner, clCrossoverNote).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        ElseIf Not bNewShapeDrawingEnabled Then
+            ctxContextMenu.Show(grTrueWind, e.Location)
         End If
+    End Sub
+
+    Private Sub mnuContext_NewShape_Click(sender As Object, e As EventArgs) Handles mnuContext_NewElement_.Click, mnuContext_NewElement_FromCoord.Click,
+            mnuContext_NewLine_.Click, mnuContext_NewLine_FromCoord.Click
+        Dim bFromCoordinates As Boolean = sender Is mnuContext_NewElement_FromCoord OrElse sender Is mnuContext_NewLine_FromCoord
+        If sender Is mnuContext_NewElement_ OrElse sender Is mnuContext_NewElement_FromCoord Then
+            MenuAddNewElement("", ElementOrLineType.NewElement, bFromCoordinates, DefaultDrawStraightLine)
+        Else
+            MenuAddNewLine("", ElementOrLineType.NewLine, bFromCoordinates, DefaultDrawStraightLine)
+        End If
+    End Sub
+
+    ''' <summary>A new note where the graph was right-clicked.</summary>
+    Private Sub mnuAddNoteHere_Click(sender As Object, e As EventArgs) Handles mnuAddNoteHere.Click
+        Dim n As New clCrossoverNote(nextNoteId, "", Now, imlNoteImages, 0)
+        n.TWA = ptLastRightClick.X
+        n.TWS = ptLastRightClick.Y
+        If Not EditNote(n) Then Exit Sub
+        AddNote(n)
+        HasPendingChanges = True
+    End Sub
+
+    Private Sub mnuNotesList_Click(sender As Object, e As EventArgs) Handles mnuAddNewNote_uc.Click, mnuShowAllNotes_uc.Click, mnuHideAllNotes_uc.Click
+        If sender Is mnuAddNewNote_uc Then mnuAddNewNote_Click(sender, e)
+        If sender Is mnuShowAllNotes_uc Then ShowAllNotes()
+        If sender Is mnuHideAllNotes_uc Then HideAllNotes()
     End Sub
 
     Private Sub grTrueWind_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseDoubleClick
@@ -1086,6 +1114,12 @@ Partial Public Class ucCrossoverChart
             HasPendingChanges = True
         End If
     End Sub
+    ''' <summary>The tick of a note in the notes list shows or hides it.</summary>
+    Private Sub lvNotes_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles lvNotes.ItemChecked
+        Dim key As String = CStr(e.Item.Tag)
+        If markerByName.ContainsKey(key) AndAlso markerByName(key).Visible <> e.Item.Checked Then markerByName(key).Visible = e.Item.Checked
+    End Sub
+
     Public Sub ShowAllNotes()
         For Each n In markerByName.Values
             n.Visible = True

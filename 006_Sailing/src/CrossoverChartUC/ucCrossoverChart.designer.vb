@@ -283,6 +283,26 @@ Partial Class ucCrossoverChart
         Me.dckManualCurosr.Controls.Add(Me.numCursorTWA)
         Me.DockContainer2.TabPages.Add(Me.dckInfoPanel)
         '
+        'Graph menu (new element or line, drawn or from coordinates, note here) and notes list menu
+        '
+        Me.ctxContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.mnuContext_NewElement = New System.Windows.Forms.ToolStripMenuItem("New element")
+        Me.mnuContext_NewElement_ = New System.Windows.Forms.ToolStripMenuItem("Draw")
+        Me.mnuContext_NewElement_FromCoord = New System.Windows.Forms.ToolStripMenuItem("From coordinates")
+        Me.mnuContext_NewElement.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuContext_NewElement_, Me.mnuContext_NewElement_FromCoord})
+        Me.mnuContext_NewLine = New System.Windows.Forms.ToolStripMenuItem("New line")
+        Me.mnuContext_NewLine_ = New System.Windows.Forms.ToolStripMenuItem("Draw")
+        Me.mnuContext_NewLine_FromCoord = New System.Windows.Forms.ToolStripMenuItem("From coordinates")
+        Me.mnuContext_NewLine.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuContext_NewLine_, Me.mnuContext_NewLine_FromCoord})
+        Me.mnuAddNoteHere = New System.Windows.Forms.ToolStripMenuItem("Add note here")
+        Me.ctxContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuContext_NewElement, Me.mnuContext_NewLine, Me.mnuAddNoteHere})
+        Me.ctxNotesListView = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.mnuAddNewNote_uc = New System.Windows.Forms.ToolStripMenuItem("New note")
+        Me.mnuShowAllNotes_uc = New System.Windows.Forms.ToolStripMenuItem("Show all")
+        Me.mnuHideAllNotes_uc = New System.Windows.Forms.ToolStripMenuItem("Hide all")
+        Me.ctxNotesListView.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuAddNewNote_uc, Me.mnuShowAllNotes_uc, Me.mnuHideAllNotes_uc})
+        Me.lvNotes.ContextMenuStrip = Me.ctxNotesListView
+        '
         'New shape: click points on the true-wind graph, then Done
         '
         Me.pnlNewShape = New System.Windows.Forms.Panel()
