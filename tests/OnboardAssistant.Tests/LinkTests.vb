@@ -62,4 +62,28 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ASailsUpButtonCodeOverUdpRecordsItsSailsUp()
+        Using day As New OnboardDay(), sender As New Net.Sockets.UdpClient()
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddHours(-1), .EventType = EventTypeEnum.DayStart})
+            AppState.SailsUpQuickAccessList.Clear()
+            AppState.SailsUpQuickAccessList.Add(New modModels.clSailsUpQuickAccess With {.Code = 2110, .SailsUp = New clSailsUp With {.Mainsail = "M1", .Headsail = "J3"}})
+
+            ' The link the start created; its events go to the main form's recording.
+            Dim link As frmSailsUpFromUDP = AppState.frmUDP_SailsUp
+            Dim h As IntPtr = day.Main.Handle
+            link.numListenPort.Value = 7430
+            Dim err As String = ""
+            Assert.True(link.ResetUDP(err), err)
+            Dim msg As Byte() = Text.Encoding.ASCII.GetBytes("#1,2110*")
+            sender.Send(msg, msg.Length, "127.0.0.1", 7430)
+
+            ' The event is recorded on the link's thread: added, then saved to the events file.
+            Dim path As String = AppState.Data.EventsFilePath
+            Assert.True(OnboardDay.WaitFor(Function() File.Exists(path) AndAlso File.ReadAllText(path).Contains("J3"), 5000))
+            Assert.Equal("J3", AppState.Data.Events.GetSailsUpAtTime(Now).Headsail)
+            link.CloseConx()
+        End Using
+    End Sub
+
 End Class
