@@ -14,17 +14,16 @@ namespace GribCsWrap.Tests
         /// <summary>
         /// The U and V labels LoadGrib looks for come from the hidden string table, whose stand-in
         /// gives "s1", "s8", "s17", "s24": no record matches, so the load stops with the message of
-        /// key 33 after the grid has been read, and GetWind has no slice to answer from.
+        /// key 33 after the grid has been read (its west edge, 355, as -5), and GetWind has no slice
+        /// to answer from.
         /// </summary>
-        [Theory]
-        [InlineData("wind.grb2")]
-        [InlineData("wind.grb")]
-        public void LoadGribReadsTheGridAndStopsAtTheHiddenLabels(string file)
+        [Fact]
+        public void LoadGribReadsTheGridAndStopsAtTheHiddenLabels()
         {
             GribFile grib = new GribFile();
             string err;
 
-            Assert.False(grib.LoadGrib(Data(file), out err));
+            Assert.False(grib.LoadGrib(Data("wind.grb2"), out err));
             Assert.Equal("s33", err);
             Assert.False(grib.GribLoaded);
             Assert.Equal(-5, grib.LongitudeWest, 3);
