@@ -13,7 +13,6 @@ namespace Tortedex.GribCS.Grib1
         /// </summary>
         public Grib1GridDefinitionSection(byte[] s)
         {
-            Length = (int)GribNumbers.UInt(s, 0, 3);
             Type = s[5];
             if (Type != 0)
                 throw new NotSupportedException("GRIB1 grid type " + Type + " is not supported");
@@ -21,15 +20,12 @@ namespace Tortedex.GribCS.Grib1
             Ny = (int)GribNumbers.UInt(s, 8, 2);
             La1 = GribNumbers.SignedInt(s, 10, 3) / 1000.0;
             Lo1 = GribNumbers.SignedInt(s, 13, 3) / 1000.0;
-            ResolutionFlag = s[16];
             La2 = GribNumbers.SignedInt(s, 17, 3) / 1000.0;
             Lo2 = GribNumbers.SignedInt(s, 20, 3) / 1000.0;
             Dx = GribNumbers.UInt(s, 23, 2) / 1000.0;
             Dy = GribNumbers.UInt(s, 25, 2) / 1000.0;
-            ScanMode = s[27];
         }
 
-        public int Length { get; private set; }
         public int Type { get; private set; }
         /// <summary>Points along a parallel.</summary>
         public int Nx { get; private set; }
@@ -43,7 +39,5 @@ namespace Tortedex.GribCS.Grib1
         public double Dx { get; private set; }
         /// <summary>Increment along a meridian (j direction).</summary>
         public double Dy { get; private set; }
-        public int ResolutionFlag { get; private set; }
-        public int ScanMode { get; private set; }
     }
 }

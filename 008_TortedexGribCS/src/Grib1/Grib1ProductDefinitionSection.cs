@@ -16,11 +16,6 @@ namespace Tortedex.GribCS.Grib1
         /// </summary>
         public Grib1ProductDefinitionSection(byte[] s)
         {
-            Length = (int)GribNumbers.UInt(s, 0, 3);
-            TableVersion = s[3];
-            Center = s[4];
-            ProcessId = s[5];
-            GridId = s[6];
             _flags = s[7];
             ParameterNumber = s[8];
             LevelType = s[9];
@@ -31,12 +26,10 @@ namespace Tortedex.GribCS.Grib1
                 LevelType == 117 || LevelType == 119 || LevelType == 125 || LevelType == 160)
             {
                 LevelValue1 = (int)GribNumbers.UInt(s, 10, 2);
-                LevelValue2 = 0;
             }
             else
             {
                 LevelValue1 = s[10];
-                LevelValue2 = s[11];
             }
             int year = (s[24] - 1) * 100 + s[12];
             RefTimeT = GribNumbers.ToTimeT(year, s[13], s[14], s[15], s[16], 0);
@@ -52,20 +45,12 @@ namespace Tortedex.GribCS.Grib1
             else
                 time = P1;
             ForecastTime = TimeUnitConverter.ToHours(TimeUnit, time);
-            SubCenter = s[25];
             DecimalScale = (int)GribNumbers.SignedInt(s, 26, 2);
         }
 
-        public int Length { get; private set; }
-        public int TableVersion { get; private set; }
-        public int Center { get; private set; }
-        public int SubCenter { get; private set; }
-        public int ProcessId { get; private set; }
-        public int GridId { get; private set; }
         public int ParameterNumber { get; private set; }
         public int LevelType { get; private set; }
         public int LevelValue1 { get; private set; }
-        public int LevelValue2 { get; private set; }
         /// <summary>Reference time in seconds since 1970-01-01 UTC.</summary>
         public long RefTimeT { get; private set; }
         public int TimeUnit { get; private set; }

@@ -21,31 +21,17 @@ namespace Tortedex.GribCS.Grib2
     }
 
     /// <summary>
-    /// GRIB2 section 1: originating centre and reference time.
+    /// GRIB2 section 1: the reference time.
     /// </summary>
     public class Grib2IdentificationSection
     {
         public Grib2IdentificationSection(byte[] s)
         {
-            Center = (int)GribNumbers.UInt(s, 5, 2);
-            SubCenter = (int)GribNumbers.UInt(s, 7, 2);
-            MasterTableVersion = s[9];
-            LocalTableVersion = s[10];
-            SignificanceOfRefTime = s[11];
             RefTimeT = GribNumbers.ToTimeT((int)GribNumbers.UInt(s, 12, 2), s[14], s[15], s[16], s[17], s[18]);
-            ProductionStatus = s[19];
-            DataType = s[20];
         }
 
-        public int Center { get; private set; }
-        public int SubCenter { get; private set; }
-        public int MasterTableVersion { get; private set; }
-        public int LocalTableVersion { get; private set; }
-        public int SignificanceOfRefTime { get; private set; }
         /// <summary>Reference time in seconds since 1970-01-01 UTC.</summary>
         public long RefTimeT { get; private set; }
-        public int ProductionStatus { get; private set; }
-        public int DataType { get; private set; }
     }
 
     /// <summary>
@@ -56,7 +42,6 @@ namespace Tortedex.GribCS.Grib2
     {
         public Grib2GridDefinitionSection(byte[] s)
         {
-            NumberOfPoints = (int)GribNumbers.UInt(s, 6, 4);
             Template = (int)GribNumbers.UInt(s, 12, 2);
             if (Template != 0)
                 throw new NotSupportedException("GRIB2 grid template 3." + Template + " is not supported");
@@ -69,16 +54,13 @@ namespace Tortedex.GribCS.Grib2
                 ? 1e-6 : (double)basicAngle / subdivisions;
             La1 = (float)(GribNumbers.SignedInt(s, 46, 4) * unit);
             Lo1 = (float)(GribNumbers.SignedInt(s, 50, 4) * unit);
-            ResolutionFlag = s[54];
             La2 = (float)(GribNumbers.SignedInt(s, 55, 4) * unit);
             Lo2 = (float)(GribNumbers.SignedInt(s, 59, 4) * unit);
             Dx = (float)(GribNumbers.UInt(s, 63, 4) * unit);
             Dy = (float)(GribNumbers.UInt(s, 67, 4) * unit);
-            ScanMode = s[71];
         }
 
         public int Template { get; private set; }
-        public int NumberOfPoints { get; private set; }
         /// <summary>Points along a parallel.</summary>
         public int Nx { get; private set; }
         /// <summary>Points along a meridian.</summary>
@@ -91,8 +73,6 @@ namespace Tortedex.GribCS.Grib2
         public float Dx { get; private set; }
         /// <summary>Increment along a meridian (j direction).</summary>
         public float Dy { get; private set; }
-        public int ResolutionFlag { get; private set; }
-        public int ScanMode { get; private set; }
     }
 
     /// <summary>
@@ -106,13 +86,9 @@ namespace Tortedex.GribCS.Grib2
             Template = (int)GribNumbers.UInt(s, 7, 2);
             ParameterCategory = s[9];
             ParameterNumber = s[10];
-            TypeGenProcess = s[11];
             TimeUnit = s[17];
             ForecastTime = TimeUnitConverter.ToHours(TimeUnit, GribNumbers.UInt(s, 18, 4));
-            TypeFirstFixedSurface = s[22];
             ValueFirstFixedSurface = SurfaceValue(s, 23);
-            TypeSecondFixedSurface = s[28];
-            ValueSecondFixedSurface = SurfaceValue(s, 29);
         }
 
         /// <summary>
@@ -126,14 +102,10 @@ namespace Tortedex.GribCS.Grib2
         public int Template { get; private set; }
         public int ParameterCategory { get; private set; }
         public int ParameterNumber { get; private set; }
-        public int TypeGenProcess { get; private set; }
         public int TimeUnit { get; private set; }
         /// <summary>Forecast time after the reference time, in hours.</summary>
         public int ForecastTime { get; private set; }
-        public int TypeFirstFixedSurface { get; private set; }
         public float ValueFirstFixedSurface { get; private set; }
-        public int TypeSecondFixedSurface { get; private set; }
-        public float ValueSecondFixedSurface { get; private set; }
     }
 
     /// <summary>
@@ -152,7 +124,6 @@ namespace Tortedex.GribCS.Grib2
             BinaryScale = (int)GribNumbers.SignedInt(s, 15, 2);
             DecimalScale = (int)GribNumbers.SignedInt(s, 17, 2);
             NumberOfBits = s[19];
-            OriginalType = s[20];
             if (Template == 2 || Template == 3)
             {
                 MissingValueManagement = s[22];
@@ -178,7 +149,6 @@ namespace Tortedex.GribCS.Grib2
         public int BinaryScale { get; private set; }
         public int DecimalScale { get; private set; }
         public int NumberOfBits { get; private set; }
-        public int OriginalType { get; private set; }
         public int MissingValueManagement { get; private set; }
         public int NumberOfGroups { get; private set; }
         public int GroupWidthReference { get; private set; }
