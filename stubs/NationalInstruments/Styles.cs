@@ -125,12 +125,11 @@ namespace NationalInstruments.UI
     {
         public AlignmentArgs(Rectangle bounds, PointF position, SizeF size, float offsetX, float offsetY)
         {
-            Bounds = bounds; Position = position; Size = size; OffsetX = offsetX; OffsetY = offsetY;
+            Bounds = bounds; Position = position; Size = size; OffsetY = offsetY;
         }
         public Rectangle Bounds { get; private set; }
         public PointF Position { get; private set; }
         public SizeF Size { get; private set; }
-        public float OffsetX { get; private set; }
         public float OffsetY { get; private set; }
     }
 
