@@ -40,12 +40,16 @@ namespace RBSP.Tests
             return received;
         }
 
-        [Fact]
-        public void UdpClient_SetUpAsTheBravoLink_ReceivesPushedValuesByChannel()
+        [Theory]
+        [InlineData(false)]
+        [InlineData(true)]
+        public void Client_SetUpAsTheBravoLink_ReceivesPushedValuesByChannel(bool tcp)
         {
-            using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(false, 0, Instruments()))
+            using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(tcp, 0, Instruments()))
             {
-                RBSPUdpClient client = new RBSPUdpClient(IPAddress.Loopback, (ushort)peer.Port, 2000);
+                RBSPClient client = tcp
+                    ? (RBSPClient)new RBSPTcpClient(IPAddress.Loopback, (ushort)peer.Port, 2000)
+                    : new RBSPUdpClient(IPAddress.Loopback, (ushort)peer.Port, 2000);
                 try
                 {
                     SVEventArgs e = SetUpAndWaitForValues(client);
@@ -53,25 +57,6 @@ namespace RBSP.Tests
                     Assert.True(client.SetSetting("WINDTABLE", 12.0));
                     Assert.True(client.Ping());
                     Assert.Equal(RBSPClient.KeepAliveStatus.Ok, client.KeepAlive());
-                }
-                finally
-                {
-                    client.Disconnect();
-                }
-            }
-        }
-
-        [Fact]
-        public void TcpClient_SetUpAsTheBravoLink_ReceivesPushedValuesAndPongs()
-        {
-            using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(true, 0, Instruments()))
-            {
-                RBSPTcpClient client = new RBSPTcpClient(IPAddress.Loopback, (ushort)peer.Port, 2000);
-                try
-                {
-                    SVEventArgs e = SetUpAndWaitForValues(client);
-                    Assert.Equal("7.25", e.Data[5]);
-                    Assert.True(client.Ping());
                 }
                 finally
                 {
