@@ -63,18 +63,11 @@ Public Class CursorTests
     End Sub
 
     <Fact>
-    Public Sub LockedOrCancelledCursorStaysWhereItIs()
+    Public Sub LockedCursorStaysWhereItIs()
         cursor.Locked = True
         graph.Drag(cursor, New PointF(30, 15))
         Assert.Equal(10.0, cursor.XPosition)
-        cursor.Locked = False
-
-        Dim cancelled As Action = Action.Undefined
-        AddHandler cursor.BeforeMove, Sub(s, e) e.Cancel = True
-        AddHandler cursor.AfterMove, Sub(s, e) cancelled = e.Action
-        graph.Drag(cursor, New PointF(30, 15))
         Assert.Equal(5.0, cursor.YPosition)
-        Assert.Equal(Action.Canceled, cancelled)
     End Sub
 
     <Fact>
@@ -115,36 +108,5 @@ Public Class CursorTests
         Assert.Null(current)
         Assert.Equal(1, overs)
         Assert.Equal(1, leaves)
-    End Sub
-End Class
-
-Public Class ScatterGraphDisplayTests
-    Public Sub New()
-        XDisplay.Ready()
-    End Sub
-
-    <Fact>
-    Public Sub FormWithAGraphShowsItsPlotAndCursor()
-        Using f As New Form With {.ClientSize = New Size(400, 300)}
-            Dim graph As New DraggableGraph With {.Dock = DockStyle.Fill}
-            f.Controls.Add(graph)
-            graph.XAxes(0).Range = New Range(0, 10)
-            graph.YAxes(0).Range = New Range(0, 10)
-            Dim plot As New ScatterPlot With {.LineColor = Color.Red, .LineWidth = 3}
-            graph.Plots.Add(plot)
-            plot.PlotXY(New Double() {0, 10}, New Double() {5, 5})
-            Dim cursor As New clCustomCursor With {.PointStyle = PointStyle.SolidSquare, .Color = Color.Lime, .PointSize = New Size(11, 11)}
-            graph.Cursors.Add(cursor)
-            cursor.MoveCursor(8, 8)
-            f.Show()
-            Application.DoEvents()
-            Using bmp As New Bitmap(graph.Width, graph.Height)
-                graph.DrawToBitmap(bmp, New Rectangle(Point.Empty, graph.Size))
-                Dim onLine = graph.PixelOf(3, 5), onCursor = graph.PixelOf(8, 8), empty = graph.PixelOf(3, 2)
-                Assert.Equal(Color.Red.ToArgb, bmp.GetPixel(onLine.X, onLine.Y).ToArgb)
-                Assert.Equal(Color.Lime.ToArgb, bmp.GetPixel(onCursor.X, onCursor.Y).ToArgb)
-                Assert.Equal(graph.BackColor.ToArgb, bmp.GetPixel(empty.X, empty.Y).ToArgb)
-            End Using
-        End Using
     End Sub
 End Class

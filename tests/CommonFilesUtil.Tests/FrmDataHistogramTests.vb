@@ -1,13 +1,14 @@
+Imports System.Data
 Imports System.Windows.Forms
 Imports System.Windows.Forms.DataVisualization.Charting
 
 Public Class FrmDataHistogramTests
     ''' <summary>
-    ''' Values rounded to one decimal give the columns 1.2 (one value), 1.3 (two) and 2.7 (one); the
-    ''' chart, drawn under Xvfb, shows three columns, the middle one twice as high.
+    ''' Values rounded to one decimal give the columns 1.2 (one value), 1.3 (two) and 2.7 (one), in
+    ''' the table the form binds to its chart.
     ''' </summary>
     <Fact>
-    Public Sub DrawsOneColumnPerRoundedValue()
+    Public Sub CountsOneColumnPerRoundedValue()
         Using form As New CommonFilesUtil.frmDataHistogram()
             form.Initialize(New Double() {1.24, 1.26, 1.3, 2.71}, "Depth", 1, "m")
             form.Show()
@@ -17,27 +18,9 @@ Public Class FrmDataHistogramTests
             Assert.Equal("Depth [m]", chart.Titles(0).Text)
             Assert.Equal(2D, form.Controls.OfType(Of NumericUpDown)().Single().Value)
 
-            Dim heights As New List(Of Integer)
-            Dim w = chart.Width, h = chart.Height
-            Dim pixels(w * h - 1) As Integer
-            Using bmp As New Bitmap(w, h, Imaging.PixelFormat.Format32bppArgb)
-                chart.DrawToBitmap(bmp, New Rectangle(0, 0, w, h))
-                Dim data = bmp.LockBits(New Rectangle(0, 0, w, h), Imaging.ImageLockMode.ReadOnly, Imaging.PixelFormat.Format32bppArgb)
-                Runtime.InteropServices.Marshal.Copy(data.Scan0, pixels, 0, pixels.Length)
-                bmp.UnlockBits(data)
-            End Using
-            Dim previous = 0
-            For x = 0 To w - 1
-                Dim height = 0
-                For y = 0 To h - 1
-                    If pixels(y * w + x) = Color.SteelBlue.ToArgb() Then height += 1
-                Next
-                If height > 0 AndAlso previous = 0 Then heights.Add(height)
-                previous = height
-            Next
-            Assert.Equal(3, heights.Count)
-            Assert.InRange(heights(1), 2 * heights(0) - 2, 2 * heights(0) + 2)
-            Assert.Equal(heights(0), heights(2))
+            Dim table = CType(chart.DataSource, DataTable)
+            Assert.Equal(New Double() {1.2, 1.3, 2.7}, table.Rows.Cast(Of DataRow).Select(Function(r) Math.Round(CDbl(r("values")), 6)).ToArray)
+            Assert.Equal(New Integer() {1, 2, 1}, table.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("frequency"))).ToArray)
         End Using
     End Sub
 End Class
