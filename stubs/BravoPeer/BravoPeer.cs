@@ -27,7 +27,6 @@ namespace BravoPeer
         private readonly Dictionary<string, double> variables =
             new Dictionary<string, double>(StringComparer.OrdinalIgnoreCase);
         private readonly SortedDictionary<byte, RefreshedVar> refreshed = new SortedDictionary<byte, RefreshedVar>();
-        private readonly Dictionary<string, double> settings = new Dictionary<string, double>(StringComparer.OrdinalIgnoreCase);
         private readonly bool useTcp;
         private Socket udp;
         private EndPoint udpClient;
@@ -210,7 +209,6 @@ namespace BravoPeer
                     case "SETSETTING":
                         if (f.Length != 3 || !double.TryParse(f[2], NumberStyles.Float, inv, out number))
                             return Frame("NEGATIVE", "Bad parameters");
-                        settings[f[1]] = number;
                         return Frame("SETTINGSET");
                     default:
                         return Frame("NEGATIVE", "Unknown command " + f[0]);
