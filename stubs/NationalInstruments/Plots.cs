@@ -293,9 +293,7 @@ namespace NationalInstruments.UI
         /// <summary>Moves the cursor onto data point <paramref name="index"/> of its Plot.</summary>
         public void MoveCursor(int index)
         {
-            if (Plot == null) throw new InvalidOperationException("The cursor has no plot.");
             double[] xs = Plot.GetXData(), ys = Plot.GetYData();
-            if (index < 0 || index >= xs.Length) throw new ArgumentOutOfRangeException("index");
             x = xs[index];
             y = ys[index];
             this.index = index;
