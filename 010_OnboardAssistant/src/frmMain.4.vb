@@ -231,8 +231,7 @@ Partial Public Class frmMain
     ''' returns True.
     ''' </summary>
     Private Function EditBoatDaySettings() As Boolean
-        ' dlgBoatDaySettings (003, issue 11) is not in the build yet: it is made by name and called late-bound.
-        Dim dlgSettings As Object
+        Dim dlgSettings As dlgBoatDaySettings
         Dim bSaved As Boolean
         Dim fqn As String
         Dim dbtn As Dictionary(Of String, String())
@@ -240,7 +239,7 @@ Partial Public Class frmMain
         Dim ent As String
 
         AppState.ErrorHandler.Message(StringTable.fv(36517), MessageType.Log)
-        dlgSettings = Activator.CreateInstance(Type.GetType("CommonFilesPerf.dlgBoatDaySettings, CommonFilesPerf", True))
+        dlgSettings = New dlgBoatDaySettings
         fqn = ""
         ' The daily comments are brought up to date before the dialog opens, so it shows the
         ' current boat, date and sails used.

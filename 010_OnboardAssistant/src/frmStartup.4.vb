@@ -16,12 +16,11 @@ Partial Public Class frmStartup
     ''' </summary>
     Private Function EditBoatDayConfig(ByVal SourceConfigFilePath As String, ByVal DestConfigFilePath As String, ByVal sBoatDayConfig As String) As Boolean
 
-        ' dlgBoatDaySettings (003, issue 11) is not in the build yet: it is made by name and called late-bound.
-        Dim dlgBoatDaySettings As Object
+        Dim dlgBoatDaySettings As dlgBoatDaySettings
 
         ErrorHandler.Message("Choose Boat Day Config ...", clErrorHandling.MessageTypeEnum.Standard)
 
-        dlgBoatDaySettings = Activator.CreateInstance(Type.GetType("CommonFilesPerf.dlgBoatDaySettings, CommonFilesPerf", True))
+        dlgBoatDaySettings = New dlgBoatDaySettings
         dlgBoatDaySettings.Initialize(Data.BoatDay, ErrorHandler, Data.Opponents, Data.BoatDayConfig.dcBoatDayConfigInventory, Data.BoatDayConfig.dcBoatDayConfig, True, sBoatDayConfig, False)
         dlgBoatDaySettings.StartPosition = FormStartPosition.CenterScreen
         Select Case dlgBoatDaySettings.ShowDialog
@@ -336,8 +335,7 @@ Partial Public Class frmStartup
     ''' </summary>
     Private Sub OnManageConfigFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfigFileManager.Click
 
-        ' frmConfigFileManager (003, issue 11) is not in the build yet: it is made by name and called late-bound.
-        Dim ConfigFileManagerForm As Object = Activator.CreateInstance(Type.GetType("CommonFilesPerf.frmConfigFileManager, CommonFilesPerf", True), Icon)
+        Dim ConfigFileManagerForm As New CommonFilesPerf.frmConfigFileManager(Icon)
         epErrorProvider.Clear()
         epErrorProvider.SetIconAlignment(Me.lblConfigFile, ErrorIconAlignment.MiddleLeft)
         epErrorProvider.SetIconAlignment(Me.lblEvFolder, ErrorIconAlignment.MiddleLeft)
