@@ -41,8 +41,8 @@ Public Class frmBalanceEvent
         Me.dtpDateTime.Value = moEvent.DateTime
         mbAddingTime = True
 
-        ' Any event type other than BalanceEventBad is shown as Good.
-        If oldEv.EventType = EventTypeEnum.BalanceEventBad Then
+        ' Any event type other than BadBalance is shown as Good.
+        If oldEv.EventType = EventTypeEnum.BadBalance Then
             Me.rdbBadBalance.Checked = True
         Else
             Me.rdbGoodBalance.Checked = True
@@ -65,9 +65,9 @@ Public Class frmBalanceEvent
         lev = New clEvent
         lev.DateTime = Me.dtpDateTime.Value
         If Me.rdbBadBalance.Checked Then
-            lev.EventType = EventTypeEnum.BalanceEventBad
+            lev.EventType = EventTypeEnum.BadBalance
         Else
-            lev.EventType = EventTypeEnum.BalanceEventGood
+            lev.EventType = EventTypeEnum.GoodBalance
         End If
         lev.Comments = Me.txtComments.Text
         Return lev

@@ -53,7 +53,7 @@ Public Class frmComments
         Dim ev As New clEvent
 
         ev.DateTime = dtpDateTime.Value
-        ev.EventType = (EventTypeEnum.EventComment)
+        ev.EventType = (EventTypeEnum.MiscEvent)
         ev.Comments = txtComments.Text
 
         Return ev

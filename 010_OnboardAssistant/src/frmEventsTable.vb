@@ -138,7 +138,7 @@ Public Class frmEventsTable
             drow("idx") = idx
             drow("Date Time") = AppState.Data.Events.Ev(idx).DateTime.ToString(DateAndTime)
             drow("Name") = AppState.Data.Events.Ev(idx).Name
-            If AppState.Data.Events.Ev(idx).EventType = EventTypeEnum.Sail Then
+            If AppState.Data.Events.Ev(idx).EventType = EventTypeEnum.SailsUp Then
                 drow("Attribute") = AppState.Data.Events.Ev(idx).SailsUp.Label
             ElseIf AppState.Data.Events.Ev(idx).EventType = EventTypeEnum.ManualEntry Then
                 Dim prev_ev As clManualEntryValues = Nothing
@@ -198,7 +198,7 @@ Public Class frmEventsTable
                                  EventTypeEnum.Reach, EventTypeEnum.Downwind
                                 dgEvents.Rows(Row).Cells(col).Style.BackColor = Color.LightGreen
 
-                            Case EventTypeEnum.Sail
+                            Case EventTypeEnum.SailsUp
                                 dgEvents.Rows(Row).Cells(col).Style.BackColor = Color.LightBlue
 
                             Case EventTypeEnum.ManualEntry

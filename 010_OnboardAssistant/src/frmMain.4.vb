@@ -464,7 +464,7 @@ Partial Public Class frmMain
             ' A manual-entry event is carried over only if values were in effect at day start.
             If Not IsNothing(d2) Then
                 newEvent = New clEvent 'create Manual entry event from values entered in Day Start event note
-                newEvent.EventType = EventTypeEnum.ManualEntryValues
+                newEvent.EventType = EventTypeEnum.ManualEntry
                 newEvent.ManualEntryVars = d2
                 newEvent.DateTime = dayStartTime.ToString(StringTable.fv(37635))
                 newEvent.Comments = StringTable.fv(37492)

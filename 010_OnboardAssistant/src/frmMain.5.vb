@@ -31,7 +31,7 @@ Partial Public Class frmMain
         'when they have brought the unit into the harbor
         If Not IsNothing(AppState.Data.Events.Ev) Then
 
-            ' Taken once so every closing DayZero added below carries the same time.
+            ' Taken once so every closing DayStop added below carries the same time.
             Dim dtNow As DateTime = Now
 
             'Get the count for date/time events
@@ -42,7 +42,7 @@ Partial Public Class frmMain
                 If sbType.EventType = EventTypeEnum.DayStart Then
                     DayStarts += 1
                     bDayStart = sbType.Attribute
-                ElseIf sbType.EventType = EventTypeEnum.DayZero Then
+                ElseIf sbType.EventType = EventTypeEnum.DayStop Then
                     DayZeroDayStarts += 1
                 End If
             Next
@@ -60,11 +60,11 @@ Partial Public Class frmMain
                 newBD.DateTime = DateAdd(DateInterval.Second, -5, AppState.Data.Events.Ev(0).DateTime)
                 newBD.Comments = StringTable.GetString(37492)
                 ' The array grew by two, so the DayStart goes in the second-last slot and the
-                ' DayZero in the last. The Sort below then moves the DayStart to the front.
+                ' DayStop in the last. The Sort below then moves the DayStart to the front.
                 AppState.Data.Events.Ev(UBound(AppState.Data.Events.Ev) - 1) = newBD
                 'add the day zero as last event
                 Dim newEV As New clEvent
-                newEV.EventType = EventTypeEnum.DayZero
+                newEV.EventType = EventTypeEnum.DayStop
                 newEV.Attribute = 0
                 newEV.DateTime = dtNow
                 newEV.Comments = StringTable.GetString(37492)
@@ -76,15 +76,15 @@ Partial Public Class frmMain
             End If
 
             ' The counts were taken before the block above, so once that block adds a pair this
-            ' test stays false (0 = 0 + 1) and no second DayZero is added. Otherwise one more
-            ' DayStart than DayZero means the last day is still open, and it is closed at shutdown
+            ' test stays false (0 = 0 + 1) and no second DayStop is added. Otherwise one more
+            ' DayStart than DayStop means the last day is still open, and it is closed at shutdown
             ' time.
             If DayStarts = DayZeroDayStarts + 1 Then
 
                 'need to add the day zero to the last action
                 ReDim Preserve AppState.Data.Events.Ev(UBound(AppState.Data.Events.Ev) + 1)
                 Dim newEV As New clEvent
-                newEV.EventType = EventTypeEnum.DayZero
+                newEV.EventType = EventTypeEnum.DayStop
                 newEV.Attribute = 0
                 newEV.DateTime = dtNow
                 newEV.Comments = StringTable.GetString(37492)
@@ -379,7 +379,7 @@ Partial Public Class frmMain
             ' the text string must match.
             btnDayStartStop.Image = iml32.Images(iml32.Images.IndexOfKey(StringTable.GetString(414)))
 
-        ElseIf e.EventType = EventTypeEnum.DayZero Then
+        ElseIf e.EventType = EventTypeEnum.DayStop Then
 
             btnDayStartStop.Text = StringTable.GetString(397)
             btnDayStartStop.Image = iml32.Images(iml32.Images.IndexOfKey(StringTable.GetString(397)))
@@ -398,7 +398,7 @@ Partial Public Class frmMain
                 AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = e.Attribute
             End If
 
-        ElseIf e.EventType = EventTypeEnum.Balance Then
+        ElseIf e.IsBalanceEvent Then
 
             ' SailVision takes priority. The VSpars message is only considered when SailVision is
             ' disabled.
@@ -431,7 +431,7 @@ Partial Public Class frmMain
 
             End If
 
-        ElseIf e.EventType = EventTypeEnum.SailChange Then
+        ElseIf e.EventType = EventTypeEnum.SailsUp Then
 
             If AppState.IsBravoOn Then
                 ' Each target has its own Try, so a failing Bravo update does not block the
@@ -459,8 +459,8 @@ Partial Public Class frmMain
         RefreshSailsStatus()
 
         'Record event to update the session timer
-        If e.EventType = EventTypeEnum.SailChange Or e.EventType = EventTypeEnum.Race Then
-            ' Only SailChange and Race events dated after Now are queued. Past or current events
+        If e.EventType = EventTypeEnum.SailsUp Or e.IsRaceEvent Then
+            ' Only sails-up and race events dated after Now are queued. Past or current events
             ' are not added.
             If e.DateTime > Now Then
                 _futureEventTimes.Add(e.DateTime)

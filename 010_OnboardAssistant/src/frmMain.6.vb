@@ -266,7 +266,7 @@ Partial Public Class frmMain
             If Not IsNothing(ManualEntryVars) Then
                 'Save the manual entry values
                 vNewEv = New clEvent
-                vNewEv.EventType = EventTypeEnum.Manual_Data_Entry
+                vNewEv.EventType = EventTypeEnum.ManualEntry
                 vNewEv.ManualEntryVars = ManualEntryVars
                 vNewEv.DateTime = dtNow.AddSeconds(-2)
                 vNewEv.Comments = StringTable.fv(37492)

@@ -316,9 +316,9 @@ Partial Public Class frmMain
         If frmTestingEv.Ok Then
             Dim evTemp As clEvent = frmTestingEv.GetEvent()
 
-            ' Blinking starts only when the returned event is Testing. Tag 0 makes the first tick
+            ' Blinking starts only when the returned event is StartTesting. Tag 0 makes the first tick
             ' turn the button cyan.
-            If evTemp.EventType = EventTypeEnum.Testing Then ' Turn on the flashing
+            If evTemp.EventType = EventTypeEnum.StartTesting Then ' Turn on the flashing
                 tmrBlinkTesting.Tag = 0
                 tmrBlinkTesting.Start()
             End If
@@ -443,14 +443,14 @@ Partial Public Class frmMain
         If frmRaceEv.Ok Then
             Dim evrae As clEvent = frmRaceEv.GetEvent()
 
-            If evrae.EventType = EventTypeEnum.StartRace Then
+            If evrae.EventType = EventTypeEnum.RaceStartGun Then
                 ' We need to see if we have an Event of this race that is prior.
                 ' If so, we need to delete
                 Dim evEnd As clEvent = Nothing
-                ' This keeps the StartRace event with the same number that is closest in time to
+                ' This keeps the RaceStartGun event with the same number that is closest in time to
                 ' the new one. On a tie, the one found first is kept.
                 For N As Integer = 0 To UBound(AppState.Data.Events.Ev, 1)
-                    If AppState.Data.Events.Ev(N).EventType <> EventTypeEnum.StartRace Then Continue For
+                    If AppState.Data.Events.Ev(N).EventType <> EventTypeEnum.RaceStartGun Then Continue For
 
                     If AppState.Data.Events.Ev(N).RaceOrMarkNum <> evrae.RaceOrMarkNum Then Continue For
                     ' It's the same number
@@ -481,14 +481,14 @@ Partial Public Class frmMain
 
             RecordEvent(Me, evrae)
 
-            If evrae.EventType = EventTypeEnum.StartRace Then
+            If evrae.EventType = EventTypeEnum.RaceStartGun Then
                 ' Need to show the Race Time if within the next 10 minutes
                 If Math.Abs(DateDiff(DateInterval.Minute, evrae.DateTime, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) < 10 Then
                     _isRunning = True
                     lblRaceTime.Visible = True
                     gdtRaceStartTime = evrae.DateTime
                 End If
-            ElseIf evrae.EventType = EventTypeEnum.StopRace Then
+            ElseIf evrae.EventType = EventTypeEnum.RaceFinish Then
                 ' Stopping only halts counting. The label stays visible and the start time is kept
                 ' until the countdown is cleared.
                 _isRunning = False

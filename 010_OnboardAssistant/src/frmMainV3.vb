@@ -110,7 +110,7 @@ Partial Public Class frmMain
 
         'added on 29 Nov 2017
         'if sails are set up or a launch happens, update activity timing variables
-        If o.EventType = EventTypeEnum.SailsUp Or o.EventType = EventTypeEnum.Launch Then
+        If o.EventType = EventTypeEnum.SailsUp Or o.EventType = EventTypeEnum.ManualEntry Then
             ' Only events strictly later than Now are recorded. An edit that moves the event to
             ' the present or the past adds nothing.
             If Date.Compare(o.DateTime, Now) > 0 Then _futureEventTimes.Add(o.DateTime)
@@ -334,7 +334,7 @@ Partial Public Class frmMain
 
         Dim newEvent As clEvent = Nothing
         Select Case e.EventType
-            Case EventTypeEnum.DaySetup, EventTypeEnum.DayConcluded
+            Case EventTypeEnum.DayStart, EventTypeEnum.DayStop
                 frmDayStartStopEv.InitializeFormForUpdate(e)
                 ' ShowDialog throws if the form is already visible, so it is hidden first. Each
                 ' case below does the same.
@@ -349,7 +349,7 @@ Partial Public Class frmMain
                 End If
 
 
-            Case EventTypeEnum.Balance, EventTypeEnum.Ballast
+            Case EventTypeEnum.GoodBalance, EventTypeEnum.BadBalance
                 frmBalanceEv.InitializeFormForUpdate(e)
                 frmBalanceEv.Visible = False
                 Dim result As DialogResult = frmBalanceEv.ShowDialog(Me)
@@ -360,8 +360,8 @@ Partial Public Class frmMain
                 End If
 
 
-            Case EventTypeEnum.Misc
-                ' A Misc event whose attribute is exactly "Calib" opens the calibration dialog
+            Case EventTypeEnum.MiscEvent
+                ' A MiscEvent whose attribute is exactly "Calib" opens the calibration dialog
                 ' instead of the comments dialog.
                 If e.Attribute = "Calib" Then
                     frmCalibEv.InitializeFormForUpdate(e)
@@ -436,7 +436,7 @@ Partial Public Class frmMain
                     End If
                 End If
 
-            Case EventTypeEnum.Launch
+            Case EventTypeEnum.ManualEntry
                 frmManEntryEv.InitializeFormForUpdate(e)
                 frmManEntryEv.Visible = False
                 Dim result As DialogResult = frmManEntryEv.ShowDialog(Me)
@@ -447,7 +447,7 @@ Partial Public Class frmMain
                     newEvent = frmManEntryEv.GetEvent
                 End If
 
-            Case EventTypeEnum.Photo
+            Case EventTypeEnum.PhotoEvent
                 frmPhotoEv.InitializeFormForUpdate(e)
                 frmPhotoEv.Visible = False
                 Dim result As DialogResult = frmPhotoEv.ShowDialog(Me)
@@ -460,7 +460,7 @@ Partial Public Class frmMain
 
                 End If
 
-            Case EventTypeEnum.Racing, EventTypeEnum.RaceStart, EventTypeEnum.RaceFinish
+            Case EventTypeEnum.RaceStartGun, EventTypeEnum.RaceMark, EventTypeEnum.RaceFinish
                 frmRaceEv.InitializeFormForUpdate(e, AppState.Data.Events)
                 frmRaceEv.Visible = False
                 Dim result As DialogResult = frmRaceEv.ShowDialog(Me)
@@ -470,7 +470,7 @@ Partial Public Class frmMain
                     newEvent = frmRaceEv.GetEvent
                 End If
 
-            Case EventTypeEnum.TestingStart, EventTypeEnum.TestingStop
+            Case EventTypeEnum.StartTesting, EventTypeEnum.StopTesting
                 frmTestingEv.InitializeFormForUpdate(e)
                 frmTestingEv.Visible = False
                 Dim result As DialogResult = frmTestingEv.ShowDialog(Me)

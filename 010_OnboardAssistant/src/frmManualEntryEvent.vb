@@ -315,13 +315,13 @@ Public Class frmManualEntryEvent
         End Set
     End Property
     ''' <summary>
-    ''' Always returns a new UserEntered event built from the current form contents.
+    ''' Always returns a new ManualEntry event built from the current form contents.
     ''' </summary>
     Public Function GetEvent() As clEvent
         Dim event_loc = New clEvent(AppState.PendingMessages)
 
         event_loc.DateTime = dtpDateTime.Value
-        event_loc.EventType = EventTypeEnum.UserEntered
+        event_loc.EventType = EventTypeEnum.ManualEntry
         event_loc.ManualEntryVars = Me.ManualEntryValues
         event_loc.Comments = Me.txtComments.Text
 

@@ -106,7 +106,7 @@ Public Class frmPhotoEvent
         ' An empty name keeps the generic attribute.
         Dim sails_up As clSailsUp = AppState.Data.Events.GetSailsUpAtTime(ec.DateTime)
 
-        ec.EventType = EventTypeEnum.EVENT_OTHER_EVENT
+        ec.EventType = EventTypeEnum.PhotoEvent
 
         If rdbHeadsail.Checked Then
             ec.Attribute = IIf(sails_up.Headsail = "", EventHelper.EventAttribute.EventHeadsail, sails_up.Headsail)

@@ -49,11 +49,11 @@ Public Class frmRaceEvent
                 cboRaceNum.SelectedIndex = cboRaceNum.Items.IndexOf("1")
             Else
                 Select Case Ev.EventType
-                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.StartGun
+                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceStartGun
                         rdbRaceMark.Checked = True
                         Try : cboMarkNum.SelectedIndex = cboMarkNum.Items.IndexOf((1).ToString) : Catch ex As Exception : End Try
                         chkDogLeg.Enabled = True
-                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.Mark
+                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark
                         If Ev.RaceOrMarkNum <> 3 Then
                             rdbRaceMark.Checked = True
                             lblRaceOrMark.Text = "Mark Number"
@@ -83,7 +83,7 @@ Public Class frmRaceEvent
                             End If
 
                         End If
-                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.Finish
+                    Case CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceFinish
                         rdbRaceStartGun.Checked = True
                         ' After a finish, the next race's start gun is suggested, e.g. Attribute
                         ' "2" gives race 3. A non-numeric Attribute such as "N/A" makes CInt
@@ -127,7 +127,7 @@ Public Class frmRaceEvent
         chkDogLeg.Checked = False
         chkDogLeg.Enabled = False
         Try
-            If oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.StartGun Or oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Finish Then
+            If oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceStartGun Or oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceFinish Then
                 ' A number not in the list gives index -1, which clears the selection rather than
                 ' throwing.
                 Try : cboRaceNum.SelectedIndex = cboRaceNum.Items.IndexOf((oldEv.RaceOrMarkNum).ToString) : Catch ex As Exception : End Try
@@ -139,15 +139,15 @@ Public Class frmRaceEvent
 
         End Try
         lblRaceOrMark.Text = "Race Number"
-        If oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.StartGun Then
+        If oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceStartGun Then
             rdbRaceStartGun.Checked = True
-        ElseIf oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Mark Then
+        ElseIf oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark Then
             rdbRaceMark.Checked = True
             chkDogLeg.Enabled = True
             lblRaceOrMark.Text = "Mark Number"
             chkDogLeg.Checked = oldEv.IsDogLeg
 
-        ElseIf oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Finish Then
+        ElseIf oldEv.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceFinish Then
             rdbRaceFinish.Checked = True
         End If
         NextRaceOrMarkNum = GetNextRaceOrMarkNum(oldEv.DateTime, evs)
@@ -193,9 +193,9 @@ Public Class frmRaceEvent
                 For i = 0 To UBound(evs.Ev)
                     If evs.Ev(i).DateTime > d Then
                         Exit For
-                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.StartGun Then
+                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceStartGun Then
                         RacesFinished = evs.Ev(i).RaceOrMarkNum
-                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Finish Then
+                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceFinish Then
                         RacesFinished = RacesFinished + 1
                     End If
                 Next
@@ -220,7 +220,7 @@ Public Class frmRaceEvent
                 For i = 0 To UBound(evs.Ev)
                     If evs.Ev(i).DateTime > d Then
                         Exit For
-                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Mark Then
+                    ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark Then
                         LastRaceOrMarkNum = evs.Ev(i).RaceOrMarkNum + 1
                     Else
                         LastRaceOrMarkNum = 1
@@ -243,7 +243,7 @@ Public Class frmRaceEvent
                 ' Checks every mark event whatever its time, so a dog leg logged after the current
                 ' time still counts.
                 For i = 0 To UBound(evs.Ev)
-                    If evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Mark And evs.Ev(i).RaceOrMarkNum = MarkNum And evs.Ev(i).IsDogLeg Then
+                    If evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark And evs.Ev(i).RaceOrMarkNum = MarkNum And evs.Ev(i).IsDogLeg Then
                         Return True
                     End If
 
@@ -257,16 +257,16 @@ Public Class frmRaceEvent
     Public Function GetEvent() As CommonFilesPerf.PerformanceObjects.clEvent
         Dim oEvent As New CommonFilesPerf.PerformanceObjects.clEvent
         If rdbRaceStartGun.Checked Then
-            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.StartGun
+            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceStartGun
             ' May be "N/A", the first list item.
             oEvent.Attribute = cboRaceNum.Text
         ElseIf rdbRaceMark.Checked Then
-            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Mark
+            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark
             ' A dog-leg rounding stores the mark number with a trailing "D", e.g. mark 2 gives
             ' "2D".
             oEvent.Attribute = cboMarkNum.Text & IIf(chkDogLeg.Checked, "D", "")
         Else
-            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.Finish
+            oEvent.EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceFinish
             oEvent.Attribute = cboRaceNum.Text
         End If
         oEvent.Comments = txtComments.Text

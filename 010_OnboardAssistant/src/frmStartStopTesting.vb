@@ -46,9 +46,9 @@ Public Class frmStartStopTesting
         Dim newEvent As New clEvent
         newEvent.DateTime = dtpDateTime.Value
         If rdbStartTesting.Checked Then
-            newEvent.EventType = EventTypeEnum.StartTestingClick
+            newEvent.EventType = EventTypeEnum.StartTesting
         Else
-            newEvent.EventType = EventTypeEnum.StopTestingClick
+            newEvent.EventType = EventTypeEnum.StopTesting
         End If
         newEvent.Comments = txtComments.Text
         Return newEvent

@@ -1276,7 +1276,7 @@ Public Class frmUDPtoBravo
                                 mSailsUp = sUp.Copy
                                 Dim evV As New clEvent
                                 evV.DateTime = Now
-                                evV.EventType = EventTypeEnum.SlupChange
+                                evV.EventType = EventTypeEnum.SailsUp
                                 evV.SailsUp = mSailsUp
                                 evV.Comments = "Change sails from the OBA variables."
                                 mdtSailChangeTime = Nothing

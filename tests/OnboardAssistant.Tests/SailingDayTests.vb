@@ -37,7 +37,7 @@ Public Class SailingDayTests
             Dim up As clEvent = NewEvent(EventTypeEnum.SailsUp, t0, "first hoist")
             up.SailsUp = sails
             Record(day.Main, up)
-            Record(day.Main, NewEvent(EventTypeEnum.EventComment, t0.AddMinutes(5), "wind shift left"))
+            Record(day.Main, NewEvent(EventTypeEnum.MiscEvent, t0.AddMinutes(5), "wind shift left"))
             Dim tech As clEvent = NewEvent(EventTypeEnum.TechnicalProblem, t0.AddMinutes(10), "log reads low")
             tech.Attribute = "Instruments"
             Record(day.Main, tech)
