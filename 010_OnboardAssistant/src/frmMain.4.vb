@@ -231,8 +231,7 @@ Partial Public Class frmMain
     ''' returns True.
     ''' </summary>
     Private Function EditBoatDaySettings() As Boolean
-        ' dlgBoatDaySettings (003, issue 11) is not in the build yet: it is made by name and called late-bound.
-        Dim dlgSettings As Object
+        Dim dlgSettings As dlgBoatDaySettings
         Dim bSaved As Boolean
         Dim fqn As String
         Dim dbtn As Dictionary(Of String, String())
@@ -240,7 +239,7 @@ Partial Public Class frmMain
         Dim ent As String
 
         AppState.ErrorHandler.Message(StringTable.fv(36517), MessageType.Log)
-        dlgSettings = Activator.CreateInstance(Type.GetType("CommonFilesPerf.dlgBoatDaySettings, CommonFilesPerf", True))
+        dlgSettings = New dlgBoatDaySettings
         fqn = ""
         ' The daily comments are brought up to date before the dialog opens, so it shows the
         ' current boat, date and sails used.
@@ -464,7 +463,7 @@ Partial Public Class frmMain
             ' A manual-entry event is carried over only if values were in effect at day start.
             If Not IsNothing(d2) Then
                 newEvent = New clEvent 'create Manual entry event from values entered in Day Start event note
-                newEvent.EventType = EventTypeEnum.ManualEntryValues
+                newEvent.EventType = EventTypeEnum.ManualEntry
                 newEvent.ManualEntryVars = d2
                 newEvent.DateTime = dayStartTime.ToString(StringTable.fv(37635))
                 newEvent.Comments = StringTable.fv(37492)
