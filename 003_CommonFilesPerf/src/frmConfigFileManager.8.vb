@@ -636,7 +636,7 @@ Partial Public Class frmConfigFileManager
                         UnitsList.Add("")
                         ' Add from current config file
 
-                        For Each pv In cfgFile.dcPerfVars.Values
+                        For Each pv As clPerfVariable In cfgFile.dcPerfVars.Values
 
                             If Not UnitsList.Contains(pv.Units) Then
 
@@ -673,7 +673,7 @@ Partial Public Class frmConfigFileManager
             If Not IsNothing(cfgFile.dcPerfVars) Then
                 If cfgFile.dcPerfVars.Count > 0 Then
 
-                    For Each pv In cfgFile.dcPerfVars.Values
+                    For Each pv As clPerfVariable In cfgFile.dcPerfVars.Values
 
                         ' discard variables already in form objects
                         If Not ((pv.Name <> KNOWN_PERF_VARS_KV_RUDDER) And NamesList.Contains(pv.Name)) Then
@@ -730,7 +730,7 @@ Partial Public Class frmConfigFileManager
             If Not IsNothing(cfgFile.dcPerfVars) Then
                 If cfgFile.dcPerfVars.Count > 0 Then
 
-                    For Each pv In cfgFile.dcPerfVars.Values
+                    For Each pv As clPerfVariable In cfgFile.dcPerfVars.Values
 
                         ' Only manual-entry variables that are not already shown in the fixed
                         ' grids are added. A duplicate is skipped and its message is not reported.

@@ -31,6 +31,8 @@ Partial Public Class frmConfigFileManager
         Dim sPath As String = If(configDir = "", configFile, IO.Path.Combine(configDir, configFile))
         txtConfigFileDir.Text = IO.Path.GetDirectoryName(sPath)
         txtConfigFileName.Text = IO.Path.GetFileName(sPath)
+        ResetConfigFileDataStructure_Default_Values()
+        If IO.File.Exists(sPath) Then LoadConfigFile(sPath, False, bVerboseOn)
     End Sub
 
 End Class

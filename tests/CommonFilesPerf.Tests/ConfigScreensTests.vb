@@ -81,4 +81,42 @@ Public Class ConfigScreensTests
         Assert.Equal(1, back.Count)
         Assert.False(back.ContainsKey("Other"))
     End Sub
+
+    Private Shared Function GridNames(f As Form, name As String) As List(Of String)
+        Dim names As New List(Of String)
+        For Each r As DataRow In DirectCast(DirectCast(f.Controls.Find(name, True)(0), DataGridView).DataSource, DataTable).Rows
+            names.Add(r("Name").ToString)
+        Next
+        Return names
+    End Function
+
+    ''' <summary>
+    ''' A configuration file written by the data classes is loaded into the manager's grids and
+    ''' boat-day lists when 010 opens the manager on it.
+    ''' </summary>
+    <Fact>
+    Public Sub ConfigFileManagerLoadsTheGivenFile()
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_load.xml")
+        If File.Exists(p) Then File.Delete(p)
+        Dim pvs As New clPerfVarSettings
+        pvs.dcPerfVars.Add("Depth", New clPerfVariable With {.Name = "Depth", .LabelInLog = "DPT", .Units = "m", .VariableType = PerfVarTypeEnum.Scalar})
+        pvs.dcPerfVars.Add("Heel2", New clPerfVariable With {.Name = "Heel2", .CalculationType = CalculatedPerfVarType.Formula, .CalculationFormula = "Heel*2", .VariableType = PerfVarTypeEnum.Scalar})
+        pvs.dcPerfVars.Add("Crew", New clPerfVariable With {.Name = "Crew", .CalculationType = CalculatedPerfVarType.ManualEntry, .VariableType = PerfVarTypeEnum.Scalar, .DefaultValue = "8"})
+        pvs.SavePerfVarSettingsConfigFile(p, True, True, True, True, True, True, True, True, True, True)
+        Dim err As String = ""
+        Assert.True(New clData(New clErrorHandling).SaveBoatDayConfigToConfigFile(p,
+            New Dictionary(Of String, String()) From {{"Keel", {"", "Deep", "Shallow"}}}, err), err)
+
+        Using f As New frmConfigFileManager(Nothing)
+            f.Initialize_OnboardAssistant(p, "", False, Path.GetTempPath(), New clErrorHandling)
+            f.Show()
+            Application.DoEvents()
+            Assert.Contains("Depth", GridNames(f, "dgOtherVars"))
+            Assert.Contains("Heel2", GridNames(f, "dgCalcVars"))
+            Assert.Equal({"Crew"}, GridNames(f, "dgManualEntryVars"))
+            Assert.Equal("Keel", f.Controls.Find("lblBoatDayConfigProp0", True)(0).Text)
+            Assert.Equal(3, DirectCast(f.Controls.Find("lsbBoatDayConfigProp0", True)(0), ListBox).Items.Count)
+            f.Close()
+        End Using
+    End Sub
 End Class
