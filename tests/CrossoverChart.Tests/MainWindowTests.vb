@@ -22,6 +22,11 @@ Public Class MainWindowTests
             Application.DoEvents()
             Assert.Same(w.Form.tscToolStripContainer.ContentPanel, w.Chart.Parent)
             Assert.True(w.Chart.Visible AndAlso w.Chart.Width > 400 AndAlso w.Chart.Height > 300)
+            ' The graphs sit in the docking host's document tabs, the element tree in a docked window.
+            Dim graph As Control = CType(w.ChartField("_grTrueWind"), Control)
+            Assert.True(graph.Visible)
+            Assert.IsType(Of TD.SandDock.TabbedDocument)(graph.Parent)
+            Assert.IsType(Of TD.SandDock.DockableWindow)(CType(w.ChartField("_tvElements"), Control).Parent)
             Assert.Same(w.Form.mnuMain, w.Form.Menu)
             ' Not registered: the RenraNex menu is taken out.
             Assert.False(w.Form.mnuTools.MenuItems.Contains(w.Form.mnuRenraNex))
