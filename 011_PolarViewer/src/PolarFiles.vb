@@ -47,7 +47,7 @@ Friend Module PolarFiles
             str = IO.File.ReadAllText(FilePath).Replace(vbCrLf, vbLf)
         Catch ex As Exception : err = ex.Message : Return Nothing : End Try
 
-        Dim bRead As Boolean = CBool(IIf(bVPP, pol.FromVPPText(str, bTargsInPolar, err), pol.FromORCText(str, bTargsInPolar, err)))
+        Dim bRead As Boolean = CBool(If(bVPP, pol.FromVPPText(str, bTargsInPolar, err), pol.FromORCText(str, bTargsInPolar, err)))
         If Not bRead Then Return Nothing
 
         pol.PolarType = PolarFileFormatEnum.Invalid
