@@ -20,11 +20,11 @@ Partial Public Class clDataPoints
     ''' must check the type. bAbs applies to numeric values only.
     ''' </summary>
     Public Function Values(ByVal pvName As String, ByVal bAbs As Boolean) As Object
-        If Not _dicPerfVar.ContainsKey(pvName) Then Return Nothing
-        If Not _dicPerfVarPos.ContainsKey(pvName) Then Return Nothing
+        If Not dcPerfVars.ContainsKey(pvName) Then Return Nothing
+        If Not dcVarNameToIndex.ContainsKey(pvName) Then Return Nothing
         ' With no points, Nothing is returned rather than an empty array.
         If NumDataPoints <= 0 Then Return Nothing
-        If _dicPerfVar(pvName).IsNumeric Then
+        If dcPerfVars(pvName).IsNumeric Then
             Dim dblValues(NumDataPoints - 1) As Double
             For i As Integer = 0 To NumDataPoints - 1
                 dblValues(i) = CDbl(Value(i, pvName))
@@ -51,27 +51,27 @@ Partial Public Class clDataPoints
         If Not HasPointIndex(i) Then
             Return New structPhaseStartTimeAndDurationSec With {.dtStartTime = Date.MinValue, .DurationSec = 0}
         End If
-        Return _dtPt(i).ParentPhase
+        Return arrPoints(i).PhaseStartTimeAndDuration
     End Function
 
     Public Property ParentPhaseId(ByVal i As Integer) As Integer
         Get
             If Not HasPointIndex(i) Then Return -1
-            Return _dtPt(i).ParentPhaseId
+            Return arrPoints(i).PhaseId
         End Get
         Set(value As Integer)
-            _dtPt(i).ParentPhaseId = value
+            arrPoints(i).PhaseId = value
         End Set
     End Property
 
     Public Property BoatName(ByVal i As Integer) As String
         Get
             If Not HasPointIndex(i) Then Return ""
-            Return _dtPt(i).BoatName
+            Return arrPoints(i).BoatName
         End Get
         Set(value As String)
             If HasPointIndex(i) Then
-                _dtPt(i).BoatName = value
+                arrPoints(i).BoatName = value
             End If
         End Set
     End Property
@@ -92,8 +92,8 @@ Partial Public Class clDataPoints
         Get
             ' An invalid index or an unset sail id yields a fresh empty clSailsUp, never Nothing.
             If Not HasPointIndex(i) Then Return New clSailsUp
-            If _dtPt(i).SailsUpId = -1 Then Return New clSailsUp
-            Return _dicSailsUpdc(_dtPt(i).SailsUpId)
+            If arrPoints(i).SailsUpId = -1 Then Return New clSailsUp
+            Return dcSailsUp(arrPoints(i).SailsUpId)
         End Get
         Set(su As clSailsUp)
             If HasPointIndex(i) Then
@@ -111,9 +111,9 @@ Partial Public Class clDataPoints
                     ' means no sails are set.
                     _intNumSailsup += 1
                     _dicSailsup.Add(strLabel, _intNumSailsup)
-                    _dicSailsUpdc.Add(_intNumSailsup, su)
+                    dcSailsUp.Add(_intNumSailsup, su)
                 End If
-                _dtPt(i).SailsUpId = _dicSailsup(strLabel)
+                arrPoints(i).SailsUpId = _dicSailsup(strLabel)
             End If
         End Set
     End Property
@@ -121,11 +121,11 @@ Partial Public Class clDataPoints
     Public Property PhaseNum(ByVal i As Integer) As Integer
         Get
             If Not HasPointIndex(i) Then Return -1
-            Return _dtPt(i).PhaseNum
+            Return arrPoints(i).PhaseNbr
         End Get
         Set(phNum_ As Integer)
             If HasPointIndex(i) Then
-                _dtPt(i).PhaseNum = phNum_
+                arrPoints(i).PhaseNbr = phNum_
             End If
         End Set
     End Property
@@ -133,11 +133,11 @@ Partial Public Class clDataPoints
     Public Property RaceNum(ByVal i As Integer) As Integer
         Get
             If Not HasPointIndex(i) Then Return -1
-            Return _dtPt(i).RaceNum
+            Return arrPoints(i).RaceNbr
         End Get
         Set(value As Integer)
             If HasPointIndex(i) Then
-                _dtPt(i).RaceNum = value
+                arrPoints(i).RaceNbr = value
             End If
         End Set
     End Property
@@ -145,11 +145,11 @@ Partial Public Class clDataPoints
     Public Property LegNum(ByVal i As Integer) As Integer
         Get
             If Not HasPointIndex(i) Then Return -1
-            Return _dtPt(i).LegNum
+            Return arrPoints(i).LegNum
         End Get
         Set(value As Integer)
             If HasPointIndex(i) Then
-                _dtPt(i).LegNum = value
+                arrPoints(i).LegNum = value
             End If
         End Set
     End Property
@@ -157,11 +157,11 @@ Partial Public Class clDataPoints
     Public Property IsDogLeg(ByVal i As Integer) As Boolean
         Get
             If Not HasPointIndex(i) Then Return True
-            Return _dtPt(i).IsDogLeg
+            Return arrPoints(i).IsDogLeg
         End Get
         Set(value As Boolean)
             If HasPointIndex(i) Then
-                _dtPt(i).IsDogLeg = value
+                arrPoints(i).IsDogLeg = value
             End If
         End Set
     End Property
@@ -188,11 +188,11 @@ Partial Public Class clDataPoints
     Public Property TWS_Bin(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            Return _dtPt(i).TWS_Bin
+            Return arrPoints(i).TWS_Bin
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                _dtPt(i).TWS_Bin = value
+                arrPoints(i).TWS_Bin = value
             End If
         End Set
     End Property
@@ -200,11 +200,11 @@ Partial Public Class clDataPoints
     Public Property TWA_Bin(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            Return _dtPt(i).TWA_Bin
+            Return arrPoints(i).TWA_Bin
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                _dtPt(i).TWA_Bin = value
+                arrPoints(i).TWA_Bin = value
             End If
         End Set
     End Property
@@ -212,11 +212,11 @@ Partial Public Class clDataPoints
     Public Property BSP_Bin(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            Return _dtPt(i).BSP_Bin
+            Return arrPoints(i).BSP_Bin
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                _dtPt(i).BSP_Bin = value
+                arrPoints(i).BSP_Bin = value
             End If
         End Set
     End Property
@@ -224,11 +224,11 @@ Partial Public Class clDataPoints
     Public Property Tag(ByVal i As Integer) As String
         Get
             If Not HasPointIndex(i) Then Return ""
-            Return _dtPt(i).Tag
+            Return arrPoints(i).PhaseTag
         End Get
         Set(value As String)
             If HasPointIndex(i) Then
-                _dtPt(i).Tag = value
+                arrPoints(i).PhaseTag = value
             End If
         End Set
     End Property
@@ -236,11 +236,11 @@ Partial Public Class clDataPoints
     Public Property DatapointType(ByVal i As Integer) As DatapointTypeEnum
         Get
             If Not HasPointIndex(i) Then Return DatapointTypeEnum.None
-            Return _dtPt(i).DatapointType
+            Return arrPoints(i).PhaseType
         End Get
         Set(value As DatapointTypeEnum)
             If HasPointIndex(i) Then
-                _dtPt(i).DatapointType = value
+                arrPoints(i).PhaseType = value
             End If
         End Set
     End Property
@@ -248,11 +248,11 @@ Partial Public Class clDataPoints
     Public Property SailingMode(ByVal i As Integer) As SailingModeEnum
         Get
             If Not HasPointIndex(i) Then Return SailingModeEnum.NotDefined
-            Return _dtPt(i).SailingMode
+            Return arrPoints(i).SailingMode
         End Get
         Set(value As SailingModeEnum)
             If HasPointIndex(i) Then
-                _dtPt(i).SailingMode = value
+                arrPoints(i).SailingMode = value
             End If
         End Set
     End Property
@@ -263,7 +263,7 @@ Partial Public Class clDataPoints
             ' Without a TWA variable the tack cannot be decided.
             If Not HasPerfVar(_strTWA) Then Return TackEnum.NotDefined
             ' A TWA of exactly 0 counts as starboard. Negative values, and NaN, give port.
-            If _dtPt(i)(_dicPerfVarPos(_strTWA)) >= 0 Then Return TackEnum.Stbd
+            If arrPoints(i)(dcVarNameToIndex(_strTWA)) >= 0 Then Return TackEnum.Stbd
             Return TackEnum.Port
         End Get
     End Property
@@ -273,7 +273,7 @@ Partial Public Class clDataPoints
             If Not HasPointIndex(i) Then Return Double.NaN
             ' The true wind and speed getters return NaN when the variable is not defined for this
             ' log, as well as for a bad index.
-            If Not _dicPerfVar.ContainsKey(_strTWS) Then Return Double.NaN
+            If Not dcPerfVars.ContainsKey(_strTWS) Then Return Double.NaN
             Return CDbl(Value(i, _strTWS))
         End Get
     End Property
@@ -281,7 +281,7 @@ Partial Public Class clDataPoints
     Public ReadOnly Property TWA(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            If Not _dicPerfVar.ContainsKey(_strTWA) Then Return Double.NaN
+            If Not dcPerfVars.ContainsKey(_strTWA) Then Return Double.NaN
             Return CDbl(Value(i, _strTWA))
         End Get
     End Property
@@ -289,7 +289,7 @@ Partial Public Class clDataPoints
     Public ReadOnly Property TWD(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            If Not _dicPerfVar.ContainsKey(_strTWD) Then Return Double.NaN
+            If Not dcPerfVars.ContainsKey(_strTWD) Then Return Double.NaN
             Return CDbl(Value(i, _strTWD))
         End Get
     End Property
@@ -297,7 +297,7 @@ Partial Public Class clDataPoints
     Public ReadOnly Property BSP(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            If Not _dicPerfVar.ContainsKey(_strBSP) Then Return Double.NaN
+            If Not dcPerfVars.ContainsKey(_strBSP) Then Return Double.NaN
             Return CDbl(Value(i, _strBSP))
         End Get
     End Property
@@ -305,7 +305,7 @@ Partial Public Class clDataPoints
     Public ReadOnly Property VMG(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            If Not _dicPerfVar.ContainsKey(_strVMG) Then Return Double.NaN
+            If Not dcPerfVars.ContainsKey(_strVMG) Then Return Double.NaN
             Return CDbl(Value(i, _strVMG))
         End Get
     End Property
@@ -313,11 +313,11 @@ Partial Public Class clDataPoints
     Public Property Rotation(ByVal i As Integer) As Double
         Get
             If Not HasPointIndex(i) Then Return Double.NaN
-            Return _dtPt(i).Rotation
+            Return arrPoints(i).Rotation
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                _dtPt(i).Rotation = value
+                arrPoints(i).Rotation = value
             End If
         End Set
     End Property
@@ -446,7 +446,7 @@ Partial Public Class clDataPoints
         ' fill performance scalar values for a given point
         Try
             err = ""
-            If Not HasDataPoints Or iPt < 0 OrElse iPt >= NumDataPoints OrElse IsNothing(_dtPt(iPt)) Then
+            If Not HasDataPoints Or iPt < 0 OrElse iPt >= NumDataPoints OrElse IsNothing(arrPoints(iPt)) Then
                 err = "Point index is invalid " & iPt & "."
                 Return False
             End If
@@ -485,7 +485,7 @@ Partial Public Class clDataPoints
                     ' Non-numeric text in a numeric column is skipped silently and not reported in
                     ' err.
                     If Not CommonFilesUtil.modUtilities.IsNumeric(strV) Then Continue For
-                    _dtPt(iPt)(_dicPerfVarPos(pv.Name)) = CDbl(strV)
+                    arrPoints(iPt)(dcVarNameToIndex(pv.Name)) = CDbl(strV)
                 End If
             Next
             Return True
@@ -502,7 +502,7 @@ Partial Public Class clDataPoints
             ' An empty or missing set of text variables succeeds without checking the point index.
             If IsNothing(dcTextVars) OrElse dcTextVars.Count = 0 Then Return True
 
-            If Not HasDataPoints OrElse iPt < 0 OrElse iPt >= NumDataPoints OrElse IsNothing(_dtPt(iPt)) Then
+            If Not HasDataPoints OrElse iPt < 0 OrElse iPt >= NumDataPoints OrElse IsNothing(arrPoints(iPt)) Then
                 err = "Point index is invalid " & iPt & "."
                 Return False
             End If
@@ -516,14 +516,14 @@ Partial Public Class clDataPoints
                 ' Deduplication happens after formatting, so raw values that format to the same
                 ' text share one id.
                 strV = CheckAndFormatLogTextValue(strV, True, 20)
-                If Not _dicTextStr.ContainsKey(strV) Then
+                If Not dcTextValueToIndex.ContainsKey(strV) Then
                     ' Text values are interned as integer ids starting at 1 and stored in the same
                     ' numeric slot as scalar values. _dicTextValues maps an id back to its text.
-                    _intNumTextValues += 1
-                    _dicTextStr.Add(strV, _intNumTextValues)
-                    _dicTextValues.Add(_intNumTextValues, strV)
+                    maxTextIndex += 1
+                    dcTextValueToIndex.Add(strV, maxTextIndex)
+                    dcTextIndexToValue.Add(maxTextIndex, strV)
                 End If
-                _dtPt(iPt)(_dicPerfVarPos(pv.Name)) = _dicTextStr(strV)
+                arrPoints(iPt)(dcVarNameToIndex(pv.Name)) = dcTextValueToIndex(strV)
             Next
             Return True
         Catch ex As Exception
@@ -554,22 +554,22 @@ Partial Public Class clDataPoints
     ''' -1 when no point lies on the requested side.
     ''' </summary>
     Private Function GetClosestPointIndex(ByVal dtDateTime As DateTime, ByVal bAfter As Boolean) As Integer
-        If IsNothing(_dtPt) Then Return -1
+        If IsNothing(arrPoints) Then Return -1
         ' Any time at or before the first point maps to index 0 for both directions. Likewise, a
         ' time equal to the last point maps to the last index.
-        If dtDateTime <= _dtPt(0).DateTime Then Return 0
-        If dtDateTime = _dtPt(UBound(_dtPt)).DateTime Then Return UBound(_dtPt)
+        If dtDateTime <= arrPoints(0).Utc Then Return 0
+        If dtDateTime = arrPoints(UBound(arrPoints)).Utc Then Return UBound(arrPoints)
 
         If bAfter Then
-            If dtDateTime > _dtPt(UBound(_dtPt)).DateTime Then Return -1
-            If dtDateTime < _dtPt(0).DateTime Then Return 0
+            If dtDateTime > arrPoints(UBound(arrPoints)).Utc Then Return -1
+            If dtDateTime < arrPoints(0).Utc Then Return 0
         Else
-            If dtDateTime > _dtPt(UBound(_dtPt)).DateTime Then Return UBound(_dtPt)
-            If dtDateTime < _dtPt(0).DateTime Then Return -1
+            If dtDateTime > arrPoints(UBound(arrPoints)).Utc Then Return UBound(arrPoints)
+            If dtDateTime < arrPoints(0).Utc Then Return -1
         End If
 
         Dim intMinIndex As Integer = 0
-        Dim intMaxIndex As Integer = UBound(_dtPt)
+        Dim intMaxIndex As Integer = UBound(arrPoints)
 
         ' The division gives a Double that is implicitly rounded to Integer using banker's
         ' rounding, so (0+5)/2 = 2.5 becomes 2 and (0+7)/2 = 3.5 becomes 4. While the gap is at
@@ -579,8 +579,8 @@ Partial Public Class clDataPoints
         ' the end the time lies strictly between the points at intMinIndex and intMaxIndex.
         While intMaxIndex - intMinIndex > 1
             iAverage = (intMaxIndex + intMinIndex) / 2
-            If _dtPt(iAverage).DateTime = dtDateTime Then Return iAverage
-            If dtDateTime < _dtPt(iAverage).DateTime Then
+            If arrPoints(iAverage).Utc = dtDateTime Then Return iAverage
+            If dtDateTime < arrPoints(iAverage).Utc Then
                 ' go to low range
                 intMaxIndex = iAverage
             Else
@@ -592,13 +592,13 @@ Partial Public Class clDataPoints
         ' iAverage here equals one of the two bounds. For ascending times, the after-branch
         ' resolves to intMaxIndex and the before-branch to intMinIndex.
         If bAfter Then
-            If dtDateTime >= _dtPt(intMaxIndex).DateTime Or dtDateTime > _dtPt(iAverage).DateTime Then Return intMaxIndex
-            If dtDateTime = _dtPt(iAverage).DateTime Or dtDateTime > _dtPt(intMinIndex).DateTime Then Return iAverage
+            If dtDateTime >= arrPoints(intMaxIndex).Utc Or dtDateTime > arrPoints(iAverage).Utc Then Return intMaxIndex
+            If dtDateTime = arrPoints(iAverage).Utc Or dtDateTime > arrPoints(intMinIndex).Utc Then Return iAverage
 
             Return intMinIndex
         Else
-            If dtDateTime <= _dtPt(intMinIndex).DateTime Or dtDateTime < _dtPt(iAverage).DateTime Then Return intMinIndex
-            If dtDateTime = _dtPt(iAverage).DateTime Or dtDateTime < _dtPt(intMaxIndex).DateTime Then Return iAverage
+            If dtDateTime <= arrPoints(intMinIndex).Utc Or dtDateTime < arrPoints(iAverage).Utc Then Return intMinIndex
+            If dtDateTime = arrPoints(iAverage).Utc Or dtDateTime < arrPoints(intMaxIndex).Utc Then Return iAverage
 
             Return intMaxIndex
         End If

@@ -193,7 +193,7 @@ Partial Public Class clDataPoints
             'Return nothing if the variable does not exist
             If Not HasPerfVar(varName) Then Return Nothing
             ' Text variables return Nothing instead of an array of converted values.
-            If Not bvq(varName).IsNumeric Then Return Nothing
+            If Not dcPerfVars(varName).IsNumeric Then Return Nothing
 
             'Save the array
             For I = 0 To NumDataPoints - 1
@@ -236,7 +236,7 @@ Partial Public Class clDataPoints
             If Not HasPerfVar(varName) Then Return Nothing
             ' This path returns Nothing, although an empty data set returns an empty list. Callers
             ' can receive either.
-            If Not bvq(varName).IsNumeric Then Return Nothing
+            If Not dcPerfVars(varName).IsNumeric Then Return Nothing
 
             'Save the array
             For I = 0 To NumDataPoints - 1
@@ -340,7 +340,7 @@ Partial Public Class clDataPoints
         'Save all values in the array
         For I = i0 To i1
             ' Reads the stored time directly rather than through the DateTime property.
-            dtAry(I - i0) = bvu(I).dws
+            dtAry(I - i0) = arrPoints(I).Utc
         Next
 
         'Return the array
@@ -364,7 +364,7 @@ Partial Public Class clDataPoints
 
 
         'Verify the variable name exists
-        If Not bvq.ContainsKey(pvName) Then Return Nothing
+        If Not dcPerfVars.ContainsKey(pvName) Then Return Nothing
 
         'Return nothing if the start is after the stop
         If dtStartDateTime > dtStopDateTime Then Return Nothing
@@ -414,7 +414,7 @@ Partial Public Class clDataPoints
         If i0 = -1 Or i1 = -1 Or i1 < i0 Then Return Nothing
 
         'Check if it is a numeric variable
-        If Not bvq(pvName).IsNumeric Then Return Nothing
+        If Not dcPerfVars(pvName).IsNumeric Then Return Nothing
 
         'Dimension the output array
         ReDim valueAry(CInt(i1) - CInt(i0))
@@ -453,16 +453,16 @@ Partial Public Class clDataPoints
         bValid = False
 
         'Verify the variable exists
-        If Not bvq.ContainsKey(pvName) Then Return 0
+        If Not dcPerfVars.ContainsKey(pvName) Then Return 0
 
         'Verify the variable is numeric
-        If Not bvq(pvName).IsNumeric Then Return 0
+        If Not dcPerfVars(pvName).IsNumeric Then Return 0
 
         'Make sure the start value is before the end value
         If i0 > i1 Then Return 0
 
         'Create average class
-        avg = New clAverage(bvq(pvName).VariableType)
+        avg = New clAverage(dcPerfVars(pvName).VariableType)
         ' Sized for every point in the range, then trimmed to the valid count. For example, i0 =
         ' 10 and i1 = 14 give 5 slots, and two NaN values trim this to 3.
         ReDim aryDbl(i1 - i0)
@@ -523,13 +523,13 @@ Partial Public Class clDataPoints
             'The sails up have not been entered
 
             'Clear the sails up values
-            For I As Integer = 0 To UBound(bvu)
+            For I As Integer = 0 To UBound(arrPoints)
 
                 'Continue if the date is outside the bounds
-                If bvu(I).dws < dtFrom Then Continue For
+                If arrPoints(I).Utc < dtFrom Then Continue For
 
                 'Make sure that the date is before the end time
-                If bvu(I).dws <= dtTo Then
+                If arrPoints(I).Utc <= dtTo Then
 
                     'Clear the sails up
                     Me.SailsUp(I) = New clSailsUp
@@ -537,7 +537,7 @@ Partial Public Class clDataPoints
                 End If
 
                 'Exit the loop if the date exceeds the bounds
-                If bvu(I).dws > dtTo Then Exit For
+                If arrPoints(I).Utc > dtTo Then Exit For
 
             Next
 
@@ -559,13 +559,13 @@ Partial Public Class clDataPoints
         If IsNothing(ary) Then
 
             ' Same clearing as above, used when the events collection returns no sails-up array.
-            For I As Integer = 0 To UBound(bvu)
+            For I As Integer = 0 To UBound(arrPoints)
 
                 'Continue if the date is outside the bounds
-                If bvu(I).dws < dtFrom Then Continue For
+                If arrPoints(I).Utc < dtFrom Then Continue For
 
                 'Make sure that the date is before the end time
-                If bvu(I).dws <= dtTo Then
+                If arrPoints(I).Utc <= dtTo Then
 
                     'Clear the sails up
                     Me.SailsUp(I) = New clSailsUp
@@ -573,7 +573,7 @@ Partial Public Class clDataPoints
                 End If
 
                 'Exit the loop if the date exceeds the bounds
-                If bvu(I).dws > dtTo Then Exit For
+                If arrPoints(I).Utc > dtTo Then Exit For
 
             Next
 
@@ -583,7 +583,7 @@ Partial Public Class clDataPoints
         End If
 
         'Add an event at the start time to update the values.
-        If ary(0).DateTime > bvu(0).dws Then
+        If ary(0).DateTime > arrPoints(0).Utc Then
 
             'Increase the array size by one
             ReDim Preserve ary(ary.Length)
@@ -597,12 +597,12 @@ Partial Public Class clDataPoints
             ary(0) = New clEvent
             ary(0).EventType = EventTypeEnum.SailsUp
             ary(0).SailsUp = New clSailsUp
-            ary(0).DateTime = bvu(0).dws
+            ary(0).DateTime = arrPoints(0).Utc
 
         End If
 
         'Add an event at the end time to update the values.
-        If ary(UBound(ary)).DateTime < bvu(UBound(bvu)).dws Then
+        If ary(UBound(ary)).DateTime < arrPoints(UBound(arrPoints)).Utc Then
 
             'Increase the array size by one
             ReDim Preserve ary(ary.Length)
@@ -613,7 +613,7 @@ Partial Public Class clDataPoints
             ' is earlier.
             ary(UBound(ary)).EventType = EventTypeEnum.SailsUp
             ary(UBound(ary)).SailsUp = New clSailsUp
-            ary(UBound(ary)).DateTime = bvu(UBound(bvu)).dws
+            ary(UBound(ary)).DateTime = arrPoints(UBound(arrPoints)).Utc
 
         End If
 
@@ -649,7 +649,7 @@ Partial Public Class clDataPoints
         For I As Integer = iCurrPtIdx To iNextPtIdx
 
             'Update the perf vars
-            If bvu(I).dws >= dtNextEvent Then
+            If arrPoints(I).Utc >= dtNextEvent Then
 
                 'Save the current perf var values, which have come from the next events
                 currSailsUp = ary(iNextEventIdx).SailsUp.Copy
@@ -695,7 +695,7 @@ Partial Public Class clDataPoints
         Dim frmObjVal As Object
 
         'Set all variables to their default values.
-        For I As Integer = 0 To UBound(bvu)
+        For I As Integer = 0 To UBound(arrPoints)
 
             'Loop over every manual entry var
             For Each pv In dcManualEntryVars.Values
@@ -720,7 +720,7 @@ Partial Public Class clDataPoints
             Next pv
 
             'Update the progress bar
-            If I Mod 100 = 0 Then bvw.SetProgressBarValue(I + 1, bvu.Length)
+            If I Mod 100 = 0 Then eh.SetProgressBarValue(I + 1, arrPoints.Length)
 
         Next
 
@@ -781,15 +781,15 @@ Partial Public Class clDataPoints
         If IsNothing(eventEmpty.Ev) OrElse eventEmpty.Ev.Length = 0 Then
 
             'Initialize to the total number of data points
-            ct = UBound(bvu)
+            ct = UBound(arrPoints)
 
             'Save the NaN to all events
             For I = 0 To ct
 
                 'Continue if the datetime is outside the range
-                If bvu(I).dws < dtFrom Then Continue For
+                If arrPoints(I).Utc < dtFrom Then Continue For
                 ' Continue rather than Exit, so this loop does not depend on point order.
-                If bvu(I).dws > dtTo Then Continue For
+                If arrPoints(I).Utc > dtTo Then Continue For
 
                 'Loop over every manual entry var
                 For Each pv In dcManualEntryVars.Values
@@ -833,17 +833,17 @@ Partial Public Class clDataPoints
         dfltManEntVals.Reset(dcManualEntryVars)
 
         'Initialize to the total number of data points
-        ct = UBound(bvu)
+        ct = UBound(arrPoints)
 
         'Save all events that occur since each point was measured
         For I = 0 To ct
 
             'Continue if the datetime is outside the range
-            If bvu(I).dws < dtFrom Then Continue For
-            If bvu(I).dws > dtTo Then Continue For
+            If arrPoints(I).Utc < dtFrom Then Continue For
+            If arrPoints(I).Utc > dtTo Then Continue For
 
             'Get the manual entry values at this time, or the default values if there are none
-            ptManEntVals = eventEmpty.GetManualEntryValuesAtDateTime(bvu(I).dws)
+            ptManEntVals = eventEmpty.GetManualEntryValuesAtDateTime(arrPoints(I).Utc)
             ' Falls back to the defaults when no manual entry applies at this point's time.
             If IsNothing(ptManEntVals) Then ptManEntVals = dfltManEntVals
 
@@ -895,27 +895,27 @@ Partial Public Class clDataPoints
     Public Sub MarkDatapointType(ByVal TJ() As clTackJibe, ByVal MR() As clMarkRounding, ByVal dtFrom As DateTime, ByVal dtTo As DateTime)
 
         'Returns with no markings if no data points or no TJ or MR events are saved.
-        If IsNothing(bvu) OrElse bvu.Length = 0 Then Exit Sub
+        If IsNothing(arrPoints) OrElse arrPoints.Length = 0 Then Exit Sub
 
         'Declarations
         Dim I, I0, I1 As Integer
         Dim dt, dt0, dt1 As DateTime
 
         'Initialize all datapoints to no tack/jibe
-        For I = 0 To UBound(bvu)
+        For I = 0 To UBound(arrPoints)
 
             'Make sure the date/time is within the bounds
             If dtFrom <> Nothing Then
                 ' Points before dtFrom keep their current type.
-                If bvu(I).dws < dtFrom Then Continue For
+                If arrPoints(I).Utc < dtFrom Then Continue For
             End If
             If dtTo <> Nothing Then
                 ' Stops at the first point past dtTo, relying on time order.
-                If bvu(I).dws > dtTo Then Exit For
+                If arrPoints(I).Utc > dtTo Then Exit For
             End If
 
             'Initialize the datapoint type
-            bvu(I).dxb = DatapointTypeEnum.None
+            arrPoints(I).PhaseType = DatapointTypeEnum.None
 
         Next
 
@@ -930,7 +930,7 @@ Partial Public Class clDataPoints
             For I = 0 To UBound(TJ)
 
                 'Update the progress bar
-                bvw.SetProgressBarValue(I + 1, TJ.Length)
+                eh.SetProgressBarValue(I + 1, TJ.Length)
 
                 'Get the main mark time
                 dt = TJ(I).DateTime
@@ -962,7 +962,7 @@ Partial Public Class clDataPoints
                 For jj As Integer = I0 To I1
 
                     'Set the value if the point is a tacking point.
-                    bvu(jj).dxb = CType(IIf(TJ(I).IsTack, DatapointTypeEnum.Tacking, DatapointTypeEnum.Jibing), DatapointTypeEnum)
+                    arrPoints(jj).PhaseType = CType(IIf(TJ(I).IsTack, DatapointTypeEnum.Tacking, DatapointTypeEnum.Jibing), DatapointTypeEnum)
 
                 Next
 
@@ -975,7 +975,7 @@ Partial Public Class clDataPoints
                 ' This exact-time pass runs after the window pass, so the point at the event's own
                 ' time becomes Tack or Jibe instead of Tacking or Jibing. It does not check dtFrom
                 ' or dtTo.
-                bvu(I0).dxb = CType(IIf(TJ(I).IsTack, DatapointTypeEnum.Tack, DatapointTypeEnum.Jibe), DatapointTypeEnum)
+                arrPoints(I0).PhaseType = CType(IIf(TJ(I).IsTack, DatapointTypeEnum.Tack, DatapointTypeEnum.Jibe), DatapointTypeEnum)
             Next
 
         End If
@@ -990,7 +990,7 @@ Partial Public Class clDataPoints
                 For I = 0 To UBound(MR)
 
                     'Update the progress bar
-                    bvw.SetProgressBarValue(I + 1, MR.Length)
+                    eh.SetProgressBarValue(I + 1, MR.Length)
 
                     'Get the main mark time
                     dt = MR(I).DateTime
@@ -1020,10 +1020,10 @@ Partial Public Class clDataPoints
                         'Save that this point is a rounding
 
                         'Only apply this marking if the datapoint is free
-                        If bvu(jj).dxb = DatapointTypeEnum.None Then
+                        If arrPoints(jj).PhaseType = DatapointTypeEnum.None Then
                             ' Windows only fill points still marked None, so tack and gybe
                             ' markings take precedence over rounding windows.
-                            bvu(jj).dxb = DatapointTypeEnum.RoundingMark
+                            arrPoints(jj).PhaseType = DatapointTypeEnum.RoundingMark
                         End If
 
                     Next
@@ -1036,7 +1036,7 @@ Partial Public Class clDataPoints
                     If I0 = -1 Then Continue For
                     ' The exact rounding time overwrites any marking, including a Tack or Jibe on
                     ' the same point. Like the tack pass, it ignores dtFrom and dtTo.
-                    bvu(I0).dxb = CType(IIf(MR(I).IsTopMark, DatapointTypeEnum.TopMark, DatapointTypeEnum.BotMark), DatapointTypeEnum)
+                    arrPoints(I0).PhaseType = CType(IIf(MR(I).IsTopMark, DatapointTypeEnum.TopMark, DatapointTypeEnum.BotMark), DatapointTypeEnum)
                 Next
 
             End If

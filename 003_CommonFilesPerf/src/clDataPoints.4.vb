@@ -56,11 +56,11 @@ Partial Public Class clDataPoints
         End If
 
         If Not bHasRaceEvents Then
-            If IsNothing(_DataPoints) Then Exit Sub
-            For i = 0 To UBound(_DataPoints)
-                _DataPoints(i).RaceNum = -1
-                _DataPoints(i).RaceLegNum = -1
-                _DataPoints(i).IsDogLeg = False
+            If IsNothing(arrPoints) Then Exit Sub
+            For i = 0 To UBound(arrPoints)
+                arrPoints(i).RaceNbr = -1
+                arrPoints(i).LegNum = -1
+                arrPoints(i).IsDogLeg = False
             Next i
             Exit Sub
         End If
@@ -91,7 +91,7 @@ Partial Public Class clDataPoints
             newEv = New At.clEvent
             newEv.EventType = At.EventTypeEnum.RaceFinish
             newEv.Attribute = ""
-            newEv.DateTime = _DataPoints(0).Utc
+            newEv.DateTime = arrPoints(0).Utc
             raceEvs.Add(newEv)
         End If
 
@@ -113,7 +113,7 @@ Partial Public Class clDataPoints
                 End If
 
                 If k = UBound(raceEvs.Ev) Then
-                    iEnd = UBound(_DataPoints)
+                    iEnd = UBound(arrPoints)
                 Else
                     ' A range ends at the point closest before the next event. The last event's
                     ' range runs to the final point.
@@ -156,9 +156,9 @@ Partial Public Class clDataPoints
                 If Not (iStart = -1 Or iEnd = -1 Or iStart > iEnd) Then
                     Try
                         For j = iStart To iEnd
-                            _DataPoints(j).RaceNum = raceNum
-                            _DataPoints(j).RaceLegNum = legNum
-                            _DataPoints(j).IsDogLeg = bDogLeg
+                            arrPoints(j).RaceNbr = raceNum
+                            arrPoints(j).LegNum = legNum
+                            arrPoints(j).IsDogLeg = bDogLeg
                         Next j
                     Catch ex As Exception
                     End Try
@@ -261,7 +261,7 @@ Partial Public Class clDataPoints
             ' Setting the name applies it to every point. With no points it does nothing.
             If NumDataPoints = 0 Then Exit Property
             For i = 0 To NumDataPoints - 1
-                _DataPoints(i).BoatName = value
+                arrPoints(i).BoatName = value
             Next i
         End Set
     End Property
@@ -309,7 +309,7 @@ Partial Public Class clDataPoints
             ReDim Preserve iStart(n)
             ReDim Preserve iEnd(n)
         End If
-        Return CloneIndexRanges(iStart, iEnd, _dcPerfVariables)
+        Return CloneIndexRanges(iStart, iEnd, dcPerfVars)
     End Function
 
     Public Function Clone(ByVal dtStart As Date, ByVal dtEnd As Date, ByVal dcPerfVars_ As Dictionary(Of String, At.clPerfVariable)) As clDataPoints
@@ -371,17 +371,17 @@ Partial Public Class clDataPoints
         Dim k As Integer
 
         If IsNothing(dcPerfVars_) Then
-            For Each key As String In _dcPerfVariables.Keys
-                dcVars.Add(key, _dcPerfVariables(key))
+            For Each key As String In dcPerfVars.Keys
+                dcVars.Add(key, dcPerfVars(key))
             Next
         Else
             ' Only names that exist in this set are kept. Unknown names are dropped silently.
             For Each key As String In dcPerfVars_.Keys
-                If _dcPerfVariables.ContainsKey(key) Then dcVars.Add(key, _dcPerfVariables(key))
+                If dcPerfVars.ContainsKey(key) Then dcVars.Add(key, dcPerfVars(key))
             Next
         End If
 
-        cl = New clDataPoints(dcVars, ErrHandler)
+        cl = New clDataPoints(dcVars, eh)
         n = -1
         cl.InitializeDatapoints(iIndex.Length)
         For k = 0 To UBound(iIndex)
@@ -389,7 +389,7 @@ Partial Public Class clDataPoints
             cl.InitializeDatapoint(n, Me.DateTime(iIndex(k)))
             ' The clone gets a copy of the point, not a shared reference. The sails and phase are
             ' then set on that copy.
-            cl._DataPoints(n) = _DataPoints(iIndex(k)).Copy()
+            cl.arrPoints(n) = arrPoints(iIndex(k)).Copy()
             cl.SailsUp(n) = SailsUp(iIndex(k)).Copy()
             cl.PhaseNum(n) = PhaseNum(iIndex(k))
             For Each key As String In dcVars.Keys
@@ -433,7 +433,7 @@ Partial Public Class clDataPoints
     ''' </summary>
     Public Sub RedimDatapoints(ByVal ubound As Integer)
         If ubound >= 0 Then
-            ReDim Preserve _DataPoints(ubound)
+            ReDim Preserve arrPoints(ubound)
             ReDim Preserve _arrStartEvent(ubound)
         End If
     End Sub
@@ -443,19 +443,19 @@ Partial Public Class clDataPoints
 #Region "Mapping Datapoints to Timestamps"
     Public Sub MapDataPointsToTimestamps()
         _dcDatapoints_DateTimeMap = New Dictionary(Of Long, Integer)
-        If IsNothing(_DataPoints) Then Exit Sub
+        If IsNothing(arrPoints) Then Exit Sub
         ' The origin is set only when it is unset. Reset does not clear it, so later rebuilds
         ' reuse the first origin.
         If _dtOrigin = Nothing Then _dtOrigin = Me.DateTime(0)
         Dim i As Integer
         Dim Dindx As Long
-        For i = 0 To UBound(_DataPoints)
+        For i = 0 To UBound(arrPoints)
             ' Also records each point's own position. This must be rerun after any reorder or
             ' removal.
-            _DataPoints(i).DataPointIndx = i
+            arrPoints(i).PointNumber = i
             ' Keys are whole seconds from _dtOrigin, so a point 90 s after the origin maps to key
             ' 90. When several points share a second, the first index wins.
-            Dindx = (DateDiff(DateInterval.Second, _dtOrigin, _DataPoints(i).Utc))
+            Dindx = (DateDiff(DateInterval.Second, _dtOrigin, arrPoints(i).Utc))
             If Not _dcDatapoints_DateTimeMap.ContainsKey(Dindx) Then _dcDatapoints_DateTimeMap.Add(Dindx, i)
         Next i
     End Sub
@@ -562,11 +562,11 @@ Partial Public Class clDataPoints
         Dim i As Integer
         ' Workers are stopped before the arrays they may be filling are cleared.
         InterruptThread()
-        If Not IsNothing(_DataPoints) Then
-            For i = 0 To UBound(_DataPoints)
-                If Not IsNothing(_DataPoints(i)) Then _DataPoints(i).Reset()
+        If Not IsNothing(arrPoints) Then
+            For i = 0 To UBound(arrPoints)
+                If Not IsNothing(arrPoints(i)) Then arrPoints(i).Reset()
             Next
-            _DataPoints = Nothing
+            arrPoints = Nothing
         End If
         _arrStartEvent = Nothing
         _dcDatapoints_DateTimeMap = New Dictionary(Of Long, Integer)
@@ -583,9 +583,9 @@ Partial Public Class clDataPoints
     Public Function IsMultiDays() As Boolean
         ' Only the day and month of the first and last points are compared. This assumes the
         ' points are in time order, and the year is not checked.
-        If IsNothing(_DataPoints) OrElse _DataPoints.Length = 0 Then Return False
-        Return _DataPoints(0).Utc.Day <> _DataPoints(UBound(_DataPoints)).Utc.Day OrElse
-               _DataPoints(0).Utc.Month <> _DataPoints(UBound(_DataPoints)).Utc.Month
+        If IsNothing(arrPoints) OrElse arrPoints.Length = 0 Then Return False
+        Return arrPoints(0).Utc.Day <> arrPoints(UBound(arrPoints)).Utc.Day OrElse
+               arrPoints(0).Utc.Month <> arrPoints(UBound(arrPoints)).Utc.Month
     End Function
 
 #End Region
@@ -602,7 +602,7 @@ Partial Public Class clDataPoints
         If HasDataPoints = False OrElse NumDataPoints = 1 Then Exit Sub
         ' Array.Sort is not stable, so points with equal timestamps may change order. The map is
         ' rebuilt because indices move.
-        Array.Sort(Of fb)(_DataPoints, Function(dp1 As fb, dp2 As fb) Date.Compare(dp1.Utc, dp2.Utc))
+        Array.Sort(Of fb)(arrPoints, Function(dp1 As fb, dp2 As fb) Date.Compare(dp1.Utc, dp2.Utc))
         MapDataPointsToTimestamps()
     End Sub
 
@@ -614,17 +614,17 @@ Partial Public Class clDataPoints
         b(0) = 1000# : b(1) = -1000
         b(2) = 1000# : b(3) = -1000
         If HasDataPoints = False Then Return Nothing
-        For i = 0 To UBound(_DataPoints)
-            If _DataPoints(i).GPS_N < b(0) Then b(0) = _DataPoints(i).GPS_N
-            If _DataPoints(i).GPS_N > b(1) Then b(1) = _DataPoints(i).GPS_N
-            If _DataPoints(i).GPS_E < b(2) Then b(2) = _DataPoints(i).GPS_E
-            If _DataPoints(i).GPS_E > b(3) Then b(3) = _DataPoints(i).GPS_E
+        For i = 0 To UBound(arrPoints)
+            If arrPoints(i).Lat < b(0) Then b(0) = arrPoints(i).Lat
+            If arrPoints(i).Lat > b(1) Then b(1) = arrPoints(i).Lat
+            If arrPoints(i).Lon < b(2) Then b(2) = arrPoints(i).Lon
+            If arrPoints(i).Lon > b(3) Then b(3) = arrPoints(i).Lon
         Next i
         Return b
     End Function
 
     Public Sub RemoveDataPointsOutsideTimes(ByVal dtStart As Date, ByVal dtStop As Date)
-        If IsNothing(_DataPoints) Then Exit Sub
+        If IsNothing(arrPoints) Then Exit Sub
         Dim i As Integer()
         i = GetPointIndicesBetweenDateTimes(dtStart, dtStop)
         ' When no point lies in the range, everything is reset, not just the points.
@@ -636,9 +636,9 @@ Partial Public Class clDataPoints
         Dim dp(UBound(i)) As fb
         Dim k As Integer
         For k = 0 To UBound(i)
-            dp(k) = _DataPoints(i(k))
+            dp(k) = arrPoints(i(k))
         Next
-        _DataPoints = dp
+        arrPoints = dp
         MapDataPointsToTimestamps()
     End Sub
 
@@ -680,7 +680,7 @@ Partial Public Class clDataPoints
                                                      intInterpolateMissingLinesSeconds_,
                                                      intRawDataFreq_, Calibration,
                                                      FilterForBoatVarFromExpeditionLogs,
-                                                     ErrHandler)
+                                                     eh)
 
         thLogFileRead.StartThread()
 

@@ -18,7 +18,7 @@ Partial Public Class clDataPoints
     ' The flag is reset before starting, so a cancel from an earlier run does not stop this one.
     bwb = False  ' the flag for the controlling module set to stop this thread
 
-    bvz = New cComputeCalculatedVariables_Thread(Me, dcPerfVars, PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_, bvw)
+    bvz = New cComputeCalculatedVariables_Thread(Me, dcPerfVars, PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_, eh)
     bvz.StartThread()
 
     ' Loop until the thread is finished
@@ -61,7 +61,7 @@ Partial Public Class clDataPoints
     For idp As Integer = 0 To NumDataPoints - 1
 
       If bwb Then
-        bvw.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         ' Cancelling returns the point count, so the caller reports every point as failed.
         Return NumDataPoints
       End If
@@ -113,7 +113,7 @@ Partial Public Class clDataPoints
         End If
       Catch ex As Exception
         NumericCountErrors += 1
-        bvw.Message(A.j.gc(168742) & CStr(idp) & A.j.gc(168829) & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+        eh.Message(A.j.gc(168742) & CStr(idp) & A.j.gc(168829) & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
       End Try
     Next
 
@@ -130,7 +130,7 @@ Partial Public Class clDataPoints
     ' Per-point failures are counted inside each step. Only an exception that escapes a step makes
     ' this return False.
     Try
-      bvw.Message(A.j.gc(168840), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+      eh.Message(A.j.gc(168840), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
 
       Dim AWACalc As Boolean = False
       Dim AWSCalc As Boolean = False
@@ -138,61 +138,61 @@ Partial Public Class clDataPoints
 
       ' AWA and AWS are computed for any calculation type other than NoCalculation, whereas the
       ' later groups require exactly FromGPS or Formula.
-      AWACalc = bvq.ContainsKey(A.j.gc(15653)) AndAlso bvq.Item(A.j.gc(15653)).CalculationType <> CalculatedPerfVarType.ReadInLog
-      AWSCalc = bvq.ContainsKey(A.j.gc(24268)) AndAlso bvq.Item(A.j.gc(24268)).CalculationType <> CalculatedPerfVarType.ReadInLog
+      AWACalc = dcPerfVars.ContainsKey(A.j.gc(15653)) AndAlso dcPerfVars.Item(A.j.gc(15653)).CalculationType <> CalculatedPerfVarType.ReadInLog
+      AWSCalc = dcPerfVars.ContainsKey(A.j.gc(24268)) AndAlso dcPerfVars.Item(A.j.gc(24268)).CalculationType <> CalculatedPerfVarType.ReadInLog
 
       If AWACalc = True Or AWSCalc = True Then
-        bvw.Message(A.j.gc(168931), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(A.j.gc(168931), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Error_Count = bwg(AWACalc, AWSCalc)
         If Error_Count > 0 Then
-          bvw.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
-          bvw.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         End If
       End If
 
-      Dim CalcBearingAngle As Boolean = bvq.ContainsKey(A.j.gc(77660)) AndAlso bvq.Item(A.j.gc(77660)).CalculationType = CalculatedPerfVarType.FromGPS
-      Dim CalcSpeed As Boolean = bvq.ContainsKey(A.j.gc(15707)) AndAlso bvq.Item(A.j.gc(15707)).CalculationType = CalculatedPerfVarType.FromGPS
-      Dim CalcSOG As Boolean = bvq.ContainsKey(A.j.gc(70744)) AndAlso bvq.Item(A.j.gc(70744)).CalculationType = CalculatedPerfVarType.FromGPS
+      Dim CalcBearingAngle As Boolean = dcPerfVars.ContainsKey(A.j.gc(77660)) AndAlso dcPerfVars.Item(A.j.gc(77660)).CalculationType = CalculatedPerfVarType.FromGPS
+      Dim CalcSpeed As Boolean = dcPerfVars.ContainsKey(A.j.gc(15707)) AndAlso dcPerfVars.Item(A.j.gc(15707)).CalculationType = CalculatedPerfVarType.FromGPS
+      Dim CalcSOG As Boolean = dcPerfVars.ContainsKey(A.j.gc(70744)) AndAlso dcPerfVars.Item(A.j.gc(70744)).CalculationType = CalculatedPerfVarType.FromGPS
 
       If CalcBearingAngle = True Or CalcSpeed = True Then
-        bvw.Message(A.j.gc(169073), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(A.j.gc(169073), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Error_Count = bwi(CalcBearingAngle, CalcSpeed, CalcSOG)
         If Error_Count > 0 Then
-          bvw.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
-          bvw.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         End If
       End If
 
       ' These read the speed and bearing keys written by the GPS step above, so that step must run
       ' first.
-      Dim CalcBearingRef As Boolean = bvq.ContainsKey(A.j.gc(78695)) AndAlso bvq.Item(A.j.gc(78695)).CalculationType = CalculatedPerfVarType.Formula
-      Dim CalcVMG_TgtBearingRef As Boolean = bvq.ContainsKey(A.j.gc(80274)) AndAlso bvq.Item(A.j.gc(80274)).CalculationType = CalculatedPerfVarType.Formula
+      Dim CalcBearingRef As Boolean = dcPerfVars.ContainsKey(A.j.gc(78695)) AndAlso dcPerfVars.Item(A.j.gc(78695)).CalculationType = CalculatedPerfVarType.Formula
+      Dim CalcVMG_TgtBearingRef As Boolean = dcPerfVars.ContainsKey(A.j.gc(80274)) AndAlso dcPerfVars.Item(A.j.gc(80274)).CalculationType = CalculatedPerfVarType.Formula
       If CalcBearingRef = True Or CalcVMG_TgtBearingRef = True Then
-        bvw.Message(A.j.gc(169114), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(A.j.gc(169114), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Error_Count = bwh(CalcBearingRef, CalcVMG_TgtBearingRef)
         If Error_Count > 0 Then
-          bvw.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
-          bvw.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+          eh.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         End If
       End If
 
       ' then do SailingMode
-      bvw.Message(A.j.gc(169155), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+      eh.Message(A.j.gc(169155), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       ' Sailing mode always runs, whether or not any other group was computed.
       Error_Count = bwg(PolarFromFile, InterpBSPTargetLineUp, InterpTWATargetLineUp, InterpBSPTargetLineDn, InterpTWATargetLineDn, UpwindTWATolerance_, DownwindTWATolerance_)
       If Error_Count > 0 Then
-        bvw.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       Else
-        bvw.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
+        eh.Message(A.j.gc(1775), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       End If
 
       Return True
 
     Catch ex As Exception
-      bvw.Message(String.Format(A.j.gc(169222), A.j.gc(12160), ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+      eh.Message(String.Format(A.j.gc(169222), A.j.gc(12160), ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
       Return False
     End Try
 
@@ -204,12 +204,12 @@ Partial Public Class clDataPoints
     For idp As Integer = 0 To NumDataPoints - 1
 
       If bwb Then
-        bvw.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+        eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If
 
       ' set the progress bar
-      If idp Mod 100 = 0 Then bvw.SetProgressBarValue(idp, NumDataPoints)
+      If idp Mod 100 = 0 Then eh.SetProgressBarValue(idp, NumDataPoints)
       Try
 
         If CalcAWA = True Then
@@ -223,7 +223,7 @@ Partial Public Class clDataPoints
         End If
 
       Catch ex As Exception
-        bvw.Message(String.Format(A.j.gc(169340), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+        eh.Message(String.Format(A.j.gc(169340), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         NumericCountErrors += 1
       End Try
 
@@ -244,30 +244,30 @@ Partial Public Class clDataPoints
 
     ' .Item throws if any of these three variables is absent, even when it is not being
     ' calculated, so all three must be in the dictionary.
-    Dim SpeedDecimals As Integer = bvq.Item(A.j.gc(15707)).Decimals
-    Dim BearingAngleDecimals As Integer = bvq.Item(A.j.gc(77660)).Decimals
-    Dim BoatSpeedVectorDecimals As Integer = bvq.Item(A.j.gc(70744)).Decimals
+    Dim SpeedDecimals As Integer = dcPerfVars.Item(A.j.gc(15707)).Decimals
+    Dim BearingAngleDecimals As Integer = dcPerfVars.Item(A.j.gc(77660)).Decimals
+    Dim BoatSpeedVectorDecimals As Integer = dcPerfVars.Item(A.j.gc(70744)).Decimals
 
     ' The first point is measured against itself, giving a zero time gap and speed 0. Its values
     ' are then replaced with point 1's after the loop, which needs at least two data points.
-    OurPointPriorLine = bvu(0)
+    OurPointPriorLine = arrPoints(0)
 
     For idp As Integer = 0 To NumDataPoints - 1
 
       If bwb Then
-        bvw.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+        eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If
 
       ' set the progress bar
-      If idp Mod 100 = 0 Then bvw.SetProgressBarValue(idp, NumDataPoints)
+      If idp Mod 100 = 0 Then eh.SetProgressBarValue(idp, NumDataPoints)
 
       Try
 
         ' DateDiff in seconds gives whole seconds, so points less than a second apart, or out of
         ' time order, get a speed of 0 rather than a division by zero or a negative speed.
-        hoursBetweenPoints = DateDiff(DateInterval.Second, OurPointPriorLine.dws, DateTime(idp)) / 3600
-        Arg = CommonFilesUtil.JalneRel.LatLong.RangeBearingRadBetweenPoints(OurPointPriorLine.eau, OurPointPriorLine.eav, GPS_N(idp), GPS_E(idp))
+        hoursBetweenPoints = DateDiff(DateInterval.Second, OurPointPriorLine.Utc, DateTime(idp)) / 3600
+        Arg = CommonFilesUtil.JalneRel.LatLong.RangeBearingRadBetweenPoints(OurPointPriorLine.Lat, OurPointPriorLine.Lon, GPS_N(idp), GPS_E(idp))
 
         ' if time difference between points is zero then set all to Zero
         ' Velocities are displacements divided by time
@@ -281,7 +281,7 @@ Partial Public Class clDataPoints
         ' The prior point moves on before the values are written, so a failed write still advances
         ' it. A failure at the range call above does not advance it, and the next point is then
         ' measured from the older position.
-        OurPointPriorLine = bvu(idp)
+        OurPointPriorLine = arrPoints(idp)
 
         If CalcSpeed = True Then
           ' An infinite distance rate gives NaN instead of a rounded infinity. The bearing and the
@@ -319,9 +319,9 @@ Partial Public Class clDataPoints
         ' Only the first 100 point errors are reported, then one notice is sent, but the count
         ' keeps growing for the summary.
         If NumericCountErrors < 100 Then
-          bvw.Message(String.Format(A.j.gc(169340), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+          eh.Message(String.Format(A.j.gc(169340), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         ElseIf NumericCountErrors = 100 Then
-          bvw.Message(A.j.gc(169453), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+          eh.Message(A.j.gc(169453), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         End If
 
         NumericCountErrors += 1
@@ -342,18 +342,18 @@ Partial Public Class clDataPoints
     Dim NumericCountErrors As Integer = 0
 
     ' Both variables must exist in the dictionary whether or not they are being calculated.
-    Dim VMG_TgtDecimals As Integer = bvq.Item(A.j.gc(80274)).Decimals
-    Dim BearingRefDecimals As Integer = bvq.Item(A.j.gc(78695)).Decimals
+    Dim VMG_TgtDecimals As Integer = dcPerfVars.Item(A.j.gc(80274)).Decimals
+    Dim BearingRefDecimals As Integer = dcPerfVars.Item(A.j.gc(78695)).Decimals
 
     For idp As Integer = 0 To NumDataPoints - 1
 
       If bwb Then
-        bvw.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+        eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If
 
       ' set the progress bar
-      If idp Mod 100 = 0 Then bvw.SetProgressBarValue(idp, NumDataPoints)
+      If idp Mod 100 = 0 Then eh.SetProgressBarValue(idp, NumDataPoints)
 
       Try
 
@@ -413,10 +413,10 @@ Partial Public Class clDataPoints
 
       Catch ex As Exception
         If NumericCountErrors < 100 Then
-          bvw.Message(String.Format(A.j.gc(169562), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+          eh.Message(String.Format(A.j.gc(169562), idp, ex.Message), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
 
         ElseIf NumericCountErrors = 100 Then
-          bvw.Message(A.j.gc(169453), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
+          eh.Message(A.j.gc(169453), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         End If
         NumericCountErrors += 1
       End Try

@@ -39,13 +39,13 @@ Partial Public Class clDataPoints
             ' treat every point as failed.
             For ii As Integer = 0 To NumDataPoints - 1
                 If m_CancelFlag Then
-                    m_ErrorHandling.Message("Calculation cancelled by user!", CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
+                    eh.Message("Calculation cancelled by user!", CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     Return NumDataPoints
                 End If
                 Try
                     ' Progress is reported only every 100 points.
                     If (ii Mod 100 = 0) Then
-                        m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                        eh.SetProgressBarValue(ii, NumDataPoints)
                     End If
 
                     Dim dblTrkCorr As Double
@@ -63,7 +63,7 @@ Partial Public Class clDataPoints
 
                     'IBS3
                     'Acousting Tracking Corr
-                    If (m_dictPerfVariables("AcTrkCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("AcTrkCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If pointElev < 90 Then
                             If (objAcCaTrackDict.ContainsKey(pointAzim)) Then
                                 dblTrkCorr = objAcCaTrackDict(pointAzim)
@@ -104,7 +104,7 @@ Partial Public Class clDataPoints
                     Me.Value(ii, "AcTrkUncert") = JalneRel.Misc.MathRound(Math.Abs(pointElev) - Math.Abs(dblTrkCorr), 1)
 
                     'Acousting Tracking Corr Slope
-                    If (m_dictPerfVariables("AcTrkCorrSlope").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("AcTrkCorrSlope").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If pointElev < 90 Then
                             If (objAcCaSlopeDict.ContainsKey(pointAzim)) Then
                                 dblTrkSlope = objAcCaSlopeDict(pointAzim)
@@ -142,7 +142,7 @@ Partial Public Class clDataPoints
 
 
                     'Calc uncorrected ratio
-                    If (m_dictPerfVariables("MeasEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("MeasEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If (Double.IsNaN(dblTrkSlope)) Then
                             Me.Value(ii, "MeasEdgeclRad") = Double.NaN
                         Else
@@ -157,17 +157,17 @@ Partial Public Class clDataPoints
 
                     'IBS16
                     'Corrected edge of overspread clutter ratio
-                    If (m_dictPerfVariables("CorrEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("CorrEdgeclRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' Uses the signed elevation converted from degrees to radians; the cosine
                         ' ignores the sign. Example: 2.0 at 60 degrees gives 1.0. Rounded to this
                         ' variable's own Decimals.
-                        dblCorrEdge = JalneRel.Misc.MathRound(Me.Value(ii, "MeasAddAtt") * Math.Cos(Me.Value(ii, "ElevAngl") * Math.PI / 180), m_dictPerfVariables("CorrEdgeclRad").Decimals)
+                        dblCorrEdge = JalneRel.Misc.MathRound(Me.Value(ii, "MeasAddAtt") * Math.Cos(Me.Value(ii, "ElevAngl") * Math.PI / 180), dcPerfVars("CorrEdgeclRad").Decimals)
                         Me.Value(ii, "CorrEdgeclRad") = dblCorrEdge
                     Else
                         dblCorrEdge = Me.Value(ii, "CorrEdgeclRad")
                     End If
 
-                    If (m_dictPerfVariables("AcTrkEdgeRef").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("AcTrkEdgeRef").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         If Double.IsNaN(dblTrkSlope) OrElse Double.IsNaN(dblTrkCorr) Then
                             Me.Value(ii, "AcTrkEdgeRef") = Double.NaN
                         Else
@@ -183,7 +183,7 @@ Partial Public Class clDataPoints
                     Me.Value(ii, "CorrEdgeclRdUn") = JalneRel.Misc.MathRound(Math.Abs(dblCorrEdge) - Math.Abs(dblEdgeRef), 2)
 
                     'Back_Corr    
-                    If (m_dictPerfVariables("BackCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("BackCorr").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         'Do logic checks
                         If Double.IsNaN(dblCorrEdge) OrElse (Double.IsNaN(dblEdgeRef) OrElse Math.Abs(dblEdgeRef) < 0.00001) Then
                             ' The 0.00001 guard keeps the division off a zero or near-zero
@@ -199,7 +199,7 @@ Partial Public Class clDataPoints
                     Me.Value(ii, "BackCorrUn") = JalneRel.Misc.MathRound(Me.Value(ii, "BackCorr") - 100, 1)
 
                     'Uncorr Front/Back Ratio - PolarizCalcType.Azimuth and PolarizCalcType.Elevation
-                    If (m_dictPerfVariables("UncorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("UncorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' pointElev is already absolute, so any elevation under 1 degree, 0
                         ' included, becomes 1 here. This changed value is also the one used in the
                         ' polar cache key.
@@ -233,7 +233,7 @@ Partial Public Class clDataPoints
                     Me.Value(ii, "UncorrFrBackUn") = JalneRel.Misc.MathRound(dblMeasAddAtt - dblFrontBack, 2)
 
                     'Corr Front/Back Ratio     PolarizCalcType.FrontBackSlope
-                    If (m_dictPerfVariables("CorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
+                    If (dcPerfVars("CorrFrBackRad").CalculationType <> CalculatedPerfVarType.ReadInLog) Then
                         ' Same near-zero guard as the back correction, so the division never runs
                         ' on zero.
                         If Double.IsNaN(dblFrontBack) OrElse Math.Abs(dblFrontBack) < 0.00001 Then
@@ -252,10 +252,10 @@ Partial Public Class clDataPoints
                     ' count keeps rising, so the return value is the total number of failed
                     ' points.
                     If (numErrors < 100) Then
-                        m_ErrorHandling.Message(String.Format("Error in CalcCorrRatio, pt {0}: {1}", ii, ex.Message),
+                        eh.Message(String.Format("Error in CalcCorrRatio, pt {0}: {1}", ii, ex.Message),
                                            CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     ElseIf (numErrors = 100) Then
-                        m_ErrorHandling.Message("More than 100 errors in CalcCorrRatio... supressing further warning messages.",
+                        eh.Message("More than 100 errors in CalcCorrRatio... supressing further warning messages.",
                                            CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
 
                     End If
@@ -268,7 +268,7 @@ Partial Public Class clDataPoints
             ' A failure outside the per-point handler ends the loop, and the count so far plus one
             ' is returned.
             numErrors += 1
-            m_ErrorHandling.Message(String.Format("Error in {0}: {1}", "CalcCorrectedRatios", ex.Message),
+            eh.Message(String.Format("Error in {0}: {1}", "CalcCorrectedRatios", ex.Message),
                                     CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
             Return numErrors
         End Try
@@ -311,7 +311,7 @@ Partial Public Class clDataPoints
                     Return NumDataPoints
                 End If
                 If (ii Mod 100 = 0) Then
-                    m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                    eh.SetProgressBarValue(ii, NumDataPoints)
                 End If
 
                 Try
@@ -346,10 +346,10 @@ Partial Public Class clDataPoints
                 Catch ex As Exception
                     Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                     If (numErrors < 100) Then
-                        m_ErrorHandling.Message(String.Format("Error in CalculateVariable_Formula ii={0}: {1}", ii, ex.Message),
+                        eh.Message(String.Format("Error in CalculateVariable_Formula ii={0}: {1}", ii, ex.Message),
                                                                            CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     ElseIf (numErrors = 100) Then
-                        m_ErrorHandling.Message("More than 100 errors in CalculateVariable_Formula... supressing further warning messages.",
+                        eh.Message("More than 100 errors in CalculateVariable_Formula... supressing further warning messages.",
                                                                            CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     End If
                     numErrors += 1
@@ -395,7 +395,7 @@ Partial Public Class clDataPoints
                 End If
 
                 If (ii Mod 100 = 0) Then
-                    m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                    eh.SetProgressBarValue(ii, NumDataPoints)
                 End If
 
                 Try
@@ -428,10 +428,10 @@ Partial Public Class clDataPoints
                 Catch ex As Exception
                     Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                     If (numErrors < 100) Then
-                        m_ErrorHandling.Message(String.Format("Error in CalculateVariable_FromTable ii={0}: {1}", ii, ex.Message),
+                        eh.Message(String.Format("Error in CalculateVariable_FromTable ii={0}: {1}", ii, ex.Message),
                                                     CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     ElseIf (numErrors = 100) Then
-                        m_ErrorHandling.Message("More than 100 errors in CalculateVariable_FromTable... supressing further warning messages.",
+                        eh.Message("More than 100 errors in CalculateVariable_FromTable... supressing further warning messages.",
                                             CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                     End If
                     numErrors += 1
@@ -482,10 +482,10 @@ Partial Public Class clDataPoints
             Dim strPredictVar As String = PerfVarToCalculate.TextFields(0)
             ' The source variable must exist and be numeric; otherwise every point counts as
             ' failed.
-            If (Not m_dictPerfVariables.ContainsKey(strPredictVar)) Then
+            If (Not dcPerfVars.ContainsKey(strPredictVar)) Then
                 strError = String.Format("Variable {0} not found", strPredictVar)
                 Return NumDataPoints
-            ElseIf (Not m_dictPerfVariables(strPredictVar).IsNumeric) Then
+            ElseIf (Not dcPerfVars(strPredictVar).IsNumeric) Then
                 strError = String.Format("Variable {0} is not a numeric variable", strPredictVar)
                 Return NumDataPoints
             End If
@@ -513,7 +513,7 @@ Partial Public Class clDataPoints
                     End If
 
                     If (ii Mod 100 = 0) Then
-                        m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                        eh.SetProgressBarValue(ii, NumDataPoints)
                     End If
                     If (Not Me.IsNan(ii, strPredictVar)) Then
                         timeAverager.AddValue(Me.Value(ii, strPredictVar), Me.DateTime(ii))
@@ -527,7 +527,7 @@ Partial Public Class clDataPoints
                     End If
 
                     If (ii Mod 100 = 0) Then
-                        m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                        eh.SetProgressBarValue(ii, NumDataPoints)
                     End If
 
                     Try
@@ -548,10 +548,10 @@ Partial Public Class clDataPoints
                     Catch ex As Exception
                         Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                         If (numErrors < 100) Then
-                            m_ErrorHandling.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
+                            eh.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
                                                    CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                         ElseIf (numErrors = 100) Then
-                            m_ErrorHandling.Message("More than 100 errors in clPerfVariables.CalclVariablesAvg... supressing further warning messages.",
+                            eh.Message("More than 100 errors in clPerfVariables.CalclVariablesAvg... supressing further warning messages.",
                                                    CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                         End If
                         numErrors += 1
@@ -565,7 +565,7 @@ Partial Public Class clDataPoints
                     End If
 
                     If (ii Mod 100 = 0) Then
-                        m_ErrorHandling.SetProgressBarValue(ii, NumDataPoints)
+                        eh.SetProgressBarValue(ii, NumDataPoints)
                     End If
 
 
@@ -587,10 +587,10 @@ Partial Public Class clDataPoints
                     Catch ex As Exception
                         Me.Value(ii, PerfVarToCalculate.Name) = Double.NaN
                         If (numErrors < 100) Then
-                            m_ErrorHandling.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
+                            eh.Message(String.Format("Error in clPerfVariables.CalclVariablesAvg, ii={0}: {1}", ii, ex.Message),
                                                                CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                         ElseIf (numErrors = 100) Then
-                            m_ErrorHandling.Message("More than 100 errors in clPerfVariables.CalclVariablesAvg... supressing further warning messages.",
+                            eh.Message("More than 100 errors in clPerfVariables.CalclVariablesAvg... supressing further warning messages.",
                                                                CommonFilesUtil.clErrorHandling.MessageTypeEnum.VBError)
                         End If
                         numErrors += 1

@@ -34,12 +34,12 @@ Partial Public Class clDataPoints
             ' A formula of the form Chr(3) & "D(name)" yields "name". TrimEnd removes every
             ' trailing ")".
             Dim SourceVariable As String = d.CalculationFormula.Replace(Chr(3) & "D(", "").TrimEnd(")"c) 'name of the variable to be differentiated
-            If Not dcCalculatedPerfVariables.ContainsKey(SourceVariable) Then
+            If Not dcPerfVars.ContainsKey(SourceVariable) Then
                 ErrMsg = String.Format("variable '{0}' is not a defined variable name", SourceVariable)
                 Return Me.NumDataPoints
             End If
-            Dim srcVar As clPerfVariable = dcCalculatedPerfVariables(SourceVariable)
-            If Not dcCalculatedPerfVariables(SourceVariable).IsNumeric Then
+            Dim srcVar As clPerfVariable = dcPerfVars(SourceVariable)
+            If Not dcPerfVars(SourceVariable).IsNumeric Then
                 ErrMsg = String.Format("source variable '{0}' is not a numeric data type", SourceVariable)
                 Return Me.NumDataPoints
             End If
@@ -127,8 +127,8 @@ Partial Public Class clDataPoints
             If Not disc.FromPerfVar(d, ErrMsg) Then Return Me.NumDataPoints
 
             ' These throws land in the outer Catch, so ErrMsg carries the text and 0 is returned.
-            If Not dcCalculatedPerfVariables.ContainsKey(disc.DiscretizedVar) Then Throw New Exception("source variable is not defined: '" & disc.DiscretizedVar & "'")
-            If Not dcCalculatedPerfVariables(disc.DiscretizedVar).IsNumeric Then Throw New Exception("source variable is not a numeric data type: '" & disc.DiscretizedVar & "'")
+            If Not dcPerfVars.ContainsKey(disc.DiscretizedVar) Then Throw New Exception("source variable is not defined: '" & disc.DiscretizedVar & "'")
+            If Not dcPerfVars(disc.DiscretizedVar).IsNumeric Then Throw New Exception("source variable is not a numeric data type: '" & disc.DiscretizedVar & "'")
 
             For i = 0 To Me.NumDataPoints - 1
                 If CancelCalc Then
@@ -212,10 +212,10 @@ Partial Public Class clDataPoints
             'compute all variables calculated from other variables
             '------------------------------------------------------------------
             For Each s In {VARNAME_LINE_HEEL, VARNAME_BSPPCT}
-                If Me.dcCalculatedPerfVariables.ContainsKey(s) Then
-                    If Me.dcCalculatedPerfVariables(s).CalculationType = CalculatedPerfVarType.Formula Then
+                If Me.dcPerfVars.ContainsKey(s) Then
+                    If Me.dcPerfVars(s).CalculationType = CalculatedPerfVarType.Formula Then
                         eh.Message(String.Format("Computing variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
-                        NumComputedInvalid = CalculateVariable_Formula(Me.dcCalculatedPerfVariables(s), ErrMsg)
+                        NumComputedInvalid = CalculateVariable_Formula(Me.dcPerfVars(s), ErrMsg)
                         eh.Message(String.Format("Finished computing variable '{0}' - Num invalid computed values = {1}", s, NumComputedInvalid), clErrorHandling.MessageTypeEnum.FinalAnswer)
                     End If
                 End If
@@ -223,9 +223,9 @@ Partial Public Class clDataPoints
 
             'compute all user-defined calculated variables in their calculation sort order, except crossovers
             '------------------------------------------------------------------
-            Dim SortedVarNames As List(Of String) = (From c In Me.dcCalculatedPerfVariables Order By c.Value.CalculationOrder Where Not c.Value.CalculationType = CalculatedPerfVarType.Crossover Select c.Key).ToList
+            Dim SortedVarNames As List(Of String) = (From c In Me.dcPerfVars Order By c.Value.CalculationOrder Where Not c.Value.CalculationType = CalculatedPerfVarType.Crossover Select c.Key).ToList
             For Each s In SortedVarNames
-                Dim dgVar As clPerfVariable = dcCalculatedPerfVariables(s)
+                Dim dgVar As clPerfVariable = Me.dcPerfVars(s)
                 Select Case dgVar.CalculationType
                     Case CalculatedPerfVarType.Formula
                         eh.Message(String.Format("Computing 'Formula' variable '{0}'...", s), clErrorHandling.MessageTypeEnum.ParameterExport)
@@ -277,11 +277,11 @@ Partial Public Class clDataPoints
                 End Select
             Next
 
-            If dcCalculatedPerfVariables.ContainsKey(VARNAME_DAY_NIGHT) Then
+            If Me.dcPerfVars.ContainsKey(VARNAME_DAY_NIGHT) Then
                 'the Day-Night variable errors have turned out to be confusing for users and are difficult to resolve, so change it to just a warning message
                 eh.Message("Computing variable: " & VARNAME_DAY_NIGHT, clErrorHandling.MessageTypeEnum.ParameterExport)
                 Dim SunAngle As Double = 0
-                Dim s2s As clPerfVariable = dcCalculatedPerfVariables(VARNAME_DAY_NIGHT)
+                Dim s2s As clPerfVariable = Me.dcPerfVars(VARNAME_DAY_NIGHT)
 
                 ' If the formula's second comma-separated field is numeric, it sets the sun angle
                 ' below the horizon. Otherwise 0 is used.

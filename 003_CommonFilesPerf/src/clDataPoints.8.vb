@@ -17,8 +17,8 @@ Partial Public Class clDataPoints
 		Try
 			ErrMsg = ""
 			If Not HasDataPoints Then Return True
-			If Not dcPerfVariables.ContainsKey(Perfvarname) Then ErrMsg = "Performance Variable was not found in the performance variables dictionary." : Return False
-			Dim perfVar As clPerfVariable = dcPerfVariables(Perfvarname)
+			If Not dcPerfVars.ContainsKey(Perfvarname) Then ErrMsg = "Performance Variable was not found in the performance variables dictionary." : Return False
+			Dim perfVar As clPerfVariable = dcPerfVars(Perfvarname)
 			Dim ii As Integer
 			If perfVar.CalculationType = CalculatedPerfVarType.Average Then
 				'AVERAGE formulation is like "AVG(PHASE_ID,2)"
@@ -45,7 +45,7 @@ Partial Public Class clDataPoints
 				Dim tmpValue As Double
 				Dim iDec As Integer = perfVar.Decimals
 				For ii = 0 To NumDataPoints - 1
-					If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii, NumDataPoints)
+					If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii, NumDataPoints)
 					tmpValue = Value(ii, SourcePerfVar)
 					' Every point is added here even in centered mode. The pruning below only runs
 					' for the standard average, so the centered pass still has all the points it
@@ -63,11 +63,11 @@ Partial Public Class clDataPoints
 				'-------------------------------------------------------------------------------------------------------------------------------
 				'   for the centered running average
 				For ii = 0 To NumDataPoints - 1
-					If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii, NumDataPoints)
+					If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii, NumDataPoints)
 					If CenteredTimeAv = True Then
 						'addition of pntXY.dwsCenteredAV turns that back into a centered value
-						Value(ii, perfVar.Name) = TimeAv.GetTimeAverage(TimeWindow, prPointXY(ii).dwsCenteredAV.AddSeconds(CInt(TimeWindow / 2)))
-						If ii Mod 100 = 0 Then TimeAv.RemovePointsBefore(prPointXY(ii).dwsCenteredAV.AddSeconds(-TimeWindow - 1))
+						Value(ii, perfVar.Name) = TimeAv.GetTimeAverage(TimeWindow, arrPoints(ii).Utc.AddSeconds(CInt(TimeWindow / 2)))
+						If ii Mod 100 = 0 Then TimeAv.RemovePointsBefore(arrPoints(ii).Utc.AddSeconds(-TimeWindow - 1))
 					End If
 				Next
 				'-------------------------------------------------------------------------------------------------------------------------------
@@ -79,14 +79,14 @@ Partial Public Class clDataPoints
 
 				' Throws if the source variable is unknown; the outer Catch turns this into
 				' ErrMsg.
-				Dim idpv As clPerfVariable = dcPerfVariables(id)
-				errorHandler.Message(String.Format("Calculating derivatives for {0}", id), clErrorHandling.MessageTypeEnum.Normal)
+				Dim idpv As clPerfVariable = dcPerfVars(id)
+				eh.Message(String.Format("Calculating derivatives for {0}", id), clErrorHandling.MessageTypeEnum.Normal)
 				' The end points have only one neighbour, so they get 0 instead of a central
 				' difference.
 				Value(0, perfVar.Name) = 0
 				Value(NumDataPoints - 1, perfVar.Name) = 0
 				For ii = 1 To NumDataPoints - 2
-					If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii, NumDataPoints)
+					If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii, NumDataPoints)
 					' DateDiff with DateInterval.Second returns whole seconds, so points less than
 					' a second apart give 0 and become NaN. The rate is a central difference over
 					' the two neighbours, e.g. 100 and 104 two seconds apart give 2 per second.
@@ -116,7 +116,7 @@ Partial Public Class clDataPoints
 			ElseIf perfVar.CalculationType = CalculatedPerfVarType.Discretize Then
 				Dim disc As New clPerfVarDiscretize
 				If Not disc.FromPerfVar(perfVar, ErrMsg) Then Return False
-				If Not dcPerfVariables.ContainsKey(disc.DiscretizedVar) Then Throw New Exception(String.Format("Variable '{0}' was not found in point's variables.", disc.DiscretizedVar))
+				If Not dcPerfVars.ContainsKey(disc.DiscretizedVar) Then Throw New Exception(String.Format("Variable '{0}' was not found in point's variables.", disc.DiscretizedVar))
 				For ii = 0 To NumDataPoints - 1
 					If IsNan(ii, disc.DiscretizedVar) Then
 						' Discretized values are stored as text, and a missing source becomes the
@@ -155,7 +155,7 @@ Partial Public Class clDataPoints
 						End If
 					Catch ex As Exception
 					End Try
-					If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii, NumDataPoints)
+					If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii, NumDataPoints)
 				Next
 
 			ElseIf perfVar.CalculationType = CalculatedPerfVarType.FromTable Then
@@ -164,7 +164,7 @@ Partial Public Class clDataPoints
 				Dim tbv As clPerfVarFromTable = perfVar.PerfVarFromTable
 				' The buffer has one slot per predictor and is reused for every point.
 				Dim Qty(UBound(tbv.PredictVarNames)) As Double
-				errorHandler.Message("Calculating from table '" & perfVar.Name & "':", clErrorHandling.MessageTypeEnum.Normal)
+				eh.Message("Calculating from table '" & perfVar.Name & "':", clErrorHandling.MessageTypeEnum.Normal)
 				For ii = 0 To NumDataPoints - 1
 					Try
 						For k As Integer = 0 To UBound(tbv.PredictVarNames)
@@ -193,7 +193,7 @@ Partial Public Class clDataPoints
 					Catch ex As Exception
 					End Try
 
-					If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii, NumDataPoints)
+					If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii, NumDataPoints)
 				Next
 			End If
 
@@ -232,8 +232,8 @@ Partial Public Class clDataPoints
         wrng = ""
 
         prVSprThread = New cLoadVSparsDataFromFile_Thread(d, VSparsFile, TimeOffset_h, cStripesData, VSparVars, VSparsDataFreq, dtDayStart_, dtDayStop_, wrng, err)
-        AddHandler prVSprThread.ehMessage, AddressOf errorHandler.Message
-        AddHandler prVSprThread.ehProgressPctg, AddressOf errorHandler.SetProgressBarValue
+        AddHandler prVSprThread.ehMessage, AddressOf eh.Message
+        AddHandler prVSprThread.ehProgressPctg, AddressOf eh.SetProgressBarValue
 
         prVSprThread.StartThread()
         ' The loop pumps the message queue so message and progress events from the worker thread
@@ -250,8 +250,8 @@ Partial Public Class clDataPoints
 
         ' The handlers are detached before the thread is dropped, so errorHandler keeps no link to
         ' it.
-        RemoveHandler prVSprThread.ehMessage, AddressOf errorHandler.Message
-        RemoveHandler prVSprThread.ehProgressPctg, AddressOf errorHandler.SetProgressBarValue
+        RemoveHandler prVSprThread.ehMessage, AddressOf eh.Message
+        RemoveHandler prVSprThread.ehProgressPctg, AddressOf eh.SetProgressBarValue
 
         prVSprThread.th.Abort()
         Thread.Sleep(100)
@@ -307,7 +307,7 @@ Partial Public Class clDataPoints
 
             Dim pvValue As Double
             For ii As Integer = 0 To NumDataPoints - 1
-                If ii Mod 100 = 0 Then errorHandler.SetProgressBarValue(ii + 1, NumDataPoints)
+                If ii Mod 100 = 0 Then eh.SetProgressBarValue(ii + 1, NumDataPoints)
                 For k As Integer = 0 To UBound(v)
                     Try
                         pvValue = Value(ii, v(k))
@@ -332,7 +332,7 @@ Partial Public Class clDataPoints
                             End If
                         End If
                     Catch ex As Exception
-                        errorHandler.Message("Error when analysing data points Value(" & v(k) & ", " & ii & "): " & ex.Message, clErrorHandling.MessageTypeEnum.Error)
+                        eh.Message("Error when analysing data points Value(" & v(k) & ", " & ii & "): " & ex.Message, clErrorHandling.MessageTypeEnum.Error)
                     End Try
                 Next
             Next
@@ -341,8 +341,8 @@ Partial Public Class clDataPoints
             For k As Integer = 0 To UBound(v)
                 tmpPerfVar = dcKPV(v(k))
                 Dim hasWarn As Boolean = False
-                errorHandler.Message("Checking data assigned to '" & v(k) & "':", clErrorHandling.MessageTypeEnum.Normal)
-                errorHandler.SetProgressBarValue(k + 1, v.Length)
+                eh.Message("Checking data assigned to '" & v(k) & "':", clErrorHandling.MessageTypeEnum.Normal)
+                eh.SetProgressBarValue(k + 1, v.Length)
                 tmp2HT = htPerfVarChecker(v(k))
                 ' More than 95% missing is an error, e.g. 951 NaN points out of 1000.
                 If (tmp2HT > (0.95 * NumDataPoints)) Then
@@ -368,9 +368,9 @@ Partial Public Class clDataPoints
                 htPerfVarChecker.Remove(v(k))
                 checkHash(k) = Nothing
                 If hasWarn Then
-                    errorHandler.Message("=> '" & v(k) & "' has issues.", clErrorHandling.MessageTypeEnum.Warning)
+                    eh.Message("=> '" & v(k) & "' has issues.", clErrorHandling.MessageTypeEnum.Warning)
                 Else
-                    errorHandler.Message("=> '" & v(k) & "' is OK.", clErrorHandling.MessageTypeEnum.Warning)
+                    eh.Message("=> '" & v(k) & "' is OK.", clErrorHandling.MessageTypeEnum.Warning)
                 End If
             Next
 

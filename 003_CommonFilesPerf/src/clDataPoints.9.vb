@@ -133,8 +133,8 @@ Partial Public Class clDataPoints
                 _phase_all_std = New Dictionary(Of String, List(Of Double))
                 ' Only numeric variables get min, max and std lists. GetPhase_min, GetPhase_max
                 ' and GetPhase_std therefore return NaN for text variables.
-                For Each s In Me._perfVariables.Keys
-                    If (Me._perfVariables(s).IsTextValue = False) Then
+                For Each s In Me.dcPerfVars.Keys
+                    If (Me.dcPerfVars(s).IsTextValue = False) Then
                         Me._phase_all_min.Add(s, New List(Of Double))
                         Me._phase_all_max.Add(s, New List(Of Double))
                         Me._phase_all_std.Add(s, New List(Of Double))
@@ -145,13 +145,13 @@ Partial Public Class clDataPoints
             For cntPhase As Integer = 0 To UBound(ph)
                 InitializeDatapoint(cntPhase, ph(cntPhase).StartTime)
                 ' PointNumber is the index of the phase within ph.
-                Me._data(cntPhase).PointNumber = cntPhase
-                Me._data(cntPhase).BoatName = ph(cntPhase).BoatName
+                Me.arrPoints(cntPhase).PointNumber = cntPhase
+                Me.arrPoints(cntPhase).BoatName = ph(cntPhase).BoatName
 
-                For Each s As String In Me._perfVariables.Keys
+                For Each s As String In Me.dcPerfVars.Keys
                     Me.Value(cntPhase, s) = ph(cntPhase).Value(s)
                     If (includeMinMaxStd = True) Then
-                        If (Me._perfVariables(s).IsTextValue = False) Then
+                        If (Me.dcPerfVars(s).IsTextValue = False) Then
                             ' Each numeric variable gets exactly one entry per phase. This keeps
                             ' list index i aligned with datapoint i.
                             Me._phase_all_min(s).Add(ph(cntPhase).Min(s))
@@ -173,7 +173,7 @@ Partial Public Class clDataPoints
                 If Not IsNothing(TWSBin) Then
                     ' The TWS bin has to be set before the BSP bin below, because ComputeBSP_Bin
                     ' reads _data(cntPhase).TWS_bin.
-                    Me._data(cntPhase).TWS_bin = Math.Round(modUtilities.GetBin(Me.TWS(cntPhase), TWSBin, twsBinBounds), 1)
+                    Me.arrPoints(cntPhase).TWS_bin = Math.Round(modUtilities.GetBin(Me.TWS(cntPhase), TWSBin, twsBinBounds), 1)
                 Else
                     ' Without a bin table, the phase's own bin is copied across, rounded to one
                     ' decimal.
@@ -182,7 +182,7 @@ Partial Public Class clDataPoints
                 If Not IsNothing(TWABin) Then
                     ' The binning uses the signed TWA set above, so port phases fall into bins on
                     ' the negative side.
-                    Me._data(cntPhase).TWA_bin = Math.Round(modUtilities.GetBin(Me.TWA(cntPhase), TWABin, twaBinBounds), 1)
+                    Me.arrPoints(cntPhase).TWA_bin = Math.Round(modUtilities.GetBin(Me.TWA(cntPhase), TWABin, twaBinBounds), 1)
                 Else
                     Me.TWA_Bin(cntPhase) = Math.Round(ph(cntPhase).TWA_Bin, 1)
                 End If
@@ -192,9 +192,9 @@ Partial Public Class clDataPoints
                         ' When binning by TWS only, the phase's own absolute TWA is passed in
                         ' place of the TWA bin. The phase value is used here, not the rounded and
                         ' signed datapoint TWA.
-                        Me.BSP_Bin(cntPhase) = Math.Round(modUtilities.ComputeBSP_Bin(ph(cntPhase).Value(CANDIDATE_WIND_VARIABLE), ph(cntPhase).Value(KnownVariableNames.BSP), Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Me._data(cntPhase).TWS_bin, Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Polar), 2)
+                        Me.BSP_Bin(cntPhase) = Math.Round(modUtilities.ComputeBSP_Bin(ph(cntPhase).Value(CANDIDATE_WIND_VARIABLE), ph(cntPhase).Value(KnownVariableNames.BSP), Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Me.arrPoints(cntPhase).TWS_bin, Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Polar), 2)
                     Else
-                        Me.BSP_Bin(cntPhase) = Math.Round(modUtilities.ComputeBSP_Bin(ph(cntPhase).Value(CANDIDATE_WIND_VARIABLE), ph(cntPhase).Value(KnownVariableNames.BSP), Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Me._data(cntPhase).TWS_bin, Me._data(cntPhase).TWA_bin, Polar), 2)
+                        Me.BSP_Bin(cntPhase) = Math.Round(modUtilities.ComputeBSP_Bin(ph(cntPhase).Value(CANDIDATE_WIND_VARIABLE), ph(cntPhase).Value(KnownVariableNames.BSP), Math.Abs(ph(cntPhase).Value(KnownVariableNames.TWA)), Me.arrPoints(cntPhase).TWS_bin, Me.arrPoints(cntPhase).TWA_bin, Polar), 2)
                     End If
                 Else
                     ' Without a polar, the phase's BSP bin is copied unrounded.
@@ -212,8 +212,8 @@ Partial Public Class clDataPoints
                 Dim pssd As New structPhaseStartTimeAndDurationSec
                 pssd.dtStartTime = ph(cntPhase).StartTime
                 pssd.DurationSec = ph(cntPhase).Duration
-                Me._data(cntPhase).PhaseStartTimeAndDuration = pssd
-                Me._data(cntPhase).PhaseId = ph(cntPhase).idPhase
+                Me.arrPoints(cntPhase).PhaseStartTimeAndDuration = pssd
+                Me.arrPoints(cntPhase).PhaseId = ph(cntPhase).idPhase
             Next
 
             ' Setup the datapoint timestamps because they do 

@@ -144,8 +144,8 @@ Partial Public Class clDataPoints
                         nVals = arrEmptyValues.Count
                     End If
                     arrPoints(iPt) = New fb(nVals, arrEmptyValues)
-                    arrPoints(iPt).dws = dt
-                    arrPoints(iPt).dwr = iPt
+                    arrPoints(iPt).Utc = dt
+                    arrPoints(iPt).PointNumber = iPt
                     ' Keys are whole seconds from dtFirstPoint, so points less than a second apart
                     ' share a key. For example, with an anchor of 12:00:00, a point at 12:00:05
                     ' gets key 5, and one before the anchor gets a negative key.
@@ -221,7 +221,7 @@ Partial Public Class clDataPoints
                     ' The slot follows the position s in indices, not the source index, so skipped
                     ' entries still use up a slot.
                     Dim idx As Integer = n0 + s
-                    arrPoints(idx) = sourcePts.arrPoints(srcIdx).ebv()
+                    arrPoints(idx) = sourcePts.arrPoints(srcIdx).Copy()
                     dcTimeKeyToIndex.Add(key, idx)
                 End If
             Next
@@ -441,14 +441,14 @@ Partial Public Class clDataPoints
             If Not HasPointIndex(i) Then
                 Return Date.MinValue
             Else
-                Return arrPoints(i).dws
+                Return arrPoints(i).Utc
             End If
         End Get
         Set(value As Date)
             ' The index is not range-checked here, so an invalid i throws. Any point already keyed
             ' at this second is re-pointed to i.
-            arrPoints(i).dws = value
-            arrPoints(i).dwr = i
+            arrPoints(i).Utc = value
+            arrPoints(i).PointNumber = i
             ' When i is 0, the fallback anchor is the value just written.
             If dtFirstPoint = Date.MinValue Then
                 dtFirstPoint = DateTime(0)
@@ -466,11 +466,11 @@ Partial Public Class clDataPoints
             If Not HasPointIndex(i) Then
                 Return -1
             Else
-                Return arrPoints(i).dwt
+                Return arrPoints(i).idBoatDay
             End If
         End Get
         Set(value As Integer)
-            arrPoints(i).dwt = value
+            arrPoints(i).idBoatDay = value
         End Set
     End Property
 
@@ -478,7 +478,7 @@ Partial Public Class clDataPoints
         If Not HasPointIndex(i) Then
             Return -1
         Else
-            Return arrPoints(i).dwr
+            Return arrPoints(i).PointNumber
         End If
     End Function
 
@@ -488,12 +488,12 @@ Partial Public Class clDataPoints
                 ' A missing point yields a NaN/NaN position rather than Nothing.
                 Return New PointLatLon(Double.NaN, Double.NaN)
             Else
-                Return arrPoints(i).dxd
+                Return arrPoints(i).LatLon
             End If
         End Get
         Set(value As PointLatLon)
             If HasPointIndex(i) Then
-                arrPoints(i).dxd = value
+                arrPoints(i).LatLon = value
             End If
         End Set
     End Property
@@ -503,12 +503,12 @@ Partial Public Class clDataPoints
             If Not HasPointIndex(i) Then
                 Return Double.NaN
             Else
-                Return arrPoints(i).dxd.Lat
+                Return arrPoints(i).LatLon.Lat
             End If
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                arrPoints(i).eau = value
+                arrPoints(i).Lat = value
             End If
         End Set
     End Property
@@ -518,12 +518,12 @@ Partial Public Class clDataPoints
             If Not HasPointIndex(i) Then
                 Return Double.NaN
             Else
-                Return arrPoints(i).dxd.Lon
+                Return arrPoints(i).LatLon.Lon
             End If
         End Get
         Set(value As Double)
             If HasPointIndex(i) Then
-                arrPoints(i).eav = value
+                arrPoints(i).Lon = value
             End If
         End Set
     End Property
@@ -545,16 +545,16 @@ Partial Public Class clDataPoints
             ElseIf bDDMM Then
                 ' The absolute value is printed and the hemisphere goes into the suffix. Exactly 0
                 ' takes the second suffix because the test is > 0.
-                Return CStr(Math.Abs(JalneRel.LatLong.DegToGPSPos(arrPoints(i).eau))) & IIf(arrPoints(i).eau > 0, A.j.gc(127186), A.j.gc(131833)).ToString() & CStr(Math.Abs(JalneRel.LatLong.DegToGPSPos(arrPoints(i).eav))) & IIf(arrPoints(i).eav > 0, A.j.gc(131838), A.j.gc(131846)).ToString()
+                Return CStr(Math.Abs(JalneRel.LatLong.DegToGPSPos(arrPoints(i).Lat))) & IIf(arrPoints(i).Lat > 0, A.j.gc(127186), A.j.gc(131833)).ToString() & CStr(Math.Abs(JalneRel.LatLong.DegToGPSPos(arrPoints(i).Lon))) & IIf(arrPoints(i).Lon > 0, A.j.gc(131838), A.j.gc(131846)).ToString()
             Else
-                Return CStr(arrPoints(i).eau) & A.j.gc(127186) & CStr(arrPoints(i).eav) & A.j.gc(131838)
+                Return CStr(arrPoints(i).Lat) & A.j.gc(127186) & CStr(arrPoints(i).Lon) & A.j.gc(131838)
             End If
         End Get
         Set(Value As String)
             If HasPointIndex(i) Then
                 Dim pt As PointLatLon = JalneRel.LatLong.GPSPOSStringToLatLon(Value, bDDMM)
-                arrPoints(i).eau = pt.Lat
-                arrPoints(i).eav = pt.Lon
+                arrPoints(i).Lat = pt.Lat
+                arrPoints(i).Lon = pt.Lon
             End If
         End Set
     End Property
