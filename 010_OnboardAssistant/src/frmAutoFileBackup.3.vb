@@ -625,7 +625,7 @@ Partial Public Class frmAutoFileBackup
         End If
 
         Dim strMsg As String = "File " & FileNameLabel(idx).Text & " successfully backed up."
-        AppState.BringMsgToFront(Me, strMsg)
+        AppState.ShowFormMessage(Me, strMsg)
     End Sub
 
     Private Sub ComboSelectionChanged(ByVal sender As Object, ByVal e As EventArgs)

@@ -66,7 +66,7 @@ Public Class frmCalibrationEvent
         dtpDateTime.Value = Now
     End Sub
     Private Sub btnOnscreenKeyboard_Click(ByVal sender As Object, e As System.EventArgs) Handles btnOnscreenKeyboard.Click
-        Call AppState.OnScreenKeyboard()
+        Call AppState.ShowOnScreenKeyboard()
         Call txtComments.Focus()
     End Sub
     Private Sub btnClear_click(sender As Object, e As EventArgs) Handles btnClear.Click

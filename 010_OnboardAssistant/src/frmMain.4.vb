@@ -339,7 +339,7 @@ Partial Public Class frmMain
             If Not bSaved Then 'just give a warning, otherwise the application will be unusable if the network share goes down
                 AppState.ErrorHandler.Message(StringTable.fv(36959) & fqn, MessageType.Log Or MessageType.Status Or MessageType.Popup)
             End If
-            AppState.bvq(Me, True)
+            AppState.bWriteDataToXML(Me, True)
             AppState.ErrorHandler.Message(StringTable.fv(36387), MessageType.Log Or MessageType.Status)
             Return True
         End If
@@ -438,7 +438,7 @@ Partial Public Class frmMain
             ' The config event goes into the current day's events before Reset clears them, so it
             ' is recorded against the day being closed.
             AppState.Data.Events.Add(newEvent)
-            AppState.bvq(Me, False)
+            AppState.bWriteDataToXML(Me, False)
             AppState.Data.Events.Reset()
             AppState.Data.Phases.Reset()
             AppState.Data.BoatDay.dtDate = dayStartTime.ToString(StringTable.fv(15440))
@@ -481,10 +481,10 @@ Partial Public Class frmMain
                     AppState.Data.Events.Add(newEvent)
                 End If
             End If
-            AppState.bvq(Me, False)
+            AppState.bWriteDataToXML(Me, False)
             AppState.Data.SaveBoatDayConfigToEventFile(AppState.Data.EventsFilePath, AppState.Data.BoatDayConfig.dcBoatDayConfig, "")
             Text = StringTable.fv(37713) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(34202) & AppState.Data.BoatDay.ConfigNum
-            AppState.bvq(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & AppState.Data.BoatDay.ConfigNum)
+            AppState.bWriteDataToXML(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & AppState.Data.BoatDay.ConfigNum)
             AppState.ErrorHandler.Message(StringTable.fv(37815), MessageType.Log)
         End If
     End Sub

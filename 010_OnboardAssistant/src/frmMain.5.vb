@@ -127,7 +127,7 @@ Partial Public Class frmMain
         End If
 
         'Save the form state
-        AppState.SaveFormState(Me, False)
+        AppState.bWriteDataToXML(Me, False)
 
         'Always show manual entry
         chkAlwaysShowPerf.Checked = mnuAlwaysShowManualEntry.Checked
@@ -350,7 +350,7 @@ Partial Public Class frmMain
         frmEvTable.UpdateEventsTable_ThreadSafe()
 
         'Client feedback
-        AppState.SaveFormState(Me, False)
+        AppState.bWriteDataToXML(Me, False)
         AppState.ErrorHandler.Message(StringTable.GetString(38244) & e.LabelWithAttr, clErrorHandling.MessageTypeEnum.Debug)
         AppState.ErrorHandler.Message(Format(e.DateTime, StringTable.GetString(18389)) & StringTable.GetString(19296) & e.Name & StringTable.GetString(19296) & e.Attribute & StringTable.GetString(19296) & e.Comments, clErrorHandling.MessageTypeEnum.Data)
         ' When bShowMessage is False, only the popup is skipped. Adding, sorting, saving and

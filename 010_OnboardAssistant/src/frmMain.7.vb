@@ -66,7 +66,7 @@ Partial Public Class frmMain
                     ' Save events
                     RecordEventDetailed(Nothing, evEvent, False)
                 Next
-                AppState.ShowInformationMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentText & ".")
+                AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentText & ".")
             End If
             AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.SharedText, _maneuverTimings, "")
             Me.Focus()

@@ -98,9 +98,9 @@ Partial Public Class frmMain
         End If
 
         frmEvTable.UpdateEventsTable_ThreadSafe()
-        AppState.SetFormControlsAndMyVariablesFromXML(Me, False)
+        AppState.bWriteDataToXML(Me, False)
 
-        AppState.SetFormControlsAndMyVariablesFromXML(d, "Edited: " & Format(o.DateTime, gDateTimeFormat) & _
+        AppState.bWriteDataToXML(d, "Edited: " & Format(o.DateTime, gDateTimeFormat) & _
                     ", " & o.Name & _
                     ", " & o.Attribute & vbCrLf & o.Comments)
 
@@ -149,7 +149,7 @@ Partial Public Class frmMain
         Dim ok As Boolean = AppState.Data.Phases.Add(e, True)
         If ok = False Then
             AppState.ErrorHandler.Message("Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText, MessageTypeEnum.Notification)
-            AppState.SetFormControlsAndMyVariablesFromXML(d, "Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText)
+            AppState.bWriteDataToXML(d, "Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText)
             AppState.ErrorHandler.Message("Edit phase end handler, not added", MessageTypeEnum.Debug)
             'OK, done
             Exit Sub
@@ -185,12 +185,12 @@ Partial Public Class frmMain
             AppState.frmUDP_EXP.SendUDP(SUBMIT_PHASE & e.StartTime.ToString(SAMPLING_DATE_FORMAT) & "<BR>" & serverRound)
         End If
 
-        AppState.SetFormControlsAndMyVariablesFromXML(Me, False)
+        AppState.bWriteDataToXML(Me, False)
 
         AppState.ErrorHandler.Message("Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " at " & Format(e.StartTime, gDateTimeFormat) & _
                 " - " & Lunch, MessageTypeEnum.Notification)
 
-        AppState.SetFormControlsAndMyVariablesFromXML(d, "Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " from " & Format(e.StartTime, gDateTimeFormat) & _
+        AppState.bWriteDataToXML(d, "Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " from " & Format(e.StartTime, gDateTimeFormat) & _
                 ", " & e.PhaseName)
 
         AppState.ErrorHandler.Message("Edit phase end handler", MessageTypeEnum.Debug)
@@ -235,19 +235,19 @@ Partial Public Class frmMain
         Dim ok As Boolean = AppState.Data.Phases.Add(o, True)
         If ok = False Then
             AppState.ErrorHandler.Message("Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText, MessageTypeEnum.Notification)
-            AppState.SetFormControlsAndMyVariablesFromXML(d, "Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText)
+            AppState.bWriteDataToXML(d, "Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText)
             AppState.ErrorHandler.Message("Modify phase end handler, not added", MessageTypeEnum.Debug)
         End If
 
         'this run resets the phase table, needed otherwise cannot find the newly entered code.
         frmPhTable.UpdatePhasesTable()
 
-        AppState.SetFormControlsAndMyVariablesFromXML(Me, False)
+        AppState.bWriteDataToXML(Me, False)
 
         AppState.ErrorHandler.Message(CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified: " & Format(o.StartTime, gDateTimeFormat) & _
                 " - " & Lunch, MessageTypeEnum.Notification)
 
-        AppState.SetFormControlsAndMyVariablesFromXML(d, CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified at " & Format(o.StartTime, gDateTimeFormat) & _
+        AppState.bWriteDataToXML(d, CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified at " & Format(o.StartTime, gDateTimeFormat) & _
                 ", " & o.PhaseName)
 
         AppState.ErrorHandler.Message("Modify phase end handler", MessageTypeEnum.Debug)
@@ -522,8 +522,8 @@ Partial Public Class frmMain
             Next i
             frmPhTable.UpdatePhasesTable()
             'this run resets the phase table, needed otherwise cannot find phase in delete routine above
-            AppState.SetFormControlsAndMyVariablesFromXML(Me, False)
-            AppState.SetFormControlsAndMyVariablesFromXML(frmPhTable, "Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & ":" & vbCrLf & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName)
+            AppState.bWriteDataToXML(Me, False)
+            AppState.bWriteDataToXML(frmPhTable, "Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & ":" & vbCrLf & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName)
             AppState.ErrorHandler.Message("Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & " " & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName, MessageTypeEnum.Status)
             'OK, done
         End If

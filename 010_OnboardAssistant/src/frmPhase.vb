@@ -962,7 +962,7 @@ Public Class frmPhase
 
     Private Sub OnscreenKeyboard(sender As Object, e As EventArgs) Handles btnOnscreenKeyboard.Click,
                                                                                                btnOnscreenKeyboard2.Click
-        AppState.OnscreenKeyboard()
+        AppState.ShowOnScreenKeyboard()
 
         If sender Is btnOnscreenKeyboard2 Then
             ' Focus goes back to the field next to the pressed button, so the on-screen keyboard

@@ -229,7 +229,7 @@ Public Class frmPhotoEvent
 
 
     Private Sub btnOnscreenKeyboard_Click(sender As Object, e As EventArgs) Handles btnOnscreenKeyboard.Click
-        AppState.LaunchOnscreenKeyboard()
+        AppState.ShowOnScreenKeyboard()
         If txtComments.Focus Then
         End If
     End Sub

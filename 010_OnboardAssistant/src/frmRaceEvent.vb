@@ -319,7 +319,7 @@ Public Class frmRaceEvent
     End Sub
 
     Private Sub btnOnscreenKeyboard_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOnscreenKeyboard.Click
-        AppCore.AppState.ShowGPOSK()
+        AppCore.AppState.ShowOnScreenKeyboard()
         txtComments.Focus()
     End Sub
 

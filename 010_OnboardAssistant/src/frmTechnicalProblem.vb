@@ -149,7 +149,7 @@ Public Class frmTechnicalProblem
 
     Private Sub btnOnscreenKeyboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOnscreenKeyboard.Click
         'Run On Screen Keyboard
-        AppState.RunOnScreenKeyboard()
+        AppState.ShowOnScreenKeyboard()
         txtComments.Focus()
     End Sub
 

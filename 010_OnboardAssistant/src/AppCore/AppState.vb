@@ -246,9 +246,7 @@ Friend Module AppState
 
     ''' <summary>
     ''' Writes the events and phases of Data into the events file; with bShowMessage a note over
-    ''' the form says so. Called under the names bvq, SaveFormState and
-    ''' SetFormControlsAndMyVariablesFromXML too; with a text in place of the flag, it shows that
-    ''' text.
+    ''' the form says so; with a text in place of the flag, it shows that text.
     ''' </summary>
     Public Function bWriteDataToXML(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
         If IsNothing(Data) OrElse String.IsNullOrEmpty(Data.EventsFilePath) Then Return False
@@ -263,28 +261,9 @@ Friend Module AppState
     Public Sub bWriteDataToXML(ByVal frm As Form, ByVal msg As String)
         ShowFormMessage(frm, msg)
     End Sub
-    Public Function bvq(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
-        Return bWriteDataToXML(frm, bShowMessage)
-    End Function
-    Public Sub bvq(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
-    End Sub
-    Public Function SaveFormState(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
-        Return bWriteDataToXML(frm, bShowMessage)
-    End Function
-    Public Sub SaveFormState(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
-    End Sub
-    Public Function SetFormControlsAndMyVariablesFromXML(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
-        Return bWriteDataToXML(frm, bShowMessage)
-    End Function
-    Public Sub SetFormControlsAndMyVariablesFromXML(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
-    End Sub
 
     ''' <summary>
     ''' Logs the text and shows it over the form in frmMessage, which closes itself after 1.5 s.
-    ''' Called as ShowInformationMessage and BringMsgToFront too.
     ''' </summary>
     Public Sub ShowFormMessage(ByVal frm As Form, ByVal msg As String)
         ErrorHandler.Message(msg, CommonFilesUtil.clErrorHandling.MessageTypeEnum.normal)
@@ -294,12 +273,6 @@ Friend Module AppState
         f.lblMessage.Text = msg
         f.StartPosition = FormStartPosition.CenterParent
         f.Show(owner)
-    End Sub
-    Public Sub ShowInformationMessage(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
-    End Sub
-    Public Sub BringMsgToFront(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
     End Sub
 
     ''' <summary>
@@ -316,7 +289,7 @@ Friend Module AppState
 #Region "On-screen keyboard"
     ''' <summary>
     ''' Starts the system's on-screen keyboard for the touch screens on board; where there is
-    ''' none, the failure is logged. Called under six other names too.
+    ''' none, the failure is logged.
     ''' </summary>
     Public Sub ShowOnScreenKeyboard()
         Try
@@ -324,18 +297,6 @@ Friend Module AppState
         Catch ex As Exception
             ErrorHandler.Message("The on-screen keyboard could not be started: " & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.normal)
         End Try
-    End Sub
-    Public Sub OnScreenKeyboard()
-        ShowOnScreenKeyboard()
-    End Sub
-    Public Sub RunOnScreenKeyboard()
-        ShowOnScreenKeyboard()
-    End Sub
-    Public Sub LaunchOnscreenKeyboard()
-        ShowOnScreenKeyboard()
-    End Sub
-    Public Sub ShowGPOSK()
-        ShowOnScreenKeyboard()
     End Sub
 #End Region
 
