@@ -24,19 +24,8 @@ Public Class frmManageSails
 
     Public Sub New()
         Me.Text = "Manage sails"
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Dim tlp As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Dock = DockStyle.Fill}
-        For Each row As Object() In {New Object() {"Sails (ticked: in today's list)", clbSails}, New Object() {"New sail", txtSailName},
-                                     New Object() {"Sail type", cboSailType}, New Object() {btnAdd, btnRemove}, New Object() {btnOk, btnCancel}}
-            If TypeOf row(0) Is String Then
-                tlp.Controls.Add(New Label With {.Text = CStr(row(0)), .AutoSize = True, .Anchor = AnchorStyles.Left})
-            Else
-                tlp.Controls.Add(CType(row(0), Control))
-            End If
-            tlp.Controls.Add(CType(row(1), Control))
-        Next
-        Me.Controls.Add(tlp)
+        AddControlRows(Me, {New Object() {"Sails (ticked: in today's list)", clbSails}, New Object() {"New sail", txtSailName},
+                            New Object() {"Sail type", cboSailType}, New Object() {btnAdd, btnRemove}, New Object() {btnOk, btnCancel}})
         Me.AcceptButton = btnOk
         Me.CancelButton = btnCancel
     End Sub

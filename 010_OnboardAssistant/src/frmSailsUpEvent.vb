@@ -35,20 +35,9 @@ Public Class frmSailsUpEvent
         Me.Text = "Sails Up"
         Me.FormBorderStyle = FormBorderStyle.FixedDialog
         Me.StartPosition = FormStartPosition.CenterParent
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Dim tlp As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Dock = DockStyle.Fill}
-        For Each row As Object() In {New Object() {"Time", dtpDateTime}, New Object() {"Mainsail", cboMainsail}, New Object() {"Reef", numMainsailReef},
-                                     New Object() {"Headsail", cboHeadsail}, New Object() {"Staysail", cboStaysail}, New Object() {"Spinnaker", cboSpinnaker},
-                                     New Object() {"Comments", txtComments}, New Object() {"Favourites", flpFavourites}, New Object() {btnOk, btnCancel}}
-            If TypeOf row(0) Is String Then
-                tlp.Controls.Add(New Label With {.Text = CStr(row(0)), .AutoSize = True, .Anchor = AnchorStyles.Left})
-            Else
-                tlp.Controls.Add(CType(row(0), Control))
-            End If
-            tlp.Controls.Add(CType(row(1), Control))
-        Next
-        Me.Controls.Add(tlp)
+        AddControlRows(Me, {New Object() {"Time", dtpDateTime}, New Object() {"Mainsail", cboMainsail}, New Object() {"Reef", numMainsailReef},
+                            New Object() {"Headsail", cboHeadsail}, New Object() {"Staysail", cboStaysail}, New Object() {"Spinnaker", cboSpinnaker},
+                            New Object() {"Comments", txtComments}, New Object() {"Favourites", flpFavourites}, New Object() {btnOk, btnCancel}})
         Me.AcceptButton = btnOk
         Me.CancelButton = btnCancel
     End Sub

@@ -22,19 +22,8 @@ Public Class frmTiming
 
     Public Sub New()
         Me.Text = "Manoeuvre timing"
-        Me.AutoSize = True
-        Me.AutoSizeMode = AutoSizeMode.GrowAndShrink
-        Dim tlp As New TableLayoutPanel With {.ColumnCount = 2, .AutoSize = True, .Dock = DockStyle.Fill}
-        For Each row As Object() In {New Object() {"Manoeuvre", cboManeuvre}, New Object() {"Steps", txtButtons},
-                                     New Object() {"", flpButtons}, New Object() {"Times", lstStamps}, New Object() {btnOk, btnCancel}}
-            If TypeOf row(0) Is String Then
-                tlp.Controls.Add(New Label With {.Text = CStr(row(0)), .AutoSize = True, .Anchor = AnchorStyles.Left})
-            Else
-                tlp.Controls.Add(CType(row(0), Control))
-            End If
-            tlp.Controls.Add(CType(row(1), Control))
-        Next
-        Me.Controls.Add(tlp)
+        AddControlRows(Me, {New Object() {"Manoeuvre", cboManeuvre}, New Object() {"Steps", txtButtons},
+                            New Object() {"", flpButtons}, New Object() {"Times", lstStamps}, New Object() {btnOk, btnCancel}})
         Me.AcceptButton = btnOk
         Me.CancelButton = btnCancel
     End Sub
