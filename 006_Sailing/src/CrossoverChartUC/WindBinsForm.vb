@@ -103,8 +103,8 @@ Partial Public Class WindBinsForm
         cboBinTolerance.SelectedIndex = cboBinTolerance.Items.IndexOf("50")
         AddHandler OK_Button.Click, AddressOf OK_Button_Click
         AddHandler Cancel_Button.Click, AddressOf Cancel_Button_Click
-        AddHandler txtTWABin.KeyPress, AddressOf txtTWABin_KeyPress
-        AddHandler txtTWSBin.KeyPress, AddressOf txtTWSBin_KeyPress
+        AddHandler txtTWABin.KeyPress, AddressOf BinBox_KeyPress
+        AddHandler txtTWSBin.KeyPress, AddressOf BinBox_KeyPress
         AddHandler chkAllowCrossover.CheckedChanged, AddressOf chkAllowCrossover_CheckedChanged
         AddHandler btnSaveDefaultBins.Click, AddressOf btnSaveDefaultBins_Click
         AddHandler btnGetDefaultBins.Click, AddressOf btnGetDefaultBins_Click
@@ -120,15 +120,6 @@ Partial Public Class WindBinsForm
     End Sub
 
 
-    ''' <summary>Bin boxes take digits, a decimal point, commas, spaces and editing keys only.</summary>
-    Private Sub txtTWABin_KeyPress(sender As Object, e As KeyPressEventArgs)
-        If Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) OrElse ".,- ".Contains(e.KeyChar)) Then e.Handled = True
-    End Sub
-
-    Private Sub txtTWSBin_KeyPress(sender As Object, e As KeyPressEventArgs)
-        txtTWABin_KeyPress(sender, e)
-    End Sub
-
     Private Sub chkAllowCrossover_CheckedChanged(sender As Object, e As EventArgs)
         cboSailsSeparator.Enabled = chkAllowCrossover.Checked
     End Sub
@@ -142,31 +133,6 @@ Partial Public Class WindBinsForm
         txtTWSBin_Default.Text = txtTWSBin.Text
         txtTWABin_Default.Text = txtTWABin.Text
     End Sub
-
-    Private Sub btnMinBinPctgHelp_Click(sender As Object, e As EventArgs)
-        MsgBox("A sail is written in a bin when its shape covers at least 100% less the tolerance of the bin." & vbCrLf &
-               "With a tolerance of 50, a sail must cover half the bin.", MsgBoxStyle.Information, "Bin tolerance")
-    End Sub
-
-    ''' <summary>The bin centres typed in box, or Nothing (and the error shown on the box) when one is no number.</summary>
-    Private Function ParseBins(box As TextBox) As Double()
-        Dim res As New List(Of Double)
-        For Each f As String In box.Text.Split({","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
-            Dim v As Double
-            If Not Double.TryParse(f, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then
-                epErrorProvider.SetError(box, "Not a number: " & f)
-                Return Nothing
-            End If
-            res.Add(v)
-        Next
-        If res.Count = 0 Then epErrorProvider.SetError(box, "No bins.") : Return Nothing
-        epErrorProvider.SetError(box, "")
-        Return res.ToArray()
-    End Function
-
-    Private Function BinsText(bins() As Double) As String
-        Return String.Join(",", bins.Select(Function(b) b.ToString(Globalization.CultureInfo.InvariantCulture)))
-    End Function
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -185,7 +151,7 @@ Partial Public Class WindBinsForm
 
     ''' <summary>Closes with the bins read into BinValues (TWS) and BinLimits (TWA); stays open on a bad bin.</summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim tws() As Double = ParseBins(txtTWSBin), twa() As Double = ParseBins(txtTWABin)
+        Dim tws() As Double = ParseBins(txtTWSBin, epErrorProvider), twa() As Double = ParseBins(txtTWABin, epErrorProvider)
         If IsNothing(tws) OrElse IsNothing(twa) Then Exit Sub
         BinValues = tws
         BinLimits = twa

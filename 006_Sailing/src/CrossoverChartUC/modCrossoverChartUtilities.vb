@@ -114,5 +114,37 @@ Namespace CrossoverChartUC
             Return best.Select(Function(c) New PointF(CSng(twsBounds(c.X)), CSng(twaBounds(c.Y)))).ToArray()
         End Function
 
+        ' The bin boxes of BinSettingsForm and WindBinsForm.
+
+        ''' <summary>Bin boxes take digits, a decimal point, commas, spaces and editing keys only.</summary>
+        Friend Sub BinBox_KeyPress(sender As Object, e As KeyPressEventArgs)
+            If Not (Char.IsDigit(e.KeyChar) OrElse Char.IsControl(e.KeyChar) OrElse ".,- ".Contains(e.KeyChar)) Then e.Handled = True
+        End Sub
+
+        Friend Sub btnMinBinPctgHelp_Click(sender As Object, e As EventArgs)
+            MsgBox("A sail is written in a bin when its shape covers at least 100% less the tolerance of the bin." & vbCrLf &
+                   "With a tolerance of 50, a sail must cover half the bin.", MsgBoxStyle.Information, "Bin tolerance")
+        End Sub
+
+        ''' <summary>The bin centres typed in box, or Nothing (and the error shown on the box by ep) when one is no number.</summary>
+        Friend Function ParseBins(box As TextBox, ep As ErrorProvider) As Double()
+            Dim res As New List(Of Double)
+            For Each f As String In box.Text.Split({","c, " "c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim v As Double
+                If Not Double.TryParse(f, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, v) Then
+                    ep.SetError(box, "Not a number: " & f)
+                    Return Nothing
+                End If
+                res.Add(v)
+            Next
+            If res.Count = 0 Then ep.SetError(box, "No bins.") : Return Nothing
+            ep.SetError(box, "")
+            Return res.ToArray()
+        End Function
+
+        Friend Function BinsText(bins() As Double) As String
+            Return String.Join(",", bins.Select(Function(b) b.ToString(Globalization.CultureInfo.InvariantCulture)))
+        End Function
+
     End Module
 End Namespace
