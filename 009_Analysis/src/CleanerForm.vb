@@ -340,12 +340,6 @@ Partial Public Class CleanerForm
         End Get
     End Property
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-        txtMessage.AppendText(text & Environment.NewLine)
-    End Sub
-
     Private Sub OnFormLoad(sender As Object, e As EventArgs)
         mtabpgTabPages = New TabPage() {tabFile, tabLabelsValues, tabDateTime, tabLatLon, tabVariables, tabFilters, tabCalculations, tabOutputOptions, tabRunCleaner}
         gfontNormal = igVars.Font
@@ -401,10 +395,7 @@ Partial Public Class CleanerForm
 
     ''' <summary>Shows the first lines of the log, one cell per column, and reads its labels.</summary>
     Private Sub LoadFile()
-        If Not IO.File.Exists(txtFilePath.Text) Then
-            PostMessage("No log file: " & txtFilePath.Text, True)
-            Return
-        End If
+        If Not LogFileFound(txtFilePath.Text, lblMessage, txtMessage) Then Return
         txtDir.Text = IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFilePath.Text))
         If txtTempFilePath.Text = "" Then txtTempFilePath.Text = txtDir.Text
         Dim lines As List(Of String) = IO.File.ReadLines(txtFilePath.Text).Take(gintTroubleLimit).ToList
@@ -425,7 +416,7 @@ Partial Public Class CleanerForm
         Next
         igData.EndUpdate()
         LoadLabels()
-        PostMessage(IO.Path.GetFileName(txtFilePath.Text) & ": " & lines.Count & " lines shown", False)
+        PostMessage(lblMessage, txtMessage, IO.Path.GetFileName(txtFilePath.Text) & ": " & lines.Count & " lines shown", False)
     End Sub
 
     ''' <summary>Reads the labels at the label row and column and offers them everywhere a variable is chosen.</summary>
@@ -468,7 +459,7 @@ Partial Public Class CleanerForm
     ''' <summary>The row picked in the preview becomes the label row or the first value row.</summary>
     Private Sub OnSelectClicked(sender As Object, e As EventArgs)
         If igData.SelectedRows.Count = 0 Then
-            PostMessage("Pick a row in the preview first.", True)
+            PostMessage(lblMessage, txtMessage, "Pick a row in the preview first.", True)
             Return
         End If
         Dim rowNumber As Integer = igData.SelectedRows(0).Index + 1
@@ -593,7 +584,7 @@ Partial Public Class CleanerForm
         rdbLatLon_SeparateCol.Checked = True
         cboLatLabel.SelectedItem = lat
         cboLonLabel.SelectedItem = lon
-        PostMessage("Date " & dateLabel & ", time " & timeLabel & ", lat " & lat & ", lon " & lon, False)
+        PostMessage(lblMessage, txtMessage, "Date " & dateLabel & ", time " & timeLabel & ", lat " & lat & ", lon " & lon, False)
     End Sub
 
 #End Region
@@ -1070,7 +1061,7 @@ Partial Public Class CleanerForm
         Try
             Process.Start(txtTempFilePath.Text)
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         End Try
     End Sub
 
@@ -1084,10 +1075,7 @@ Partial Public Class CleanerForm
     ''' and position as the Output tab sets them.
     ''' </summary>
     Private Sub OnDoCleanClick(sender As Object, e As EventArgs)
-        If Not IO.File.Exists(txtFilePath.Text) Then
-            PostMessage("No log file: " & txtFilePath.Text, True)
-            Return
-        End If
+        If Not LogFileFound(txtFilePath.Text, lblMessage, txtMessage) Then Return
         gcrRunner = BuildRunner()
         Dim folder As String = If(txtTempFilePath.Text = "", IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFilePath.Text)), txtTempFilePath.Text)
         gcrRunner.OutputFile = IO.Path.Combine(folder, IO.Path.GetFileNameWithoutExtension(txtFilePath.Text) & "_clean" & IO.Path.GetExtension(txtFilePath.Text))
@@ -1144,12 +1132,12 @@ Partial Public Class CleanerForm
             txtStats.Text = "Rows read: " & gcrRunner.RowsRead & Environment.NewLine & "Rows written: " & gcrRunner.RowsWritten & Environment.NewLine &
                             "Output: " & gcrRunner.OutputFile & Environment.NewLine & "Time: " & (Now - started).TotalSeconds.ToString("0.0") & " s"
             txtVarErrors.Text = String.Join(Environment.NewLine, gcrRunner.VariableErrors.Take(gintTroubleLimit).Select(Function(p) p.Key & ": " & p.Value & " cells not read"))
-            PostMessage(gcrRunner.RowsWritten & " rows written to " & gcrRunner.OutputFile, False)
+            PostMessage(lblMessage, txtMessage, gcrRunner.RowsWritten & " rows written to " & gcrRunner.OutputFile, False)
             RaiseEvent Completed()
             If chkShowInFolderWhenDone.Checked Then OnOpenOutputFolderClick(sender, e)
         Catch ex As Exception
             gbolCleanAborted = True
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         End Try
         gcrRunner = Nothing
         gbolCleanAborted = True

@@ -81,12 +81,6 @@ Partial Public Class ConcatForm
 
 #Region "Handler"
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-        txtMessage.AppendText(text & Environment.NewLine)
-    End Sub
-
     Private Sub ConcatForm_Load(sender As Object, e As EventArgs)
         lsvConcat.Items.Clear()
     End Sub
@@ -152,11 +146,11 @@ Partial Public Class ConcatForm
     Private Sub btnConcat_Click(sender As Object, e As EventArgs)
         Dim files As List(Of String) = Me.ConcatInputFiles
         If files.Count < 2 Then
-            PostMessage("Add at least two existing files.", True)
+            PostMessage(lblMessage, txtMessage, "Add at least two existing files.", True)
             Return
         End If
         Dim output As String = txtConcat_Files.Text
-        If output = "" Then output = IO.Path.Combine(IO.Path.GetDirectoryName(files(0)), IO.Path.GetFileNameWithoutExtension(files(0)) & "_concat" & IO.Path.GetExtension(files(0)))
+        If output = "" Then output = OutputFileBeside(files(0), "_concat")
         gbolWorking = True
         gobjCommon = New ConcatWorker(files, output, chkConcat_LineSkip.Checked, rdbSmartConcat.Checked)
         AddHandler gobjCommon.ProgressChanged, Sub(p)
@@ -166,10 +160,10 @@ Partial Public Class ConcatForm
         Try
             gobjCommon.Run()
             txtConcat_Files.Text = output
-            PostMessage(files.Count & " files written to " & output, False)
+            PostMessage(lblMessage, txtMessage, files.Count & " files written to " & output, False)
             RaiseEvent Completed()
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         Finally
             gbolWorking = False
         End Try
@@ -212,7 +206,7 @@ Partial Public Class ConcatForm
         Try
             Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtConcat_Files.Text)))
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         End Try
     End Sub
 

@@ -18,7 +18,7 @@ Public Class ExtractionWorker
         Me.IncludeHeader = includeHeader
         Me.SkipLines = skipLines
         Me.Lines = lines
-        Me.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(inputFile)), IO.Path.GetFileNameWithoutExtension(inputFile) & "_extract" & IO.Path.GetExtension(inputFile))
+        Me.OutputFile = OutputFileBeside(inputFile, "_extract")
     End Sub
 
     ''' <summary>Refuses a log whose data lines end before the block starts.</summary>

@@ -34,12 +34,6 @@ Public Class ExtractorForm
 
     Public Delegate Sub CompletedHandler()
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-        txtMessage.AppendText(text & Environment.NewLine)
-    End Sub
-
     Private Sub ExtractorForm_Load(sender As Object, e As EventArgs)
         txtLog.Text = logPath
     End Sub
@@ -70,19 +64,16 @@ Public Class ExtractorForm
     End Sub
 
     Private Sub btnExtract_Click(sender As Object, e As EventArgs)
-        If Not IO.File.Exists(txtLog.Text) Then
-            PostMessage("No log file: " & txtLog.Text, True)
-            Return
-        End If
+        If Not LogFileFound(txtLog.Text, lblMessage, txtMessage) Then Return
         isRunning = True
         worker = New ExtractionWorker(txtLog.Text, CInt(numLabelLines.Value), chkIncludeHeader.Checked, CInt(numSkipLines.Value), CInt(numLines.Value))
         Try
             worker.Run()
             prbProgressBar.Value = 100
-            PostMessage(worker.LinesWritten & " lines written to " & worker.OutputFile, False)
+            PostMessage(lblMessage, txtMessage, worker.LinesWritten & " lines written to " & worker.OutputFile, False)
             RaiseEvent Completed()
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         Finally
             isRunning = False
         End Try

@@ -36,12 +36,6 @@ Public Class MainForm2
 
     Public Delegate Sub ProcessHandler()
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-        txtMessage.AppendText(text & Environment.NewLine)
-    End Sub
-
     Private Sub MainForm2_Load(sender As Object, e As EventArgs)
         txtFileName.Text = msTmpFile1
         AddHandler btnVarMapping.Click, Sub()
@@ -64,12 +58,12 @@ Public Class MainForm2
     ''' </summary>
     Private Sub btnProcess_Click(sender As Object, e As EventArgs)
         If Not IO.File.Exists(txtFileName.Text) OrElse Not IO.File.Exists(txtVarMapping.Text) Then
-            PostMessage("Choose the log and the variable-mapping file.", True)
+            PostMessage(lblMessage, txtMessage, "Choose the log and the variable-mapping file.", True)
             Return
         End If
         Dim runner As New CleanerRunner
         runner.InputFile = txtFileName.Text
-        runner.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFileName.Text)), IO.Path.GetFileNameWithoutExtension(txtFileName.Text) & "_boat" & numBoat.Value & IO.Path.GetExtension(txtFileName.Text))
+        runner.OutputFile = OutputFileBeside(txtFileName.Text, "_boat" & numBoat.Value)
         runner.SelectedLabels = New List(Of String)
         mlHash.Clear()
         For Each line As String In IO.File.ReadAllLines(txtVarMapping.Text)
@@ -83,10 +77,10 @@ Public Class MainForm2
         AddHandler runner.ProgressChanged, Sub(p) prbProgressBar.Value = p
         Try
             runner.Run()
-            PostMessage(runner.RowsWritten & " rows written to " & runner.OutputFile, False)
+            PostMessage(lblMessage, txtMessage, runner.RowsWritten & " rows written to " & runner.OutputFile, False)
             RaiseEvent Processed()
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         Finally
             mbBusy = False
         End Try

@@ -37,12 +37,6 @@ Public Class SplitterForm
         AddHandler btnM_OpenOutputFolder.Click, AddressOf btnM_OpenOutputFolder_Click
     End Sub
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-        txtMessage.AppendText(text & Environment.NewLine)
-    End Sub
-
     Private Sub SplitterForm_Load(sender As Object, e As EventArgs)
         txtLog.Text = M_Public_File_Name
     End Sub
@@ -73,10 +67,7 @@ Public Class SplitterForm
     End Sub
 
     Private Sub btnSplit_Click(sender As Object, e As EventArgs)
-        If Not IO.File.Exists(txtLog.Text) Then
-            PostMessage("No log file: " & txtLog.Text, True)
-            Return
-        End If
+        If Not LogFileFound(txtLog.Text, lblMessage, txtMessage) Then Return
         m_frWaiting = True
         prbProgressBar.Value = 0
         m_frmWaiting = New SplitJob(txtLog.Text, CInt(numNumberOfFiles.Value), CInt(numLabelLines.Value))
@@ -87,9 +78,9 @@ Public Class SplitterForm
                                                  End Sub
         Try
             m_frmWaiting.Run()
-            PostMessage(m_frmWaiting.OutputFiles.Count & " files written: " & String.Join(", ", m_frmWaiting.OutputFiles.Select(Function(f) IO.Path.GetFileName(f))), False)
+            PostMessage(lblMessage, txtMessage, m_frmWaiting.OutputFiles.Count & " files written: " & String.Join(", ", m_frmWaiting.OutputFiles.Select(Function(f) IO.Path.GetFileName(f))), False)
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         Finally
             m_frWaiting = False
         End Try
@@ -103,7 +94,7 @@ Public Class SplitterForm
         Try
             Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtLog.Text)))
         Catch ex As Exception
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, txtMessage, ex.Message, True)
         End Try
     End Sub
 

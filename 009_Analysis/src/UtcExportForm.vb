@@ -53,11 +53,7 @@ Public Class UtcExportForm
         prbProgressBar.Value = 0
 
         is_dirty = True
-        If Not IO.File.Exists(txtFileName.Text) Then
-            lblMessage.ForeColor = Drawing.Color.Red
-            lblMessage.Text = "No log file: " & txtFileName.Text
-            Return
-        End If
+        If Not LogFileFound(txtFileName.Text, lblMessage, Nothing) Then Return
         Try
             Dim output As String = IO.Path.ChangeExtension(IO.Path.GetFullPath(txtFileName.Text), ".nmea")
             Dim count As Integer = ExportNmea(txtFileName.Text, output)

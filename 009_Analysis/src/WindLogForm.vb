@@ -36,13 +36,10 @@ Public Class WindLogForm
     ''' </summary>
     Private Sub btnCleanUp_Click(sender As Object, e As EventArgs) Handles btnCleanUp.Click
         lblMessage.Text = ""
-        If Not IO.File.Exists(txtFileName.Text) Then
-            PostMessage("No log file: " & txtFileName.Text, True)
-            Return
-        End If
+        If Not LogFileFound(txtFileName.Text, lblMessage, Nothing) Then Return
         Dim runner As New CleanerRunner
         runner.InputFile = txtFileName.Text
-        runner.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFileName.Text)), IO.Path.GetFileNameWithoutExtension(txtFileName.Text) & "_wind" & IO.Path.GetExtension(txtFileName.Text))
+        runner.OutputFile = OutputFileBeside(txtFileName.Text, "_wind")
         Dim labels As List(Of String) = CleanerRunner.ReadLabels(txtFileName.Text)
         runner.DateLabel = FindLabel(labels, "Date")
         runner.TimeLabel = FindLabel(labels, "Time")
@@ -54,11 +51,11 @@ Public Class WindLogForm
         RaiseEvent CleanUpRequested()
         Try
             runner.Run()
-            PostMessage(runner.RowsWritten & " rows written to " & runner.OutputFile, False)
+            PostMessage(lblMessage, Nothing, runner.RowsWritten & " rows written to " & runner.OutputFile, False)
             is_dirty = False
         Catch ex As Exception
             prbProgressBar.Value = 0
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, Nothing, ex.Message, True)
         End Try
     End Sub
 
@@ -68,11 +65,6 @@ Public Class WindLogForm
         Next
         Return ""
     End Function
-
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-    End Sub
 
     Private Sub WindLogForm_Load(sender As Object, e As EventArgs)
         txtFileName.Text = m_fn

@@ -41,11 +41,6 @@ Partial Public Class LogSettingsForm
         Return "BSP"
     End Function
 
-    Private Sub PostMessage(ByVal text As String, ByVal isError As Boolean)
-        lblMessage.Text = text
-        lblMessage.ForeColor = If(isError, Drawing.Color.Red, Drawing.Color.Green)
-    End Sub
-
     ''' <summary>Lists the log's labels and puts each standard variable's column in its box.</summary>
     Private Sub LoadLabels()
         lsbSelectedLabels.Items.Clear()
@@ -111,12 +106,12 @@ Partial Public Class LogSettingsForm
     ''' </summary>
     Private Sub btnCleanUp_Click(sender As Object, e As EventArgs)
         If lsbSelectedLabels.SelectedItems.Count = 0 Then
-            PostMessage("Select the labels to keep.", True)
+            PostMessage(lblMessage, Nothing, "Select the labels to keep.", True)
             Return
         End If
         Dim runner As New CleanerRunner
         runner.InputFile = txtFileName.Text
-        runner.OutputFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFileName.Text)), IO.Path.GetFileNameWithoutExtension(txtFileName.Text) & "_clean" & IO.Path.GetExtension(txtFileName.Text))
+        runner.OutputFile = OutputFileBeside(txtFileName.Text, "_clean")
         runner.SelectedLabels = lsbSelectedLabels.SelectedItems.Cast(Of String).ToList
         For Each cbo As ComboBox In comboBoxes
             If cbo.Text <> "" AndAlso Not runner.Renames.ContainsKey(cbo.Text) Then runner.Renames.Add(cbo.Text, StandardName(cbo))
@@ -131,11 +126,11 @@ Partial Public Class LogSettingsForm
         AddHandler runner.ProgressChanged, Sub(p) prbProgressBar.Value = p
         Try
             runner.Run()
-            PostMessage(runner.RowsWritten & " of " & runner.RowsRead & " rows written to " & runner.OutputFile, False)
+            PostMessage(lblMessage, Nothing, runner.RowsWritten & " of " & runner.RowsRead & " rows written to " & runner.OutputFile, False)
             RaiseEvent SettingsChanged()
         Catch ex As Exception
             prbProgressBar.Value = 0
-            PostMessage(ex.Message, True)
+            PostMessage(lblMessage, Nothing, ex.Message, True)
         End Try
     End Sub
 
