@@ -924,10 +924,14 @@ Partial Public Class CleanerForm
         End Using
     End Sub
 
-    ''' <summary>Left click edits a calculated variable, right click removes it.</summary>
+    ''' <summary>Left click edits a row of the grid, right click removes it.</summary>
+    Private Sub EditOrRemoveRow(ByVal grid As iGrid, ByVal e As iGCellMouseDownEventArgs, ByVal edit As Action(Of iGRow))
+        If e.RowIndex < 0 OrElse e.RowIndex >= grid.Rows.Count Then Return
+        If e.Button = MouseButtons.Right Then grid.Rows.RemoveAt(e.RowIndex) Else edit(grid.Rows(e.RowIndex))
+    End Sub
+
     Private Sub OnCalcVarsCellMouseDown(sender As Object, e As iGCellMouseDownEventArgs)
-        If e.RowIndex < 0 OrElse e.RowIndex >= igCalcVars.Rows.Count Then Return
-        If e.Button = MouseButtons.Right Then igCalcVars.Rows.RemoveAt(e.RowIndex) Else EditCalcVar(igCalcVars.Rows(e.RowIndex))
+        EditOrRemoveRow(igCalcVars, e, AddressOf EditCalcVar)
     End Sub
 
     Private Sub OnClearAllCalcVarClick(sender As Object, e As EventArgs)
@@ -988,8 +992,7 @@ Partial Public Class CleanerForm
     End Function
 
     Private Sub OnTextToNumCellMouseDown(sender As Object, e As iGCellMouseDownEventArgs)
-        If e.RowIndex < 0 OrElse e.RowIndex >= igCalcVars_TextToNum.Rows.Count Then Return
-        If e.Button = MouseButtons.Right Then igCalcVars_TextToNum.Rows.RemoveAt(e.RowIndex) Else EditTextToNum(igCalcVars_TextToNum.Rows(e.RowIndex))
+        EditOrRemoveRow(igCalcVars_TextToNum, e, AddressOf EditTextToNum)
     End Sub
 
     Private Sub OnClearAllTextToNumClick(sender As Object, e As EventArgs)

@@ -215,16 +215,19 @@ Partial Public Class MainForm
 		MessageBox.Show(Me, "Version " & g_stringVersion, Me.Text)
 	End Sub
 
-	Private Sub btnLogCleaner_Click(sender As Object, e As EventArgs) Handles btnLogCleaner.Click
+	''' <summary>Shows the tool form that create makes, kept in its field, once the licence lets the tools run.</summary>
+	Private Sub OpenTool(Of T As Form)(ByRef field As T, ByVal create As Func(Of T))
 		If Not AllowedToRun() Then Return
-		mclsCSVDataSel = New CleanerForm(mclsAdrenaProcessor, "", "", "")
-		mclsCSVDataSel.Show()
+		field = create()
+		field.Show()
+	End Sub
+
+	Private Sub btnLogCleaner_Click(sender As Object, e As EventArgs) Handles btnLogCleaner.Click
+		OpenTool(mclsCSVDataSel, Function() New CleanerForm(mclsAdrenaProcessor, "", "", ""))
 	End Sub
 
 	Private Sub btnLogConcat_Click(sender As Object, e As EventArgs) Handles btnLogConcat.Click
-		If Not AllowedToRun() Then Return
-		mclsDataMergerSel = New ConcatForm(mclsAdrenaProcessor, "")
-		mclsDataMergerSel.Show()
+		OpenTool(mclsDataMergerSel, Function() New ConcatForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnLogMerger_Click(sender As Object, e As EventArgs) Handles btnLogMerger.Click
@@ -234,45 +237,31 @@ Partial Public Class MainForm
 	End Sub
 
 	Private Sub btnLogSplitter_Click(sender As Object, e As EventArgs) Handles btnLogSplitter.Click
-		If Not AllowedToRun() Then Return
-		mclsDataSplitterSel = New SplitterForm(mclsAdrenaProcessor, "")
-		mclsDataSplitterSel.Show()
+		OpenTool(mclsDataSplitterSel, Function() New SplitterForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnLogExtract_Click(sender As Object, e As EventArgs) Handles btnLogExtract.Click
-		If Not AllowedToRun() Then Return
-		mclsGPXDataSel = New ExtractorForm(mclsAdrenaProcessor, "")
-		mclsGPXDataSel.Show()
+		OpenTool(mclsGPXDataSel, Function() New ExtractorForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnNmeaToLog_Click(sender As Object, e As EventArgs) Handles btnNmeaToLog.Click
-		If Not AllowedToRun() Then Return
-		mclsNMEADataSel = New LogSettingsForm(mclsAdrenaProcessor, "")
-		mclsNMEADataSel.Show()
+		OpenTool(mclsNMEADataSel, Function() New LogSettingsForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnKmlToLog_Click(sender As Object, e As EventArgs) Handles btnKmlToLog.Click
-		If Not AllowedToRun() Then Return
-		mclsKMLDataSel = New UtcExportForm(mclsAdrenaProcessor, "")
-		mclsKMLDataSel.Show()
+		OpenTool(mclsKMLDataSel, Function() New UtcExportForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnGpxToLog_Click(sender As Object, e As EventArgs) Handles btnGpxToLog.Click
-		If Not AllowedToRun() Then Return
-		mclsELCDataSel = New MainForm2(mclsAdrenaProcessor, "")
-		mclsELCDataSel.Show()
+		OpenTool(mclsELCDataSel, Function() New MainForm2(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnSailmonCleaner_Click(sender As Object, e As EventArgs) Handles btnSailmonCleaner.Click
-		If Not AllowedToRun() Then Return
-		mclsSailmonDataSel = New WindLogForm(mclsAdrenaProcessor, "")
-		mclsSailmonDataSel.Show()
+		OpenTool(mclsSailmonDataSel, Function() New WindLogForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	Private Sub btnExpeditionLogCleaner_Click(sender As Object, e As EventArgs) Handles btnExpeditionLogCleaner.Click
-		If Not AllowedToRun() Then Return
-		mclsExpeditionDataSel = New WindLogForm(mclsAdrenaProcessor, "")
-		mclsExpeditionDataSel.Show()
+		OpenTool(mclsExpeditionDataSel, Function() New WindLogForm(mclsAdrenaProcessor, ""))
 	End Sub
 
 	''' <summary>Cleans a log the user picks into a file the user names, behind the splash.</summary>

@@ -498,13 +498,23 @@ Partial Public Class WindSourceControl
         If _routeContext IsNot Nothing Then btnTryReadLog_Click(sender, e)
     End Sub
 
+    ''' <summary>True when the file the text box names exists; otherwise the box is flagged with the text given.</summary>
+    Private Function FileFound(ByVal txt As TextBox, ByVal missing As String) As Boolean
+        Dim found As Boolean = IO.File.Exists(txt.Text)
+        epErrorProvider.SetError(txt, If(found, "", missing))
+        Return found
+    End Function
+
+    ''' <summary>Puts the file picked in the open dialog in the text box; False when none is picked.</summary>
+    Private Function PickFile(ByVal txt As TextBox) As Boolean
+        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return False
+        txt.Text = ofdOpenFile.FileName
+        Return True
+    End Function
+
     ''' <summary>Offers the wind log's labels in the label boxes, each set to the label its text box holds.</summary>
     Private Sub btnReadVariablesFromLog_Click(sender As Object, e As EventArgs)
-        If Not IO.File.Exists(txtLogFile.Text) Then
-            epErrorProvider.SetError(txtLogFile, "No wind log")
-            Return
-        End If
-        epErrorProvider.SetError(txtLogFile, "")
+        If Not FileFound(txtLogFile, "No wind log") Then Return
         _routeContext = New RouteContext
         _routeContext.InputFile = txtLogFile.Text
         _routeContext.Labels = CleanerRunner.ReadLabels(txtLogFile.Text)
@@ -534,9 +544,7 @@ Partial Public Class WindSourceControl
     End Sub
 
     Private Sub btnLoadLog_Click(sender As Object, e As EventArgs)
-        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return
-        txtLogFile.Text = ofdOpenFile.FileName
-        btnReadVariablesFromLog_Click(sender, e)
+        If PickFile(txtLogFile) Then btnReadVariablesFromLog_Click(sender, e)
     End Sub
 
     Private Sub txtLogFile_KeyDown(sender As Object, e As KeyEventArgs)
@@ -548,19 +556,13 @@ Partial Public Class WindSourceControl
     End Sub
 
     Private Sub btnTestGribFile_Click(sender As Object, e As EventArgs)
-        If Not IO.File.Exists(txtGribFile.Text) Then
-            epErrorProvider.SetError(txtGribFile, "No GRIB file")
-            Return
-        End If
-        epErrorProvider.SetError(txtGribFile, "")
+        If Not FileFound(txtGribFile, "No GRIB file") Then Return
         txtGribInfo.Text = CleanerRunner.GribInfo(txtGribFile.Text)
         PostMessage(txtGribInfo.Text, msgKind8)
     End Sub
 
     Private Sub btnLoadGribFile_Click(sender As Object, e As EventArgs)
-        If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Return
-        txtGribFile.Text = ofdOpenFile.FileName
-        btnTestGribFile_Click(sender, e)
+        If PickFile(txtGribFile) Then btnTestGribFile_Click(sender, e)
     End Sub
 
     Private Sub txtGribFile_KeyDown(sender As Object, e As KeyEventArgs)
