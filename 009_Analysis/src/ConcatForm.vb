@@ -203,11 +203,7 @@ Partial Public Class ConcatForm
     End Sub
 
     Private Sub btnM_OpenOutputFolder_Click(sender As Object, e As EventArgs)
-        Try
-            Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtConcat_Files.Text)))
-        Catch ex As Exception
-            PostMessage(lblMessage, txtMessage, ex.Message, True)
-        End Try
+        OpenFolderOf(txtConcat_Files.Text, lblMessage, txtMessage)
     End Sub
 
 #End Region

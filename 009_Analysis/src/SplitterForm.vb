@@ -91,11 +91,7 @@ Public Class SplitterForm
     End Sub
 
     Private Sub btnM_OpenOutputFolder_Click(sender As Object, e As EventArgs)
-        Try
-            Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtLog.Text)))
-        Catch ex As Exception
-            PostMessage(lblMessage, txtMessage, ex.Message, True)
-        End Try
+        OpenFolderOf(txtLog.Text, lblMessage, txtMessage)
     End Sub
 
 End Class

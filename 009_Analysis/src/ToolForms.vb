@@ -1,5 +1,6 @@
 ''' <summary>
-''' What the tool forms share: their message line and the name of the file they write beside a log.
+''' What the tool forms share: their message line, their output folder and the name of the file
+''' they write beside a log.
 ''' </summary>
 Friend Module ToolForms
 
@@ -19,6 +20,15 @@ Friend Module ToolForms
         PostMessage(lbl, log, "No log file: " & path, True)
         Return False
     End Function
+
+    ''' <summary>Opens the folder that holds the file; what fails is said on the message line.</summary>
+    Friend Sub OpenFolderOf(ByVal path As String, ByVal lbl As Label, ByVal log As TextBox)
+        Try
+            Process.Start(IO.Path.GetDirectoryName(IO.Path.GetFullPath(path)))
+        Catch ex As Exception
+            PostMessage(lbl, log, ex.Message, True)
+        End Try
+    End Sub
 
     ''' <summary>name + suffix + ext, in the log's folder.</summary>
     Friend Function OutputFileBeside(ByVal path As String, ByVal suffix As String) As String
