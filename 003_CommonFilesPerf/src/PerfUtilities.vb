@@ -421,4 +421,17 @@ Public Module PerfUtilities
         End Try
     End Function
 
+    ''' <summary>
+    ''' Appends item to arr, which Nothing makes a one-item array; a Nothing item is not added.
+    ''' </summary>
+    Friend Sub AppendToArray(Of T)(ByRef arr() As T, ByVal item As T)
+        If IsNothing(item) Then Exit Sub
+        If IsNothing(arr) Then
+            ReDim arr(0)
+        Else
+            ReDim Preserve arr(UBound(arr) + 1)
+        End If
+        arr(UBound(arr)) = item
+    End Sub
+
 End Module

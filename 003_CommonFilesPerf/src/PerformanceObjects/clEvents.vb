@@ -68,13 +68,7 @@ Public Class clEvents
     End Property
 
     Public Sub Add(ByVal e As clEvent)
-        If IsNothing(e) Then Exit Sub
-        If IsNothing(Ev) Then
-            ReDim Ev(0)
-        Else
-            ReDim Preserve Ev(UBound(Ev) + 1)
-        End If
-        Ev(UBound(Ev)) = e
+        AppendToArray(Ev, e)
     End Sub
 
     Public Sub Add(ByVal e() As clEvent)

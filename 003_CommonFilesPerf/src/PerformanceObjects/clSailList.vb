@@ -16,13 +16,7 @@ Public Class clSailList
     Public bLoaded As Boolean = False
 
     Public Sub AddSail(ByVal s As clSail)
-        If IsNothing(s) Then Exit Sub
-        If IsNothing(AllSails) Then
-            ReDim AllSails(0)
-        Else
-            ReDim Preserve AllSails(UBound(AllSails) + 1)
-        End If
-        AllSails(UBound(AllSails)) = s
+        AppendToArray(AllSails, s)
     End Sub
 
     Public Sub AddSails(ByVal s() As clSail)

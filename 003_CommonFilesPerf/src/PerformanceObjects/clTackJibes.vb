@@ -18,13 +18,7 @@ Public Class clTackJibes
     End Property
 
     Public Sub Add(ByVal tj_ As clTackJibe)
-        If IsNothing(tj_) Then Exit Sub
-        If IsNothing(TJ) Then
-            ReDim TJ(0)
-        Else
-            ReDim Preserve TJ(UBound(TJ) + 1)
-        End If
-        TJ(UBound(TJ)) = tj_
+        AppendToArray(TJ, tj_)
     End Sub
 
     Public Sub Sort()
