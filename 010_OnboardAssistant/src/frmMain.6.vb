@@ -419,7 +419,7 @@ Partial Public Class frmMain
 
     End Sub
     Private Sub ShowExpeditionForm(d As Object, e As EventArgs) Handles mnuExpeditionSettings.Click
-        If Not AppState.bExpeditionActive Then
+        If Not AppState.ExpRunning Then
             Exit Sub
         End If
 

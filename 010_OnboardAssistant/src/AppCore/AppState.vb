@@ -193,12 +193,6 @@ Friend Module AppState
         End Get
     End Property
 
-    Public ReadOnly Property bExpeditionActive As Boolean
-        Get
-            Return ExpRunning
-        End Get
-    End Property
-
     ''' <summary>
     ''' The last position report the tracker link wrote (a .rep file for Adrena).
     ''' </summary>
