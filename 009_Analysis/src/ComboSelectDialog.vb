@@ -43,14 +43,4 @@ Partial Public Class ComboSelectDialog
     End Property
 #End Region
 
-    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
-    End Sub
-
 End Class

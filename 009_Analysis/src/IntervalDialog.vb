@@ -17,14 +17,4 @@ Partial Public Class IntervalDialog
         End Get
     End Property
 
-    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
-    End Sub
-
 End Class

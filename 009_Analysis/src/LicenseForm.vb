@@ -9,7 +9,7 @@ Public Class LicenseForm
         Me.txtRefKey.Text = referenceKey
         Me.Icon = formIcon
 
-        AddHandler Me.btnOk.Click, AddressOf btnOk_Click
+        AddHandler Me.btnOk.Click, AddressOf OK_Button_Click
         AddHandler Me.lnkEmail.LinkClicked, AddressOf lnkEmail_LinkClicked
     End Sub
     Public ReadOnly Property LicenseKey As String
@@ -19,11 +19,6 @@ Public Class LicenseForm
             Return If(Me.txtLicenseKey.Text = "", "", Me.txtLicenseKey.Text.Replace(StringTable.jq(1187), "").Replace(StringTable.jq(4377), "").Replace(StringTable.jq(4380), "").Replace(StringTable.jq(4383), ""))
         End Get
     End Property
-
-    Private Sub btnOk_Click(sender As Object, e As EventArgs)
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
 
     Private Sub lnkEmail_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
         Try

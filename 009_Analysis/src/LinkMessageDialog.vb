@@ -15,11 +15,6 @@ Partial Public Class LinkMessageDialog
         AddHandler lnkLabel.LinkClicked, AddressOf lnkLabel_LinkClicked
     End Sub
 
-    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
     Private Sub lnkLabel_LinkClicked(ByVal sender As Object, ByVal e As LinkLabelLinkClickedEventArgs)
         If String.IsNullOrEmpty(mLinkTarget) Then Return
         Try

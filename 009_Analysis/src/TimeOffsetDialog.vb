@@ -119,16 +119,6 @@ Partial Public Class TimeOffsetDialog
         End Set
     End Property
 
-    Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
-    End Sub
-
     ''' <summary>
     ''' A field run past its top carries into the next larger unit (60 s → 1 m), one run below
     ''' zero borrows from it; the title shows the offset in seconds.
