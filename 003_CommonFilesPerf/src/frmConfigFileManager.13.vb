@@ -99,7 +99,7 @@ Partial Public Class frmConfigFileManager
     Private Function SaveConfigFile(ByVal bTreatAsNewFile As Boolean) As Boolean
 
         ' Earlier Data messages are cleared so the log shows only this save.
-        GlobalErrorHandler.Clear(clErrorHandling.MessageTypeEnum.Data)
+        myErrorHandler.Clear(clErrorHandling.MessageTypeEnum.Data)
 
         Dim ocf As New PerformanceObjects.clConfigFile
         Dim sErr As String = ""
@@ -127,7 +127,7 @@ Partial Public Class frmConfigFileManager
             bSaveQuietlyIfFileExists = True
         End If
 
-        Dim sFile As String = txtConfigFileDir.Text & "\" & txtConfigFileName.Text
+        Dim sFile As String = IO.Path.Combine(txtConfigFileDir.Text, txtConfigFileName.Text)
 
         '//------------------------------------------------
         '// Data Settings
@@ -237,11 +237,11 @@ Partial Public Class frmConfigFileManager
 
         If m_bLoaded_CalcVars Then
             If Not ocf.SaveCreateVarVMCToConfigFile(sFile, oPerfVarSettings.bCreateVarVMC, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Create VMC"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Create VMC"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
             End If
             If Not ocf.SaveCreateVarDayNightToConfigFile(sFile, oPerfVarSettings.bCreateVarDayNight, oPerfVarSettings.DayNightCalcVar_UTCOffset, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Create Day / Night"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Create Day / Night"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
             End If
         End If
@@ -256,7 +256,7 @@ Partial Public Class frmConfigFileManager
 
             sErr = ""
             If Not ocf.SavePerfVarsToConfigFile(sFile, oPerfVarSettings, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Known Perf Vars"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Known Perf Vars"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
                 ' OK goes on with the next section. Cancel stops and returns False, leaving
                 ' earlier sections written.
@@ -275,7 +275,7 @@ Partial Public Class frmConfigFileManager
                 ' This relies on the oPerfVarSettings filled by GetKnownVars just above. It must
                 ' stay after that call and before the object is replaced for the log vars.
                 If Not ocf.SaveCountdownVarToConfigFile(sFile, oPerfVarSettings, sErr) Then
-                    GlobalErrorHandler.Message("Error encountered while saving the ""Countdown Var to Config File"" configuration file:  " & sErr,
+                    myErrorHandler.Message("Error encountered while saving the ""Countdown Var to Config File"" configuration file:  " & sErr,
                         clErrorHandling.MessageTypeEnum.Warning)
                     If MsgBox("Error encountered while saving the ""Countdown Var to Config File"" configuration file:  " & sErr &
                               vbNewLine & vbNewLine &
@@ -294,7 +294,7 @@ Partial Public Class frmConfigFileManager
 
             sErr = ""
             If Not ocf.SavePerfVarsToConfigFile(sFile, oPerfVarSettings, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Manual Entry Vars"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Manual Entry Vars"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
                 If MsgBox("Error encountered while saving the ""Manual Entry Vars"" configuration file:  " & sErr &
                           vbNewLine & vbNewLine &
@@ -315,7 +315,7 @@ Partial Public Class frmConfigFileManager
 
             sErr = ""
             If Not ocf.SavePerfVarsToConfigFile(sFile, oPerfVarSettings, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Other Derived Vars"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Other Derived Vars"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
                 If MsgBox("Error encountered while saving the ""Other Derived Vars"" configuration file:  " & sErr &
                           vbNewLine & vbNewLine &
@@ -336,7 +336,7 @@ Partial Public Class frmConfigFileManager
 
             sErr = ""
             If Not ocf.SaveManPerfVarsToConfigFile(sFile, oPerfVarSettings, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the ""Manual Vars"" configuration file:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the ""Manual Vars"" configuration file:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
                 If MsgBox("Error encountered while saving the ""Manual Vars"" configuration file:  " & sErr &
                           vbNewLine & vbNewLine &
@@ -356,10 +356,10 @@ Partial Public Class frmConfigFileManager
             ' switches to the Sails tab so the user can correct it.
             Dim osail As PerformanceObjects.clSail() = GetSailInventory(sErr)
             If sErr <> "" Then
-                GlobalErrorHandler.Message("Error encountered while saving the Sail Inventory: " & sErr,
+                myErrorHandler.Message("Error encountered while saving the Sail Inventory: " & sErr,
                     clErrorHandling.MessageTypeEnum.Errors)
 
-                GlobalErrorHandler.Message("Error encountered while saving the Sail Inventory:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the Sail Inventory:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
 
                 Me.tbcTabControl.SelectedTab = Me.tabSails
@@ -368,17 +368,17 @@ Partial Public Class frmConfigFileManager
 
             sErr = ""
             If Not ocf.SaveSailInventoryToConfigFile(sFile, osail, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the Sail Inventory" & sErr,
+                myErrorHandler.Message("Error encountered while saving the Sail Inventory" & sErr,
                     clErrorHandling.MessageTypeEnum.Errors)
             End If
 
             ' The sails-up colour map is written when sails were loaded. Otherwise it is removed
             ' from the file.
             If bSail_HasBeenLoaded Then
-                Dim oData2 As New CommonFilesPerf.PerformanceObjects.clData(GlobalErrorHandler)
-                oData2.SaveSailsUpToColour_ToXMLFile(sFile, dc_oSailsUpToColour, "")
+                Dim oData2 As New CommonFilesPerf.PerformanceObjects.clData(myErrorHandler)
+                oData2.SaveSailsUpToColour_ToXMLFile(sFile, m_SailColours, "")
             Else
-                Dim oData2 As New CommonFilesPerf.PerformanceObjects.clData(GlobalErrorHandler)
+                Dim oData2 As New CommonFilesPerf.PerformanceObjects.clData(myErrorHandler)
                 oData2.RemoveSailsUpToColour_FromXMLFile(sFile, "")
             End If
         End If
@@ -392,10 +392,10 @@ Partial Public Class frmConfigFileManager
             ' Same rule as the sails: a read error stops the save and shows the File Format tab.
             Dim dWindAngleBin As Double() = Me.GetWindAngleBins(sErr)
             If sErr <> "" Then
-                GlobalErrorHandler.Message("Error encountered while saving the Wind angle bins: " & sErr,
+                myErrorHandler.Message("Error encountered while saving the Wind angle bins: " & sErr,
                     clErrorHandling.MessageTypeEnum.Errors)
 
-                GlobalErrorHandler.Message("Error encountered while saving the Wind angle bins:  " & sErr,
+                myErrorHandler.Message("Error encountered while saving the Wind angle bins:  " & sErr,
                     clErrorHandling.MessageTypeEnum.Warning)
 
                 Me.tbcTabControl.SelectedTab = Me.tabFileFormat
@@ -441,19 +441,19 @@ Partial Public Class frmConfigFileManager
 
         If m_bLoadedBoatConfig Then
 
-            Dim oData As New CommonFilesPerf.PerformanceObjects.clData(GlobalErrorHandler)
+            Dim oData As New CommonFilesPerf.PerformanceObjects.clData(myErrorHandler)
             ' The old boat-day definitions are deleted first, so rows cleared in the form do not
             ' remain in the file.
             oData.DeleteBoatDayConfigFromXMLFile(sFile, sErr)
 
             If Not oData.SaveBoatDayConfigToConfigFile(sFile, Me.dcBoatDayDefinitions, sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the boat configurations configuration file: " & sErr,
+                myErrorHandler.Message("Error encountered while saving the boat configurations configuration file: " & sErr,
                     clErrorHandling.MessageTypeEnum.Errors)
             End If
 
 
             If Not oData.SaveBoatPropertiesToXMLFile(sFile, CDbl(numBoatLength.Value), sErr) Then
-                GlobalErrorHandler.Message("Error encountered while saving the boat properties configuration file: " & sErr,
+                myErrorHandler.Message("Error encountered while saving the boat properties configuration file: " & sErr,
                     clErrorHandling.MessageTypeEnum.Errors)
             End If
         End If
@@ -477,7 +477,7 @@ Partial Public Class frmConfigFileManager
                     ostripe(ile).HeightPctg = CDbl(Me.numVS_MnStripe(s).Value)
                     ostripe(ile).SailType = PerformanceObjects.VSparsSailType.Main
                     ' Each stripe gets its own copy of its sail type's filter.
-                    ostripe(ile).CopyFilter(m_oVSpars_Main)
+                    ostripe(ile).CopyFilter(VSparsUserChoice_MainSail)
                 End If
 
                 '// 2. Jib Sail
@@ -488,7 +488,7 @@ Partial Public Class frmConfigFileManager
                     ostripe(ile).StripeNum = s
                     ostripe(ile).HeightPctg = CDbl(Me.numVS_JbStripe(s).Value)
                     ostripe(ile).SailType = PerformanceObjects.VSparsSailType.Jib
-                    ostripe(ile).CopyFilter(m_oVSpars_Jib)
+                    ostripe(ile).CopyFilter(VSparsUserChoice_JibSail)
                 End If
 
                 '// 3. Spin Sail
@@ -499,7 +499,7 @@ Partial Public Class frmConfigFileManager
                     ostripe(ile).StripeNum = s
                     ostripe(ile).HeightPctg = CDbl(Me.numVS_SpStripe(s).Value)
                     ostripe(ile).SailType = PerformanceObjects.VSparsSailType.Spin
-                    ostripe(ile).CopyFilter(m_oVSpars_Spin)
+                    ostripe(ile).CopyFilter(VSparsUserChoice_SpinSail)
                 End If
             Next
             ' CInt rounds the decimal to the nearest integer, with halves going to the even one,
@@ -516,13 +516,13 @@ Partial Public Class frmConfigFileManager
             ocf.SaveDataFiltersToConfigFile(sFile,
                 Me.DataFilterDirectory)
         End If
-        GlobalErrorHandler.Message("Save to configuration file successfully completed.", clErrorHandling.MessageTypeEnum.Information)
+        myErrorHandler.Message("Save to configuration file successfully completed.", clErrorHandling.MessageTypeEnum.Information)
 
 
         ' The popup is shown only for quiet saves, because with the dialog the user has just
         ' chosen the file.
         If bSaveQuietlyIfFileExists Then
-            GlobalErrorHandler.Message("Save to configuration file successfully completed.",
+            myErrorHandler.Message("Save to configuration file successfully completed.",
             clErrorHandling.MessageTypeEnum.Popup)
         End If
 
@@ -613,8 +613,8 @@ Partial Public Class frmConfigFileManager
     ''' </summary>
     Private Sub StopTestPhaseLimitsThread() Handles mnuImportExpeditionAllSails.Click
 
-        If Not IsNothing(m_oTestLogThread) Then
-            m_oTestLogThread.StopThread()
+        If Not IsNothing(_logFileThread) Then
+            _logFileThread.StopThread()
         End If
 
         '// Show the current table
@@ -622,7 +622,7 @@ Partial Public Class frmConfigFileManager
 
         Me.btnBreak.Visible = False
 
-        GlobalErrorHandler.Message(("User forces the break of loading file."), clErrorHandling.MessageTypeEnum.Warning)
+        myErrorHandler.Message(("User forces the break of loading file."), clErrorHandling.MessageTypeEnum.Warning)
 
     End Sub
 
@@ -677,7 +677,7 @@ Partial Public Class frmConfigFileManager
             ' a user interrupt, so both uses must name the same file.
             oerrorhandler.Initialize("LogFile_Thread", Me.txtMessage, Me.lblProgressBar, Me.prbProgressBar, , , False, sLogFileName, True)
 
-            GlobalErrorHandler.Message("Loading of the configuration file: " & System.IO.Path.GetFileName(sFile),
+            myErrorHandler.Message("Loading of the configuration file: " & System.IO.Path.GetFileName(sFile),
                 clErrorHandling.MessageTypeEnum.Warning)
 
             '//-----------------------------------------------------------------------------       
@@ -704,24 +704,24 @@ Partial Public Class frmConfigFileManager
             '// Kill the thread if it existed already and the user decided
             '// to load another project before the first one has completed.
             '//-------------------------------------------------------------
-            If Not IsNothing(m_oTestLogThread) Then
+            If Not IsNothing(_logFileThread) Then
                 Try
-                    m_oTestLogThread.th.Abort()
+                    _logFileThread.th.Abort()
                     Threading.Thread.Sleep(100)
-                    m_oTestLogThread.th = Nothing
-                    m_oTestLogThread = Nothing
+                    _logFileThread.th = Nothing
+                    _logFileThread = Nothing
                 Catch exx2 As Exception
 
                 End Try
             End If
 
             Me.btnBreak.Visible = True
-            m_oTestLogThread = New LogFileThreadObjects.cTestLogFile_Thread(sFile, oPerfVarSettings, asIndispensableVarNames, oPerfVarSettings.DataFilter,
+            _logFileThread = New LogFileThreadObjects.cTestLogFile_Thread(sFile, oPerfVarSettings, asIndispensableVarNames, oPerfVarSettings.DataFilter,
                                   oerrorhandler)
 
-            m_oTestLogThread.StartThread()
+            _logFileThread.StartThread()
             '// Wait for the thread to complete while waiting. 
-            While m_oTestLogThread.IsRunning
+            While _logFileThread.IsRunning
                 Windows.Forms.Application.DoEvents()
             End While
 
@@ -738,17 +738,17 @@ Partial Public Class frmConfigFileManager
 
             Dim oCasesWithStats As Dictionary(Of String, PerformanceObjects.clPerfVariable) = Nothing
             ' The results must be read here, before the thread object is released below. Reading
-            ' them after m_oTestLogThread is set to Nothing would throw.
-            m_oTestLogThread.GetResults(bErrorOccured, sErrorMessage, bUserInterrupt, oCasesWithStats)
+            ' them after _logFileThread is set to Nothing would throw.
+            _logFileThread.GetResults(bErrorOccured, sErrorMessage, bUserInterrupt, oCasesWithStats)
 
             '//------------------------------------------------
             '// Close the thread
             '//------------------------------------------------
             Threading.Thread.Sleep(100)
-            m_oTestLogThread.th.Abort()
+            _logFileThread.th.Abort()
             Threading.Thread.Sleep(100)
-            m_oTestLogThread.th = Nothing
-            m_oTestLogThread = Nothing
+            _logFileThread.th = Nothing
+            _logFileThread = Nothing
 
             oerrorhandler = Nothing
 
@@ -761,11 +761,11 @@ Partial Public Class frmConfigFileManager
             ' An error takes priority over a user interrupt, and only an interrupt offers to open
             ' the report.
             If bErrorOccured Then
-                GlobalErrorHandler.Message("Loading of the configuration file could not be completed successfully:", clErrorHandling.MessageTypeEnum.Warning)
-                GlobalErrorHandler.Message(sErrorMessage, clErrorHandling.MessageTypeEnum.Errors)
+                myErrorHandler.Message("Loading of the configuration file could not be completed successfully:", clErrorHandling.MessageTypeEnum.Warning)
+                myErrorHandler.Message(sErrorMessage, clErrorHandling.MessageTypeEnum.Errors)
             ElseIf bUserInterrupt Then
 
-                GlobalErrorHandler.Message("User chose to stop the loading of the Test Log file." &
+                myErrorHandler.Message("User chose to stop the loading of the Test Log file." &
                     IIf(sErrorMessage <> "", vbNewLine & sErrorMessage, "") & vbNewLine & "The Test Log file was only partially loaded.", clErrorHandling.MessageTypeEnum.Warning)
 
                 If MsgBox("User chose to stop the loading of the Test Log file." &
@@ -777,8 +777,8 @@ Partial Public Class frmConfigFileManager
                     modUtilities.OpenNotepad(sLogFileName)
                 End If
             Else
-                GlobalErrorHandler.Message("Loading of the Test Log file successfully completed.", clErrorHandling.MessageTypeEnum.Warning)
-                GlobalErrorHandler.Message("Field Analysis Variables Modification Complete. You may now save the configuration file.", clErrorHandling.MessageTypeEnum.Warning Or clErrorHandling.MessageTypeEnum.Popup)
+                myErrorHandler.Message("Loading of the Test Log file successfully completed.", clErrorHandling.MessageTypeEnum.Warning)
+                myErrorHandler.Message("Field Analysis Variables Modification Complete. You may now save the configuration file.", clErrorHandling.MessageTypeEnum.Warning Or clErrorHandling.MessageTypeEnum.Popup)
             End If
 
         Catch ex As Exception
@@ -847,7 +847,7 @@ Partial Public Class frmConfigFileManager
 
                 ' tabDataFilter must directly hold all forty controls named with suffixes 0 to 9.
                 ' A name not found gives Nothing here, and the next line would then throw.
-                Dim cb As ComboBox = CType(tabDataFilter.Controls.Item("cboDataFilterColName_" & i), ComboBox)
+                Dim cb As ComboBox = CType(tabDataFilter.Controls.Item("cboDF_var_" & i), ComboBox)
                 cb.Items.Clear()
                 ' The empty entry at index 0 means no column is chosen for this row.
                 cb.Items.Add("")
@@ -867,7 +867,7 @@ Partial Public Class frmConfigFileManager
                 Me.dic_DataFilter_ComboBoxes_DataCol.Add(i, cb)
                 AutosizeComboBoxDropDown(cb)
 
-                cb = CType(tabDataFilter.Controls.Item("cboDataFilterMaxOrMin_" & i), ComboBox)
+                cb = CType(tabDataFilter.Controls.Item("cboDF_Action_" & i), ComboBox)
                 cb.Tag = i
                 cb.Items.Clear()
                 cb.Items.Add(">=")
@@ -876,7 +876,7 @@ Partial Public Class frmConfigFileManager
                 cb.SelectedIndex = 0
                 Me.dic_DataFilter_ComboBoxes_MaxOrMin.Add(i, cb)
 
-                Dim num As NumericUpDown = CType(tabDataFilter.Controls.Item("numDataFilterMin_" & i), NumericUpDown)
+                Dim num As NumericUpDown = CType(tabDataFilter.Controls.Item("numDF_Min_" & i), NumericUpDown)
                 ' Setting Value outside the control's Minimum and Maximum throws, so each Min
                 ' control's range must include 0 and each Max control's range must include 100.
                 num.Value = CDec(0)
@@ -884,17 +884,17 @@ Partial Public Class frmConfigFileManager
                 Me.dic_DataFilter_NumericUpDown_Min.Add(i, num)
 
 
-                num = CType(tabDataFilter.Controls.Item("numDataFilterMax_" & i), NumericUpDown)
+                num = CType(tabDataFilter.Controls.Item("numDF_Max_" & i), NumericUpDown)
                 num.Value = CDec(100)
                 num.Tag = i
                 Me.dic_DataFilter_NumericUpDown_Max.Add(i, num)
 
             Next
             For i As Integer = 0 To 9
-                AddHandler Me.cboDF_ColName(i).SelectedIndexChanged, AddressOf comboDataFilterColName_SelectedIndexChanged
-                AddHandler Me.cboDF_MaxOrMin(i).SelectedIndexChanged, AddressOf comboMinOrMax_SelectedIndexChanged
-                AddHandler Me.numDF_Max(i).ValueChanged, AddressOf numDataFilterMinOrMax_ValueChanged
-                AddHandler Me.numDF_Min(i).ValueChanged, AddressOf numDataFilterMinOrMax_ValueChanged
+                AddHandler Me.cboDF_ColName(i).SelectedIndexChanged, AddressOf cboDF_ScoreField_SelectedValueChanged
+                AddHandler Me.cboDF_MaxOrMin(i).SelectedIndexChanged, AddressOf cboDF_Operator_SelectedValueChanged
+                AddHandler Me.numDF_Max(i).ValueChanged, AddressOf cboDF_Value_SelectedValueChanged
+                AddHandler Me.numDF_Min(i).ValueChanged, AddressOf cboDF_Value_SelectedValueChanged
             Next
         End If
     End Sub

@@ -98,18 +98,18 @@ GetName:
         dblSelectedWeight = NewSail.SailWeight
         SelectedColour = NewSail.SailColour
         If strSelectedName = "" Then
-            m_ErrorHandler.Message("You must enter a name for the sail.", vbOKOnly + vbInformation)
+            myErrorHandler.Message("You must enter a name for the sail.", vbOKOnly + vbInformation)
             ' Jumps back to show the same dialog again. The loop ends only on a valid name or on
             ' Cancel.
             GoTo GetName
         End If
         ' 15 characters is the longest sail name accepted.
         If strSelectedName.Length > 15 Then
-            m_ErrorHandler.Message("Sail name can only be 15 characters or less due to file restrictions", vbOKOnly + vbInformation)
+            myErrorHandler.Message("Sail name can only be 15 characters or less due to file restrictions", vbOKOnly + vbInformation)
             GoTo GetName
         End If
         If HasIllegalCharacter(strSelectedName, ILLEGAL_CHARACTERS_Standard) Then
-            m_ErrorHandler.Message("Incorrect character is used in the name provided:" & GetIllegalCharactersForDisplay(strSelectedName, ILLEGAL_CHARACTERS_Standard), vbOKOnly + vbInformation)
+            myErrorHandler.Message("Incorrect character is used in the name provided:" & GetIllegalCharactersForDisplay(strSelectedName, ILLEGAL_CHARACTERS_Standard), vbOKOnly + vbInformation)
             GoTo GetName
         End If
         If dgSailInventory.RowCount > 0 Then
@@ -117,7 +117,7 @@ GetName:
                 ' Names are compared in lower case, so "Main" and "MAIN" count as the same sail. A
                 ' duplicate ends the add without showing the dialog again.
                 If dgSailInventory.Rows(I).Cells(ColName_SailID).Value.ToString.ToLower = strSelectedName.ToLower Then
-                    m_ErrorHandler.Message("Sail Name provided already exists.", vbOKOnly + vbInformation)
+                    myErrorHandler.Message("Sail Name provided already exists.", vbOKOnly + vbInformation)
                     Exit Sub
                 End If
             Next I
@@ -261,7 +261,7 @@ GetName:
         End If
         If Not HasVSparsStripes Then
             btnVSpars_FilteringScheme.BackColor = SystemColors.Control
-            m_ErrorHandler.Message("No V-Sparc striped sails have been identified yet.  In order to filter data from Optimal TWA, change sails or reduce reef when " &
+            myErrorHandler.Message("No V-Sparc striped sails have been identified yet.  In order to filter data from Optimal TWA, change sails or reduce reef when " &
                                    "Stripes are present and you are in Main, Code Zero, Spinnaker or Gennaker.", vbOKOnly + vbCritical)
             Exit Sub
         End If
@@ -339,7 +339,7 @@ GetName:
         ' Counts the eight GPS option combos that are not on the default text. Six or more in use
         ' blocks adding another column.
         For I = 0 To 7
-            If cboOptions_GPS(I).Text <> COMBOBOX_DefaultText Then intNumUsedBins += 1
+            If lsbBoatDayConfigProp(I).Text <> COMBOBOX_DefaultText Then intNumUsedBins += 1
         Next
 
         If intNumUsedBins >= 6 Then
@@ -350,7 +350,7 @@ GetName:
         End If
 
         'Add property not already found in the cboOptions_GPS (unless it's in the bad words)
-        Dim dictProperties = GPSOptions
+        Dim dictProperties = dcBoatDayDefinitions
         Dim NewColumn As String = InputBox("Please enter your new column name as it appears in the raw log file.", "Add Column To Log-File")
         ' InputBox returns an empty string when Cancel is pressed.
         If NewColumn = "" Or NewColumn = DELIMITER_COMMA Then Exit Sub        'cancel was pressed or commas
@@ -381,7 +381,7 @@ GetName:
 
         dictProperties.Add(NewColumn, newOptions.ToArray)
 
-        SetGPSOptions(dictProperties)
+        PopulateBoatConfigInForm(dictProperties)
         m_SuppressMessages = False
     End Sub
 
@@ -390,9 +390,9 @@ GetName:
         Dim cbo_IDX As Integer = -1
         For I = 0 To 7
             'Get the list associated with the sender, unless it still shows the default text.
-            If sender Is cboOptions_GPS(I) Then
-                If cboOptions_GPS(I).Text <> COMBOBOX_DefaultText Then
-                    strName = cboOptions_GPS(I).Text
+            If sender Is lsbBoatDayConfigProp(I) Then
+                If lsbBoatDayConfigProp(I).Text <> COMBOBOX_DefaultText Then
+                    strName = lsbBoatDayConfigProp(I).Text
                     ' The entry showing COMBOBOX_Default_Options_GPS is looked up under the
                     ' DELIMITER_COMMA key, the same key the delete handler treats as permanent.
                     If strName = COMBOBOX_Default_Options_GPS Then strName = DELIMITER_COMMA
@@ -409,7 +409,7 @@ GetName:
 
         'Create listing of ITEMS IN CBO to be able to remove the SpecificProperty
         Dim BinValues As New List(Of String)
-        For Each S In cboOptions_GPS(cbo_IDX).Items
+        For Each S In lsbBoatDayConfigProp(cbo_IDX).Items
             If Not S = COMBOBOX_DefaultText Then BinValues.Add(S)
         Next S
 
@@ -430,9 +430,9 @@ GetName:
         binVal.InsertRange(0, {COMBOBOX_DefaultText})
         'Add the items back
         Try
-            cboOptions_GPS(cbo_IDX).Items.Clear()
-            cboOptions_GPS(cbo_IDX).Items.AddRange(binVal.ToArray)
-            cboOptions_GPS(cbo_IDX).SetSelected(0, True)
+            lsbBoatDayConfigProp(cbo_IDX).Items.Clear()
+            lsbBoatDayConfigProp(cbo_IDX).Items.AddRange(binVal.ToArray)
+            lsbBoatDayConfigProp(cbo_IDX).SetSelected(0, True)
         Catch ex As Exception
 
         End Try
@@ -442,7 +442,7 @@ GetName:
 
     Private Sub btnBoatDayConfig_DelProp_Click(sender As Object, e As EventArgs) Handles btnBoatDayConfig_DelProp.Click
         If m_ProgramIsClosing Then Exit Sub
-        Dim dictProperties = GPSOptions
+        Dim dictProperties = dcBoatDayDefinitions
         Dim lstColumns As New List(Of String)
         lstColumns.AddRange(dictProperties.Keys.ToArray)
         ' If the DELIMITER_COMMA entry is the only key, nothing can be removed. Below, that key is
@@ -466,7 +466,7 @@ GetName:
             dictProperties.Remove(strColumn)
         Next
 
-        SetGPSOptions(dictProperties)
+        PopulateBoatConfigInForm(dictProperties)
         m_SuppressMessages = False
     End Sub
 
@@ -503,7 +503,7 @@ GetName:
         'Open the file and extract the values
         Try
 
-            Dim PerfData = New clData(m_ErrorHandler)
+            Dim PerfData = New clData(myErrorHandler)
             Dim aryWindBin() As Double = PerfData.ReadWindBinFromXMLFile(ofdOpenFile.FileName, ParameterName.WIND_BIN, False)
             ' If reading the file throws, the Catch leaves the bin text as it was.
             txtTWABin.Text = String.Join(DELIMITER_COMMA, aryWindBin)
@@ -531,14 +531,14 @@ GetName:
         ' The ten score-field combos are hidden while DF_PrepareData runs. They are shown again
         ' after a 100 ms pause, which blocks the UI thread.
         For I = 0 To 9
-            cboDF_ScoreField(I).Visible = False
+            cboDF_ColName(I).Visible = False
         Next
-        DF_PrepareData()
+        RefreshCalculatedVariablesComboAndCheckList()
         btnDF_Refresh.BackColor = System.Drawing.SystemColors.Control
 
         System.Threading.Thread.Sleep(100)
         For I = 0 To 9
-            cboDF_ScoreField(I).Visible = True
+            cboDF_ColName(I).Visible = True
         Next
 
     End Sub
@@ -563,20 +563,20 @@ GetName:
             ' the same i.
             Dim i As Integer = CType(CType(sender, ComboBox).Tag, Integer)
             If Not m_SuppressRefresh Then m_SuppressMessages = False
-            If cboDF_ScoreField(i).SelectedIndex > 0 Then
-                cboDF_Operator(i).Enabled = True
+            If cboDF_ColName(i).SelectedIndex > 0 Then
+                cboDF_MaxOrMin(i).Enabled = True
                 cboDF_Value(i).Enabled = True
-                cboDF_Operator(i).Enabled = True
+                cboDF_MaxOrMin(i).Enabled = True
                 ' Operator index 0 is the blank entry. Once a score field is chosen, the operator
                 ' is moved to index 1 so a live row never has an empty operator.
-                If cboDF_Operator(i).SelectedIndex = 0 Then                     'Force a selection of at least > (never blank)
-                    cboDF_Operator(i).SelectedIndex = 1
+                If cboDF_MaxOrMin(i).SelectedIndex = 0 Then                     'Force a selection of at least > (never blank)
+                    cboDF_MaxOrMin(i).SelectedIndex = 1
                 End If
             Else
-                cboDF_Operator(i).Enabled = False
-                cboDF_Operator(i).SelectedIndex = 0
+                cboDF_MaxOrMin(i).Enabled = False
+                cboDF_MaxOrMin(i).SelectedIndex = 0
                 cboDF_Value(i).Enabled = False
-                cboDF_Operator(i).Enabled = False
+                cboDF_MaxOrMin(i).Enabled = False
             End If
 
             'Refresh dataview of available parameters
@@ -601,11 +601,11 @@ GetName:
             Dim i As Integer = CType(CType(sender, ComboBox).Tag, Integer)
             ' Setting the operator back to blank also resets the score field to index 0 and
             ' disables the row. Field and operator are therefore always both set or both cleared.
-            If cboDF_Operator(i).SelectedIndex = 0 Then
-                cboDF_Operator(i).Enabled = False
-                cboDF_ScoreField(i).SelectedIndex = 0
+            If cboDF_MaxOrMin(i).SelectedIndex = 0 Then
+                cboDF_MaxOrMin(i).Enabled = False
+                cboDF_ColName(i).SelectedIndex = 0
                 cboDF_Value(i).Enabled = False
-                cboDF_Operator(i).Enabled = False
+                cboDF_MaxOrMin(i).Enabled = False
             End If
             Dim msg As String = DF_IdentifyAvailData()
         Catch ex As Exception

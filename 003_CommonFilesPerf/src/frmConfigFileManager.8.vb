@@ -23,7 +23,7 @@ Partial Public Class frmConfigFileManager
 
         ' Clear all messages
 
-        p_ErrorHandler.Clear(clErrorHandling.MessageTypeEnum.LargeErrorMessage)
+        myErrorHandler.Clear(clErrorHandling.MessageTypeEnum.LargeErrorMessage)
 
         '
         ' Read the base variable settings from the config file
@@ -36,9 +36,9 @@ Partial Public Class frmConfigFileManager
         ' the form be filled from whatever was read.
         If (errMsg <> "") Or (warnMsg <> "") Then
             If bVerboseOn Then
-                p_ErrorHandler.Message("The config file read returned the following response: " & errMsg & ControlChars.CrLf & warnMsg, clErrorHandling.MessageTypeEnum.Information)
+                myErrorHandler.Message("The config file read returned the following response: " & errMsg & ControlChars.CrLf & warnMsg, clErrorHandling.MessageTypeEnum.Information)
             End If
-            p_ErrorHandler.Message("The config file read returned the following response: " & errMsg & ControlChars.CrLf & warnMsg, clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace)
+            myErrorHandler.Message("The config file read returned the following response: " & errMsg & ControlChars.CrLf & warnMsg, clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace)
         End If
 
 
@@ -55,7 +55,7 @@ Partial Public Class frmConfigFileManager
 
             ' The popup is shown only in verbose mode. The large-message and Trace flags are
             ' always set, so the failure is logged either way.
-            p_ErrorHandler.Message("The config file read returned the following error: " & warnMsg, IIf(bVerboseOn, clErrorHandling.MessageTypeEnum.PopupMessage, 0) + clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace)
+            myErrorHandler.Message("The config file read returned the following error: " & warnMsg, IIf(bVerboseOn, clErrorHandling.MessageTypeEnum.PopupMessage, 0) + clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace)
             cfgFile = Nothing
             Exit Sub
 
@@ -162,7 +162,7 @@ Partial Public Class frmConfigFileManager
         '
         If p_bReadBoatDayConfigThisHardware Then
             Dim BoatConfig_dcBoatDayConfig As Dictionary(Of String, String())
-            Dim cfg As clData = New clData(p_ErrorHandler)
+            Dim cfg As clData = New clData(myErrorHandler)
             ErrMsg2 = ""
             BoatConfig_dcBoatDayConfig = cfg.ReadBoatDayConfigsFromConfigFile(cfgFilePath, ErrMsg2)
             ' With one configuration per file, only the entry for this hardware is kept. If the
@@ -300,7 +300,7 @@ Partial Public Class frmConfigFileManager
                 Me.Text = "Config File Manager"
             End Try
         Else
-            p_ErrorHandler.Message(errMsg, clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace + IIf(bVerboseOn, clErrorHandling.MessageTypeEnum.Information, 0))
+            myErrorHandler.Message(errMsg, clErrorHandling.MessageTypeEnum.LargeErrorMessage + clErrorHandling.MessageTypeEnum.Trace + IIf(bVerboseOn, clErrorHandling.MessageTypeEnum.Information, 0))
         End If
 
 
@@ -501,7 +501,7 @@ Partial Public Class frmConfigFileManager
                                             End If
 
                                         Catch ex As Exception
-                                            p_ErrorHandler.Message("? progammation error? - Wrong index of calculation options combo box for variable '" & perfVar.Name & "'.", clErrorHandling.MessageTypeEnum.LargeErrorMessage)
+                                            myErrorHandler.Message("? progammation error? - Wrong index of calculation options combo box for variable '" & perfVar.Name & "'.", clErrorHandling.MessageTypeEnum.LargeErrorMessage)
                                             ' When an option text cannot be applied, the combo
                                             ' falls back to its first entry.
                                             cboKV_Options(KNOWN_PERF_VARS(i)).SelectedIndex = 0

@@ -8,7 +8,6 @@ Partial Public Class frmConfigFileManager
     ''' Directory the form writes its working files to (the calculated variables of a test on a log).
     ''' </summary>
     Private m_sMainOutputDir As String = ""
-    Private p_ErrorHandler As clErrorHandling
 
     ''' <summary>
     ''' Full path of the configuration file shown in the form (the last one loaded or saved).
@@ -26,13 +25,16 @@ Partial Public Class frmConfigFileManager
     ''' </summary>
     Public Sub Initialize_OnboardAssistant(ByVal configFile As String, ByVal configDir As String, ByVal bVerboseOn As Boolean,
                                            ByVal outputDir As String, ByVal eh As clErrorHandling)
-        p_ErrorHandler = eh
+        myErrorHandler = eh
         m_sMainOutputDir = outputDir
         Dim sPath As String = If(configDir = "", configFile, IO.Path.Combine(configDir, configFile))
         txtConfigFileDir.Text = IO.Path.GetDirectoryName(sPath)
         txtConfigFileName.Text = IO.Path.GetFileName(sPath)
         ResetConfigFileDataStructure_Default_Values()
-        If IO.File.Exists(sPath) Then LoadConfigFile(sPath, False, bVerboseOn)
+        ' An existing file is loaded, and Save writes back to it without asking.
+        m_bConfigFileHasBeenSaved = IO.File.Exists(sPath)
+        If m_bConfigFileHasBeenSaved Then LoadConfigFile(sPath, False, bVerboseOn)
+        PopulateSailInventory(sPath)
     End Sub
 
 End Class

@@ -542,11 +542,16 @@ Partial Public Class frmConfigFileManager
         Me.Label82.Name = "Label82"
         Me.Label82.Text = "Label82"
         Me.cboTrueMag_TWD.Name = "cboTrueMag_TWD"
+        Me.cboTrueMag_TWD.Items.AddRange(New Object() {"True", "Magnetic"})
         Me.cboTrueMag_HDG.Name = "cboTrueMag_HDG"
+        Me.cboTrueMag_HDG.Items.AddRange(New Object() {"True", "Magnetic"})
         Me.cboTrueMag_CSE.Name = "cboTrueMag_CSE"
+        Me.cboTrueMag_CSE.Items.AddRange(New Object() {"True", "Magnetic"})
         Me.cboTrueMag_COG.Name = "cboTrueMag_COG"
+        Me.cboTrueMag_COG.Items.AddRange(New Object() {"True", "Magnetic"})
         Me.pnlOptions_CUR_DIR.Name = "pnlOptions_CUR_DIR"
         Me.cboTrueMag_CUR_DIR.Name = "cboTrueMag_CUR_DIR"
+        Me.cboTrueMag_CUR_DIR.Items.AddRange(New Object() {"True", "Magnetic"})
         Me.chkKV_MagVar_InvertSign.Name = "chkKV_MagVar_InvertSign"
         Me.chkKV_MagVar_InvertSign.Text = "KV MagVar InvertSign"
         Me.gpRawVariables.Name = "gpRawVariables"
@@ -1180,6 +1185,7 @@ Partial Public Class frmConfigFileManager
         Me.tabSails.Name = "tabSails"
         Me.tabSails.Text = "Sails"
         Me.dgSailInventory.Name = "dgSailInventory"
+        Me.dgSailInventory.AllowUserToAddRows = False
         Me.Label2.Name = "Label2"
         Me.Label2.Text = "Label2"
         Me.btnAddSail.Name = "btnAddSail"

@@ -136,6 +136,8 @@ Partial Public Class frmConfigFileManager
     Private m_CalcVars_configData As DataTable
     Private m_ManualEntryVars_configData As DataTable
     Private m_DataFilters() As clDataFilter
+    ' The variables read, so that a known variable saves back with what its row does not show.
+    Private m_dcLoadedPerfVars As Dictionary(Of String, clPerfVariable)
 
     Private Shared Function NewVarTable(ParamArray columns() As String) As DataTable
         Dim dt As New DataTable
@@ -150,8 +152,8 @@ Partial Public Class frmConfigFileManager
     ''' </summary>
     Private Sub ResetConfigFileDataStructure_Default_Values()
         If m_OtherVars_configData Is Nothing Then
-            m_OtherVars_configData = NewVarTable(KV_Name, KV_LabelInLog, KV_Units, KV_Decimals, KV_Comments)
-            m_CalcVars_configData = NewVarTable(KV_CalcVar_Name, KV_CalculationType, KV_Formula, KV_CalculationOrder, KV_Units, KV_Decimals, KV_Comments)
+            m_OtherVars_configData = NewVarTable(KV_Name, KV_LabelInLog, KV_VariableType, KV_Units, KV_Decimals, KV_Comments)
+            m_CalcVars_configData = NewVarTable(KV_CalcVar_Name, KV_CalculationType, KV_Formula, KV_CalculationOrder, KV_VariableType, KV_Units, KV_Decimals, KV_Comments)
             m_ManualEntryVars_configData = NewVarTable(KV_Name, KV_VariableType, KV_DefaultValue, KV_DefaultValueBackup, KV_Decimals, KV_CalculationOrder, KV_Units, KV_Comments)
             dgOtherVars.DataSource = m_OtherVars_configData
             dgCalcVars.DataSource = m_CalcVars_configData
@@ -170,12 +172,14 @@ Partial Public Class frmConfigFileManager
     ''' </summary>
     Private Sub OtherVars_PopulateFromScratch(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bKeepRows As Boolean)
         If Not bKeepRows Then m_OtherVars_configData.Rows.Clear()
+        m_dcLoadedPerfVars = dcPerfVars
         For Each pv As clPerfVariable In dcPerfVars.Values
             If pv.CalculationType <> CalculatedPerfVarType.ReadInLog Then Continue For
             If cboKV_NameInLogFile(pv.Name) IsNot cboNothing Then Continue For
             Dim row As DataRow = m_OtherVars_configData.NewRow
             row(KV_Name) = pv.Name
             row(KV_LabelInLog) = pv.LabelInLog
+            row(KV_VariableType) = pv.VariableType.ToString
             row(KV_Units) = pv.Units
             row(KV_Decimals) = pv.Decimals
             row(KV_Comments) = pv.Comments
@@ -205,6 +209,7 @@ Partial Public Class frmConfigFileManager
         row(KV_CalculationType) = pv.CalculationType.ToString
         row(KV_Formula) = pv.CalculationFormula
         row(KV_CalculationOrder) = pv.CalculationOrder
+        row(KV_VariableType) = pv.VariableType.ToString
         row(KV_Units) = pv.Units
         row(KV_Decimals) = pv.Decimals
         row(KV_Comments) = pv.Comments

@@ -119,4 +119,152 @@ Public Class ConfigScreensTests
             f.Close()
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Answers the modal dialogs the form opens, in order; any other dialog (a message) is closed
+    ''' and its text kept in Unexpected.
+    ''' </summary>
+    Private Class DialogDriver
+        Implements IDisposable
+        Private ReadOnly answers As New Queue(Of Action(Of Form))
+        Private ReadOnly seen As New List(Of Form)
+        Private WithEvents tmr As New Timer With {.Interval = 100, .Enabled = True}
+        Public ReadOnly Unexpected As New List(Of String)
+
+        Public Sub Answer(a As Action(Of Form))
+            answers.Enqueue(a)
+        End Sub
+
+        Private Sub Tick(sender As Object, e As EventArgs) Handles tmr.Tick
+            For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                If Not f.Modal OrElse seen.Contains(f) OrElse Not f.Visible Then Continue For
+                seen.Add(f)
+                If answers.Count > 0 Then
+                    ' Answered from the dialog's own loop, so that a dialog it opens is answered too.
+                    Dim a = answers.Dequeue()
+                    f.BeginInvoke(New Action(Sub() a(f)))
+                Else
+                    Unexpected.Add(f.Text & ": " & String.Join(" ", AllControls(f).Select(Function(c) c.Text)))
+                    f.Close()
+                End If
+            Next
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            tmr.Dispose()
+        End Sub
+    End Class
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    ' Types the text into the input box and presses OK.
+    Private Shared Function Typed(text As String) As Action(Of Form)
+        Return Sub(f)
+                   AllControls(f).OfType(Of TextBox).First.Text = text
+                   f.AcceptButton.PerformClick()
+               End Sub
+    End Function
+
+    Private Shared Function SailAdded(name As String, type As String) As Action(Of Form)
+        Return Sub(f)
+                   Ctl(Of TextBox)(f, "txtNewSailName").Text = name
+                   Ctl(Of ComboBox)(f, "cboSailType").Text = type
+                   Ctl(Of Button)(f, "OK_Button").PerformClick()
+               End Sub
+    End Function
+
+    ' Brings the button's tab to the front (a hidden button takes no click) and presses it.
+    Private Shared Sub Click(f As Form, name As String)
+        Dim b = Ctl(Of Button)(f, name)
+        Dim tab As Control = b.Parent
+        While Not TypeOf tab Is TabPage
+            tab = tab.Parent
+        End While
+        DirectCast(tab.Parent, TabControl).SelectedTab = DirectCast(tab, TabPage)
+        Application.DoEvents()
+        b.PerformClick()
+    End Sub
+
+    Private Shared Function ManagerOn(p As String) As frmConfigFileManager
+        Dim f As New frmConfigFileManager(Nothing)
+        f.Initialize_OnboardAssistant(p, "", False, Path.GetTempPath(), New clErrorHandling)
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Private Shared Sub Save(f As Form)
+        DirectCast(GetType(frmConfigFileManager).GetField("_mnuSave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripMenuItem).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function BoatDayLists(f As Form) As Dictionary(Of String, String())
+        Return Enumerable.Range(0, 8).Where(Function(i) Ctl(Of Label)(f, "lblBoatDayConfigProp" & i).Text <> "").ToDictionary(
+            Function(i) Ctl(Of Label)(f, "lblBoatDayConfigProp" & i).Text, Function(i) Ctl(Of ListBox)(f, "lsbBoatDayConfigProp" & i).Items.Cast(Of String).ToArray)
+    End Function
+
+    Private Shared Function SailNames(f As Form) As List(Of String)
+        Return DirectCast(Ctl(Of DataGridView)(f, "dgSailInventory").DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToList
+    End Function
+
+    ''' <summary>
+    ''' Opened as 010 opens it, the manager takes a variable (the heading's column in the log), a
+    ''' sail and a boat-day field, and saves a file that loads back the same; a sail named twice is
+    ''' refused.
+    ''' </summary>
+    <Fact>
+    Public Sub ConfigFileManagerSavesAddedEntriesThatLoadBack()
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_save.xml")
+        If File.Exists(p) Then File.Delete(p)
+        Dim pvs As New clPerfVarSettings
+        pvs.dcPerfVars.Add("Depth", New clPerfVariable With {.Name = "Depth", .LabelInLog = "DPT", .Units = "m", .VariableType = PerfVarTypeEnum.Scalar})
+        pvs.SavePerfVarSettingsConfigFile(p, True, True, True, True, True, True, True, True, True, True)
+        Dim err As String = ""
+        Assert.True(New clData(New clErrorHandling).SaveBoatDayConfigToConfigFile(p,
+            New Dictionary(Of String, String()) From {{"Keel", {"", "Deep", "Shallow"}}}, err), err)
+        Dim cfg As New clConfigFile
+        Assert.True(cfg.SaveSailInventoryToConfigFile(p, {New clSail With {.SailName = "M1", .SailType = New clSailType With {.Name = "Main"}}}, err), err)
+        cfg.SaveTestPhaseSubjectsX(p, {"Upwind"})
+        cfg.SaveTechnicalProblemTypes(p, {"Sensor"})
+
+        Dim boatDay As Dictionary(Of String, String())
+        Using d As New DialogDriver
+            Using f = ManagerOn(p)
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
+                d.Answer(SailAdded("J2", "Jib"))
+                Click(f, "btnAddSail")
+                d.Answer(SailAdded("m1", "Main"))
+                Click(f, "btnAddSail")
+                Assert.Equal({"M1", "J2"}, SailNames(f))
+                d.Answer(Typed("Mast"))
+                d.Answer(Sub(dlg)
+                             d.Answer(Typed("Carbon"))
+                             Ctl(Of Button)(dlg, "btnAdd").PerformClick()
+                             Ctl(Of Button)(dlg, "OK_Button").PerformClick()
+                         End Sub)
+                Click(f, "btnBoatDayConfig_AddProp")
+                boatDay = BoatDayLists(f)
+                Assert.Equal({"", "Carbon"}, boatDay("Mast"))
+                Save(f)
+                f.Close()
+            End Using
+
+            Using f = ManagerOn(p)
+                Assert.Equal("Hdg", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
+                Assert.Equal({"M1", "J2"}, SailNames(f))
+                Assert.Contains("Depth", GridNames(f, "dgOtherVars"))
+                Dim back = BoatDayLists(f)
+                For Each k In {"Keel", "Mast"}
+                    Assert.Equal(boatDay(k), back(k))
+                Next
+                f.Close()
+            End Using
+        End Using
+    End Sub
 End Class
