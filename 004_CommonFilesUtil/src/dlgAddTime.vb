@@ -7,8 +7,8 @@ Public Class dlgAddTime
 
     Private dtpDateTime As New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "yyyy-MM-dd HH:mm:ss", .ShowUpDown = True, .Location = New Point(12, 12), .Width = 170}
     Private WithEvents padAddTime As New frmAddTime With {.TopLevel = False, .Locked = False, .FormBorderStyle = FormBorderStyle.None, .Location = New Point(12, 42)}
-    Private WithEvents OK_Button As New Button With {.Text = "OK", .Size = New Size(75, 23)}
-    Private WithEvents Cancel_Button As New Button With {.Text = "Cancel", .Size = New Size(75, 23)}
+    Private OK_Button As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Size = New Size(75, 23)}
+    Private Cancel_Button As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Size = New Size(75, 23)}
 
     Public Sub New()
         Me.Text = "Set time"
@@ -49,15 +49,5 @@ Public Class dlgAddTime
             dtpDateTime.Value = dtpDateTime.Value.AddSeconds(seconds)
         Catch ex As ArgumentOutOfRangeException
         End Try
-    End Sub
-
-    Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
     End Sub
 End Class

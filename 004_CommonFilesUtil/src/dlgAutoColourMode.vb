@@ -8,8 +8,8 @@ Public Class dlgAutoColourMode
     Private WithEvents rdoAutomatic As New RadioButton With {.Text = "Fully automatic", .Checked = True, .AutoSize = True, .Location = New Point(12, 12)}
     Private WithEvents rdoNumColours As New RadioButton With {.Text = "Number of colours:", .AutoSize = True, .Location = New Point(12, 40)}
     Private numColours As New NumericUpDown With {.Minimum = 1, .Maximum = 100, .Value = 5, .Enabled = False, .Location = New Point(150, 38), .Width = 60}
-    Private WithEvents OK_Button As New Button With {.Text = "OK", .Location = New Point(54, 76), .Size = New Size(75, 23)}
-    Private WithEvents Cancel_Button As New Button With {.Text = "Cancel", .Location = New Point(135, 76), .Size = New Size(75, 23)}
+    Private OK_Button As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Location = New Point(54, 76), .Size = New Size(75, 23)}
+    Private Cancel_Button As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(135, 76), .Size = New Size(75, 23)}
 
     Public Sub New()
         Me.Text = "Automatic colours"
@@ -32,15 +32,5 @@ Public Class dlgAutoColourMode
 
     Private Sub rdoNumColours_CheckedChanged(sender As Object, e As EventArgs) Handles rdoNumColours.CheckedChanged
         numColours.Enabled = rdoNumColours.Checked
-    End Sub
-
-    Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
-
-    Private Sub Cancel_Button_Click(sender As Object, e As EventArgs) Handles Cancel_Button.Click
-        Me.DialogResult = DialogResult.Cancel
-        Me.Close()
     End Sub
 End Class

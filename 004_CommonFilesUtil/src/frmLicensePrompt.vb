@@ -9,7 +9,7 @@ Public Class frmLicensePrompt
     Private txtLicenseKey As New TextBox With {.Width = 260}
     Private txtErrorCode As New TextBox With {.Width = 260, .ReadOnly = True}
     Private txtRefKey As New TextBox With {.Width = 260, .ReadOnly = True}
-    Private WithEvents btnOk As New Button With {.Text = "OK", .Size = New Size(75, 23)}
+    Private btnOk As New Button With {.Text = "OK", .Size = New Size(75, 23), .DialogResult = DialogResult.OK}
     Private btnCancel As New Button With {.Text = "Cancel", .Size = New Size(75, 23), .DialogResult = DialogResult.Cancel}
 
     Public Sub New(productName As String, count As Integer, errorCode As String, referenceKey As String, formIcon As Icon)
@@ -53,9 +53,4 @@ Public Class frmLicensePrompt
             Return Trim(txtLicenseKey.Text)
         End Get
     End Property
-
-    Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
-    End Sub
 End Class
