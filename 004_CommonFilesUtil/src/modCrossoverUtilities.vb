@@ -30,18 +30,23 @@ Public Module modCrossoverUtilities
     End Function
 
     ''' <summary>
-    ''' Every element of the file; err is set and the list empty when the file can't be read.
+    ''' Reads one groupName/itemName entry of a crossover file; Nothing with err set when it can't.
     ''' </summary>
-    Public Function ReadXOElementsFromXMLFile(ByVal XMLFilePath As String, ByRef err As String) As List(Of clCrossydaRenement)
-        Dim res As New List(Of clCrossydaRenement)
+    Private Delegate Function XOItemFromXML(Of T)(ByVal xEl As XElement, ByRef err As String) As T
+
+    ''' <summary>
+    ''' Every groupName/itemName entry of the file; err is set and the list empty when the file can't be read.
+    ''' </summary>
+    Private Function ReadXOItemsFromXMLFile(Of T)(ByVal XMLFilePath As String, ByVal groupName As String, ByVal itemName As String, ByVal fromXML As XOItemFromXML(Of T), ByRef err As String) As List(Of T)
+        Dim res As New List(Of T)
         err = ""
         Try
             Dim xRoot As XElement = XDocument.Load(XMLFilePath).Root
-            If Not xRoot.Elements("crossoverobjects").Any Then Return res
-            For Each xEl In xRoot.Element("crossoverobjects").Elements("savedelement")
-                Dim el As New clCrossydaRenement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
-                If Not el.FromXML(xEl, True, err) Then Throw New Exception(err)
-                res.Add(el)
+            If Not xRoot.Elements(groupName).Any Then Return res
+            For Each xEl In xRoot.Element(groupName).Elements(itemName)
+                Dim item As T = fromXML(xEl, err)
+                If IsNothing(item) Then Throw New Exception(err)
+                res.Add(item)
             Next
         Catch ex As Exception
             err = ex.Message
@@ -51,24 +56,25 @@ Public Module modCrossoverUtilities
     End Function
 
     ''' <summary>
+    ''' Every element of the file; err is set and the list empty when the file can't be read.
+    ''' </summary>
+    Public Function ReadXOElementsFromXMLFile(ByVal XMLFilePath As String, ByRef err As String) As List(Of clCrossydaRenement)
+        Return ReadXOItemsFromXMLFile(Of clCrossydaRenement)(XMLFilePath, "crossoverobjects", "savedelement",
+            Function(xEl As XElement, ByRef elErr As String)
+                Dim el As New clCrossydaRenement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
+                Return If(el.FromXML(xEl, True, elErr), el, Nothing)
+            End Function, err)
+    End Function
+
+    ''' <summary>
     ''' Every line of the file; err is set and the list empty when the file can't be read.
     ''' </summary>
     Public Function ReadXOLinesFromXMLFile(ByVal XMLFilePath As String, ByRef err As String) As List(Of clCrossoverLine)
-        Dim res As New List(Of clCrossoverLine)
-        err = ""
-        Try
-            Dim xRoot As XElement = XDocument.Load(XMLFilePath).Root
-            If Not xRoot.Elements("BoatSailClasses").Any Then Return res
-            For Each xEl In xRoot.Element("BoatSailClasses").Elements("BoatSailClass")
+        Return ReadXOItemsFromXMLFile(Of clCrossoverLine)(XMLFilePath, "BoatSailClasses", "BoatSailClass",
+            Function(xEl As XElement, ByRef lnErr As String)
                 Dim ln As New clCrossoverLine(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", XMLFilePath)
-                If Not ln.FromXML(xEl, True, err) Then Throw New Exception(err)
-                res.Add(ln)
-            Next
-        Catch ex As Exception
-            err = ex.Message
-            res.Clear()
-        End Try
-        Return res
+                Return If(ln.FromXML(xEl, True, lnErr), ln, Nothing)
+            End Function, err)
     End Function
 
     ''' <summary>
