@@ -611,7 +611,7 @@ Partial Public Class frmConfigFileManager
     ''' for the worker. The load loop in LoadConfigFile_PerfVars sees IsRunning end and reports the
     ''' interrupt.
     ''' </summary>
-    Private Sub StopTestPhaseLimitsThread() Handles mnuImportExpeditionAllSails.Click
+    Private Sub StopTestPhaseLimitsThread() Handles btnBreak.Click
 
         If Not IsNothing(_logFileThread) Then
             _logFileThread.StopThread()
@@ -835,7 +835,7 @@ Partial Public Class frmConfigFileManager
     ''' Set up everything that appears on a combobox
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub SetupDataFiltering_GroupBoxes() Handles mnuManualEntryVars_LoadFromAnotherConfigFile.Click
+    Private Sub SetupDataFiltering_GroupBoxes()
 
         If Me.HasDataFiltering Then
 
