@@ -50,9 +50,9 @@ Partial Public Class frmConfigFileManager
     ''' <summary>
     ''' Where the bins of another configuration file are read from (the file's root).
     ''' </summary>
-    Private Enum ParameterName
-        WIND_BIN
-    End Enum
+    Private NotInheritable Class ParameterName
+        Public Const WIND_BIN As String = ""
+    End Class
 
     Private ReadOnly Property FieldSeparator As String
         Get
