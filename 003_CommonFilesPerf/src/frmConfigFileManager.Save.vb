@@ -191,6 +191,8 @@ Partial Public Class frmConfigFileManager
 
     ''' <summary>
     ''' Names of the known variables shown with a label and of the variables of the grids asked for.
+    ''' Crossover and discretized variables are rows of the calculated grid; the date, time and
+    ''' position columns are no variables of their own here.
     ''' </summary>
     Private Function GetKnownAndUnknownPerfVars(ByVal bDate As Boolean, ByVal bKnown As Boolean, ByVal bGPS As Boolean, ByVal bOther As Boolean,
                                                 ByVal bCrossover As Boolean, ByVal bCalc As Boolean, ByVal bDiscrete As Boolean, ByVal bManualEntry As Boolean) As List(Of String)
