@@ -44,6 +44,11 @@ Public Class dlgAddTime
         End Set
     End Property
 
+    Private Sub dlgAddTime_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' Mono's ShowDialog disables every other form, the pad hosted here included.
+        padAddTime.Enabled = True
+    End Sub
+
     Private Sub padAddTime_AddTime(ByVal seconds As Integer) Handles padAddTime.AddTime
         Try
             dtpDateTime.Value = dtpDateTime.Value.AddSeconds(seconds)

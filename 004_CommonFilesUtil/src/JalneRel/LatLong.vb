@@ -134,7 +134,7 @@ Public Module LatLong
             valueSplit = Split(Value, ",")
 
             Dim sign As Double
-            If InStr(valueSplit(0), "S") > 0 Then
+            If InStr(value_.ToUpper(), "S") > 0 Then
                 sign = -1.0#
             Else
                 sign = 1.0#
@@ -143,10 +143,10 @@ Public Module LatLong
             Dim sNumbersLat As String = RemoveIllegalCharacters(valueSplit(0), "+-.0123456789")
             result.Lat = sign * GPSPosToDeg(CType(sNumbersLat, Double))
 
-            sNumbersLat = Mid(valueSplit(1), 1, Len(valueSplit(1)) - 1)
+            sNumbersLat = valueSplit(1)
             sNumbersLat = RemoveIllegalCharacters(sNumbersLat, "+-.0123456789")
 
-            If InStr(valueSplit(1), "W") > 0 Then
+            If InStr(value_.ToUpper(), "W") > 0 Then
                 sign = -1.0#
             Else
                 sign = 1.0#
