@@ -44,6 +44,12 @@ Partial Class ColumnMappingForm
         '
         'The data file and the column (1 = A) of each variable in it
         '
+        Me.txtDataFilePath.Name = "txtDataFilePath"
+        Me.numTWScol.Name = "numTWScol"
+        Me.numTWAcol.Name = "numTWAcol"
+        Me.numPerfCol.Name = "numPerfCol"
+        Me.numSailNameCol.Name = "numSailNameCol"
+        Me.chkHasSailCombo.Name = "chkHasSailCombo"
         Me.lblDataFile.Text = "Data file"
         Me.lblDataFile.Location = New System.Drawing.Point(12, 15)
         Me.lblDataFile.AutoSize = True
