@@ -229,7 +229,7 @@ Partial Public Class clExcelPerfReport
             ' column starting at B.
             For i = 0 To dtDateFrom.Count - 1
                 ws.Cells(GetColChar(i + 2) & 2).Value = "From " & dtDateFrom(i).ToString("dd-MMM-yy")
-                ws.Cells(GetColChar(i + 2) & 3).Value = "From " & dtDateTo(i).ToString("dd-MMM-yy")
+                ws.Cells(GetColChar(i + 2) & 3).Value = DateDiff(DateInterval.Minute, dtDateFrom(i), dtDateTo(i))
             Next
 
 

@@ -169,20 +169,20 @@ Partial Public Class clExcelPerfReport
             WriteToExcelSheet.Cells("A" + CStr(iPack)).Style.Font.Bold = False
             WriteToExcelSheet.Cells("A" + CStr(iPack + 1) + ":A" + CStr(iPack + 30)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Right
             WriteToExcelSheet.Cells("A" + CStr(iPack + 1) + ":B" + CStr(iPack + 30)).Style.Font.Bold = False
-            WriteToExcelSheet.Cells("A" + CStr(iPack + 1)).Value = "Angles"
+            WriteToExcelSheet.Cells("A" + CStr(iPack + 1)).Value = "TWS"
             WriteToExcelSheet.Cells(CStr(iPack + 1) + ":" + CStr(iPack + 1)).Style.Font.Bold = True
             ' Shading runs from column A to column tws.Length+1, which is the last TWS column.
             WriteToExcelSheet.Cells("A" + CStr(iPack + 1) + ":" + GetExcelColumnName(tws.Length + 1) + CStr(iPack + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
             WriteToExcelSheet.Cells("A" + CStr(iPack + 1) + ":" + GetExcelColumnName(tws.Length + 1) + CStr(iPack + 1)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
 
-            WriteToExcelSheet.Cells("A" + CStr(iPack + 2)).Value = "TWA"
+            WriteToExcelSheet.Cells("A" + CStr(iPack + 2)).Value = "Target TWA"
             If Not bColourCodeCells Then
                 WriteToExcelSheet.Cells("A" + CStr(iPack + 2)).Style.Fill.PatternType = ExcelFillStyle.Solid
                 WriteToExcelSheet.Cells("A" + CStr(iPack + 2)).Style.Fill.BackgroundColor.SetColor(colorOrig)
             End If
             WriteToExcelSheet.Cells(CStr(iPack + 2) + ":" + CStr(iPack + 2)).Style.Font.Bold = True
 
-            WriteToExcelSheet.Cells("A" + CStr(iPack + 3)).Value = "Target TWA"
+            WriteToExcelSheet.Cells("A" + CStr(iPack + 3)).Value = "TWA"
             WriteToExcelSheet.Cells("A" + CStr(iPack + 4)).Value = "Target BSP"
             If Not bColourCodeCells Then
                 WriteToExcelSheet.Cells("A" + CStr(iPack + 4)).Style.Fill.PatternType = ExcelFillStyle.Solid
@@ -191,7 +191,7 @@ Partial Public Class clExcelPerfReport
             WriteToExcelSheet.Cells(CStr(iPack + 4) + ":" + CStr(iPack + 4)).Style.Font.Bold = True
 
             WriteToExcelSheet.Cells("A" + CStr(iPack + 5)).Value = "BSP"
-            WriteToExcelSheet.Cells("A" + CStr(iPack + 6)).Value = "Best recorded BSP"
+            WriteToExcelSheet.Cells("A" + CStr(iPack + 6)).Value = "Target VMG"
             If Not bColourCodeCells Then
                 WriteToExcelSheet.Cells("A" + CStr(iPack + 6)).Style.Fill.PatternType = ExcelFillStyle.Solid
                 WriteToExcelSheet.Cells("A" + CStr(iPack + 6)).Style.Fill.BackgroundColor.SetColor(colorOrig)

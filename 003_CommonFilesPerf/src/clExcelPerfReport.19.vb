@@ -137,7 +137,7 @@ Partial Public Class clExcelPerfReport
             Dim sTitle As String = ""
 
             CreateExcelBinTable(wb, ws, TWS_Bin, TWA_Bin, s, Nothing, Not pv.IsTextValue, NotFromListAutoColour, dc, Nothing, Nothing, Nothing,
-                                Nothing, Nothing, Nothing, Nothing, sTitle, StartRow, False, False, ExcelBorderStyle.None, System.Drawing.Color.Black,
+                                Nothing, Nothing, Nothing, Nothing, "A", StartRow, False, False, ExcelBorderStyle.None, System.Drawing.Color.Black,
                                 bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, bws)
 
             ' AutoFitColumns(6) sizes column B to its content but never narrower than 6.

@@ -346,7 +346,7 @@ Partial Public Class clExcelPerfReport
             ' Format "0" shows BSP and TWS as whole numbers, while the cells keep the one-decimal
             ' values.
             ws.Cells(String.Format("C{0}:E{1}", rowNo - 2, rowNo - 1)).Style.Numberformat.Format = "0"
-            ws.Cells(String.Format("B{0}:A{1}", rowNo - 2, rowNo)).Style.Font.Italic = True
+            ws.Cells(String.Format("B{0}:B{1}", rowNo - 2, rowNo)).Style.Font.Italic = True
             ws.Cells(String.Format("B{0}:B{1}", rowNo - 2, rowNo)).Style.Font.Bold = True
             ws.Cells(String.Format("C{0}:E{1}", rowNo - 2, rowNo)).Style.Font.Italic = True
             ws.Cells(String.Format("C{0}:E{1}", rowNo - 2, rowNo - 1)).Style.Font.UnderLine = True
@@ -381,7 +381,7 @@ Partial Public Class clExcelPerfReport
                     totalSecs = totalSecs + DateDiff(DateInterval.Second, d.DataPoints.DateTime(i - 1), d.DataPoints.DateTime(i))
                 End If
                 ' Distance is summed for every pair, whatever the GPS quality.
-                totalMeters = totalMeters + LatLong.RangeBetweenPoints(d.DataPoints.gps(i - 1), d.DataPoints.gps(i))
+                totalMeters = totalMeters + LatLong.RangeBetweenPoints(d.DataPoints.gps(i - 1), d.DataPoints.gps(i)) * NM_TO_METERS
             Next
             ws.Cells("B" & rowNo).Value = SecondsToDaysHourMinuteSecondsString(totalSecs)
             If Not ws.Cells("B" & rowNo).Value.ToString.Contains("XXX") Then

@@ -420,7 +420,7 @@ Partial Public Class clExcelPerfReport
             ws.Cells("A3").Style.Font.Bold = True
             ws.Cells("A3").Style.Font.Size = 12
 
-            n = CreateExcelBinTable(wb, ws, TWSBins, TWABins, StrData, StrText, False, Nothing, Foreclor, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "SailsUpProp_ErrorChecking", 3, False, True, ExcelBorderStyle.Medium, Color.Black, bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, mnErrTabsCreated)
+            n = CreateExcelBinTable(wb, ws, TWSBins, TWABins, StrData, StrText, False, Nothing, Foreclor, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "A", 4, False, True, ExcelBorderStyle.Medium, Color.Black, bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, mnErrTabsCreated)
             ws.Cells.AutoFitColumns()
 
             Return True

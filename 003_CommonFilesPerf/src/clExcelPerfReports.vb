@@ -36,7 +36,7 @@ Partial Public Class clExcelPerfReport
             ' A minimum width of 20, the length of the padded text "   Different Tack   ".
             ws.Column(2).AutoFit("   Different Tack   ".Length)
 
-            ws.Cells(rnt & iRow).Value = BtD.BoatName & " on " & Format(BtD.dtDate, "mm/dd/yyyy")
+            ws.Cells(rnt & iRow).Value = BtD.BoatName & " on " & Format(BtD.dtDate, "MM/dd/yyyy")
             ws.Cells(rnt & iRow).Style.Font.Size = 14
             ws.Cells(rnt & iRow).Style.Font.Bold = True
             iRow += 2
@@ -489,7 +489,7 @@ Partial Public Class clExcelPerfReport
 NextDisk:
             '-------------------------------------------------
 
-            ws.Cells("A" & rnt & cnt(ws.Dimension.End.Column)).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
+            ws.Cells(rnt & "1:" & cnt(ws.Dimension.End.Column)).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
             ' Every used column from 2 onward is refit with a minimum width of 3 after all
             ' sections are written.
             For Col As Integer = 2 To ws.Dimension.End.Column

@@ -1,0 +1,128 @@
+Imports System.IO
+Imports OfficeOpenXml
+Imports CommonFilesPerf
+Imports CommonFilesPerf.PerformanceObjects
+Imports CommonFilesUtil
+
+''' <summary>
+''' clExcelPerfReport's reports on a small data set built through 003's own classes, the workbook
+''' read back with EPPlus: each label stands over its value.
+''' </summary>
+Public Class ExcelReportCellsTests
+    ''' <summary>
+    ''' The error-checking report lists the sail sets of each TWS/TWA bin in a grid under its title,
+    ''' and gives each manual-entry variable a sheet with its phase values in the same grid.
+    ''' </summary>
+    <Fact>
+    Public Sub ErrorCheckingReportHasSailGridAndManualVariableSheet()
+        Dim waves As New clPerfVariable With {.Name = "Waves", .VariableType = PerfVarTypeEnum.Scalar, .CalculationType = CalculatedPerfVarType.ManualEntry, .Decimals = 1}
+        Dim pvs As New Dictionary(Of String, clPerfVariable) From {{"Waves", waves}}
+        Dim phs As New clPhases(pvs)
+        For Each p In {(10.0, 40.0, "J1", 0.5), (14.0, 150.0, "A2", 1.5)}
+            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.TWS_Bin = p.Item1, .TWA_Bin = p.Item2}
+            ph.SailsUp.Mainsail = "M1"
+            ph.SailsUp.Headsail = p.Item3
+            ph.Average("Waves") = p.Item4
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateErrorCheckingReport(phs, {10.0, 14.0}, {40.0, 150.0}, New Hashtable From {{"Waves", waves}}, Nothing, True, True, True, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Phases")
+                Assert.Equal("Number of Records in Different Sail Sets for development purposes", ws.Cells("A3").Value)
+                Assert.Equal({"TWA", "40", "150", "10", "J1", "14", "A2"}, {"A4", "B4", "C4", "A5", "B5", "A6", "C6"}.Select(Function(a) CStr(ws.Cells(a).Value)).ToArray)
+                ws = pkg.Workbook.Worksheets("Waves")
+                Assert.Equal({"TWA", "40", "150", "10", "0.5", "14", "1.5"}, {"A3", "B3", "C3", "A4", "B4", "A5", "C5"}.Select(Function(a) CStr(ws.Cells(a).Value)).ToArray)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The day-report piece writes the breakdown labels in italics and goes on to the duration,
+    ''' the GPS time and the distance in metres.
+    ''' </summary>
+    <Fact>
+    Public Sub DayReportWritesBreakdownDurationAndDistance()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.BoatName = "Boat1"
+        d.BoatDay.dtDate = #6/15/2024#
+        Dim gq As New clPerfVariable With {.Name = "GPS_Quality_Indicator", .VariableType = PerfVarTypeEnum.Scalar}
+        d.DataPoints = New clDataPoints(New Dictionary(Of String, clPerfVariable) From {{gq.Name, gq}}, New clErrorHandling)
+        d.DataPoints.InitializeDatapoints(3)
+        For i = 0 To 2
+            d.DataPoints.InitializeDatapoint(i, #6/15/2024 10:00:00 AM#.AddMinutes(30 * i))
+            d.DataPoints.Value(i, gq.Name) = 95
+            d.DataPoints.GPS_N(i) = 45 + i / 60    ' one minute of latitude, about a nautical mile
+            d.DataPoints.GPS_E(i) = -1
+        Next
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Day")
+            Assert.True(New clExcelPerfReport(Nothing).PerfReport_DayReport(d, #6/15/2024 10:00:00 AM#, #6/15/2024 12:00:00 PM#, ws))
+            Dim row = Enumerable.Range(1, 40).First(Function(r) CStr(ws.Cells(r, 1).Value) = "Breakdown Times")
+            Assert.Equal("TWD (degb)", ws.Cells(row + 3, 2).Value)
+            Assert.True(ws.Cells(row + 3, 2).Style.Font.Italic)
+            Assert.Equal({"Recorded Duration", "GPS Available", "Total Distance"}, {4, 5, 6}.Select(Function(k) CStr(ws.Cells(row + k, 1).Value)).ToArray)
+            Assert.Equal(0.5, CDbl(ws.Cells(row + 5, 3).Value))
+            Dim metres = CDbl(CStr(ws.Cells(row + 6, 2).Value).Replace(" m", ""))
+            Assert.InRange(metres, 3700, 3710)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The tack/jibe report titles the sheet with the boat and the day, writes one row per valid
+    ''' tack under its headers and centres the used columns.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportWritesTackUnderHeaders()
+        Dim tjs As New clTackJibes
+        Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:30:00 AM#, .IsTack = True, .IsValidCalib = True, .TimeBeforeSeconds = 20, .TimeAfterSeconds = 30}
+        tj.SailsUp.Headsail = "J1"
+        tj.dcPerfVars = New Dictionary(Of String, clPerfVariable)
+        tj.ValueBefore("BSP") = 7.2
+        tj.ValueAfter("BSP") = 6.1
+        tjs.Add(tj)
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1", .dtDate = #6/15/2024#}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Assert.Equal("Boat1 on 06/15/2024", ws.Cells("A1").Value)
+                Assert.Equal({"Tacks", "From Tack", "J1", "Time", "Before", "20", "After", "30", "BSPs", "7.2", "6.1"},
+                             {"A3", "B4", "B5", "L3", "L4", "L5", "M4", "M5", "O3", "O5", "P5"}.Select(Function(a) CStr(ws.Cells(a).Value)).ToArray)
+                Assert.Equal(Style.ExcelHorizontalAlignment.Center, ws.Cells("O5").Style.HorizontalAlignment)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The VMG-target report writes the TWS header, then each target row over its recorded row:
+    ''' TWA, BSP and VMG (target BSP times the cosine of target TWA).
+    ''' </summary>
+    <Fact>
+    Public Sub VmgTargetReportLabelsStandOverValues()
+        Dim tws = {6.0, 10.0}
+        Dim twaTarget As New JalneRel.clInterpLine(JalneRel.InterpolationTypeEnum.Linear)
+        twaTarget.XYData(tws, {45.0, 42.0})
+        Dim bspTarget As New JalneRel.clInterpLine(JalneRel.InterpolationTypeEnum.Linear)
+        bspTarget.XYData(tws, {6.0, 7.0})
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateVmgTargetExcelReport(True, bspTarget, twaTarget, tws, {44.0, 43.0}, {5.9, 7.1}, {4.2, 5.2}, 0, 1, 2, True, {"a", "b"}, 1, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets(1)
+                Dim rows = Enumerable.Range(2, 7).Select(Function(r) ws.Cells(r, 1).Value & "=" & ws.Cells(r, 2).Value).ToArray
+                Assert.Equal({"TWS=6", "Target TWA=45", "TWA=44", "Target BSP=6", "BSP=5.9", "Target VMG=4.24", "VMG=4.2"}, rows)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+End Class
