@@ -31,6 +31,10 @@ namespace NationalInstruments.UI.WindowsForms
         public NICollection<ScatterPlot> Plots { get; private set; }
         public NICollection<XYCursor> Cursors { get; private set; }
 
+        private Color plotAreaColor = Color.Black;
+        /// <summary>The colour the plot area is filled with (black unless the code sets one).</summary>
+        public Color PlotAreaColor { get { return plotAreaColor; } set { plotAreaColor = value; Invalidate(); } }
+
         public void BeginInit() { }
         public void EndInit() { Invalidate(); }
 
@@ -90,6 +94,7 @@ namespace NationalInstruments.UI.WindowsForms
             base.OnPaint(e);
             Graphics g = e.Graphics;
             Rectangle b = PlotAreaBounds;
+            using (var area = new SolidBrush(PlotAreaColor)) g.FillRectangle(area, b);
             DrawAxes(g, b);
             g.SetClip(b);
             foreach (ScatterPlot p in Plots) if (p.Visible) p.Draw(g, b);

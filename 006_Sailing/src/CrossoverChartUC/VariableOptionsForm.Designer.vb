@@ -107,13 +107,13 @@ Partial Class VariableOptionsForm
         Me.rdbDeckman.Text = "Deckman"
         Me.rdbDeckman.Checked = True
         Me.rdbDeckman.Location = New System.Drawing.Point(8, 18)
-        Me.rdbDeckman.AutoSize = True
+        Me.rdbDeckman.Size = New System.Drawing.Size(75, 20)
         Me.rdbExpedition.Text = "Expedition"
         Me.rdbExpedition.Location = New System.Drawing.Point(85, 18)
-        Me.rdbExpedition.AutoSize = True
+        Me.rdbExpedition.Size = New System.Drawing.Size(85, 20)
         Me.rdbCSV.Text = "CSV"
         Me.rdbCSV.Location = New System.Drawing.Point(175, 18)
-        Me.rdbCSV.AutoSize = True
+        Me.rdbCSV.Size = New System.Drawing.Size(60, 20)
         Me.gpPolarFileType.Controls.AddRange(New System.Windows.Forms.Control() {Me.rdbDeckman, Me.rdbExpedition, Me.rdbCSV})
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label1, Me.txtVarName, Me.gpLines, Me.gpVariableType, Me.gpPolarFileType})
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(117, 289)

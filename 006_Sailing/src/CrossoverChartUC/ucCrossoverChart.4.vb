@@ -136,6 +136,13 @@ Partial Public Class ucCrossoverChart
                     ClearPolar()
                 End If
             End If
+            If .DisplayPolarLabelsChanged OrElse .DisplayPolarTargetLinesChanged OrElse .DisplayPolarAwsLinesChanged OrElse .DisplayPolarAwaLinesChanged Then
+                .DisplayPolarLabelsChanged = False
+                .DisplayPolarTargetLinesChanged = False
+                .DisplayPolarAwsLinesChanged = False
+                .DisplayPolarAwaLinesChanged = False
+                DrawPolarOptionLines()
+            End If
         End With
     End Sub
 
@@ -252,6 +259,7 @@ Partial Public Class ucCrossoverChart
             ln.Polar = Nothing
         Next
         igPolarNumbers.Rows.Clear()
+        DrawPolarOptionLines()
         RaiseEvent PolarCleared()
     End Sub
 
@@ -265,6 +273,98 @@ Partial Public Class ucCrossoverChart
             ln.RedrawBezierApparent()
         Next
         UpdatePolarNumbersTable()
+        DrawPolarOptionLines()
+    End Sub
+
+    ''' <summary>The polar graph's lines and labels that the Options' polar tab switches on, one plot each.</summary>
+    Private ReadOnly pltTargetLines As New ScatterPlot With {.LineColor = Color.Blue, .LineWidth = 2}
+    Private ReadOnly pltAwsLines As New ScatterPlot With {.LineColor = Color.Gray, .LineStyle = LineStyle.Dash}
+    Private ReadOnly pltAwaLines As New ScatterPlot With {.LineColor = Color.Gray, .LineStyle = LineStyle.Dot}
+    Private ReadOnly pltBSPlabels As New CommonFilesNI.clCustomScatterPlot_PtLabels With {.LineStyle = LineStyle.None, .PointStyle = PointStyle.SolidCircle, .PointColor = Color.Black, .PointSize = New Size(3, 3)}
+
+    ''' <summary>
+    ''' Draws on the polar graph (TWS as radius, TWA as angle) what the Options' polar tab shows, from
+    ''' the polar: the up and down targets (its VMG optimum), the AWS and AWA lines at the options'
+    ''' steps up to their maxima, and the BSP labels (on a TWS x TWA grid, and at the targets). An
+    ''' option that is off, or no polar, takes its plot off the graph.
+    ''' </summary>
+    Private Sub DrawPolarOptionLines()
+        Dim x As New List(Of Double), y As New List(Of Double), labels As New List(Of String)
+        Dim bPolar As Boolean = HasPolar AndAlso Not IsNothing(_optionsForm)
+        Dim twsMin As Double = 0, twsMax As Double = 0
+        If bPolar Then twsMin = cBSPPolar.TWS.Min : twsMax = cBSPPolar.TWS.Max
+        Dim AddPoint = Sub(tws As Double, twa As Double)
+                           x.Add(tws * Math.Sin(twa * Math.PI / 180))
+                           y.Add(tws * Math.Cos(twa * Math.PI / 180))
+                       End Sub
+        Dim EndLine = Sub()
+                          x.Add(Double.NaN) : y.Add(Double.NaN)
+                      End Sub
+
+        If bPolar AndAlso _optionsForm.ShowPolarUpDnTrgLines Then
+            For Each target In {cBSPPolar.UpTWATarget, cBSPPolar.DnTWATarget}
+                For i As Integer = 0 To 40
+                    Dim tws As Double = twsMin + i * (twsMax - twsMin) / 40
+                    AddPoint(tws, target.Eval(tws))
+                Next
+                EndLine()
+            Next
+        End If
+        ShowPolarPlot(pltTargetLines, x, y)
+
+        If bPolar AndAlso _optionsForm.ShowPolarAwsLines Then
+            For aws As Double = _optionsForm.PolarAwsLineStep To _optionsForm.PolarAwsLineMax Step _optionsForm.PolarAwsLineStep
+                For awa As Double = 0 To 180 Step 5
+                    Dim tw() As Double = ComputeTwsTwaFromApparentWind(aws, awa)
+                    AddPoint(tw(0), tw(1))
+                Next
+                EndLine()
+            Next
+        End If
+        ShowPolarPlot(pltAwsLines, x, y)
+
+        If bPolar AndAlso _optionsForm.ShowPolarAwaLines Then
+            For awa As Double = _optionsForm.PolarAwaLineStep To _optionsForm.PolarAwaLineMax Step _optionsForm.PolarAwaLineStep
+                For aws As Double = 0.5 To 3 * twsMax Step 0.5
+                    Dim tw() As Double = ComputeTwsTwaFromApparentWind(aws, awa)
+                    If tw(0) > twsMax Then Exit For
+                    AddPoint(tw(0), tw(1))
+                Next
+                EndLine()
+            Next
+        End If
+        ShowPolarPlot(pltAwaLines, x, y)
+
+        If bPolar AndAlso _optionsForm.ShowBSPlabels Then
+            For tws As Double = _optionsForm.BSPlabelsTWSstep To twsMax Step _optionsForm.BSPlabelsTWSstep
+                For twa As Double = _optionsForm.BSPlabelsTWAstep To 180 Step _optionsForm.BSPlabelsTWAstep
+                    AddPoint(tws, twa)
+                    labels.Add(Format(cBSPPolar.Eval(tws, twa), "0.0"))
+                Next
+            Next
+            If _optionsForm.ShowBSPlabelsAtVMG Then
+                For Each tws As Double In cBSPPolar.TWS
+                    AddPoint(tws, cBSPPolar.UpTWATarget.Eval(tws))
+                    labels.Add(Format(cBSPPolar.UpBSPTarget.Eval(tws), "0.0"))
+                    AddPoint(tws, cBSPPolar.DnTWATarget.Eval(tws))
+                    labels.Add(Format(cBSPPolar.DnBSPTarget.Eval(tws), "0.0"))
+                Next
+            End If
+            pltBSPlabels.PointLabelFonts = Enumerable.Repeat(New Font(grPolar.Font.FontFamily, _optionsForm.BSPlabelsSize), labels.Count).ToArray
+        End If
+        pltBSPlabels.PointLabels = labels.ToArray
+        ShowPolarPlot(pltBSPlabels, x, y)
+    End Sub
+
+    ''' <summary>Plots the points (x, y) on the polar graph, or takes the plot off it when there are none; the lists are emptied.</summary>
+    Private Sub ShowPolarPlot(plt As ScatterPlot, x As List(Of Double), y As List(Of Double))
+        plt.PlotXY(x.ToArray, y.ToArray)
+        If x.Count = 0 Then
+            grPolar.Plots.Remove(plt)
+        ElseIf Not grPolar.Plots.Contains(plt) Then
+            grPolar.Plots.Add(plt)
+        End If
+        x.Clear() : y.Clear()
     End Sub
 
     ''' <summary>Fills the polar values panel: one row per TWA, one column per TWS, boat speed in the cells.</summary>
@@ -634,7 +734,7 @@ Partial Public Class ucCrossoverChart
             ln.ResetLabelPosition()
         Next
     End Sub
-    ''' <summary>Multiplies the TWS of every control point by coeff (mast-height correction).</summary>
+    ''' <summary>Divides the TWS of every control point by coeff (mast-height correction).</summary>
     Public Sub ApplyTwsCorrection(ByVal coeff As Double)
         For Each el In seriesByName.Values
             el.ApplyTwsCorrection(coeff)
@@ -943,8 +1043,9 @@ Partial Public Class ucCrossoverChart
     ''' <summary>Reads the chart file; with bAdd its shapes join those on the chart, else they replace them.</summary>
     Public Function ProcessNewXMLFile(ByVal FilePath As String, ByVal bAdd As Boolean) As Boolean
         Try
-            If Not bAdd Then CloseCurrentCrossover(False)
+            ' The file is read before the current chart is closed, so a file that can't be read leaves it in place.
             Dim root As XElement = XDocument.Load(FilePath).Root
+            If Not bAdd Then CloseCurrentCrossover(False)
             Dim err As String = ""
             If root.Elements("crossoverobjects").Any Then
                 For Each x In root.Element("crossoverobjects").Elements("savedelement")
@@ -952,6 +1053,8 @@ Partial Public Class ucCrossoverChart
                     If name <> x.Attribute("name").Value Then Continue For
                     Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
                     If el.ReadElementFromXMLFile(name, FilePath, err) Then
+                        ' The reader keeps the colour read in the field only; set through Colour, it is drawn.
+                        el.Colour = el.Colour
                         el.DrawBezierCurve(el.StraightLine)
                         el.DrawBezierControlPoints()
                         el.BezierControlPointsVisible = False
@@ -966,7 +1069,12 @@ Partial Public Class ucCrossoverChart
                     Dim name As String = x.Attribute("name").Value
                     If polarMarkers.ContainsKey(name) Then Continue For
                     Dim ln = CreateLine(name, "", ElementOrLineType.NewLine, Color.Black, False, FilePath)
-                    If ln.ReadLineFromXMLFile(name, FilePath, False) Then RegisterLine(ln) Else ln.Delete()
+                    If ln.ReadLineFromXMLFile(name, FilePath, False) Then
+                        ln.Colour = ln.Colour
+                        RegisterLine(ln)
+                    Else
+                        ln.Delete()
+                    End If
                 Next
             End If
             If root.Elements("notes").Any Then
@@ -988,10 +1096,11 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Opens the chart files: the first replaces the chart unless bAdd, the others are added.</summary>
     Public Sub OpenAddCrossover(ByVal files() As String, ByVal bReplace As Boolean, ByVal bAddToRecent As Boolean)
+        Dim bFirstRead As Boolean = False
         For i As Integer = 0 To files.Length - 1
-            ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0))
+            If ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0)) AndAlso i = 0 Then bFirstRead = True
         Next
-        If files.Length > 0 Then CurrentXMLFilePath = files(0)
+        If bFirstRead Then CurrentXMLFilePath = files(0)
     End Sub
 
     ''' <summary>Removes every shape and note; with bAsk the user may first save the changes.</summary>

@@ -173,6 +173,9 @@ Partial Class ucCrossoverChart
         Me.yAxisAppWind.Range = New NationalInstruments.UI.Range(0, 40)
         Me.grAppWind.Plots.Add(Me.ScatterPlot3)
         Me.grAppWind.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.grTrueWind.PlotAreaColor = System.Drawing.Color.White
+        Me.grPolar.PlotAreaColor = System.Drawing.Color.White
+        Me.grAppWind.PlotAreaColor = System.Drawing.Color.White
         Me.annBckGrdImg = New NationalInstruments.UI.XYPointAnnotation()
         '
         'Documents: one tab per graph
