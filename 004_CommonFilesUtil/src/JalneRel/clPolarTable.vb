@@ -654,7 +654,7 @@ NextTWSRow:
    '*****************************************************************************************
    For iTws As Integer = 0 To UBound(nTWS)
 
-    ' Each TWS line is the TWS, then angle/speed pairs, then the extra value. It is parsed back
+    ' Each TWS line is the TWS, then angle/speed pairs, then the 180° pair. It is parsed back
     ' with bDeckman False; the literal ByRef arguments discard the VMG outputs.
     header += vbLf
     header &= nTWS(iTws)
@@ -664,7 +664,7 @@ NextTWSRow:
     Next
 
     Dim dblTWAOpt As Double = twa_table(iTws, iNumCols - 1)
-    ' The extra value starts as 2/3 of the downwind VMG |speed·cos(angle)|. Above 145° it moves
+    ' The speed at 180° starts as 2/3 of the downwind VMG |speed·cos(angle)|. Above 145° it moves
     ' toward 0.99 of it as the angle nears 180. E.g. VMG 6 at 160° gives 5.94 - 1.94·20/45 = 5.08.
     Dim dblBRacing As Double = Math.Abs(val_table(iTws, iNumCols - 1) * Math.Cos(Angles.DegToRad(dblTWAOpt)))
     Dim dblPlusBReacing As Double = dblBRacing * 2 / 3
@@ -673,7 +673,7 @@ NextTWSRow:
      dblPlusBReacing = dblMaxBReacing - (((dblMaxBReacing - dblPlusBReacing) * (180 - dblTWAOpt)) / 45)
     End If
 
-    header += vbTab & vbTab & Math.Round(dblPlusBReacing, 2)
+    header += vbTab & 180 & vbTab & Math.Round(dblPlusBReacing, 2)
 
    Next
 
@@ -831,7 +831,7 @@ NextTWSRow:
       dblPlusBReacing = dblMaxBReacing - (((dblMaxBReacing - dblPlusBReacing) * (180 - dblTWAOpt)) / 45)
      End If
 
-     header += vbTab & vbTab & Math.Round(dblPlusBReacing, 2)
+     header += vbTab & 180 & vbTab & Math.Round(dblPlusBReacing, 2)
 
     Next
 
@@ -1059,8 +1059,8 @@ NextTWSRow:
 
      header += vbLf
      header &= lstTWS(iTws)
-     ' Row layout: TWS, upwind target pair, kept polar pairs, downwind target pair, then the extra
-     ' value.
+     ' Row layout: TWS, upwind target pair, kept polar pairs, downwind target pair, then the 180°
+     ' pair.
      header += vbTab & lstTargTWAUp(iTws) & vbTab & lstTargBSPUp(iTws)
 
      For iTwa As Integer = 0 To lstTWA.Count - 1
@@ -1077,7 +1077,7 @@ NextTWSRow:
       dblPlusBReacing = dblMaxBReacing - (((dblMaxBReacing - dblPlusBReacing) * (180 - dblTWAOpt)) / 45)
      End If
 
-     header += vbTab & vbTab & Math.Round(dblPlusBReacing, 2)
+     header += vbTab & 180 & vbTab & Math.Round(dblPlusBReacing, 2)
 
     Next
 
