@@ -682,8 +682,10 @@ Partial Public Class CleanerForm
         End Using
     End Sub
 
-    Private Sub LoadConfig(ByVal file As String)
+    ''' <summary>A config file's settings; with logFile, for that log in place of the config's own.</summary>
+    Private Sub LoadConfig(ByVal file As String, Optional ByVal logFile As String = Nothing)
         Dim lines() As String = IO.File.ReadAllLines(file)
+        If logFile IsNot Nothing Then lines = lines.Select(Function(l) If(l.StartsWith(txtFilePath.Name & "="), txtFilePath.Name & "=" & logFile, l)).ToArray
         Dim byName As Dictionary(Of String, Control) = ConfigControls(Me).ToDictionary(Function(c) c.Name)
         ' the log first, so that its labels are there for the boxes
         For Each line As String In lines.Where(Function(l) l.StartsWith(txtFilePath.Name & "=") OrElse l.StartsWith("num"))
@@ -1079,6 +1081,26 @@ Partial Public Class CleanerForm
     ''' </summary>
     Private Sub OnDoCleanClick(sender As Object, e As EventArgs)
         If Not LogFileFound(txtFilePath.Text, lblMessage, txtMessage) Then Return
+        SetUpRunner()
+        RunCleaner(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' The runner that a config saved through File > Save config sets up, for logFile and into
+    ''' outputFile, as the Clean button runs it.
+    ''' </summary>
+    Friend Shared Function RunnerFromConfig(ByVal configFile As String, ByVal logFile As String, ByVal outputFile As String) As CleanerRunner
+        Using frm As New CleanerForm(New StatusReporter, "", logFile, "")
+            frm.OnFormLoad(Nothing, Nothing)
+            frm.LoadConfig(configFile, logFile)
+            frm.SetUpRunner()
+            frm.gcrRunner.OutputFile = outputFile
+            Return frm.gcrRunner
+        End Using
+    End Function
+
+    ''' <summary>gcrRunner as the tabs set it up.</summary>
+    Private Sub SetUpRunner()
         gcrRunner = BuildRunner()
         Dim folder As String = If(txtTempFilePath.Text = "", IO.Path.GetDirectoryName(IO.Path.GetFullPath(txtFilePath.Text)), txtTempFilePath.Text)
         gcrRunner.OutputFile = IO.Path.Combine(folder, IO.Path.GetFileNameWithoutExtension(txtFilePath.Text) & "_clean" & IO.Path.GetExtension(txtFilePath.Text))
@@ -1124,6 +1146,9 @@ Partial Public Class CleanerForm
                 gcrRunner.BowHeadingLabel = cboBowOffsetAlong.Text
             End If
         End If
+    End Sub
+
+    Private Sub RunCleaner(sender As Object, e As EventArgs)
         AddHandler gcrRunner.ProgressChanged, Sub(p)
                                                   prbOutput.Value = p
                                                   Application.DoEvents()

@@ -264,14 +264,20 @@ Partial Public Class MainForm
 		OpenTool(mclsExpeditionDataSel, Function() New WindLogForm(mclsAdrenaProcessor, ""))
 	End Sub
 
-	''' <summary>Cleans a log the user picks into a file the user names, behind the splash.</summary>
+	''' <summary>
+	''' Cleans a log the user picks into a file the user names, behind the splash, with the settings
+	''' the Log Cleaner saved (File > Save config).
+	''' </summary>
 	Private Sub btnAdrenaLogCleaner_Click(sender As Object, e As EventArgs) Handles btnAdrenaLogCleaner.Click
 		If Not AllowedToRun() Then Return
-		Using ofd As New OpenFileDialog, sfd As New SaveFileDialog
+		Using cfg As New OpenFileDialog, ofd As New OpenFileDialog, sfd As New SaveFileDialog
+			cfg.Title = "Log Cleaner settings"
+			If cfg.ShowDialog(Me) <> DialogResult.OK Then Return
+			ofd.Title = "Log to clean"
 			If ofd.ShowDialog(Me) <> DialogResult.OK Then Return
 			sfd.FileName = IO.Path.GetFileNameWithoutExtension(ofd.FileName) & "_clean" & IO.Path.GetExtension(ofd.FileName)
 			If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
-			mclsADXDataSel = New ExportJob(ofd.FileName, ofd.FileName, sfd.FileName, Nothing)
+			mclsADXDataSel = New ExportJob(cfg.FileName, ofd.FileName, sfd.FileName, Nothing)
 			mclsADXDataSel.Start()
 		End Using
 	End Sub

@@ -20,8 +20,8 @@ Public Class ExportJob
     End Sub
 
     ''' <summary>
-    ''' Shows the splash (AboutForm) and cleans ImportFilename into ExportFilename on Worker;
-    ''' the splash closes when the job ends.
+    ''' Shows the splash (AboutForm) and cleans ImportFilename into ExportFilename on Worker, with
+    ''' the Log Cleaner's settings saved in StartingFilename; the splash closes when the job ends.
     ''' </summary>
     Public Sub Start()
         ProcessedFrm = New AboutForm
@@ -38,10 +38,7 @@ Public Class ExportJob
 
     Public Sub Run()
         Try
-            Dim runner As New CleanerRunner
-            runner.InputFile = ImportFilename
-            runner.OutputFile = ExportFilename
-            runner.Run()
+            CleanerForm.RunnerFromConfig(StartingFilename, ImportFilename, ExportFilename).Run()
         Catch ex As Exception
             ErrorMessage = ex.Message
         End Try
