@@ -143,7 +143,7 @@ Partial Class MainForm
         Me.tscStartupToolstripContainer.TopToolStripPanel.Controls.Add(Me.mnsMainMenuStrip)
         Me.Controls.Add(Me.tscStartupToolstripContainer)
         Me.tmrLicenseCheck.Interval = 60000
-        Me.ClientSize = New System.Drawing.Size(404, 190)
+        Me.ClientSize = New System.Drawing.Size(484, 190)
         Me.AutoScroll = True
         Me.Text = "Log Cleaner"
         Me.Name = "MainForm"
