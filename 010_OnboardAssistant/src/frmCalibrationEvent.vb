@@ -23,13 +23,14 @@ Public Class frmCalibrationEvent
         Ok = False
     End Sub
     ''' <summary>
-    ''' Always returns a new calibration event with Attribute cleared.
+    ''' Always returns a new calibration event: a MiscEvent with the attribute "Calib", which
+    ''' the edit path (frmMain.EditEvent) opens in this form again.
     ''' </summary>
     Public Function GetEvent() As clEvent
         Dim NE As New clEvent
         NE.DateTime = dtpDateTime.Value
-        NE.Attribute = Nothing
-        NE.EventType = EventTypeEnum.CalibrationEvent
+        NE.Attribute = "Calib"
+        NE.EventType = EventTypeEnum.MiscEvent
         NE.Comments = txtComments.Text
         GetEvent = NE
     End Function

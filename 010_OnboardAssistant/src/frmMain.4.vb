@@ -144,7 +144,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' The Tag of each button holds its caption, so hiding sets the text to empty and showing
+    ''' Hiding keeps each button's caption in its Tag and sets the text to empty; showing
     ''' restores it from the Tag. Controls other than buttons are skipped.
     ''' </summary>
     Private WriteOnly Property EventLabelsVisible As Boolean
@@ -153,11 +153,13 @@ Partial Public Class frmMain
             Dim cBtn As Button
             chkEventButtonsLabelVisible.Checked = value
             mnuEventButtonsLabelVisible.Checked = value
+            If Not value AndAlso btnDayStartStop.Text <> "" Then btnDayStartStop.Tag = btnDayStartStop.Text
             btnDayStartStop.Text = IIf(value, btnDayStartStop.Tag, "")
             For Each c In tlpEvents.Controls
                 If Not TypeOf (c) Is Button Then
                 Else
                     cBtn = c
+                    If Not value AndAlso cBtn.Text <> "" Then cBtn.Tag = cBtn.Text
                     cBtn.Text = IIf(value, cBtn.Tag, "")
                 End If
             Next
@@ -165,6 +167,7 @@ Partial Public Class frmMain
                 If Not TypeOf (c) Is Button Then
                 Else
                     Dim photosBtn As Button = c
+                    If Not value AndAlso photosBtn.Text <> "" Then photosBtn.Tag = photosBtn.Text
                     photosBtn.Text = IIf(value, photosBtn.Tag, "")
                 End If
             Next

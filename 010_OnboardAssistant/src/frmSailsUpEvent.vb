@@ -6,7 +6,9 @@ Imports OnboardAssistant.modModels
 ''' <summary>
 ''' Records a sails-up event: the time, the mainsail and its reef, headsail, staysail and
 ''' spinnaker chosen from the day's sail list, and a comment. Keeps the sails-up favourites it was
-''' given (AppState.SailsUpQuickAccessList); a favourite button sets its sails.
+''' given (AppState.SailsUpQuickAccessList); a favourite button sets its sails, a right click on it
+''' edits it, and Add favourite keeps the sails in the boxes as a new one (dlgEditSailsUpFavourite).
+''' The caller saves the edited favourites.
 ''' </summary>
 Public Class frmSailsUpEvent
     Inherits System.Windows.Forms.Form
@@ -28,6 +30,7 @@ Public Class frmSailsUpEvent
     Friend WithEvents cboSpinnaker As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
     Friend WithEvents txtComments As New TextBox With {.Width = 300}
     Friend WithEvents flpFavourites As New FlowLayoutPanel With {.AutoSize = True, .Dock = DockStyle.Fill}
+    Friend WithEvents btnAddFavourite As New Button With {.Text = "Add favourite", .AutoSize = True}
     Friend WithEvents btnOk As New Button With {.Text = "OK"}
     Friend WithEvents btnCancel As New Button With {.Text = "Cancel"}
 
@@ -37,7 +40,7 @@ Public Class frmSailsUpEvent
         Me.StartPosition = FormStartPosition.CenterParent
         AddControlRows(Me, {New Object() {"Time", dtpDateTime}, New Object() {"Mainsail", cboMainsail}, New Object() {"Reef", numMainsailReef},
                             New Object() {"Headsail", cboHeadsail}, New Object() {"Staysail", cboStaysail}, New Object() {"Spinnaker", cboSpinnaker},
-                            New Object() {"Comments", txtComments}, New Object() {"Favourites", flpFavourites}, New Object() {btnOk, btnCancel}})
+                            New Object() {"Comments", txtComments}, New Object() {"Favourites", flpFavourites}, New Object() {"", btnAddFavourite}, New Object() {btnOk, btnCancel}})
         Me.AcceptButton = btnOk
         Me.CancelButton = btnCancel
     End Sub
@@ -146,8 +149,10 @@ Public Class frmSailsUpEvent
         flpFavourites.Controls.Clear()
         For Each fav As clSailsUpQuickAccess In _favourites
             If IsNothing(fav.SailsUp) Then Continue For
-            Dim btn As New Button With {.Text = fav.Code & ": " & fav.SailsUp.Label(True, True, True), .AutoSize = True, .Tag = fav}
+            Dim btn As New Button With {.Text = If(String.IsNullOrEmpty(fav.Label), fav.Code & ": " & fav.SailsUp.Label(True, True, True), fav.Label), .AutoSize = True, .Tag = fav}
+            If Not fav.Colour.IsEmpty Then btn.BackColor = fav.Colour
             AddHandler btn.Click, Sub(s As Object, e As EventArgs) SailsUp = CType(CType(s, Button).Tag, clSailsUpQuickAccess).SailsUp
+            AddHandler btn.MouseUp, AddressOf Favourite_MouseUp
             flpFavourites.Controls.Add(btn)
         Next
     End Sub
@@ -157,6 +162,59 @@ Public Class frmSailsUpEvent
             Return _favourites
         End Get
     End Property
+
+    ''' <summary>
+    ''' The sails in the boxes become a new favourite, with the next free code.
+    ''' </summary>
+    Private Sub btnAddFavourite_Click(sender As Object, e As EventArgs) Handles btnAddFavourite.Click
+        Dim fav As New clSailsUpQuickAccess With {.SailsUp = SailsUp, .Code = If(_favourites.Count = 0, 1, _favourites.Max(Function(f) f.Code) + 1)}
+        Dim dlg As dlgEditSailsUpFavourite = FavouriteDialog(fav)
+        dlg.HideDeleteButton()
+        dlg.HideMoveButtons()
+        If dlg.ShowDialog(Me) = DialogResult.OK Then
+            TakeFavourite(fav, dlg)
+            _favourites.Add(fav)
+            UpdateFavourites(_favourites)
+        End If
+        dlg.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A right click on a favourite edits its label, colour and code, moves it left or right, or
+    ''' deletes it.
+    ''' </summary>
+    Private Sub Favourite_MouseUp(sender As Object, e As MouseEventArgs)
+        If e.Button <> MouseButtons.Right Then Exit Sub
+        Dim fav As clSailsUpQuickAccess = CType(CType(sender, Button).Tag, clSailsUpQuickAccess)
+        Dim i As Integer = _favourites.IndexOf(fav)
+        Dim dlg As dlgEditSailsUpFavourite = FavouriteDialog(fav)
+        dlg.ShowMoveButtons(False, False, i > 0, i < _favourites.Count - 1)
+        If dlg.ShowDialog(Me) = DialogResult.OK Then
+            _favourites.RemoveAt(i)
+            If Not dlg.Delete Then
+                TakeFavourite(fav, dlg)
+                _favourites.Insert(i + If(dlg.MoveLeft, -1, 0) + If(dlg.MoveRight, 1, 0), fav)
+            End If
+            UpdateFavourites(_favourites)
+        End If
+        dlg.Dispose()
+    End Sub
+
+    Private Function FavouriteDialog(ByVal fav As clSailsUpQuickAccess) As dlgEditSailsUpFavourite
+        Dim dlg As New dlgEditSailsUpFavourite With {.StartPosition = FormStartPosition.CenterParent}
+        dlg.EnableUDPIds = AppState.SailsUpEnabled
+        dlg.UDPId = fav.Code
+        dlg.FavLabel = fav.Label
+        If Not fav.Colour.IsEmpty Then dlg.FavColour = fav.Colour
+        dlg.SailsUp = fav.SailsUp.Label(True, True, True)
+        Return dlg
+    End Function
+
+    Private Sub TakeFavourite(ByVal fav As clSailsUpQuickAccess, ByVal dlg As dlgEditSailsUpFavourite)
+        fav.Label = dlg.FavLabel
+        fav.Colour = dlg.FavColour
+        fav.Code = dlg.UDPId
+    End Sub
 #End Region
 
     Public Function GetEvent() As clEvent

@@ -25,7 +25,7 @@ Public Module modConstants
 
 #Region "Config sections"
     Public Const gstrSTARTUP As String = "frmMain"
-    Public Const FAVOURITES_MODULE As String = "SailsUpFavourites"
+    Public Const FAVOURITES_MODULE As String = gstrSTARTUP
     Public Const NOD_FORMDATA As String = "frmUDPtoBravo"
 #End Region
 

@@ -6,11 +6,14 @@ Imports CommonFilesPerf.PerformanceObjects
 Public Module modModels
 
     ''' <summary>
-    ''' A sails-up favourite: the button code that selects it (also sent over UDP) and its sails.
+    ''' A sails-up favourite: the button code that selects it (also sent over UDP), its sails, and
+    ''' the label and colour of its button (dlgEditSailsUpFavourite).
     ''' </summary>
     Public Class clSailsUpQuickAccess
         Public Property Code As Integer
         Public Property SailsUp As clSailsUp
+        Public Property Label As String = ""
+        Public Property Colour As Color
     End Class
 
     ''' <summary>

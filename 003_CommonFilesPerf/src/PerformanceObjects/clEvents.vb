@@ -125,9 +125,10 @@ Public Class clEvents
     End Function
 
     ''' <summary>
-    ''' Time of the last DayStop event; throws when there is none.
+    ''' Time of the last DayStop event; Date.MaxValue while the day has none (a day in progress).
     ''' </summary>
     Public Function GetDayStopTime() As Date
+        If Not HasEvents(EventTypeEnum.DayStop) Then Return Date.MaxValue
         Return GetEventsOfType(EventTypeEnum.DayStop).Last.DateTime
     End Function
 

@@ -1,0 +1,134 @@
+Imports System.Reflection
+Imports AppCore
+Imports CommonFilesPerf.PerformanceObjects
+Imports OnboardAssistant
+
+''' <summary>
+''' Calibration, Manage Sails, the event buttons' labels and the sails-up favourites, from the main
+''' form as the start builds it; its dialogs are answered as a user answers them.
+''' </summary>
+Public Class MainFormEventsTests
+
+    ''' <summary>
+    ''' Runs act on the first shown form of type T (a modal dialog) once it is up.
+    ''' </summary>
+    Private Shared Function WhenShown(Of T As Form)(ByVal act As Action(Of T)) As Timer
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                 If IsNothing(f) Then Exit Sub
+                                 tmr.Stop()
+                                 act(f)
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
+    Private Shared Function ReadBack() As clEvent()
+        Dim msg As String = ""
+        Return New clData(AppState.ErrorHandler).ReadEventsFromXMLFile(AppState.Data.EventsFilePath, False, Nothing, Nothing, New List(Of String), msg)
+    End Function
+
+    Private Shared Function FavouriteButtons(ByVal f As frmSailsUpEvent) As List(Of Button)
+        Return f.flpFavourites.Controls.OfType(Of Button)().ToList()
+    End Function
+
+    <Fact>
+    Public Sub ACalibrationIsRecordedAndOpensInItsFormAgainForEditing()
+        Using day As New OnboardDay()
+            Using WhenShown(Of frmCalibrationEvent)(Sub(f)
+                                                        f.txtComments.Text = "BSP"
+                                                        SailingDayTests.Click(f.btnOk)
+                                                    End Sub)
+                SailingDayTests.Click(day.Main.btnCalibration)
+            End Using
+            Dim ev As clEvent = ReadBack().Single()
+            Assert.Equal("Calib", ev.Attribute)
+            Assert.Equal("BSP", ev.Comments)
+
+            ' Modify Events hands the event to the main form's edit path.
+            Using WhenShown(Of frmCalibrationEvent)(Sub(f)
+                                                        f.txtComments.Text = "BSP table"
+                                                        SailingDayTests.Click(f.btnOk)
+                                                    End Sub)
+                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+            End Using
+            Assert.Equal("BSP table", ReadBack().Single().Comments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ManageSailsOpensOnADayInProgressAndOnAStoppedDay()
+        Using day As New OnboardDay()
+            Dim opened As Integer = 0
+            For Each et As EventTypeEnum In {EventTypeEnum.DayStart, EventTypeEnum.DayStop}
+                AppState.Data.Events.Add(New clEvent With {.DateTime = Now, .EventType = et})
+                Using WhenShown(Of frmManageSails)(Sub(f)
+                                                       opened += 1
+                                                       SailingDayTests.Click(f.btnCancel)
+                                                   End Sub)
+                    day.Main.mnuManageSails.PerformClick()
+                End Using
+            Next
+            Assert.Equal(2, opened)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShowLabelsHidesTheEventButtonLabelsAndBringsThemBack()
+        Using day As New OnboardDay()
+            Dim captions As String() = {day.Main.btnCalibration.Text, day.Main.btnPhotoEvent.Text, day.Main.btnDayStartStop.Text}
+            day.Main.mnuEventButtonsLabelVisible.PerformClick()
+            Assert.Equal({"", "", ""}, {day.Main.btnCalibration.Text, day.Main.btnPhotoEvent.Text, day.Main.btnDayStartStop.Text})
+            day.Main.mnuEventButtonsLabelVisible.PerformClick()
+            Assert.Equal(captions, {day.Main.btnCalibration.Text, day.Main.btnPhotoEvent.Text, day.Main.btnDayStartStop.Text})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFavouriteEditedInTheSailsUpFormIsSavedAndIsAButtonAfterARestart()
+        Using day As New OnboardDay()
+            Dim edit = Sub(f As frmSailsUpEvent, act As Action(Of dlgEditSailsUpFavourite), open As Action)
+                           Using WhenShown(act)
+                               open()
+                           End Using
+                       End Sub
+            Using WhenShown(Of frmSailsUpEvent)(
+                Sub(f)
+                    ' Two favourites added, the first renamed, the second removed.
+                    For Each strSail As String In {"J2", "A2"}
+                        f.SailsUp = New clSailsUp With {.Mainsail = "M1", .Headsail = strSail}
+                        edit(f, Sub(d)
+                                    d.txtLabel.Text = strSail
+                                    SailingDayTests.Click(d.btnOk)
+                                End Sub, Sub() SailingDayTests.Click(f.btnAddFavourite))
+                    Next
+                    Dim rightClick = Sub(b As Button) GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, New Object() {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})
+                    edit(f, Sub(d)
+                                d.txtLabel.Text = "Upwind J2"
+                                SailingDayTests.Click(d.btnOk)
+                            End Sub, Sub() rightClick(FavouriteButtons(f)(0)))
+                    edit(f, Sub(d) SailingDayTests.Click(d.btnDelete), Sub() rightClick(FavouriteButtons(f)(1)))
+                    SailingDayTests.Click(f.btnCancel)
+                End Sub)
+                SailingDayTests.Click(day.Main.btnSailsUp)
+            End Using
+
+            ' A restart reads the favourites back from the configuration file.
+            AppState.SailsUpQuickAccessList = New List(Of modModels.clSailsUpQuickAccess)
+            Using again As New frmMain
+                again.InitializeMainForm()
+                Dim shown As String() = Nothing
+                Using WhenShown(Of frmSailsUpEvent)(Sub(f)
+                                                        shown = FavouriteButtons(f).Select(Function(b) b.Text).ToArray()
+                                                        SailingDayTests.Click(f.btnCancel)
+                                                    End Sub)
+                    SailingDayTests.Click(again.btnSailsUp)
+                End Using
+                Assert.Equal({"Upwind J2"}, shown)
+                Assert.Equal("J2", AppState.SailsUpQuickAccessList.Single().SailsUp.Headsail)
+            End Using
+        End Using
+    End Sub
+
+End Class
