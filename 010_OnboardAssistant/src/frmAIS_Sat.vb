@@ -233,7 +233,7 @@ Public Class frmAIS_Sat
                         Dim lines() As String = Split(res, ",")
                         For i = 0 To UBound(lines)
                             If Not lines(i).Contains(":") Then Continue For
-                            Dim parts() As String = Split(lines(i), ":")
+                            Dim parts() As String = Split(lines(i), ":", 2)
                             If parts.Length < 0 Then Continue For
                             Dim key As String = parts(0).ToLower
                             Select Case key
