@@ -125,10 +125,11 @@ Public Class clEvents
     End Function
 
     ''' <summary>
-    ''' Time of the last DayStop event; Date.MaxValue while the day has none (a day in progress).
+    ''' Time of the last DayStop event. A day without one is in progress: it runs to its latest
+    ''' event so far, or to now when it has none.
     ''' </summary>
     Public Function GetDayStopTime() As Date
-        If Not HasEvents(EventTypeEnum.DayStop) Then Return Date.MaxValue
+        If Not HasEvents(EventTypeEnum.DayStop) Then Return If(HasEvents, Ev.Max(Function(x) x.DateTime), Now)
         Return GetEventsOfType(EventTypeEnum.DayStop).Last.DateTime
     End Function
 
