@@ -88,6 +88,8 @@ Public Class MainFormEventsTests
     <Fact>
     Public Sub AFavouriteEditedInTheSailsUpFormIsSavedAndIsAButtonAfterARestart()
         Using day As New OnboardDay()
+            ' The program starts with no favourites; earlier tests in this process may have left some.
+            AppState.SailsUpQuickAccessList = New List(Of modModels.clSailsUpQuickAccess)
             Dim edit = Sub(f As frmSailsUpEvent, act As Action(Of dlgEditSailsUpFavourite), open As Action)
                            Using WhenShown(act)
                                open()
