@@ -72,7 +72,9 @@ Partial Module PerfConstants
     Public Const MSG_PERF_SETTINGS_FILE_NOT_FOUND As String = "Performance settings file not found: "
     Public Const PERF_VAR_NAME_AVG_SOG As String = "AVG_SOG"
     Public Const PERF_VAR_NAME_AVG_STW As String = "AVG_STW"
-    Public Const PERF_VAR_NAME_BSP As String = "BSP"
+    ' The variable rebuilt as the USBEARING formula (as Phase is from USPhase); not the known boat
+    ' speed BSP, whose log name a read would otherwise drop.
+    Public Const PERF_VAR_NAME_BSP As String = "BEARING"
     Public Const PERF_VAR_NAME_CURRENT_SOG As String = "CURRENT_SOG"
     Public Const PERF_VAR_NAME_CURRENT_STW As String = "CURRENT_STW"
     Public Const PERF_VAR_NAME_DATE As String = "Date"

@@ -48,8 +48,9 @@ Partial Public Class frmConfigFileManager
     Private Const KNOWN_PERF_VARS_KV_MAGVAR As String = "MagVar"
     Private Const KNOWN_PERF_VARS_KV_VMG As String = "VMG"
     Private Const KNOWN_PERF_VARS_KV_VMC As String = "VMC"
-    Private Const KNOWN_PERF_VARS_KV_TRUEWIND_SPD As String = "TWS"
-    Private Const KNOWN_PERF_VARS_KV_TRUEWIND_TRUEDIR As String = "TWD"
+    ' Variables without a row of their own (TWS and TWD have rows, so their log names load back).
+    Private Const KNOWN_PERF_VARS_KV_TRUEWIND_SPD As String = "TrueWindSpeed"
+    Private Const KNOWN_PERF_VARS_KV_TRUEWIND_TRUEDIR As String = "TrueWindDirection"
     Private Const KNOWN_PERF_VARS_KV_BOATDAY_MVTL As String = "MVTL"
     Private Const KNOWN_PERF_VARS_KV_BOATDAY_SVTL As String = "SVTL"
     Private Const KNOWN_PERF_VARS_KV_BOATDAY_SPIN As String = "SPIN"
@@ -265,10 +266,12 @@ Partial Public Class frmConfigFileManager
     End Sub
 
     ''' <summary>
-    ''' The run options the form shows: the up- and downwind target tolerances.
+    ''' The run options the form shows: the TWA bins and the up- and downwind target tolerances.
     ''' </summary>
     Private Sub PopulateFormWithConfigFileOptions(ByVal cfgFilePath As String, ByRef errMsg As String)
         Dim cfg As New clConfigFile
+        Dim twaBins() As Double = cfg.ReadTWABinFromConfigFile(cfgFilePath, ParameterName.WIND_BIN, "")
+        txtTWABin.Text = If(twaBins Is Nothing, "", String.Join(DELIMITER_COMMA, twaBins))
         Try
             numO_UpwindTWATolerance.Value = CDec(cfg.ReadUpwindTargetTolerance(cfgFilePath, ""))
             numO_DownwindTWATolerance.Value = CDec(cfg.ReadDownwindTargetTolerance(cfgFilePath, ""))

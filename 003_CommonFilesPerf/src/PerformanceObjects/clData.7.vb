@@ -290,10 +290,10 @@ Namespace PerformanceObjects
                 End If
 
                 Try
-                    ' Bin values are one ";"-separated attribute. For example, "8;4;abc;8;12"
-                    ' gives {4, 8, 12}. A missing attribute throws here and ends in the Catch,
-                    ' returning Nothing.
-                    strXMLArray = Split(xEl.Attribute(ATTR_VALUE).Value.ToString, ";")
+                    ' Bin values are one comma-separated attribute, as clConfigFile writes it. For
+                    ' example, "8,4,abc,8,12" gives {4, 8, 12}. A missing attribute throws here and
+                    ' ends in the Catch, returning Nothing.
+                    strXMLArray = Split(xEl.Attribute(ATTR_VALUE).Value.ToString, COL_DELIM)
                     If IsNothing(strXMLArray) = False Then
                         For i = 0 To UBound(strXMLArray) Step 1
                             If modUtilities.IsNumeric(strXMLArray(i)) = True Then
