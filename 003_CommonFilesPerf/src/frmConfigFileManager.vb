@@ -240,10 +240,10 @@ Partial Public Class frmConfigFileManager
     Private iRdbRow As Integer
 
     ''' <summary>
-    ''' Nothing until it is created. A List grows as needed, so it places no limit on how many
-    ''' histogram forms it holds.
+    ''' The histogram forms opened from this screen, closed with it. A List grows as needed, so it
+    ''' places no limit on how many histogram forms it holds.
     ''' </summary>
-    Private lstDataHistogramForm As List(Of frmDataHistogram)
+    Private lstDataHistogramForm As New List(Of frmDataHistogram)
 
     ''' <summary>
     ''' List of all the characters that are allowed for variable names

@@ -47,4 +47,70 @@ Partial Public Class ConfigScreensTests
             f.Close()
         End Using
     End Sub
+    Private Shared Sub Menu(f As Form, name As String)
+        DirectCast(GetType(frmConfigFileManager).GetField("_" & name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripMenuItem).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ' Presses the dialog's button of that text (a message box's OK, Yes, ...).
+    Private Shared Function Pressed(text As String) As Action(Of Form)
+        Return Sub(dlg) AllControls(dlg).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+    End Function
+
+    ' Types the path in a file dialog's name box and presses Open (Save).
+    Private Shared Function FileChosen(path As String) As Action(Of Form)
+        Return Sub(dlg)
+                   AllControls(dlg).OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   AllControls(dlg).OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' File > Open loads another file, New clears the form, Quit and Cancel close without saving,
+    ''' OK saves and closes.
+    ''' </summary>
+    <Fact>
+    Public Sub FileMenuAndButtonsOpenClearQuitAndSave()
+        Dim a = NewConfigFile("menuA.xml")
+        Dim b = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_menuB.xml")
+        If File.Exists(b) Then File.Delete(b)
+        Dim pvs As New clPerfVarSettings
+        pvs.dcPerfVars.Add("Speed2", New clPerfVariable With {.Name = "Speed2", .LabelInLog = "SPD", .VariableType = PerfVarTypeEnum.Scalar})
+        pvs.SavePerfVarSettingsConfigFile(b, True, True, True, True, True, True, True, True, True, True)
+        Dim before = File.ReadAllText(b)
+        Using d As New DialogDriver
+            Using f = ManagerOn(a)
+                d.Answer(FileChosen(b))
+                d.Answer(Pressed("OK"))
+                Menu(f, "mnuOpenConfigFile")
+                Assert.Equal(b, f.ConfigFileName)
+                Assert.Equal({"Speed2"}, GridNames(f, "dgOtherVars"))
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
+                Ctl(Of Button)(f, "btnCancel").PerformClick()
+                Assert.False(f.Visible)
+            End Using
+            Assert.Equal(before, File.ReadAllText(b))
+            Using f = ManagerOn(b)
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
+                Menu(f, "mnuQuit")
+                Assert.False(f.Visible)
+            End Using
+            Assert.Equal(before, File.ReadAllText(b))
+            Using f = ManagerOn(b)
+                d.Answer(Pressed("OK"))
+                Menu(f, "mnuNew")
+                Assert.Empty(GridNames(f, "dgOtherVars"))
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
+                d.Answer(FileChosen(b))
+                d.Answer(Pressed("OK"))
+                Ctl(Of Button)(f, "btnOk").PerformClick()
+                Assert.False(f.Visible)
+            End Using
+            Using f = ManagerOn(b)
+                Assert.Equal("Hdg", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
+                Assert.Empty(GridNames(f, "dgOtherVars"))
+                f.Close()
+            End Using
+        End Using
+    End Sub
 End Class
