@@ -8,7 +8,8 @@ Partial Module PerfConstants
     Public Const C_VARIABLEHOLDER As String = "_"
     ''' <summary>Prefix of a variable's name inside a formula ("_BSP").</summary>
     Public Const C_MATH_FXCOMMAVARNAME As String = "_"
-    Friend Const ILLEGAL_WINFILE_CHARACTER As String = "\/:*?""<>|"
+    ''' <summary>What a variable's name may hold: HasIllegalCharacter takes the valid characters.</summary>
+    Friend Const ILLEGAL_WINFILE_CHARACTER As String = PERFVAR_VALID_CHARS
     Friend Const gsMain As String = "Main"
 End Module
 

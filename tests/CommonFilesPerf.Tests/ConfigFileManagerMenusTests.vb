@@ -113,4 +113,77 @@ Partial Public Class ConfigScreensTests
             End Using
         End Using
     End Sub
+    ''' <summary>
+    ''' The imports bring another file's sails, boat-day properties and manual-entry variables into
+    ''' the form, and a save keeps them.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportsBringInSailsBoatDayFieldsAndManualEntryVariables()
+        Dim a = NewConfigFile("importA.xml")
+        Dim c = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_importC.xml")
+        If File.Exists(c) Then File.Delete(c)
+        Dim pvs As New clPerfVarSettings
+        pvs.dcPerfVars.Add("Crew", New clPerfVariable With {.Name = "Crew", .CalculationType = CalculatedPerfVarType.ManualEntry, .VariableType = PerfVarTypeEnum.Scalar, .DefaultValue = "8"})
+        pvs.SavePerfVarSettingsConfigFile(c, True, True, True, True, True, True, True, True, True, True)
+        Dim err As String = ""
+        Assert.True(New clData(New clErrorHandling).SaveBoatDayConfigToConfigFile(c, New Dictionary(Of String, String()) From {{"Mast", {"", "Carbon"}}}, err), err)
+        Assert.True(New clConfigFile().SaveSailInventoryToConfigFile(c, {New clSail With {.SailName = "J3", .SailType = New clSailType With {.Name = "Jib"}}}, err), err)
+        Using d As New DialogDriver
+            Using f = ManagerOn(a)
+                For Each m In {"mnuImportSailsFromXMLFile", "mnuBoatDayConfig_Import", "mnuManualEntryVars_LoadFromAnotherConfigFile"}
+                    ' A fresh file dialog each time: the driver answers each dialog window once.
+                    GetType(frmConfigFileManager).GetField("_ofdOpenFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, New OpenFileDialog)
+                    d.Answer(FileChosen(c))
+                    Menu(f, m)
+                Next
+                Assert.Equal({"J3"}, SailNames(f))
+                Assert.Equal({"", "Carbon"}, BoatDayLists(f)("Mast"))
+                Assert.Equal({"Crew"}, GridNames(f, "dgManualEntryVars"))
+                Save(f)
+                f.Close()
+            End Using
+            Using f = ManagerOn(a)
+                Assert.Equal({"J3"}, SailNames(f))
+                Assert.Equal({"", "Carbon"}, BoatDayLists(f)("Mast"))
+                Assert.Equal({"Crew"}, GridNames(f, "dgManualEntryVars"))
+                Assert.Contains("Depth", GridNames(f, "dgOtherVars"))
+                f.Close()
+            End Using
+        End Using
+    End Sub
+    Private Shared Function VariableNamed(name As String, Optional formula As String = Nothing) As Action(Of Form)
+        Return Sub(dlg)
+                   Ctl(Of TextBox)(dlg, "txtVarName").Text = name
+                   If formula IsNot Nothing Then Ctl(Of TextBox)(dlg, "txtCalc_Formula").Text = formula
+                   Ctl(Of Button)(dlg, "btnOk").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' The Add buttons add a calculated, an averaged and a manual-entry variable that a save writes
+    ''' and a reopen shows.
+    ''' </summary>
+    <Fact>
+    Public Sub AddButtonsAddVariablesThatLoadBack()
+        Dim p = NewConfigFile("add.xml")
+        Using d As New DialogDriver
+            Using f = ManagerOn(p)
+                d.Answer(VariableNamed("Depth2", "Depth*2"))
+                Click(f, "btnC_AddCalcVar")
+                d.Answer(VariableNamed("DepthAvg"))
+                Click(f, "btnC_AddAvgVar")
+                d.Answer(VariableNamed("Crew"))
+                Click(f, "btnME_AddNew")
+                Assert.Empty(d.Unexpected)
+                Save(f)
+                f.Close()
+            End Using
+            Using f = ManagerOn(p)
+                Assert.Contains("Depth2", GridNames(f, "dgCalcVars"))
+                Assert.Contains("DepthAvg", GridNames(f, "dgCalcVars"))
+                Assert.Equal({"Crew"}, GridNames(f, "dgManualEntryVars"))
+                f.Close()
+            End Using
+        End Using
+    End Sub
 End Class
