@@ -9,7 +9,7 @@ Imports CommonFilesPerf.PerformanceObjects
 ' those of .15, .16 and frmConfigFileManager_bak.vb are brought in, their other names pointed at
 ' the form's declared ones (mbConfigFileLoaded -> m_bConfigFileHasBeenSaved; EH, errHandler, moErrorHandling -> myErrorHandler; jtr.GetJetString ->
 ' A.j.gc; sLocalConfigFilePath, logFilePath -> sLogFileName; the grids' c_*/ms* column names ->
-' KV_*; LoadNamesToList -> GetKnownAndUnknownPerfVars; AddToManEntryGrid ->
+' KV_* (c_OtherVars_Name, the log column, -> KV_LabelInLog); LoadNamesToList -> GetKnownAndUnknownPerfVars; AddToManEntryGrid ->
 ' AddManualDataVariableInGrid; ExtractDataFromConfigFileAndTestNewVariables ->
 ' LoadConfigFile_PerfVars).
 Partial Public Class frmConfigFileManager
@@ -588,10 +588,6 @@ Partial Public Class frmConfigFileManager
         cell.Style.ForeColor = If(bEnabled, SystemColors.ControlText, SystemColors.GrayText)
     End Sub
 
-    Private Sub SortOtherVariablesByTypeThenName()
-        m_OtherVars_configData.DefaultView.Sort = KV_VariableType & ", " & KV_Name
-    End Sub
-
     Private Sub ctxOtherVariables_ProcessType(sender As Object, e As System.EventArgs) Handles mnuVarType_Scalar.Click, mnuVarType_Angle360.Click, mnuVarType_Angle180.Click
         If lastIndexRightClick <> -1 Then
             If dgOtherVars.RowCount <> 0 Then
@@ -710,10 +706,9 @@ Partial Public Class frmConfigFileManager
         Catch ex As Exception
             myErrorHandler.Message("There was an error generating the data column:" & ex.Message, clErrorHandling.MessageTypeEnum.ExceptionTrap)
         End Try
-        ' Runs after the Try, so the cursor is restored and the grid re-sorted even when
+        ' Runs after the Try, so the cursor is restored even when
         ' reading fails.
         Me.Cursor = Cursors.Default
-        SortOtherVariablesByTypeThenName()
     End Sub
 
     Private Sub viewDataDistributionToolStripMenuItem_Click(ByVal sender As Object, e As System.EventArgs) Handles mnuViewDataDistribution.Click
@@ -728,7 +723,7 @@ Partial Public Class frmConfigFileManager
 
                 myErrorHandler.Message("Please wait while the program reads in your log file to analyze the variable.", clErrorHandling.MessageTypeEnum.UserStatus)
 
-                Dim analysisName As String = dgOtherVars.Rows(lastIndexRightClick).Cells(KV_Name).Value
+                Dim analysisName As String = dgOtherVars.Rows(lastIndexRightClick).Cells(KV_LabelInLog).Value
                 If dgOtherVars.Rows(lastIndexRightClick).Cells(KV_VariableType).Value <> PerfVarTypeEnum.Text.ToString Then
                     ' A decimals cell holding "Auto" or "" cannot convert to Integer. The
                     ' exception goes to the Catch below, and no histogram is shown.
@@ -743,7 +738,6 @@ Partial Public Class frmConfigFileManager
                 myErrorHandler.Message("There was an error processing your data: " & ex.Message, clErrorHandling.MessageTypeEnum.ExceptionTrap)
             End Try
             Me.Cursor = Cursors.Default
-            SortOtherVariablesByTypeThenName()
             lastIndexRightClick = -1
         End If
     End Sub

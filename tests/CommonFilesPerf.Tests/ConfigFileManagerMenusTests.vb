@@ -186,4 +186,56 @@ Partial Public Class ConfigScreensTests
             End Using
         End Using
     End Sub
+    ' The Depth row of the other-variables grid, once the grid has bound its rows.
+    Private Shared Function DepthRow(grid As DataGridView) As DataGridViewRow
+        For i = 1 To 50
+            Application.DoEvents()
+            Dim r = grid.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(x) "Depth".Equals(x.Cells("Name").Value))
+            If r IsNot Nothing Then Return r
+            Threading.Thread.Sleep(20)
+        Next
+        Return Nothing
+    End Function
+
+    ' The values each open histogram window shows.
+    Private Shared Function HistogramValues() As List(Of Double())
+        Return Application.OpenForms.OfType(Of frmDataHistogram).Select(Function(h) DirectCast(GetType(frmDataHistogram).GetField("yvals_", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(h), Double())).ToList
+    End Function
+
+    ''' <summary>
+    ''' A log chosen through the delimiter detection feeds the histogram and distribution views of
+    ''' a variable read in it; the row menus set its type and the Select buttons select the rows.
+    ''' </summary>
+    <Fact>
+    Public Sub LogViewsShowTheLogsValues()
+        ' A folder of its own: the file dialog without a filter would list every file in the temp folder.
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_views")).FullName
+        Dim p = Path.Combine(dir, "views.xml")
+        File.Copy(NewConfigFile("views.xml"), p, True)
+        Dim log = Path.Combine(dir, "views.csv")
+        File.WriteAllText(log, "DPT,SPD" & vbLf & "1.5,6" & vbLf & "2.5,7" & vbLf & "3.5,8" & vbLf)
+        Using d As New DialogDriver, f = ManagerOn(p)
+            d.Answer(FileChosen(log))
+            Click(f, "btnF_AutodetectFieldDelimiter")
+            ' The detected separator is matched against hidden strings (A.j.gc(3493), ...), so it is set by hand.
+            Ctl(Of RadioButton)(f, "rdbFieldSeparatorComma").Checked = True
+            Dim grid = Ctl(Of DataGridView)(f, "dgOtherVars")
+            Click(f, "btnPV_SelectAll")
+            Assert.True(DepthRow(grid).Selected)
+            grid.CurrentCell = DepthRow(grid).Cells(0)
+            Menu(f, "mnuVarType_Angle360")
+            Assert.Equal("Angle360", DepthRow(grid).Cells("VariableType").Value)
+            Menu(f, "mnuViewDataDistribution")
+            Assert.Equal({1.5, 2.5, 3.5}, HistogramValues.Single)
+            d.Answer(Sub(dlg)
+                         Ctl(Of ListBox)(dlg, "lsbListbox").SelectedItem = "DPT"
+                         Ctl(Of Button)(dlg, "OK_Button").PerformClick()
+                     End Sub)
+            Menu(f, "mnuViewDataHistogram")
+            Assert.Equal(2, HistogramValues.Count)
+            Assert.Equal({1.5, 2.5, 3.5}, HistogramValues.Last)
+            f.Close()
+            Assert.Empty(HistogramValues)
+        End Using
+    End Sub
 End Class
