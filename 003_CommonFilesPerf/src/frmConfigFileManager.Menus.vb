@@ -7,11 +7,15 @@ Imports CommonFilesPerf.PerformanceObjects
 ' The handlers of the form's menus and buttons that only pieces out of the build hold. Those of the
 ' obfuscated .14 are written from their names and steps through the form's load and save members;
 ' those of .15, .16 and frmConfigFileManager_bak.vb are brought in, their other names pointed at
-' the form's declared ones (mbConfigFileLoaded -> m_bConfigFileHasBeenSaved; EH, errHandler, moErrorHandling -> myErrorHandler; jtr.GetJetString ->
-' A.j.gc; sLocalConfigFilePath, logFilePath -> sLogFileName; the grids' c_*/ms* column names ->
-' KV_* (c_OtherVars_Name, the log column, -> KV_LabelInLog); LoadNamesToList -> GetKnownAndUnknownPerfVars; AddToManEntryGrid ->
-' AddManualDataVariableInGrid; ExtractDataFromConfigFileAndTestNewVariables ->
-' LoadConfigFile_PerfVars).
+' the form's declared ones: EH, errHandler, moErrorHandling -> myErrorHandler; jtr.GetJetString ->
+' A.j.gc; sLocalConfigFilePath, logFilePath -> sLogFileName; bBeingOpened -> bFormBeingInitialized;
+' the grids' c_*/ms* column names -> KV_* (c_OtherVars_Name, the log column, -> KV_LabelInLog);
+' LoadNamesToList -> GetKnownAndUnknownPerfVars; mbConfigFileLoaded -> m_bConfigFileHasBeenSaved;
+' AddToManEntryGrid -> AddManualDataVariableInGrid; AddToCalcVarGrid ->
+' AddCalculatedVariableInDataGridView; CreateCalcVarJSON -> RefreshCalculatedVariablesComboAndCheckList;
+' msConfigFileJson, SetAsXOTable -> m_sCrossoverChartFile, LoadChartFile; FillClass_* -> Get*Vars;
+' ExtractDataFromConfigFileAndTestNewVariables -> LoadConfigFile_PerfVars. Lines for grid columns
+' this form does not have (Required, CalcOptional, LineMarkers) are left out.
 Partial Public Class frmConfigFileManager
 
     ''' <summary>
@@ -874,6 +878,84 @@ Partial Public Class frmConfigFileManager
         If Not AddManualDataVariableInGrid(perfVar, msg) Then myErrorHandler.Message(msg, clErrorHandling.MessageTypeEnum.tmeError)
         ' The other-variables table is rebuilt after every add, including one that
         ' AddToManEntryGrid rejected.
+        RefreshCalculatedVariablesComboAndCheckList()
+
+    End Sub
+
+    'Add Variable from Table button
+    Private Sub btnC_AddTableVar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnC_AddTableVar.Click
+
+
+        Dim dictAllPerfVarType As New Dictionary(Of String, clPerfVariable)
+
+        ' Unlike the calculated variable path, non-numeric variables are also offered here.
+        Dim dictPerfVarType As PerformanceObjects.clPerfVarSettings = LoadPerfVarDictionary()
+        If dictPerfVarType.dcPerfVars.Count = 0 Then Exit Sub
+        Dim lstSourceText As List(Of String) = GetKnownAndUnknownPerfVars(False, True, False, m_bConfigFileHasBeenSaved, False, True, False, False)
+        For Each ss As String In lstSourceText
+            If dictPerfVarType.dcPerfVars.ContainsKey(ss) Then
+                dictAllPerfVarType.Add(ss, dictPerfVarType.dcPerfVars(ss))
+            End If
+        Next
+
+        Dim dlgRead As New dlgAddVariableFromTable
+        dlgRead.Initialize(dictAllPerfVarType, txtTableVarDir.Text, True, myErrorHandler)
+        dlgRead.CalculationOrder = GetNextCalculationOrder()
+        If dlgRead.ShowDialog = DialogResult.Cancel Then
+            dlgRead.Dispose()
+            Exit Sub
+        End If
+        ' The folder chosen in the dialog is kept, so the next table dialog opens there.
+        txtTableVarDir.Text = dlgRead.DefaultFolder
+        Dim perfVar As clPerfVariable = dlgRead.PerfVariable
+        dlgRead.Dispose()
+        Dim msg As String = ""
+        AddCalculatedVariableInDataGridView(perfVar, msg)
+        If msg <> "" Then myErrorHandler.Message(msg, clErrorHandling.MessageTypeEnum.tmeError)
+        If dgCalcVars.SortOrder <> System.Windows.Forms.SortOrder.Ascending Then
+            dgCalcVars.Sort(dgCalcVars.Columns(KV_CalculationOrder), System.ComponentModel.ListSortDirection.Ascending)
+        End If
+        RefreshCalculatedVariablesComboAndCheckList()
+    End Sub
+    'Add Variable from Crossover Table button
+    Private Sub btnC_AddCrossoverVar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnC_AddCrossoverVar.Click
+
+        ' A crossover variable needs an existing crossover file. If the user picks one and it is
+        ' read, the add goes on. Any other answer leaves without adding.
+        If m_sCrossoverChartFile = "" OrElse Not System.IO.File.Exists(m_sCrossoverChartFile) Then
+            If MsgBox("Existing Crossover table has not been provided.  Would you like to pick a Crossover table?" _
+                      , MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "Crossover Table") = MsgBoxResult.Yes Then
+                If Not Me.LoadChartFile() Then Exit Sub
+            Else
+                Exit Sub
+            End If
+        End If
+
+        Dim dictAllPerfVarType As New Dictionary(Of String, clPerfVariable)
+
+        Dim dictPerfVarType As PerformanceObjects.clPerfVarSettings = LoadPerfVarDictionary()
+        If dictPerfVarType.dcPerfVars.Count = 0 Then Exit Sub
+        Dim lstSourceText As List(Of String) = GetKnownAndUnknownPerfVars(True, True, False, m_bConfigFileHasBeenSaved, False, True, False, True)
+
+        Dim dlgRead As New dlgAddVariableFromCrossover
+
+        ' The last argument is False here, while the other add dialogs get True in their
+        ' Initialize calls.
+        dlgRead.Initialize(m_sCrossoverChartFile, txtConfigFileDir.Text, lstSourceText, False)
+
+        If dlgRead.ShowDialog = DialogResult.Cancel Then
+            dlgRead.Dispose()
+            Exit Sub
+        End If
+        Dim perfVar As clPerfVariable = dlgRead.PerfVariable()
+
+        dlgRead.Dispose()
+        Dim msg As String = ""
+        AddCalculatedVariableInDataGridView(perfVar, msg)
+        If msg <> "" Then myErrorHandler.Message(msg, clErrorHandling.MessageTypeEnum.tmeError)
+        If dgCalcVars.SortOrder <> System.Windows.Forms.SortOrder.Ascending Then
+            dgCalcVars.Sort(dgCalcVars.Columns(KV_CalculationOrder), System.ComponentModel.ListSortDirection.Ascending)
+        End If
         RefreshCalculatedVariablesComboAndCheckList()
 
     End Sub

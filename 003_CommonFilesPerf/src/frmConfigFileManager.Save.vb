@@ -310,6 +310,8 @@ Partial Public Class frmConfigFileManager
         Return ""
     End Function
     Private m_CrossoverElements As List(Of clCrossydaRenement)
+    ' The crossover chart file they were read from.
+    Private m_sCrossoverChartFile As String = ""
 
     ''' <summary>
     ''' Asks for a crossover chart file and reads its elements; False on cancel or a read error.
@@ -321,6 +323,7 @@ Partial Public Class frmConfigFileManager
         If ofdOpenFile.ShowDialog() = DialogResult.Cancel Then Return False
         Dim sErr As String = ""
         m_CrossoverElements = modCrossoverUtilities.ReadXOElementsFromXMLFile(ofdOpenFile.FileName, sErr)
+        m_sCrossoverChartFile = ofdOpenFile.FileName
         If sErr <> "" Then myErrorHandler.Message(sErr, clErrorHandling.MessageTypeEnum.Warning)
         Return sErr = ""
     End Function

@@ -160,12 +160,20 @@ Partial Public Class ConfigScreensTests
     End Function
 
     ''' <summary>
-    ''' The Add buttons add a calculated, an averaged and a manual-entry variable that a save writes
+    ''' The Add buttons add a calculated, an averaged, a manual-entry, a table and a crossover variable
+    ''' that a save writes
     ''' and a reopen shows.
     ''' </summary>
     <Fact>
     Public Sub AddButtonsAddVariablesThatLoadBack()
         Dim p = NewConfigFile("add.xml")
+        Dim table = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_table.csv")
+        File.WriteAllText(table, "Depth,Corr" & vbLf & "1,0.1" & vbLf & "2,0.2" & vbLf)
+        Dim xo = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_xo.xml")
+        Dim jib As New clCrossydaRenement("J1", "Jibs", modCrossoverUtilities.ElementOrLineType.Sail, Color.Blue, False, "me", New Date(2024, 3, 1), "", 40, modCrossoverUtilities.strSqUnits_Metric, 0, "", xo)
+        Dim err As String = ""
+        Assert.True(jib.CreateNewElement(New Double() {6, 20, 20, 6}, New Double() {30, 30, 60, 60}, True, err), err)
+        Call New XDocument(New XElement("root", New XElement("crossoverobjects", jib.ToXml))).Save(xo)
         Using d As New DialogDriver
             Using f = ManagerOn(p)
                 d.Answer(VariableNamed("Depth2", "Depth*2"))
@@ -174,6 +182,15 @@ Partial Public Class ConfigScreensTests
                 Click(f, "btnC_AddAvgVar")
                 d.Answer(VariableNamed("Crew"))
                 Click(f, "btnME_AddNew")
+                d.Answer(Sub(dlg)
+                             Ctl(Of TextBox)(dlg, "txtTableFile").Text = table
+                             VariableNamed("DepthCorr")(dlg)
+                         End Sub)
+                Click(f, "btnC_AddTableVar")
+                d.Answer(Pressed("Yes"))
+                d.Answer(FileChosen(xo))
+                d.Answer(VariableNamed("SailXO"))
+                Click(f, "btnC_AddCrossoverVar")
                 Assert.Empty(d.Unexpected)
                 Save(f)
                 f.Close()
@@ -181,6 +198,8 @@ Partial Public Class ConfigScreensTests
             Using f = ManagerOn(p)
                 Assert.Contains("Depth2", GridNames(f, "dgCalcVars"))
                 Assert.Contains("DepthAvg", GridNames(f, "dgCalcVars"))
+                Assert.Contains("DepthCorr", GridNames(f, "dgCalcVars"))
+                Assert.Contains("SailXO", GridNames(f, "dgCalcVars"))
                 Assert.Equal({"Crew"}, GridNames(f, "dgManualEntryVars"))
                 f.Close()
             End Using
