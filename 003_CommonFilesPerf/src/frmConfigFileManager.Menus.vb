@@ -15,7 +15,8 @@ Imports CommonFilesPerf.PerformanceObjects
 ' AddCalculatedVariableInDataGridView; CreateCalcVarJSON -> RefreshCalculatedVariablesComboAndCheckList;
 ' msConfigFileJson, SetAsXOTable -> m_sCrossoverChartFile, LoadChartFile; FillClass_* -> Get*Vars;
 ' ExtractDataFromConfigFileAndTestNewVariables -> LoadConfigFile_PerfVars. Lines for grid columns
-' this form does not have (Required, CalcOptional, LineMarkers) are left out.
+' this form does not have (Required, CalcOptional, LineMarkers) are left out; the row menus act on
+' the grid's current row (lastIndexRightClick).
 Partial Public Class frmConfigFileManager
 
     ''' <summary>
@@ -583,13 +584,63 @@ Partial Public Class frmConfigFileManager
             Return If(dgOtherVars.CurrentCell Is Nothing, -1, dgOtherVars.CurrentCell.RowIndex)
         End Get
         Set(value As Integer)
-            If value = -1 Then dgOtherVars.CurrentCell = Nothing
+            dgOtherVars.CurrentCell = If(value = -1, Nothing, dgOtherVars.Rows(value).Cells(0))
         End Set
     End Property
 
     Private Sub SetOtherVariableCellsEnabled(ByVal cell As DataGridViewCell, ByVal bEnabled As Boolean)
         cell.ReadOnly = Not bEnabled
         cell.Style.ForeColor = If(bEnabled, SystemColors.ControlText, SystemColors.GrayText)
+    End Sub
+
+    ' Opens the row menus: the views on the log column (right click) and the type menu (a click on the
+    ' type); the decimals and units menus of the other version are left out.
+    Private Sub dgOtherVars_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgOtherVars.CellMouseDown
+        If Not bFormBeingInitialized Then
+            If dgOtherVars.RowCount <> 0 Then
+                If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
+                    Dim rowIndex As Integer = e.RowIndex
+                    Dim colIndex As Integer = e.ColumnIndex
+
+                    If e.Button = MouseButtons.Right Then
+                        If dgOtherVars.Columns(colIndex).Name = KV_LabelInLog Then
+                            Try
+                                lastIndexRightClick = rowIndex
+                                Dim pt As Point = dgOtherVars.PointToClient(Control.MousePosition)
+                                ctxOtherVariables_ViewDataDistrib.Show(CType(sender, Control), pt)
+                            Catch ex As Exception
+                            End Try
+                        End If
+                    End If
+
+                    If e.Button = MouseButtons.Left Then
+                        If dgOtherVars.Columns(colIndex).Name = KV_VariableType Then
+                            Try
+                                lastIndexRightClick = rowIndex
+                                Dim pt As Point = dgOtherVars.PointToClient(Control.MousePosition)
+                                mnuVarType_Scalar.Checked = False
+                                mnuVarType_Angle180.Checked = False
+                                mnuVarType_Angle360.Checked = False
+                                mnuVarType_Text.Checked = False
+                                ' Any unrecognised or empty type checks Scalar.
+                                Select Case dgOtherVars.Rows(rowIndex).Cells(KV_VariableType).Value
+                                    Case PerfVarTypeEnum.Angle180.ToString
+                                        mnuVarType_Angle180.Checked = True
+                                    Case PerfVarTypeEnum.Angle360.ToString
+                                        mnuVarType_Angle360.Checked = True
+                                    Case PerfVarTypeEnum.Text.ToString
+                                        mnuVarType_Text.Checked = True
+                                    Case Else
+                                        mnuVarType_Scalar.Checked = True
+                                End Select
+                                ctxOtherVariables_Type.Show(CType(sender, Control), pt)
+                            Catch ex As Exception
+                            End Try
+                        End If
+                    End If
+                End If
+            End If
+        End If
     End Sub
 
     Private Sub ctxOtherVariables_ProcessType(sender As Object, e As System.EventArgs) Handles mnuVarType_Scalar.Click, mnuVarType_Angle360.Click, mnuVarType_Angle180.Click

@@ -216,6 +216,13 @@ Partial Public Class ConfigScreensTests
         Return Nothing
     End Function
 
+    ' A mouse press on the Depth row's cell of that column (which opens the row's menu).
+    Private Shared Sub CellClicked(grid As DataGridView, column As String, button As MouseButtons)
+        Dim e As New DataGridViewCellMouseEventArgs(grid.Columns(column).Index, DepthRow(grid).Index, 1, 1, New MouseEventArgs(button, 1, 1, 1, 0))
+        GetType(DataGridView).GetMethod("OnCellMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {e})
+        Application.DoEvents()
+    End Sub
+
     ' The values each open histogram window shows.
     Private Shared Function HistogramValues() As List(Of Double())
         Return Application.OpenForms.OfType(Of frmDataHistogram).Select(Function(h) DirectCast(GetType(frmDataHistogram).GetField("yvals_", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(h), Double())).ToList
@@ -241,9 +248,10 @@ Partial Public Class ConfigScreensTests
             Dim grid = Ctl(Of DataGridView)(f, "dgOtherVars")
             Click(f, "btnPV_SelectAll")
             Assert.True(DepthRow(grid).Selected)
-            grid.CurrentCell = DepthRow(grid).Cells(0)
+            CellClicked(grid, "VariableType", MouseButtons.Left)
             Menu(f, "mnuVarType_Angle360")
             Assert.Equal("Angle360", DepthRow(grid).Cells("VariableType").Value)
+            CellClicked(grid, "LabelInLog", MouseButtons.Right)
             Menu(f, "mnuViewDataDistribution")
             Assert.Equal({1.5, 2.5, 3.5}, HistogramValues.Single)
             d.Answer(Sub(dlg)
