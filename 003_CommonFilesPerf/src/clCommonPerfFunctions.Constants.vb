@@ -26,7 +26,7 @@ Partial Class clCommonPerfFunctions
     Friend Const kSail As String = "Sail"
     Friend Const kSailGroup As String = "Group"
     Friend Const kSailInventory As String = "SailInventory"
-    Friend Const kSailList As String = "SailList"
+    Friend Const kSailList As String = "ListOfSailsUsed"
     Friend Const kSailType As String = "Type"
     Friend Const kTWA As String = "TWA"
     Friend Const kTWS As String = "TWS"

@@ -166,8 +166,8 @@ Partial Public Class frmStartup
         If File.Exists(EventFileName) Then
             Try
                 ' Unlike EditBoatDayConfig, this replaces the whole Data.BoatDay object with the
-                ' one read from the file.
-                Data.BoatDay = Me.Data.ReadBoatDayParametersFromXMLFile(EventFileName, EventFileMsg)
+                ' one read from the file; a file that can't be read keeps the day there was.
+                Data.BoatDay = If(Me.Data.ReadBoatDayParametersFromXMLFile(EventFileName, EventFileMsg), Data.BoatDay)
                 RefreshBoatDayInputs()
 
                 If EventFileMsg <> "" Then

@@ -138,10 +138,18 @@ Partial Public Class frmStartup
     End Function
 
     ''' <summary>
-    ''' Saves this form's settings (the controls read at Load) to the settings file.
+    ''' Saves this form's settings (the controls read at Load) to the settings file, in the
+    ''' section as Load's rewrite names it, so that each save replaces the last.
     ''' </summary>
     Private Sub SaveSettings()
-        modUtilities.WriteFormControlsToXML(AppState.LastSentMessage & gsConfigFile, _tagTable, "zenroBex", "")
+        modUtilities.WriteFormControlsToXML(AppState.LastSentMessage & gsConfigFile, _tagTable, "zenrobex", "")
+    End Sub
+
+    ''' <summary>
+    ''' Done closes the form as the close box does; the choices are saved for the next start.
+    ''' </summary>
+    Private Sub OnFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        SaveSettings()
     End Sub
 
     ''' <summary>

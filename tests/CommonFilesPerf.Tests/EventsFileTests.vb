@@ -124,8 +124,8 @@ Public Class EventsFileTests
         Assert.Equal(14.0, CDbl(mev("TWS")))
         Assert.Equal("Bob", mev("Crew"))
 
-        ' Without DayStart and DayStop events the day limits cannot be read.
-        Assert.ThrowsAny(Of Exception)(Function() e.GetDayStartTime())
+        ' Without a DayStart event the day has no start time.
+        Assert.Equal(Date.MinValue, e.GetDayStartTime())
         e.Add(Ev(#6/15/2024 9:00:00 AM#, EventTypeEnum.DayStart, ""))
         e.Sort()
         Assert.Equal(#6/15/2024 9:00:00 AM#, e.Ev(0).DateTime)

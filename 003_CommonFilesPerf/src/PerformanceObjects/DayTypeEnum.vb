@@ -9,9 +9,9 @@ Public Enum DayTypeEnum As Integer
     Offshore = 16
     Other = 32
     Coastal = 64
-    Invalid = -1
+    Invalid = 0
     DayType_Null = 0
-    Coaching = 2
+    Coaching = 0
     Experiment = 128
     HeavyWeatherStarts = 256
     HeavyAirDay = 512

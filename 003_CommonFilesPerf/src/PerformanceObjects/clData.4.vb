@@ -155,26 +155,26 @@ Partial Public Class clData
                 ' repeats, the last one wins. boatdaycomments and boatdaydescription both set
                 ' BoatDayDescription, so whichever comes later in the file is kept.
                 Select Case xel.Name.ToString.ToLower
-                    Case "boat"
-                        ReadBoatDayParametersFromXMLFile.BoatName = xel.Attribute("v").Value
+                    Case "boatname"
+                        ReadBoatDayParametersFromXMLFile.BoatName = xel.Attribute("Data").Value
                     Case "date"
-                        ReadBoatDayParametersFromXMLFile.dtDate = CDate(xel.Attribute("v").Value)
-                    Case "config"
+                        ReadBoatDayParametersFromXMLFile.dtDate = CDate(xel.Attribute("Data").Value)
+                    Case "confignum"
                         ' CInt, CDbl and CDate parse with the current culture, so a value like
                         ' 72.5 reads differently under a comma-decimal culture.
-                        ReadBoatDayParametersFromXMLFile.ConfigNum = CInt(xel.Attribute("v").Value)
-                    Case "daytype"
-                        ReadBoatDayParametersFromXMLFile.DayType = CInt(xel.Attribute("v").Value)
+                        ReadBoatDayParametersFromXMLFile.ConfigNum = CInt(xel.Attribute("Data").Value)
+                    Case "boatdaytype"
+                        ReadBoatDayParametersFromXMLFile.DayType = CInt(xel.Attribute("Data").Value)
                     Case "location"
-                        ReadBoatDayParametersFromXMLFile.Location = xel.Attribute("v").Value
+                        ReadBoatDayParametersFromXMLFile.Location = xel.Attribute("Data").Value
                     Case "crewweight"
-                        ReadBoatDayParametersFromXMLFile.CrewWeight = CDbl(xel.Attribute("v").Value)
+                        ReadBoatDayParametersFromXMLFile.CrewWeight = CDbl(xel.Attribute("Data").Value)
                     Case "extraweight"
-                        ReadBoatDayParametersFromXMLFile.ExtraWeight = CDbl(xel.Attribute("v").Value)
+                        ReadBoatDayParametersFromXMLFile.ExtraWeight = CDbl(xel.Attribute("Data").Value)
                     Case "boatdaycomments"
-                        ReadBoatDayParametersFromXMLFile.BoatDayDescription = HTMLToCharCodes(xel.Attribute("v").Value)
+                        ReadBoatDayParametersFromXMLFile.BoatDayDescription = HTMLToCharCodes(xel.Attribute("Data").Value)
                     Case "boatdaydescription"
-                        ReadBoatDayParametersFromXMLFile.BoatDayDescription = HTMLToCharCodes(xel.Attribute("v").Value)
+                        ReadBoatDayParametersFromXMLFile.BoatDayDescription = HTMLToCharCodes(xel.Attribute("Data").Value)
                 End Select
             Next
         Catch ex As Exception
@@ -203,13 +203,13 @@ Partial Public Class clData
         Dim evs As clEvents = Nothing
 
         'only read events file if there is at least one event
-        If xeRoot.Elements("events").Any() Then
+        If xeRoot.Elements("Events").Any() Then
             ' evs is only created when at least one event element exists. Otherwise it stays
             ' Nothing and the defaults below apply.
-            If xeRoot.Elements("events").Elements("event").Any Then
+            If xeRoot.Elements("Events").Elements("Ev").Any Then
                 evs = New clEvents
                 evs.Reset()
-                For Each xel In xeRoot.Elements("events").Elements("event")
+                For Each xel In xeRoot.Elements("Events").Elements("Ev")
                     Try
                         Dim Ev As New clEvent
                         Try
@@ -217,8 +217,8 @@ Partial Public Class clData
                             ' name wins. If neither matches, or matching throws, EventType keeps
                             ' its default.
                             For Each et As EventTypeEnum In System.Enum.GetValues(GetType(EventTypeEnum))
-                                If xel.Attributes("type").Any Then
-                                    If et.ToString.ToLower = xel.Attribute("type").Value.ToLower Then
+                                If xel.Attributes("Type").Any Then
+                                    If et.ToString.ToLower = xel.Attribute("Type").Value.ToLower Then
                                         Ev.EventType = et
                                         Exit For
                                     End If
@@ -237,9 +237,9 @@ Partial Public Class clData
                         If Ev.EventType = EventTypeEnum.DayStart Or Ev.EventType = EventTypeEnum.DayStop Then
                             If xel.Attributes("dt").Any Then
                                 Ev.DateTime = CDate(xel.Attribute("dt").Value)
-                            ElseIf xel.Attributes("date").Any Then
+                            ElseIf xel.Attributes("Date").Any Then
                                 'this file has a date and a time in separate attributes. combine to create dateTime
-                                Ev.DateTime = ToDateTime(CDate(xel.Attribute("date").Value), CDate(xel.Attribute("t").Value))
+                                Ev.DateTime = ToDateTime(CDate(xel.Attribute("Date").Value), CDate(xel.Attribute("Time").Value))
                             ElseIf xel.Attributes("t").Any Then
                                 'older version only has t attribute
                                 Ev.DateTime = ToDateTime(ReadBoatDayParametersFromXMLFile.dtDate, CDate(xel.Attribute("t").Value))
@@ -280,6 +280,7 @@ Partial Public Class clData
                 ' Start and stop fall back independently, so a file with only a DayStop still
                 ' keeps its stop time.
                 ReadBoatDayParametersFromXMLFile.DayStart = evs.GetDayStartTime
+                If ReadBoatDayParametersFromXMLFile.DayStart = Nothing Then Throw New Exception("No day start")
             Catch ex As Exception
                 ReadBoatDayParametersFromXMLFile.DayStart = ToDateTime(ReadBoatDayParametersFromXMLFile.dtDate, "10:00")
                 ErrMsg = ErrMsg & IIf(ErrMsg <> "", vbCrLf, "") & _

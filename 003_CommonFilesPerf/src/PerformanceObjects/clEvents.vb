@@ -118,10 +118,11 @@ Public Class clEvents
     End Function
 
     ''' <summary>
-    ''' Time of the first DayStart event; throws when there is none.
+    ''' Time of the first DayStart event; Nothing when the day has not started.
     ''' </summary>
     Public Function GetDayStartTime() As Date
-        Return GetEventsOfType(EventTypeEnum.DayStart).First.DateTime
+        Dim starts() As clEvent = GetEventsOfType(EventTypeEnum.DayStart)
+        Return If(IsNothing(starts), Nothing, starts.First.DateTime)
     End Function
 
     ''' <summary>
