@@ -212,8 +212,8 @@ Public Class dlgBoatDaySettings
             'initialize value
             inputBoatDay.DayType = DayTypeEnum.Invalid
 
-            ' Racing and Coaching are exclusive. An unchecked Racing box always records Coaching,
-            ' so the DayType value carries one of the two in every case.
+            ' Racing and Coaching are exclusive. An unchecked Racing box records Coaching, which
+            ' carries no bit, so with nothing ticked the value stays Invalid and is refused below.
             If (chkRacing.Checked) Then
                 inputBoatDay.DayType = inputBoatDay.DayType Or DayTypeEnum.Racing
             Else

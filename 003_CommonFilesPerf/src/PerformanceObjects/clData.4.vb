@@ -147,7 +147,7 @@ Partial Public Class clData
         ReadBoatDayParametersFromXMLFile = New clBoatDay
         ReadBoatDayParametersFromXMLFile.dtDate = Nothing 'clear out the date in boatday.  actual date is filled in below. it can not be just set now or it will shift days to the end of the file is written and then read in (if the date is after 7PM local time)
         Dim xel As XElement
-        ' A missing v attribute or a bad number anywhere in this loop discards the whole BoatDay,
+        ' A missing Data attribute or a bad number anywhere in this loop discards the whole BoatDay,
         ' not just that field.
         Try
             For Each xel In xeRoot.Elements
