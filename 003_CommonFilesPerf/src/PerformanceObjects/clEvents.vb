@@ -118,19 +118,19 @@ Public Class clEvents
     End Function
 
     ''' <summary>
-    ''' Time of the first DayStart event; throws when there is none.
+    ''' Time of the first DayStart event; Nothing when the day has not started.
     ''' </summary>
     Public Function GetDayStartTime() As Date
-        Return GetEventsOfType(EventTypeEnum.DayStart).First.DateTime
+        Dim starts() As clEvent = GetEventsOfType(EventTypeEnum.DayStart)
+        Return If(IsNothing(starts), Nothing, starts.First.DateTime)
     End Function
 
     ''' <summary>
-    ''' Time of the last DayStop event. A day without one is in progress: it runs to its latest
-    ''' event so far, or to now when it has none.
+    ''' Time of the last DayStop event; Nothing when the day is still in progress.
     ''' </summary>
     Public Function GetDayStopTime() As Date
-        If Not HasEvents(EventTypeEnum.DayStop) Then Return If(HasEvents, Ev.Max(Function(x) x.DateTime), Now)
-        Return GetEventsOfType(EventTypeEnum.DayStop).Last.DateTime
+        Dim stops() As clEvent = GetEventsOfType(EventTypeEnum.DayStop)
+        Return If(IsNothing(stops), Nothing, stops.Last.DateTime)
     End Function
 
     ''' <summary>
