@@ -386,7 +386,7 @@ Partial Public Class frmMain
 
         ElseIf e.EventType = EventTypeEnum.TechnicalProblem Then
             'Add to the autofill array
-            If Not AppState.ConfigKeys.Contains(e.Attribute) Then
+            If IsNothing(AppState.ConfigKeys) OrElse Not AppState.ConfigKeys.Contains(e.Attribute) Then
                 If IsNothing(AppState.ConfigKeys) Then
                     ' With no existing array, a single slot is created.
                     ReDim AppState.ConfigKeys(0)

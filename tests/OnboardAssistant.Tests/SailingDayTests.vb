@@ -38,6 +38,8 @@ Public Class SailingDayTests
             up.SailsUp = sails
             Record(day.Main, up)
             Record(day.Main, NewEvent(EventTypeEnum.MiscEvent, t0.AddMinutes(5), "wind shift left"))
+            ' A configuration file without technical problem types leaves none.
+            AppState.ConfigKeys = Nothing
             Dim tech As clEvent = NewEvent(EventTypeEnum.TechnicalProblem, t0.AddMinutes(10), "log reads low")
             tech.Attribute = "Instruments"
             Record(day.Main, tech)
