@@ -19,6 +19,11 @@ Public Class PolarViewerTests
         "10" & vbTab & "5.9" & vbTab & "40" & vbTab & "6.7" & vbTab & "52" & vbTab & "7.5" & vbTab & "90" & vbTab & "7.4" & vbTab & "125" & vbTab & "6.3" & vbTab & "155" & vbLf &
         "14" & vbTab & "6.5" & vbTab & "38" & vbTab & "7.1" & vbTab & "50" & vbTab & "8.1" & vbTab & "90" & vbTab & "8.3" & vbTab & "125" & vbTab & "7.7" & vbTab & "155" & vbLf
 
+    Private Const TARGETS As String = "43	4.8	-	-" & vbLf & "41	-	5.7	-" & vbLf & "40	-	-	6.2" & vbLf &
+        "145	4.3	-	-" & vbLf & "150	-	5.4	-" & vbLf & "160	-	-	6.6" & vbLf
+    Private Const ROWS As String = "52	5.0	6.0	6.5" & vbLf & "60	5.3	6.3	6.8" & vbLf & "90	5.6	6.6	7.1" & vbLf &
+        "120	5.2	6.4	7.0" & vbLf & "150	4.0	5.0	6.0" & vbLf
+
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "PolarViewerTests_" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
@@ -124,5 +129,32 @@ Public Class PolarViewerTests
             Assert.Equal(4 * 0.4535924 * 1000, frm.Displacement, 6)
             Assert.Equal(55 * 0.092903, frm.MainJibArea, 6)
         End Using
+    End Sub
+
+    Private Function ReadOrc(text As String, ByRef err As String) As clPolar
+        Dim warning As String = ""
+        Return PolarFiles.ReadPolarText(WriteFile("orc.txt", "Corrected speed	6	8	10" & vbLf & text), False, warning, err)
+    End Function
+
+    ''' <summary>
+    ''' Import > ORC of a polar with target rows ("-" in the other TWS columns).
+    ''' </summary>
+    <Fact>
+    Public Sub OrcPolar_ReadsWithItsTargets_WithoutThem_AndRefusesAShortRow()
+        Dim err As String = ""
+        Dim pol As clPolar = ReadOrc(TARGETS & ROWS, err)
+        Assert.True(pol IsNot Nothing, err)
+        ' upwind target, the angles between the targets, downwind target, then the run at 180°
+        Assert.Equal(New Double() {41, 52, 60, 90, 120, 150, 180}, pol.TWAi(1))
+        Assert.Equal(New Double() {5.7, 6.0, 6.3, 6.6, 6.4, 5.4, 3.62}, Enumerable.Range(0, 7).Select(Function(c) pol.ValueArr(1, c)).ToArray)
+        Assert.Equal(New Double() {40, 52, 60, 90, 120, 160, 180}, pol.TWAi(2))
+
+        pol = ReadOrc(ROWS, err)
+        Assert.True(pol IsNot Nothing, err)
+        Assert.Equal(New Double() {52, 60, 90, 120, 150}, pol.TWAi(0))
+        Assert.Equal(7.1, pol.ValueArr(2, 2))
+
+        Assert.Null(ReadOrc(TARGETS & ROWS & "100	5.0	6.0" & vbLf, err))
+        Assert.StartsWith("There are too less speed values", err)
     End Sub
 End Class
