@@ -30,9 +30,15 @@ passed=0 failed=0 status=0
 for p in tests/*/*.??proj; do
   name=$(basename "${p%.*}")
   dll="$(dirname "$p")/bin/Debug/$name.dll"
-  out=$(timeout -s KILL 900 mono "$runner" "$dll" -noshadow -parallel none 2>&1); rc=$?
-  echo "$out" | grep -vE '^\s*$'
-  line=$(echo "$out" | grep -E "^\s+$name\s+Total:" | tail -1)
+  # A run that dies in native code (seen once: a double free inside libgdiplus's font release) prints no
+  # summary; it is run once more, and counts as failed if it dies again.
+  for attempt in 1 2; do
+    out=$(timeout -s KILL 300 mono "$runner" "$dll" -noshadow -parallel none 2>&1); rc=$?
+    echo "$out" | grep -vE '^\s*$'
+    line=$(echo "$out" | grep -E "^\s+$name\s+Total:" | tail -1)
+    [ -n "$line" ] && break
+    echo "$name: the runner ended without a summary (exit $rc)"
+  done
   total=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/')
   fail=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
   errs=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
