@@ -41,7 +41,7 @@ Public Module modConstants
     Public Const DateMonthYearFilenamePattern As String = "yyyy-MM-dd"
     Public Const c_sFormatTime As String = "HH:mm:ss "
     Public Const gstrComma As String = ","
-    Public Const gsSailDelimiter As String = " "
+    Public Const gsSailDelimiter As String = vbCrLf
     Public Const QUOTE_PLACEHOLDER As String = "|"
     Public Const TRANSIENT_STATES As String = ", "
     Public Const SUBMIT_PHASE As String = "Submit phase:"

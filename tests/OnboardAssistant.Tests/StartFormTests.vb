@@ -21,12 +21,14 @@ Public Class StartFormTests
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
-        ' A configuration file with no variables and the sails M1 and J2.
+        ' A configuration file with no variables and the sails M1, M3, J2 and Code 0.
         Call New clPerfVarSettings().SavePerfVarSettingsConfigFile(ConfigFile, True, True, True, True, True, True, True, True, True, True)
         Dim types() As clSailType = GetSailTypes()
         Call New clConfigFile().SaveSailInventoryToConfigFile(ConfigFile, {
             New clSail With {.SailName = "M1", .SailType = types.First(Function(t) t.Name = "Main")},
-            New clSail With {.SailName = "J2", .SailType = types.First(Function(t) t.Name = "Jib")}}, "")
+            New clSail With {.SailName = "M3", .SailType = types.First(Function(t) t.Name = "Main")},
+            New clSail With {.SailName = "J2", .SailType = types.First(Function(t) t.Name = "Jib")},
+            New clSail With {.SailName = "Code 0", .SailType = types.First(Function(t) t.Name = "Jib")}}, "")
     End Sub
 
     ''' <summary>
@@ -196,7 +198,7 @@ Public Class StartFormTests
     Private Function Restart() As frmStartup
         Dim frm = NewStartForm()
         Dim table = CType(GetType(frmStartup).GetField("_tagTable", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), Hashtable)
-        For Each c As Control In {frm.txtBoatName, frm.txtConfigFilePath, frm.txtEventFileDir, frm.chkO_AutomaticallyCheckForUpdates}
+        For Each c As Control In {frm.txtBoatName, frm.txtConfigFilePath, frm.txtEventFileDir, frm.txtSelectedSails, frm.chkO_AutomaticallyCheckForUpdates}
             table.Add(c.Name, c)
         Next
         Dim settings As String = AppState.LastSentMessage & gsConfigFile
@@ -223,6 +225,29 @@ Public Class StartFormTests
             Assert.Equal(choice = "A1", back.chkO_AutomaticallyCheckForUpdates.Checked)
             back.Dispose()
         Next
+    End Sub
+
+    ''' <summary>
+    ''' As Load lists the inventory and selects the sails named by its split of the saved text.
+    ''' </summary>
+    Private Shared Sub SelectSails(frm As frmStartup, names() As String)
+        For Each m In {"DisplaySailInventory", "ReadSelectedSailsFromEventFile"}
+            Dim mi = GetType(frmStartup).GetMethod(m, BindingFlags.NonPublic Or BindingFlags.Instance)
+            mi.Invoke(frm, If(mi.GetParameters.Length = 0, Nothing, {names, ""}))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheChosenSailsAreSelectedAtTheNextStart()
+        Dim frm = Restart()
+        SelectSails(frm, {"M1", "M3", "J2", "Code 0"})
+        Done(frm, DayTypes("chkRacing"))
+        GetType(Form).GetMethod("OnFormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New FormClosingEventArgs(CloseReason.UserClosing, False)})
+
+        Dim back = Restart()
+        SelectSails(back, Split(back.txtSelectedSails.Text, gsSailDelimiter))
+        Assert.Equal({"M1", "M3", "J2", "Code 0"}, back.lsbMainsails.SelectedItems.Cast(Of String).Concat(back.lsbHeadsails.SelectedItems.Cast(Of String)).ToArray)
+        back.Dispose()
     End Sub
 
     Private Shared Sub EndProgram()

@@ -113,8 +113,8 @@ Public Module LatLong
                 ' degrees gives ddmm.
                 If Split(valueSplit(1), ".")(0).Length = 1 Then valueSplit(1) = "0" + valueSplit(1)
                 If Split(valueSplit(3), ".")(0).Length = 1 Then valueSplit(3) = "0" + valueSplit(3)
-                'Reinsert comma
-                Value = valueSplit(0) & valueSplit(1) & "," & valueSplit(2) & valueSplit(3)
+                'Reinsert a space, which becomes the comma below
+                Value = valueSplit(0) & valueSplit(1) & " " & valueSplit(2) & valueSplit(3)
             End If
             'And remove them
             Value = Value.Replace(",", "")
