@@ -71,6 +71,12 @@ Partial Public Class frmConfigFileManager
     Private Const KV_CalculationFormula As String = "Formula"
     Private Const KV_CalculationFromPolar As String = "From polar"
 
+    ' The known variables the form's load and save walk: PerfConstants.KNOWN_PERF_VARS, which
+    ' other users keep as it is, and the rows of the known-variables tab it does not list. Inside
+    ' the form an unqualified KNOWN_PERF_VARS names this list.
+    Private ReadOnly KNOWN_PERF_VARS() As String = PerfConstants.KNOWN_PERF_VARS.Concat({"TWD", "HEEL", "BSPpol", "Orig_TWA", "Orig_TWS", "RUDDER",
+        "FORESTAY", "TRIM", "CUR_DIR", "CUR_RATE", "CSE", "AWS", "AWA", "BSP_trg", "TWA_trg", "VMG_trg", "MagVar", "MHU_OFF"}).ToArray
+
     ' A known variable with no row in the form gets cboNothing.
     Private Function KnownVarControl(ByVal sName As String) As ComboBox
         Dim found() As Control = Me.Controls.Find(sName, True)
@@ -149,7 +155,8 @@ Partial Public Class frmConfigFileManager
     End Function
 
     ''' <summary>
-    ''' Empties the grids (creating and binding their tables the first time) and the filters.
+    ''' Empties the grids (creating and binding their tables the first time), the filters, the log
+    ''' names and the known variables' options, so that a file loaded next shows only what it holds.
     ''' </summary>
     Private Sub ResetConfigFileDataStructure_Default_Values()
         If m_OtherVars_configData Is Nothing Then
@@ -165,6 +172,13 @@ Partial Public Class frmConfigFileManager
             m_ManualEntryVars_configData.Rows.Clear()
         End If
         m_DataFilters = Nothing
+        For Each cbo As ComboBox In {cboNameInLogFile_DATETIME, cboNameInLogFile_DATE, cboNameInLogFile_TIME, cboNameInLogFile_GPSPOS, cboNameInLogFile_GPSLAT, cboNameInLogFile_GPSLON}
+            cbo.Text = ""
+        Next
+        For Each sName As String In KNOWN_PERF_VARS
+            cboKV_NameInLogFile(sName).Text = ""
+            cboKV_Options(sName).Text = ""
+        Next
     End Sub
 
     ''' <summary>

@@ -51,12 +51,6 @@ Partial Public Class frmConfigFileManager
         If MsgBox(A.j.gc(106958), MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then Exit Sub
         myErrorHandler.Clear(clErrorHandling.MessageTypeEnum.Display)
         ResetConfigFileDataStructure_Default_Values()
-        For Each cbo As ComboBox In {cboNameInLogFile_DATETIME, cboNameInLogFile_DATE, cboNameInLogFile_TIME, cboNameInLogFile_GPSPOS, cboNameInLogFile_GPSLAT, cboNameInLogFile_GPSLON}
-            cbo.Text = ""
-        Next
-        For Each sName As String In KNOWN_PERF_VARS
-            cboKV_NameInLogFile(sName).Text = ""
-        Next
         FiltersTabPage_Populate(Nothing)
         PopulateBoatConfigInForm(Nothing)
         mSailNames.Rows.Clear()

@@ -123,6 +123,11 @@ Partial Public Class frmConfigFileManager
             If p_ComboBox_Calculation_Mag_or_True_AWA.ContainsKey(sName) Then
                 pv.IsMagnetic = (p_ComboBox_Calculation_Mag_or_True_AWA(sName).SelectedIndex = 1)
             End If
+            ' The sign options of the rows that have them (chkKV_[name]_InvertSign, _SignTack).
+            Dim chk() As Control = Controls.Find("chkKV_" & sName & "_InvertSign", True)
+            If chk.Length > 0 Then pv.InvertSign = DirectCast(chk(0), CheckBox).Checked
+            chk = Controls.Find("chkKV_" & sName & "_SignTack", True)
+            If chk.Length > 0 Then pv.SignDependsOnTack = DirectCast(chk(0), CheckBox).Checked
             If Not pvs.dcPerfVars.ContainsKey(sName) Then pvs.dcPerfVars.Add(sName, pv)
         Next
         pvs.HasCountdown = chkKV_Countdown.Checked

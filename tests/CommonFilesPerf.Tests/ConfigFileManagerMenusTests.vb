@@ -16,14 +16,19 @@ Partial Public Class ConfigScreensTests
         Return p
     End Function
 
-    ' The known variables that have a log-name row on the form.
+    ' The known variables that have a log-name row on the form's known-variables tab.
     Private Shared Function KnownRows(f As Form) As String()
-        Return PerfConstants.KNOWN_PERF_VARS.Where(Function(k) f.Controls.Find("cboNameInLogFile_" & k, True).Length > 0).ToArray
+        Return AllControls(Ctl(Of TableLayoutPanel)(f, "tlpKnownVariables")).Where(Function(c) c.Name.StartsWith("cboNameInLogFile_")).Select(Function(c) c.Name.Substring(17)).ToArray
+    End Function
+
+    ' The sign options (invert, depends on tack) of the known-variables tab.
+    Private Shared Function SignBoxes(f As Form) As CheckBox()
+        Return AllControls(Ctl(Of TableLayoutPanel)(f, "tlpKnownVariables")).OfType(Of CheckBox).Where(Function(c) c.Name.Contains("Sign")).ToArray
     End Function
 
     ''' <summary>
-    ''' TWA bins typed in the form and every known variable's log name (boat speed and true wind speed too) are saved and come
-    ''' back when the form is reopened, and through clConfigFile's own reader.
+    ''' TWA bins typed in the form and every known-variable row's log name (boat speed, heel and true wind direction too) and sign
+    ''' options are saved and come back when the form is reopened, and through clConfigFile's own reader.
     ''' </summary>
     <Fact>
     Public Sub BinsAndKnownVariableNamesSurviveSaveAndReopen()
@@ -32,6 +37,9 @@ Partial Public Class ConfigScreensTests
             For Each k In KnownRows(f)
                 Ctl(Of ComboBox)(f, "cboNameInLogFile_" & k).Text = "L" & k
             Next
+            For Each c In SignBoxes(f)
+                c.Checked = True
+            Next
             Ctl(Of TextBox)(f, "txtTWABin").Text = "30,45,60"
             Save(f)
             f.Close()
@@ -39,10 +47,11 @@ Partial Public Class ConfigScreensTests
         Dim err As String = ""
         Assert.Equal({30.0, 45.0, 60.0}, New clConfigFile().ReadTWABinFromConfigFile(p, "", err))
         Using f = ManagerOn(p)
-            Assert.Contains("BSP", KnownRows(f))
+            Assert.Contains("HEEL", KnownRows(f))
             For Each k In KnownRows(f)
                 Assert.Equal("L" & k, Ctl(Of ComboBox)(f, "cboNameInLogFile_" & k).Text)
             Next
+            Assert.All(SignBoxes(f), Sub(c) Assert.True(c.Checked, c.Name))
             Assert.Equal("30,45,60", Ctl(Of TextBox)(f, "txtTWABin").Text)
             f.Close()
         End Using
@@ -66,25 +75,33 @@ Partial Public Class ConfigScreensTests
     End Function
 
     ''' <summary>
-    ''' File > Open loads another file, New clears the form, Quit and Cancel close without saving,
-    ''' OK saves and closes.
+    ''' File > Open loads another file and shows none of the first file's log names (a save writes none),
+    ''' New clears the form, Quit and Cancel close without saving, OK saves and closes.
     ''' </summary>
     <Fact>
     Public Sub FileMenuAndButtonsOpenClearQuitAndSave()
         Dim a = NewConfigFile("menuA.xml")
         Dim b = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_menuB.xml")
         If File.Exists(b) Then File.Delete(b)
-        Dim pvs As New clPerfVarSettings
+        Dim pvs As New clPerfVarSettings, err As String = ""
+        pvs.dcPerfVars.Add("HDG", New clPerfVariable With {.Name = "HDG", .LabelInLog = "Hdg", .VariableType = PerfVarTypeEnum.Scalar})
+        Assert.True(New clConfigFile().SavePerfVarsToConfigFile(a, pvs, err), err)
+        pvs = New clPerfVarSettings
         pvs.dcPerfVars.Add("Speed2", New clPerfVariable With {.Name = "Speed2", .LabelInLog = "SPD", .VariableType = PerfVarTypeEnum.Scalar})
         pvs.SavePerfVarSettingsConfigFile(b, True, True, True, True, True, True, True, True, True, True)
-        Dim before = File.ReadAllText(b)
+        Dim before As String
         Using d As New DialogDriver
             Using f = ManagerOn(a)
+                Assert.Equal("Hdg", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
                 d.Answer(FileChosen(b))
                 d.Answer(Pressed("OK"))
                 Menu(f, "mnuOpenConfigFile")
                 Assert.Equal(b, f.ConfigFileName)
+                Assert.Equal("", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
                 Assert.Equal({"Speed2"}, GridNames(f, "dgOtherVars"))
+                Save(f)
+                before = File.ReadAllText(b)
+                Assert.DoesNotContain("HDG", before)
                 Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
                 Ctl(Of Button)(f, "btnCancel").PerformClick()
                 Assert.False(f.Visible)
