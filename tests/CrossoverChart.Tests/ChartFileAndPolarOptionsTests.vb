@@ -44,13 +44,26 @@ Public Class ChartFileAndPolarOptionsTests
     Public Sub MalformedChartFileLeavesTheChartInPlace()
         Using w As New MainWindow
             Dim path As String = SavedChart(w)
-            Dim bad As String = w.InFolder("bad.xo")
-            IO.File.WriteAllText(bad, "<crossoverchart><crossoverobjects>")
-            ' What File > Open does with the file picked.
-            w.Chart.OpenAddCrossover({bad}, True, True)
-            Assert.Equal(3, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
-            Assert.Equal(path, w.Chart.CurrentXMLFilePath)
-            Assert.Contains("Error while reading " & bad, IO.File.ReadAllText(w.InFolder("log.txt")))
+            Dim title As String = w.Form.Text
+            Dim graph = DirectCast(w.ChartField("_grTrueWind"), WindowsForms.ScatterGraph)
+            Dim Drawn = Function() graph.Plots.Where(Function(p) p.Visible).Count
+            Dim plots As Integer = Drawn()
+            ' A truncated file, a chart file whose second element has no name, and XML that holds no chart.
+            Dim noname = XDocument.Load(path)
+            noname.Root.Element("crossoverobjects").Elements("savedelement")(1).Attribute("name").Remove()
+            noname.Save(w.InFolder("noname.xo"))
+            IO.File.WriteAllText(w.InFolder("notchart.xo"), "<crossoverchart><other/></crossoverchart>")
+            IO.File.WriteAllText(w.InFolder("bad.xo"), "<crossoverchart><crossoverobjects>")
+            For Each bad In {w.InFolder("bad.xo"), w.InFolder("noname.xo"), w.InFolder("notchart.xo")}
+                ' What File > Open does with the file picked.
+                w.Chart.OpenAddCrossover({bad}, True, True)
+                Assert.Equal(3, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
+                Assert.Equal(plots, Drawn())
+                Assert.Equal(path, w.Chart.CurrentXMLFilePath)
+                Assert.Equal(title, w.Form.Text)
+                Assert.Equal(path, w.Form.mnuFile_Recent.MenuItems(0).Tag)
+                Assert.Contains("Error while reading " & bad, IO.File.ReadAllText(w.InFolder("log.txt")))
+            Next
         End Using
     End Sub
 

@@ -1042,41 +1042,51 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Reads the chart file; with bAdd its shapes join those on the chart, else they replace them.</summary>
     Public Function ProcessNewXMLFile(ByVal FilePath As String, ByVal bAdd As Boolean) As Boolean
+        ' The file's shapes are read aside and the current chart is closed only once they all are, so a
+        ' file that can't be read, or holds no chart, leaves it in place (the shapes read are taken off).
+        Dim els As New List(Of clCrossydaRenementGr), lns As New List(Of clCrossoverLineGr)
         Try
-            ' The file is read before the current chart is closed, so a file that can't be read leaves it in place.
             Dim root As XElement = XDocument.Load(FilePath).Root
-            If Not bAdd Then CloseCurrentCrossover(False)
+            If Not (root.Elements("crossoverobjects").Any OrElse root.Elements("lines").Any OrElse root.Elements("notes").Any) Then Throw New IO.InvalidDataException("the file holds no crossover chart.")
             Dim err As String = ""
             If root.Elements("crossoverobjects").Any Then
                 For Each x In root.Element("crossoverobjects").Elements("savedelement")
-                    Dim name As String = UniqueName(x.Attribute("name").Value)
-                    If name <> x.Attribute("name").Value Then Continue For
+                    Dim name As String = x.Attribute("name").Value
                     Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
+                    els.Add(el)
                     If el.ReadElementFromXMLFile(name, FilePath, err) Then
                         ' The reader keeps the colour read in the field only; set through Colour, it is drawn.
                         el.Colour = el.Colour
                         el.DrawBezierCurve(el.StraightLine)
                         el.DrawBezierControlPoints()
                         el.BezierControlPointsVisible = False
-                        RegisterElement(el)
                     Else
                         el.Delete()
+                        els.Remove(el)
                     End If
                 Next
             End If
             If root.Elements("lines").Any Then
                 For Each x In root.Element("lines").Elements("line")
                     Dim name As String = x.Attribute("name").Value
-                    If polarMarkers.ContainsKey(name) Then Continue For
                     Dim ln = CreateLine(name, "", ElementOrLineType.NewLine, Color.Black, False, FilePath)
+                    lns.Add(ln)
                     If ln.ReadLineFromXMLFile(name, FilePath, False) Then
                         ln.Colour = ln.Colour
-                        RegisterLine(ln)
                     Else
                         ln.Delete()
+                        lns.Remove(ln)
                     End If
                 Next
             End If
+            If Not bAdd Then CloseCurrentCrossover(False)
+            ' A shape whose name is taken already (on the chart, or earlier in the file) is left out.
+            For Each el In els
+                If UniqueName(el.ElementName) = el.ElementName Then RegisterElement(el) Else el.Delete()
+            Next
+            For Each ln In lns
+                If polarMarkers.ContainsKey(ln.LineName) Then ln.Delete() Else RegisterLine(ln)
+            Next
             If root.Elements("notes").Any Then
                 For Each x In root.Element("notes").Elements("note")
                     Dim n As New clCrossoverNote(nextNoteId, "", Now, imlNoteImages, 0)
@@ -1089,6 +1099,8 @@ Partial Public Class ucCrossoverChart
             RaiseEvent evAllowViewElementsLinesMenu(True)
             Return True
         Catch ex As Exception
+            els.ForEach(Sub(el) el.Delete())
+            lns.ForEach(Sub(ln) ln.Delete())
             If Not IsNothing(eh) Then eh.Message("Error while reading " & FilePath & ": " & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMsg)
             Return False
         End Try
