@@ -11,11 +11,18 @@ Public Class LatLonParsingTests
         Assert.Equal(-7.42167, sw.Lon, 5)
     End Sub
 
-    <Fact>
-    Public Sub ReadsAPositionWrittenDegMinDegMin()
-        Dim ne = LatLong.GPSPOSStringToLatLon("43,57.5N,007,25.3E", True)
-        Assert.Equal({43.95833, 7.42167}, {Math.Round(ne.Lat, 5), Math.Round(ne.Lon, 5)})
-        Dim sw = LatLong.GPSPOSStringToLatLon("43,57.5S,007,25.3W", True)
-        Assert.Equal({-43.95833, -7.42167}, {Math.Round(sw.Lat, 5), Math.Round(sw.Lon, 5)})
+    <Theory>
+    <InlineData("43,57.5N,007,25.3E", 43.95833, 7.42167)>
+    <InlineData("43,57.5S,007,25.3W", -43.95833, -7.42167)>
+    <InlineData("43,57.5N, 007,25.3E", 43.95833, 7.42167)>
+    <InlineData("4357.5,N,00725.3,E", 43.95833, 7.42167)>
+    <InlineData("4357,N,00725,E", 43.95, 7.41667)>
+    <InlineData("4357.5N, 00725.3E", 43.95833, 7.42167)>
+    <InlineData("4357.5N", 0, 0)>
+    <InlineData("garbage", 0, 0)>
+    <InlineData("", 0, 0)>
+    Public Sub ReadsAPositionWrittenDegMinDegMin(text As String, lat As Double, lon As Double)
+        Dim pt = LatLong.GPSPOSStringToLatLon(text, True)
+        Assert.Equal({lat, lon}, {Math.Round(pt.Lat, 5), Math.Round(pt.Lon, 5)})
     End Sub
 End Class

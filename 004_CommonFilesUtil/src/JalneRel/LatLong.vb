@@ -111,10 +111,10 @@ Public Module LatLong
                 ' Exactly three commas means degrees, minutes, degrees, minutes. A single-digit
                 ' minute gets a leading zero, e.g. "5.5" becomes "05.5", so joining it to the
                 ' degrees gives ddmm.
-                If Split(valueSplit(1), ".")(0).Length = 1 Then valueSplit(1) = "0" + valueSplit(1)
-                If Split(valueSplit(3), ".")(0).Length = 1 Then valueSplit(3) = "0" + valueSplit(3)
+                If Split(valueSplit(1), ".")(0) Like "#" Then valueSplit(1) = "0" + valueSplit(1)
+                If Split(valueSplit(3), ".")(0) Like "#" Then valueSplit(3) = "0" + valueSplit(3)
                 'Reinsert a space, which becomes the comma below
-                Value = valueSplit(0) & valueSplit(1) & " " & valueSplit(2) & valueSplit(3)
+                Value = valueSplit(0) & valueSplit(1) & " " & valueSplit(2).Trim & valueSplit(3)
             End If
             'And remove them
             Value = Value.Replace(",", "")
