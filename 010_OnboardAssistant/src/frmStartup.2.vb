@@ -278,6 +278,14 @@ Partial Public Class frmStartup
 
     End Sub
 
+    ''' <summary>
+    ''' Shown follows the end of Load: from here a change of selection in the sail lists is the
+    ''' user's, and rebuilds the sail list.
+    ''' </summary>
+    Private Sub OnStartupShown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        _isLoaded = True
+    End Sub
+
     Private Sub CheckForUpdates()
         If modUtilities.InternetAvailable = False Then Exit Sub
 

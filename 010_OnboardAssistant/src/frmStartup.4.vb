@@ -578,8 +578,8 @@ Partial Public Class frmStartup
         ' loop does not run.
         If Not IsNothing(Sails) Then
             For i = 0 To UBound(Sails)
-                ' Names are joined with single spaces, for example "M1" and "J2" give "M1 J2".
-                Me.txtSelectedSails.Text = Me.txtSelectedSails.Text & IIf(Me.txtSelectedSails.Text = "", "", " ").ToString & Sails(i)
+                ' Names are joined with gsSailDelimiter, as Done and the next start read them.
+                Me.txtSelectedSails.Text = Me.txtSelectedSails.Text & IIf(Me.txtSelectedSails.Text = "", "", gsSailDelimiter).ToString & Sails(i)
                 Data.SailList.AddSail(Data.SailInventory.GetSail(Sails(i)))
             Next
         End If

@@ -21,11 +21,12 @@ Public Class StartFormTests
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
-        ' A configuration file with no variables and the sails M1, M3, J2 and Code 0.
+        ' A configuration file with no variables and the sails M1, M2, M3, J2 and Code 0.
         Call New clPerfVarSettings().SavePerfVarSettingsConfigFile(ConfigFile, True, True, True, True, True, True, True, True, True, True)
         Dim types() As clSailType = GetSailTypes()
         Call New clConfigFile().SaveSailInventoryToConfigFile(ConfigFile, {
             New clSail With {.SailName = "M1", .SailType = types.First(Function(t) t.Name = "Main")},
+            New clSail With {.SailName = "M2", .SailType = types.First(Function(t) t.Name = "Main")},
             New clSail With {.SailName = "M3", .SailType = types.First(Function(t) t.Name = "Main")},
             New clSail With {.SailName = "J2", .SailType = types.First(Function(t) t.Name = "Jib")},
             New clSail With {.SailName = "Code 0", .SailType = types.First(Function(t) t.Name = "Jib")}}, "")
@@ -216,8 +217,7 @@ Public Class StartFormTests
             frm.txtEventFileDir.Text = Path.Combine(Folder, choice)
             frm.chkO_AutomaticallyCheckForUpdates.Checked = (choice = "A1")
             ' Closed as the user closes it (Done closes it the same way).
-            GetType(Form).GetMethod("OnFormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New FormClosingEventArgs(CloseReason.UserClosing, False)})
-            frm.Dispose()
+            CloseBox(frm)
 
             Dim back = Restart()
             Assert.Equal({"S" & choice, Path.Combine(Folder, choice & ".xml"), Path.Combine(Folder, choice)},
@@ -237,17 +237,53 @@ Public Class StartFormTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' A start as Load leaves it (the saved sails selected), then shown.
+    ''' </summary>
+    Private Function Started() As frmStartup
+        Dim frm = Restart()
+        SelectSails(frm, Split(frm.txtSelectedSails.Text, gsSailDelimiter))
+        GetType(Form).GetMethod("OnShown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {EventArgs.Empty})
+        Return frm
+    End Function
+
+    Private Shared Function Chosen(frm As frmStartup) As String()
+        Return frm.lsbMainsails.SelectedItems.Cast(Of String).Concat(frm.lsbHeadsails.SelectedItems.Cast(Of String)).ToArray
+    End Function
+
+    Private Shared Sub CloseBox(frm As frmStartup)
+        GetType(Form).GetMethod("OnFormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New FormClosingEventArgs(CloseReason.UserClosing, False)})
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Kept by Done; by Manage sails (Cancel, then OK) and the close box; by clicks and the close box.
+    ''' </summary>
     <Fact>
     Public Sub TheChosenSailsAreSelectedAtTheNextStart()
+        Dim four = {"M1", "M3", "J2", "Code 0"}
         Dim frm = Restart()
-        SelectSails(frm, {"M1", "M3", "J2", "Code 0"})
+        SelectSails(frm, four)
         Done(frm, DayTypes("chkRacing"))
-        GetType(Form).GetMethod("OnFormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {New FormClosingEventArgs(CloseReason.UserClosing, False)})
+        CloseBox(frm)
+        For Each answer In {"Cancel", "OK"}
+            frm = Started()
+            Assert.Equal(four, Chosen(frm))
+            Using New DialogDriver(Press(answer))
+                SailingDayTests.Click(frm.btnManageSails)
+            End Using
+            CloseBox(frm)
+        Next
 
-        Dim back = Restart()
-        SelectSails(back, Split(back.txtSelectedSails.Text, gsSailDelimiter))
-        Assert.Equal({"M1", "M3", "J2", "Code 0"}, back.lsbMainsails.SelectedItems.Cast(Of String).Concat(back.lsbHeadsails.SelectedItems.Cast(Of String)).ToArray)
-        back.Dispose()
+        frm = Started()
+        Assert.Equal(four, Chosen(frm))
+        frm.lsbMainsails.SetSelected(frm.lsbMainsails.Items.IndexOf("M3"), False)
+        frm.lsbHeadsails.SetSelected(frm.lsbHeadsails.Items.IndexOf("Code 0"), False)
+        frm.lsbMainsails.SetSelected(frm.lsbMainsails.Items.IndexOf("M2"), True)
+        CloseBox(frm)
+        frm = Started()
+        Assert.Equal({"M1", "M2", "J2"}, Chosen(frm))
+        frm.Dispose()
     End Sub
 
     Private Shared Sub EndProgram()
