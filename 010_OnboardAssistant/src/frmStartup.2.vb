@@ -278,10 +278,7 @@ Partial Public Class frmStartup
 
     End Sub
 
-    ''' <summary>
-    ''' Shown follows the end of Load: from here a change of selection in the sail lists is the
-    ''' user's, and rebuilds the sail list.
-    ''' </summary>
+    ' Shown follows the end of Load: from here a click in the sail lists rebuilds the sail list.
     Private Sub OnStartupShown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         _isLoaded = True
     End Sub
