@@ -48,13 +48,14 @@ Public Class ChartFileAndPolarOptionsTests
             Dim graph = DirectCast(w.ChartField("_grTrueWind"), WindowsForms.ScatterGraph)
             Dim Drawn = Function() graph.Plots.Where(Function(p) p.Visible).Count
             Dim plots As Integer = Drawn()
-            ' A truncated file, a chart file whose second element has no name, and XML that holds no chart.
+            ' A truncated file, a chart file whose second element has no name, XML that holds no chart, and an apparent-wind export.
             Dim noname = XDocument.Load(path)
             noname.Root.Element("crossoverobjects").Elements("savedelement")(1).Attribute("name").Remove()
             noname.Save(w.InFolder("noname.xo"))
             IO.File.WriteAllText(w.InFolder("notchart.xo"), "<crossoverchart><other/></crossoverchart>")
             IO.File.WriteAllText(w.InFolder("bad.xo"), "<crossoverchart><crossoverobjects>")
-            For Each bad In {w.InFolder("bad.xo"), w.InFolder("noname.xo"), w.InFolder("notchart.xo")}
+            IO.File.WriteAllText(w.InFolder("appwind.xo"), "<crossoverchart><elements/><lines/></crossoverchart>")
+            For Each bad In {w.InFolder("bad.xo"), w.InFolder("noname.xo"), w.InFolder("notchart.xo"), w.InFolder("appwind.xo")}
                 ' What File > Open does with the file picked.
                 w.Chart.OpenAddCrossover({bad}, True, True)
                 Assert.Equal(3, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
@@ -64,6 +65,27 @@ Public Class ChartFileAndPolarOptionsTests
                 Assert.Equal(path, w.Form.mnuFile_Recent.MenuItems(0).Tag)
                 Assert.Contains("Error while reading " & bad, IO.File.ReadAllText(w.InFolder("log.txt")))
             Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddedChartFileIsSavedIntoTheChartsOwnFile()
+        Using w As New MainWindow
+            Dim path As String = SavedChart(w)
+            Dim title As String = w.Form.Text
+            ' A second file: two elements renamed, the third's name taken on the chart.
+            Dim added = XDocument.Load(path), addedPath As String = w.InFolder("added.xo")
+            For i As Integer = 0 To 1
+                added.Root.Element("crossoverobjects").Elements("savedelement")(i).Attribute("name").Value = "new" & i
+            Next
+            added.Save(addedPath)
+            Dim bytes() As Byte = IO.File.ReadAllBytes(addedPath)
+            ' What File > Open does with the file picked and Add chosen, then File > Save.
+            w.Chart.OpenAddCrossover({addedPath}, False, True)
+            w.Form.mnuSaveXML.PerformClick()
+            Assert.Equal(bytes, IO.File.ReadAllBytes(addedPath))
+            Assert.Equal(5, XDocument.Load(path).Root.Element("crossoverobjects").Elements.Count)
+            Assert.Equal(title, w.Form.Text)
         End Using
     End Sub
 

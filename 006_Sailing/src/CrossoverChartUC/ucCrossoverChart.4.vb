@@ -1047,7 +1047,7 @@ Partial Public Class ucCrossoverChart
         Dim els As New List(Of clCrossydaRenementGr), lns As New List(Of clCrossoverLineGr)
         Try
             Dim root As XElement = XDocument.Load(FilePath).Root
-            If Not (root.Elements("crossoverobjects").Any OrElse root.Elements("lines").Any OrElse root.Elements("notes").Any) Then Throw New IO.InvalidDataException("the file holds no crossover chart.")
+            If root.Elements("elements").Any OrElse Not (root.Elements("crossoverobjects").Any OrElse root.Elements("lines").Any OrElse root.Elements("notes").Any) Then Throw New IO.InvalidDataException("the file holds no crossover chart.")
             Dim err As String = ""
             If root.Elements("crossoverobjects").Any Then
                 For Each x In root.Element("crossoverobjects").Elements("savedelement")
@@ -1093,7 +1093,7 @@ Partial Public Class ucCrossoverChart
                     If n.FromXElement(x) Then AddNote(n)
                 Next
             End If
-            CurrentXMLFilePath = FilePath
+            If Not bAdd Then CurrentXMLFilePath = FilePath
             HasPendingChanges = bAdd
             RaiseEvent evAddToRecentFiles(FilePath)
             RaiseEvent evAllowViewElementsLinesMenu(True)
@@ -1108,11 +1108,9 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Opens the chart files: the first replaces the chart unless bAdd, the others are added.</summary>
     Public Sub OpenAddCrossover(ByVal files() As String, ByVal bReplace As Boolean, ByVal bAddToRecent As Boolean)
-        Dim bFirstRead As Boolean = False
         For i As Integer = 0 To files.Length - 1
-            If ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0)) AndAlso i = 0 Then bFirstRead = True
+            ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0))
         Next
-        If bFirstRead Then CurrentXMLFilePath = files(0)
     End Sub
 
     ''' <summary>Removes every shape and note; with bAsk the user may first save the changes.</summary>
