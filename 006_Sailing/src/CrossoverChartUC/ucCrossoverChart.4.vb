@@ -1106,7 +1106,7 @@ Partial Public Class ucCrossoverChart
         End Try
     End Function
 
-    ''' <summary>Opens the chart files: the first replaces the chart unless bAdd, the others are added.</summary>
+    ''' <summary>Opens the chart files: with bReplace the first replaces the chart, the others are added.</summary>
     Public Sub OpenAddCrossover(ByVal files() As String, ByVal bReplace As Boolean, ByVal bAddToRecent As Boolean)
         For i As Integer = 0 To files.Length - 1
             ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0))
