@@ -45,7 +45,7 @@ Partial Public Class frmConfigFileManager
         ' Reset form titles
         txtConfigFileDir.Text = Path.GetDirectoryName(cfgFilePath)
         ' These boxes are set before the warning check and the confirmation prompt. They show the
-        ' chosen file even when loading stops below.
+        ' chosen file even when loading stops below, until File > Open puts the previous one back.
         txtConfigFileName.Text = Path.GetFileName(cfgFilePath)
 
         ' If a warning was returned, then exit sub
@@ -68,7 +68,7 @@ Partial Public Class frmConfigFileManager
                 If MsgBox("If the configuration file read has variable definitions, any existing variable definitions will be replaced.  Do you wish to continue?" _
                     , MsgBoxStyle.OkCancel + MsgBoxStyle.Information) = MsgBoxResult.Cancel Then
                     ' On cancel, nothing in the form is reset. Only the directory and file name
-                    ' boxes above have changed.
+                    ' boxes above have changed (File > Open puts them back).
                     cfgFile = Nothing
                     Exit Sub
                 End If

@@ -145,6 +145,8 @@ Partial Public Class frmConfigFileManager
     Private m_DataFilters() As clDataFilter
     ' The variables read, so that a known variable saves back with what its row does not show.
     Private m_dcLoadedPerfVars As Dictionary(Of String, clPerfVariable)
+    ' Set by each reset of the form: File > Open tells by it that the file was loaded.
+    Private m_bConfigFileDataReset As Boolean
 
     Private Shared Function NewVarTable(ParamArray columns() As String) As DataTable
         Dim dt As New DataTable
@@ -156,7 +158,8 @@ Partial Public Class frmConfigFileManager
 
     ''' <summary>
     ''' Empties the grids (creating and binding their tables the first time), the filters, the log
-    ''' names and the known variables' options, so that a file loaded next shows only what it holds.
+    ''' names and the known variables' options, sign options and true/magnetic choices, so that a file
+    ''' loaded next shows only what it holds.
     ''' </summary>
     Private Sub ResetConfigFileDataStructure_Default_Values()
         If m_OtherVars_configData Is Nothing Then
@@ -172,12 +175,17 @@ Partial Public Class frmConfigFileManager
             m_ManualEntryVars_configData.Rows.Clear()
         End If
         m_DataFilters = Nothing
+        m_bConfigFileDataReset = True
         For Each cbo As ComboBox In {cboNameInLogFile_DATETIME, cboNameInLogFile_DATE, cboNameInLogFile_TIME, cboNameInLogFile_GPSPOS, cboNameInLogFile_GPSLAT, cboNameInLogFile_GPSLON}
             cbo.Text = ""
         Next
         For Each sName As String In KNOWN_PERF_VARS
             cboKV_NameInLogFile(sName).Text = ""
             cboKV_Options(sName).Text = ""
+            For Each chk As Control In Controls.Find("chkKV_" & sName & "_InvertSign", True).Concat(Controls.Find("chkKV_" & sName & "_SignTack", True))
+                DirectCast(chk, CheckBox).Checked = False
+            Next
+            If p_ComboBox_Calculation_Mag_or_True_AWA.ContainsKey(sName) Then p_ComboBox_Calculation_Mag_or_True_AWA(sName).SelectedIndex = -1
         Next
     End Sub
 
@@ -190,7 +198,8 @@ Partial Public Class frmConfigFileManager
         m_dcLoadedPerfVars = dcPerfVars
         For Each pv As clPerfVariable In dcPerfVars.Values
             If pv.CalculationType <> CalculatedPerfVarType.ReadInLog Then Continue For
-            If cboKV_NameInLogFile(pv.Name) IsNot cboNothing Then Continue For
+            ' A row takes its exact name only (a variable Heel stays here beside the HEEL row).
+            If KNOWN_PERF_VARS.Contains(pv.Name) AndAlso cboKV_NameInLogFile(pv.Name) IsNot cboNothing Then Continue For
             Dim row As DataRow = m_OtherVars_configData.NewRow
             row(KV_Name) = pv.Name
             row(KV_LabelInLog) = pv.LabelInLog

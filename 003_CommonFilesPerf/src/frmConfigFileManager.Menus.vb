@@ -35,11 +35,22 @@ Partial Public Class frmConfigFileManager
     End Function
 
     ''' <summary>
-    ''' Loads another configuration file into the form; Save then writes to it.
+    ''' Loads another configuration file into the form; Save then writes to it. An open that stops (a
+    ''' file the reader refuses, Cancel at the prompt) leaves the form on the file it had.
     ''' </summary>
     Private Sub mnuOpenConfigFile_Click(sender As Object, e As EventArgs) Handles mnuOpenConfigFile.Click
         If Not AskConfigFile() Then Exit Sub
+        ' LoadConfigFile names the chosen file in the two boxes before it may stop; it went through
+        ' when it reset the form.
+        Dim sDir As String = txtConfigFileDir.Text
+        Dim sFile As String = txtConfigFileName.Text
+        m_bConfigFileDataReset = False
         LoadConfigFile(ofdOpenFile.FileName, True, True)
+        If Not m_bConfigFileDataReset Then
+            txtConfigFileDir.Text = sDir
+            txtConfigFileName.Text = sFile
+            Exit Sub
+        End If
         PopulateSailInventory(ofdOpenFile.FileName)
         m_bConfigFileHasBeenSaved = True
     End Sub

@@ -107,7 +107,8 @@ Partial Public Class frmConfigFileManager
     Private Sub GetKnownVars(ByVal pvs As clPerfVarSettings)
         For Each sName As String In KNOWN_PERF_VARS
             Dim cboLabel As ComboBox = cboKV_NameInLogFile(sName)
-            If cboLabel Is cboNothing OrElse (cboLabel.Text = "" AndAlso cboKV_Options(sName).Text = "") Then Continue For
+            ' Read in log, which the loader sets on a named row, is no option of its own without a name.
+            If cboLabel Is cboNothing OrElse (cboLabel.Text = "" AndAlso {"", KV_ReadLogFile}.Contains(cboKV_Options(sName).Text)) Then Continue For
             Dim pv As New clPerfVariable With {.VariableType = PerfVarTypeEnum.Scalar}
             If m_dcLoadedPerfVars IsNot Nothing AndAlso m_dcLoadedPerfVars.ContainsKey(sName) Then pv = m_dcLoadedPerfVars(sName)
             pv.Name = sName

@@ -28,12 +28,17 @@ Partial Public Class ConfigScreensTests
 
     ''' <summary>
     ''' TWA bins typed in the form and every known-variable row's log name (boat speed, heel and true wind direction too) and sign
-    ''' options are saved and come back when the form is reopened, and through clConfigFile's own reader.
+    ''' options are saved and come back when the form is reopened, and through clConfigFile's own reader; a log variable Heel
+    ''' stays in the other-variables grid beside the HEEL row, and a log name deleted from a row leaves no row in the file.
     ''' </summary>
     <Fact>
     Public Sub BinsAndKnownVariableNamesSurviveSaveAndReopen()
         Dim p = NewConfigFile("bins.xml")
+        Dim pvs As New clPerfVarSettings, err As String = ""
+        pvs.dcPerfVars.Add("Heel", New clPerfVariable With {.Name = "Heel", .LabelInLog = "HEEL", .VariableType = PerfVarTypeEnum.Scalar})
+        Assert.True(New clConfigFile().SavePerfVarsToConfigFile(p, pvs, err), err)
         Using d As New DialogDriver, f = ManagerOn(p)
+            Assert.Contains("Heel", GridNames(f, "dgOtherVars"))
             For Each k In KnownRows(f)
                 Ctl(Of ComboBox)(f, "cboNameInLogFile_" & k).Text = "L" & k
             Next
@@ -44,15 +49,18 @@ Partial Public Class ConfigScreensTests
             Save(f)
             f.Close()
         End Using
-        Dim err As String = ""
         Assert.Equal({30.0, 45.0, 60.0}, New clConfigFile().ReadTWABinFromConfigFile(p, "", err))
-        Using f = ManagerOn(p)
+        Using d As New DialogDriver, f = ManagerOn(p)
+            Assert.Contains("Heel", GridNames(f, "dgOtherVars"))
             Assert.Contains("HEEL", KnownRows(f))
             For Each k In KnownRows(f)
                 Assert.Equal("L" & k, Ctl(Of ComboBox)(f, "cboNameInLogFile_" & k).Text)
             Next
             Assert.All(SignBoxes(f), Sub(c) Assert.True(c.Checked, c.Name))
             Assert.Equal("30,45,60", Ctl(Of TextBox)(f, "txtTWABin").Text)
+            Ctl(Of ComboBox)(f, "cboNameInLogFile_TRIM").Text = ""
+            Save(f)
+            Assert.DoesNotContain("""TRIM""", File.ReadAllText(p))
             f.Close()
         End Using
     End Sub
@@ -65,6 +73,11 @@ Partial Public Class ConfigScreensTests
     Private Shared Function Pressed(text As String) As Action(Of Form)
         Return Sub(dlg) AllControls(dlg).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Function
+
+    ' A fresh file dialog for the next menu: the driver answers each dialog window once.
+    Private Shared Sub NewFileDialog(f As Form)
+        GetType(frmConfigFileManager).GetField("_ofdOpenFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, New OpenFileDialog)
+    End Sub
 
     ' Types the path in a file dialog's name box and presses Open (Save).
     Private Shared Function FileChosen(path As String) As Action(Of Form)
@@ -85,23 +98,47 @@ Partial Public Class ConfigScreensTests
         If File.Exists(b) Then File.Delete(b)
         Dim pvs As New clPerfVarSettings, err As String = ""
         pvs.dcPerfVars.Add("HDG", New clPerfVariable With {.Name = "HDG", .LabelInLog = "Hdg", .VariableType = PerfVarTypeEnum.Scalar})
+        pvs.dcPerfVars.Add("TWD", New clPerfVariable With {.Name = "TWD", .LabelInLog = "Twd", .VariableType = PerfVarTypeEnum.Scalar, .IsMagnetic = True})
+        pvs.dcPerfVars.Add("HEEL", New clPerfVariable With {.Name = "HEEL", .LabelInLog = "Heel", .VariableType = PerfVarTypeEnum.Scalar, .InvertSign = True})
         Assert.True(New clConfigFile().SavePerfVarsToConfigFile(a, pvs, err), err)
         pvs = New clPerfVarSettings
         pvs.dcPerfVars.Add("Speed2", New clPerfVariable With {.Name = "Speed2", .LabelInLog = "SPD", .VariableType = PerfVarTypeEnum.Scalar})
         pvs.SavePerfVarSettingsConfigFile(b, True, True, True, True, True, True, True, True, True, True)
-        Dim before As String
+        Assert.True(New clConfigFile().SaveSailInventoryToConfigFile(b, {New clSail With {.SailName = "J3", .SailType = New clSailType With {.Name = "Jib"}}}, err), err)
+        ' An XML file that is no configuration file: the reader refuses it.
+        Dim refused = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_menuRefused.xml")
+        File.WriteAllText(refused, "<root/>")
+        Dim before As String = File.ReadAllText(b)
         Using d As New DialogDriver
             Using f = ManagerOn(a)
                 Assert.Equal("Hdg", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
+                ' Cancel at the prompt, and OK at the refusal of a file that is no configuration file.
+                For Each chosen In {b, refused}
+                    NewFileDialog(f)
+                    d.Answer(FileChosen(chosen))
+                    d.Answer(Pressed(If(chosen = b, "Cancel", "OK")))
+                    Menu(f, "mnuOpenConfigFile")
+                    Assert.Equal(a, f.ConfigFileName)
+                    Assert.Empty(SailNames(f))
+                Next
+                Save(f)
+                Assert.Equal(before, File.ReadAllText(b))
+                Assert.Equal("<root/>", File.ReadAllText(refused))
+                NewFileDialog(f)
                 d.Answer(FileChosen(b))
                 d.Answer(Pressed("OK"))
                 Menu(f, "mnuOpenConfigFile")
                 Assert.Equal(b, f.ConfigFileName)
+                Assert.Equal({"J3"}, SailNames(f))
                 Assert.Equal("", Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text)
                 Assert.Equal({"Speed2"}, GridNames(f, "dgOtherVars"))
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_TWD").Text = "Twd"
+                Ctl(Of ComboBox)(f, "cboNameInLogFile_HEEL").Text = "Heel"
                 Save(f)
                 before = File.ReadAllText(b)
                 Assert.DoesNotContain("HDG", before)
+                Assert.DoesNotContain("IsMagnetic", before)
+                Assert.DoesNotContain("Invert_Sign", before)
                 Ctl(Of ComboBox)(f, "cboNameInLogFile_HDG").Text = "Hdg"
                 Ctl(Of Button)(f, "btnCancel").PerformClick()
                 Assert.False(f.Visible)
@@ -148,8 +185,7 @@ Partial Public Class ConfigScreensTests
         Using d As New DialogDriver
             Using f = ManagerOn(a)
                 For Each m In {"mnuImportSailsFromXMLFile", "mnuBoatDayConfig_Import", "mnuManualEntryVars_LoadFromAnotherConfigFile"}
-                    ' A fresh file dialog each time: the driver answers each dialog window once.
-                    GetType(frmConfigFileManager).GetField("_ofdOpenFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, New OpenFileDialog)
+                    NewFileDialog(f)
                     d.Answer(FileChosen(c))
                     Menu(f, m)
                 Next
