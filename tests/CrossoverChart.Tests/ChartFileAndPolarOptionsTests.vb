@@ -65,6 +65,35 @@ Public Class ChartFileAndPolarOptionsTests
                 Assert.Equal(path, w.Form.mnuFile_Recent.MenuItems(0).Tag)
                 Assert.Contains("Error while reading " & bad, IO.File.ReadAllText(w.InFolder("log.txt")))
             Next
+            ' Replace with a refused file first: the next chart that reads takes the chart's place.
+            Dim other = XDocument.Load(path), otherPath As String = w.InFolder("other.xo")
+            other.Root.Element("crossoverobjects").Elements("savedelement").Skip(1).Remove()
+            other.Save(otherPath)
+            w.Chart.OpenAddCrossover({w.InFolder("notchart.xo"), otherPath}, True, True)
+            Assert.Equal(1, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
+            Assert.Equal(otherPath, w.Chart.CurrentXMLFilePath)
+            Assert.EndsWith("other.xo", w.Form.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChartWithNoFileIsSavedWhereTheUserPicksBeforeAnotherOpens()
+        Using w As New MainWindow
+            Dim elements = DirectCast(w.ChartField("seriesByName"), IDictionary), path As String = SavedChart(w)
+            w.Form.mnuNew.PerformClick()
+            w.DrawElement(New Point(120, 250), New Point(170, 150), New Point(230, 230), New Point(170, 320))
+            ' File > Recent, Save the changes? Yes, then Cancel at the picker: nothing saved, nothing opened.
+            MainWindow.PressOnDialogs("Yes", "Cancel")
+            w.Form.mnuFile_Recent.MenuItems(0).PerformClick()
+            Assert.Equal(1, elements.Count)
+            Assert.Equal("", w.Chart.CurrentXMLFilePath)
+            ' Yes, then a file picked: the drawn chart is saved there, then the recent chart opens.
+            MainWindow.PressOnDialogs("Yes")
+            MainWindow.AnswerFileDialog(w.ChartField("_sfdSaveFile"), w.InFolder("drawn.xo"))
+            w.Form.mnuFile_Recent.MenuItems(0).PerformClick()
+            Assert.Equal(1, XDocument.Load(w.InFolder("drawn.xo")).Root.Element("crossoverobjects").Elements.Count)
+            Assert.Equal(3, elements.Count)
+            Assert.Equal(path, w.Chart.CurrentXMLFilePath)
         End Using
     End Sub
 

@@ -83,6 +83,22 @@ Public NotInheritable Class MainWindow
         t.Start()
     End Sub
 
+    ''' <summary>Presses the button of that text on each of the next dialogs shown (a message box, a file dialog), in turn.</summary>
+    Public Shared Sub PressOnDialogs(ParamArray buttons() As String)
+        Dim answers As New Queue(Of String)(buttons), seen As New List(Of Form)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not seen.Contains(x)).ToArray
+                                   seen.Add(f)
+                                   Dim text As String = answers.Dequeue()
+                                   If answers.Count = 0 Then t.Stop()
+                                   Dim AllControls As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+                                   AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
     Private Shared Function DialogPart(ByVal dialog As FileDialog, ByVal name As String) As Object
         Return GetType(FileDialog).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(dialog)
     End Function

@@ -169,6 +169,38 @@ Public Class ChartTests
         Assert.Null(chart.ComputeTwsTwaFromApparentWind(aws, awa))
     End Sub
     <Fact>
+    Public Sub ApparentWindExportComesBackByTheImport()
+        chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Green, True, {10, 14, 18}, {100, 120, 140})
+        chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 15, 20}, {40, 80, 120})
+        Dim path As String = IO.Path.Combine(folder, "appwind.xo"), err As String = ""
+        Assert.False(chart.ImportApparentWindCrossoverFile(path, err))
+        Assert.Equal("No polar loaded.", err)
+        ' A polar of 4 TWS x 10 TWA.
+        Dim polar As String = IO.Path.Combine(folder, "boat.txt")
+        IO.File.WriteAllLines(polar, {"!Expedition polar"}.Concat({6, 10, 14, 20}.Select(Function(speed) speed & String.Concat({40, 50, 60, 75, 90, 105, 120, 135, 150, 165}.Select(
+            Function(angle) vbTab & angle & vbTab & Math.Round(2.6 * Math.Sqrt(speed) * Math.Sin(angle * Math.PI / 180) ^ 0.6, 1))))))
+        Assert.True(chart.LoadPolarFromFile(polar, JalneRel.PolarFileFormatEnum.Expedition))
+        Assert.True(chart.SaveAllApparentWindCrossoverFile(path, err))
+        Dim before As XElement = chart.GetChartXML().Root
+        chart.CloseCurrentCrossover(False)
+        Assert.True(chart.ImportApparentWindCrossoverFile(path, err))
+        Dim after As XElement = chart.GetChartXML().Root
+        ' Each shape by name, in its colour, its points within 0.5 kn and 1 degree of where they were.
+        For Each kind In {({"crossoverobjects", "savedelement", "color", "ctrlpoints", "TWS", "TWA"}), ({"lines", "line", "colour", "bezierpoints", "tws", "twa"})}
+            Assert.Equal(before.Element(kind(0)).Elements.Count, after.Element(kind(0)).Elements.Count)
+            For Each was In before.Element(kind(0)).Elements(kind(1))
+                Dim now = after.Element(kind(0)).Elements(kind(1)).Single(Function(x) x.Attribute("name").Value = was.Attribute("name").Value)
+                Assert.Equal(was.Element(kind(2)).ToString, now.Element(kind(2)).ToString)
+                Dim pts = was.Element(kind(3)).Elements.Zip(now.Element(kind(3)).Elements, Function(a, b) {CDbl(a.Attribute(kind(4))) - CDbl(b.Attribute(kind(4))), CDbl(a.Attribute(kind(5))) - CDbl(b.Attribute(kind(5)))})
+                Assert.Equal(was.Element(kind(3)).Elements.Count, pts.Count)
+                Assert.All(pts, Sub(d) Assert.True(Math.Abs(d(0)) <= 0.5 AndAlso Math.Abs(d(1)) <= 1, String.Join(" ", d)))
+            Next
+        Next
+        Dim elements = DirectCast(GetType(ucCrossoverChart).GetField("seriesByName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), IDictionary)
+        Assert.Equal(Color.Green.ToArgb, DirectCast(elements("A2"), clCrossydaRenementGr).pltBezierPlot_T.LineColor.ToArgb)
+    End Sub
+    <Fact>
     Public Sub LinesOfAVariableFromATable()
         ' Heel in degrees at TWS 6-18 and TWA 40-150 (an Expedition table: TWS, then TWA/value pairs).
         Dim path As String = IO.Path.Combine(folder, "heel.txt")

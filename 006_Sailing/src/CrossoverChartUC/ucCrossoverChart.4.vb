@@ -1010,10 +1010,15 @@ Partial Public Class ucCrossoverChart
         Return New XDocument(root)
     End Function
 
-    ''' <summary>Writes the chart to FilePath; with bOverwrite False an existing file is kept.</summary>
+    ''' <summary>Writes the chart to FilePath (none: the one the user picks); with bOverwrite False an existing file is kept.</summary>
     Public Function SaveAll_XMLFile(ByVal FilePath As String, ByVal bOverwrite As Boolean) As Boolean
         Try
-            If FilePath = "" Then Return False
+            If FilePath = "" Then
+                sfdSaveFile.Filter = "Crossover chart (*.xo)|*.xo"
+                sfdSaveFile.FileName = IO.Path.GetFileName(CurrentXMLFilePath)
+                If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Return False
+                FilePath = sfdSaveFile.FileName
+            End If
             If File.Exists(FilePath) AndAlso Not bOverwrite Then Return False
             GetChartXML().Save(FilePath)
             For Each el In seriesByName.Values
@@ -1030,14 +1035,7 @@ Partial Public Class ucCrossoverChart
     End Function
 
     Public Sub mnuSaveXML_Click(ByVal bSaveAs As Boolean)
-        Dim path As String = CurrentXMLFilePath
-        If bSaveAs OrElse path = "" Then
-            sfdSaveFile.Filter = "Crossover chart (*.xo)|*.xo"
-            sfdSaveFile.FileName = IO.Path.GetFileName(path)
-            If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
-            path = sfdSaveFile.FileName
-        End If
-        SaveAll_XMLFile(path, True)
+        SaveAll_XMLFile(If(bSaveAs, "", CurrentXMLFilePath), True)
     End Sub
 
     ''' <summary>Reads the chart file; with bAdd its shapes join those on the chart, else they replace them.</summary>
@@ -1106,10 +1104,10 @@ Partial Public Class ucCrossoverChart
         End Try
     End Function
 
-    ''' <summary>Opens the chart files: with bReplace the first replaces the chart, the others are added.</summary>
+    ''' <summary>Opens the chart files: with bReplace the first that reads replaces the chart, the others are added.</summary>
     Public Sub OpenAddCrossover(ByVal files() As String, ByVal bReplace As Boolean, ByVal bAddToRecent As Boolean)
-        For i As Integer = 0 To files.Length - 1
-            ProcessNewXMLFile(files(i), Not (bReplace AndAlso i = 0))
+        For Each f As String In files
+            If ProcessNewXMLFile(f, Not bReplace) Then bReplace = False
         Next
     End Sub
 
@@ -1147,7 +1145,10 @@ Partial Public Class ucCrossoverChart
         Try
             If Not HasPolar Then err = "No polar loaded." : Return False
             Dim root As New XElement("crossoverchart")
-            root.Add(New XElement("elements", seriesByName.Values.Select(Function(el) el.GetXMLElement_AppWind(cBSPPolar))))
+            ' The reader takes an element's properties from its savedelement, its points and styles from its element.
+            Dim els = seriesByName.Values.Select(Function(el) el.GetXMLElement_AppWind(cBSPPolar)).ToList
+            root.Add(New XElement("crossoverobjects", els))
+            root.Add(New XElement("elements", els.Select(Function(x) New XElement("element", x.Attributes, x.Elements))))
             root.Add(New XElement("lines", polarMarkers.Values.Select(Function(ln) ln.GetXMLElement_AppWind(cBSPPolar))))
             root.Save(FilePath)
             Return True
@@ -1162,12 +1163,30 @@ Partial Public Class ucCrossoverChart
         Try
             If Not HasPolar Then err = "No polar loaded." : Return False
             Dim root As XElement = XDocument.Load(FilePath).Root
+            ' The boat speed at each AWS/AWA of the polar's own TWS x TWA points, for the readers to turn a point back.
+            Dim aws As New List(Of Double), awa As New List(Of Double), bsp As New List(Of Double)
+            For i As Integer = 0 To cBSPPolar.TWS.Length - 1
+                Dim tws As Double = cBSPPolar.TWS(i)
+                For Each twa As Double In cBSPPolar.TWAi(i)
+                    bsp.Add(cBSPPolar.Eval(tws, twa))
+                    aws.Add(WindCalculation.GetAWS(twa, tws, bsp.Last))
+                    awa.Add(WindCalculation.GetAWA(twa, tws, bsp.Last))
+                Next
+            Next
             Dim interp As New clRadialBasisInterp2D
+            If Not interp.XYZData(aws.ToArray, awa.ToArray, bsp.ToArray, err) Then Return False
             For Each x In root.Element("elements").Elements("element")
                 Dim name As String = x.Attribute("name").Value
                 If seriesByName.ContainsKey(name) Then Continue For
                 Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
-                If el.ReadElementFromApparentWindXMLFile(name, FilePath, interp) Then RegisterElement(el) Else el.Delete()
+                ' As a chart file's: the colour read is drawn once set through Colour.
+                If el.ReadElementFromApparentWindXMLFile(name, FilePath, interp) Then el.Colour = el.Colour : RegisterElement(el) Else el.Delete()
+            Next
+            For Each x In root.Elements("lines").Elements("line")
+                Dim name As String = x.Attribute("name").Value
+                If polarMarkers.ContainsKey(name) Then Continue For
+                Dim ln = CreateLine(name, "", ElementOrLineType.NewLine, Color.Black, False, FilePath)
+                If ln.ReadLineFromApparentWindXMLFile(name, FilePath, interp) Then ln.Colour = ln.Colour : RegisterLine(ln) Else ln.Delete()
             Next
             HasPendingChanges = True
             Return True
