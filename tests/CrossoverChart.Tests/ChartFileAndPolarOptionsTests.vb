@@ -82,10 +82,13 @@ Public Class ChartFileAndPolarOptionsTests
             Dim elements = DirectCast(w.ChartField("seriesByName"), IDictionary), path As String = SavedChart(w)
             w.Form.mnuNew.PerformClick()
             w.DrawElement(New Point(120, 250), New Point(170, 150), New Point(230, 230), New Point(170, 320))
-            ' File > Recent, Save the changes? Yes, then Cancel at the picker: nothing saved, nothing opened.
+            ' File > Close Project, then File > Recent: Save the changes? Yes, then Cancel at the picker: nothing saved, closed or opened.
+            MainWindow.PressOnDialogs("Yes", "Cancel")
+            w.Form.mnuClose.PerformClick()
             MainWindow.PressOnDialogs("Yes", "Cancel")
             w.Form.mnuFile_Recent.MenuItems(0).PerformClick()
             Assert.Equal(1, elements.Count)
+            Assert.True(w.Chart.NeedsSaving)
             Assert.Equal("", w.Chart.CurrentXMLFilePath)
             ' Yes, then a file picked: the drawn chart is saved there, then the recent chart opens.
             MainWindow.PressOnDialogs("Yes")

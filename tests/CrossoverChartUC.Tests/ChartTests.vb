@@ -173,6 +173,8 @@ Public Class ChartTests
         chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
         chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Green, True, {10, 14, 18}, {100, 120, 140})
         chart.AddNewLine("Reef", "", ElementOrLineType.NewLine, Color.Blue, False, {10, 15, 20}, {40, 80, 120})
+        ' Past the polar's last TWS and TWA.
+        chart.AddNewElement("S3", "", ElementOrLineType.NewElement, Color.Navy, False, {16, 27, 27, 16}, {160, 160, 175, 175})
         Dim path As String = IO.Path.Combine(folder, "appwind.xo"), err As String = ""
         Assert.False(chart.ImportApparentWindCrossoverFile(path, err))
         Assert.Equal("No polar loaded.", err)

@@ -1116,7 +1116,7 @@ Partial Public Class ucCrossoverChart
         If bAsk AndAlso NeedsSaving Then
             Select Case MsgBox("Save the changes to the chart?", MsgBoxStyle.YesNoCancel)
                 Case MsgBoxResult.Cancel : Exit Sub
-                Case MsgBoxResult.Yes : mnuSaveXML_Click(False)
+                Case MsgBoxResult.Yes : If Not SaveAll_XMLFile(CurrentXMLFilePath, True) Then Exit Sub
             End Select
         End If
         For Each el In seriesByName.Values.ToList
@@ -1163,11 +1163,16 @@ Partial Public Class ucCrossoverChart
         Try
             If Not HasPolar Then err = "No polar loaded." : Return False
             Dim root As XElement = XDocument.Load(FilePath).Root
-            ' The boat speed at each AWS/AWA of the polar's own TWS x TWA points, for the readers to turn a point back.
+            ' The boat speed at the AWS/AWA of points over the true-wind graph's TWS x TWA range, where the chart's
+            ' shapes lie (the export's Eval reaches past the polar's table there too), for the readers to turn a point back.
             Dim aws As New List(Of Double), awa As New List(Of Double), bsp As New List(Of Double)
-            For i As Integer = 0 To cBSPPolar.TWS.Length - 1
-                Dim tws As Double = cBSPPolar.TWS(i)
-                For Each twa As Double In cBSPPolar.TWAi(i)
+            Dim rTWS As Range = If(bXisTWA, grTrueWind.YAxes(0).Range, grTrueWind.XAxes(0).Range)
+            Dim rTWA As Range = If(bXisTWA, grTrueWind.XAxes(0).Range, grTrueWind.YAxes(0).Range)
+            For i As Integer = 0 To 14
+                Dim tws As Double = rTWS.Minimum + (rTWS.Maximum - rTWS.Minimum) * i / 14
+                If tws <= 0 Then Continue For
+                For j As Integer = 0 To 14
+                    Dim twa As Double = rTWA.Minimum + (rTWA.Maximum - rTWA.Minimum) * j / 14
                     bsp.Add(cBSPPolar.Eval(tws, twa))
                     aws.Add(WindCalculation.GetAWS(twa, tws, bsp.Last))
                     awa.Add(WindCalculation.GetAWA(twa, tws, bsp.Last))
