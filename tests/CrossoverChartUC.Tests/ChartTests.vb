@@ -186,6 +186,9 @@ Public Class ChartTests
         Assert.True(chart.SaveAllApparentWindCrossoverFile(path, err))
         Dim before As XElement = chart.GetChartXML().Root
         chart.CloseCurrentCrossover(False)
+        ' Whatever the zoom of the true-wind graph.
+        chart.btnZoomIn.PerformClick()
+        chart.btnZoomIn.PerformClick()
         Assert.True(chart.ImportApparentWindCrossoverFile(path, err))
         Dim after As XElement = chart.GetChartXML().Root
         ' Each shape by name, in its colour, its points within 0.5 kn and 1 degree of where they were.

@@ -1163,11 +1163,11 @@ Partial Public Class ucCrossoverChart
         Try
             If Not HasPolar Then err = "No polar loaded." : Return False
             Dim root As XElement = XDocument.Load(FilePath).Root
-            ' The boat speed at the AWS/AWA of points over the true-wind graph's TWS x TWA range, where the chart's
+            ' The boat speed at the AWS/AWA of points over the Options' TWS x TWA range that the chart is set to, where its
             ' shapes lie (the export's Eval reaches past the polar's table there too), for the readers to turn a point back.
             Dim aws As New List(Of Double), awa As New List(Of Double), bsp As New List(Of Double)
-            Dim rTWS As Range = If(bXisTWA, grTrueWind.YAxes(0).Range, grTrueWind.XAxes(0).Range)
-            Dim rTWA As Range = If(bXisTWA, grTrueWind.XAxes(0).Range, grTrueWind.YAxes(0).Range)
+            Dim rTWS As New Range(CDbl(_optionsForm.numC_TWSMin.Value), CDbl(_optionsForm.numC_TWSMax.Value))
+            Dim rTWA As New Range(CDbl(_optionsForm.numC_TWAMin.Value), CDbl(_optionsForm.numC_TWAMax.Value))
             For i As Integer = 0 To 14
                 Dim tws As Double = rTWS.Minimum + (rTWS.Maximum - rTWS.Minimum) * i / 14
                 If tws <= 0 Then Continue For
