@@ -33,6 +33,12 @@ namespace GribCsWrap.Tests
             Assert.True(grib.IsInLatLonRange(48.5, 357));
             Assert.False(grib.IsInTimeRange(new DateTime(2024, 6, 1, 0, 0, 0, DateTimeKind.Utc)));
             Assert.Null(grib.GetWind(new DateTime(2024, 6, 1, 0, 0, 0, DateTimeKind.Utc), 50, -5));
+
+            // A grid across the 180th meridian, whose west edge (178) lies above its east edge (-178).
+            Assert.False(grib.LoadGrib(Data("seam.grb2"), out err));
+            Assert.True(grib.IsInLatLonRange(48.5, 180));
+            Assert.True(grib.IsInLatLonRange(48.5, -179));
+            Assert.False(grib.IsInLatLonRange(48.5, 0));
         }
 
         /// <summary>

@@ -53,7 +53,7 @@ namespace GribCsWrap
       // If West is not below East, the range wraps across the longitude seam and is tested the
       // other way round.
       if (_West < _East) return (lon >= _West && lon <= _East);
-      else return (lon <= _West && lon >= _East);
+      else return (lon >= _West || lon <= _East);
     }
     #endregion
     #region Load definitions
@@ -179,8 +179,8 @@ namespace GribCsWrap
         // Compute wind using bilinear interpolation
         double lat1 = Math.Max(Math.Floor(lat / _LatRes) * _LatRes, _South); // should never exceed grid
         double lat2 = Math.Min(Math.Ceiling(lat / _LatRes) * _LatRes, _North); // should never exceed grid
-        double lon1 = Math.Max(Math.Floor(lon / _LonRes) * _LonRes, _West); // should never exceed grid
-        double lon2 = Math.Min(Math.Ceiling(lon / _LonRes) * _LonRes, _East); // should never exceed grid
+        double lon1 = Math.Max(Math.Floor((lon < _West ? lon + 360 : lon) / _LonRes) * _LonRes, _West); // should never exceed grid
+        double lon2 = Math.Min(Math.Ceiling((lon < _West ? lon + 360 : lon) / _LonRes) * _LonRes, (_East < _West ? _East + 360 : _East)); // should never exceed grid
         // Row indexes count down from North, so a higher latitude gives a lower row.
         int iLat1 = (int)((_North - lat1) / _LatRes);
         int iLat2 = (int)((_North - lat2) / _LatRes);
