@@ -395,9 +395,16 @@ namespace RBSP
 						return(false);
 
 					// Busy marks the client as in use for the whole exchange. The finally block
-					// always restores Idle, whatever the outcome: success, reject, timeout or any
-					// other exception.
+					// restores Idle, whatever the outcome: success, reject, timeout or any other
+					// exception, unless Stop has made the client Invalid meanwhile.
 					state = TRBSPState.rbspBusy;
+
+					// Clean receive queue
+					lock (recvQueue.SyncRoot)
+					{
+						recvQueue.Clear();
+						decoder.QueueHandle.Reset();
+					}
 
 					// Send request to server
 					lock (sendQueue.SyncRoot)
@@ -463,7 +470,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				// True only when the expected response type arrived. Rejects and timeouts leave by
@@ -632,7 +640,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				return(itemList);
@@ -793,7 +802,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				return(table);
@@ -955,7 +965,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				return(polar);
@@ -1038,7 +1049,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				return(curve);
@@ -1067,6 +1079,13 @@ namespace RBSP
 						throw new InvalidOperationException("Invalid Protocol State");
 
 					state = TRBSPState.rbspBusy;
+
+					// Clean receive queue
+					lock (recvQueue.SyncRoot)
+					{
+						recvQueue.Clear();
+						decoder.QueueHandle.Reset();
+					}
 
 					// Send request to server
 					lock (sendQueue.SyncRoot)
@@ -1142,7 +1161,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 
 				return(s);
@@ -1184,7 +1204,8 @@ namespace RBSP
 				}
 				finally
 				{
-					state = TRBSPState.rbspIdle;
+					if (state == TRBSPState.rbspBusy)
+						state = TRBSPState.rbspIdle;
 				}
 			}
 		}

@@ -62,6 +62,9 @@ namespace RBSP.Tests
                 {
                     client.Disconnect();
                 }
+                // Once stopped, the client refuses requests, the second one too.
+                Assert.False(client.Ping());
+                Assert.False(client.Ping());
             }
         }
 
