@@ -66,7 +66,8 @@ namespace RBSP
 
         public override System.IAsyncResult BeginConnect(AsyncCallback callback)
         {
-            // BeginConnect needs a socket created first; this one exists only after Connect().
+            // BeginConnect needs a socket created first.
+            socket = new Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp);
             socket.Bind(localEP);
             return socket.BeginConnect(remoteEP, callback, socket);
         }
