@@ -174,9 +174,8 @@ namespace Tortedex.GribCS
                     }
                     catch (GribDataException)
                     {
-                        // On a data error the caller gets a zero-filled array sized to the
-                        // declared data point count instead of an exception.
-                        values = new float[(int)_grib2Record.DRS.DataPoints];
+                        // On a data error the exception is passed on to the caller.
+                        throw;
                     }
                 }
                 else
