@@ -46,8 +46,7 @@ namespace SplitVideo
 
                 outputFilePath = args[1];
                 
-                double.TryParse(args[2], out offsetSeconds);
-                if (offsetSeconds <= 0.0)
+                if (!double.TryParse(args[2], out offsetSeconds) || offsetSeconds < 0.0)
                 {
                     throw new Exception("Invalid start seconds offset.");
                 }

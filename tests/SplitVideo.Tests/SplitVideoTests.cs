@@ -85,11 +85,13 @@ namespace SplitVideo.Tests
             }
         }
 
-        [Fact]
-        public void Run_WritesThePieceWithItsDurationAndModifiedTime()
+        [Theory]
+        [InlineData("2")]
+        [InlineData("0")]
+        public void Run_WritesThePieceWithItsDurationAndModifiedTime(string offset)
         {
             string output = Path.Combine(video.Folder, "piece.mp4");
-            string printed = Run(null, video.Input, output, "2", "3", "2024-06-01 12:00:00", "opendir");
+            string printed = Run(null, video.Input, output, offset, "3", "2024-06-01 12:00:00", "opendir");
             Assert.Contains("Video extracted successfully!", printed);
             Assert.InRange(Duration(output), 2.9, 3.1);
             Assert.Equal(new DateTime(2024, 6, 1, 12, 0, 0), File.GetLastWriteTime(output));
@@ -117,7 +119,7 @@ namespace SplitVideo.Tests
         [Theory]
         [InlineData("Missing/invalid input data.", "in", "out.mp4", "2")]
         [InlineData("Invalid input video.", "missing.mp4", "out.mp4", "2", "3")]
-        [InlineData("Invalid start seconds offset.", "in", "out.mp4", "0", "3")]
+        [InlineData("Invalid start seconds offset.", "in", "out.mp4", "-1", "3")]
         [InlineData("Invalid duration.", "in", "out.mp4", "2", "three")]
         public void Run_BadArguments_AreRefused(string message, params string[] args)
         {
