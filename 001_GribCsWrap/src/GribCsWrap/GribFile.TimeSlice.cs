@@ -16,13 +16,13 @@ namespace GribCsWrap
       public void SetU(GribRecord record)
       {
         wxParamU = record;
-        vU = vAux1 = vAux2 = null;
+        vU = vSpeed = vDirection = null;
       }
 
       public void SetV(GribRecord record)
       {
         wxParamV = record;
-        vV = vAux1 = vAux2 = null;
+        vV = vSpeed = vDirection = null;
       }
 
       private float[] thisV
@@ -38,17 +38,17 @@ namespace GribCsWrap
       }
 
       /// <summary>Wind speed per grid point, knots.</summary>
-      public float[] GetValuesU()
+      public float[] GetSpeeds()
       {
-        if (vAux1 == null) Convert();
-        return vAux1;
+        if (vSpeed == null) Convert();
+        return vSpeed;
       }
 
       /// <summary>Wind direction (from) per grid point, degrees in [0, 360).</summary>
-      public float[] GetValuesV()
+      public float[] GetDirections()
       {
-        if (vAux2 == null) Convert();
-        return vAux2;
+        if (vDirection == null) Convert();
+        return vDirection;
       }
 
       private void Convert()
@@ -61,8 +61,8 @@ namespace GribCsWrap
           speed[i] = (float)(Math.Sqrt(u[i] * u[i] + v[i] * v[i]) * KnotsPerMeterPerSecond);
           direction[i] = (float)Angles.NormalizeDirection(Math.Atan2(-u[i], -v[i]) * 180 / Math.PI);
         }
-        vAux1 = speed;
-        vAux2 = direction;
+        vSpeed = speed;
+        vDirection = direction;
       }
     }
   }

@@ -187,42 +187,42 @@ namespace GribCsWrap
         int iLon1 = (int)((lon1 - _West) / _LonRes);
         int iLon2 = (int)((lon2 - _West) / _LonRes);
 
-        double val, wspeed = double.NaN;
+        double val, wdir = double.NaN;
         double distLat = Geometry.CalcDist(lat2, lon, lat, lon);
         double distLatSpan = Geometry.CalcDist(lat1, lon, lat2, lon);
         double distLon = Geometry.CalcDist(lat, lon1, lat, lon);
         double distLonSpan = Geometry.CalcDist(lat, lon1, lat, lon2);
         double vBL, vBR, vTL, vTR;
         // Do UU first
-        vBL = _Slice[utc1].GetValuesU()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc1].GetValuesU()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc1].GetValuesU()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc1].GetValuesU()[_ix(iLat1, iLon2)];
+        vBL = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon2)];
         val = Interpolation.BilinearInterpolate(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // Then UV
-        vBL = _Slice[utc1].GetValuesV()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc1].GetValuesV()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc1].GetValuesV()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc1].GetValuesV()[_ix(iLat1, iLon2)];
-        wspeed = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
+        vBL = _Slice[utc1].GetDirections()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc1].GetDirections()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc1].GetDirections()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc1].GetDirections()[_ix(iLat1, iLon2)];
+        wdir = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // When the target falls exactly on one slice, no time interpolation is needed.
         if (utc1 == utc2)
-          return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wspeed, 1)) };
+          return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wdir, 1)) };
         // Then interpolate data at the other endpoint
-        vBL = _Slice[utc2].GetValuesU()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc2].GetValuesU()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc2].GetValuesU()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc2].GetValuesU()[_ix(iLat1, iLon2)];
+        vBL = _Slice[utc2].GetSpeeds()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc2].GetSpeeds()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc2].GetSpeeds()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc2].GetSpeeds()[_ix(iLat1, iLon2)];
         double val2 = Interpolation.BilinearInterpolate(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
-        vBL = _Slice[utc2].GetValuesV()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc2].GetValuesV()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc2].GetValuesV()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc2].GetValuesV()[_ix(iLat1, iLon2)];
-        double wspeed2 = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
+        vBL = _Slice[utc2].GetDirections()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc2].GetDirections()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc2].GetDirections()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc2].GetDirections()[_ix(iLat1, iLon2)];
+        double wdir2 = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // Then tie the 2 endpoints together
         val = Interpolation.LinearInterpolate((double)(utc - utc1), 0, utc2 - utc1, val, val2, true);
-        wspeed = Interpolation.LinearInterpolateAngle((double)(utc - utc1), 0, utc2 - utc1, wspeed, wspeed2, true);
-        return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wspeed, 1)) };
+        wdir = Interpolation.LinearInterpolateAngle((double)(utc - utc1), 0, utc2 - utc1, wdir, wdir2, true);
+        return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wdir, 1)) };
       }
       catch (Exception)
       {
@@ -240,8 +240,8 @@ namespace GribCsWrap
       private GribRecord wxParamV;
       private float[] vU;
       private float[] vV;
-      private float[] vAux1;
-      private float[] vAux2;
+      private float[] vSpeed;
+      private float[] vDirection;
       private readonly long _Utc;
 
       public TimeSlice(long utc) { _Utc = utc; }
