@@ -81,8 +81,8 @@ namespace GribCsWrap
           _Rows = GRIB.DataMatrixYSize;
           long utcMin = long.MaxValue;
           long utcMax = long.MinValue;
-          List<string> jobU = new List<string> { EmbeddedData.GetString(1), EmbeddedData.GetString(8) };
-          List<string> jobV = new List<string> { EmbeddedData.GetString(17), EmbeddedData.GetString(24) };
+          List<string> labelsU = new List<string> { EmbeddedData.GetString(1), EmbeddedData.GetString(8) };
+          List<string> labelsV = new List<string> { EmbeddedData.GetString(17), EmbeddedData.GetString(24) };
           for (int i = 0; i < GRIB.RecordCount; i++)
           {
             GribRecord record = GRIB.GetRecord(i);
@@ -91,7 +91,7 @@ namespace GribCsWrap
             if (record.FirstFixedSurfaceValue == 10)
             {
               string str = record.getBandTypeLabel().ToUpper();
-              if (jobU.Contains(str) || jobV.Contains(str))
+              if (labelsU.Contains(str) || labelsV.Contains(str))
               {
                 // Keys are seconds on the time_t scale: the run time plus the forecast hour times
                 // 3600, so forecast hour 6 gives a key 21600 after the run time.
@@ -105,7 +105,7 @@ namespace GribCsWrap
                 }
                 // The U and V records with the same key share one slice, whichever one is read
                 // first.
-                if (jobU.Contains(str))
+                if (labelsU.Contains(str))
                   _Slice[key].SetU(record);
                 else
                   _Slice[key].SetV(record);
