@@ -215,7 +215,7 @@ namespace RBSP
                     string s = m.Groups["command"].Value;
                     // Case-insensitive, so "#sv," and "#SV," both give SV; an unknown name throws
                     // and ends up as Invalid.
-                    return (TRBSPFrameType)Enum.Parse(typeof(TRBSPFrameType), (string)s, true);
+                    return (TRBSPFrameType)Enum.Parse(typeof(TRBSPFrameType), s, true);
                 }
             }
             catch (Exception)
