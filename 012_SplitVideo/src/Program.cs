@@ -271,7 +271,7 @@ namespace SplitVideo
         {
             try
             {
-                System.Diagnostics.Process p = System.Diagnostics.Process.Start(url);
+                System.Diagnostics.Process.Start(url);
             }
             catch (Exception)
             {
