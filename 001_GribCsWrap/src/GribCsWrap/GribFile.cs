@@ -95,7 +95,7 @@ namespace GribCsWrap
               {
                 // Keys are seconds on the time_t scale: the run time plus the forecast hour times
                 // 3600, so forecast hour 6 gives a key 21600 after the run time.
-                long key = GRIB.Runtime + (long)record.ForecastTime * 3600L;
+                long key = GRIB.Runtime + record.ForecastTime * 3600L;
                 if (key < utcMin) utcMin = key;
                 if (key > utcMax) utcMax = key;
                 if (!_Slice.ContainsKey(key))
@@ -220,8 +220,8 @@ namespace GribCsWrap
         vTR = _Slice[utc2].GetDirections()[_ix(iLat1, iLon2)];
         double wdir2 = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // Then tie the 2 endpoints together
-        val = Interpolation.LinearInterpolate((double)(utc - utc1), 0, utc2 - utc1, val, val2, true);
-        wdir = Interpolation.LinearInterpolateAngle((double)(utc - utc1), 0, utc2 - utc1, wdir, wdir2, true);
+        val = Interpolation.LinearInterpolate(utc - utc1, 0, utc2 - utc1, val, val2, true);
+        wdir = Interpolation.LinearInterpolateAngle(utc - utc1, 0, utc2 - utc1, wdir, wdir2, true);
         return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wdir, 1)) };
       }
       catch (Exception)
