@@ -100,8 +100,7 @@ namespace GribCsWrap
                 if (key > utcMax) utcMax = key;
                 if (!_Slice.ContainsKey(key))
                 {
-                  TimeSlice dataSlice = new TimeSlice(key);
-                  _Slice.Add(key, dataSlice);
+                  _Slice.Add(key, new TimeSlice(key));
                 }
                 // The U and V records with the same key share one slice, whichever one is read
                 // first.
