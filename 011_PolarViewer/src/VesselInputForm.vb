@@ -4,8 +4,8 @@ Public Class VesselInputForm
     Private Const LFT_2_MET_INV As Double = 3.28084    '* m to ft
     Private Const P_LB_2_KG As Double = 0.4535924      '* 0.4535924 kg per pound
     Private Const P_LB_2_KG_INV As Double = 2.2046224  '* 2.205 pounds per kg
-    Private Const P_FTSQ_2_METSQ = 10.764              '* square meters to square feet
-    Private Const P_FTSQ_2_METSQ_INV = 0.092903        '* square feet to square meters
+    Private Const P_FTSQ_2_METSQ_INV = 10.764          '* square meters to square feet
+    Private Const P_FTSQ_2_METSQ = 0.092903            '* square feet to square meters
 
     ''' <summary>
     ''' Handlers are attached after InitializeComponent, so values set by the designer do not fire
@@ -70,7 +70,7 @@ Public Class VesselInputForm
 
             If cboUnits.SelectedIndex = 1 Then
                 ' 0.092903 turns square feet into square meters: 100 ft² gives 9.29 m².
-                MainJibArea *= P_FTSQ_2_METSQ_INV
+                MainJibArea *= P_FTSQ_2_METSQ
             End If
         End Get
     End Property
@@ -87,7 +87,7 @@ Public Class VesselInputForm
             End If
 
             If cboUnits.SelectedIndex = 1 Then
-                SpinnakerArea *= P_FTSQ_2_METSQ_INV
+                SpinnakerArea *= P_FTSQ_2_METSQ
             End If
         End Get
     End Property
@@ -104,7 +104,7 @@ Public Class VesselInputForm
 
 
             If cboUnits.SelectedIndex = 1 Then
-                AsymmetricArea *= P_FTSQ_2_METSQ_INV
+                AsymmetricArea *= P_FTSQ_2_METSQ
             End If
         End Get
     End Property
