@@ -57,7 +57,7 @@ Public Class clCustomScatterPlotTrackColour
             Return pdblValuesArray
         End Get
         Set(ByVal value As Double())
-            pdblValuesArray = CType(value, Double())
+            pdblValuesArray = value
             ' Setting Nothing turns colouring off and restores standard plotting.
             pmyCustomColor.Enabled = Not IsNothing(pdblValuesArray)
         End Set
