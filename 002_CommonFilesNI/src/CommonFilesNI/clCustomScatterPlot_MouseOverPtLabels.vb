@@ -6,7 +6,7 @@ Public Class clCustomScatterPlot_MouseOverPtLabels
     Inherits clCustomScatterPlotMouseOver
     Dim g_PointLabels() As String = Nothing
     Dim g_Opacity As Integer= 100
-    Dim g_asFnt As new Font ("Microsoft Sans Serif", 8.25,  FontStyle.Regular,  GraphicsUnit.Point,  CType(0, Byte))
+    Dim g_asFnt As new Font (gDEFAULT_FONT, 8.25,  FontStyle.Regular,  GraphicsUnit.Point,  CType(0, Byte))
     Dim g_asLblFonts() As Font = Nothing
     Dim g_abLblBackCols() As Color = Nothing
     Dim g_abLblForeCols() As Color = Nothing
