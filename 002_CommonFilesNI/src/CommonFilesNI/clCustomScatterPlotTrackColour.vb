@@ -172,7 +172,7 @@ PlotAsUsual:
     ''' True only when each value is strictly greater than the one before. One value or an empty
     ''' array gives True, Nothing gives False.
     ''' </summary>
-    Private Function AllEqualInAscendingOrder(ByVal ar() As Double) As Boolean
+    Private Function AllInAscendingOrder(ByVal ar() As Double) As Boolean
         If IsNothing(ar) Then Return False
         If ar.Length = 1 Then Return True
 
