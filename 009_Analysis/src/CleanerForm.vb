@@ -5,7 +5,7 @@ Imports TenTec.Windows.iGridLib
 Partial Public Class CleanerForm
     Private mhtbData As Hashtable = New Hashtable
     Private gbolCleanAborted As Boolean = True
-    Private msndMain As StatusReporter
+    Private mReporter As StatusReporter
     Private gstrInputFilePath As String = ""
     Private gstrVarConfig As String = ""
     Private gstrTempFilePath As String = ""
@@ -50,15 +50,15 @@ Partial Public Class CleanerForm
     ''' </summary>
     Public Delegate Sub CompletionHandler()
 
-    Public Sub New(ByVal tmain As StatusReporter, ByVal tmain_strVarConfig As String, InputFilename As String, stroutputFolder As String)
+    Public Sub New(ByVal reporter As StatusReporter, ByVal strVarConfig As String, InputFilename As String, stroutputFolder As String)
 
         ' This call is required by the designer.
         InitializeComponent()
 
         ' Kept as given. None of the shown code checks it for Nothing.
-        msndMain = tmain
+        mReporter = reporter
         gstrInputFilePath = InputFilename
-        gstrVarConfig = tmain_strVarConfig
+        gstrVarConfig = strVarConfig
         ' The temp path comes from the output folder argument.
         gstrTempFilePath = stroutputFolder
 

@@ -1,6 +1,6 @@
 Public Class CleanupForm
 
-    Private moParent As New StatusReporter
+    Private moReporter As New StatusReporter
     Private mbCancel As Boolean = True
 
     Private mlHash As New Hashtable
@@ -12,7 +12,7 @@ Public Class CleanupForm
     ' Function: New
     '       New form
     '============================================================
-    Public Sub New(ByVal poParent As StatusReporter,
+    Public Sub New(ByVal poReporter As StatusReporter,
                    ByVal psTmpFile1 As String)
 
         MyBase.New()
@@ -20,7 +20,7 @@ Public Class CleanupForm
 
         ' The caller's reporter replaces the one made at declaration; passing Nothing leaves this
         ' field Nothing.
-        moParent = poParent
+        moReporter = poReporter
         msTmpFile1 = psTmpFile1
 
         ' Attach only after InitializeComponent creates the controls; earlier, btnCleanUp and

@@ -4,7 +4,7 @@ Partial Public Class ConcatForm
     '##   VIKTIGT: [ UI ]-KLASS FÖR KOMBINATION ( tidigare frmKombination ) . ANVÄNDS FÖR ATT KOMBINERA FLERA ASCII-TXT FILER ( ENDAST FILER HAR HANTERAS ! ) TILL EN FIL.
     '###################################################################################################################################################################
     '###################################################################################################################################################################
-    Private gobjFG As StatusReporter = New StatusReporter
+    Private gobjReporter As StatusReporter = New StatusReporter
     Private gbolDFlash As Boolean = True  '##   Dynamic Flash für Meldungsboxen
     Private gghstInputFiles As Hashtable = New Hashtable
     Private gstrCodeTable As String
@@ -48,13 +48,13 @@ Partial Public Class ConcatForm
 #Region "Initialisierungen"
 
     ''' <summary>
-    ''' poFG replaces the StatusReporter created at the field declaration.
+    ''' poReporter replaces the StatusReporter created at the field declaration.
     ''' </summary>
-    Public Sub New(ByVal poFG As StatusReporter, ByVal psCodeTable As String)
+    Public Sub New(ByVal poReporter As StatusReporter, ByVal psCodeTable As String)
         '   Dieser Aufruf ist für den Designer erforderlich.
         InitializeComponent()
         '   Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
-        Me.gobjFG = poFG
+        Me.gobjReporter = poReporter
         Me.gstrCodeTable = psCodeTable
         ' Handlers are attached here instead of through Handles clauses. A method that also
         ' declared Handles for the same event would run twice.

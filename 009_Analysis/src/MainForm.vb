@@ -70,7 +70,7 @@ Partial Public Class MainForm
 #End Region
 
 #Region "Modular data members"
-	Private mclsAdrenaProcessor As StatusReporter
+	Private mclsReporter As StatusReporter
 
 	Private mstrValueA As String
 	Private mstrValueB As String
@@ -163,7 +163,7 @@ Partial Public Class MainForm
 #Region "methods"
 
 	Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-		mclsAdrenaProcessor = New StatusReporter
+		mclsReporter = New StatusReporter
 		tmrLicenseCheck.Start()
 	End Sub
 
@@ -223,11 +223,11 @@ Partial Public Class MainForm
 	End Sub
 
 	Private Sub btnLogCleaner_Click(sender As Object, e As EventArgs) Handles btnLogCleaner.Click
-		OpenTool(mclsCSVDataSel, Function() New CleanerForm(mclsAdrenaProcessor, "", "", ""))
+		OpenTool(mclsCSVDataSel, Function() New CleanerForm(mclsReporter, "", "", ""))
 	End Sub
 
 	Private Sub btnLogConcat_Click(sender As Object, e As EventArgs) Handles btnLogConcat.Click
-		OpenTool(mclsDataMergerSel, Function() New ConcatForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsDataMergerSel, Function() New ConcatForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnLogMerger_Click(sender As Object, e As EventArgs) Handles btnLogMerger.Click
@@ -237,31 +237,31 @@ Partial Public Class MainForm
 	End Sub
 
 	Private Sub btnLogSplitter_Click(sender As Object, e As EventArgs) Handles btnLogSplitter.Click
-		OpenTool(mclsDataSplitterSel, Function() New SplitterForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsDataSplitterSel, Function() New SplitterForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnLogExtract_Click(sender As Object, e As EventArgs) Handles btnLogExtract.Click
-		OpenTool(mclsGPXDataSel, Function() New ExtractorForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsGPXDataSel, Function() New ExtractorForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnNmeaToLog_Click(sender As Object, e As EventArgs) Handles btnNmeaToLog.Click
-		OpenTool(mclsNMEADataSel, Function() New LogSettingsForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsNMEADataSel, Function() New LogSettingsForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnKmlToLog_Click(sender As Object, e As EventArgs) Handles btnKmlToLog.Click
-		OpenTool(mclsKMLDataSel, Function() New UtcExportForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsKMLDataSel, Function() New UtcExportForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnGpxToLog_Click(sender As Object, e As EventArgs) Handles btnGpxToLog.Click
-		OpenTool(mclsELCDataSel, Function() New MainForm2(mclsAdrenaProcessor, ""))
+		OpenTool(mclsELCDataSel, Function() New MainForm2(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnSailmonCleaner_Click(sender As Object, e As EventArgs) Handles btnSailmonCleaner.Click
-		OpenTool(mclsSailmonDataSel, Function() New WindLogForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsSailmonDataSel, Function() New WindLogForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnExpeditionLogCleaner_Click(sender As Object, e As EventArgs) Handles btnExpeditionLogCleaner.Click
-		OpenTool(mclsExpeditionDataSel, Function() New WindLogForm(mclsAdrenaProcessor, ""))
+		OpenTool(mclsExpeditionDataSel, Function() New WindLogForm(mclsReporter, ""))
 	End Sub
 
 	''' <summary>

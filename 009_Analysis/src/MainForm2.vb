@@ -1,6 +1,6 @@
 Public Class MainForm2
 
-    Private moParent As New StatusReporter
+    Private moReporter As New StatusReporter
     Private mbCancel As Boolean = True
 
     Private mlHash As New Hashtable
@@ -12,7 +12,7 @@ Public Class MainForm2
     ' Function: New
     '       New form
     '============================================================
-    Public Sub New(ByVal poParent As StatusReporter,
+    Public Sub New(ByVal poReporter As StatusReporter,
                    ByVal psTmpFile1 As String)
 
         MyBase.New()
@@ -20,7 +20,7 @@ Public Class MainForm2
 
         ' Replaces the reporter created at declaration with the caller's, so status goes to the
         ' shared one.
-        moParent = poParent
+        moReporter = poReporter
         msTmpFile1 = psTmpFile1
 
         ' Handlers attach only after InitializeComponent, since the controls are Nothing before it

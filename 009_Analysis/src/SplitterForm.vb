@@ -1,6 +1,6 @@
 Public Class SplitterForm
 
-    Dim M_InputExcelFilePath As New StatusReporter
+    Dim M_Reporter As New StatusReporter
 
     Dim M_LogFileOpen As Boolean = True
 
@@ -15,11 +15,11 @@ Public Class SplitterForm
 
     Public Event ProgressChanged As ProgressCallback
 
-    Public Sub New(ByVal Incoming_Object As StatusReporter, ByVal Incoming_File As String)
+    Public Sub New(ByVal Incoming_Reporter As StatusReporter, ByVal Incoming_File As String)
         InitializeComponent()
 
         ' Replaces the reporter created at field initialization with the caller's.
-        M_InputExcelFilePath = Incoming_Object
+        M_Reporter = Incoming_Reporter
         M_Public_File_Name = Incoming_File
 
         ' Handlers are attached here, after InitializeComponent has created the controls. Moving

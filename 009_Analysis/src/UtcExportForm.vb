@@ -1,5 +1,5 @@
 Public Class UtcExportForm
-    Private m_KASSEN As StatusReporter = New StatusReporter
+    Private m_Reporter As StatusReporter = New StatusReporter
 
     Private m_EOForever As Boolean = True
     Private m_EOVS_List As Collections.Hashtable = New Collections.Hashtable
@@ -9,10 +9,10 @@ Public Class UtcExportForm
     ''' Load and Closing are attached here rather than with Handles, so removing these lines
     ''' detaches both handlers.
     ''' </summary>
-    Public Sub New(ByVal tasse As StatusReporter, ByVal FN As String)
+    Public Sub New(ByVal reporter As StatusReporter, ByVal FN As String)
         Call Me.InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        m_KASSEN = tasse
+        m_Reporter = reporter
         m_fn = FN
         AddHandler Me.Load, AddressOf UtcExportForm_Load
         AddHandler Me.Closing, AddressOf UtcExportForm_Closing

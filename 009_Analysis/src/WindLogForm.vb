@@ -6,7 +6,7 @@ Public Class WindLogForm
 
     Public Delegate Sub CleanUpHandler()
 
-    Private m_KASSEN As StatusReporter = New StatusReporter
+    Private m_Reporter As StatusReporter = New StatusReporter
     Private m_EO As Boolean = True
 
     Private m_EOVS_List As Collections.Hashtable = New Collections.Hashtable
@@ -17,12 +17,12 @@ Public Class WindLogForm
     ''' Load and Closing are attached here rather than with Handles, so removing these lines
     ''' detaches both handlers.
     ''' </summary>
-    Public Sub New(ByVal tasse As StatusReporter, ByVal FN As String)
+    Public Sub New(ByVal reporter As StatusReporter, ByVal FN As String)
         Call Me.InitializeComponent()
 
 
         ' Add any initialization after the InitializeComponent() call.
-        m_KASSEN = tasse
+        m_Reporter = reporter
         m_fn = FN
         AddHandler Me.Load, AddressOf WindLogForm_Load
         AddHandler Me.Closing, AddressOf WindLogForm_Closing
