@@ -298,9 +298,9 @@ Partial Public Class CleanerForm
         End Get
         Set(value As Integer)
             ' The magnitude and the sign are handled separately. The four parts from
-            ' ValueFormats.cdl are written in index order, and each is written only when it is
+            ' ValueFormats.SplitFlooredSeconds are written in index order, and each is written only when it is
             ' positive.
-            Dim intParts() As Integer = ValueFormats.cdl(CDbl(Math.Abs(value)))
+            Dim intParts() As Integer = ValueFormats.SplitFlooredSeconds(CDbl(Math.Abs(value)))
             txtShiftOutputTimeBy.Text = ""
             If intParts(0) > 0 Then
                 txtShiftOutputTimeBy.Text &= CStr(intParts(0)) & StringTable.jq(34830)

@@ -6,15 +6,15 @@ Public Class DataSeries
     Public Note As String = ""
 
     ''' <summary>
-    ''' The largest bmk result over BaseValue and every entry in Values. With Values empty it is the
-    ''' bmk result of BaseValue alone.
+    ''' The largest RoundToInt result over BaseValue and every entry in Values. With Values empty it is the
+    ''' RoundToInt result of BaseValue alone.
     ''' </summary>
     Public ReadOnly Property MaxRoundedValue As Integer
         Get
-            Dim iRet As Integer = ValueFormats.bmk(Me.BaseValue)
+            Dim iRet As Integer = ValueFormats.RoundToInt(Me.BaseValue)
             If Me.Values.Count > 0 Then
                 For Each Key As String In Me.Values.Keys
-                    Dim iVal As Integer = ValueFormats.bmk(Me.Values(Key))
+                    Dim iVal As Integer = ValueFormats.RoundToInt(Me.Values(Key))
                     If iVal > iRet Then iRet = iVal
                 Next
             End If

@@ -35,7 +35,7 @@ Public Module ValueFormats
   Public Const DefaultDate As Date = #1/1/2050 11:59:59 PM#
 
   ''' <summary>Value rounded to the nearest integer.</summary>
-  Public Function bmk(ByVal value As Double) As Integer
+  Public Function RoundToInt(ByVal value As Double) As Integer
     Return CInt(Math.Round(value))
   End Function
 
@@ -44,7 +44,7 @@ Public Module ValueFormats
     Return New Integer() {seconds \ 86400, (seconds Mod 86400) \ 3600, (seconds Mod 3600) \ 60, seconds Mod 60}
   End Function
 
-  Public Function cdl(ByVal seconds As Double) As Integer()
+  Public Function SplitFlooredSeconds(ByVal seconds As Double) As Integer()
     Return SplitSeconds(CInt(Math.Floor(seconds)))
   End Function
 
