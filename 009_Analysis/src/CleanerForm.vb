@@ -300,7 +300,7 @@ Partial Public Class CleanerForm
             ' The magnitude and the sign are handled separately. The four parts from
             ' ValueFormats.SplitFlooredSeconds are written in index order, and each is written only when it is
             ' positive.
-            Dim intParts() As Integer = ValueFormats.SplitFlooredSeconds(CDbl(Math.Abs(value)))
+            Dim intParts() As Integer = ValueFormats.SplitFlooredSeconds(Math.Abs(value))
             txtShiftOutputTimeBy.Text = ""
             If intParts(0) > 0 Then
                 txtShiftOutputTimeBy.Text &= CStr(intParts(0)) & StringTable.jq(34830)
