@@ -9,16 +9,16 @@ Partial Public Class WindSourceControl
 
 #Region "Sources Contants"
 
-    Private Const msgKind8 As StatusReporter.MessageKind = CType(8, StatusReporter.MessageKind)
-    Private Const msgKind2 As StatusReporter.MessageKind = CType(2, StatusReporter.MessageKind)
-    Private Const msgKind16 As StatusReporter.MessageKind = CType(16, StatusReporter.MessageKind)
-    Private Const msgKind32 As StatusReporter.MessageKind = CType(32, StatusReporter.MessageKind)
-    Private Const msgKind64 As StatusReporter.MessageKind = CType(64, StatusReporter.MessageKind)
-    Private Const msgKind4 As StatusReporter.MessageKind = CType(4, StatusReporter.MessageKind)
+    Private Const msgKind8 As StatusReporter.MessageKind = StatusReporter.MessageKind.Success
+    Private Const msgKind2 As StatusReporter.MessageKind = StatusReporter.MessageKind.Warning
+    Private Const msgKind16 As StatusReporter.MessageKind = StatusReporter.MessageKind.Debug
+    Private Const msgKind32 As StatusReporter.MessageKind = StatusReporter.MessageKind.Verbose
+    Private Const msgKind64 As StatusReporter.MessageKind = StatusReporter.MessageKind.Trace
+    Private Const msgKind4 As StatusReporter.MessageKind = StatusReporter.MessageKind.Error
 
-    Private Const msgKind128 As StatusReporter.MessageKind = CType(128, StatusReporter.MessageKind)
-    Private Const msgKind256 As StatusReporter.MessageKind = CType(256, StatusReporter.MessageKind)
-    Private Const msgKind512 As StatusReporter.MessageKind = CType(512, StatusReporter.MessageKind)
+    Private Const msgKind128 As StatusReporter.MessageKind = StatusReporter.MessageKind.Progress
+    Private Const msgKind256 As StatusReporter.MessageKind = StatusReporter.MessageKind.Complete
+    Private Const msgKind512 As StatusReporter.MessageKind = StatusReporter.MessageKind.Cancel
 
 #End Region
 
