@@ -9,16 +9,16 @@ Partial Public Class WindSourceControl
 
 #Region "Sources Contants"
 
-    Private Const msgKind8 As StatusReporter.MessageKind = StatusReporter.MessageKind.Success
-    Private Const msgKind2 As StatusReporter.MessageKind = StatusReporter.MessageKind.Warning
-    Private Const msgKind16 As StatusReporter.MessageKind = StatusReporter.MessageKind.Debug
-    Private Const msgKind32 As StatusReporter.MessageKind = StatusReporter.MessageKind.Verbose
-    Private Const msgKind64 As StatusReporter.MessageKind = StatusReporter.MessageKind.Trace
-    Private Const msgKind4 As StatusReporter.MessageKind = StatusReporter.MessageKind.Error
+    Private Const msgSuccess As StatusReporter.MessageKind = StatusReporter.MessageKind.Success
+    Private Const msgWarning As StatusReporter.MessageKind = StatusReporter.MessageKind.Warning
+    Private Const msgDebug As StatusReporter.MessageKind = StatusReporter.MessageKind.Debug
+    Private Const msgVerbose As StatusReporter.MessageKind = StatusReporter.MessageKind.Verbose
+    Private Const msgTrace As StatusReporter.MessageKind = StatusReporter.MessageKind.Trace
+    Private Const msgError As StatusReporter.MessageKind = StatusReporter.MessageKind.Error
 
-    Private Const msgKind128 As StatusReporter.MessageKind = StatusReporter.MessageKind.Progress
-    Private Const msgKind256 As StatusReporter.MessageKind = StatusReporter.MessageKind.Complete
-    Private Const msgKind512 As StatusReporter.MessageKind = StatusReporter.MessageKind.Cancel
+    Private Const msgProgress As StatusReporter.MessageKind = StatusReporter.MessageKind.Progress
+    Private Const msgComplete As StatusReporter.MessageKind = StatusReporter.MessageKind.Complete
+    Private Const msgCancel As StatusReporter.MessageKind = StatusReporter.MessageKind.Cancel
 
 #End Region
 
@@ -536,10 +536,10 @@ Partial Public Class WindSourceControl
             If runner.Wind.Kind <> WindSourceSettings.WindSourceKind.Log Then Return
             Dim count As Integer = runner.LoadWindLog()
             txtLogInfo.Text = count & " wind samples read"
-            PostMessage(txtLogInfo.Text, msgKind8)
+            PostMessage(txtLogInfo.Text, msgSuccess)
         Catch ex As Exception
             txtLogInfo.Text = ex.Message
-            PostMessage(ex.Message, msgKind4)
+            PostMessage(ex.Message, msgError)
         End Try
     End Sub
 
@@ -558,7 +558,7 @@ Partial Public Class WindSourceControl
     Private Sub btnTestGribFile_Click(sender As Object, e As EventArgs)
         If Not FileFound(txtGribFile, "No GRIB file") Then Return
         txtGribInfo.Text = CleanerRunner.GribInfo(txtGribFile.Text)
-        PostMessage(txtGribInfo.Text, msgKind8)
+        PostMessage(txtGribInfo.Text, msgSuccess)
     End Sub
 
     Private Sub btnLoadGribFile_Click(sender As Object, e As EventArgs)
