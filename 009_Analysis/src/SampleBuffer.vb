@@ -4,8 +4,8 @@
 ''' </summary>
 Public Class SampleBuffer
 
-    Public Sub New(ByVal kyBnsDictionary As Dictionary(Of String, DataSeries2))
-        Me.columns = kyBnsDictionary
+    Public Sub New(ByVal columnSeries As Dictionary(Of String, DataSeries2))
+        Me.columns = columnSeries
         Me.columnNames = New Dictionary(Of Integer, String)
         Me.columnIndexes = New Dictionary(Of String, Integer)
         Me.lastColumnIndex = -1
