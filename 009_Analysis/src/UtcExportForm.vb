@@ -1,7 +1,7 @@
 Public Class UtcExportForm
     Private m_Reporter As StatusReporter = New StatusReporter
 
-    Private m_EOForever As Boolean = True
+    Private m_IsOpen As Boolean = True
     Private m_EOVS_List As Collections.Hashtable = New Collections.Hashtable
     Private m_fn As String
 
@@ -130,7 +130,7 @@ Public Class UtcExportForm
     End Sub
 
     Private Sub UtcExportForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
-        m_EOForever = False
+        m_IsOpen = False
     End Sub
 
 #Region "Dirty Form"

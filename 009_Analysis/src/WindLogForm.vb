@@ -7,7 +7,7 @@ Public Class WindLogForm
     Public Delegate Sub CleanUpHandler()
 
     Private m_Reporter As StatusReporter = New StatusReporter
-    Private m_EO As Boolean = True
+    Private m_IsOpen As Boolean = True
 
     Private m_EOVS_List As Collections.Hashtable = New Collections.Hashtable
     Private m_fn As String
@@ -71,7 +71,7 @@ Public Class WindLogForm
     End Sub
 
     Private Sub WindLogForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
-        m_EO = False
+        m_IsOpen = False
     End Sub
 
 #End Region
