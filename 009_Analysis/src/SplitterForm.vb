@@ -7,9 +7,9 @@ Public Class SplitterForm
     Dim M_AllTransactions As Hashtable = New Hashtable
     Dim M_Public_File_Name As String
 
-    Dim m_frWaiting As Boolean
+    Dim m_IsSplitting As Boolean
 
-    Dim m_frmWaiting As SplitJob
+    Dim m_SplitJob As SplitJob
 
     Public Delegate Sub ProgressCallback()
 
@@ -43,7 +43,7 @@ Public Class SplitterForm
 
     Private Sub SplitterForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
         ' A running split is stopped first.
-        If m_frWaiting Then e.Cancel = True
+        If m_IsSplitting Then e.Cancel = True
     End Sub
 
     Private Sub mnuViewApplicationLog_Click(sender As Object, e As EventArgs)
@@ -59,7 +59,7 @@ Public Class SplitterForm
     End Sub
 
     Private Sub btnStopThread_Click(sender As Object, e As EventArgs)
-        If m_frmWaiting IsNot Nothing Then m_frmWaiting.Cancel = True
+        If m_SplitJob IsNot Nothing Then m_SplitJob.Cancel = True
     End Sub
 
     Private Sub txtMessage_DoubleClick(sender As Object, e As EventArgs)
@@ -68,21 +68,21 @@ Public Class SplitterForm
 
     Private Sub btnSplit_Click(sender As Object, e As EventArgs)
         If Not LogFileFound(txtLog.Text, lblMessage, txtMessage) Then Return
-        m_frWaiting = True
+        m_IsSplitting = True
         prbProgressBar.Value = 0
-        m_frmWaiting = New SplitJob(txtLog.Text, CInt(numNumberOfFiles.Value), CInt(numLabelLines.Value))
-        AddHandler m_frmWaiting.ProgressChanged, Sub(p)
+        m_SplitJob = New SplitJob(txtLog.Text, CInt(numNumberOfFiles.Value), CInt(numLabelLines.Value))
+        AddHandler m_SplitJob.ProgressChanged, Sub(p)
                                                      prbProgressBar.Value = p
                                                      RaiseEvent ProgressChanged()
                                                      Application.DoEvents()
                                                  End Sub
         Try
-            m_frmWaiting.Run()
-            PostMessage(lblMessage, txtMessage, m_frmWaiting.OutputFiles.Count & " files written: " & String.Join(", ", m_frmWaiting.OutputFiles.Select(Function(f) IO.Path.GetFileName(f))), False)
+            m_SplitJob.Run()
+            PostMessage(lblMessage, txtMessage, m_SplitJob.OutputFiles.Count & " files written: " & String.Join(", ", m_SplitJob.OutputFiles.Select(Function(f) IO.Path.GetFileName(f))), False)
         Catch ex As Exception
             PostMessage(lblMessage, txtMessage, ex.Message, True)
         Finally
-            m_frWaiting = False
+            m_IsSplitting = False
         End Try
     End Sub
 
