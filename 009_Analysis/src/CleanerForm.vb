@@ -22,7 +22,7 @@ Partial Public Class CleanerForm
     Private gstrSelectedBasePath As String = StringTable.jq(8343)
     Private gcrRunner As CleanerRunner
     Public Event Completed As CompletionHandler
-    Private gdctLabels_cbo As Generic.List(Of DataPlotForm) = New Generic.List(Of DataPlotForm)
+    Private glstPlotForms As Generic.List(Of DataPlotForm) = New Generic.List(Of DataPlotForm)
     Private gdctDF_Actions_cbo As Generic.Dictionary(Of Integer, ComboBox) = New Generic.Dictionary(Of Integer, ComboBox)
     Private gdctDF_Vars_cbo As Generic.Dictionary(Of Integer, ComboBox) = New Generic.Dictionary(Of Integer, ComboBox)
     Private gdctDF_Vars_Num As Generic.Dictionary(Of Integer, NumericUpDown) = New Generic.Dictionary(Of Integer, NumericUpDown)
@@ -369,7 +369,7 @@ Partial Public Class CleanerForm
 
     Private Overloads Sub OnFormClosing(sender As Object, e As FormClosingEventArgs)
         If gcrRunner IsNot Nothing AndAlso Not gbolCleanAborted Then e.Cancel = True
-        For Each frm As DataPlotForm In gdctLabels_cbo
+        For Each frm As DataPlotForm In glstPlotForms
             frm.Close()
         Next
     End Sub
@@ -844,7 +844,7 @@ Partial Public Class CleanerForm
         frm.lblStats.Text = If(numbers.Count > 0, String.Format(Globalization.CultureInfo.InvariantCulture, "{0} values, min {1}, max {2}, mean {3:0.###}", numbers.Count, numbers.Min, numbers.Max, numbers.Average), "") &
                             If(texts.Count > 0, Environment.NewLine & String.Join(", ", texts.Select(Function(t) t.Key & " ×" & t.Value)), "")
         frm.lblStats.AutoSize = True
-        gdctLabels_cbo.Add(frm)
+        glstPlotForms.Add(frm)
         frm.Show(Me)
     End Sub
 
