@@ -4,7 +4,7 @@ Public Class CleanupForm
     Private mbCancel As Boolean = True
 
     Private mlHash As New Hashtable
-    Private msTmpFile1 As String
+    Private msLogFile As String
     Private mbBusy As Boolean
 
 
@@ -13,7 +13,7 @@ Public Class CleanupForm
     '       New form
     '============================================================
     Public Sub New(ByVal poReporter As StatusReporter,
-                   ByVal psTmpFile1 As String)
+                   ByVal psLogFile As String)
 
         MyBase.New()
         InitializeComponent()
@@ -21,7 +21,7 @@ Public Class CleanupForm
         ' The caller's reporter replaces the one made at declaration; passing Nothing leaves this
         ' field Nothing.
         moReporter = poReporter
-        msTmpFile1 = psTmpFile1
+        msLogFile = psLogFile
 
         ' Attach only after InitializeComponent creates the controls; earlier, btnCleanUp and
         ' txtFileName would be Nothing.

@@ -3,8 +3,8 @@ Public Class MainForm2
     Private moReporter As New StatusReporter
     Private mbCancel As Boolean = True
 
-    Private mlHash As New Hashtable
-    Private msTmpFile1 As String
+    Private mhtbMapping As New Hashtable
+    Private msLogFile As String
     Private mbBusy As Boolean
 
 
@@ -13,7 +13,7 @@ Public Class MainForm2
     '       New form
     '============================================================
     Public Sub New(ByVal poReporter As StatusReporter,
-                   ByVal psTmpFile1 As String)
+                   ByVal psLogFile As String)
 
         MyBase.New()
         InitializeComponent()
@@ -21,7 +21,7 @@ Public Class MainForm2
         ' Replaces the reporter created at declaration with the caller's, so status goes to the
         ' shared one.
         moReporter = poReporter
-        msTmpFile1 = psTmpFile1
+        msLogFile = psLogFile
 
         ' Handlers attach only after InitializeComponent, since the controls are Nothing before it
         ' runs.
@@ -37,7 +37,7 @@ Public Class MainForm2
     Public Delegate Sub ProcessHandler()
 
     Private Sub MainForm2_Load(sender As Object, e As EventArgs)
-        txtFileName.Text = msTmpFile1
+        txtFileName.Text = msLogFile
         AddHandler btnVarMapping.Click, Sub()
                                             If ofdOpenFile.ShowDialog(Me) = DialogResult.OK Then txtVarMapping.Text = ofdOpenFile.FileName
                                         End Sub
@@ -65,11 +65,11 @@ Public Class MainForm2
         runner.InputFile = txtFileName.Text
         runner.OutputFile = OutputFileBeside(txtFileName.Text, "_boat" & numBoat.Value)
         runner.SelectedLabels = New List(Of String)
-        mlHash.Clear()
+        mhtbMapping.Clear()
         For Each line As String In IO.File.ReadAllLines(txtVarMapping.Text)
             Dim parts() As String = line.Split(New Char() {","c, ";"c, ControlChars.Tab, "="c}, 2)
-            If parts.Length < 2 OrElse parts(0).Trim = "" OrElse mlHash.ContainsKey(parts(0).Trim) Then Continue For
-            mlHash.Add(parts(0).Trim, parts(1).Trim)
+            If parts.Length < 2 OrElse parts(0).Trim = "" OrElse mhtbMapping.ContainsKey(parts(0).Trim) Then Continue For
+            mhtbMapping.Add(parts(0).Trim, parts(1).Trim)
             runner.SelectedLabels.Add(parts(0).Trim)
             runner.Renames(parts(0).Trim) = parts(1).Trim
         Next
