@@ -16,12 +16,12 @@ Public Class VariableEditorForm
     ''' </summary>
     Public Property Variable() As DataSeries
         Get
-            Dim frm As New DataSeries
-            frm.Caption = txtName.Text
-            frm.Unit = cboVariable.Text
+            Dim series As New DataSeries
+            series.Caption = txtName.Text
+            series.Unit = cboVariable.Text
             ' Empty or non-numeric default text leaves BaseValue unset on the new series.
             If String.IsNullOrEmpty(txtDefaultValue.Text) = False AndAlso IsNumeric(txtDefaultValue.Text) Then
-                frm.BaseValue = CDbl(txtDefaultValue.Text)
+                series.BaseValue = CDbl(txtDefaultValue.Text)
             End If
             If igMap.Rows.Count > 0 Then
                 For x As Integer = 0 To igMap.Rows.Count - 1
@@ -32,19 +32,19 @@ Public Class VariableEditorForm
                         varName = varName.Trim(" "c)
                         ' When a trimmed name repeats, the first row wins and later rows are
                         ' ignored.
-                        If frm.Values.ContainsKey(varName) = False Then
+                        If series.Values.ContainsKey(varName) = False Then
                             Dim mapStr As String = CStr(igMap.Rows(x).Cells(StringTable.GetString(1068)).Value)
                             ' A row whose factor is empty or non-numeric is dropped rather than
                             ' stored.
                             If String.IsNullOrEmpty(mapStr) = False AndAlso IsNumeric(mapStr) Then
-                                frm.Values.Add(varName, CDbl(mapStr))
+                                series.Values.Add(varName, CDbl(mapStr))
                             End If
                         End If
                     End If
                 Next
             End If
-            frm.Note = txtComments.Text
-            Return frm
+            series.Note = txtComments.Text
+            Return series
         End Get
         Set(value As DataSeries)
             Try
