@@ -76,18 +76,18 @@ Partial Public Class MainForm
 	Private mstrValueB As String
 	Private mstrValueC As String
 
-	Private mclsADXDataSel As ExportJob
-	Private mclsCSVDataSel As CleanerForm
-	Private mclsComboDataSel As MergeProcessor
-	Private mclsDataMergerSel As ConcatForm
-	Private mclsDataSplitterSel As SplitterForm
-	Private mclsGPXDataSel As ExtractorForm
-	Private mclsNMEADataSel As LogSettingsForm
-    Private mclsSailmonDataSel As WindLogForm
+	Private mclsExportJob As ExportJob
+	Private mclsCleanerForm As CleanerForm
+	Private mclsMergeProcessor As MergeProcessor
+	Private mclsConcatForm As ConcatForm
+	Private mclsSplitterForm As SplitterForm
+	Private mclsExtractorForm As ExtractorForm
+	Private mclsLogSettingsForm As LogSettingsForm
+    Private mclsSailmonWindLogForm As WindLogForm
     Private mclsSailmonExtractSel As WindLogForm
-    Private mclsKMLDataSel As UtcExportForm
-    Private mclsELCDataSel As MainForm2
-    Private mclsExpeditionDataSel As WindLogForm
+    Private mclsUtcExportForm As UtcExportForm
+    Private mclsMainForm2 As MainForm2
+    Private mclsExpeditionWindLogForm As WindLogForm
 #End Region
 
 #End Region
@@ -223,45 +223,45 @@ Partial Public Class MainForm
 	End Sub
 
 	Private Sub btnLogCleaner_Click(sender As Object, e As EventArgs) Handles btnLogCleaner.Click
-		OpenTool(mclsCSVDataSel, Function() New CleanerForm(mclsReporter, "", "", ""))
+		OpenTool(mclsCleanerForm, Function() New CleanerForm(mclsReporter, "", "", ""))
 	End Sub
 
 	Private Sub btnLogConcat_Click(sender As Object, e As EventArgs) Handles btnLogConcat.Click
-		OpenTool(mclsDataMergerSel, Function() New ConcatForm(mclsReporter, ""))
+		OpenTool(mclsConcatForm, Function() New ConcatForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnLogMerger_Click(sender As Object, e As EventArgs) Handles btnLogMerger.Click
 		If Not AllowedToRun() Then Return
-		mclsComboDataSel = New MergeProcessor()
-		mclsComboDataSel.Start(Me)
+		mclsMergeProcessor = New MergeProcessor()
+		mclsMergeProcessor.Start(Me)
 	End Sub
 
 	Private Sub btnLogSplitter_Click(sender As Object, e As EventArgs) Handles btnLogSplitter.Click
-		OpenTool(mclsDataSplitterSel, Function() New SplitterForm(mclsReporter, ""))
+		OpenTool(mclsSplitterForm, Function() New SplitterForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnLogExtract_Click(sender As Object, e As EventArgs) Handles btnLogExtract.Click
-		OpenTool(mclsGPXDataSel, Function() New ExtractorForm(mclsReporter, ""))
+		OpenTool(mclsExtractorForm, Function() New ExtractorForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnNmeaToLog_Click(sender As Object, e As EventArgs) Handles btnNmeaToLog.Click
-		OpenTool(mclsNMEADataSel, Function() New LogSettingsForm(mclsReporter, ""))
+		OpenTool(mclsLogSettingsForm, Function() New LogSettingsForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnKmlToLog_Click(sender As Object, e As EventArgs) Handles btnKmlToLog.Click
-		OpenTool(mclsKMLDataSel, Function() New UtcExportForm(mclsReporter, ""))
+		OpenTool(mclsUtcExportForm, Function() New UtcExportForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnGpxToLog_Click(sender As Object, e As EventArgs) Handles btnGpxToLog.Click
-		OpenTool(mclsELCDataSel, Function() New MainForm2(mclsReporter, ""))
+		OpenTool(mclsMainForm2, Function() New MainForm2(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnSailmonCleaner_Click(sender As Object, e As EventArgs) Handles btnSailmonCleaner.Click
-		OpenTool(mclsSailmonDataSel, Function() New WindLogForm(mclsReporter, ""))
+		OpenTool(mclsSailmonWindLogForm, Function() New WindLogForm(mclsReporter, ""))
 	End Sub
 
 	Private Sub btnExpeditionLogCleaner_Click(sender As Object, e As EventArgs) Handles btnExpeditionLogCleaner.Click
-		OpenTool(mclsExpeditionDataSel, Function() New WindLogForm(mclsReporter, ""))
+		OpenTool(mclsExpeditionWindLogForm, Function() New WindLogForm(mclsReporter, ""))
 	End Sub
 
 	''' <summary>
@@ -277,8 +277,8 @@ Partial Public Class MainForm
 			If ofd.ShowDialog(Me) <> DialogResult.OK Then Return
 			sfd.FileName = IO.Path.GetFileNameWithoutExtension(ofd.FileName) & "_clean" & IO.Path.GetExtension(ofd.FileName)
 			If sfd.ShowDialog(Me) <> DialogResult.OK Then Return
-			mclsADXDataSel = New ExportJob(cfg.FileName, ofd.FileName, sfd.FileName, Nothing)
-			mclsADXDataSel.Start()
+			mclsExportJob = New ExportJob(cfg.FileName, ofd.FileName, sfd.FileName, Nothing)
+			mclsExportJob.Start()
 		End Using
 	End Sub
 
