@@ -296,8 +296,8 @@ Public Class clErrorHandling
             If mErrorLogPath <> "" Then
                 ' Output creates or truncates the file, and Append creates it if missing. It is
                 ' closed at once because LogMessage writes only to a file that already exists.
-                FileOpen(100, ErrorLogFilePath, IIf(Overwrite, OpenMode.Output, OpenMode.Append))
-                FileClose(100)
+                FileOpen(FILE_NUMBER, ErrorLogFilePath, IIf(Overwrite, OpenMode.Output, OpenMode.Append))
+                FileClose(FILE_NUMBER)
             End If
 
             ' The header line is written only when the log was truncated.
@@ -419,9 +419,9 @@ Public Class clErrorHandling
 
             ' The file is opened and closed for each message, so it is not held open between
             ' calls.
-            FileOpen(100, mErrorLogPath, OpenMode.Append)
-            PrintLine(100, ErrorText)
-            FileClose(100)
+            FileOpen(FILE_NUMBER, mErrorLogPath, OpenMode.Append)
+            PrintLine(FILE_NUMBER, ErrorText)
+            FileClose(FILE_NUMBER)
         Catch ex As Exception
         End Try
     End Sub
