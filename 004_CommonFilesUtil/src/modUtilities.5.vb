@@ -30,8 +30,7 @@ Partial Public Module modUtilities
                     Return New Date()
                 End If
 
-                Dim ret As Date = modUtilities.ExpeditionUtcToDate(CDbl(strDateTime))
-                Return ret
+                Return modUtilities.ExpeditionUtcToDate(CDbl(strDateTime))
 
             Catch ex As Exception
                 err = "Error loading date: " + ex.Message
@@ -70,8 +69,7 @@ Partial Public Module modUtilities
                     Throw New Exception("time value isn't numeric")
                 End If
 
-                Dim ret As Date = CDate(sYr & "-" & sMo & "-" & sDa & " " & sHr & ":" & sMi & ":" & sSe)
-                Return ret
+                Return CDate(sYr & "-" & sMo & "-" & sDa & " " & sHr & ":" & sMi & ":" & sSe)
 
             Catch ex As Exception
                 err = "Error loading date: " + ex.Message
@@ -213,8 +211,7 @@ Partial Public Module modUtilities
             Dim sMi As String = Mid(strTime, 3, 2)
             Dim sSe As String = Mid(strTime, 5, 2)
 
-            Dim ret As Date = CDate(sYr & "-" & sMo & "-" & sDa & " " & sHr & ":" & sMi & ":" & sSe & subSeconds)
-            Return ret
+            Return CDate(sYr & "-" & sMo & "-" & sDa & " " & sHr & ":" & sMi & ":" & sSe & subSeconds)
 
         Catch ex As Exception
             err = "Error loading date: " + ex.Message

@@ -368,35 +368,25 @@ Partial Public Module modUtilities
     Public Function NumberToColour(ByVal num As Integer) As Color
         Select Case num Mod 10
             Case 0
-                Dim colA = Color.Red
-                Return colA
+                Return Color.Red
             Case 1
-                Dim colB = Color.DodgerBlue
-                Return colB
+                Return Color.DodgerBlue
             Case 2
-                Dim colC = Color.Lime
-                Return colC
+                Return Color.Lime
             Case 3
-                Dim colD = Color.Cyan
-                Return colD
+                Return Color.Cyan
             Case 4
-                Dim colE = Color.Orange
-                Return colE
+                Return Color.Orange
             Case 5
-                Dim colF = Color.Violet
-                Return colF
+                Return Color.Violet
             Case 6
-                Dim colG = Color.Peru
-                Return colG
+                Return Color.Peru
             Case 7
-                Dim colH = Color.Yellow
-                Return colH
+                Return Color.Yellow
             Case 8
-                Dim colI = Color.LightGray
-                Return colI
+                Return Color.LightGray
             Case 9
-                Dim colJ = Color.Pink
-                Return colJ
+                Return Color.Pink
         End Select
     End Function
     ''' <summary>
@@ -483,8 +473,7 @@ Partial Public Module modUtilities
         ' The weights add up to 1, so the result stays within 0..255. The three-argument FromArgb
         ' makes the colour opaque.
         Dim Grayscale As Int32 = CInt((c.R * 0.3 + c.G * 0.59 + c.B * 0.11))
-        Dim nc = Color.FromArgb(Grayscale, Grayscale, Grayscale)
-        Return nc
+        Return Color.FromArgb(Grayscale, Grayscale, Grayscale)
     End Function
 
     Public Function MakeGrayscale3(ByVal original As Bitmap) As Bitmap
