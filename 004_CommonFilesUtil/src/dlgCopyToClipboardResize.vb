@@ -176,7 +176,7 @@ Public Class dlgCopyToClipboardResize
         Get
             ' After a failed setup the caller gets the pixel unit as the default.
             If Not gpResize.Enabled Then Return "pixel"
-            Return CType(Me.cboUnits.Text, String)
+            Return Me.cboUnits.Text
         End Get
     End Property
 
