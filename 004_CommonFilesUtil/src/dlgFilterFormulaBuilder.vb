@@ -356,7 +356,7 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
 
     End Sub
 
-    Private Sub dlgIDFCN_FC_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
+    Private Sub dlgFilterFormulaBuilder_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) _
             Handles Me.KeyUp
 
         If e.KeyCode = Keys.Escape Then
