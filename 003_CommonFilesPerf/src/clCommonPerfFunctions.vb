@@ -174,7 +174,7 @@ Public Class clCommonPerfFunctions
 	''' For each bin: group the phases, thin them by minimum time, drop top and bottom phases,
 	''' average the rest, then add targets, table values and crossover sails.
 	''' </summary>
-	Public Function GetGroupedBinPhases(ByVal AllPhases() As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteriaPerBin(,) As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossydaRenement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase(,)()
+	Public Function GetGroupedBinPhases(ByVal AllPhases() As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteriaPerBin(,) As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossoverElement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase(,)()
 		Dim Res(UBound(TWSBins), UBound(TWABins))() As clPhase
 		Dim i As Integer
 		Dim j As Integer
@@ -380,7 +380,7 @@ Public Class clCommonPerfFunctions
 										' containing the point adds its sails, so more than one
 										' element can be recommended.
 										Dim pt As New PointF(Math.Round(p.Value(kEtmsc_TWAbs)), p.Value(kEtmsc_TWS))
-										For Each elem As clCrossydaRenement In XOElements
+										For Each elem As clCrossoverElement In XOElements
 											If JalneRel.Geometry.PointIsInsidePolygon(elem.AllPoints, pt) Then
 												p.AddRecommendedCrossoverSails(elem.ElementName)
 											End If
@@ -420,7 +420,7 @@ Public Class clCommonPerfFunctions
 	''' VMG counterpart of GetGroupedBinPhases: phases are binned by TWS only, and one side, upwind
 	''' or downwind, is processed per call.
 	''' </summary>
-	Public Function GetGroupedAndBinnedVmgPhases(ByVal AllPhases() As clPhase, ByVal bUpwind As Boolean, ByVal TWSBins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteria As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossydaRenement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase()()
+	Public Function GetGroupedAndBinnedVmgPhases(ByVal AllPhases() As clPhase, ByVal bUpwind As Boolean, ByVal TWSBins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteria As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossoverElement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase()()
 		Dim i As Integer
 		Dim j As Integer
 		Dim strCriteriaName As String
@@ -618,7 +618,7 @@ Public Class clCommonPerfFunctions
 								p.Tag = kTWS & TWSBins(i) & kBin & IIf(bUpwind, kUpwind, kDownwind) & kBin & strGroup
 								If bFindXOSail And Not IsNothing(XOElements) Then
 									Dim pt As New PointF(Math.Round(p.Value(kEtmsc_TWAbs)), p.Value(kEtmsc_TWS))
-									For Each elem As clCrossydaRenement In XOElements
+									For Each elem As clCrossoverElement In XOElements
 										If JalneRel.Geometry.PointIsInsidePolygon(elem.AllPoints, pt) Then
 											p.AddRecommendedCrossoverSails(elem.ElementName)
 										End If

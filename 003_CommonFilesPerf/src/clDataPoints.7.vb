@@ -386,7 +386,7 @@ Partial Public Class clDataPoints
 
     End Function
 
-    Public Function ComputeCrossoverVariables_Thread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossydaRenement), ByRef err As String) As Boolean
+    Public Function ComputeCrossoverVariables_Thread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossoverElement), ByRef err As String) As Boolean
         'computes all crossover polar analysis variables (runs as thread)
 
         Me.CancelCalc = False
@@ -408,7 +408,7 @@ Partial Public Class clDataPoints
         Return err = ""
 
     End Function
-    Public Function ComputeCrossoverVariables_NotThread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossydaRenement), ByRef ErrMsg As String, ByVal eh As clErrorHandling) As Boolean
+    Public Function ComputeCrossoverVariables_NotThread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossoverElement), ByRef ErrMsg As String, ByVal eh As clErrorHandling) As Boolean
         'computes all crossover polar analysis variables (runs as NOT thread)
 
         Try
@@ -425,7 +425,7 @@ Partial Public Class clDataPoints
                     End If
                     ' The first comma-separated field of the formula names the crossover group.
                     Dim GroupName As String = Split(pv.CalculationFormula, CommaSep)(0)
-                    Dim CrossElements As New List(Of clCrossydaRenement)
+                    Dim CrossElements As New List(Of clCrossoverElement)
                     If CrossydaRenements.Count > 0 Then
                         For i = 0 To CrossydaRenements.Count - 1
                             If CrossydaRenements(i).GroupName = GroupName Then

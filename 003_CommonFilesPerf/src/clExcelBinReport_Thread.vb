@@ -39,7 +39,7 @@ Partial Public Class clExcelBinReport_Thread
     Public bSailsUpReport As Boolean = False
     Public bCrossoverReport As Boolean = False
     Public DisplayXOSail As Boolean
-    Public XOElements As New List(Of CommonFilesUtil.clCrossydaRenement)
+    Public XOElements As New List(Of CommonFilesUtil.clCrossoverElement)
     Public bMainsailReport As Boolean = False
     Public bStaysailReport As Boolean = False
     Public bReefReport As Boolean = False

@@ -14,7 +14,7 @@ Public Class dlgAddVariableFromCrossover
     Private ReadOnly cboGroup As New ComboBox With {.Name = "cboGroup", .Left = 120, .Top = 42, .Width = 240, .DropDownStyle = ComboBoxStyle.DropDownList}
     Private WithEvents btnOk As New Button With {.Name = "btnOk", .Text = "OK", .Left = 170, .Top = 80, .Width = 90}
     Private ReadOnly Cancel_Button As New Button With {.Name = "Cancel_Button", .Text = "Cancel", .Left = 270, .Top = 80, .Width = 90, .DialogResult = DialogResult.Cancel}
-    Private mElements As New List(Of clCrossydaRenement)
+    Private mElements As New List(Of clCrossoverElement)
     Private mNamesInUse As List(Of String)
 
     Public Sub New()

@@ -14,9 +14,9 @@ Public Class dlgSailCrossoverAssociation
 
         lblSail.Text = sailName
 
-        Dim XOElements As New List(Of clCrossydaRenement)
+        Dim XOElements As New List(Of clCrossoverElement)
         Dim xoElementNames() As String
-        Dim xoElementsDict As Dictionary(Of String, clCrossydaRenement)
+        Dim xoElementsDict As Dictionary(Of String, clCrossoverElement)
 
         Try
             XOElements = ReadXOElementsFromXMLFile(XOFile, "")
@@ -28,7 +28,7 @@ Public Class dlgSailCrossoverAssociation
         'Populate the crossover sail assignment listbox with crossover elements suitable for this sail
 
         ReDim xoElementNames(XOElements.Count - 1)
-        xoElementsDict = New Dictionary(Of String, clCrossydaRenement)
+        xoElementsDict = New Dictionary(Of String, clCrossoverElement)
 
         For i = 0 To XOElements.Count - 1
             xoElementNames(i) = XOElements(i).ElementName

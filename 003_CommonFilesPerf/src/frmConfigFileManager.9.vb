@@ -567,7 +567,7 @@ Partial Public Class frmConfigFileManager
         Dim bFormInvalidated As Boolean = bjf
         bjf = True
         Dim i_strDum As String = ""
-        Dim cElements As New Generic.List(Of clCrossydaRenement)
+        Dim cElements As New Generic.List(Of clCrossoverElement)
 
         If bjm Then
             If IO.File.Exists(bjk) Then cElements = ReadXOElementsFromXMLFile(bjk, i_strDum)

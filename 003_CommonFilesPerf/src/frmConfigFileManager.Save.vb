@@ -315,7 +315,7 @@ Partial Public Class frmConfigFileManager
         Next
         Return ""
     End Function
-    Private m_CrossoverElements As List(Of clCrossydaRenement)
+    Private m_CrossoverElements As List(Of clCrossoverElement)
     ' The crossover chart file they were read from.
     Private m_sCrossoverChartFile As String = ""
 

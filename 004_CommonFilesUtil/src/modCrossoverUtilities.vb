@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Shared names of the crossover chart elements (clCrossydaRenement) and lines (clCrossoverLine),
+''' Shared names of the crossover chart elements (clCrossoverElement) and lines (clCrossoverLine),
 ''' and the readers of the crossover XML file: root, crossoverobjects/savedelement for the
 ''' elements, BoatSailClasses/BoatSailClass for the lines.
 ''' </summary>
@@ -58,10 +58,10 @@ Public Module modCrossoverUtilities
     ''' <summary>
     ''' Every element of the file; err is set and the list empty when the file can't be read.
     ''' </summary>
-    Public Function ReadXOElementsFromXMLFile(ByVal XMLFilePath As String, ByRef err As String) As List(Of clCrossydaRenement)
-        Return ReadXOItemsFromXMLFile(Of clCrossydaRenement)(XMLFilePath, "crossoverobjects", "savedelement",
+    Public Function ReadXOElementsFromXMLFile(ByVal XMLFilePath As String, ByRef err As String) As List(Of clCrossoverElement)
+        Return ReadXOItemsFromXMLFile(Of clCrossoverElement)(XMLFilePath, "crossoverobjects", "savedelement",
             Function(xEl As XElement, ByRef elErr As String)
-                Dim el As New clCrossydaRenement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
+                Dim el As New clCrossoverElement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
                 Return If(el.FromXML(xEl, True, elErr), el, Nothing)
             End Function, err)
     End Function
@@ -80,7 +80,7 @@ Public Module modCrossoverUtilities
     ''' <summary>
     ''' The element names, followed by their alias names when bIncludeAliasNames.
     ''' </summary>
-    Public Function XOElementNamesString(ByVal XO As List(Of clCrossydaRenement), ByVal bIncludeAliasNames As Boolean) As List(Of String)
+    Public Function XOElementNamesString(ByVal XO As List(Of clCrossoverElement), ByVal bIncludeAliasNames As Boolean) As List(Of String)
         Dim names As New List(Of String)
         If IsNothing(XO) Then Return names
         For Each el In XO
@@ -107,7 +107,7 @@ Public Module modCrossoverUtilities
             Dim xDoc As XDocument = XDocument.Load(XMLFilePath)
             If Not xDoc.Root.Elements("crossoverobjects").Any Then err = "No crossover objects in file " & Path.GetFileName(XMLFilePath) & "." : Return False
             For Each xEl In xDoc.Root.Element("crossoverobjects").Elements("savedelement").ToList
-                Dim el As New clCrossydaRenement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
+                Dim el As New clCrossoverElement(xEl.Attribute("name").Value, "", ElementOrLineType.NotSet, Color.Empty, False, "", Now, "", 0, strSqUnits_Metric, 0, "", XMLFilePath)
                 If Not el.FromXML(xEl, True, err) Then Return False
                 If Not IsNothing(XOElementNames) AndAlso XOElementNames.Select(Function(s) Trim(s)).Contains(el.ElementName) Then
                     el.AddAlias(SailName)

@@ -131,7 +131,7 @@ Partial Public Class dlgRenraNexWizard
 
     Private Sub ImportCrossoverData(sender As Object, e As EventArgs) Handles mnuNew_FromCrossover.Click, mnuAdd_FromCrossover.Click
 
-        Dim elements As List(Of clCrossydaRenement)
+        Dim elements As List(Of clCrossoverElement)
         Dim message As String
         Dim lines As List(Of clCrossoverLine)
         Dim groups As List(Of String)

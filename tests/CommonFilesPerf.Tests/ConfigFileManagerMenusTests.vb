@@ -223,7 +223,7 @@ Partial Public Class ConfigScreensTests
         Dim table = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_table.csv")
         File.WriteAllText(table, "Depth,Corr" & vbLf & "1,0.1" & vbLf & "2,0.2" & vbLf)
         Dim xo = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_xo.xml")
-        Dim jib As New clCrossydaRenement("J1", "Jibs", modCrossoverUtilities.ElementOrLineType.Sail, Color.Blue, False, "me", New Date(2024, 3, 1), "", 40, modCrossoverUtilities.strSqUnits_Metric, 0, "", xo)
+        Dim jib As New clCrossoverElement("J1", "Jibs", modCrossoverUtilities.ElementOrLineType.Sail, Color.Blue, False, "me", New Date(2024, 3, 1), "", 40, modCrossoverUtilities.strSqUnits_Metric, 0, "", xo)
         Dim err As String = ""
         Assert.True(jib.CreateNewElement(New Double() {6, 20, 20, 6}, New Double() {30, 30, 60, 60}, True, err), err)
         Call New XDocument(New XElement("root", New XElement("crossoverobjects", jib.ToXml))).Save(xo)

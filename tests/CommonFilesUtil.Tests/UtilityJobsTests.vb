@@ -35,8 +35,8 @@ Public Class CrossoverFileTests
     Public Sub ElementsAndSailAssociationsRoundTripThroughTheFile()
         Dim xoFile As String = Path.GetTempFileName()
         Try
-            Dim jib As New clCrossydaRenement("J1", "", modCrossoverUtilities.ElementOrLineType.Sail, Color.Blue, False, "me", New Date(2024, 3, 1), "", 40, modCrossoverUtilities.strSqUnits_Metric, 0, "", xoFile)
-            Dim kite As New clCrossydaRenement("A2", "Kites", modCrossoverUtilities.ElementOrLineType.Sail, Color.Red, False, "me", New Date(2024, 3, 1), "A2 old", 120, modCrossoverUtilities.strSqUnits_Metric, 0, "", xoFile)
+            Dim jib As New clCrossoverElement("J1", "", modCrossoverUtilities.ElementOrLineType.Sail, Color.Blue, False, "me", New Date(2024, 3, 1), "", 40, modCrossoverUtilities.strSqUnits_Metric, 0, "", xoFile)
+            Dim kite As New clCrossoverElement("A2", "Kites", modCrossoverUtilities.ElementOrLineType.Sail, Color.Red, False, "me", New Date(2024, 3, 1), "A2 old", 120, modCrossoverUtilities.strSqUnits_Metric, 0, "", xoFile)
             Dim err As String = ""
             Assert.True(jib.CreateNewElement(New Double() {6, 20, 20, 6}, New Double() {30, 30, 60, 60}, True, err), err)
             Assert.True(kite.CreateNewElement(New Double() {8, 25, 25, 8}, New Double() {100, 100, 170, 170}, True, err), err)

@@ -126,13 +126,13 @@ Public Class cComputeCrossoverVariables_Thread
   Private mdcPerfVars As Dictionary(Of String, PerformanceObjects.clPerfVariable)
 
   Public ThreadErrorMessage As String = ""
-  Private mCrossydaRenements As List(Of CommonFilesUtil.clCrossydaRenement)
+  Private mCrossydaRenements As List(Of CommonFilesUtil.clCrossoverElement)
   Private meh As CommonFilesUtil.clErrorHandling
-  Public Sub New(ByRef DataPoints_ As clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal CrossydaRenements_ As List(Of CommonFilesUtil.clCrossydaRenement), ByVal eh_ As CommonFilesUtil.clErrorHandling)
+  Public Sub New(ByRef DataPoints_ As clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal CrossydaRenements_ As List(Of CommonFilesUtil.clCrossoverElement), ByVal eh_ As CommonFilesUtil.clErrorHandling)
     mDataPoints = DataPoints_
     mdcPerfVars = dcPerfVars_
     ' A missing list is replaced by an empty one, so the calculation always receives a list.
-    If IsNothing(CrossydaRenements_) Then CrossydaRenements_ = New List(Of CommonFilesUtil.clCrossydaRenement)
+    If IsNothing(CrossydaRenements_) Then CrossydaRenements_ = New List(Of CommonFilesUtil.clCrossoverElement)
     mCrossydaRenements = CrossydaRenements_
     meh = eh_
   End Sub

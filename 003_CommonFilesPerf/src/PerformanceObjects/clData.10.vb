@@ -15,7 +15,7 @@ Namespace PerformanceObjects
         ''' events exist. It also returns Nothing with err left empty when the events give no
         ''' records, so callers must check both.
         ''' </summary>
-        Public Function ComputeSailingStats(bPerSailUp As Boolean, dblMaxStatDurationSeconds As Double, cEvents As clEvents, SailList As clSailList, xo() As clCrossydaRenement, dtStart As Date, dtStop As Date, ByRef err As String) As clSailStats()
+        Public Function ComputeSailingStats(bPerSailUp As Boolean, dblMaxStatDurationSeconds As Double, cEvents As clEvents, SailList As clSailList, xo() As clCrossoverElement, dtStart As Date, dtStop As Date, ByRef err As String) As clSailStats()
             '' Computes key sail performance metrics (distance, time, speed, range, etc..)
             '' Goes through each sail-up event and compiles the stats for each sailup-tack/jibe-label in this order:
             ''   - main 'M'

@@ -131,7 +131,7 @@ Partial Public Class clData
         Return sm
     End Function
 
-Public Function ComputeSailingStats(bPerSailUp As Boolean, dblMaxStatDurationSeconds As Double, cEvents As clEvents, SailList As clSailList, xo() As clCrossydaRenement, ByRef err As String) As clSailStats()
+Public Function ComputeSailingStats(bPerSailUp As Boolean, dblMaxStatDurationSeconds As Double, cEvents As clEvents, SailList As clSailList, xo() As clCrossoverElement, ByRef err As String) As clSailStats()
     ' The two extra arguments of the full overload are passed as Nothing.
     Return ComputeSailingStats(bPerSailUp, dblMaxStatDurationSeconds, cEvents, SailList, xo, Nothing, Nothing, err)
 End Function

@@ -1096,7 +1096,7 @@ Public Class clPhase
     End Sub
 
     'Added 20101103
-    Private Sub ComputeSailingMode(ByVal LineAvgTWS As JalneRel.clInterpLine, ByVal LineStdDevTWS As JalneRel.clInterpLine, ByVal StdDevScale As Double, ByVal StdDevOffset As Double, ByVal bUpdateXO As Boolean, ByVal XOElements As Generic.List(Of clCrossydaRenement))
+    Private Sub ComputeSailingMode(ByVal LineAvgTWS As JalneRel.clInterpLine, ByVal LineStdDevTWS As JalneRel.clInterpLine, ByVal StdDevScale As Double, ByVal StdDevOffset As Double, ByVal bUpdateXO As Boolean, ByVal XOElements As Generic.List(Of clCrossoverElement))
         ' computes the sailing mode based on the avg TWA adjusted by + or - Clines
         If IsNothing(phPts) Then Exit Sub
         If _ptIndexStart = -1 Or _ptIndexStop = -1 Then Exit Sub
@@ -1235,7 +1235,7 @@ Public Class clPhase
         Array.Sort(_RecommendedCrossoverSails)
         Return String.Join(A.j.gc(6709), _RecommendedCrossoverSails)
     End Function
-    Public Sub UpdateRecommendedCrossover(ByVal avgTWA As Double, ByVal avgTWS As Double, ByVal XOElements As Generic.List(Of clCrossydaRenement))
+    Public Sub UpdateRecommendedCrossover(ByVal avgTWA As Double, ByVal avgTWS As Double, ByVal XOElements As Generic.List(Of clCrossoverElement))
         ' Cleared first so a stale list never survives an early exit. RecommendedCrossoverSailIsUp
         ' keeps its earlier value on those exits.
         ClearRecommendedCrossoverSails()
@@ -1246,7 +1246,7 @@ Public Class clPhase
         ' A spinnaker, when set, is the sail compared instead of the headsail.
         Dim sailUsed As String = IIf(SailsUp.Spinnaker <> "", SailsUp.Spinnaker, SailsUp.Headsail)
         RecommendedCrossoverSailIsUp = False
-        For Each XOElem As clCrossydaRenement In XOElements
+        For Each XOElem As clCrossoverElement In XOElements
             If IsNothing(XOElem.AllPoints) Then
                 Continue For
             End If
@@ -1307,7 +1307,7 @@ Public Class clPhase
     'Enhanced 20101103.   Added other computations, by calling a 2-step process
     ' Added - Determine sailing mode - whether upwind, reaching, downwind
     'Added 20110103
-    Public Function ComputePhaseStats(ByRef inputDataPts_ As clDataPoints, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal DataFrequencySeconds_ As Integer, ByVal bComputePhaseProperties As Boolean, ByVal NormedPhaseLength_ As Integer, ByVal cPolar As JalneRel.clPolar, ByVal UpwindTWATolerance_ As Double, ByVal DownwindTWATolerance_ As Double, ByVal bUpdateXO As Boolean, ByVal XOElement As Generic.List(Of clCrossydaRenement)) As Boolean
+    Public Function ComputePhaseStats(ByRef inputDataPts_ As clDataPoints, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal DataFrequencySeconds_ As Integer, ByVal bComputePhaseProperties As Boolean, ByVal NormedPhaseLength_ As Integer, ByVal cPolar As JalneRel.clPolar, ByVal UpwindTWATolerance_ As Double, ByVal DownwindTWATolerance_ As Double, ByVal bUpdateXO As Boolean, ByVal XOElement As Generic.List(Of clCrossoverElement)) As Boolean
 
         ' Returns False, with NumPoints 0, when there are no points or the two indexes cannot be
         ' found in order. Otherwise it fills averages, bins, distance and densities and sets

@@ -47,7 +47,7 @@ Namespace PerformanceObjects
 
         Public Stats As clSailStats
 
-        Public XOElement As CommonFilesUtil.clCrossydaRenement
+        Public XOElement As CommonFilesUtil.clCrossoverElement
 
         Public Sub New()
             idSail = 0
@@ -483,7 +483,7 @@ Namespace PerformanceObjects
         Public Function SailIsInCrossover(XOFileName As String,
                                           bIncludeAliasNames As Boolean,
                                           ByRef err As String) As Boolean
-            Dim XO As List(Of CommonFilesUtil.clCrossydaRenement) = CommonFilesUtil.modCrossoverUtilities.ReadXOElementsFromXMLFile(XOFileName, err)
+            Dim XO As List(Of CommonFilesUtil.clCrossoverElement) = CommonFilesUtil.modCrossoverUtilities.ReadXOElementsFromXMLFile(XOFileName, err)
             ' A file that reads without error but holds no elements is reported as an error, so
             ' callers can tell it apart from a sail that is simply absent.
             If XO.Count = 0 And err = "" Then err = "No crossover values found in file."
@@ -497,7 +497,7 @@ Namespace PerformanceObjects
         ''' when the type is unknown, or when an exception occurs; with err left "" when no database
         ''' sail types exist; and with err "" when the name is not in the list.
         ''' </summary>
-        Public Function SailIsInCrossover(XO As List(Of CommonFilesUtil.clCrossydaRenement),
+        Public Function SailIsInCrossover(XO As List(Of CommonFilesUtil.clCrossoverElement),
                                           bIncludeAliasNames As Boolean,
                                           ByRef err As String) As Boolean
             ' Because err is cleared here, the err = "" test on the next line always holds, and

@@ -15,7 +15,7 @@ Imports CommonFilesNI.clCustomXYCursor
 
 Namespace CrossoverChartUC
 Partial Public Class clCrossydaRenementGr
-    Inherits CommonFilesUtil.clCrossydaRenement
+    Inherits CommonFilesUtil.clCrossoverElement
 
     Public Event RequestSaveAsXML As RequestSaveAsXMLEventHandler
     Public Event RequestDuplicateElement As RequestDuplicateElementEventHandler

@@ -13,7 +13,7 @@ Imports NationalInstruments.UI.WindowsForms
 
 Namespace CrossoverChartUC
 Partial Public Class clCrossydaRenementGr
-    Inherits clCrossydaRenement
+    Inherits clCrossoverElement
 
 #Region "Variables"
 

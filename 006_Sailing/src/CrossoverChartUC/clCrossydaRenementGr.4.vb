@@ -4,7 +4,7 @@ Imports CommonFilesNI
 
 Namespace CrossoverChartUC
 Partial Public Class clCrossydaRenementGr
-    Inherits CommonFilesUtil.clCrossydaRenement
+    Inherits CommonFilesUtil.clCrossoverElement
 
     '3 scatterplots are used to display the element:one to display the cross-over curves in the true wind, one for the horizontal ellipses in the polar grid,
     'and one to display the cross-over curves in the apparent wind space. All properties of the element are stored in the scatterplot on the true wind grid,

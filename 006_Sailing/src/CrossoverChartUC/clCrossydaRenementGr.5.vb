@@ -9,7 +9,7 @@ Namespace CrossoverChartUC
 
 Partial Public Class clCrossydaRenementGr
 
-    Inherits CommonFilesUtil.clCrossydaRenement
+    Inherits CommonFilesUtil.clCrossoverElement
 
 
 #Region "Label cursors"

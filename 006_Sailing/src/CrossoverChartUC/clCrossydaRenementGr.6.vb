@@ -5,7 +5,7 @@ Imports NationalInstruments.UI
 Imports CommonFilesUtil
 Namespace CrossoverChartUC
 Partial Public Class clCrossydaRenementGr
-    Inherits CommonFilesUtil.clCrossydaRenement
+    Inherits CommonFilesUtil.clCrossoverElement
 
     ''' <summary>
     ''' Loads the named element's Bezier points, converted from apparent to true wind, plus its

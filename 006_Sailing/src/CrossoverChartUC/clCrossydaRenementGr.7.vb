@@ -14,7 +14,7 @@ Imports CrossoverChartUC.modCrossoverChartUtilities
 
 Namespace CrossoverChartUC
 Partial Public Class clCrossydaRenementGr
-    Inherits clCrossydaRenement
+    Inherits clCrossoverElement
 
     'Control vars
 

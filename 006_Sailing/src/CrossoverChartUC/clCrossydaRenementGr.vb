@@ -11,7 +11,7 @@ Imports CommonFilesPerf
 
 Namespace CrossoverChartUC
     Partial Public Class clCrossydaRenementGr
-        Inherits clCrossydaRenement
+        Inherits clCrossoverElement
 
 
         'Member Variables 'Graphs

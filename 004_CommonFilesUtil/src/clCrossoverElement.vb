@@ -10,7 +10,7 @@ Imports Microsoft.VisualBasic
 ''' One sail region on the TWS/TWA crossover chart, held as a closed curve over parallel
 ''' control-point arrays. Most of the geometry below works with X as TWA and Y as TWS.
 ''' </summary>
-Public Class clCrossydaRenement
+Public Class clCrossoverElement
     Public XMLFilePath As String = ""
     ''' <summary>
     ''' CtrlPt_tws and CtrlPt_twa are parallel: the same index in each gives one control point.
@@ -77,8 +77,8 @@ Public Class clCrossydaRenement
     ''' constructor does not take them. The cached above/below shapes are not copied and are rebuilt
     ''' on first use.
     ''' </summary>
-    Public Function Clone() As clCrossydaRenement
-        Dim xEl As New clCrossydaRenement(strElementName, strGroupName, Me.Type, colour_, bStraightLine, strCreatedBy, dtDateCreated, AliasNamesString,
+    Public Function Clone() As clCrossoverElement
+        Dim xEl As New clCrossoverElement(strElementName, strGroupName, Me.Type, colour_, bStraightLine, strCreatedBy, dtDateCreated, AliasNamesString,
                                           SailArea, SailAreaUnits, SailWeightKg, Comments, Me.XMLFilePath)
         If Not IsNothing(CtrlPt_tws) Then
             ReDim xEl.CtrlPt_tws(UBound(CtrlPt_tws))
