@@ -343,7 +343,7 @@ Partial Public Class clPerfVarSettings
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ReadInLog And bSavePerfVars = False And bSaveKnownVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ManualEntry And bSaveManualEntryVars = False Then
                     Else
-                        'these are out of order so should be performed later in issue 1357
+                        'these are out of order so should be performed later
                         If pv.Name.ToUpper = enumSOG_K.ToUpper Then Continue For
                         ' Together with the line above, these names are compared ignoring case and
                         ' are never written by this method.
