@@ -6,39 +6,39 @@ Namespace PerformanceObjects
 Public Class clEvent
   Public DateTime As Date
   Public EventType As EventTypeEnum = EventTypeEnum.MiscEvent
-  Private bpk As String = ""
+  Private m_Attribute As String = ""
   Public Comments As String = "" 'formerly Note
   Public PhotoPath As String = "" 'Path to photo that is an event
 
   Public Sub New()
     DateTime = Date.MinValue
-    bpk = ""
+    m_Attribute = ""
     Comments = ""
   End Sub
 
   Public Sub New(ByVal arrPvFromList_ As List(Of String))
     Me.New()
 
-    ' A Nothing list becomes empty, so bpp is never Nothing after this constructor.
+    ' A Nothing list becomes empty, so m_PvFromList is never Nothing after this constructor.
     If IsNothing(arrPvFromList_) Then arrPvFromList_ = New List(Of String)
-    bpp = arrPvFromList_
+    m_PvFromList = arrPvFromList_
   End Sub
 
   Public Property Attribute() As String
     Get
-      Attribute = bpk
+      Attribute = m_Attribute
     End Get
     Set(ByVal Value As String)
-      bpk = Value
+      m_Attribute = Value
 
       ' Set EventType before Attribute: only the cache for the current type is rebuilt here. For
       ' sails, clearing the flag and then reading SailsUp re-parses at once.
       If EventType = EventTypeEnum.SailsUp Then
-        bpm = False 'indicate that SU arrays need to be re-loaded
+        bSailsUpLoaded = False 'indicate that SU arrays need to be re-loaded
         Dim SU As clSailsUp = Me.SailsUp
       ElseIf EventType = EventTypeEnum.ManualEntry Then
-        bpr()
-        bpo = True 'not necessarily a good assumption since the value was assigned here, but...
+        LoadManualEntryVarsFromAttribute()
+        bManualEntryLoaded = True 'not necessarily a good assumption since the value was assigned here, but...
       End If
     End Set
   End Property
@@ -82,29 +82,29 @@ Public Class clEvent
     End Get
   End Property
 
-  Private bpl As New clSailsUp
-  Private bpm As Boolean = False 'we have not yet called up the sails up values from the attribute
+  Private m_SailsUp As New clSailsUp
+  Private bSailsUpLoaded As Boolean = False 'we have not yet called up the sails up values from the attribute
 
-  Private bpn As New clManualEntryValues
-  Private bpo As Boolean = False 'we have not yet called up the manual entry values from the attribute
+  Private m_ManualEntryVars As New clManualEntryValues
+  Private bManualEntryLoaded As Boolean = False 'we have not yet called up the manual entry values from the attribute
 
-  Private bpp As List(Of String) = Nothing 'This list is used to determine if the value for the variable is an external ID and will not be specified explicitly in the attribute. ID should be as toString returned.
+  Private m_PvFromList As List(Of String) = Nothing 'This list is used to determine if the value for the variable is an external ID and will not be specified explicitly in the attribute. ID should be as toString returned.
 
   Public Property LabelAlign() As LabelAlignmentEnum
     Get
-      Return bpq
+      Return m_LabelAlign
     End Get
     Set(ByVal value As LabelAlignmentEnum)
-      bpq = value
+      m_LabelAlign = value
     End Set
   End Property
 
-  Private bpq As LabelAlignmentEnum = LabelAlignmentEnum.Top
+  Private m_LabelAlign As LabelAlignmentEnum = LabelAlignmentEnum.Top
 
   Public Property SailsUp() As clSailsUp
     Get
-      If bpm = False Then 'just pull the SU values from the attribute
-        bpl = New clSailsUp
+      If bSailsUpLoaded = False Then 'just pull the SU values from the attribute
+        m_SailsUp = New clSailsUp
         Dim s() As String = Split(Attribute, My.Resources.CommaDelim)
 
         Try
@@ -113,57 +113,57 @@ Public Class clEvent
             ' throw and the catch below would blank the mainsail.
             s(0) = s(0).Replace(My.Resources.Reef, "")
             Dim s2 As String() = Split(s(0), My.Resources.DelimCOLON)
-            bpl.Mainsail = s2(0)
-            bpl.MainsailReef = CInt(s2(1))
+            m_SailsUp.Mainsail = s2(0)
+            m_SailsUp.MainsailReef = CInt(s2(1))
           Else
-            bpl.Mainsail = s(0)
-            bpl.MainsailReef = 0
+            m_SailsUp.Mainsail = s(0)
+            m_SailsUp.MainsailReef = 0
           End If
         Catch ex As Exception
-          bpl.Mainsail = ""
-          bpl.MainsailReef = 0
-          bpl.idMainsail = 0
+          m_SailsUp.Mainsail = ""
+          m_SailsUp.MainsailReef = 0
+          m_SailsUp.idMainsail = 0
         End Try
 
         If s.Length >= 2 Then
           Try
-            bpl.Headsail = s(1)
+            m_SailsUp.Headsail = s(1)
           Catch ex As Exception
-            bpl.Headsail = ""
-            bpl.idHeadsail = 0
+            m_SailsUp.Headsail = ""
+            m_SailsUp.idHeadsail = 0
           End Try
         End If
 
         If s.Length >= 3 Then
           Try
-            bpl.Staysail = s(2)
+            m_SailsUp.Staysail = s(2)
           Catch ex As Exception
-            bpl.Staysail = ""
-            bpl.idStaysail = 0
+            m_SailsUp.Staysail = ""
+            m_SailsUp.idStaysail = 0
           End Try
         End If
 
         If s.Length >= 4 Then
           Try
-            bpl.Spinnaker = s(3)
+            m_SailsUp.Spinnaker = s(3)
           Catch ex As Exception
-            bpl.Spinnaker = ""
-            bpl.idSpinnaker = 0
+            m_SailsUp.Spinnaker = ""
+            m_SailsUp.idSpinnaker = 0
           End Try
         End If
       End If
-      bpm = True
-      SailsUp = bpl
+      bSailsUpLoaded = True
+      SailsUp = m_SailsUp
     End Get
     Set(ByVal value As clSailsUp)
       If IsNothing(value) Then value = New clSailsUp
-      bpl = value
+      m_SailsUp = value
       ' Always writes four comma-separated fields, empty ones included, so the getter finds each
       ' sail at a fixed position. The reef count follows the colon delimiter and is closed by the
       ' reef text only when above zero; the getter strips the reef text before splitting on the
       ' colon.
-      bpk = bpl.Mainsail & IIf(bpl.MainsailReef > 0, My.Resources.DelimCOLON & CStr(bpl.MainsailReef) & My.Resources.Reef, "") & My.Resources.CommaDelim & bpl.Headsail & My.Resources.CommaDelim & bpl.Staysail & My.Resources.CommaDelim & bpl.Spinnaker
-      bpm = True 'indicate that SU arrays are up to date wrt the Attribute
+      m_Attribute = m_SailsUp.Mainsail & IIf(m_SailsUp.MainsailReef > 0, My.Resources.DelimCOLON & CStr(m_SailsUp.MainsailReef) & My.Resources.Reef, "") & My.Resources.CommaDelim & m_SailsUp.Headsail & My.Resources.CommaDelim & m_SailsUp.Staysail & My.Resources.CommaDelim & m_SailsUp.Spinnaker
+      bSailsUpLoaded = True 'indicate that SU arrays are up to date wrt the Attribute
     End Set
   End Property
 
@@ -171,8 +171,8 @@ Public Class clEvent
   '   Purpose: Populate the clManualEntryValues object with values from the attribute
   '      Date: 1/22/2016
   '-----------------------------------------------------------------
-  Private Sub bpr()
-    bpn = New clManualEntryValues
+  Private Sub LoadManualEntryVarsFromAttribute()
+    m_ManualEntryVars = New clManualEntryValues
 
     Dim s() As String = Split(Attribute, My.Resources.CommaDelim)
 
@@ -188,17 +188,17 @@ Public Class clEvent
       Dim sVar() As String = Split(s(iNdx), My.Resources.ColonDelim)
       Dim bAddFromList As Boolean = False
       Try
-        ' A non-numeric value, or a name listed in bpp, is kept as list text rather than a Double.
-        ' bpp is Nothing after the default constructor, so then only non-numeric values go to the
+        ' A non-numeric value, or a name listed in m_PvFromList, is kept as list text rather than a Double.
+        ' m_PvFromList is Nothing after the default constructor, so then only non-numeric values go to the
         ' list.
-        If Not IsNumeric(sVar(1)) OrElse (Not IsNothing(bpp) AndAlso bpp.Contains(sVar(0))) Then bAddFromList = True
+        If Not IsNumeric(sVar(1)) OrElse (Not IsNothing(m_PvFromList) AndAlso m_PvFromList.Contains(sVar(0))) Then bAddFromList = True
         If bAddFromList = False Then
-          bpn(sVar(0)) = CDbl(sVar(1))
+          m_ManualEntryVars(sVar(0)) = CDbl(sVar(1))
 
           '793
           'GPS & log frequency are added by the attribute symbol
         Else
-          bpn.ValueFromList(sVar(0)) = sVar(1)
+          m_ManualEntryVars.ValueFromList(sVar(0)) = sVar(1)
         End If
 
       Catch ex As Exception
@@ -208,7 +208,7 @@ Public Class clEvent
 
   Public Sub CleanUpManualEntryValues(ByVal dcPV_ As Dictionary(Of String, clPerfVariable))
     ' Taken before the loop, so removing variables below does not disturb the iteration.
-    Dim vVar() As String = bpn.GetVariables
+    Dim vVar() As String = m_ManualEntryVars.GetVariables
 
     If IsNothing(dcPV_) Then Exit Sub
     If dcPV_.Count = 0 Then Exit Sub
@@ -218,36 +218,36 @@ Public Class clEvent
     Dim iNdx As Integer
     For iNdx = 0 To UBound(vVar)
       If dcPV_.ContainsKey(vVar(iNdx)) = False Then 'this variable has been removed from the performance file
-        bpn.RemoveVariable(vVar(iNdx))
+        m_ManualEntryVars.RemoveVariable(vVar(iNdx))
       Else 'the variable exists, but is it now an autocalc?
         Dim PV As clPerfVariable = dcPV_.Item(vVar(iNdx))
         If PV.IsManualEntry = False Then
-          bpn.RemoveVariable(vVar(iNdx))
+          m_ManualEntryVars.RemoveVariable(vVar(iNdx))
         Else
 
           '1201 Changing a variable from Auto to FromList on the Perf Settings page
           If PV.VariableType = PerfVarTypeEnum.FromList Then
             Dim sOldVal As String = ""
-            If IsNothing(bpn.Value(vVar(iNdx))) = False Then sOldVal = bpn.Value(vVar(iNdx))
+            If IsNothing(m_ManualEntryVars.Value(vVar(iNdx))) = False Then sOldVal = m_ManualEntryVars.Value(vVar(iNdx))
 
-            If bpn.IsNumericValue(vVar(iNdx)) Then
-              bpn.RemoveVariable(vVar(iNdx))
+            If m_ManualEntryVars.IsNumericValue(vVar(iNdx)) Then
+              m_ManualEntryVars.RemoveVariable(vVar(iNdx))
             End If
             If Not sOldVal = "" Then
               ' A list value may be a label or an external ID; it is kept only if the formula text
               ' contains it, otherwise the default value is used.
               If PV.CalculationFormula.Contains(sOldVal) Then 'a ValueFromList variable can have a label or externalID as its value. Check whether the Formula has those labels or Ids and then set set the value. 
-                bpn.Value(vVar(iNdx)) = sOldVal
+                m_ManualEntryVars.Value(vVar(iNdx)) = sOldVal
                 Continue For
               End If
             End If
-            bpn.Value(vVar(iNdx)) = PV.DefaultValue
+            m_ManualEntryVars.Value(vVar(iNdx)) = PV.DefaultValue
 
           Else
             ' A numeric variable left holding text becomes NaN instead of being removed.
-            If IsNumeric(bpn.Value(vVar(iNdx))) = False Then
-              'it should not be valuefromlist, because if it is, the value (if any) is supposed to be an ID number, which clEvent.bpr() will have naturally found as a name-value pair in the attribute when it extracted the values to bpn
-              bpn.Value(vVar(iNdx)) = Double.NaN
+            If IsNumeric(m_ManualEntryVars.Value(vVar(iNdx))) = False Then
+              'it should not be valuefromlist, because if it is, the value (if any) is supposed to be an ID number, which clEvent.LoadManualEntryVarsFromAttribute() will have naturally found as a name-value pair in the attribute when it extracted the values to m_ManualEntryVars
+              m_ManualEntryVars.Value(vVar(iNdx)) = Double.NaN
             End If
           End If
         End If
@@ -255,34 +255,34 @@ Public Class clEvent
     Next iNdx
 
     ' Writes the cleaned values back as text; for a ManualEntry event the setter then re-parses
-    ' them into bpn.
-    Attribute = bpn.ToAttribute
+    ' them into m_ManualEntryVars.
+    Attribute = m_ManualEntryVars.ToAttribute
   End Sub
 
   Public Property ManualEntryVars() As clManualEntryValues
     Get
-      If bpo = False Then 'just pull the ME values from the attribute
-        bpr()
+      If bManualEntryLoaded = False Then 'just pull the ME values from the attribute
+        LoadManualEntryVarsFromAttribute()
 
-        bpo = True 'indicate that SU arrays are up to date wrt the Attribute
+        bManualEntryLoaded = True 'indicate that SU arrays are up to date wrt the Attribute
       End If
-      Return bpn
+      Return m_ManualEntryVars
     End Get
     Set(ByVal value As clManualEntryValues)
       ' Nothing is ignored, keeping the current values and attribute.
       If IsNothing(value) Then Exit Property
-      bpn = value
-      bpk = ""
-      Dim sVar() As String = bpn.GetVariables
+      m_ManualEntryVars = value
+      m_Attribute = ""
+      Dim sVar() As String = m_ManualEntryVars.GetVariables
       If IsNothing(sVar) = False Then
         Dim iNdx As Integer
         For iNdx = 0 To UBound(sVar)
           ' Every pair ends with a comma, so two variables give name, colon, value, comma, twice
           ' over.
-          bpk &= sVar(iNdx) & My.Resources.ColonDelim & bpn(sVar(iNdx)) & My.Resources.CommaDelim 'NOTE: leave trailing commas...they are needed! 
+          m_Attribute &= sVar(iNdx) & My.Resources.ColonDelim & m_ManualEntryVars(sVar(iNdx)) & My.Resources.CommaDelim 'NOTE: leave trailing commas...they are needed! 
         Next iNdx
       End If
-      bpo = True 'indicate that SU arrays are up to date wrt the Attribute
+      bManualEntryLoaded = True 'indicate that SU arrays are up to date wrt the Attribute
     End Set
   End Property
 
@@ -320,8 +320,8 @@ Public Class clEvent
     If IsNothing(ev) Then Return False
     If ev.DateTime <> Me.DateTime Then Return False
     If ev.EventType <> Me.EventType Then Return False
-    ' bpk is the Attribute backing field. PhotoPath and LabelAlign are not compared.
-    If ev.bpk <> Attribute Then Return False
+    ' m_Attribute is the Attribute backing field. PhotoPath and LabelAlign are not compared.
+    If ev.m_Attribute <> Attribute Then Return False
     If ev.Comments <> Me.Comments Then Return False
     Return True
   End Function
@@ -338,24 +338,24 @@ Public Class clEvent
 
   ''' <summary>
   ''' Fields are copied directly, bypassing the Attribute setter, so nothing is re-parsed and the
-  ''' cached values carry over with their flags. bpp is not copied; the copy's list stays Nothing.
+  ''' cached values carry over with their flags. m_PvFromList is not copied; the copy's list stays Nothing.
   ''' </summary>
   Public Function Copy() As clEvent
     Dim EV As New clEvent
     EV.DateTime = DateTime
     EV.EventType = EventType
-    EV.bpk = Attribute
+    EV.m_Attribute = Attribute
     EV.Comments = Comments
     EV.PhotoPath = PhotoPath
 
 
-    EV.bpl = bpl.Copy
-    EV.bpm = bpm
+    EV.m_SailsUp = m_SailsUp.Copy
+    EV.bSailsUpLoaded = bSailsUpLoaded
 
-    EV.bpn = bpn.Copy
-    EV.bpo = bpo
+    EV.m_ManualEntryVars = m_ManualEntryVars.Copy
+    EV.bManualEntryLoaded = bManualEntryLoaded
 
-    EV.bpq = bpq
+    EV.m_LabelAlign = m_LabelAlign
 
     Return EV
   End Function
