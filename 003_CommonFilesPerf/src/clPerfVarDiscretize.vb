@@ -5,19 +5,19 @@ Public Class clPerfVarDiscretize
     Public Name As String = ""
     Public DiscretizedVar As String = ""
     Public Abs As Boolean = False
-    Private bsw As New List(Of Double)
+    Private m_Steps As New List(Of Double)
     Public Property Steps() As List(Of Double)
         Get
             ' This returns the list itself, so Steps.Add skips the de-duplication and sorting done
             ' by the setter, and callers that add must sort again, as FromPerfVar and ToPerfVar
             ' do. Setting Nothing keeps the current list.
-            Return bsw
+            Return m_Steps
         End Get
         Set(ByVal value As List(Of Double))
             If IsNothing(value) Then
             Else
-                bsw = value.Distinct().ToList
-                bsw.Sort()
+                m_Steps = value.Distinct().ToList
+                m_Steps.Sort()
             End If
         End Set
     End Property
@@ -51,29 +51,29 @@ Public Class clPerfVarDiscretize
     ''' </summary>
     Public Function Discretize(ByVal val As Double) As Double
         If Double.IsNaN(val) OrElse Double.IsInfinity(val) Then Return Double.NaN
-        If bsw.Count = 0 Then Return 0 '// No discretize --> set all values to 0
-        If bsw.Count = 1 Then Return bsw(0) '// No discretize --> set all values to single entry
+        If m_Steps.Count = 0 Then Return 0 '// No discretize --> set all values to 0
+        If m_Steps.Count = 1 Then Return m_Steps(0) '// No discretize --> set all values to single entry
 
         ' Abs is applied before comparing, so -7 is matched like 7.
         If Me.Abs Then val = Math.Abs(val)
 
         Dim delta As Double
-        Dim dprev As Double = bsw(0)
+        Dim dprev As Double = m_Steps(0)
         Dim delta_prev As Double = Math.Abs(val - dprev)
-        For i = 1 To bsw.Count - 1
-            delta = Math.Abs(val - bsw(i))
+        For i = 1 To m_Steps.Count - 1
+            delta = Math.Abs(val - m_Steps(i))
 
             If delta > delta_prev Then '// Delta is increasing, break here
                 Return dprev
             Else
                 delta_prev = delta
-                dprev = bsw(i)
+                dprev = m_Steps(i)
             End If
 
         Next
 
         '// We should have find the value before reaching this line. Except if the discretize values are bugged.
-        Return bsw(bsw.Count - 1)
+        Return m_Steps(m_Steps.Count - 1)
     End Function
     ''' <summary>
     ''' This function extracts the properties that describes the discretize calculation of a Perf Var

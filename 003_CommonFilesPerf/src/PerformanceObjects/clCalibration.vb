@@ -252,11 +252,11 @@ Public Class clCalibrationStep
     Public Values() As Double = Nothing 'the db value
     Public Corrections() As Double = Nothing 'the db value, this would be a Unit
 
-    Dim bov As clInterpLine = Nothing
+    Dim m_InterpLine As clInterpLine = Nothing
 
     Public ConditionFormula As String = "" 'apply correction only if this Boolfunction is True
     Public dtFrom, dtTo As DateTime
-    Dim bow As clBoolFunctionParser = Nothing
+    Dim m_ConditionParser As clBoolFunctionParser = Nothing
     Public Comments As String = ""
 
     Sub New()
@@ -276,15 +276,15 @@ Public Class clCalibrationStep
             If Not IsNothing(Values) AndAlso Not IsNothing(Corrections) AndAlso Values.Length = Corrections.Length Then
             Else
                 ' Null or unequal-length arrays leave the Try without a Return, so the function
-                ' returns False with err still empty and bov unchanged.
+                ' returns False with err still empty and m_InterpLine unchanged.
                 Exit Try
             End If
-            bov = New clInterpLine(InterpolationTypeEnum.InterpLinear)
-            Dim bRet As Boolean = bov.XYData(Values, Corrections)
+            m_InterpLine = New clInterpLine(InterpolationTypeEnum.InterpLinear)
+            Dim bRet As Boolean = m_InterpLine.XYData(Values, Corrections)
             If Not bRet Then err = gc(118660) + VarName + gc(45950)
             If ConditionFormula <> "" Then
-                bow = New clBoolFunctionParser()
-                bow.Formula = ConditionFormula
+                m_ConditionParser = New clBoolFunctionParser()
+                m_ConditionParser.Formula = ConditionFormula
             End If
             Return bRet
         Catch ex As Exception
@@ -294,9 +294,9 @@ Public Class clCalibrationStep
     End Function
 
     Function HasCondition() As Boolean
-        ' bow is created only by Initialize, so this is False until Initialize has run, even when
+        ' m_ConditionParser is created only by Initialize, so this is False until Initialize has run, even when
         ' a formula is set.
-        If IsNothing(bow) OrElse ConditionFormula = "" Then Return False
+        If IsNothing(m_ConditionParser) OrElse ConditionFormula = "" Then Return False
         Return True
     End Function
 
@@ -325,14 +325,14 @@ Public Class clCalibrationStep
 
     Function ConditionCheck(ByVal pts As clDataPoints, ByVal iPt As Integer) As Boolean
         Dim fV As Double
-        For i As Integer = 0 To UBound(bow.Variables)
-            ' Any condition variable that is NaN at this point makes the condition False. bow must
+        For i As Integer = 0 To UBound(m_ConditionParser.Variables)
+            ' Any condition variable that is NaN at this point makes the condition False. m_ConditionParser must
             ' already exist, so check HasCondition first.
-            fV = pts.Value(iPt, bow.Variables(i))
+            fV = pts.Value(iPt, m_ConditionParser.Variables(i))
             If Double.IsNaN(fV) Then Return False
-            bow.Value(bow.Variables(i)) = fV
+            m_ConditionParser.Value(m_ConditionParser.Variables(i)) = fV
         Next
-        Return bow.Evaluate("")
+        Return m_ConditionParser.Evaluate("")
     End Function
 
     Function EqualTo(ByVal cal As clCalibrationStep) As Boolean
@@ -362,9 +362,9 @@ Public Class clCalibrationStep
     Function Eval(ByVal val As Double) As Double
         ' Returns 0 when not initialised or when interpolation throws. Callers cannot tell this
         ' from a real zero correction.
-        If IsNothing(bov) Then Return 0
+        If IsNothing(m_InterpLine) Then Return 0
         Try
-            Return bov.Eval(val)
+            Return m_InterpLine.Eval(val)
         Catch ex As Exception
             Return 0
         End Try

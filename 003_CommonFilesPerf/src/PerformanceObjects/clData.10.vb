@@ -238,22 +238,22 @@ skipa1:
                         ' A segment owns the tacks/jibes in [start, end), so a tack at a boundary
                         ' falls in the segment that starts there.
                         If tw.DateTime >= end1.DateTime And tw.DateTime < end2.DateTime Then
-                            Dim bsw As Boolean = False
+                            Dim bFlapping As Boolean = False
                             '' first of all, detect if a tack is 'flapping'
                             If j = 0 And UBound(Me.TackJibes.TJ) > 0 Then
-                                bsw = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j + 1).DateTime)) < toff
+                                bFlapping = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j + 1).DateTime)) < toff
                             ElseIf j = UBound(Me.TackJibes.TJ) And UBound(Me.TackJibes.TJ) > 0 Then
-                                bsw = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j - 1).DateTime)) < toff
+                                bFlapping = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j - 1).DateTime)) < toff
                             Else
                                 If (UBound(Me.TackJibes.TJ) > 0) Then
-                                    bsw = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j + 1).DateTime)) < toff
-                                    If j > 0 Then bsw = bsw Or Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j - 1).DateTime)) < toff
+                                    bFlapping = Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j + 1).DateTime)) < toff
+                                    If j > 0 Then bFlapping = bFlapping Or Abs(DateDiff(DateInterval.Second, tw.DateTime, Me.TackJibes.TJ(j - 1).DateTime)) < toff
                                 End If
                             End If
                             ' The last tack/jibe in TJ has no successor, so it is always counted
                             ' as a tack or jibe. Example: tacks at 10:00:00 and 10:00:40 give 40
                             ' s, about 0.011 h, of flapping, and no tack count for the first one.
-                            If bsw = True And Not j = UBound(Me.TackJibes.TJ) Then
+                            If bFlapping = True And Not j = UBound(Me.TackJibes.TJ) Then
                                 '' flapping state detected
                                 Dim tw2 As clTackJibe, tt1, tt2 As Date
                                 tw2 = Me.TackJibes.TJ(j + 1)

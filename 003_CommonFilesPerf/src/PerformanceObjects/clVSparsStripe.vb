@@ -12,9 +12,9 @@ Public Class clVSparsStripe
     Public HeightPctg As Double = 0
 
     '// Filters
-    Private bst(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As Double '//Lower limit
-    Private bsu(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As Double '//Upper limit
-    Private bsv(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As String '//Tack sign
+    Private m_MinValue(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As Double '//Lower limit
+    Private m_MaxValue(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As Double '//Upper limit
+    Private m_TackSign(UBound(PerfConstants.VSPARS_STRIPE_PROP)) As String '//Tack sign
 
     ''' <summary>
     ''' NaN limits and an empty tack sign mean no filter on that property. HasFilter and ToXml rely
@@ -22,8 +22,8 @@ Public Class clVSparsStripe
     ''' </summary>
     Public Sub New()
         For i = 0 To UBound(PerfConstants.VSPARS_STRIPE_PROP)
-            bst(i) = Double.NaN
-            bsu(i) = Double.NaN
+            m_MinValue(i) = Double.NaN
+            m_MaxValue(i) = Double.NaN
             TackSign(i) = ""
         Next
     End Sub
@@ -36,14 +36,14 @@ Public Class clVSparsStripe
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 Return Double.NaN
             Else
-                Return bst(iProp)
+                Return m_MinValue(iProp)
             End If
         End Get
         Set(value As Double)
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 'Error, do nothing
             Else
-                bst(iProp) = value
+                m_MinValue(iProp) = value
             End If
         End Set
     End Property
@@ -72,14 +72,14 @@ Public Class clVSparsStripe
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 Return Double.NaN
             Else
-                Return bsu(iProp)
+                Return m_MaxValue(iProp)
             End If
         End Get
         Set(value As Double)
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 'Error, do nothing
             Else
-                bsu(iProp) = value
+                m_MaxValue(iProp) = value
             End If
         End Set
     End Property
@@ -104,14 +104,14 @@ Public Class clVSparsStripe
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 Return ""
             Else
-                Return bsv(iProp)
+                Return m_TackSign(iProp)
             End If
         End Get
         Set(value As String)
             If iProp < 0 Or iProp > UBound(PerfConstants.VSPARS_STRIPE_PROP) Then
                 'Error, do nothing
             Else
-                bsv(iProp) = value
+                m_TackSign(iProp) = value
             End If
         End Set
     End Property
@@ -171,9 +171,9 @@ Public Class clVSparsStripe
     Public Sub ResetFilters()
         Dim i As Integer
         For i = 0 To UBound(PerfConstants.VSPARS_STRIPE_PROP)
-            bst(i) = Double.NaN
-            bsu(i) = Double.NaN
-            bsv(i) = ""
+            m_MinValue(i) = Double.NaN
+            m_MaxValue(i) = Double.NaN
+            m_TackSign(i) = ""
         Next
 
     End Sub
@@ -184,11 +184,11 @@ Public Class clVSparsStripe
     Public Sub CopyFilter(ByVal source As clVSparsStripe)
         Dim i As Integer
         For i = 0 To UBound(PerfConstants.VSPARS_STRIPE_PROP)
-            ' Accessing source.bst throws NullReferenceException when source is Nothing. Both
+            ' Accessing source.m_MinValue throws NullReferenceException when source is Nothing. Both
             ' arrays have equal length since they are sized from the same constant.
-            Me.bst(i) = source.bst(i)
-            Me.bsu(i) = source.bsu(i)
-            Me.bsv(i) = source.bsv(i)
+            Me.m_MinValue(i) = source.m_MinValue(i)
+            Me.m_MaxValue(i) = source.m_MaxValue(i)
+            Me.m_TackSign(i) = source.m_TackSign(i)
         Next
     End Sub
 
@@ -218,18 +218,18 @@ Public Class clVSparsStripe
 
                     ' Only limits that are set get written. A missing attribute reloads as NaN or
                     ' "" after ResetFilters.
-                    If Not Double.IsNaN(bst(i)) Then
-                        xAtt = New XAttribute("lowerLimit", bst(i))
+                    If Not Double.IsNaN(m_MinValue(i)) Then
+                        xAtt = New XAttribute("lowerLimit", m_MinValue(i))
                         xStripeProp.Add(xAtt)
                     End If
 
-                    If Not Double.IsNaN(bsu(i)) Then
-                        xAtt = New XAttribute("upperLimit", bsu(i))
+                    If Not Double.IsNaN(m_MaxValue(i)) Then
+                        xAtt = New XAttribute("upperLimit", m_MaxValue(i))
                         xStripeProp.Add(xAtt)
                     End If
 
-                    If bsv(i) <> "" Then
-                        xAtt = New XAttribute("tackSign", bsv(i))
+                    If m_TackSign(i) <> "" Then
+                        xAtt = New XAttribute("tackSign", m_TackSign(i))
                         xStripeProp.Add(xAtt)
                     End If
 
