@@ -6,8 +6,8 @@ Partial Public Class clDataPoints
 
 #Region "Private Vars"
 
-  Private bvz As cComputeCalculatedVariables_Thread
-  Private bwb As Boolean   ' flag for if the CalcOptions Thread is cancelled
+  Private m_CalcVarsThread As cComputeCalculatedVariables_Thread
+  Private bCancelCalcVars As Boolean   ' flag for if the CalcOptions Thread is cancelled
 
 #End Region
 
@@ -16,28 +16,28 @@ Partial Public Class clDataPoints
                                     ByVal UpwindTWATolerance_ As Double, ByVal DownwindTWATolerance_ As Double) As Boolean
 
     ' The flag is reset before starting, so a cancel from an earlier run does not stop this one.
-    bwb = False  ' the flag for the controlling module set to stop this thread
+    bCancelCalcVars = False  ' the flag for the controlling module set to stop this thread
 
-    bvz = New cComputeCalculatedVariables_Thread(Me, dcPerfVars, PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_, eh)
-    bvz.StartThread()
+    m_CalcVarsThread = New cComputeCalculatedVariables_Thread(Me, dcPerfVars, PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_, eh)
+    m_CalcVarsThread.StartThread()
 
     ' Loop until the thread is finished
-    Do While bvz.IsRunning
+    Do While m_CalcVarsThread.IsRunning
       ' DoEvents keeps the window painting and responding, so cancel and progress updates get
       ' through while the worker runs.
       Application.DoEvents()
     Loop
 
     System.Threading.Thread.Sleep(100)
-    ComputeCalculatedVariables_Thread = bvz.ThreadSuccess
-    bvz.th.Abort()
+    ComputeCalculatedVariables_Thread = m_CalcVarsThread.ThreadSuccess
+    m_CalcVarsThread.th.Abort()
     System.Threading.Thread.Sleep(100)
-    bvz.th = Nothing
+    m_CalcVarsThread.th = Nothing
 
-    bvz = Nothing
+    m_CalcVarsThread = Nothing
   End Function
 
-  Private Function bwg(ByVal PolarFromFile As CommonFilesUtil.JalneRel.clPolar, _
+  Private Function CalcSailingModeVariables(ByVal PolarFromFile As CommonFilesUtil.JalneRel.clPolar, _
                        ByVal InterpBSPTargetLineUp As CommonFilesUtil.JalneRel.clInterpLine, _
                        ByVal InterpTWATargetLineUp As CommonFilesUtil.JalneRel.clInterpLine, _
                        ByVal InterpBSPTargetLineDn As CommonFilesUtil.JalneRel.clInterpLine, _
@@ -60,7 +60,7 @@ Partial Public Class clDataPoints
     ' Each point is classified from its absolute TWA, so port and starboard share the same limits.
     For idp As Integer = 0 To NumDataPoints - 1
 
-      If bwb Then
+      If bCancelCalcVars Then
         eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         ' Cancelling returns the point count, so the caller reports every point as failed.
         Return NumDataPoints
@@ -121,7 +121,7 @@ Partial Public Class clDataPoints
 
   End Function
 
-  Private Function ebu(ByVal PolarFromFile As CommonFilesUtil.JalneRel.clPolar, _
+  Private Function ComputeCalculatedVarsFromPolar(ByVal PolarFromFile As CommonFilesUtil.JalneRel.clPolar, _
                                    ByVal InterpBSPTargetLineUp As CommonFilesUtil.JalneRel.clInterpLine, _
                                    ByVal InterpTWATargetLineUp As CommonFilesUtil.JalneRel.clInterpLine, _
                                    ByVal InterpBSPTargetLineDn As CommonFilesUtil.JalneRel.clInterpLine, _
@@ -143,7 +143,7 @@ Partial Public Class clDataPoints
 
       If AWACalc = True Or AWSCalc = True Then
         eh.Message(A.j.gc(168931), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
-        Error_Count = bwg(AWACalc, AWSCalc)
+        Error_Count = CalcApparentWind(AWACalc, AWSCalc)
         If Error_Count > 0 Then
           eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
@@ -157,7 +157,7 @@ Partial Public Class clDataPoints
 
       If CalcBearingAngle = True Or CalcSpeed = True Then
         eh.Message(A.j.gc(169073), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
-        Error_Count = bwi(CalcBearingAngle, CalcSpeed, CalcSOG)
+        Error_Count = CalcGPSVariables(CalcBearingAngle, CalcSpeed, CalcSOG)
         If Error_Count > 0 Then
           eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
@@ -171,7 +171,7 @@ Partial Public Class clDataPoints
       Dim CalcVMG_TgtBearingRef As Boolean = dcPerfVars.ContainsKey(A.j.gc(80274)) AndAlso dcPerfVars.Item(A.j.gc(80274)).CalculationType = CalculatedPerfVarType.Formula
       If CalcBearingRef = True Or CalcVMG_TgtBearingRef = True Then
         eh.Message(A.j.gc(169114), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
-        Error_Count = bwh(CalcBearingRef, CalcVMG_TgtBearingRef)
+        Error_Count = CalcBearingRefVariables(CalcBearingRef, CalcVMG_TgtBearingRef)
         If Error_Count > 0 Then
           eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
         Else
@@ -182,7 +182,7 @@ Partial Public Class clDataPoints
       ' then do SailingMode
       eh.Message(A.j.gc(169155), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       ' Sailing mode always runs, whether or not any other group was computed.
-      Error_Count = bwg(PolarFromFile, InterpBSPTargetLineUp, InterpTWATargetLineUp, InterpBSPTargetLineDn, InterpTWATargetLineDn, UpwindTWATolerance_, DownwindTWATolerance_)
+      Error_Count = CalcSailingModeVariables(PolarFromFile, InterpBSPTargetLineUp, InterpTWATargetLineUp, InterpBSPTargetLineDn, InterpTWATargetLineDn, UpwindTWATolerance_, DownwindTWATolerance_)
       If Error_Count > 0 Then
         eh.Message(String.Format(A.j.gc(168984), Error_Count, NumDataPoints), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel2)
       Else
@@ -198,12 +198,12 @@ Partial Public Class clDataPoints
 
   End Function
 
-  Private Function bwg(ByVal CalcAWA As Boolean, ByVal CalcAWS As Boolean) As Integer
+  Private Function CalcApparentWind(ByVal CalcAWA As Boolean, ByVal CalcAWS As Boolean) As Integer
     Dim NumericCountErrors As Integer = 0
 
     For idp As Integer = 0 To NumDataPoints - 1
 
-      If bwb Then
+      If bCancelCalcVars Then
         eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If
@@ -232,7 +232,7 @@ Partial Public Class clDataPoints
 
   End Function
 
-  Private Function bwi(ByVal CalcBearingAngle As Boolean, ByVal CalcSpeed As Boolean, ByVal CalcSOG As Boolean) As Integer
+  Private Function CalcGPSVariables(ByVal CalcBearingAngle As Boolean, ByVal CalcSpeed As Boolean, ByVal CalcSOG As Boolean) As Integer
 
     ' Calculate Base Variables Bearing Angle and Speed from the GPS positions
 
@@ -254,7 +254,7 @@ Partial Public Class clDataPoints
 
     For idp As Integer = 0 To NumDataPoints - 1
 
-      If bwb Then
+      If bCancelCalcVars Then
         eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If
@@ -337,7 +337,7 @@ Partial Public Class clDataPoints
 
   End Function
 
-  Private Function bwh(ByVal CalcBearingRef As Boolean, ByVal CalcVMG_Tgt As Boolean) As Integer
+  Private Function CalcBearingRefVariables(ByVal CalcBearingRef As Boolean, ByVal CalcVMG_Tgt As Boolean) As Integer
 
     Dim NumericCountErrors As Integer = 0
 
@@ -347,7 +347,7 @@ Partial Public Class clDataPoints
 
     For idp As Integer = 0 To NumDataPoints - 1
 
-      If bwb Then
+      If bCancelCalcVars Then
         eh.Message(A.j.gc(168701), CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorLevel3)
         Return NumDataPoints
       End If

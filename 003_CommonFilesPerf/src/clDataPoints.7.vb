@@ -205,7 +205,7 @@ Partial Public Class clDataPoints
             ErrMsg = ""
             eh.Message("Computing performance variables - boat speed and VMG...", clErrorHandling.MessageTypeEnum.ParameterExport)
 
-            BoatPolarComputed = ebu(PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_)
+            BoatPolarComputed = ComputeCalculatedVarsFromPolar(PerfPolar, UpBSPTarget, UpTWATarget, DnBSPTarget, DnTWATarget, UpwindTWATolerance_, DownwindTWATolerance_)
 
             eh.Message(String.Format("Computing performance variables - boat speed and VMG {0}", IIf(BoatPolarComputed, "", "(see error message above)")), clErrorHandling.MessageTypeEnum.FinalAnswer)
 

@@ -18,7 +18,7 @@ Partial Public Class clDataPoints
         ''' <summary>
         ''' Grows the values so that index iVar exists; new values are NaN.
         ''' </summary>
-        Public Sub dxl(ByVal iVar As Integer)
+        Public Sub EnsureVariableIndex(ByVal iVar As Integer)
             Dim n As Integer = 0
             If Not IsNothing(_data) Then n = _data.Length
             If iVar < n Then Exit Sub

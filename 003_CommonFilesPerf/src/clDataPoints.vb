@@ -297,12 +297,12 @@ Partial Public Class clDataPoints
                     End If
                     ' Runs after maxVarIndex was incremented, so each point receives the new
                     ' variable's index.
-                    arrPoints(j).dxl(maxVarIndex)
+                    arrPoints(j).EnsureVariableIndex(maxVarIndex)
                 Next
             End If
             eh.Clear(clErrorHandling.MessageTypeEnum.ProgressBar)
             If bComputeValue Then
-                Return bwg(pv.Name, err)
+                Return CalcApparentWind(pv.Name, err)
             End If
             Return True
         Catch ex As Exception
