@@ -10,11 +10,11 @@ Imports CommonFilesUtil
 ''' constructor.
 ''' </summary>
 Public Class clCommonPerfFunctions
-	Private bvh As clErrorHandling = Nothing
+	Private eh As clErrorHandling = Nothing
 	Public Sub New()
 	End Sub
 	Public Sub New(ByVal eh_ As clErrorHandling)
-		bvh = eh_
+		eh = eh_
 	End Sub
 
 	Public Function FillDefaultBSP_Bin(ByVal strFileName As String, ByVal intDefaultBSP_BinCoeff As Integer, ByRef DefaultPhases(,) As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable)) As Boolean
@@ -72,7 +72,7 @@ Public Class clCommonPerfFunctions
 		Catch ex As Exception
 			' Closes file number 1 in case it was left open. Errors from closing are ignored.
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default BSP/Bin file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default BSP/Bin file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function
@@ -126,7 +126,7 @@ Public Class clCommonPerfFunctions
 			Return Res
 
 		Catch ex As Exception
-			bvh.Message("Error searching for bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
+			eh.Message("Error searching for bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
 			Return Nothing
 		End Try
 	End Function
@@ -165,7 +165,7 @@ Public Class clCommonPerfFunctions
 			Return Res
 
 		Catch ex As Exception
-			bvh.Message("Error searching for Vmg bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
+			eh.Message("Error searching for Vmg bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
 			Return Nothing
 		End Try
 	End Function
@@ -200,7 +200,7 @@ Public Class clCommonPerfFunctions
 		Try
 			For i = 0 To UBound(TWSBins)
 				' Goes from 0 to 100 over the loop. Example: 5 TWS bins report 0, 25, 50, 75, 100.
-				bvh.SetProgressBarValue((i * 100) / UBound(TWSBins))
+				eh.SetProgressBarValue((i * 100) / UBound(TWSBins))
 
 				For j = 0 To UBound(TWABins)
 					' Perf is the criterion unless the bin's setting is BSP, SOG or GeoSPD.
@@ -257,7 +257,7 @@ Public Class clCommonPerfFunctions
 							' ================ Computing
 							If minTimeBetweenPhasesSec > 0 Then
 								If Not phA.ApplyMinBufferTimeBetweenPhases(strCriteriaName, minTimeBetweenPhasesSec, err) Then
-									bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								End If
 							End If
 
@@ -273,13 +273,13 @@ Public Class clCommonPerfFunctions
 								If NumPhasesRemoveTop > 0 Or NumPhasesRemoveBot > 0 Then
 									err = ""
 									If Not phA.RemoveTopBot(strCriteriaName, NumPhasesRemoveTop, NumPhasesRemoveBot, err) Then
-										bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+										eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 									End If
 								End If
 
 								p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, TWABins, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 								If IsNothing(p) Then
-									bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 									Stop
 								Else
 									' add BSPBin
@@ -460,7 +460,7 @@ Public Class clCommonPerfFunctions
 
 		Try
 			For i = 0 To UBound(TWSBins)
-				bvh.SetProgressBarValue((i * 100) / UBound(TWSBins))
+				eh.SetProgressBarValue((i * 100) / UBound(TWSBins))
 
 				' Stops early once every phase of the selected mode has been placed in a bin.
 				' Later bins keep their initial value.
@@ -511,7 +511,7 @@ Public Class clCommonPerfFunctions
 						' ================ Computing
 						If minTimeBetweenPhasesSec > 0 Then
 							If Not phA.ApplyMinBufferTimeBetweenPhases(strCriteriaName, minTimeBetweenPhasesSec, err) Then
-								bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+								eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 							End If
 						End If
 
@@ -525,7 +525,7 @@ Public Class clCommonPerfFunctions
 							If NumPhasesRemoveTop > 0 Or NumPhasesRemoveBot > 0 Then
 								err = ""
 								If Not phA.RemoveTopBot(strCriteriaName, NumPhasesRemoveTop, NumPhasesRemoveBot, err) Then
-									bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								End If
 							End If
 
@@ -533,7 +533,7 @@ Public Class clCommonPerfFunctions
 							' passed for averaging.
 							p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, New Double() {30, 60, 90, 120, 150}, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 							If IsNothing(p) Then
-								bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+								eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								Stop
 							Else
 								' add BSPBin
@@ -688,7 +688,7 @@ Public Class clCommonPerfFunctions
 
 		Catch ex As Exception
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default " & strPerfValName & " file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default " & strPerfValName & " file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function
@@ -757,7 +757,7 @@ Public Class clCommonPerfFunctions
 
 		Catch ex As Exception
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default SailsUp file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default SailsUp file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function

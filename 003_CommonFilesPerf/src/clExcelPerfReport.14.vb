@@ -19,7 +19,7 @@ Partial Public Class clExcelPerfReport
         Dim nCols As Integer
         Dim sTmpFile As String
         Dim dtSails() As clSail
-        bwr.SetProgressBarValue(0)
+        eh.SetProgressBarValue(0)
         Dim package As ExcelPackage
         Try
             err = ""
@@ -45,9 +45,9 @@ Partial Public Class clExcelPerfReport
                 dtSails = SailList.GetSailsOfType(SailTypes(s).Name)
                 ' Sail types with no sails get no title, header or spacer row.
                 If Not IsNothing(dtSails) Then
-                    bwr.Message("Processing sail statistics for " & SailTypes(s).Name & ": " & s + 1 & " of " & SailTypes.Length & "", clErrorHandling.MessageTypeEnum.Progress)
+                    eh.Message("Processing sail statistics for " & SailTypes(s).Name & ": " & s + 1 & " of " & SailTypes.Length & "", clErrorHandling.MessageTypeEnum.Progress)
                     ' Percentage of types processed, e.g. the first of 3 types gives 33.
-                    bwr.SetProgressBarValue(CInt(100 * (s + 1) / SailTypes.Length))
+                    eh.SetProgressBarValue(CInt(100 * (s + 1) / SailTypes.Length))
                     ws.Cells(r & ":" & r).Style.Font.Bold = True
                     ws.Cells(r & ":" & r).Style.Font.Size = 12
                     c = 1 ' Use the first row as titles
@@ -179,7 +179,7 @@ Partial Public Class clExcelPerfReport
                     r = r + 1
                 End If
             Next
-            bwr.SetProgressBarValue(0, 100)
+            eh.SetProgressBarValue(0, 100)
 
             ' If no sail type returned any sails, nCols is still 0 and no column is auto-fitted.
             For c = 4 To nCols + 1
@@ -206,7 +206,7 @@ Partial Public Class clExcelPerfReport
         Dim s As Integer, i As Integer, c As Integer
 
         Dim sTmpFile As String
-        bwr.SetProgressBarValue(0)
+        eh.SetProgressBarValue(0)
 
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         Dim package As ExcelPackage

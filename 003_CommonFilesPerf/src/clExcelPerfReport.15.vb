@@ -16,7 +16,7 @@ Partial Public Class clExcelPerfReport
 #Region "Members"
   Private ReadOnly Property m_eh As CommonFilesUtil.clErrorHandling
     Get
-      Return bwr
+      Return eh
     End Get
   End Property
   Dim m_iReportMode As Integer

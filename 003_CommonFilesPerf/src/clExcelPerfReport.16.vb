@@ -51,8 +51,8 @@ Partial Public Class clExcelPerfReport
             ' en-US keeps decimal points in the written numbers. The culture is not restored,
             ' so the calling thread keeps en-US after this returns.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-            bwr.Message("Creating Excel Workbook for Performance Report", MessageTypeEnum.Debug)
-            bwr.SetProgressBarValue(0)
+            eh.Message("Creating Excel Workbook for Performance Report", MessageTypeEnum.Debug)
+            eh.SetProgressBarValue(0)
 
 
             '*****************************************************************************
@@ -218,10 +218,10 @@ Partial Public Class clExcelPerfReport
                         tackColor = Color.LightGray
 
                 End Select
-                bwr.Message("Writing Bin Table " + str_Tack, MessageTypeEnum.Normal)
+                eh.Message("Writing Bin Table " + str_Tack, MessageTypeEnum.Normal)
 
 
-                bwr.IncrementProgressBarValue(10)
+                eh.IncrementProgressBarValue(10)
 
                 binWor.Cells("A" & CStr(iCummulativeRow)).Value = str_Tack
                 ' The argument is the minimum width, so column A is never narrower than 6.
@@ -241,7 +241,7 @@ Partial Public Class clExcelPerfReport
                                                       backColorBin, borderColorBin, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
                                                       "A", iCummulativeRow, _
                                                       False, True, Style.ExcelBorderStyle.Medium, Color.Black, _
-                                                      bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, bws)
+                                                      bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, ExcelShapeCount)
                 '*************************************************************************************
                 ' Write the time spent at each sail for each Port and Stbd tack into the table
                 '*************************************************************************************
@@ -387,9 +387,9 @@ Partial Public Class clExcelPerfReport
                 '*************************************************************************************
                 ' Report on progress
                 '*************************************************************************************
-                If Not IsNothing(bwr) Then
-                    bwr.SetProgressBarValue(i + 1, CS.Length)
-                    bwr.Message("Creating Chart and Stats Table for " & CS(i).ChartTitle, MessageTypeEnum.Normal)
+                If Not IsNothing(eh) Then
+                    eh.SetProgressBarValue(i + 1, CS.Length)
+                    eh.Message("Creating Chart and Stats Table for " & CS(i).ChartTitle, MessageTypeEnum.Normal)
                 End If
 
 

@@ -12,7 +12,7 @@ Partial Public Class clExcelPerfReport
 
     Private ReadOnly Property erh As clErrorHandling
         Get
-            Return bwr
+            Return eh
         End Get
     End Property
 

@@ -138,15 +138,15 @@ Partial Public Class clExcelPerfReport
 
             CreateExcelBinTable(wb, ws, TWS_Bin, TWA_Bin, s, Nothing, Not pv.IsTextValue, NotFromListAutoColour, dc, Nothing, Nothing, Nothing,
                                 Nothing, Nothing, Nothing, Nothing, "A", StartRow, False, False, ExcelBorderStyle.None, System.Drawing.Color.Black,
-                                bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, bws)
+                                bTwaAtTop, bTwaAsc, bTwsAsc, False, Nothing, ExcelShapeCount)
 
             ' AutoFitColumns(6) sizes column B to its content but never narrower than 6.
             ws.Cells("B:B").AutoFitColumns(6)
 
         Catch ex As Exception
-            ' Errors are reported through bwr and not rethrown, so the caller gets no sign that
+            ' Errors are reported through eh and not rethrown, so the caller gets no sign that
             ' the report failed.
-            bwr.Message("ManualEntryVarBinReport error: " & ex.Message, clErrorHandling.MessageTypeEnum.Critical)
+            eh.Message("ManualEntryVarBinReport error: " & ex.Message, clErrorHandling.MessageTypeEnum.Critical)
         End Try
 
     End Sub
@@ -171,9 +171,9 @@ Partial Public Class clExcelPerfReport
 
             CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-us")
 
-            bwr.Message("Creating Close-up Table in Excel", clErrorHandling.MessageTypeEnum.Normal)
-            bwr.SetProgressBarValue(0)
-            bwr.Message("  Creating workbook and worksheet...", clErrorHandling.MessageTypeEnum.NoHeader)
+            eh.Message("Creating Close-up Table in Excel", clErrorHandling.MessageTypeEnum.Normal)
+            eh.SetProgressBarValue(0)
+            eh.Message("  Creating workbook and worksheet...", clErrorHandling.MessageTypeEnum.NoHeader)
 
             pkg = New ExcelPackage()
             Dim wb As ExcelWorkbook = pkg.Workbook
@@ -181,7 +181,7 @@ Partial Public Class clExcelPerfReport
 
             Dim ws As ExcelWorksheet = wb.Worksheets.Add("Close-up Data")
 
-            bwr.SetProgressBarValue(1, 4)
+            eh.SetProgressBarValue(1, 4)
 
             ' The header block fills rows 1 and 2 of columns A to E. Titles go in row 1 and values
             ' in row 2.
@@ -212,8 +212,8 @@ Partial Public Class clExcelPerfReport
 
             ' R becomes 4, which leaves row 3 blank between the header block and the table.
             R += 3
-            bwr.SetProgressBarValue(2, 4)
-            bwr.Message("  Creating table header...", clErrorHandling.MessageTypeEnum.NoHeader)
+            eh.SetProgressBarValue(2, 4)
+            eh.Message("  Creating table header...", clErrorHandling.MessageTypeEnum.NoHeader)
 
             ' The header range spans one column per label, starting at column A.
             Dim strRange = ExcelColName(1) & R & ":" & ExcelColName(labels.Length) & R
@@ -227,7 +227,7 @@ Partial Public Class clExcelPerfReport
             ws.Cells(strRange).Style.Font.Bold = True
 
             R += 1
-            bwr.Message("  Creating table values...", clErrorHandling.MessageTypeEnum.NoHeader)
+            eh.Message("  Creating table values...", clErrorHandling.MessageTypeEnum.NoHeader)
 
             ' Data starts on row 5, so value(row, c) lands on sheet row 5 + row. numRows must not
             ' exceed the first dimension of value, and value needs at least labels.Length columns.
@@ -252,7 +252,7 @@ Partial Public Class clExcelPerfReport
                 Next
             Next
 
-            bwr.SetProgressBarValue(3, 4)
+            eh.SetProgressBarValue(3, 4)
 
             For row As Integer = 0 To numRows - 1
                 For c As Integer = 0 To UBound(labels)
@@ -292,13 +292,13 @@ Partial Public Class clExcelPerfReport
 
             pkg.Dispose()
 
-            bwr.Clear(clErrorHandling.MessageTypeEnum.NoHeader)
+            eh.Clear(clErrorHandling.MessageTypeEnum.NoHeader)
 
-            bwr.Message("Excel table saved", clErrorHandling.MessageTypeEnum.Normal)
+            eh.Message("Excel table saved", clErrorHandling.MessageTypeEnum.Normal)
 
-            bwr.Clear(clErrorHandling.MessageTypeEnum.NoHeader)
+            eh.Clear(clErrorHandling.MessageTypeEnum.NoHeader)
 
-            bwr.SetProgressBarValue(0)
+            eh.SetProgressBarValue(0)
 
             Return True
 

@@ -84,9 +84,9 @@ Partial Public Class clExcelPerfReport
         End If
 
         If bProgressbar Then
-            bwr.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
-            bwr.SetProgressBarValue(0)
-            bwr.Message(gc("CAL msgCreating") & strHeading & gc("CAL msgSpecReport"), CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
+            eh.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
+            eh.SetProgressBarValue(0)
+            eh.Message(gc("CAL msgCreating") & strHeading & gc("CAL msgSpecReport"), CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
         End If
 
         '----fill HeadingRow---
@@ -446,7 +446,7 @@ Partial Public Class clExcelPerfReport
 
                 If bProgressbar Then
                     ' The progress value runs from 1 to the number of phases.
-                    bwr.SetProgressBarValue(l + 1, clPhaseArray.Length)
+                    eh.SetProgressBarValue(l + 1, clPhaseArray.Length)
                 End If
 
                 ' Each phase gets a fresh colour array so colours from the previous row do not
@@ -895,19 +895,19 @@ Partial Public Class clExcelPerfReport
             RowOffset = RowOffset + 2
 
             ' This clears the progress display whether or not bProgressbar was set.
-            bwr.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
-            bwr.SetProgressBarValue(0)
+            eh.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
+            eh.SetProgressBarValue(0)
 
-            bwr.SetProgressBarValue(0)
+            eh.SetProgressBarValue(0)
 
             Return True
 
         Catch ex As Exception
             ' The same cleanup as on success, so the progress bar is always reset.
-            bwr.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
-            bwr.SetProgressBarValue(0)
+            eh.Clear(CommonFilesUtil.clErrorHandling.MessageTypeEnum.Message)
+            eh.SetProgressBarValue(0)
 
-            bwr.SetProgressBarValue(0)
+            eh.SetProgressBarValue(0)
 
             strMessage = ex.Message
             Return False

@@ -21,11 +21,11 @@ Partial Public Class clExcelPerfReport
 
       Dim wsInfo As OfficeOpenXml.ExcelWorksheet
 
-      bwr.Message(gc(176834), clErrorHandling.MessageTypeEnum.Success)
-      bwr.SetProgressBarValue(0)
+      eh.Message(gc(176834), clErrorHandling.MessageTypeEnum.Success)
+      eh.SetProgressBarValue(0)
       wsInfo = wb.Worksheets.Add(gc(176893))
       wsInfo.Name = gc(176906)
-      bwr.SetProgressBarValue(30)
+      eh.SetProgressBarValue(30)
       PerfReport_DayReport(d, dtFrom, dtTo, wsInfo)
 
       If Not IsNothing(imgScreenShot) Then
@@ -40,7 +40,7 @@ Partial Public Class clExcelPerfReport
       End If
 
       Dim wsEvents As OfficeOpenXml.ExcelWorksheet = wb.Worksheets.Add(gc(176959))
-      bwr.SetProgressBarValue(60)
+      eh.SetProgressBarValue(60)
       DailyComments_AddEventsSheet(d, dtFrom, dtTo, wsEvents)
 
       package.SaveAs(New System.IO.FileInfo(sFileName))

@@ -506,7 +506,7 @@ Partial Public Class clExcelPerfReport
         Catch ex As Exception
             ' The error is logged as Information. Rows written before the failure stay on the
             ' sheet.
-            bwr.Message("Error outputting DAY REPORT: " & ex.Message, clErrorHandling.MessageTypeEnum.Information)
+            eh.Message("Error outputting DAY REPORT: " & ex.Message, clErrorHandling.MessageTypeEnum.Information)
             Return False
         End Try
     End Function

@@ -11,7 +11,7 @@ Partial Public Class clExcelPerfReport
 #Region " Error Handling "
     Private ReadOnly Property mcEH As clErrorHandling
         Get
-            Return bwr
+            Return eh
         End Get
     End Property
 #End Region ' Error Handling 

@@ -39,8 +39,8 @@ Partial Public Class clExcelPerfReport
             ' later formatting on this thread use that culture.
             Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
             Dim Filename As String = GetTmpFile("PhotoReport")
-            bwr.Message("Creating Perf Photo Report", clErrorHandling.MessageTypeEnum.ToUser)
-            bwr.SetProgressBarValue(0)
+            eh.Message("Creating Perf Photo Report", clErrorHandling.MessageTypeEnum.ToUser)
+            eh.SetProgressBarValue(0)
             ' A missing or empty event list ends here before any workbook is created.
             If IsNothing(Evs_) OrElse Not Evs_.HasEvents Then
                 err = "There are no photos on the selected day"
@@ -69,8 +69,8 @@ Partial Public Class clExcelPerfReport
             For p = 0 To bAllPhotoes.Ev.Length - 1
                 rw = 1
                 ' Percent of events handled so far, e.g. 4 events and p = 0 gives 25%.
-                bwr.Message("Processing events: " & CStr(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length)))) & "%", clErrorHandling.MessageTypeEnum.ToScreen)
-                bwr.SetProgressBarValue(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length))))
+                eh.Message("Processing events: " & CStr(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length)))) & "%", clErrorHandling.MessageTypeEnum.ToScreen)
+                eh.SetProgressBarValue(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length))))
                 If bAllPhotoes.Ev(p).EventType = EventTypeEnum.PhotoEvent AndAlso bAllPhotoes.Ev(p).HasValidPhotoPath Then
                     Dim dt As Date = bAllPhotoes.Ev(p).DateTime
                     ' A time of 14:05:09.123 gives "140509 - 09.123". The date prefix is added
@@ -231,7 +231,7 @@ Partial Public Class clExcelPerfReport
                 rw = 1
                 For p = 0 To UBound(bAllPhotoes.Ev)
                     ' Progress restarts from the beginning for this second pass.
-                    bwr.SetProgressBarValue(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length))))
+                    eh.SetProgressBarValue(CInt(100 * ((p + 1) / CDbl(bAllPhotoes.Ev.Length))))
                     If bAllPhotoes.Ev(p).EventType = EventTypeEnum.PhotoEvent AndAlso Not bAllPhotoes.Ev(p).HasValidPhotoPath Then
                         Dim dt As Date = bAllPhotoes.Ev(p).DateTime
                         ' Every event on this sheet takes two rows, its own header row and then
@@ -267,7 +267,7 @@ Partial Public Class clExcelPerfReport
                             Dim phaseErr As String = ""
                             WriteSinglePhaseData(ws, phPerf, rw, PerfVarOrder.Length, perfStart - 1, PerfVarOrder, Nothing, Nothing, Nothing, "", 0, phaseErr)
                             If phaseErr <> "" Then
-                                bwr.Message("Error writing single phase data: " & phaseErr, clErrorHandling.MessageTypeEnum.ToLog)
+                                eh.Message("Error writing single phase data: " & phaseErr, clErrorHandling.MessageTypeEnum.ToLog)
                             End If
 
                             ' Columns are autofitted only when the first event on the sheet has

@@ -15,7 +15,7 @@ Imports CommonFilesPerf.modExcelPerfReportTools
 Partial Public Class clExcelPerfReport
     Private ReadOnly Property cEH As CommonFilesUtil.clErrorHandling
         Get
-            Return bwr
+            Return eh
         End Get
     End Property
     Private mnErrTabsCreated As Integer

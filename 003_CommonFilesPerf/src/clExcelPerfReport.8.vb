@@ -51,7 +51,7 @@ Partial Public Class clExcelPerfReport
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
 
 
-            bwr.Message("Exporting Speed and Angle Tables to Spreadsheet Table Perf Report", CommonFilesUtil.clErrorHandling.MessageTypeEnum.KeyStep)
+            eh.Message("Exporting Speed and Angle Tables to Spreadsheet Table Perf Report", CommonFilesUtil.clErrorHandling.MessageTypeEnum.KeyStep)
 
             ' define the list of variables to display in the BSP Calibration 
             Dim lCalibBSPVars As New List(Of String)
@@ -397,7 +397,7 @@ Partial Public Class clExcelPerfReport
                     For idxSailChange = 0 To UBound(opt.SCs.SC)
                         ' The progress value is 1-based. For example, the 3rd of 10 sail changes
                         ' reports 3 of 10.
-                        bwr.SetProgressBarValue(idxSailChange + 1, opt.SCs.SC.Length)
+                        eh.SetProgressBarValue(idxSailChange + 1, opt.SCs.SC.Length)
                         If opt.SCs.SC(idxSailChange).IsValid Then
 
                             '
@@ -547,7 +547,7 @@ Partial Public Class clExcelPerfReport
                         ' export.
                         err = ""
                         If Not OutputTables(wbExcel, wsTack, opt, lCalibBSPVars, err) Then
-                            bwr.Message("Error while exporting Table Analysis' Tack Jibe Table: " & err, CommonFilesUtil.clErrorHandling.MessageTypeEnum.Warning)
+                            eh.Message("Error while exporting Table Analysis' Tack Jibe Table: " & err, CommonFilesUtil.clErrorHandling.MessageTypeEnum.Warning)
                         End If
                     End If
                 End If

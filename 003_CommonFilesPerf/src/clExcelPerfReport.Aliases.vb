@@ -89,7 +89,7 @@ Partial Public Class clExcelPerfReport
     ' clExcelPerfReport.17 names the report's error handler so.
     Private ReadOnly Property ErrHandler As clErrorHandling
         Get
-            Return bwr
+            Return eh
         End Get
     End Property
 
@@ -98,7 +98,7 @@ Partial Public Class clExcelPerfReport
     Private Function CreateRaceAnalysisSheet(ws As OfficeOpenXml.ExcelWorksheet, phases() As clPhase, iRow As Integer, title As String,
                                              opt As clPhaseReportOptions, bUpdateProgressBar As Boolean, ByRef err As String) As Boolean
         Try
-            Dim writer As New clCreatePhasesReport_Thread(opt, ws.Name, False, bwr)
+            Dim writer As New clCreatePhasesReport_Thread(opt, ws.Name, False, eh)
             writer.WritePhaseReportVariables_v2(ws, phases, iRow, title, opt, bUpdateProgressBar, opt.bShowGroupStatistics)
             Return True
         Catch ex As Exception

@@ -12,14 +12,14 @@ Imports System.Windows.Forms
 Imports OfficeOpenXml.Style
 
 Partial Public Class clExcelPerfReport
-    Private bwr As CommonFilesUtil.clErrorHandling
+    Private eh As CommonFilesUtil.clErrorHandling
     Public CodeExecutionMillisec As Integer
 
     Public Sub New(eh_ As clErrorHandling)
-        bwr = eh_
-        If IsNothing(bwr) Then
-            bwr = New clErrorHandling
-            bwr.Initialize("")
+        eh = eh_
+        If IsNothing(eh) Then
+            eh = New clErrorHandling
+            eh.Initialize("")
         End If
     End Sub
 
@@ -32,12 +32,12 @@ Partial Public Class clExcelPerfReport
 
     End Function
 
-    Private bws As Integer = 0
+    Private ExcelShapeCount As Integer = 0
     Private Function GetXLLetterO(lastLetter As String) As String
 
         ' The counter is per instance and never resets, so "A" gives "A1", then "A2".
-        bws += 1
-        Return lastLetter & bws.ToString
+        ExcelShapeCount += 1
+        Return lastLetter & ExcelShapeCount.ToString
     End Function
 
     Public Function CreateRaceLegReport(opt As clPhaseReportOptions, ByRef err As String) As Boolean
@@ -47,9 +47,9 @@ Partial Public Class clExcelPerfReport
             ' Sets the whole calling thread to en-US, and it stays that way after return. The "/"
             ' in the date formats below is the culture's date separator, so this fixes it to "/".
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-            bwr.Message("Create Race Report", 128)
-            bwr.Message("Flatten Stats", 10)
-            bwr.SetProgressBarValue(0)
+            eh.Message("Create Race Report", 128)
+            eh.Message("Flatten Stats", 10)
+            eh.SetProgressBarValue(0)
 
             ' Only the first dictionary entry is checked and used. Any other phase groups are
             ' ignored.
@@ -89,16 +89,16 @@ Partial Public Class clExcelPerfReport
                 ' Leaves a blank row before the analysis: it starts at row 4, or row 5 when
                 ' comments are present.
                 iLine += 1
-                bwr.Message("Write data to Excel  finished.", 138)
+                eh.Message("Write data to Excel  finished.", 138)
                 If Not (CreateRaceAnalysisSheet(sheetPrint, phGrp, iLine,
                                                 "Race Analysis", opt, True, err)) Then
                     Throw New Exception("Create Poi Summary Sheet: " + err)
                 End If
 
-                bwr.Clear(128)
-                bwr.SetProgressBarValue(0)
+                eh.Clear(128)
+                eh.SetProgressBarValue(0)
 
-                bwr.SetProgressBarValue(0)
+                eh.SetProgressBarValue(0)
 
             End With
 
