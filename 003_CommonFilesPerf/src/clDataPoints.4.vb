@@ -602,7 +602,7 @@ Partial Public Class clDataPoints
         If HasDataPoints = False OrElse NumDataPoints = 1 Then Exit Sub
         ' Array.Sort is not stable, so points with equal timestamps may change order. The map is
         ' rebuilt because indices move.
-        Array.Sort(Of fb)(arrPoints, Function(dp1 As fb, dp2 As fb) Date.Compare(dp1.Utc, dp2.Utc))
+        Array.Sort(Of DataPoint)(arrPoints, Function(dp1 As DataPoint, dp2 As DataPoint) Date.Compare(dp1.Utc, dp2.Utc))
         MapDataPointsToTimestamps()
     End Sub
 
@@ -633,7 +633,7 @@ Partial Public Class clDataPoints
             Exit Sub
         End If
 
-        Dim dp(UBound(i)) As fb
+        Dim dp(UBound(i)) As DataPoint
         Dim k As Integer
         For k = 0 To UBound(i)
             dp(k) = arrPoints(i(k))

@@ -240,7 +240,7 @@ Partial Public Class clDataPoints
 
     Dim hoursBetweenPoints As Double
     Dim Arg() As Double
-    Dim OurPointPriorLine As clDataPoints.fb = Nothing
+    Dim OurPointPriorLine As clDataPoints.DataPoint = Nothing
 
     ' .Item throws if any of these three variables is absent, even when it is not being
     ' calculated, so all three must be in the dictionary.

@@ -20,7 +20,7 @@ Partial Public Class clDataPoints
     ''' <summary>
     ''' Class to store performance data for a time (typically 1 second)
     ''' </summary>
-    Private Class fb
+    Private Class DataPoint
         Public PointNumber As Integer = -1
         Public Utc As DateTime = Date.MinValue
         'UTC start time of the datapoint

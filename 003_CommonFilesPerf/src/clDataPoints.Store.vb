@@ -1,7 +1,7 @@
-' The members of a point (fb, declared in clDataPoints.9.vb) that the other pieces of clDataPoints
-' use and that fb lacks.
+' The members of a point (DataPoint, declared in clDataPoints.9.vb) that the other pieces of clDataPoints
+' use and that DataPoint lacks.
 Partial Public Class clDataPoints
-    Partial Private Class fb
+    Partial Private Class DataPoint
         Public idBoatDay As Integer = -1
         Public Rotation As Double = Double.NaN
         Public SailsUpId As Integer = -1
@@ -9,8 +9,8 @@ Partial Public Class clDataPoints
         ''' <summary>
         ''' A copy of the point with its own values.
         ''' </summary>
-        Public Function Copy() As fb
-            Dim c As fb = DirectCast(Me.MemberwiseClone, fb)
+        Public Function Copy() As DataPoint
+            Dim c As DataPoint = DirectCast(Me.MemberwiseClone, DataPoint)
             If Not IsNothing(_data) Then c._data = DirectCast(_data.Clone, Double())
             Return c
         End Function

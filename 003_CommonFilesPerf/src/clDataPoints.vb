@@ -43,7 +43,7 @@ Partial Public Class clDataPoints
     ''' data from different sources
     ''' </summary>
     ''' <remarks>array of items, each with its own time</remarks>
-    Private arrPoints() As fb
+    Private arrPoints() As DataPoint
     Private arrPointLabels() As String = Nothing
     Private eh As New clErrorHandling
     Dim thrLoadData As cLoadDataFromFile_Thread
@@ -143,7 +143,7 @@ Partial Public Class clDataPoints
                     If Not IsNothing(arrEmptyValues) Then
                         nVals = arrEmptyValues.Count
                     End If
-                    arrPoints(iPt) = New fb(nVals, arrEmptyValues)
+                    arrPoints(iPt) = New DataPoint(nVals, arrEmptyValues)
                     arrPoints(iPt).Utc = dt
                     arrPoints(iPt).PointNumber = iPt
                     ' Keys are whole seconds from dtFirstPoint, so points less than a second apart
