@@ -62,10 +62,6 @@ Partial Public Class clExcelPerfReport
         Return XLNumberToLetter(i)
     End Function
 
-    Private Function cnt(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
     Private Function bwt(tack As TackEnum) As Color
         Return GetTackColor(tack)
     End Function

@@ -33,9 +33,9 @@ Partial Public Class clExcelPerfReport
 
     ' Tack/jibe report (clExcelPerfReports.vb): first column, the before/after headers and the
     ' variables read from each tack or jibe by name.
-    Private Const rnt As String = "A"
-    Private Const Yr70s As String = "Before"
-    Private Const YrTime As String = "After"
+    Private Const FirstColumn As String = "A"
+    Private Const BeforeLabel As String = "Before"
+    Private Const AfterLabel As String = "After"
 
     Private NotInheritable Class AllPerfColumns
         Public Const BSP_kts As String = "BSP"
