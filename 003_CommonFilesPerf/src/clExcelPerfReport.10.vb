@@ -14,7 +14,7 @@ Partial Public Class clExcelPerfReport
     ''' Mean row when both tacks exist. Then comes one block of detail rows per mode and tack, which
     ''' the summary averages through formulas. phases is indexed by sailing mode, then tack.
     ''' </summary>
-    Private Sub bwt(ws As ExcelWorksheet, phases()() As List(Of clPhase), opts As clCalibrationReportOptions, angleVars As List(Of String))
+    Private Sub WriteCalibrationSheet(ws As ExcelWorksheet, phases()() As List(Of clPhase), opts As clCalibrationReportOptions, angleVars As List(Of String))
         ' With no phases, the sheet holds only a message in A1.
         If opts.PHs.HasPhases = False Then
             ws.Cells("A1").Value = "No calibration data to analyse"
@@ -74,7 +74,7 @@ Partial Public Class clExcelPerfReport
         End If
 
         For n = 0 To headers.Count - 1
-            ws.Cells(bwt(n + firstHeaderCol) & rowNo).Value = headers(n)
+            ws.Cells(XLNumberToLetter(n + firstHeaderCol) & rowNo).Value = headers(n)
         Next 'n
 
         ws.Cells(rowNo, 1, rowNo, 1 + firstHeaderCol + headers.Count).Style.Font.Bold = True
@@ -96,10 +96,10 @@ Partial Public Class clExcelPerfReport
                     ' The mode label goes on the first row written for the mode: the port row, or
                     ' the starboard row when port has none.
                     If tack = TackEnum.Port Or phases(mode)(1).Count = 0 Then
-                        ws.Cells(bwt(firstHeaderCol - 1) & rowNo).Value = mode.ToString
-                        ws.Cells(bwt(firstHeaderCol - 1) & rowNo).Style.Font.Size = 12
-                        ws.Cells(bwt(firstHeaderCol - 1) & rowNo).Style.Font.Bold = True
-                        ws.Cells(bwt(firstHeaderCol - 1) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Right
+                        ws.Cells(XLNumberToLetter(firstHeaderCol - 1) & rowNo).Value = mode.ToString
+                        ws.Cells(XLNumberToLetter(firstHeaderCol - 1) & rowNo).Style.Font.Size = 12
+                        ws.Cells(XLNumberToLetter(firstHeaderCol - 1) & rowNo).Style.Font.Bold = True
+                        ws.Cells(XLNumberToLetter(firstHeaderCol - 1) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Right
                     End If
                     ' Row 1 holds both the title and the headers, so the first summary row is row
                     ' 2.
@@ -108,8 +108,8 @@ Partial Public Class clExcelPerfReport
                     ' Column 4 gets the mode colour. The tack colour starts at column 5 so the two
                     ' don't overwrite each other.
                     ws.Cells(rowNo, 4, rowNo, 1 + headers.Count).Style.Fill.PatternType = ExcelFillStyle.Solid
-                    ws.Cells(rowNo, 5, rowNo, 1 + headers.Count).Style.Fill.BackgroundColor.SetColor(bwt(tack))
-                    ws.Cells(rowNo, 4).Style.Fill.BackgroundColor.SetColor(bwt(mode))
+                    ws.Cells(rowNo, 5, rowNo, 1 + headers.Count).Style.Fill.BackgroundColor.SetColor(GetTackColor(tack))
+                    ws.Cells(rowNo, 4).Style.Fill.BackgroundColor.SetColor(GetSailingModeColor(mode))
                     tackRowCount = tackRowCount + 1
                 Else
                     summaryRows(mode)(tack) = -1
@@ -121,10 +121,10 @@ Partial Public Class clExcelPerfReport
                 ' directly above it.
                 If tackRowCount >= 2 Then
                     rowNo = rowNo + 1
-                    ws.Cells(bwt(tackCol) & rowNo).Value = "Mean"
-                    ws.Cells(bwt(tackCol) & rowNo).Style.Font.Size = 12
-                    ws.Cells(bwt(tackCol) & rowNo).Style.Font.Bold = True
-                    ws.Cells(bwt(tackCol) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo).Value = "Mean"
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo).Style.Font.Size = 12
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo).Style.Font.Bold = True
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
 
                     ' The tack column is skipped because it holds the "Mean" label. Heading,
                     ' course, leeway and start-end columns are left blank in this row.
@@ -142,7 +142,7 @@ Partial Public Class clExcelPerfReport
                                                                 ' & binds more loosely than -, so rowNo - 2 is
                                                                 ' computed before it is joined to the column. With
                                                                 ' the mean on row 4, the range is rows 2 to 3.
-                                                                ws.Cells(bwt(n + firstHeaderCol) & rowNo).Formula = String.Format("AVERAGE({0}:{1})", bwt(n + firstHeaderCol) & rowNo - 2, bwt(n + firstHeaderCol) & rowNo - 1)
+                                                                ws.Cells(XLNumberToLetter(n + firstHeaderCol) & rowNo).Formula = String.Format("AVERAGE({0}:{1})", XLNumberToLetter(n + firstHeaderCol) & rowNo - 2, XLNumberToLetter(n + firstHeaderCol) & rowNo - 1)
 
                                                         End Select
                                                     End If
@@ -155,8 +155,8 @@ Partial Public Class clExcelPerfReport
                         End If
                     Next n
                     modExcelUtilities.DrawXLFrame(ws, rowNo, tackCol, rowNo, firstHeaderCol + headers.Count - 1, ExcelBorderStyle.Thick, System.Drawing.Color.Black)
-                    ws.Cells(bwt(tackCol) & rowNo & ":" & bwt(firstHeaderCol + headers.Count - 1) & rowNo).Style.Font.Bold = True
-                    ws.Cells(bwt(tackCol) & rowNo & ":" & bwt(firstHeaderCol + headers.Count - 1) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo & ":" & XLNumberToLetter(firstHeaderCol + headers.Count - 1) & rowNo).Style.Font.Bold = True
+                    ws.Cells(XLNumberToLetter(tackCol) & rowNo & ":" & XLNumberToLetter(firstHeaderCol + headers.Count - 1) & rowNo).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
                 End If
             End If
             rowNo = rowNo + 1
@@ -186,7 +186,7 @@ skp2:
         sailsUpCol = headers.IndexOf("Tack") + 2
 
         For n = 0 To headers.Count - 1
-            ws.Cells(bwt(CInt(n + firstHeaderCol - IIf(opts.ShowRaceLeg, 2, 1))) & rowNo).Value = headers(n)
+            ws.Cells(XLNumberToLetter(CInt(n + firstHeaderCol - IIf(opts.ShowRaceLeg, 2, 1))) & rowNo).Value = headers(n)
         Next
 
         ws.Cells(rowNo, 1, rowNo, 1 + headers.Count).Style.Font.Bold = True
@@ -326,9 +326,9 @@ skp2:
                     ' rowNo here is the sheet row this phase will be written to, because it
                     ' advances once per phase, in step with the write pass below. The formula
                     ' subtracts BspOut from VMG on that same row.
-                    rowData.Add("=" & bwt(vmgCol) & rowNo & "-" & bwt(bspOutCol) & rowNo)
+                    rowData.Add("=" & XLNumberToLetter(vmgCol) & rowNo & "-" & XLNumberToLetter(bspOutCol) & rowNo)
                     colNo = colNo + 1
-                    rowData.Add("=" & bwt(vmgCol) & rowNo & "\" & bwt(bspOutCol) & rowNo)
+                    rowData.Add("=" & XLNumberToLetter(vmgCol) & rowNo & "\" & XLNumberToLetter(bspOutCol) & rowNo)
                     If Double.IsNaN(ph.Average("Hdg")) = False Then
                         val1 = JalneRel.Angles.Angle360(JalneRel.Misc.MathRound(ph.Average("Hdg"), 1))
                         ' The heading is written as the tack's reference plus JalneRel's wrapped
@@ -383,18 +383,18 @@ skp2:
                     ' Banding follows the sheet row number, so which row of a block is shaded
                     ' first depends on where the block starts.
                     If rowNo Mod 2 = 0 Then
-                        ws.Cells(bwt(1) & rowNo & ":" & bwt(lastCol) & rowNo).Style.Fill.PatternType = ExcelFillStyle.Solid
-                        ws.Cells(bwt(1) & rowNo & ":" & bwt(lastCol) & rowNo).Style.Fill.BackgroundColor.SetColor(Color.PaleTurquoise)
+                        ws.Cells(XLNumberToLetter(1) & rowNo & ":" & XLNumberToLetter(lastCol) & rowNo).Style.Fill.PatternType = ExcelFillStyle.Solid
+                        ws.Cells(XLNumberToLetter(1) & rowNo & ":" & XLNumberToLetter(lastCol) & rowNo).Style.Fill.BackgroundColor.SetColor(Color.PaleTurquoise)
                     End If
                     ' Thin separators go under every phase except the last, and the block gets a
                     ' medium outline afterwards.
                     If phaseNo < tackPhases.Count Then
-                        ws.Cells(bwt(1) & rowNo & ":" & bwt(lastCol) & rowNo).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
-                        ws.Cells(bwt(1) & rowNo & ":" & bwt(lastCol) & rowNo).Style.Border.Bottom.Color.SetColor(Color.PaleTurquoise)
+                        ws.Cells(XLNumberToLetter(1) & rowNo & ":" & XLNumberToLetter(lastCol) & rowNo).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
+                        ws.Cells(XLNumberToLetter(1) & rowNo & ":" & XLNumberToLetter(lastCol) & rowNo).Style.Border.Bottom.Color.SetColor(Color.PaleTurquoise)
                     End If
                     rowNo = rowNo + 1
                 Next ph
-                ws.Cells(bwt(1) & firstDataRow & ":" & bwt(lastCol) & rowNo - 1).Style.Border.BorderAround(ExcelBorderStyle.Medium)
+                ws.Cells(XLNumberToLetter(1) & firstDataRow & ":" & XLNumberToLetter(lastCol) & rowNo - 1).Style.Border.BorderAround(ExcelBorderStyle.Medium)
 
                 For rowIdx = 0 To rowsData.Count - 1
                     For colIdx = 0 To rowsData(rowIdx).Count - 1
@@ -406,14 +406,14 @@ skp2:
                                     ' rowNo ends at 23, so the first phase lands on 23 - 3 + 0 =
                                     ' 20. The column is the value's position in rowData plus one,
                                     ' not the colNo counted while building.
-                                    ws.Cells(bwt(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Formula = rowsData(rowIdx)(colIdx).ToString
+                                    ws.Cells(XLNumberToLetter(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Formula = rowsData(rowIdx)(colIdx).ToString
                                 Else
                                     ' Numeric strings are stored as Double so Excel holds them as
                                     ' numbers; anything else is written as text.
                                     If modUtilities.IsNumeric(CStr(rowsData(rowIdx)(colIdx))) Then
-                                        ws.Cells(bwt(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Value = CDbl(rowsData(rowIdx)(colIdx))
+                                        ws.Cells(XLNumberToLetter(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Value = CDbl(rowsData(rowIdx)(colIdx))
                                     Else
-                                        ws.Cells(bwt(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Value = rowsData(rowIdx)(colIdx).ToString
+                                        ws.Cells(XLNumberToLetter(colIdx + 1) & rowNo - rowsData.Count + rowIdx).Value = rowsData(rowIdx)(colIdx).ToString
                                     End If
                                 End If
                             End If
@@ -425,29 +425,29 @@ skp2:
                 ' label in each detail row. They take the tack and mode colours, as in the
                 ' summary.
                 ws.Cells(firstDataRow, tackCol, rowNo - 1, tackCol).Style.Fill.PatternType = ExcelFillStyle.Solid
-                ws.Cells(firstDataRow, tackCol, rowNo - 1, tackCol).Style.Fill.BackgroundColor.SetColor(bwt(tack))
+                ws.Cells(firstDataRow, tackCol, rowNo - 1, tackCol).Style.Fill.BackgroundColor.SetColor(GetTackColor(tack))
                 ws.Cells(firstDataRow, nCol, rowNo - 1, nCol).Style.Fill.PatternType = ExcelFillStyle.Solid
-                ws.Cells(firstDataRow, nCol, rowNo - 1, nCol).Style.Fill.BackgroundColor.SetColor(bwt(mode))
+                ws.Cells(firstDataRow, nCol, rowNo - 1, nCol).Style.Fill.BackgroundColor.SetColor(GetSailingModeColor(mode))
                 ' raceLegCol is above 0 only when race legs are shown. Race legs and sail sets
                 ' with no colour entry stay unfilled.
                 If raceLegCol > 0 Then
                     For r = firstDataRow To rowNo - 1
-                        Dim cellText As String = ws.Cells(bwt(raceLegCol) & r).Value
+                        Dim cellText As String = ws.Cells(XLNumberToLetter(raceLegCol) & r).Value
                         If String.IsNullOrEmpty(cellText) = False Then
                             If opts.dcRaceLegToColour.HasField(cellText) Then
-                                ws.Cells(bwt(raceLegCol) & r).Style.Fill.PatternType = ExcelFillStyle.Solid
-                                ws.Cells(bwt(raceLegCol) & r).Style.Fill.BackgroundColor.SetColor(opts.dcRaceLegToColour.GetColour(cellText, False))
+                                ws.Cells(XLNumberToLetter(raceLegCol) & r).Style.Fill.PatternType = ExcelFillStyle.Solid
+                                ws.Cells(XLNumberToLetter(raceLegCol) & r).Style.Fill.BackgroundColor.SetColor(opts.dcRaceLegToColour.GetColour(cellText, False))
                             End If
                         End If
                     Next r
                 End If
                 If sailsUpCol > 0 Then
                     For r = firstDataRow To rowNo - 1
-                        Dim cellText As String = ws.Cells(bwt(sailsUpCol) & r).Value
+                        Dim cellText As String = ws.Cells(XLNumberToLetter(sailsUpCol) & r).Value
                         If String.IsNullOrEmpty(cellText) = False Then
                             If opts.dcSailsUpToColour.ContainsKey(cellText) Then
-                                ws.Cells(bwt(sailsUpCol) & r).Style.Fill.PatternType = ExcelFillStyle.Solid
-                                ws.Cells(bwt(sailsUpCol) & r).Style.Fill.BackgroundColor.SetColor(opts.dcSailsUpToColour(cellText))
+                                ws.Cells(XLNumberToLetter(sailsUpCol) & r).Style.Fill.PatternType = ExcelFillStyle.Solid
+                                ws.Cells(XLNumberToLetter(sailsUpCol) & r).Style.Fill.BackgroundColor.SetColor(opts.dcSailsUpToColour(cellText))
                             End If
                         End If
                     Next r
@@ -460,8 +460,8 @@ skp2:
                 summaryRow = summaryRows(mode)(tack)
 
                 ' The n column gets the number of phases behind this summary row.
-                ws.Cells(bwt(firstHeaderCol) & summaryRow).Value = phases(mode)(tack).Count
-                ws.Cells(bwt(tackCol) & summaryRow).Value = tack.ToString
+                ws.Cells(XLNumberToLetter(firstHeaderCol) & summaryRow).Value = phases(mode)(tack).Count
+                ws.Cells(XLNumberToLetter(tackCol) & summaryRow).Value = tack.ToString
 
                 ' Summary formulas for this tack average each detail column from firstDataRow to
                 ' rowNo - 1, starting at twaCol. This works because the detail rows put Twa in the
@@ -469,39 +469,39 @@ skp2:
                 ' to the detail build must also be stepped over here, or every later formula moves
                 ' to the wrong column.
                 colNo = twaCol
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
                 If tack = TackEnum.Port Then
-                    ws.Cells(bwt(colNo) & summaryRow).Formula = String.Format("=AVERAGE({0}:{1})", bwt(colNo) & firstDataRow, bwt(colNo) & rowNo - 1)
+                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = String.Format("=AVERAGE({0}:{1})", XLNumberToLetter(colNo) & firstDataRow, XLNumberToLetter(colNo) & rowNo - 1)
                     colNo = colNo + 1
                 Else
-                    ws.Cells(bwt(colNo) & summaryRow).Formula = String.Format("=AVERAGE({0}:{1})", bwt(colNo) & firstDataRow, bwt(colNo) & rowNo - 1)
+                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = String.Format("=AVERAGE({0}:{1})", XLNumberToLetter(colNo) & firstDataRow, XLNumberToLetter(colNo) & rowNo - 1)
                     colNo = colNo + 1
                 End If
                 If opts.dcPerfVar.ContainsKey("CBSP") Then
-                    ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                     colNo = colNo + 1
                     If opts.dcPerfVar("CBSP").SignDependsOnTack = True Or opts.dcPerfVar("CBSP").InvertSign = True Then
-                        ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                        ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                         colNo = colNo + 1
                     End If
                 End If
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=" & bwt(colNo - 2) & summaryRow.ToString & "-" & bwt(colNo - 1) & summaryRow.ToString & ""
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=" & XLNumberToLetter(colNo - 2) & summaryRow.ToString & "-" & XLNumberToLetter(colNo - 1) & summaryRow.ToString & ""
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=" & bwt(colNo - 3) & summaryRow.ToString & "\" & bwt(colNo - 2) & summaryRow.ToString & ""
-                ws.Cells(bwt(colNo) & summaryRow).Style.Numberformat.Format = "0.0"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=" & XLNumberToLetter(colNo - 3) & summaryRow.ToString & "\" & XLNumberToLetter(colNo - 2) & summaryRow.ToString & ""
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Style.Numberformat.Format = "0.0"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ")"
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
 
 
                 If opts.ExtraBSPCalibVars.Count > 0 Then
@@ -510,10 +510,10 @@ skp2:
                         Try
                             perfVar = opts.dcPerfVar(opts.ExtraBSPCalibVars(varIdx))
                             If perfVar.IsTextValue = False Then
-                                ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
+                                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
                                 If perfVar.SignDependsOnTack = True Or perfVar.InvertSign = True Then
                                     colNo = colNo + 1
-                                    ws.Cells(bwt(colNo) & summaryRow).Formula = "=AVERAGE(" & bwt(colNo) & firstDataRow & ":" & bwt(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
+                                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
                                 End If
                             End If
                         Catch ex As Exception
@@ -524,13 +524,13 @@ skp2:
                 ' From the column after n, port rows take MistyRose and starboard rows take
                 ' PaleGreen.
                 If tack = TackEnum.Port Then
-                    ws.Cells(bwt(firstHeaderCol + 1) & summaryRow & ":" & bwt(colNo) & summaryRow).Style.Fill.PatternType = ExcelFillStyle.Solid
-                    ws.Cells(bwt(firstHeaderCol + 1) & summaryRow & ":" & bwt(colNo) & summaryRow).Style.Fill.BackgroundColor.SetColor(Color.MistyRose)
+                    ws.Cells(XLNumberToLetter(firstHeaderCol + 1) & summaryRow & ":" & XLNumberToLetter(colNo) & summaryRow).Style.Fill.PatternType = ExcelFillStyle.Solid
+                    ws.Cells(XLNumberToLetter(firstHeaderCol + 1) & summaryRow & ":" & XLNumberToLetter(colNo) & summaryRow).Style.Fill.BackgroundColor.SetColor(Color.MistyRose)
                 Else
-                    ws.Cells(bwt(firstHeaderCol + 1) & summaryRow & ":" & bwt(colNo) & summaryRow).Style.Fill.PatternType = ExcelFillStyle.Solid
-                    ws.Cells(bwt(firstHeaderCol + 1) & summaryRow & ":" & bwt(colNo) & summaryRow).Style.Fill.BackgroundColor.SetColor(Color.PaleGreen)
+                    ws.Cells(XLNumberToLetter(firstHeaderCol + 1) & summaryRow & ":" & XLNumberToLetter(colNo) & summaryRow).Style.Fill.PatternType = ExcelFillStyle.Solid
+                    ws.Cells(XLNumberToLetter(firstHeaderCol + 1) & summaryRow & ":" & XLNumberToLetter(colNo) & summaryRow).Style.Fill.BackgroundColor.SetColor(Color.PaleGreen)
                 End If
-                ws.Cells(bwt(firstHeaderCol) & summaryRow & ":" & bwt(colNo) & summaryRow).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
+                ws.Cells(XLNumberToLetter(firstHeaderCol) & summaryRow & ":" & XLNumberToLetter(colNo) & summaryRow).Style.HorizontalAlignment = OfficeOpenXml.Style.ExcelHorizontalAlignment.Center
                 ' Leaves two blank rows before the next tack or mode block.
                 rowNo = rowNo + 2
 skp5:
@@ -540,7 +540,7 @@ skp3:
 
         ' From row 4 down, this covers both summary and detail rows in formulaCol, the value set
         ' by the last detail row built.
-        ws.Cells(bwt(formulaCol) & "4:" & bwt(formulaCol) & rowNo).Style.Numberformat.Format = "0.0"
+        ws.Cells(XLNumberToLetter(formulaCol) & "4:" & XLNumberToLetter(formulaCol) & rowNo).Style.Numberformat.Format = "0.0"
         ' colNo is the last column reached by the final summary row; one more column is
         ' auto-fitted.
         Dim lastAutoFitCol As Integer = colNo + 1

@@ -258,59 +258,59 @@ Partial Public Class clExcelPerfReport
 
 
                 ' After this loop i is one past the last sail index, so the border below uses
-                ' bwt(i + 3) to reach the same column as the last sail, which was written at
-                ' bwt(UBound(SailsUp) + 4).
+                ' XLNumberToLetter(i + 3) to reach the same column as the last sail, which was written at
+                ' XLNumberToLetter(UBound(SailsUp) + 4).
                 For i = 0 To UBound(SailsUp)
 
                     ' Each sail has its own column, offset by 4 from its index in SailsUp.
-                    binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow)).Value = SailsUp(i)
-                    binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow)).Style.Font.Bold = True
+                    binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow)).Value = SailsUp(i)
+                    binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow)).Style.Font.Bold = True
 
                     ' set the background colour
 
                     If dcSailsUpToColour.ContainsKey(SailsUp(i)) Then
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow)).Style.Fill.BackgroundColor.SetColor(dcSailsUpToColour(SailsUp(i)))
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow)).Style.Fill.BackgroundColor.SetColor(dcSailsUpToColour(SailsUp(i)))
                     End If
 
                     ' Write decimal format if time ratio
-                    binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Value = Math.Round(dcSailsUpToTimes(SailsUp(i)), 2)
-                    binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Style.Font.Bold = False
+                    binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Value = Math.Round(dcSailsUpToTimes(SailsUp(i)), 2)
+                    binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Style.Font.Bold = False
 
 
                     ' Write hh:mm:ss format if time measured
                     If units = "hours" Then
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Value = HoursToDayHoursMinuteSecondsString(dcSailsUpToTimes(SailsUp(i)))
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Style.Font.Bold = False
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Value = HoursToDayHoursMinuteSecondsString(dcSailsUpToTimes(SailsUp(i)))
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Style.Font.Bold = False
                     End If
 
                     ' The Both summary rows keep no fill; only tack-specific rows get the pale
                     ' tack colour.
                     If eTack = TackEnum.Port Then
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.BackgroundColor.SetColor(bkgndColorPort)
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.BackgroundColor.SetColor(bkgndColorPort)
 
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.BackgroundColor.SetColor(bkgndColorPort)
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.BackgroundColor.SetColor(bkgndColorPort)
 
                     ElseIf eTack = TackEnum.Stbd Then
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.BackgroundColor.SetColor(bkgndColorStbd)
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 1)).Style.Fill.BackgroundColor.SetColor(bkgndColorStbd)
 
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
-                        binWor.Cells(bwt(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.BackgroundColor.SetColor(bkgndColorStbd)
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.PatternType = Style.ExcelFillStyle.Solid
+                        binWor.Cells(XLNumberToLetter(i + 4) & CStr(iCummulativeRow + 2)).Style.Fill.BackgroundColor.SetColor(bkgndColorStbd)
                     End If
 
                 Next '** next sail **
                 '************************************************************************
 
                 ' Write a border around the time table and write the column headings in bold
-                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & bwt(i + 3) & _
+                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & XLNumberToLetter(i + 3) & _
                              CStr(iCummulativeRow + IIf(units = "hours", 2, 1))).Style.Border.BorderAround(Style.ExcelBorderStyle.Medium, Color.Black)
-                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & bwt(binWor.Dimension.End.Column) & CStr(iCummulativeRow)).Style.Font.Bold = True
+                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & XLNumberToLetter(binWor.Dimension.End.Column) & CStr(iCummulativeRow)).Style.Font.Bold = True
                 ' Dimension.End.Column is the widest used column anywhere on the sheet,
                 ' including the bin tables, so alignment can reach past the last sail column.
-                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & bwt(binWor.Dimension.End.Column) & CStr(iCummulativeRow + 2)).Style.HorizontalAlignment = Style.ExcelHorizontalAlignment.Center
+                binWor.Cells("A" & CStr(iCummulativeRow) & ":" & XLNumberToLetter(binWor.Dimension.End.Column) & CStr(iCummulativeRow + 2)).Style.HorizontalAlignment = Style.ExcelHorizontalAlignment.Center
 
                 ' This leaves blank rows between one tack's summary and the next tack's
                 ' heading.
@@ -401,16 +401,16 @@ Partial Public Class clExcelPerfReport
                 '*************************************************************************************
                 ' Set up titles in the worksheet
                 '*************************************************************************************
-                ws.Cells(bwt(categoryRow) & CStr(1)).Value = CS(i).xAxisLabel
+                ws.Cells(XLNumberToLetter(categoryRow) & CStr(1)).Value = CS(i).xAxisLabel
 
 
                 ' xData sets the row count even for non-scalar data, so xStringData must have
                 ' at least as many entries as xData.
                 For j As Integer = 0 To UBound(CS(i).xData)
                     If CS(i).IsScalar Then
-                        ws.Cells(bwt(categoryRow) & CStr(j + 2)).Value = CS(i).xData(j)
+                        ws.Cells(XLNumberToLetter(categoryRow) & CStr(j + 2)).Value = CS(i).xData(j)
                     Else
-                        ws.Cells(bwt(categoryRow) & CStr(j + 2)).Value = CS(i).xStringData(j)
+                        ws.Cells(XLNumberToLetter(categoryRow) & CStr(j + 2)).Value = CS(i).xStringData(j)
                     End If
                 Next
 
@@ -418,13 +418,13 @@ Partial Public Class clExcelPerfReport
 
                 For k As Integer = 0 To CS(i).numSeries - 1
                     categoryRow += 1
-                    ws.Cells(bwt(categoryRow) & CStr(1)).Value = CS(i).ySeriesLabel(k)
+                    ws.Cells(XLNumberToLetter(categoryRow) & CStr(1)).Value = CS(i).ySeriesLabel(k)
 
 
                     For j As Integer = 0 To UBound(CS(i).xData)
                         ' Values sit in rows 2 onward under the header in row 1, which is the
                         ' range the chart series point to below.
-                        ws.Cells(bwt(categoryRow) & CStr(j + 2)).Value = CS(i).ySeries(k)(j)
+                        ws.Cells(XLNumberToLetter(categoryRow) & CStr(j + 2)).Value = CS(i).ySeries(k)(j)
                     Next
                 Next
 
@@ -432,7 +432,7 @@ Partial Public Class clExcelPerfReport
                 ' Add Chart
                 '****************************************************************************
 
-                Dim dataChart As ExcelChart = ws.Drawings.AddChart(bwt("E"), eChartType.ColumnClustered)
+                Dim dataChart As ExcelChart = ws.Drawings.AddChart(GetXLLetterO("E"), eChartType.ColumnClustered)
                 dataChart.Title.Text = CS(i).ChartTitle
                 dataChart.SetSize(cX, cY)
                 ' YPos is the pixel offset from the top and XPos the pixel offset from the

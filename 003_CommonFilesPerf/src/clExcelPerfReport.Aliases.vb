@@ -1,6 +1,6 @@
 ' The report pieces call the same members under names of their own: the column number/letter
-' conversion of modExcelUtilities, the tack and sailing-mode colours of clExcelPerfReport.9 and the
-' unique-name counter of clExcelPerfReport.vb. These names hand on to them.
+' conversion of modExcelUtilities and the tack colour of clExcelPerfReport.9. These names hand on
+' to them.
 Imports CommonFilesPerf.PerformanceObjects
 Imports CommonFilesUtil
 
@@ -23,10 +23,6 @@ Partial Public Class clExcelPerfReport
     End Function
 
     Private Function AdrX(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
-    Private Function bwt(i As Integer) As String
         Return XLNumberToLetter(i)
     End Function
 
@@ -60,18 +56,6 @@ Partial Public Class clExcelPerfReport
 
     Private Shared Function GetColumnName(i As Integer) As String
         Return XLNumberToLetter(i)
-    End Function
-
-    Private Function bwt(tack As TackEnum) As Color
-        Return GetTackColor(tack)
-    End Function
-
-    Private Function bwt(mode As SailingModeEnum) As Color
-        Return GetSailingModeColor(mode)
-    End Function
-
-    Private Function bwt(lastLetter As String) As String
-        Return GetXLLetterO(lastLetter)
     End Function
 
     Private Function dcCol(s As String) As Integer
