@@ -302,7 +302,7 @@ Partial Public Class clDataPoints
             End If
             eh.Clear(clErrorHandling.MessageTypeEnum.ProgressBar)
             If bComputeValue Then
-                Return CalcApparentWind(pv.Name, err)
+                Return AddCalcVar(pv.Name, err)
             End If
             Return True
         Catch ex As Exception
