@@ -235,8 +235,8 @@ Partial Public Class frmMain
 		Debug.AutoFlush = True
 
 		' show the splash screen using a thread
-		_splashScreen = New clShowSplashScreen_Thread(AppServices.vi.Info.ProductName, _
-										ResourceHolder.sk(29748) & AppServices.vi.Info.Version.Major & "." & AppServices.vi.Info.Version.Minor & "." & AppServices.vi.Info.Version.Build, AppServices.vi.Info.Copyright, _
+		_splashScreen = New clShowSplashScreen_Thread(My.Application.Info.ProductName, _
+										ResourceHolder.sk(29748) & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build, My.Application.Info.Copyright, _
 										Embedded.Resources.Logo_428by368)
 		_splashScreen.StartThread()
 
@@ -403,10 +403,10 @@ Partial Public Class frmMain
 					Dim recentFiles As String() = Split(txtRecentXO.Text, ResourceHolder.sk(5439))
 					ofdOpenFile.InitialDirectory = Path.GetDirectoryName(recentFiles(0))
 				Else
-					ofdOpenFile.InitialDirectory = AppServices.vh.FileSystem.SpecialDirectories.MyDocuments
+					ofdOpenFile.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 				End If
 			Catch ex As Exception
-				ofdOpenFile.InitialDirectory = AppServices.vh.FileSystem.SpecialDirectories.MyDocuments
+				ofdOpenFile.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 			End Try
 
 			ofdOpenFile.Filter = ResourceHolder.sk(11847)
@@ -531,7 +531,7 @@ Partial Public Class frmMain
 		If File.Exists(currentPath) Then
 			ofdOpenFile.InitialDirectory = Path.GetDirectoryName(currentPath)
 		Else
-			ofdOpenFile.InitialDirectory = AppServices.vh.FileSystem.SpecialDirectories.MyDocuments
+			ofdOpenFile.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 		End If
 
 		If ofdOpenFile.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
@@ -567,7 +567,7 @@ Partial Public Class frmMain
 			fileName = Mid(fileName, 1, fileName.Length - 3) & ResourceHolder.sk(31386)
 			sfdSaveFile.FileName = fileName
 		Else
-			sfdSaveFile.InitialDirectory = AppServices.vh.FileSystem.SpecialDirectories.MyDocuments
+			sfdSaveFile.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 			sfdSaveFile.FileName = ResourceHolder.sk(31409)
 		End If
 

@@ -28,8 +28,8 @@ Partial Public Class frmMain
         AboutBox.StartPosition = FormStartPosition.CenterParent
 
         Dim Title As String = gc.gc_appname & IIf(boolIsDemo, gc.gc_demomsg, "")
-        Dim Version As String = AppServices.vi.Info.Version.Major & "." & AppServices.vi.Info.Version.Minor & "." & AppServices.vi.Info.Version.Build
-        Dim Copyright As String = AppServices.vi.Info.Copyright.Replace(GC.gc_copyrightsymbol, "")
+        Dim Version As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
+        Dim Copyright As String = My.Application.Info.Copyright.Replace(GC.gc_copyrightsymbol, "")
         Dim IconImage As Icon = Me.Icon
         If IsRegistered Then
             AboutBox.Initialize(Title, Copyright, Version, LicenseOwner, True, LicenseCount, LicenseExpiry, GC.gc_websitelink, IconImage)
@@ -115,9 +115,9 @@ Partial Public Class frmMain
                     Exit Sub
                 End Try
                 ' Then compare
-                If arr_Int(0) < AppServices.vi.Info.Version.Major _
-                    Or (arr_Int(0) = AppServices.vi.Info.Version.Major And arr_Int(1) < AppServices.vi.Info.Version.Minor) _
-                    Or (arr_Int(0) = AppServices.vi.Info.Version.Major And arr_Int(1) = AppServices.vi.Info.Version.Minor And arr_Int(2) <= AppServices.vi.Info.Version.Build) Then
+                If arr_Int(0) < My.Application.Info.Version.Major _
+                    Or (arr_Int(0) = My.Application.Info.Version.Major And arr_Int(1) < My.Application.Info.Version.Minor) _
+                    Or (arr_Int(0) = My.Application.Info.Version.Major And arr_Int(1) = My.Application.Info.Version.Minor And arr_Int(2) <= My.Application.Info.Version.Build) Then
                     ' Online version number is LOWER THAN OR EQUAL TO the Current version number
                     ' Return a message
                     Dim result As MsgBoxResult = MsgBox(GC.gc_textnonewversion, MsgBoxStyle.Information)
@@ -126,7 +126,7 @@ Partial Public Class frmMain
                     ' Return a message
 
                     Dim nv As New dlgNewVersion
-                    nv.Initialize(GC.gc_appname, AppServices.vi.Info.Version.Major & "." & AppServices.vi.Info.Version.Minor & "." & AppServices.vi.Info.Version.Build,
+                    nv.Initialize(GC.gc_appname, My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build,
                                   onlineversions(GC.gc_varnameVERSIONongithub), GC.gc_websitelink)
                     ' Do NOT setup a parent. Let the dlg center on the screen
                     Dim result As DialogResult = nv.ShowDialog
