@@ -33,7 +33,7 @@ Public Class ChartFileAndPolarOptionsTests
             w.Form.mnuFile_Recent.MenuItems(0).PerformClick()
             Dim elements = DirectCast(w.ChartField("seriesByName"), IDictionary)
             For i As Integer = 0 To 2
-                Dim el = DirectCast(elements(Names(i)), CrossoverChartUC.clCrossydaRenementGr)
+                Dim el = DirectCast(elements(Names(i)), CrossoverChartUC.clCrossoverElementGr)
                 Assert.Equal(Colours(i).ToArgb, el.pltBezierPlot_T.LineColor.ToArgb)
                 Assert.Equal(Colours(i).ToArgb, el.pltBezierPlot_P.LineColor.ToArgb)
             Next

@@ -203,7 +203,7 @@ Public Class ChartTests
             Next
         Next
         Dim elements = DirectCast(GetType(ucCrossoverChart).GetField("seriesByName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), IDictionary)
-        Assert.Equal(Color.Green.ToArgb, DirectCast(elements("A2"), clCrossydaRenementGr).pltBezierPlot_T.LineColor.ToArgb)
+        Assert.Equal(Color.Green.ToArgb, DirectCast(elements("A2"), clCrossoverElementGr).pltBezierPlot_T.LineColor.ToArgb)
     End Sub
     <Fact>
     Public Sub LinesOfAVariableFromATable()

@@ -87,7 +87,7 @@ Public Class DialogTests
         chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.Red, True, {6, 14, 14, 6}, {40, 40, 70, 70})
         chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Blue, True, {10, 20, 20, 10}, {60, 60, 120, 120})
         Dim tws() As Double = {4, 8, 12, 16}, twa() As Double = {20, 55, 90, 130}
-        Dim names = Function(t As List(Of clCrossydaRenementGr)) String.Join(",", t.Select(Function(e) e.ElementName))
+        Dim names = Function(t As List(Of clCrossoverElementGr)) String.Join(",", t.Select(Function(e) e.ElementName))
         Dim table = chart.CrossoverTable(tws, twa, 50, True)
         Assert.Equal("J1", names(table(1, 1)))
         Assert.Equal("J1", names(table(2, 1)))

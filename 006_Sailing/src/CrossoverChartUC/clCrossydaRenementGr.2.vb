@@ -14,7 +14,7 @@ Imports CommonFilesNI.clCustomScatterPlotMouseOver
 Imports CommonFilesNI.clCustomXYCursor
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
     Inherits CommonFilesUtil.clCrossoverElement
 
     Public Event RequestSaveAsXML As RequestSaveAsXMLEventHandler
@@ -95,8 +95,8 @@ Partial Public Class clCrossydaRenementGr
 
     End Sub
 
-    Public Function CloneGr() As clCrossydaRenementGr
-        Dim res As New clCrossydaRenementGr(MyBase.ElementName, GroupName, Type, Me.Colour, Me.bStraightLine, MyBase.CreatedBy, MyBase.DateCreated, grTrueWind, grPolar, grAppWind, Polar, Me.NumPtsInCurve, Me.tension, eh, Me.XMLFilePath, Me.bXisTWA, MyBase.AliasNamesString, SailArea, SailAreaUnits, Me.bDisplaySailAreaInName, SailWeightKg, MyBase.Comments, False, Me.bRenraNex)
+    Public Function CloneGr() As clCrossoverElementGr
+        Dim res As New clCrossoverElementGr(MyBase.ElementName, GroupName, Type, Me.Colour, Me.bStraightLine, MyBase.CreatedBy, MyBase.DateCreated, grTrueWind, grPolar, grAppWind, Polar, Me.NumPtsInCurve, Me.tension, eh, Me.XMLFilePath, Me.bXisTWA, MyBase.AliasNamesString, SailArea, SailAreaUnits, Me.bDisplaySailAreaInName, SailWeightKg, MyBase.Comments, False, Me.bRenraNex)
         ' The clone takes its shape from an XML round trip of this element. ShapePattern,
         ' LinePattern and LineWidth are set afterwards, so the source's values win over whatever
         ' FromXML leaves.

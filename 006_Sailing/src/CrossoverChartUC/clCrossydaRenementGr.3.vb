@@ -12,7 +12,7 @@ Imports NationalInstruments.UI
 Imports NationalInstruments.UI.WindowsForms
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
     Inherits clCrossoverElement
 
 #Region "Variables"

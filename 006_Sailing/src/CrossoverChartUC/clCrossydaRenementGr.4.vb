@@ -3,7 +3,7 @@ Imports NationalInstruments.UI.WindowsForms
 Imports CommonFilesNI
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
     Inherits CommonFilesUtil.clCrossoverElement
 
     '3 scatterplots are used to display the element:one to display the cross-over curves in the true wind, one for the horizontal ellipses in the polar grid,

@@ -7,7 +7,7 @@ Imports NationalInstruments.UI.WindowsForms
 
 Namespace CrossoverChartUC
 
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
 
     Inherits CommonFilesUtil.clCrossoverElement
 

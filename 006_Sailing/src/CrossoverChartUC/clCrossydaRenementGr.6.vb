@@ -4,7 +4,7 @@ Imports NationalInstruments.UI.WindowsForms
 Imports NationalInstruments.UI
 Imports CommonFilesUtil
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
     Inherits CommonFilesUtil.clCrossoverElement
 
     ''' <summary>

@@ -13,7 +13,7 @@ Imports CrossoverChartUC.modCrossoverChartUtilities
 
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
+Partial Public Class clCrossoverElementGr
     Inherits clCrossoverElement
 
     'Control vars
@@ -24,17 +24,17 @@ Partial Public Class clCrossydaRenementGr
     ''' Receives the state as it was before the change, so undo can restore it.
     ''' </summary>
     Public Delegate Sub AddToUndoActionStackEventHandler(ByVal stateBeforeChange As clCrossoverObjectState)
-    Public Delegate Sub AddUpdateInRenraNexProjectEventHandler(ByVal sender As clCrossydaRenementGr)
+    Public Delegate Sub AddUpdateInRenraNexProjectEventHandler(ByVal sender As clCrossoverElementGr)
     Public Delegate Sub NeedsSavingEventHandler()
-    Public Delegate Sub RequestDeleteEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestDuplicateElementEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestMoveLabelHereEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestPropertiesEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestRenameEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestResetLabelEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub RequestSaveAsXMLEventHandler(ByVal sender As clCrossydaRenementGr)
-    Public Delegate Sub SelectedChangeEventHandler(ByVal sender As clCrossydaRenementGr, ByVal bSelected As Boolean)
-    Public Delegate Sub ShapeChangedEventHandler(ByVal sender As clCrossydaRenementGr)
+    Public Delegate Sub RequestDeleteEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestDuplicateElementEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestMoveLabelHereEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestPropertiesEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestRenameEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestResetLabelEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub RequestSaveAsXMLEventHandler(ByVal sender As clCrossoverElementGr)
+    Public Delegate Sub SelectedChangeEventHandler(ByVal sender As clCrossoverElementGr, ByVal bSelected As Boolean)
+    Public Delegate Sub ShapeChangedEventHandler(ByVal sender As clCrossoverElementGr)
 
 #Region " Property Procedures "
 

@@ -10,7 +10,7 @@ Imports CommonFilesNI
 Imports CommonFilesPerf
 
 Namespace CrossoverChartUC
-    Partial Public Class clCrossydaRenementGr
+    Partial Public Class clCrossoverElementGr
         Inherits clCrossoverElement
 
 

@@ -11,7 +11,7 @@ Partial Public Class ucCrossoverChart
 
 #Region "Members the constructor sets"
     ''' <summary>The elements (closed shapes) of the chart by name, and its lines by name.</summary>
-    Private seriesByName As Dictionary(Of String, clCrossydaRenementGr)
+    Private seriesByName As Dictionary(Of String, clCrossoverElementGr)
     Private polarMarkers As Dictionary(Of String, clCrossoverLineGr)
     Private trueWindMarkers, markersByKey, markerLookup As Dictionary(Of String, clCrossoverLineGr)
     ''' <summary>The notes of the chart by id.</summary>
@@ -569,8 +569,8 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Adds an element with control points (tws, twa) to the three graphs and the elements tree.</summary>
     Friend Function AddNewElement(ByVal name As String, ByVal group As String, ByVal type As ElementOrLineType, ByVal colour As Color,
-                                  ByVal bStraight As Boolean, ByVal tws() As Double, ByVal twa() As Double) As clCrossydaRenementGr
-        Dim el As clCrossydaRenementGr = CreateElement(name, group, type, colour, bStraight, "")
+                                  ByVal bStraight As Boolean, ByVal tws() As Double, ByVal twa() As Double) As clCrossoverElementGr
+        Dim el As clCrossoverElementGr = CreateElement(name, group, type, colour, bStraight, "")
         If Not el.CreateNewElement(tws, twa) Then
             el.Delete()
             Return Nothing
@@ -595,8 +595,8 @@ Partial Public Class ucCrossoverChart
         Return ln
     End Function
 
-    Private Function CreateElement(name As String, group As String, type As ElementOrLineType, colour As Color, bStraight As Boolean, xmlPath As String) As clCrossydaRenementGr
-        Return New clCrossydaRenementGr(name, If(group = "", strDefaultGroupName, group), type, colour, bStraight, strUserName, Now, grTrueWind, grPolar, grAppWind,
+    Private Function CreateElement(name As String, group As String, type As ElementOrLineType, colour As Color, bStraight As Boolean, xmlPath As String) As clCrossoverElementGr
+        Return New clCrossoverElementGr(name, If(group = "", strDefaultGroupName, group), type, colour, bStraight, strUserName, Now, grTrueWind, grPolar, grAppWind,
                                         cBSPPolar, NUM_PTS_IN_CURVE, CURVE_TENSION, eh, xmlPath, bXisTWA, "", 0, strSqUnits_Metric, False, 0, "", True, bRenraNexEnabled)
     End Function
 
@@ -606,7 +606,7 @@ Partial Public Class ucCrossoverChart
                                      NUM_PTS_IN_CURVE, CURVE_TENSION, eh, xmlPath, bXisTWA, bApparentOrTarget, bRenraNexEnabled)
     End Function
 
-    Private Sub RegisterElement(el As clCrossydaRenementGr)
+    Private Sub RegisterElement(el As clCrossoverElementGr)
         seriesByName(el.ElementName) = el
         AddHandler el.NeedsSaving, AddressOf Shape_NeedsSaving
         AddHandler el.AddToUndoActionStack, AddressOf Shape_AddToUndoActionStack
@@ -655,11 +655,11 @@ Partial Public Class ucCrossoverChart
         RaiseEvent evUpdateTitle(CurrentXMLFilePath)
     End Sub
 
-    Private Sub Element_RequestDelete(sender As clCrossydaRenementGr)
+    Private Sub Element_RequestDelete(sender As clCrossoverElementGr)
         AddToUndo(sender.GetState(), sender.ElementName, True)
         RemoveElement(sender)
     End Sub
-    Private Sub RemoveElement(el As clCrossydaRenementGr)
+    Private Sub RemoveElement(el As clCrossoverElementGr)
         el.Delete()
         seriesByName.Remove(el.ElementName)
         RemoveTreeNode(tvElements, el.ElementName)
@@ -675,7 +675,7 @@ Partial Public Class ucCrossoverChart
         RemoveTreeNode(tvLines, ln.LineName)
         HasPendingChanges = True
     End Sub
-    Private Sub Element_RequestRename(sender As clCrossydaRenementGr)
+    Private Sub Element_RequestRename(sender As clCrossoverElementGr)
         Dim newName As String = InputBox("New name", "Rename", sender.ElementName)
         If newName = "" OrElse seriesByName.ContainsKey(newName) Then Exit Sub
         seriesByName.Remove(sender.ElementName)
@@ -693,7 +693,7 @@ Partial Public Class ucCrossoverChart
         polarMarkers(newName) = sender
         AddTreeNode(tvLines, sender.GroupName, newName, sender.Visible)
     End Sub
-    Private Sub Element_RequestDuplicate(sender As clCrossydaRenementGr)
+    Private Sub Element_RequestDuplicate(sender As clCrossoverElementGr)
         AddNewElement(UniqueName(sender.ElementName), sender.GroupName, sender.Type, sender.Colour, sender.StraightLine,
                       CType(sender.CtrlPt_tws.Clone(), Double()), CType(sender.CtrlPt_twa.Clone(), Double()))
     End Sub
@@ -713,7 +713,7 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>The control points of the element named name (or whose alias it is), as (TWS, TWA); Nothing when none.</summary>
     Public Function GetElementControlPoints(ByVal name As String) As List(Of PointF)
-        Dim el As clCrossydaRenementGr = seriesByName.Values.FirstOrDefault(Function(x) x.ElementName = name OrElse x.HasAlias(name))
+        Dim el As clCrossoverElementGr = seriesByName.Values.FirstOrDefault(Function(x) x.ElementName = name OrElse x.HasAlias(name))
         If IsNothing(el) OrElse IsNothing(el.CtrlPt_tws) Then Return Nothing
         Return el.CtrlPt_tws.Select(Function(tws, i) New PointF(CSng(tws), CSng(el.CtrlPt_twa(i)))).ToList()
     End Function
@@ -776,8 +776,8 @@ Partial Public Class ucCrossoverChart
         ptLastRightClick = If(bXisTWA, p, New PointF(p.Y, p.X))
         Dim cur As XYCursor = grTrueWind.GetCursorAt(e.X, e.Y)
         Dim owner As Object = CursorOwner(cur)
-        If TypeOf owner Is clCrossydaRenementGr Then
-            CType(owner, clCrossydaRenementGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        If TypeOf owner Is clCrossoverElementGr Then
+            CType(owner, clCrossoverElementGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
         ElseIf TypeOf owner Is clCrossoverLineGr Then
             CType(owner, clCrossoverLineGr).Cursor_RightClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
         ElseIf TypeOf owner Is clCrossoverNote Then
@@ -816,8 +816,8 @@ Partial Public Class ucCrossoverChart
     Private Sub grTrueWind_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles grTrueWind.MouseDoubleClick
         Dim cur As XYCursor = grTrueWind.GetCursorAt(e.X, e.Y)
         Dim owner As Object = CursorOwner(cur)
-        If TypeOf owner Is clCrossydaRenementGr Then
-            CType(owner, clCrossydaRenementGr).Cursor_DoubleClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
+        If TypeOf owner Is clCrossoverElementGr Then
+            CType(owner, clCrossoverElementGr).Cursor_DoubleClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
         ElseIf TypeOf owner Is clCrossoverLineGr Then
             CType(owner, clCrossoverLineGr).Cursor_DoubleClick(CType(cur, CommonFilesNI.clCustomCursor), e.Location)
         End If
@@ -825,11 +825,11 @@ Partial Public Class ucCrossoverChart
 
     ''' <summary>Properties of an element or line: its colour.</summary>
     Private Sub Shape_RequestProperties(sender As Object)
-        Dim state As clCrossoverObjectState = If(TypeOf sender Is clCrossydaRenementGr, CType(sender, clCrossydaRenementGr).GetState(), CType(sender, clCrossoverLineGr).GetState())
+        Dim state As clCrossoverObjectState = If(TypeOf sender Is clCrossoverElementGr, CType(sender, clCrossoverElementGr).GetState(), CType(sender, clCrossoverLineGr).GetState())
         dlgPickColour.Color = state.colour
         If dlgPickColour.ShowDialog() <> DialogResult.OK Then Exit Sub
         Shape_AddToUndoActionStack(state)
-        If TypeOf sender Is clCrossydaRenementGr Then CType(sender, clCrossydaRenementGr).Colour = dlgPickColour.Color Else CType(sender, clCrossoverLineGr).Colour = dlgPickColour.Color
+        If TypeOf sender Is clCrossoverElementGr Then CType(sender, clCrossoverElementGr).Colour = dlgPickColour.Color Else CType(sender, clCrossoverLineGr).Colour = dlgPickColour.Color
     End Sub
 #End Region
 
@@ -1042,7 +1042,7 @@ Partial Public Class ucCrossoverChart
     Public Function ProcessNewXMLFile(ByVal FilePath As String, ByVal bAdd As Boolean) As Boolean
         ' The file's shapes are read aside and the current chart is closed only once they all are, so a
         ' file that can't be read, or holds no chart, leaves it in place (the shapes read are taken off).
-        Dim els As New List(Of clCrossydaRenementGr), lns As New List(Of clCrossoverLineGr)
+        Dim els As New List(Of clCrossoverElementGr), lns As New List(Of clCrossoverLineGr)
         Try
             Dim root As XElement = XDocument.Load(FilePath).Root
             If root.Elements("elements").Any OrElse Not (root.Elements("crossoverobjects").Any OrElse root.Elements("lines").Any OrElse root.Elements("notes").Any) Then Throw New IO.InvalidDataException("the file holds no crossover chart.")
@@ -1567,9 +1567,9 @@ Partial Public Class ucCrossoverChart
     ''' least minPct percent of the bin, largest share first; only the largest one without crossover.
     ''' </summary>
     Friend Function CrossoverTable(ByVal twsBins() As Double, ByVal twaBins() As Double, ByVal minPct As Double,
-                                   ByVal bAllowCrossover As Boolean) As List(Of clCrossydaRenementGr)(,)
+                                   ByVal bAllowCrossover As Boolean) As List(Of clCrossoverElementGr)(,)
         Dim twsB() As Double = GetTWSBinBounds(twsBins), twaB() As Double = GetTWABinBounds(twaBins)
-        Dim res(twsBins.Length - 1, twaBins.Length - 1) As List(Of clCrossydaRenementGr)
+        Dim res(twsBins.Length - 1, twaBins.Length - 1) As List(Of clCrossoverElementGr)
         For i As Integer = 0 To twsBins.Length - 1
             For j As Integer = 0 To twaBins.Length - 1
                 Dim shares = seriesByName.Values.Where(Function(el) el.Visible).
@@ -1582,7 +1582,7 @@ Partial Public Class ucCrossoverChart
     End Function
 
     ''' <summary>The table as rows of text cells: TWA across the first row (or down the first column), in the orders asked for.</summary>
-    Private Function CrossoverTableRows(twsBins() As Double, twaBins() As Double, table As List(Of clCrossydaRenementGr)(,), bFirstRowTWA As Boolean,
+    Private Function CrossoverTableRows(twsBins() As Double, twaBins() As Double, table As List(Of clCrossoverElementGr)(,), bFirstRowTWA As Boolean,
                                         bTWSAsc As Boolean, bTWAAsc As Boolean, sailsSeparator As String) As List(Of String())
         Dim iTws = Enumerable.Range(0, twsBins.Length).OrderBy(Function(i) If(bTWSAsc, twsBins(i), -twsBins(i))).ToArray()
         Dim iTwa = Enumerable.Range(0, twaBins.Length).OrderBy(Function(j) If(bTWAAsc, twaBins(j), -twaBins(j))).ToArray()

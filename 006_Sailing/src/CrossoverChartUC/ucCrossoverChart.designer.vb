@@ -29,7 +29,7 @@ Partial Class ucCrossoverChart
         linesCollection = New Collection()
         elementsCollection = New Collection()
         activeGroup = Nothing
-        seriesByName = New Dictionary(Of String, clCrossydaRenementGr)()
+        seriesByName = New Dictionary(Of String, clCrossoverElementGr)()
         polarMarkers = New Dictionary(Of String, clCrossoverLineGr)()
         trueWindMarkers = New Dictionary(Of String, clCrossoverLineGr)()
         polarValues = New Dictionary(Of String, Double)()
@@ -73,7 +73,7 @@ Partial Class ucCrossoverChart
         trueWindMaxRange = 80.0
         zeroOffset = 0.0
         fullCircleDegrees = 320.0
-        elementsList = New List(Of clCrossydaRenementGr)()
+        elementsList = New List(Of clCrossoverElementGr)()
         selectedElement = -1
         isOverlayVisible = False
         isGridVisible = False

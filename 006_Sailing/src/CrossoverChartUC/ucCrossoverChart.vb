@@ -339,7 +339,7 @@ Namespace CrossoverChartUC
         ''' </summary>
         Private fullCircleDegrees As Double
         Private Const MaxElements As Integer = 120
-        Private elementsList As System.Collections.Generic.List(Of clCrossydaRenementGr)
+        Private elementsList As System.Collections.Generic.List(Of clCrossoverElementGr)
         Private selectedElement As Integer
         Private Const MaxDataPoints As Integer = 10000
         Public isOverlayVisible As Boolean
