@@ -201,9 +201,9 @@ Namespace CrossoverChartUC
 
             ' If neither thumb was hit, the click steps a thumb one notch toward the pointer.
             If Not lowerThumbPressed AndAlso Not upperThumbPressed Then   'Default clicking the tracks to move instead of slider hitbox
-                Dim cal As Thumb = HitTest(e.Location)
+                Dim nearestThumb As Thumb = HitTest(e.Location)
 
-                If cal = Thumb.Lower Then
+                If nearestThumb = Thumb.Lower Then
 
                     If e.X < GetLowerThumbRectangle(Nothing).X Then
                         DecrementValue()

@@ -417,7 +417,7 @@ Partial Public Class clCrossoverElementGr
         ' records.
         res.ptLabelPosition = New PointF(curLabel_T.XPosition, curLabel_T.YPosition)
         ' A new Font is built so the state does not share the label's Font instance.
-        res.LabelFontX = New Font(curLabel_T.LabelFont, curLabel_T.LabelFont.Style)
+        res.LabelFont = New Font(curLabel_T.LabelFont, curLabel_T.LabelFont.Style)
         res.LabelColour = curLabel_T.LabelForeColor
         res.BezierControlPointsVisible = BezierControlPointsVisible
         Return res

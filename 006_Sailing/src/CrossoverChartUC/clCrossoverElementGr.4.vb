@@ -51,20 +51,20 @@ Partial Public Class clCrossoverElementGr
         'Recalculates the line drawn in the apparent wind grid, from the True wind control pts. For each pt on the twa curve, calculate the apparent wind.
         If IsNothing(grAppWind) OrElse IsNothing(Polar) OrElse IsNothing(CtrlPt_tws) Then Exit Sub
 
-        Dim vs As Double
-        Dim vb As Double = curLabel_T.YPosition
-        Dim va As Double = curLabel_T.XPosition
-        ' The label stores (X, Y) in axis order. When X is not TWA the pair is swapped, so va is
-        ' always TWA and vb is always TWS before Polar.Eval(tws, twa).
-        If Not bXisTWA Then CommonFilesUtil.JalneRel.Arrays.SwapXY(vb, va)
+        Dim bsp As Double
+        Dim labelTws As Double = curLabel_T.YPosition
+        Dim labelTwa As Double = curLabel_T.XPosition
+        ' The label stores (X, Y) in axis order. When X is not TWA the pair is swapped, so labelTwa is
+        ' always TWA and labelTws is always TWS before Polar.Eval(tws, twa).
+        If Not bXisTWA Then CommonFilesUtil.JalneRel.Arrays.SwapXY(labelTws, labelTwa)
 
         Dim twa As Double, tws As Double
-        vs = Polar.Eval(vb, va)
+        bsp = Polar.Eval(labelTws, labelTwa)
         If bXisTWA Then
             ' The apparent-wind label is placed in the same axis order as the true-wind graph.
-            curLabel_A.MoveCursor(CommonFilesUtil.JalneRel.WindCalculation.GetAWA(va, vb, vs), CommonFilesUtil.JalneRel.WindCalculation.GetAWS(va, vb, vs))
+            curLabel_A.MoveCursor(CommonFilesUtil.JalneRel.WindCalculation.GetAWA(labelTwa, labelTws, bsp), CommonFilesUtil.JalneRel.WindCalculation.GetAWS(labelTwa, labelTws, bsp))
         Else
-            curLabel_A.MoveCursor(CommonFilesUtil.JalneRel.WindCalculation.GetAWS(va, vb, vs), CommonFilesUtil.JalneRel.WindCalculation.GetAWA(va, vb, vs))
+            curLabel_A.MoveCursor(CommonFilesUtil.JalneRel.WindCalculation.GetAWS(labelTwa, labelTws, bsp), CommonFilesUtil.JalneRel.WindCalculation.GetAWA(labelTwa, labelTws, bsp))
         End If
         ' Each control point pairs CtrlPt_twa(i) with CtrlPt_tws(i), so CtrlPt_twa must have at
         ' least as many entries as CtrlPt_tws.
@@ -81,8 +81,8 @@ Partial Public Class clCrossoverElementGr
         Dim prevawa As Double
         For i As Integer = 0 To UBound(curve_pts)
             twa = curve_pts(i).X : tws = curve_pts(i).Y
-            vs = Polar.Eval(tws, twa)
-            awa_pts(i) = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, vs)
+            bsp = Polar.Eval(tws, twa)
+            awa_pts(i) = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, bsp)
             If i > 0 Then
                 ' Consecutive apparent angles that differ by more than 90 degrees are treated as a
                 ' wrap and shifted by 180, so the outline does not jump across the graph. For
@@ -91,7 +91,7 @@ Partial Public Class clCrossoverElementGr
                 If Math.Abs(awa_pts(i) - prevawa) > 90 Then awa_pts(i) += 180
             End If
             prevawa = awa_pts(i)
-            aws_pts(i) = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, vs)
+            aws_pts(i) = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, bsp)
         Next
         ' The arrays are computed as (AWA, AWS) and swapped so they match the graph's axis order,
         ' as for the label above.
@@ -326,9 +326,9 @@ Partial Public Class clCrossoverElementGr
         If Not IsNothing(curLabel_A) And Not IsNothing(Polar) Then
             Dim vis As Boolean = curLabel_A.Visible  'Save current visibility and set to true for using the Label - MoveCursor command doesn't work if label not visible.
             curLabel_A.Visible = True
-            Dim vaw As Double = Polar.Eval(tws, twa)
-            Dim awa As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, vaw)
-            Dim aws As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, vaw)
+            Dim bsp As Double = Polar.Eval(tws, twa)
+            Dim awa As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, bsp)
+            Dim aws As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, bsp)
             If bXisTWA Then
                 curLabel_A.MoveCursor(awa, aws)
             Else
@@ -382,9 +382,9 @@ Partial Public Class clCrossoverElementGr
         If Not IsNothing(curLabel_A) And Not IsNothing(Polar) Then
             Dim vis As Boolean = curLabel_A.Visible  'Save current visibility and set to true for using the Label - MoveCursor command doesn't work if label not visible.
             curLabel_A.Visible = True
-            Dim vaw As Double = Polar.Eval(tws, twa)
-            Dim awa As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, vaw)
-            Dim aws As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, vaw)
+            Dim bsp As Double = Polar.Eval(tws, twa)
+            Dim awa As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWA(twa, tws, bsp)
+            Dim aws As Double = CommonFilesUtil.JalneRel.WindCalculation.GetAWS(twa, tws, bsp)
             If bXisTWA Then
                 curLabel_A.MoveCursor(awa, aws)
             Else

@@ -140,8 +140,8 @@ Partial Public Class clCrossoverElementGr
             Dim fntstyle As FontStyle
             Dim fntcolor As Color = Color.Black
 
-            Dim I_ As Double
-            Dim J_ As Double
+            Dim labelTws As Double
+            Dim labelTwa As Double
 
             For Each xeEl In xe.Element("crossoverobjects").Elements("savedelement")
 
@@ -155,10 +155,10 @@ Partial Public Class clCrossoverElementGr
                 If Not IsNothing(xeEl.Element("labelposition")) Then
                     Try
                         xe_v = xeEl.Element("labelposition")
-                        ' J_ holds TWA and I_ holds TWS. The stored position is used only when
+                        ' The stored position is used only when
                         ' both attributes parse; otherwise the label is reset further down.
-                        J_ = CDbl(xe_v.Attribute("twa").Value)
-                        I_ = CDbl(xe_v.Attribute("tws").Value)
+                        labelTwa = CDbl(xe_v.Attribute("twa").Value)
+                        labelTws = CDbl(xe_v.Attribute("tws").Value)
                         fOK_label = True
                     Catch ex As Exception
 
@@ -308,9 +308,9 @@ Partial Public Class clCrossoverElementGr
                 ' When bXisTWA is set, X is TWA and Y is TWS, the reverse of the stored tws/twa
                 ' order.
                 If bXisTWA = True Then
-                    curLabel_T.MoveCursor(J_, I_)
+                    curLabel_T.MoveCursor(labelTwa, labelTws)
                 Else
-                    curLabel_T.MoveCursor(I_, J_)
+                    curLabel_T.MoveCursor(labelTws, labelTwa)
                 End If
 
                 curLabel_T.Visible = bVisible
@@ -320,9 +320,9 @@ Partial Public Class clCrossoverElementGr
                     Dim x_, y_ As Double
                     ' The angle is measured from the Y axis. For example, TWS 10 at TWA 90 gives
                     ' (10, 0), and at TWA 0 it gives (0, 10).
-                    Dim alpha As Double = J_ * Math.PI / 180
-                    x_ = I_ * Math.Sin(alpha)
-                    y_ = I_ * Math.Cos(alpha)
+                    Dim alpha As Double = labelTwa * Math.PI / 180
+                    x_ = labelTws * Math.Sin(alpha)
+                    y_ = labelTws * Math.Cos(alpha)
                     curLabel_P.Visible = True
                     curLabel_P.MoveCursor(x_, y_)
                     curLabel_P.Visible = bVisible
@@ -334,9 +334,9 @@ Partial Public Class clCrossoverElementGr
                     Dim aws As Double
                     ' The value from Polar.Eval at this TWS/TWA is the third input of both
                     ' apparent wind calculations.
-                    Dim hdg As Double = Polar.Eval(I_, J_)
-                    awa = JalneRel.WindCalculation.GetAWA(J_, I_, hdg)
-                    aws = JalneRel.WindCalculation.GetAWS(J_, I_, hdg)
+                    Dim bsp As Double = Polar.Eval(labelTws, labelTwa)
+                    awa = JalneRel.WindCalculation.GetAWA(labelTwa, labelTws, bsp)
+                    aws = JalneRel.WindCalculation.GetAWS(labelTwa, labelTws, bsp)
                     curLabel_A.Visible = True
 
                     If bXisTWA = True Then
@@ -407,9 +407,9 @@ Partial Public Class clCrossoverElementGr
                     Dim tws As Double = CtrlPt_tws(i_point)
                     Dim twa As Double = CtrlPt_twa(i_point)
 
-                    Dim hdg As Double = pol.Eval(tws, twa)
-                    Dim awa As Double = JalneRel.WindCalculation.GetAWA(twa, tws, hdg)
-                    Dim aws As Double = JalneRel.WindCalculation.GetAWS(twa, tws, hdg)
+                    Dim bsp As Double = pol.Eval(tws, twa)
+                    Dim awa As Double = JalneRel.WindCalculation.GetAWA(twa, tws, bsp)
+                    Dim aws As Double = JalneRel.WindCalculation.GetAWS(twa, tws, bsp)
 
                     ' The points are stored as aws/awa rather than tws/twa, so this output carries
                     ' apparent wind coordinates.

@@ -431,9 +431,9 @@ Partial Friend Class clCrossoverLineGr
                 curLabel_T.Visible = bCurVis
                 If Not IsNothing(grPolar) Then
                     'Also update the label polar cursor.
-                    Dim tngeM_rads As Double = TWA_ * Math.PI / 180
-                    Dim mH = TWS_ * Math.Sin(tngeM_rads)
-                    Dim mV = TWS_ * Math.Cos(tngeM_rads)
+                    Dim twa_radians As Double = TWA_ * Math.PI / 180
+                    Dim mH = TWS_ * Math.Sin(twa_radians)
+                    Dim mV = TWS_ * Math.Cos(twa_radians)
                     curLabel_P.Visible = True
                     curLabel_P.MoveCursor(mH, mV)
                     curLabel_P.Visible = bCurVis

@@ -142,14 +142,14 @@ Partial Friend Class clCrossoverLineGr
                     lineChildChildXElement = New XElement("point")
                     lineChildXElement.Add(lineChildChildXElement)
 
-                    Dim tws, twa, hdg, awa, aws As Double
+                    Dim tws, twa, bsp, awa, aws As Double
                     tws = CtrlPt_tws(i)
                     twa = CtrlPt_twa(i)
                     ' The polar value at this true-wind point is the third argument that GetAWA
                     ' and GetAWS take.
-                    hdg = pol.Eval(tws, twa)
-                    awa = JalneRel.WindCalculation.GetAWA(twa, tws, hdg)
-                    aws = JalneRel.WindCalculation.GetAWS(twa, tws, hdg)
+                    bsp = pol.Eval(tws, twa)
+                    awa = JalneRel.WindCalculation.GetAWA(twa, tws, bsp)
+                    aws = JalneRel.WindCalculation.GetAWS(twa, tws, bsp)
 
                     ' Values are rounded to one decimal, so a save and reload round trip does not
                     ' reproduce the original control points exactly.

@@ -19,7 +19,7 @@ Namespace CrossoverChartUC
             Public LineWidth As Single
             Public Visible As Boolean
             Public ptLabelPosition As PointF
-            Public LabelFontX As Font
+            Public LabelFont As Font
             Public LabelColour As Color
             Public BezierControlPointsVisible As Boolean
             ''' <summary>The centre that a transform moves, stretches and rotates the shape about.</summary>
