@@ -209,13 +209,13 @@ Partial Public Class dlgRenraNexWizard
       ' This starts on the current tab and is moved to the type of the last failed row.
       Dim lCurrentSailType = Me.SelectedTab
 
-      For Each lSwTp As NSSailType In NSSailTypes
+      For Each lSailType As NSSailType In NSSailTypes
 
-         For i = 0 To Me(lSwTp).Rows.Count - 1
+         For i = 0 To Me(lSailType).Rows.Count - 1
 
-            If Not Me(lSwTp, i) Then Continue For
+            If Not Me(lSailType, i) Then Continue For
 
-            Dim lSail As clNSSail = ReadSailRow(lSwTp, i)
+            Dim lSail As clNSSail = ReadSailRow(lSailType, i)
 
             If IsNothing(lSail) Then Continue For
 
@@ -230,10 +230,10 @@ Partial Public Class dlgRenraNexWizard
             ' A Nothing result or any error text counts as a failure. The row keeps its old
             ' values, and the tab of the last failing type is shown afterwards.
             If IsNothing(lSail) OrElse Not String.IsNullOrEmpty(lErrMessage) Then
-               lFailedComputationList.Add(CStr("  -'" & Me(lSwTp).Rows(i).Cells(iColName).Value & "' Failed: " & lErrMessage))
-               lCurrentSailType = lSwTp
+               lFailedComputationList.Add(CStr("  -'" & Me(lSailType).Rows(i).Cells(iColName).Value & "' Failed: " & lErrMessage))
+               lCurrentSailType = lSailType
             Else
-               FillSailRow(lSwTp, lSail)
+               FillSailRow(lSailType, lSail)
             End If
 
          Next
@@ -245,8 +245,8 @@ Partial Public Class dlgRenraNexWizard
       Me._appWindChecked = True
       Me._trueWindChecked = True
 
-      For Each lSwTp As NSSailType In NSSailTypes
-         SortSailRows(lSwTp)
+      For Each lSailType As NSSailType In NSSailTypes
+         SortSailRows(lSailType)
       Next
 
       Me.SelectedTab = lCurrentSailType
@@ -281,23 +281,23 @@ Partial Public Class dlgRenraNexWizard
 
       Dim currTab = Me.SelectedTab
 
-      For Each lSwTp As NSSailType In NSSailTypes
-         For i = 0 To Me(lSwTp).Rows.Count - 1
-            If Not Me(lSwTp, i) Then Continue For
+      For Each lSailType As NSSailType In NSSailTypes
+         For i = 0 To Me(lSailType).Rows.Count - 1
+            If Not Me(lSailType, i) Then Continue For
 
             Dim MissingLines As New List(Of String)
 
-            Dim vRes As Boolean = UpdateSailTypeVPDRowWithComputedFigures(lSwTp, i, MissingLines)
+            Dim vRes As Boolean = UpdateSailTypeVPDRowWithComputedFigures(lSailType, i, MissingLines)
 
             If Not vRes Then
                lFailedRowList.AddRange(MissingLines.ToArray)
                ' The tab of the last type with a failure is shown together with the failure
                ' message.
-               currTab = lSwTp
+               currTab = lSailType
             End If
 
          Next
-         Me.SortSailRows(lSwTp)
+         Me.SortSailRows(lSailType)
       Next
       Me.NeedsSaving = True
       Me.Cursor = Cursors.Default

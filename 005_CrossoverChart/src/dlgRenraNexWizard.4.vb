@@ -9,34 +9,34 @@ Partial Public Class dlgRenraNexWizard
     Inherits Form
 
     ''' <summary>Extract the sails into new sail objects</summary>
-    Private Function ReadSailRow(ByVal runBy As NSSailType, ByVal rowNo As Integer) As clNSSail
+    Private Function ReadSailRow(ByVal eSailType As NSSailType, ByVal rowNo As Integer) As clNSSail
 
         ' Returns Nothing for any row that fails the two-argument check, so callers must handle a
         ' Nothing result.
-        If Not Me(runBy, rowNo) Then Return Nothing
+        If Not Me(eSailType, rowNo) Then Return Nothing
 
-        Dim _sVal As New clNSSail(runBy)
+        Dim newSail As New clNSSail(eSailType)
 
-        _sVal.Name = Me(runBy).Rows(rowNo).Cells(iColName).Value
-        _sVal.Selected = Me(runBy).Rows(rowNo).Cells(iColSelected).Value
+        newSail.Name = Me(eSailType).Rows(rowNo).Cells(iColName).Value
+        newSail.Selected = Me(eSailType).Rows(rowNo).Cells(iColSelected).Value
 
         ' An alias cell that is Nothing falls back to the name. An empty-string alias is kept as
         ' it is.
-        If IsNothing(Me(runBy).Rows(rowNo).Cells(iColAlias).Value) Then
-            _sVal.Alias = _sVal.Name
+        If IsNothing(Me(eSailType).Rows(rowNo).Cells(iColAlias).Value) Then
+            newSail.Alias = newSail.Name
         Else
-            _sVal.Alias = Me(runBy).Rows(rowNo).Cells(iColAlias).Value
+            newSail.Alias = Me(eSailType).Rows(rowNo).Cells(iColAlias).Value
         End If
 
-        If runBy = NSSailType.Downwind Then _sVal.Asym = Me(runBy).Rows(rowNo).Cells(iColAsym).Value
+        If eSailType = NSSailType.Downwind Then newSail.Asym = Me(eSailType).Rows(rowNo).Cells(iColAsym).Value
 
-        If runBy = NSSailType.Reaching Or runBy = NSSailType.Downwind Then
-            _sVal.LightAirCorner = Me(runBy).Rows(rowNo).Cells(iColLightAirCorner).Value
-            _sVal.Triangle = Me(runBy).Rows(rowNo).Cells(iColTriangle).Value
+        If eSailType = NSSailType.Reaching Or eSailType = NSSailType.Downwind Then
+            newSail.LightAirCorner = Me(eSailType).Rows(rowNo).Cells(iColLightAirCorner).Value
+            newSail.Triangle = Me(eSailType).Rows(rowNo).Cells(iColTriangle).Value
         End If
 
-        If runBy <> NSSailType.UpwindReef Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColSailAreaFt).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColSailAreaFt).Value) Then _sVal.SailArea = Me(runBy).Rows(rowNo).Cells(iColSailAreaFt).Value
+        If eSailType <> NSSailType.UpwindReef Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColSailAreaFt).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColSailAreaFt).Value) Then newSail.SailArea = Me(eSailType).Rows(rowNo).Cells(iColSailAreaFt).Value
 
         End If
 
@@ -46,83 +46,83 @@ Partial Public Class dlgRenraNexWizard
             ' Only the wind columns present in this sail type's grid are read. Blank or
             ' non-numeric cells are skipped, so the sail keeps whatever value the new object
             ' started with.
-            If Not Me(runBy).Cols.KeyExists(sVar) Then Continue For
-            If IsNothing(Me(runBy).Rows(rowNo).Cells(sVar).Value) Then Continue For
-            If Not IsNumeric(Me(runBy).Rows(rowNo).Cells(sVar).Value) Then Continue For
-            _sVal(sVar) = Me(runBy).Rows(rowNo).Cells(sVar).Value
+            If Not Me(eSailType).Cols.KeyExists(sVar) Then Continue For
+            If IsNothing(Me(eSailType).Rows(rowNo).Cells(sVar).Value) Then Continue For
+            If Not IsNumeric(Me(eSailType).Rows(rowNo).Cells(sVar).Value) Then Continue For
+            newSail(sVar) = Me(eSailType).Rows(rowNo).Cells(sVar).Value
         Next
 
-        If runBy = NSSailType.Upwind Or runBy = NSSailType.Reaching Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColtargAws).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColtargAws).Value) Then _sVal.targAws = Me(runBy).Rows(rowNo).Cells(iColtargAws).Value
+        If eSailType = NSSailType.Upwind Or eSailType = NSSailType.Reaching Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColtargAws).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColtargAws).Value) Then newSail.targAws = Me(eSailType).Rows(rowNo).Cells(iColtargAws).Value
 
         End If
 
-        If runBy = NSSailType.Upwind Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColMidCamber).Value) Then
-                Dim ss As String = (Me(runBy).Rows(rowNo).Cells(iColMidCamber).Value)
+        If eSailType = NSSailType.Upwind Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColMidCamber).Value) Then
+                Dim ss As String = (Me(eSailType).Rows(rowNo).Cells(iColMidCamber).Value)
                 ' GP_DEV is removed from the cell text before the numeric test, so a value shown
                 ' with that suffix still parses.
                 ss = ss.Replace(GP_DEV, "")
-                If IsNumeric(ss) Then _sVal.MidCamber = ss
+                If IsNumeric(ss) Then newSail.MidCamber = ss
             End If
 
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColadjstedModulo).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColadjstedModulo).Value) Then _sVal.AdjustedModulous = Me(runBy).Rows(rowNo).Cells(iColadjstedModulo).Value
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColadjstedModulo).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColadjstedModulo).Value) Then newSail.AdjustedModulous = Me(eSailType).Rows(rowNo).Cells(iColadjstedModulo).Value
 
         End If
 
-        If runBy = NSSailType.Upwind Or runBy = NSSailType.Reaching Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColLL).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColLL).Value) Then _sVal.LL = Me(runBy).Rows(rowNo).Cells(iColLL).Value
+        If eSailType = NSSailType.Upwind Or eSailType = NSSailType.Reaching Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColLL).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColLL).Value) Then newSail.LL = Me(eSailType).Rows(rowNo).Cells(iColLL).Value
 
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColLP).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColLP).Value) Then _sVal.LP = Me(runBy).Rows(rowNo).Cells(iColLP).Value
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColLP).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColLP).Value) Then newSail.LP = Me(eSailType).Rows(rowNo).Cells(iColLP).Value
         End If
 
-        If runBy = NSSailType.Reaching Or runBy = NSSailType.Downwind Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColtargAwa).Value) AndAlso IsNumeric(Me(runBy).Rows(rowNo).Cells(iColtargAwa).Value) Then _sVal.targAwa = Me(runBy).Rows(rowNo).Cells(iColtargAwa).Value
+        If eSailType = NSSailType.Reaching Or eSailType = NSSailType.Downwind Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColtargAwa).Value) AndAlso IsNumeric(Me(eSailType).Rows(rowNo).Cells(iColtargAwa).Value) Then newSail.targAwa = Me(eSailType).Rows(rowNo).Cells(iColtargAwa).Value
         End If
 
-        If _sVal.Type <> NSSailType.UpwindReef Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColminDepth).Value) Then
-                Dim ss As String = (Me(runBy).Rows(rowNo).Cells(iColminDepth).Value)
+        If newSail.Type <> NSSailType.UpwindReef Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColminDepth).Value) Then
+                Dim ss As String = (Me(eSailType).Rows(rowNo).Cells(iColminDepth).Value)
                 ss = ss.Replace(GP_DEV, "")
-                If IsNumeric(ss) Then _sVal.miterDepth = ss
+                If IsNumeric(ss) Then newSail.miterDepth = ss
             End If
         End If
 
-        If _sVal.Type <> NSSailType.UpwindReef Then
-            If Not IsNothing(Me(runBy).Rows(rowNo).Cells(iColLoadShare).Value) Then
-                Dim ss As String = (Me(runBy).Rows(rowNo).Cells(iColLoadShare).Value)
-                If IsValidLoadShareValue(ss) Then _sVal.loadShare = ss
+        If newSail.Type <> NSSailType.UpwindReef Then
+            If Not IsNothing(Me(eSailType).Rows(rowNo).Cells(iColLoadShare).Value) Then
+                Dim ss As String = (Me(eSailType).Rows(rowNo).Cells(iColLoadShare).Value)
+                If IsValidLoadShareValue(ss) Then newSail.loadShare = ss
             End If
         End If
 
         ' A missing or malformed style XML is ignored, and the style stays as the new sail object
         ' set it.
         Try
-            Dim sA As XDocument = XDocument.Parse(Me(runBy).Rows(rowNo).Cells(iColXmlStyle).Value)
-            _sVal.Style.FromXml(sA.Root)
+            Dim styleDoc As XDocument = XDocument.Parse(Me(eSailType).Rows(rowNo).Cells(iColXmlStyle).Value)
+            newSail.Style.FromXml(styleDoc.Root)
         Catch ex As Exception
 
         End Try
 
-        ReadSailRow = _sVal
+        ReadSailRow = newSail
     End Function
 
-    Private Sub RemoveRowByName(ByVal runBy As NSSailType, ByVal sName As String)
+    Private Sub RemoveRowByName(ByVal eSailType As NSSailType, ByVal sName As String)
 
         If sName = "" Then Exit Sub
 
-        If Me(runBy).Rows.Count = 0 Then Exit Sub
+        If Me(eSailType).Rows.Count = 0 Then Exit Sub
 
-        For iii = 0 To Me(runBy).Rows.Count - 1
+        For iii = 0 To Me(eSailType).Rows.Count - 1
             ' Rows that fail the two-argument check are never matched, even when their name is
             ' equal.
-            If Not Me(runBy, iii) Then Continue For
+            If Not Me(eSailType, iii) Then Continue For
 
-            If Me(runBy).Rows(iii).Cells(iColName).Value = sName Then
+            If Me(eSailType).Rows(iii).Cells(iColName).Value = sName Then
                 ' Exit For is needed here. RemoveAt shifts the later rows down while the loop
                 ' bound was fixed at the start, so carrying on would skip a row and run past the
                 ' end. Only the first matching row is removed.
-                Me(runBy).Rows.RemoveAt(iii)
+                Me(eSailType).Rows.RemoveAt(iii)
                 Exit For
             End If
 
@@ -134,78 +134,78 @@ Partial Public Class dlgRenraNexWizard
     ''' Sets colour, enabled and read-only state for one row. Selected rows are editable; unselected
     ''' rows are greyed and read-only. Out-of-range indexes are ignored.
     ''' </summary>
-    Private Sub UpdateRowEditState(ByVal runBy As NSSailType, ByVal iB As Integer)
+    Private Sub UpdateRowEditState(ByVal eSailType As NSSailType, ByVal iRow As Integer)
 
-        If Me(runBy).Rows.Count = 0 Then Exit Sub
-        If iB < 0 Then Exit Sub
-        If iB >= Me(runBy).Rows.Count Then Exit Sub
+        If Me(eSailType).Rows.Count = 0 Then Exit Sub
+        If iRow < 0 Then Exit Sub
+        If iRow >= Me(eSailType).Rows.Count Then Exit Sub
 
         Try
-            Dim ikn As Boolean = WindMode = NSWindMode.ApparentWind
-            Dim [iS] As iGBool = 0
-            If CBool(Me(runBy).Rows(iB).Cells(iColSelected).Value) Then [iS] = 1
+            Dim bApparentWind As Boolean = WindMode = NSWindMode.ApparentWind
+            Dim iSelected As iGBool = 0
+            If CBool(Me(eSailType).Rows(iRow).Cells(iColSelected).Value) Then iSelected = 1
 
-            ' ixj is the inverse of the selection flag and is used as ReadOnly, so unselected rows
+            ' The inverse of the selection flag, used as ReadOnly, so unselected rows
             ' become read-only.
-            Dim ixj As iGBool = IIf([iS] = 0, 1, 0)
+            Dim iReadOnly As iGBool = IIf(iSelected = 0, 1, 0)
 
             Dim bg As Color = SystemColors.Window
-            Dim sF As Color = SystemColors.ControlLight
-            Dim sc As Color = bg
-            If [iS] = 0 Then sc = sF
+            Dim clrLocked As Color = SystemColors.ControlLight
+            Dim clrRow As Color = bg
+            If iSelected = 0 Then clrRow = clrLocked
 
-            With Me(runBy).Rows(iB)
+            With Me(eSailType).Rows(iRow)
                 ' The name is always greyed and read-only. Only the alias can be changed after the
                 ' row is created.
-                .Cells(iColName).BackColor = sF
-                .Cells(iColName).Enabled = [iS]
+                .Cells(iColName).BackColor = clrLocked
+                .Cells(iColName).Enabled = iSelected
                 .Cells(iColName).ReadOnly = 1
 
-                .Cells(iColAlias).BackColor = sc
-                .Cells(iColAlias).Enabled = [iS]
-                .Cells(iColAlias).ReadOnly = ixj
+                .Cells(iColAlias).BackColor = clrRow
+                .Cells(iColAlias).Enabled = iSelected
+                .Cells(iColAlias).ReadOnly = iReadOnly
 
-                If runBy <> NSSailType.UpwindReef Then
-                    .Cells(iColSailAreaFt).BackColor = sc
-                    .Cells(iColSailAreaFt).Enabled = [iS]
-                    .Cells(iColSailAreaFt).ReadOnly = ixj
+                If eSailType <> NSSailType.UpwindReef Then
+                    .Cells(iColSailAreaFt).BackColor = clrRow
+                    .Cells(iColSailAreaFt).Enabled = iSelected
+                    .Cells(iColSailAreaFt).ReadOnly = iReadOnly
                 End If
 
 
-                If runBy = NSSailType.Downwind Then
-                    .Cells(iColAsym).BackColor = sc
-                    .Cells(iColAsym).Enabled = [iS]
-                    .Cells(iColAsym).ReadOnly = ixj
+                If eSailType = NSSailType.Downwind Then
+                    .Cells(iColAsym).BackColor = clrRow
+                    .Cells(iColAsym).Enabled = iSelected
+                    .Cells(iColAsym).ReadOnly = iReadOnly
                 End If
 
                 ' The stick-to-grid image is only set in apparent wind mode. In true wind mode the
                 ' cell keeps whatever it had before.
-                If Me(runBy).Cols.KeyExists(iColImgStickToGrid) And (WindMode = NSWindMode.ApparentWind) Then
+                If Me(eSailType).Cols.KeyExists(iColImgStickToGrid) And (WindMode = NSWindMode.ApparentWind) Then
 
                     .Cells(iColImgStickToGrid).ImageList = SailImageList
-                    If [iS] = 1 Then
+                    If iSelected = 1 Then
                         .Cells(iColImgStickToGrid).ImageIndex = 0
 
-                        .Cells(iColImgStickToGrid).BackColor = sc
+                        .Cells(iColImgStickToGrid).BackColor = clrRow
                         .Cells(iColImgStickToGrid).Enabled = 1
                         .Cells(iColImgStickToGrid).ReadOnly = 1
                     Else
                         .Cells(iColImgStickToGrid).ImageIndex = -1
 
-                        .Cells(iColImgStickToGrid).BackColor = sF
+                        .Cells(iColImgStickToGrid).BackColor = clrLocked
                         .Cells(iColImgStickToGrid).Enabled = 0
                         .Cells(iColImgStickToGrid).ReadOnly = 1
                     End If
 
                 End If
 
-                If runBy = NSSailType.Reaching Or runBy = NSSailType.Downwind Then
+                If eSailType = NSSailType.Reaching Or eSailType = NSSailType.Downwind Then
                     If WindMode = NSWindMode.ApparentWind Then
-                        .Cells(iColLightAirCorner).BackColor = sc
-                        .Cells(iColLightAirCorner).Enabled = [iS]
-                        .Cells(iColLightAirCorner).ReadOnly = ixj
+                        .Cells(iColLightAirCorner).BackColor = clrRow
+                        .Cells(iColLightAirCorner).Enabled = iSelected
+                        .Cells(iColLightAirCorner).ReadOnly = iReadOnly
                     Else
-                        .Cells(iColLightAirCorner).BackColor = sF
+                        .Cells(iColLightAirCorner).BackColor = clrLocked
                         .Cells(iColLightAirCorner).Enabled = 0
                         .Cells(iColLightAirCorner).ReadOnly = 1
 
@@ -214,13 +214,13 @@ Partial Public Class dlgRenraNexWizard
                         .Cells(iColLightAirCorner).Value = False
                     End If
                 End If
-                If runBy = NSSailType.Reaching Or runBy = NSSailType.Downwind Then
+                If eSailType = NSSailType.Reaching Or eSailType = NSSailType.Downwind Then
                     If WindMode = NSWindMode.ApparentWind Then
-                        .Cells(iColTriangle).BackColor = sc
-                        .Cells(iColTriangle).Enabled = [iS]
-                        .Cells(iColTriangle).ReadOnly = ixj
+                        .Cells(iColTriangle).BackColor = clrRow
+                        .Cells(iColTriangle).Enabled = iSelected
+                        .Cells(iColTriangle).ReadOnly = iReadOnly
                     Else
-                        .Cells(iColTriangle).BackColor = sF
+                        .Cells(iColTriangle).BackColor = clrLocked
                         .Cells(iColTriangle).Enabled = 0
                         .Cells(iColTriangle).ReadOnly = 1
 
@@ -232,21 +232,21 @@ Partial Public Class dlgRenraNexWizard
                 ' reopened. Without this reset, cells enabled under the other mode would stay
                 ' editable.
                 For Each sVar In WIND_VARS
-                    If Not Me(runBy).Cols.KeyExists(sVar) Then Continue For
-                    .Cells(sVar).BackColor = sF
+                    If Not Me(eSailType).Cols.KeyExists(sVar) Then Continue For
+                    .Cells(sVar).BackColor = clrLocked
                     .Cells(sVar).Enabled = 0
                     .Cells(sVar).ReadOnly = 1
                 Next
 
-                If [iS] = 1 Then
+                If iSelected = 1 Then
                     For Each sVar In WIND_VARS
-                        If Not Me(runBy).Cols.KeyExists(sVar) Then Continue For
+                        If Not Me(eSailType).Cols.KeyExists(sVar) Then Continue For
 
                         ' In apparent wind, keys containing "AP" are editable; in true wind, keys
                         ' containing "TW". A key with neither stays locked in both modes.
-                        Dim bEnb As Boolean = (ikn And sVar.Contains("AP")) Or (Not ikn And sVar.Contains("TW"))
+                        Dim bEnb As Boolean = (bApparentWind And sVar.Contains("AP")) Or (Not bApparentWind And sVar.Contains("TW"))
 
-                        If runBy = NSSailType.UpwindReef Then
+                        If eSailType = NSSailType.UpwindReef Then
                             ' Upwind reef rows keep camber and depth locked even when selected.
                             If sVar = iColCamber Or sVar = IColDepth Then bEnb = False
                         End If
@@ -258,26 +258,26 @@ Partial Public Class dlgRenraNexWizard
                     Next
                 End If
 
-                If Me(runBy).Cols.KeyExists(iColtargAws) Then
-                    .Cells(iColtargAws).BackColor = sF
+                If Me(eSailType).Cols.KeyExists(iColtargAws) Then
+                    .Cells(iColtargAws).BackColor = clrLocked
                     .Cells(iColtargAws).Enabled = 0
                     .Cells(iColtargAws).ReadOnly = 1
 
                     ' Target AWS and AWA are editable only for selected rows in apparent wind
                     ' mode.
-                    If ikn And [iS] = 1 Then
+                    If bApparentWind And iSelected = 1 Then
                         .Cells(iColtargAws).BackColor = bg
                         .Cells(iColtargAws).Enabled = 1
                         .Cells(iColtargAws).ReadOnly = 0
                     End If
 
                 End If
-                If Me(runBy).Cols.KeyExists(iColtargAwa) Then
-                    .Cells(iColtargAwa).BackColor = sF
+                If Me(eSailType).Cols.KeyExists(iColtargAwa) Then
+                    .Cells(iColtargAwa).BackColor = clrLocked
                     .Cells(iColtargAwa).Enabled = 0
                     .Cells(iColtargAwa).ReadOnly = 1
 
-                    If ikn And [iS] = 1 Then
+                    If bApparentWind And iSelected = 1 Then
                         .Cells(iColtargAwa).BackColor = bg
                         .Cells(iColtargAwa).Enabled = 1
                         .Cells(iColtargAwa).ReadOnly = 0
@@ -285,9 +285,9 @@ Partial Public Class dlgRenraNexWizard
 
                 End If
 
-                If runBy = NSSailType.Upwind Or runBy = NSSailType.Reaching Then
+                If eSailType = NSSailType.Upwind Or eSailType = NSSailType.Reaching Then
 
-                    If [iS] = 1 Then
+                    If iSelected = 1 Then
 
                         ' The tint is Salmon with alpha 30 out of 255, so it is mostly transparent
                         ' over the grid background.
@@ -313,73 +313,73 @@ Partial Public Class dlgRenraNexWizard
                             sail.LL = .Cells(iColLL).Value
                             sail.LP = .Cells(iColLP).Value
 
-                            Dim pSpar As Double = sail.AspectRatio
+                            Dim dAspectRatio As Double = sail.AspectRatio
                             ' A NaN result is shown as a blank cell rather than "NaN".
-                            If Not Double.IsNaN(pSpar) Then
-                                .Cells(iColAspectRatio).Value = pSpar
+                            If Not Double.IsNaN(dAspectRatio) Then
+                                .Cells(iColAspectRatio).Value = dAspectRatio
                             Else
                                 .Cells(iColAspectRatio).Value = ""
                             End If
                         End If
 
                     Else
-                        .Cells(iColAspectRatio).BackColor = sc
+                        .Cells(iColAspectRatio).BackColor = clrRow
                         .Cells(iColAspectRatio).Value = ""
                     End If
 
-                    .Cells(iColAspectRatio).Enabled = [iS]
+                    .Cells(iColAspectRatio).Enabled = iSelected
                     ' The aspect ratio is always read-only because it is computed from LL and LP.
                     .Cells(iColAspectRatio).ReadOnly = 1
-                    .Cells(iColLL).BackColor = sc
-                    .Cells(iColLL).Enabled = [iS]
-                    .Cells(iColLL).ReadOnly = ixj
-                    .Cells(iColLP).BackColor = sc
-                    .Cells(iColLP).Enabled = [iS]
-                    .Cells(iColLP).ReadOnly = ixj
+                    .Cells(iColLL).BackColor = clrRow
+                    .Cells(iColLL).Enabled = iSelected
+                    .Cells(iColLL).ReadOnly = iReadOnly
+                    .Cells(iColLP).BackColor = clrRow
+                    .Cells(iColLP).Enabled = iSelected
+                    .Cells(iColLP).ReadOnly = iReadOnly
                 End If
 
-                If runBy = NSSailType.Upwind Then
-                    .Cells(iColMidCamber).BackColor = sc
-                    .Cells(iColMidCamber).Enabled = [iS]
-                    .Cells(iColMidCamber).ReadOnly = ixj
+                If eSailType = NSSailType.Upwind Then
+                    .Cells(iColMidCamber).BackColor = clrRow
+                    .Cells(iColMidCamber).Enabled = iSelected
+                    .Cells(iColMidCamber).ReadOnly = iReadOnly
 
-                    .Cells(iColadjstedModulo).BackColor = sc
-                    .Cells(iColadjstedModulo).Enabled = [iS]
-                    .Cells(iColadjstedModulo).ReadOnly = ixj
+                    .Cells(iColadjstedModulo).BackColor = clrRow
+                    .Cells(iColadjstedModulo).Enabled = iSelected
+                    .Cells(iColadjstedModulo).ReadOnly = iReadOnly
 
                 End If
 
-                If runBy <> NSSailType.UpwindReef Then
+                If eSailType <> NSSailType.UpwindReef Then
 
-                    .Cells(iColminDepth).BackColor = sc
-                    .Cells(iColminDepth).Enabled = [iS]
-                    .Cells(iColminDepth).ReadOnly = ixj
+                    .Cells(iColminDepth).BackColor = clrRow
+                    .Cells(iColminDepth).Enabled = iSelected
+                    .Cells(iColminDepth).ReadOnly = iReadOnly
 
-                    .Cells(iColLoadShare).BackColor = sc
-                    .Cells(iColLoadShare).Enabled = [iS]
-                    .Cells(iColLoadShare).ReadOnly = ixj
+                    .Cells(iColLoadShare).BackColor = clrRow
+                    .Cells(iColLoadShare).Enabled = iSelected
+                    .Cells(iColLoadShare).ReadOnly = iReadOnly
                 End If
 
-                .Cells(iColSailStyle).Enabled = [iS]
-                .Cells(iColSailStyle).ReadOnly = ixj
+                .Cells(iColSailStyle).Enabled = iSelected
+                .Cells(iColSailStyle).ReadOnly = iReadOnly
 
-                If [iS] = 1 Then
+                If iSelected = 1 Then
                     Try
-                        ' CBool gives False only when runBy's numeric value is 0, and True for
+                        ' CBool gives False only when eSailType's numeric value is 0, and True for
                         ' every other sail type.
-                        Dim ff As New clShapeOrLineStyle(CBool(runBy))
+                        Dim shapeStyle As New clShapeOrLineStyle(CBool(eSailType))
 
-                        Dim sA As XDocument = XDocument.Parse(.Cells(iColXmlStyle).Value)
-                        ff.FromXml(sA.Root)
+                        Dim styleDoc As XDocument = XDocument.Parse(.Cells(iColXmlStyle).Value)
+                        shapeStyle.FromXml(styleDoc.Root)
 
                         ' If the style XML fails to parse, the style cell keeps its previous
                         ' background.
-                        .Cells(iColSailStyle).BackColor = ff.Colour
+                        .Cells(iColSailStyle).BackColor = shapeStyle.Colour
                     Catch ex As Exception
 
                     End Try
                 Else
-                    .Cells(iColSailStyle).BackColor = sc
+                    .Cells(iColSailStyle).BackColor = clrRow
                 End If
 
             End With
@@ -392,23 +392,23 @@ Partial Public Class dlgRenraNexWizard
     ''' Searches every sail type's grid for a selected row with this name, excluding the row being
     ''' edited.
     ''' </summary>
-    Private Function NameExistsInOtherRows(targSail As String, ByVal runBy As NSSailType, ByVal rowNo As Integer)
+    Private Function NameExistsInOtherRows(targSail As String, ByVal eSailType As NSSailType, ByVal rowNo As Integer)
 
-        For Each nt In NSSailTypes
+        For Each eType In NSSailTypes
 
-            If Me(nt).Rows.Count = 0 Then Continue For
+            If Me(eType).Rows.Count = 0 Then Continue For
 
-            For iii = 0 To Me(nt).Rows.Count - 1
+            For iii = 0 To Me(eType).Rows.Count - 1
                 ' The excluded row is identified by sail type and index together, so the same
                 ' index in another grid is still checked.
-                If runBy = nt And iii = rowNo Then Continue For
+                If eSailType = eType And iii = rowNo Then Continue For
                 ' CBool of a Nothing cell is False, so rows that were never selected are skipped.
-                If Not CBool(Me(nt).Rows(iii).Cells(iColSelected).Value) Then Continue For
-                If IsNothing(Me(nt).Rows(iii).Cells(iColName).Value) Then Continue For
+                If Not CBool(Me(eType).Rows(iii).Cells(iColSelected).Value) Then Continue For
+                If IsNothing(Me(eType).Rows(iii).Cells(iColName).Value) Then Continue For
                 ' Blank names never count as a match, so several unnamed rows do not clash.
-                If String.IsNullOrEmpty(Me(nt).Rows(iii).Cells(iColName).Value) Then Continue For
+                If String.IsNullOrEmpty(Me(eType).Rows(iii).Cells(iColName).Value) Then Continue For
 
-                If Me(nt).Rows(iii).Cells(iColName).Value = targSail Then Return True
+                If Me(eType).Rows(iii).Cells(iColName).Value = targSail Then Return True
             Next
         Next
         Return False
@@ -419,19 +419,19 @@ Partial Public Class dlgRenraNexWizard
     ''' Compares only against other rows' aliases. An alias equal to another row's name is not
     ''' caught here.
     ''' </summary>
-    Private Function AliasExistsInOtherRows(targSail As String, ByVal runBy As NSSailType, ByVal rowNo As Integer)
+    Private Function AliasExistsInOtherRows(targSail As String, ByVal eSailType As NSSailType, ByVal rowNo As Integer)
 
-        For Each nt In NSSailTypes
+        For Each eType In NSSailTypes
 
-            If Me(nt).Rows.Count = 0 Then Continue For
+            If Me(eType).Rows.Count = 0 Then Continue For
 
-            For iii = 0 To Me(nt).Rows.Count - 1
-                If runBy = nt And iii = rowNo Then Continue For
-                If Not CBool(Me(nt).Rows(iii).Cells(iColSelected).Value) Then Continue For
-                If IsNothing(Me(nt).Rows(iii).Cells(iColAlias).Value) Then Continue For
-                If String.IsNullOrEmpty(Me(nt).Rows(iii).Cells(iColAlias).Value) Then Continue For
+            For iii = 0 To Me(eType).Rows.Count - 1
+                If eSailType = eType And iii = rowNo Then Continue For
+                If Not CBool(Me(eType).Rows(iii).Cells(iColSelected).Value) Then Continue For
+                If IsNothing(Me(eType).Rows(iii).Cells(iColAlias).Value) Then Continue For
+                If String.IsNullOrEmpty(Me(eType).Rows(iii).Cells(iColAlias).Value) Then Continue For
 
-                If Me(nt).Rows(iii).Cells(iColAlias).Value = targSail Then Return True
+                If Me(eType).Rows(iii).Cells(iColAlias).Value = targSail Then Return True
             Next
         Next
         Return False
