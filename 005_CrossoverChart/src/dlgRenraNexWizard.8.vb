@@ -13,7 +13,7 @@ Partial Public Class dlgRenraNexWizard
     Private Sub UpdateRowFonts(ByVal sailType As modRenraNexModels.NSSailType, ByVal rowIndex As Integer)
         If Not Me(sailType, rowIndex) Then Exit Sub
         If sailType = NSSailType.UpwindReef Then Exit Sub 'no automatic calculations
-        Dim iAluminiumElasticity As Double
+        Dim dCalculated As Double
         Dim sMsg As String
 
         Dim sail = ReadSailRow(sailType, rowIndex)
@@ -25,9 +25,9 @@ Partial Public Class dlgRenraNexWizard
             Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(5934)).Style.Font = New Font(Me(sailType).Font, FontStyle.Underline)
             ' The cell is underlined first and set back to regular only when the calculated value
             ' exactly equals the stored one. A stored NaN leaves it underlined with no message.
-            iAluminiumElasticity = sail.CalculatedMidCamber(sMsg)
+            dCalculated = sail.CalculatedMidCamber(sMsg)
             If Not Double.IsNaN(sail.midCamber) Then
-                If iAluminiumElasticity = sail.midCamber Then
+                If dCalculated = sail.midCamber Then
                     Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(5934)).Style.Font = New Font(Me(sailType).Font, FontStyle.Regular)
                 Else
                     Try
@@ -44,9 +44,9 @@ Partial Public Class dlgRenraNexWizard
         End If
         If Me(sailType).Cols.KeyExists(ResourceHolder.GetString(6000)) Then 'adjustedmodulous (alu elast)
             Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(6000)).Style.Font = New Font(Me(sailType).Font, FontStyle.Underline)
-            iAluminiumElasticity = sail.CalculatedAdjustedModulous(HullType, sMsg)
+            dCalculated = sail.CalculatedAdjustedModulous(HullType, sMsg)
             If Not Double.IsNaN(sail.adjustedModulous) Then
-                If iAluminiumElasticity = sail.adjustedModulous Then
+                If dCalculated = sail.adjustedModulous Then
                     Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(6000)).Style.Font = New Font(Me(sailType).Font, FontStyle.Regular)
                 Else
                     Try
@@ -62,8 +62,8 @@ Partial Public Class dlgRenraNexWizard
         ' not touched at all.
         If Me(sailType).Cols.KeyExists(ResourceHolder.GetString(5864)) AndAlso Not Double.IsNaN(sail.miterDepth) Then 'miterdepth
             Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(5864)).Style.Font = New Font(Me(sailType).Font, FontStyle.Underline)
-            iAluminiumElasticity = sail.CalculatedMiterDepth(sMsg)
-            If iAluminiumElasticity = sail.miterDepth Then
+            dCalculated = sail.CalculatedMiterDepth(sMsg)
+            If dCalculated = sail.miterDepth Then
                 Me(sailType).Rows(rowIndex).Cells(ResourceHolder.GetString(5864)).Style.Font = New Font(Me(sailType).Font, FontStyle.Regular)
             Else
                 Try

@@ -282,18 +282,18 @@ Public Module modRenraNexModels
                             l.Add(New XAttribute("textAlignmentTws", pts(CInt((pts.Count - 1) / 2)).X))
                             l.Add(New XAttribute("textAlignmentTwa", pts(CInt((pts.Count - 1) / 2)).Y))
                         End If
-                        Dim elip As XElement
-                        Dim tp As XElement
-                        tp = New XElement("points")
-                        e.Add(tp)
+                        Dim xPt As XElement
+                        Dim xPoints As XElement
+                        xPoints = New XElement("points")
+                        e.Add(xPoints)
 
                         For Each pt As PointF In pts
-                            elip = New XElement("pt")
-                            tp.Add(elip)
+                            xPt = New XElement("pt")
+                            xPoints.Add(xPt)
                             ' The points are rounded to one decimal. X is written as TWS and Y as
                             ' TWA.
-                            elip.Add(New XAttribute("textAlignmentTws", Math.Round(pt.X, 1)))
-                            elip.Add(New XAttribute("textAlignmentTwa", Math.Round(pt.Y, 1)))
+                            xPt.Add(New XAttribute("textAlignmentTws", Math.Round(pt.X, 1)))
+                            xPt.Add(New XAttribute("textAlignmentTwa", Math.Round(pt.Y, 1)))
                         Next
                     Next
 
