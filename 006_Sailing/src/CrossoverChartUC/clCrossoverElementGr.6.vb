@@ -71,7 +71,7 @@ Partial Public Class clCrossoverElementGr
                         ' Each saved point is in apparent wind. The interpolated value at (AWS,
                         ' AWA) is the third input needed to convert it to TWS and TWA, each
                         ' rounded to one decimal.
-                        Dim dAppWind As Double = interpAppWind.Eval(dAWS, dAWA)
+                        Dim dBsp As Double = interpAppWind.Eval(dAWS, dAWA)
                         If IsNothing(CtrlPt_tws) Then
                             ReDim CtrlPt_tws(0)
                         Else
@@ -80,8 +80,8 @@ Partial Public Class clCrossoverElementGr
                             ReDim Preserve CtrlPt_tws(CtrlPt_tws.Length)
                         End If
                         ReDim Preserve CtrlPt_twa(UBound(CtrlPt_tws))
-                        CtrlPt_tws(UBound(CtrlPt_tws)) = JalneRel.Misc.MathRound(JalneRel.WindCalculation.GetTWS(dAWA, dAWS, dAppWind), 1)
-                        CtrlPt_twa(UBound(CtrlPt_twa)) = JalneRel.Misc.MathRound(JalneRel.WindCalculation.GetTWA(dAWA, dAWS, dAppWind), 1)
+                        CtrlPt_tws(UBound(CtrlPt_tws)) = JalneRel.Misc.MathRound(JalneRel.WindCalculation.GetTWS(dAWA, dAWS, dBsp), 1)
+                        CtrlPt_twa(UBound(CtrlPt_twa)) = JalneRel.Misc.MathRound(JalneRel.WindCalculation.GetTWA(dAWA, dAWS, dBsp), 1)
                     Next
 
                 Catch ex As Exception

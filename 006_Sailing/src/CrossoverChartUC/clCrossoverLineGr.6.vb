@@ -345,7 +345,7 @@ Partial Friend Class clCrossoverLineGr
 
                     Dim ln_awa As Double
                     Dim ln_aws As Double
-                    Dim ln_hdg As Double
+                    Dim ln_bsp As Double
                     Dim ln_tws As Double
                     Dim ln_twa As Double
 
@@ -364,7 +364,7 @@ Partial Friend Class clCrossoverLineGr
                         ' The interpolator is evaluated at (aws, awa) to give the third argument
                         ' that GetTWS and GetTWA need, mirroring how the save uses pol.Eval at
                         ' (tws, twa).
-                        ln_hdg = interpAppWind.Eval(ln_aws, ln_awa)
+                        ln_bsp = interpAppWind.Eval(ln_aws, ln_awa)
 
                         ' Both arrays grow by one per point, and CtrlPt_twa is resized to
                         ' CtrlPt_tws's upper bound so the two always stay the same length.
@@ -375,8 +375,8 @@ Partial Friend Class clCrossoverLineGr
                         End If
 
                         ReDim Preserve CtrlPt_twa(UBound(CtrlPt_tws))
-                        ln_tws = JalneRel.WindCalculation.GetTWS(ln_awa, ln_aws, ln_hdg)
-                        ln_twa = JalneRel.WindCalculation.GetTWA(ln_awa, ln_aws, ln_hdg)
+                        ln_tws = JalneRel.WindCalculation.GetTWS(ln_awa, ln_aws, ln_bsp)
+                        ln_twa = JalneRel.WindCalculation.GetTWA(ln_awa, ln_aws, ln_bsp)
                         CtrlPt_tws(UBound(CtrlPt_tws)) = JalneRel.Misc.MathRound(ln_tws, 1)
                         CtrlPt_twa(UBound(CtrlPt_twa)) = JalneRel.Misc.MathRound(ln_twa, 1)
 
