@@ -294,8 +294,8 @@ Partial Public Class ucCrossoverChart
         Dim twsMin As Double = 0, twsMax As Double = 0
         If bPolar Then twsMin = cBSPPolar.TWS.Min : twsMax = cBSPPolar.TWS.Max
         Dim AddPoint = Sub(tws As Double, twa As Double)
-                           x.Add(tws * Math.Sin(twa * Math.PI / 180))
-                           y.Add(tws * Math.Cos(twa * Math.PI / 180))
+                           x.Add(tws * Math.Sin(twa * Math.PI / HalfCircleDegrees))
+                           y.Add(tws * Math.Cos(twa * Math.PI / HalfCircleDegrees))
                        End Sub
         Dim EndLine = Sub()
                           x.Add(Double.NaN) : y.Add(Double.NaN)
@@ -532,7 +532,7 @@ Partial Public Class ucCrossoverChart
             If HasPolar Then
                 Dim bsp As Double = cBSPPolar.Eval(tws, twa)
                 sBSP = Format(bsp, "0.00") & " kn"
-                sVMG = Format(bsp * Math.Cos(twa * Math.PI / 180), "0.00") & " kn"
+                sVMG = Format(bsp * Math.Cos(twa * Math.PI / HalfCircleDegrees), "0.00") & " kn"
                 sAWA = Format(WindCalculation.GetAWA(twa, tws, bsp), "0.0") & "°"
                 sAWS = Format(WindCalculation.GetAWS(twa, tws, bsp), "0.0") & " kn"
             End If
@@ -1472,7 +1472,7 @@ Partial Public Class ucCrossoverChart
                 liveTrack(i).SetPointOpacity(CInt(100 * (i + 1) / liveTrack.Count))
             Next
             RaiseEvent evUpdateNumbersLabelStrip(Format(tws, "0.0") & " kn", Format(twa, "0") & "°", Format(pt.BSP, "0.00") & " kn",
-                                                 Format(pt.BSP * Math.Cos(twa * Math.PI / 180), "0.00") & " kn", Format(pt.AWA, "0.0") & "°", Format(pt.AWS, "0.0") & " kn", "")
+                                                 Format(pt.BSP * Math.Cos(twa * Math.PI / HalfCircleDegrees), "0.00") & " kn", Format(pt.AWA, "0.0") & "°", Format(pt.AWS, "0.0") & " kn", "")
         End If
         If Live_ViewWhatIf Then
             If IsNothing(liveWhatIf) Then liveWhatIf = New clLiveDataPoint(grTrueWind, grPolar, grAppWind, _optionsForm.LiveDataPointSize + 4, -1)
@@ -1494,8 +1494,8 @@ Partial Public Class ucCrossoverChart
             pt.pt_C.XPosition = pt.TWS : pt.pt_C.YPosition = pt.TWA
             pt.pt_A.XPosition = pt.AWS : pt.pt_A.YPosition = pt.AWA
         End If
-        pt.pt_P.XPosition = pt.TWS * Math.Sin(pt.TWA * Math.PI / 180)
-        pt.pt_P.YPosition = pt.TWS * Math.Cos(pt.TWA * Math.PI / 180)
+        pt.pt_P.XPosition = pt.TWS * Math.Sin(pt.TWA * Math.PI / HalfCircleDegrees)
+        pt.pt_P.YPosition = pt.TWS * Math.Cos(pt.TWA * Math.PI / HalfCircleDegrees)
         pt.Visible = True
     End Sub
 
