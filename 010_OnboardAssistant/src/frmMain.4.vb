@@ -120,7 +120,7 @@ Partial Public Class frmMain
             ' blank from the clear above.
             If _isCalibrating Then
                 Dim maeData As clManualEntryValues
-                maeData = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.PendingMessages)
+                maeData = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.ManualEntryPerfVars)
 
                 If Not IsNothing(maeData) Then
                     'update the indicator label
@@ -281,8 +281,8 @@ Partial Public Class frmMain
             ' replaced.
             If Not AppState.Data.BoatDayConfig.EqualTo_BoatDayConfigInventory(dbtn) Then
                 AppState.Data.BoatDayConfig.dcBoatDayConfigInventory = dbtn
-                AppState.Data.DeleteBoatDayConfigFromXMLFile(AppState.SharedText, fqn)
-                bSaved = AppState.Data.SaveBoatDayConfigToConfigFile(AppState.SharedText, AppState.Data.BoatDayConfig.dcBoatDayConfigInventory, fqn)
+                AppState.Data.DeleteBoatDayConfigFromXMLFile(AppState.ConfigFilePath, fqn)
+                bSaved = AppState.Data.SaveBoatDayConfigToConfigFile(AppState.ConfigFilePath, AppState.Data.BoatDayConfig.dcBoatDayConfigInventory, fqn)
                 If Not bSaved Then
                     AppState.ErrorHandler.Message(StringTable.fv(36587) & fqn, MessageType.Log Or MessageType.Status Or MessageType.Popup)
                 End If
@@ -358,7 +358,7 @@ Partial Public Class frmMain
             End If
             Dim cs As New clConfigFile
 
-            cs.SaveTestPhaseSubjectsX(AppState.SharedText, subjects)
+            cs.SaveTestPhaseSubjectsX(AppState.ConfigFilePath, subjects)
 
         Catch ex As Exception
 
@@ -431,7 +431,7 @@ Partial Public Class frmMain
             ' The sails and manual-entry values at day start are read here, before Events.Reset
             ' below clears the events they are taken from; they then seed the new day.
             Dim d1 As clSailsUp = AppState.Data.Events.GetSailsUpAtTime(dayStartTime)
-            Dim d2 = AppState.Data.Events.GetManualEntryValuesAtDateTime(dayStartTime, AppState.PendingMessages)
+            Dim d2 = AppState.Data.Events.GetManualEntryValuesAtDateTime(dayStartTime, AppState.ManualEntryPerfVars)
 
             Dim newEvent As New clEvent 'create config event
             newEvent.EventType = EventTypeEnum.Config

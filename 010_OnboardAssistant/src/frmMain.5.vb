@@ -386,16 +386,16 @@ Partial Public Class frmMain
 
         ElseIf e.EventType = EventTypeEnum.TechnicalProblem Then
             'Add to the autofill array
-            If IsNothing(AppState.ConfigKeys) OrElse Not AppState.ConfigKeys.Contains(e.Attribute) Then
-                If IsNothing(AppState.ConfigKeys) Then
+            If IsNothing(AppState.TechnicalProblemTypes) OrElse Not AppState.TechnicalProblemTypes.Contains(e.Attribute) Then
+                If IsNothing(AppState.TechnicalProblemTypes) Then
                     ' With no existing array, a single slot is created.
-                    ReDim AppState.ConfigKeys(0)
+                    ReDim AppState.TechnicalProblemTypes(0)
                 Else
                     ' Grows by one. For example, 3 entries (UBound 2) become 4, and the new
                     ' attribute goes in slot 3.
-                    ReDim Preserve AppState.ConfigKeys(AppState.ConfigKeys.Length)
+                    ReDim Preserve AppState.TechnicalProblemTypes(AppState.TechnicalProblemTypes.Length)
                 End If
-                AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = e.Attribute
+                AppState.TechnicalProblemTypes(UBound(AppState.TechnicalProblemTypes)) = e.Attribute
             End If
 
         ElseIf e.IsBalanceEvent Then

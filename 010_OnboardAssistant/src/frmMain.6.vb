@@ -99,7 +99,7 @@ Partial Public Class frmMain
     Private Sub OpenNotepadFile(d As Object, e As EventArgs) Handles mnuViewApplicationLog.Click
         Try
             ' Any failure to open the log is ignored, and no message is shown.
-            OpenNotepad(AppState.LastSentStatus)
+            OpenNotepad(AppState.LogFilePath)
         Catch ex As Exception
 
         End Try
@@ -189,7 +189,7 @@ Partial Public Class frmMain
             Dim T As clSailsUp = AppState.Data.Events.GetSailsUpAtTime(dtNow)
 
             'Also save any manual entry values...
-            Dim ManualEntryVars As clManualEntryValues = AppState.Data.Events.GetManualEntryValuesAtDateTime(dtNow, AppState.PendingMessages)
+            Dim ManualEntryVars As clManualEntryValues = AppState.Data.Events.GetManualEntryValuesAtDateTime(dtNow, AppState.ManualEntryPerfVars)
 
             'Put a "New Bdcfg" event into the OLD file to mark the start of the new.
             Dim OldEv As New clEvent
@@ -537,7 +537,7 @@ Partial Public Class frmMain
 
                     Dim cCFD As New clConfigFile
                     Dim bSavedToConfig As Boolean = _
-                        cCFD.SaveSailInventoryToConfigFile(AppState.SharedText, _
+                        cCFD.SaveSailInventoryToConfigFile(AppState.ConfigFilePath, _
                                 AppState.Data.SailInventory.AllSails, otherError)
 
 

@@ -49,7 +49,7 @@ Partial Public Class frmMain
         If frmt.ShowDialog(Me) = DialogResult.Cancel Then
             If frmt.TimingsChanged Then
                 _maneuverTimings = frmt.ManeuvreTimings
-                AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.SharedText, _maneuverTimings, "")
+                AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.ConfigFilePath, _maneuverTimings, "")
             End If
             frmt.Dispose()
         Else
@@ -68,7 +68,7 @@ Partial Public Class frmMain
                 Next
                 AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentText & ".")
             End If
-            AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.SharedText, _maneuverTimings, "")
+            AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.ConfigFilePath, _maneuverTimings, "")
             Me.Focus()
             Me.BringToFront()
         End If
@@ -401,7 +401,7 @@ Partial Public Class frmMain
 
         AppState.ErrorHandler.Message("TechnicalProblem Button", clErrorHandling.MessageTypeEnum.ObsScreen)
 
-        frmTechProbEv.InitializeForm(AppState.ConfigKeys)
+        frmTechProbEv.InitializeForm(AppState.TechnicalProblemTypes)
         frmTechProbEv.Visible = False
 
         Dim dr As DialogResult = frmTechProbEv.ShowDialog(Me)
@@ -697,7 +697,7 @@ Partial Public Class frmMain
 
         ' Manual-entry values are sent only while calibrating; otherwise Nothing is passed.
         If _isCalibrating Then
-            m_manualentryvalues = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.PendingMessages)
+            m_manualentryvalues = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.ManualEntryPerfVars)
             ' With no recorded values, each manual-entry variable falls back to its default. A
             ' numeric variable whose default is not a number gets 0.
             If IsNothing(m_manualentryvalues) Then

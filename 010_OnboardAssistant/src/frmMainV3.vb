@@ -87,13 +87,13 @@ Partial Public Class frmMain
         ' ReDim Preserve to Length adds one slot: with 3 keys the array becomes 0..3 and the new
         ' key goes at index 3.
         If o.EventType = EventTypeEnum.TechnicalProblem Then
-            If Not AppState.ConfigKeys.Contains(o.Attribute) Then
-                If IsNothing(AppState.ConfigKeys) Then
-                    ReDim AppState.ConfigKeys(0)
+            If Not AppState.TechnicalProblemTypes.Contains(o.Attribute) Then
+                If IsNothing(AppState.TechnicalProblemTypes) Then
+                    ReDim AppState.TechnicalProblemTypes(0)
                 Else
-                    ReDim Preserve AppState.ConfigKeys(AppState.ConfigKeys.Length)
+                    ReDim Preserve AppState.TechnicalProblemTypes(AppState.TechnicalProblemTypes.Length)
                 End If
-                AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = o.Attribute
+                AppState.TechnicalProblemTypes(UBound(AppState.TechnicalProblemTypes)) = o.Attribute
             End If
         End If
 
@@ -388,7 +388,7 @@ Partial Public Class frmMain
             Case EventTypeEnum.TechnicalProblem
                 ' The known attributes are offered as choices. A newly typed one is appended after
                 ' Ok, so the later append in ReplaceEvent finds it already present.
-                frmTechProbEv.InitializeFormForUpdate(e, AppState.ConfigKeys)
+                frmTechProbEv.InitializeFormForUpdate(e, AppState.TechnicalProblemTypes)
 
                 frmTechProbEv.Visible = False
                 Dim result As DialogResult = frmTechProbEv.ShowDialog(Me)
@@ -398,13 +398,13 @@ Partial Public Class frmMain
                     newEvent = frmTechProbEv.GetEvent
                 End If
 
-                If Not AppState.ConfigKeys.Contains(newEvent.Attribute) Then
-                    If IsNothing(AppState.ConfigKeys) Then
-                        ReDim AppState.ConfigKeys(0)
+                If Not AppState.TechnicalProblemTypes.Contains(newEvent.Attribute) Then
+                    If IsNothing(AppState.TechnicalProblemTypes) Then
+                        ReDim AppState.TechnicalProblemTypes(0)
                     Else
-                        ReDim Preserve AppState.ConfigKeys(AppState.ConfigKeys.Length)
+                        ReDim Preserve AppState.TechnicalProblemTypes(AppState.TechnicalProblemTypes.Length)
                     End If
-                    AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = newEvent.Attribute
+                    AppState.TechnicalProblemTypes(UBound(AppState.TechnicalProblemTypes)) = newEvent.Attribute
                 End If
 
             Case EventTypeEnum.SailsUp

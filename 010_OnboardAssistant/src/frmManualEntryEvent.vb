@@ -194,7 +194,7 @@ Public Class frmManualEntryEvent
         mblnUpdateEvent = False
         dtpDateTime.Value = Now
 
-        oManVars = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.PendingMessages)
+        oManVars = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.ManualEntryPerfVars)
 
         If IsNothing(oManVars) Then       'initialize from default values
             oManVars = New clManualEntryValues
@@ -318,7 +318,7 @@ Public Class frmManualEntryEvent
     ''' Always returns a new ManualEntry event built from the current form contents.
     ''' </summary>
     Public Function GetEvent() As clEvent
-        Dim event_loc = New clEvent(AppState.PendingMessages)
+        Dim event_loc = New clEvent(AppState.ManualEntryPerfVars)
 
         event_loc.DateTime = dtpDateTime.Value
         event_loc.EventType = EventTypeEnum.ManualEntry

@@ -115,19 +115,19 @@ Public Class frmPhase
         ' Index 0 is a blank entry so that no subject can be chosen. bIndex is reused as the loop
         ' counter below.
         Dim bIndex As Integer = cboTestSubject.Items.Add("")
-        If IsNothing(AppState.StringValues) Then
+        If IsNothing(AppState.TestPhaseSubjects) Then
             ' Defaults are used only when no subject list exists yet.
-            AppState.StringValues = {"Trim", "Tune", "Stability Test"}
+            AppState.TestPhaseSubjects = {"Trim", "Tune", "Stability Test"}
 
         Else
             TestSubjects_ = New List(Of String)
-            TestSubjects_.AddRange(AppState.StringValues)
+            TestSubjects_.AddRange(AppState.TestPhaseSubjects)
             TestSubjects_.Sort()
             ' The sorted copy is written back, so the shared list stays alphabetical.
-            AppState.StringValues = TestSubjects_.ToArray
+            AppState.TestPhaseSubjects = TestSubjects_.ToArray
         End If
-        For bIndex = 0 To UBound(AppState.StringValues)
-            cboTestSubject.Items.Add(AppState.StringValues(bIndex))
+        For bIndex = 0 To UBound(AppState.TestPhaseSubjects)
+            cboTestSubject.Items.Add(AppState.TestPhaseSubjects(bIndex))
         Next
 
         cboTestSubject.Text = ""
@@ -1058,15 +1058,15 @@ Public Class frmPhase
             Dim bIndex As Integer = cboTestSubject.Items.Add(newTestSubject)
             cboTestSubject.Text = newTestSubject
 
-            If Not AppState.StringValues.Contains(newTestSubject) Then
+            If Not AppState.TestPhaseSubjects.Contains(newTestSubject) Then
 
                 Dim testsubjects_ As List(Of String) = New List(Of String)
-                testsubjects_.AddRange(AppState.StringValues)
+                testsubjects_.AddRange(AppState.TestPhaseSubjects)
                 testsubjects_.Add(newTestSubject)
                 testsubjects_.Sort()
-                AppState.StringValues = testsubjects_.ToArray
+                AppState.TestPhaseSubjects = testsubjects_.ToArray
 
-                RaiseEvent PhasesSubjectsChanged(AppState.StringValues)
+                RaiseEvent PhasesSubjectsChanged(AppState.TestPhaseSubjects)
 
             End If
         End If

@@ -90,7 +90,7 @@ Public Class frmSailsUpFromUDP
         msIniFile = InitFile_
 
         'Initialise local error handler
-        Errs.Initialize("frmSailsUpFromUpd", Me.txtMessage, Nothing, Nothing, Nothing, Nothing, False, AppState.LastSentStatus, False)
+        Errs.Initialize("frmSailsUpFromUpd", Me.txtMessage, Nothing, Nothing, Nothing, Nothing, False, AppState.LogFilePath, False)
 
         'Logic for saving form controls entries
         mhashControls.Add(chkEnabled.Name, chkEnabled)

@@ -234,7 +234,7 @@ Partial Public Class frmStartup
         epErrorProvider.SetIconAlignment(lblConfigFile, ErrorIconAlignment.MiddleLeft)
         epErrorProvider.SetIconAlignment(lblSelectSails, ErrorIconAlignment.MiddleRight)
 
-        AppState.SharedText = txtConfigFilePath.Text
+        AppState.ConfigFilePath = txtConfigFilePath.Text
         Dim sConfigFilePath As String = txtConfigFilePath.Text
         If System.IO.File.Exists(sConfigFilePath) Then
             'Reads the Sail Inventory from the configuration file

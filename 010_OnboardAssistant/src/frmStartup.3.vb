@@ -141,7 +141,7 @@ Partial Public Class frmStartup
 
             ' Reset on every attempt, so names are not queued twice when the button is pressed
             ' again.
-            AppState.PendingMessages = New List(Of String)
+            AppState.ManualEntryPerfVars = New List(Of String)
 
             '---------------------------------
             ' Ensuring that there are no variables that are not processed automatically or that are not manually entered
@@ -149,7 +149,7 @@ Partial Public Class frmStartup
                 ErrorHandler.Message(My.Resources.S_009, CommonFilesUtil.clErrorHandling.MessageTypeEnum.ErrorMessage)
             Else
                 ' A variable may start only if it is manual entry and of one of the four listed
-                ' types; those are queued in PendingMessages, and any other variable blocks the
+                ' types; those are queued in ManualEntryPerfVars, and any other variable blocks the
                 ' start.
                 Dim arUnprocessedVars As New ArrayList
                 For Each cpv As PerformanceObjects.clPerfVariable In Data.dcPerfVars.Values
@@ -160,7 +160,7 @@ Partial Public Class frmStartup
                             cpv.VariableType = PerformanceObjects.PerfVarTypeEnum.Sequence Or
                             cpv.VariableType = PerformanceObjects.PerfVarTypeEnum.TechnicalProblem Then
 
-                        AppState.PendingMessages.Add(cpv.Name)
+                        AppState.ManualEntryPerfVars.Add(cpv.Name)
 
                     Else
                         arUnprocessedVars.Add(cpv.Name)
@@ -185,9 +185,9 @@ Partial Public Class frmStartup
 
             Dim CFile As New PerformanceObjects.clConfigFile
 
-            AppState.StringValues = CFile.ReadTestPhaseSubjectsFromConfigFileX(txtConfigFilePath.Text, "")
+            AppState.TestPhaseSubjects = CFile.ReadTestPhaseSubjectsFromConfigFileX(txtConfigFilePath.Text, "")
 
-            AppState.ConfigKeys = CFile.ReadTechnicalProblemTypesFromConfigFile(txtConfigFilePath.Text, "")
+            AppState.TechnicalProblemTypes = CFile.ReadTechnicalProblemTypesFromConfigFile(txtConfigFilePath.Text, "")
 
             '-----------------
             'Setting which file to read from.
@@ -293,7 +293,7 @@ Partial Public Class frmStartup
 
                         Data.BoatDayConfig.dcBoatDayConfig = Data.ReadBoatDayConfigsFromEventFile(Data.EventsFilePath, Data.BoatDayConfig.dcBoatDayConfigInventory, strErrorMessage)
 
-                        Data.Events.Ev = Data.ReadEventsFromXMLFile(Data.EventsFilePath, False, Nothing, Nothing, AppState.PendingMessages, strMessage)
+                        Data.Events.Ev = Data.ReadEventsFromXMLFile(Data.EventsFilePath, False, Nothing, Nothing, AppState.ManualEntryPerfVars, strMessage)
                         If strMessage <> "" Then
                             ErrorHandler.Message(My.Resources.S_011 & strMessage, CommonFilesUtil.clErrorHandling.MessageTypeEnum.WarningMessage)
                         End If

@@ -242,9 +242,9 @@ Partial Public Class frmStartup
 
         '  Store configuration file name 
         Me.txtConfigFilePath.Text = ofdOpenFile.FileName
-        ' AppState.SharedText is kept equal to the config path, both here and after the config
+        ' AppState.ConfigFilePath is kept equal to the config path, both here and after the config
         ' file manager closes.
-        AppState.SharedText = Me.txtConfigFilePath.Text
+        AppState.ConfigFilePath = Me.txtConfigFilePath.Text
 
         epErrorProvider.SetError(Me.lblSelectSails, "")
 
@@ -388,7 +388,7 @@ Partial Public Class frmStartup
 
         '**********************************
         Me.txtConfigFilePath.Text = ConfigFileManagerForm.ConfigFileName
-        AppState.SharedText = Me.txtConfigFilePath.Text
+        AppState.ConfigFilePath = Me.txtConfigFilePath.Text
 
         ConfigFileManagerForm.Dispose()
 

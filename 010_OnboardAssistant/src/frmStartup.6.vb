@@ -317,7 +317,7 @@ Partial Public Class frmStartup
     ''' The configuration file is the one shown; it is the file the other screens read.
     ''' </summary>
     Private Sub SetConfigPath()
-        AppState.SharedText = txtConfigFilePath.Text
+        AppState.ConfigFilePath = txtConfigFilePath.Text
     End Sub
 #End Region
 

@@ -172,7 +172,7 @@ Public Class frmTechnicalProblem
     Private Sub btnEdit_Click(sender As Object, e As EventArgs) Handles btnEdit.Click
         'Edit the list of technical problem types.
         Dim dlgEditTechnicalProblemTypes As New dlgEditTechnicalProblemTypes
-        dlgEditTechnicalProblemTypes.TechnicalProblemTypes = AppState.ConfigKeys
+        dlgEditTechnicalProblemTypes.TechnicalProblemTypes = AppState.TechnicalProblemTypes
         dlgEditTechnicalProblemTypes.StartPosition = FormStartPosition.CenterParent
         ' Cancel leaves both the list and the configuration unchanged.
         If dlgEditTechnicalProblemTypes.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
@@ -188,12 +188,12 @@ Public Class frmTechnicalProblem
         v_strTechnicalProblemTypes.AddRange(strTechnicalProblemTypes)
         If v_strTechnicalProblemTypes.Contains("") Then v_strTechnicalProblemTypes.Remove("")
         ' The new list is not sorted here, unlike when the form is initialized.
-        AppState.ConfigKeys = v_strTechnicalProblemTypes.ToArray
+        AppState.TechnicalProblemTypes = v_strTechnicalProblemTypes.ToArray
         cboTechnicalProblem.Items.Clear()
         cboTechnicalProblem.Items.Add("")
-        For i = 0 To UBound(AppState.ConfigKeys)
-            If AppState.ConfigKeys(i) <> "" Then
-                Dim idx As Integer = cboTechnicalProblem.Items.Add(AppState.ConfigKeys(i))
+        For i = 0 To UBound(AppState.TechnicalProblemTypes)
+            If AppState.TechnicalProblemTypes(i) <> "" Then
+                Dim idx As Integer = cboTechnicalProblem.Items.Add(AppState.TechnicalProblemTypes(i))
             End If
         Next
         ' The previous choice is lost and the blank entry is selected.
@@ -203,7 +203,7 @@ Public Class frmTechnicalProblem
         Dim oConfigFile As New clConfigFile
         ' If saving fails, the new list still stays in memory and in the box for this session.
         Try
-            oConfigFile.SaveTechnicalProblemTypes(AppState.SharedText, AppState.ConfigKeys)
+            oConfigFile.SaveTechnicalProblemTypes(AppState.ConfigFilePath, AppState.TechnicalProblemTypes)
         Catch ex As Exception
             AppState.ErrorHandler.Message("Error saving technical problem types. " & ex.Message, clErrorHandling.MessageTypeEnum.Crash)
         End Try

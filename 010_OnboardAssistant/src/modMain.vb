@@ -21,10 +21,10 @@ Module modMain
         Dim strFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), gsCompany, gsFolderName_OnboardAssist)
         Directory.CreateDirectory(strFolder)
         AppState.LastSentMessage = strFolder & Path.DirectorySeparatorChar
-        AppState.LastSentStatus = AppState.LastSentMessage & "OnboardAssistant.log"
+        AppState.LogFilePath = AppState.LastSentMessage & "OnboardAssistant.log"
 
         Dim frm As New frmStartup
-        AppState.ErrorHandler.Initialize("Onboard Assistant", frm.txtMessage, ErrorLogFilePath:=AppState.LastSentStatus)
+        AppState.ErrorHandler.Initialize("Onboard Assistant", frm.txtMessage, ErrorLogFilePath:=AppState.LogFilePath)
         frm.Data = New clData(AppState.ErrorHandler)
         frm.ErrorHandler = AppState.ErrorHandler
         frm.eh = AppState.ErrorHandler

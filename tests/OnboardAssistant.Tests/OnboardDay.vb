@@ -16,8 +16,8 @@ Friend Class OnboardDay
         Folder = Path.Combine(Path.GetTempPath(), "oba_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Folder)
         AppState.LastSentMessage = Folder & Path.DirectorySeparatorChar
-        AppState.LastSentStatus = Path.Combine(Folder, "OnboardAssistant.log")
-        AppState.ErrorHandler.Initialize("Onboard Assistant", ErrorLogFilePath:=AppState.LastSentStatus)
+        AppState.LogFilePath = Path.Combine(Folder, "OnboardAssistant.log")
+        AppState.ErrorHandler.Initialize("Onboard Assistant", ErrorLogFilePath:=AppState.LogFilePath)
         Dim data As New clData(AppState.ErrorHandler)
         data.BoatDay.BoatName = "Alpha"
         data.BoatDay.dtDate = Today

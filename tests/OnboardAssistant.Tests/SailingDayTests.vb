@@ -39,7 +39,7 @@ Public Class SailingDayTests
             Record(day.Main, up)
             Record(day.Main, NewEvent(EventTypeEnum.MiscEvent, t0.AddMinutes(5), "wind shift left"))
             ' A configuration file without technical problem types leaves none.
-            AppState.ConfigKeys = Nothing
+            AppState.TechnicalProblemTypes = Nothing
             Dim tech As clEvent = NewEvent(EventTypeEnum.TechnicalProblem, t0.AddMinutes(10), "log reads low")
             tech.Attribute = "Instruments"
             Record(day.Main, tech)
@@ -53,7 +53,7 @@ Public Class SailingDayTests
             Assert.Equal("wind shift left", evs(1).Comments)
             Assert.Equal("Instruments", evs(2).Attribute)
             ' A technical problem's attribute joins the list offered next time.
-            Assert.Contains("Instruments", AppState.ConfigKeys)
+            Assert.Contains("Instruments", AppState.TechnicalProblemTypes)
         End Using
     End Sub
 

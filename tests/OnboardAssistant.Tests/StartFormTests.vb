@@ -17,7 +17,7 @@ Public Class StartFormTests
     Private ReadOnly ConfigFile As String = Path.Combine(Folder, "boat.xml")
     ' Done sets the technical problem types from the configuration file (none here); the other
     ' tests start from the program's own.
-    Private ReadOnly ProblemTypes() As String = AppState.ConfigKeys
+    Private ReadOnly ProblemTypes() As String = AppState.TechnicalProblemTypes
 
     Public Sub New()
         Directory.CreateDirectory(Folder)
@@ -38,9 +38,9 @@ Public Class StartFormTests
     ''' </summary>
     Private Function NewStartForm() As frmStartup
         AppState.LastSentMessage = Folder & Path.DirectorySeparatorChar
-        AppState.LastSentStatus = Path.Combine(Folder, "OnboardAssistant.log")
+        AppState.LogFilePath = Path.Combine(Folder, "OnboardAssistant.log")
         Dim frm As New frmStartup
-        AppState.ErrorHandler.Initialize("Onboard Assistant", frm.txtMessage, ErrorLogFilePath:=AppState.LastSentStatus)
+        AppState.ErrorHandler.Initialize("Onboard Assistant", frm.txtMessage, ErrorLogFilePath:=AppState.LogFilePath)
         frm.Data = New clData(AppState.ErrorHandler)
         frm.ErrorHandler = AppState.ErrorHandler
         frm.eh = AppState.ErrorHandler
@@ -294,7 +294,7 @@ Public Class StartFormTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         EndProgram()
-        AppState.ConfigKeys = ProblemTypes
+        AppState.TechnicalProblemTypes = ProblemTypes
         Try
             Directory.Delete(Folder, True)
         Catch ex As Exception

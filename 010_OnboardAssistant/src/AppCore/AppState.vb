@@ -28,9 +28,9 @@ Friend Module AppState
 #Region "Public variables for Performance reconstructiuon"
     Public WithEvents Data As CommonFilesPerf.PerformanceObjects.clData
 
-    Public PendingMessages As New List(Of String)
-    Public SharedText As String
-    Public StringValues As String()
+    Public ManualEntryPerfVars As New List(Of String)
+    Public ConfigFilePath As String
+    Public TestPhaseSubjects As String()
 #End Region
 #Region "Public Variables for Altimeter (Depth) Monitor"
     Public StatusText As String = ""
@@ -150,7 +150,7 @@ Friend Module AppState
 
 #End Region
 #Region "Public Variables for Bravo UDP Data Forwarding"
-    Public ConfigKeys As String() = {"Date", "Time", "Lat", "Lng", "Speed"}
+    Public TechnicalProblemTypes As String() = {"Date", "Time", "Lat", "Lng", "Speed"}
 #End Region
 
 #Region "Setting DPI Awareness for the application"
@@ -295,7 +295,7 @@ Friend Module AppState
 #End Region
 
     Public LastSentMessage As String = ""
-    Public LastSentStatus As String = ""
+    Public LogFilePath As String = ""
 
 End Module
 End Namespace
