@@ -1,14 +1,8 @@
 ''' <summary>
-''' The program's services: the computer (file system), the current data store, which is the
-''' events file in use, and the layout of the forms built in code.
+''' The program's services: the current data store, which is the events file in use, and the
+''' layout of the forms built in code.
 ''' </summary>
 Friend Module AppServices
-
-    Friend ReadOnly Property Computer As Microsoft.VisualBasic.Devices.Computer
-        Get
-            Return My.Computer
-        End Get
-    End Property
 
     Friend ReadOnly Property CurrentDatabase As CurrentDatabaseInfo
         Get

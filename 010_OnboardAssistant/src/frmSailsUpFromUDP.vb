@@ -351,7 +351,7 @@ Public Class frmSailsUpFromUDP
         s &= String.Format("{0}If a sails up change is detected it will automatically created a sails-up change event and mark a new leg start{0}and no further changes will be automatically possible{0}", vbCrLf)
 
         ' The help file is overwritten each time rather than appended to.
-        AppServices.Computer.FileSystem.WriteAllText(asTmp, s, False)
+        My.Computer.FileSystem.WriteAllText(asTmp, s, False)
         OpenNotepad(asTmp)
     End Sub
 End Class
