@@ -36,12 +36,12 @@ Public Class dlgEditTechnicalProblemTypes
                 Dim ProbTypes As New List(Of String)
                 ' Splits on CRLF, the separator the setter joins with. Example: lines "b", "a",
                 ' "", "b" read back as "", "a", "b".
-                Dim LVP() As String = Split(txtTypes.Text, vbCrLf)
-                For I As Integer = 0 To UBound(LVP)
-                    If LVP(I) <> "" Then
+                Dim vLines() As String = Split(txtTypes.Text, vbCrLf)
+                For I As Integer = 0 To UBound(vLines)
+                    If vLines(I) <> "" Then
                         'looks like we got one. Make sure that one that matches wasn't used before
-                        If Not ProbTypes.Contains(LVP(I)) Then
-                            ProbTypes.Add(LVP(I))
+                        If Not ProbTypes.Contains(vLines(I)) Then
+                            ProbTypes.Add(vLines(I))
                         End If
                     End If
                 Next

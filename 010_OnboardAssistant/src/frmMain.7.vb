@@ -441,9 +441,9 @@ Partial Public Class frmMain
         Dim dr As DialogResult = frmRaceEv.ShowDialog(Me)
 
         If frmRaceEv.Ok Then
-            Dim evrae As clEvent = frmRaceEv.GetEvent()
+            Dim evRace As clEvent = frmRaceEv.GetEvent()
 
-            If evrae.EventType = EventTypeEnum.RaceStartGun Then
+            If evRace.EventType = EventTypeEnum.RaceStartGun Then
                 ' We need to see if we have an Event of this race that is prior.
                 ' If so, we need to delete
                 Dim evEnd As clEvent = Nothing
@@ -452,14 +452,14 @@ Partial Public Class frmMain
                 For N As Integer = 0 To UBound(AppState.Data.Events.Ev, 1)
                     If AppState.Data.Events.Ev(N).EventType <> EventTypeEnum.RaceStartGun Then Continue For
 
-                    If AppState.Data.Events.Ev(N).RaceOrMarkNum <> evrae.RaceOrMarkNum Then Continue For
+                    If AppState.Data.Events.Ev(N).RaceOrMarkNum <> evRace.RaceOrMarkNum Then Continue For
                     ' It's the same number
                     If IsNothing(evEnd) Then
                         ' Start with lowest 
                         evEnd = AppState.Data.Events.Ev(N)
                     Else
                         ' Find closest to one being shown
-                        If Math.Abs(DateDiff(DateInterval.Second, AppState.Data.Events.Ev(N).DateTime, evrae.DateTime)) < Math.Abs(DateDiff(DateInterval.Second, evEnd.DateTime, evrae.DateTime)) Then
+                        If Math.Abs(DateDiff(DateInterval.Second, AppState.Data.Events.Ev(N).DateTime, evRace.DateTime)) < Math.Abs(DateDiff(DateInterval.Second, evEnd.DateTime, evRace.DateTime)) Then
                             evEnd = AppState.Data.Events.Ev(N)
                         End If
                     End If
@@ -479,16 +479,16 @@ Partial Public Class frmMain
                 End If
             End If
 
-            RecordEvent(Me, evrae)
+            RecordEvent(Me, evRace)
 
-            If evrae.EventType = EventTypeEnum.RaceStartGun Then
+            If evRace.EventType = EventTypeEnum.RaceStartGun Then
                 ' Need to show the Race Time if within the next 10 minutes
-                If Math.Abs(DateDiff(DateInterval.Minute, evrae.DateTime, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) < 10 Then
+                If Math.Abs(DateDiff(DateInterval.Minute, evRace.DateTime, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) < 10 Then
                     _isRunning = True
                     lblRaceTime.Visible = True
-                    gdtRaceStartTime = evrae.DateTime
+                    gdtRaceStartTime = evRace.DateTime
                 End If
-            ElseIf evrae.EventType = EventTypeEnum.RaceFinish Then
+            ElseIf evRace.EventType = EventTypeEnum.RaceFinish Then
                 ' Stopping only halts counting. The label stays visible and the start time is kept
                 ' until the countdown is cleared.
                 _isRunning = False

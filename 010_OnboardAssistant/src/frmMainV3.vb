@@ -160,29 +160,29 @@ Partial Public Class frmMain
         'If sailing then send UDP to ADRN
         'later in the code: updates to Expedition server
         If AppState.IsAdrenaOn AndAlso AppState.frmUDP_ADRN.AdrenaOn Then
-            Dim serverRound As String = ""
-            If e.TestSubject <> "" Then serverRound = e.TestSubject & ", "
-            serverRound = serverRound & e.Comments
+            Dim phaseComments As String = ""
+            If e.TestSubject <> "" Then phaseComments = e.TestSubject & ", "
+            phaseComments = phaseComments & e.Comments
             ' Any <BR> in the comments becomes a tab, so the only <BR> left in the message is the
             ' separator after the phase name. TestSubject "J2" with comments "up<BR>down" gives
             ' "J2, up<tab>down".
-            serverRound = serverRound.Replace("<BR>", vbTab)
-            serverRound = serverRound.Replace(vbCr, "")
-            serverRound = serverRound.Replace(QUOTE_PLACEHOLDER, ", ")
-            AppState.frmUDP_ADRN.SendUDP(SUBMIT_PHASE & e.PhaseName & "<BR>" & serverRound)
+            phaseComments = phaseComments.Replace("<BR>", vbTab)
+            phaseComments = phaseComments.Replace(vbCr, "")
+            phaseComments = phaseComments.Replace(QUOTE_PLACEHOLDER, ", ")
+            AppState.frmUDP_ADRN.SendUDP(SUBMIT_PHASE & e.PhaseName & "<BR>" & phaseComments)
         End If
 
         'report with sail number replaced with test subject
         If AppState.IsExpeditionOn AndAlso AppState.frmUDP_EXP.ExpeditionOn Then
-            Dim serverRound As String = ""
-            If e.TestSubject <> "" Then serverRound = e.TestSubject & ", "
-            serverRound = serverRound & e.Comments
-            serverRound = serverRound.Replace("<BR>", vbTab)
-            serverRound = serverRound.Replace(vbCr, "")
-            serverRound = serverRound.Replace(QUOTE_PLACEHOLDER, TRANSIENT_STATES)
+            Dim phaseComments As String = ""
+            If e.TestSubject <> "" Then phaseComments = e.TestSubject & ", "
+            phaseComments = phaseComments & e.Comments
+            phaseComments = phaseComments.Replace("<BR>", vbTab)
+            phaseComments = phaseComments.Replace(vbCr, "")
+            phaseComments = phaseComments.Replace(QUOTE_PLACEHOLDER, TRANSIENT_STATES)
             ' Unlike Adrena, Expedition gets the start time in SAMPLING_DATE_FORMAT instead of the
             ' phase name, and the placeholder becomes TRANSIENT_STATES instead of ", ".
-            AppState.frmUDP_EXP.SendUDP(SUBMIT_PHASE & e.StartTime.ToString(SAMPLING_DATE_FORMAT) & "<BR>" & serverRound)
+            AppState.frmUDP_EXP.SendUDP(SUBMIT_PHASE & e.StartTime.ToString(SAMPLING_DATE_FORMAT) & "<BR>" & phaseComments)
         End If
 
         AppState.bWriteDataToXML(Me, False)

@@ -189,12 +189,12 @@ Partial Public Class frmStartup
         Dim err As String = ""
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim fpElements As Dictionary(Of String, String) = modUtilities.GetOnlineVersions(err)
+            Dim dcOnlineVersions As Dictionary(Of String, String) = modUtilities.GetOnlineVersions(err)
             ' The cursor is reset before the early return below. The outer catch resets it too if
             ' GetOnlineVersions throws.
             Me.Cursor = Cursors.Default
             ' OrElse stops at the first true test, so ContainsKey is never called on Nothing.
-            If IsNothing(fpElements) OrElse err <> "" OrElse fpElements.ContainsKey("Onboard Assistant") = False Then
+            If IsNothing(dcOnlineVersions) OrElse err <> "" OrElse dcOnlineVersions.ContainsKey("Onboard Assistant") = False Then
                 eh.Message("There was a problem validating the Onboard Assistant download version with the script in the cloud: " & err, clErrorHandling.MessageTypeEnum.ErrorOKOnly)
                 Return
             End If
@@ -207,7 +207,7 @@ Partial Public Class frmStartup
             Dim version_online(2) As Integer
             ' A fourth part such as a revision number is ignored. Only major, minor and build are
             ' compared.
-            s_online_versions = Split(fpElements("Onboard Assistant"), ".")
+            s_online_versions = Split(dcOnlineVersions("Onboard Assistant"), ".")
 
             ' ---------------------------------------------------------------------------------------
             ' Convert to major, minor and build #
@@ -242,7 +242,7 @@ Partial Public Class frmStartup
             Else
                 Dim dlgNew As New dlgNewVersion
                 dlgNew.StartPosition = FormStartPosition.CenterScreen
-                dlgNew.Initialize("Onboard Assistant", My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build, fpElements("Onboard Assistant"), msNEWER_VERSION_ON_FILE_SHARE)
+                dlgNew.Initialize("Onboard Assistant", My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build, dcOnlineVersions("Onboard Assistant"), msNEWER_VERSION_ON_FILE_SHARE)
                 Dim dlg As DialogResult = dlgNew.ShowDialog
                 ' A form shown with ShowDialog is hidden, not disposed, when closed, so it is
                 ' disposed here.

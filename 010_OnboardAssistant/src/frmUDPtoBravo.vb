@@ -1323,10 +1323,10 @@ Public Class frmUDPtoBravo
 
         ' The template is written only when the file is absent, so an existing mapping is never
         ' overwritten.
-        Dim bcc As String = "spinnaker, " & c_iWindTableEmptySpinValue & vbNewLine &
+        Dim strTemplate As String = "spinnaker, " & c_iWindTableEmptySpinValue & vbNewLine &
         c_sTitle_strObaSailName & ", " & c_sTitle_iMainsailReef & ", " & c_sTitle_iWindSpeeedtableRow_Num & ", " & c_sTitle_iWindAngletableRow_Num
         If Not File.Exists(mstrTextFile) Then
-            File.WriteAllText(mstrTextFile, bcc)
+            File.WriteAllText(mstrTextFile, strTemplate)
         End If
         OpenNotepad(mstrTextFile)
         ' The mapping is read at reset, so editing it takes effect only after Reset UDP.

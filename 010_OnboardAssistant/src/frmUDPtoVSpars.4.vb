@@ -161,7 +161,7 @@ Partial Public Class frmUDPtoVSpars
 
         ' UpdateVarMappingGrid looks up grid cells by the name "LastValue".
         _varMappingTable = New DataTable("UDPtoVSpars_DgDataTable")
-        Dim idquestColumn As DataColumn = _varMappingTable.Columns.Add("ID", Type.GetType("System.String"))
+        Dim idColumn As DataColumn = _varMappingTable.Columns.Add("ID", Type.GetType("System.String"))
         _varMappingTable.Columns.Add("Variable", Type.GetType("System.String"))
         Dim lastvalueColumn As DataColumn = _varMappingTable.Columns.Add("LastValue", Type.GetType("System.String"))
 

@@ -719,7 +719,7 @@ Partial Public Class frmUDPtoVSpars
 
             'update current mapping values from datagridview data
             For Each dgRow As DataGridViewRow In dgVarMapping.Rows
-                Dim AtoCIndye As String = dgRow.Cells(StringTable.ToEnglish(13201)).Value.ToString()
+                Dim rowLabel As String = dgRow.Cells(StringTable.ToEnglish(13201)).Value.ToString()
                 Dim VarMapping As String = dgRow.Cells(StringTable.ToEnglish(82854)).Value.ToString()
 
                 ' Only whole numbers from 0 to 1000 are kept. For example "12.5", "-1", "1001" and
@@ -733,7 +733,7 @@ Partial Public Class frmUDPtoVSpars
                     End If
                 End If
 
-                Dim sailVars_index As Integer = Array.IndexOf(_labels, AtoCIndye)
+                Dim sailVars_index As Integer = Array.IndexOf(_labels, rowLabel)
 
                 ' Rows whose label is not in _labels are skipped and left out of the mapping text.
                 If sailVars_index = -1 Then Continue For
@@ -743,7 +743,7 @@ Partial Public Class frmUDPtoVSpars
                     ' as the separator, rows (A, "12") and (B, "abc") give "A S 12 S B S"; an
                     ' unmapped label keeps its trailing separator.
                     txtVarMapping_Dfw.Text = String.Concat(txtVarMapping_Dfw.Text,
-                                                    IIf(txtVarMapping_Dfw.Text = "", "", StringTable.ToEnglish(11150)).ToString(), AtoCIndye, StringTable.ToEnglish(11150))
+                                                    IIf(txtVarMapping_Dfw.Text = "", "", StringTable.ToEnglish(11150)).ToString(), rowLabel, StringTable.ToEnglish(11150))
                     If modUtilities.IsNumeric(VarMapping) Then txtVarMapping_Dfw.Text = String.Concat(txtVarMapping_Dfw.Text, CStr(CInt(VarMapping)))
 
                     If VarMapping = "" Then
@@ -760,7 +760,7 @@ Partial Public Class frmUDPtoVSpars
                     End If
 
                 Else
-                    txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, IIf(txtVarMapping_Exp.Text = "", "", StringTable.ToEnglish(11150)).ToString(), AtoCIndye, StringTable.ToEnglish(11150))
+                    txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, IIf(txtVarMapping_Exp.Text = "", "", StringTable.ToEnglish(11150)).ToString(), rowLabel, StringTable.ToEnglish(11150))
                     If modUtilities.IsNumeric(VarMapping) Then txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, CStr(CInt(VarMapping)))
 
                     If VarMapping = "" Then
