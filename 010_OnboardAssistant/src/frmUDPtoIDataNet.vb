@@ -13,15 +13,15 @@ Public Class frmUDPtoIDataNet
   Public Locked As Boolean = True   'ensures no exit if true
 
   Private hhtCrtlList As Hashtable = New Hashtable    'list of controls on form
-  Private hhtLoaded As Boolean    'form has loaded
-  Private hhtClosing As Boolean = False     'form is in process of closing
-  Private hhtInitFile As String     'name of initialisation file
-  Private hhtUDP As clUPDSocket     'UDP object
-  Private hhtHandler As clErrorHandlingSimple     'error handler object
-  Private hhtSocketOpen As Boolean = False 'UDP socket is open
+  Private _loaded As Boolean    'form has loaded
+  Private _closing As Boolean = False     'form is in process of closing
+  Private _initFile As String     'name of initialisation file
+  Private _udp As clUPDSocket     'UDP object
+  Private _errorHandler As clErrorHandlingSimple     'error handler object
+  Private _socketOpen As Boolean = False 'UDP socket is open
 
   Public Sub InitializeForm(ByVal InitFile_ As String)
-    hhtInitFile = InitFile_
+    _initFile = InitFile_
     ' Keys are control names, which the settings file uses to match stored values. Hashtable.Add
     ' throws on a duplicate key, so this method can run only once per form.
     hhtCrtlList.Add(numPort.Name, numPort)
@@ -38,36 +38,36 @@ Public Class frmUDPtoIDataNet
 
     Dim Err_ As String
     Err_ = ""
-    Dim Res_ As Boolean = ReadFormControlsFromXML(hhtInitFile, hhtCrtlList, Me.Name, Err_)
+    Dim Res_ As Boolean = ReadFormControlsFromXML(_initFile, hhtCrtlList, Me.Name, Err_)
 
-    hhtHandler = New clErrorHandlingSimple
-    hhtHandler.Initialize(Me.Name, txtMessage)
+    _errorHandler = New clErrorHandlingSimple
+    _errorHandler.Initialize(Me.Name, txtMessage)
 
     chkMainsail.Enabled = chkSendSails.Checked
     chkSplitSailsUp.Enabled = chkSendSails.Checked
 
-    hhtSocketOpen = False
+    _socketOpen = False
     btnResetUDP.BackColor = Color.Salmon
     If chkAutoStart.Checked Then
       Dim Err As String = ""
       ' A failed auto start is not reported; the button just stays salmon.
-      hhtSocketOpen = ResetUDP(Err)
+      _socketOpen = ResetUDP(Err)
     End If
-    If hhtSocketOpen Then btnResetUDP.BackColor = SystemColors.Control
+    If _socketOpen Then btnResetUDP.BackColor = SystemColors.Control
     '
-    ShowSendControls(hhtSocketOpen)
+    ShowSendControls(_socketOpen)
   End Sub
 
   Public ReadOnly Property iDataNetOn As Boolean
     Get
-      Return hhtSocketOpen
+      Return _socketOpen
     End Get
   End Property
 
 
   Public Sub SendMessageToiDataNet(ByVal sailsup As clSailsUp, ByVal mpv As clManualEntryValues)
     ' Sends nothing and logs nothing while the socket is closed.
-    If Not hhtSocketOpen Then Exit Sub
+    If Not _socketOpen Then Exit Sub
     Try
       ' build message
       Dim Msg_ As String = "IData UDP dump"
@@ -105,12 +105,12 @@ Public Class frmUDPtoIDataNet
       End If
 
       If chkTime.Checked Then Msg_ &= "  " & Now.ToString("HH:mm:ss")
-      hhtUDP.UDP_Send(numIP1.Text & "." & numIP2.Text & "." & numIP3.Text & "." & numIP4.Text, Convert.ToInt32(numPort.Value), Msg_)
+      _udp.UDP_Send(numIP1.Text & "." & numIP2.Text & "." & numIP3.Text & "." & numIP4.Text, Convert.ToInt32(numPort.Value), Msg_)
       If Me.Visible Then
-        hhtHandler.Message(Msg_, clErrorHandlingSimple.MessageTypeEnum.Info)
+        _errorHandler.Message(Msg_, clErrorHandlingSimple.MessageTypeEnum.Info)
       End If
     Catch ex As Exception
-      hhtHandler.Message("Error in SendMessageToiData " & ex.Message, clErrorHandlingSimple.MessageTypeEnum.Info)
+      _errorHandler.Message("Error in SendMessageToiData " & ex.Message, clErrorHandlingSimple.MessageTypeEnum.Info)
     End Try
   End Sub
 
@@ -121,28 +121,28 @@ Public Class frmUDPtoIDataNet
       ' The old socket is closed and its handler removed first, so a reset never leaves two error
       ' handlers attached.
       CloseConx()
-      hhtUDP = New clUPDSocket()
-      AddHandler hhtUDP.UDP_Error, AddressOf ShowUDPBufferError
+      _udp = New clUPDSocket()
+      AddHandler _udp.UDP_Error, AddressOf ShowUDPBufferError
       ' The socket counts as open once the object is created; no send is tried here.
-      hhtSocketOpen = True
+      _socketOpen = True
     Catch ex As Exception
-      hhtSocketOpen = False
+      _socketOpen = False
       Err_ = ex.Message
     End Try
-    Return hhtSocketOpen
+    Return _socketOpen
   End Function
 
   Public Sub CloseConx()
-    hhtSocketOpen = False
-    ShowSendControls(hhtSocketOpen)
-    If Not (IsNothing(hhtUDP)) Then
+    _socketOpen = False
+    ShowSendControls(_socketOpen)
+    If Not (IsNothing(_udp)) Then
       Try
-        hhtUDP.Close()
-        RemoveHandler hhtUDP.UDP_Error, AddressOf ShowUDPBufferError
+        _udp.Close()
+        RemoveHandler _udp.UDP_Error, AddressOf ShowUDPBufferError
       Catch ex As Exception
 
       End Try
-      hhtUDP = Nothing
+      _udp = Nothing
     End If
   End Sub
 
@@ -176,37 +176,37 @@ Public Class frmUDPtoIDataNet
     Else
       ' Set before closing the socket, so errors raised during shutdown are not written to the
       ' message box.
-      hhtClosing = True
+      _closing = True
       CloseConx()
       Dim Err_ As String = ""
       ' The save result is ignored.
-      Dim Res_ As Boolean = WriteFormControlsToXML(hhtInitFile, hhtCrtlList, Me.Name, Err_)
+      Dim Res_ As Boolean = WriteFormControlsToXML(_initFile, hhtCrtlList, Me.Name, Err_)
     End If
   End Sub
 
   Private Sub btnResetUDP_Click(sender As Object, e As EventArgs) Handles btnResetUDP.Click
     Dim Err As String = ""
-    hhtSocketOpen = ResetUDP(Err)
-    ShowSendControls(hhtSocketOpen)
-    If Not hhtSocketOpen Then
-      hhtHandler.Message("Cannot reset UDP port " & Err, clErrorHandlingSimple.MessageTypeEnum.Problem)
+    _socketOpen = ResetUDP(Err)
+    ShowSendControls(_socketOpen)
+    If Not _socketOpen Then
+      _errorHandler.Message("Cannot reset UDP port " & Err, clErrorHandlingSimple.MessageTypeEnum.Problem)
     End If
   End Sub
 
   Private Sub btnStop_Click(sender As Object, e As EventArgs) Handles btnStop.Click
-    hhtSocketOpen = False
+    _socketOpen = False
     CloseConx()
-    ShowSendControls(hhtSocketOpen)
+    ShowSendControls(_socketOpen)
   End Sub
 
   Private Sub ShowUDPBufferError(Msg_ByVal As String)
-    If Not hhtClosing Then
-      hhtHandler.Message(Msg_ByVal, clErrorHandlingSimple.MessageTypeEnum.Warning)
+    If Not _closing Then
+      _errorHandler.Message(Msg_ByVal, clErrorHandlingSimple.MessageTypeEnum.Warning)
     End If
   End Sub
 
   Private Sub chkSendSails_CheckedChanged(sender As Object, e As EventArgs) Handles chkSendSails.CheckedChanged
-    If hhtLoaded Then Exit Sub
+    If _loaded Then Exit Sub
     chkMainsail.Enabled = chkSendSails.Checked
     chkSplitSailsUp.Enabled = chkSendSails.Checked
   End Sub
