@@ -42,7 +42,7 @@ Public Class dlgStartPhaseConfirm
                 'SailVision sail-up UDP
                 If AppState.IsVSparsReady AndAlso AppState.frmUDP_SV.SailVisionOn Then
                     If ev.Mainsail <> "" Then
-                        AppState.frmUDP_SV.SendUDP(CStr("MainSail=" & ev.Mainsail & IIf(ev.MainsailReef > 0, " Reef" & ev.MainsailReef & "", "")))
+                        AppState.frmUDP_SV.SendUDP("MainSail=" & ev.Mainsail & IIf(ev.MainsailReef > 0, " Reef" & ev.MainsailReef, ""))
                     Else
                         ' An empty value is still sent so the display clears the mainsail.
                         AppState.frmUDP_SV.SendUDP("MainSail=")
