@@ -12,28 +12,28 @@ Partial Public Class frmAutoFileBackup
     '=========================== Auto File Backup ===============================
     '============================================================================
     Private _initializing As Boolean = True
-    Dim _backupTable1 As New Hashtable
-    Dim _backupTable2 As New Hashtable
-    Dim _backupTable3 As New Hashtable
-    Dim _backupTable4 As New Hashtable
+    Dim _sourceDisplayBoxes As New Hashtable
+    Dim _sourcePathBoxes As New Hashtable
+    Dim _browseFileButtons As New Hashtable
+    Dim _clearFileButtons As New Hashtable
     Dim _actionTable As New Hashtable
-    Dim _backupTable6 As New Hashtable
-    Dim _backupTable7 As New Hashtable
-    Dim _backupTable8 As New Hashtable
-    Dim _backupTable9 As New Hashtable
-    Dim _backupTable10 As New Hashtable
-    Dim _backupTable11 As New Hashtable
+    Dim _destinationDisplayBoxes As New Hashtable
+    Dim _destinationPathBoxes As New Hashtable
+    Dim _browseDirButtons As New Hashtable
+    Dim _namingCombos As New Hashtable
+    Dim _intervalCombos As New Hashtable
+    Dim _runNowButtons As New Hashtable
     ''' <summary>
     ''' Declared with an upper bound of 9, so each array holds ten slots, indexed 0 to 9. Unset
     ''' entries read as Date.MinValue and 0 seconds.
     ''' </summary>
     Dim _nextBackupTimes(9) As Date
     Dim _intervalSeconds(9) As Integer
-    Dim _backupTable12 As New Hashtable
-    Dim _backupTable13 As New Hashtable
-    Dim _backupTable14 As New Hashtable
-    Dim _backupTable15 As New Hashtable
-    Dim _backupTable16 As New Hashtable
+    Dim _dateTextBoxes As New Hashtable
+    Dim _sizeTextBoxes As New Hashtable
+    Dim _versionTextBoxes As New Hashtable
+    Dim _fileNameLabels As New Hashtable
+    Dim _savedControls As New Hashtable
     ''' <summary>
     ''' Field initializers run during construction, before InitializeComponent in New, so these
     ''' lookups happen once, before any control exists.

@@ -14,8 +14,8 @@ Partial Public Class frmAutoFileBackup
     ''' </summary>
     Private ReadOnly Property SourceDisplayBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable1.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable1(idx), TextBox)
+            If _sourceDisplayBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_sourceDisplayBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -24,8 +24,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property SourcePathBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable2.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable2(idx), TextBox)
+            If _sourcePathBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_sourcePathBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -34,8 +34,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property DestinationDisplayBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable6.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable6(idx), TextBox)
+            If _destinationDisplayBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_destinationDisplayBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -44,8 +44,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property DestinationPathBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable7.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable7(idx), TextBox)
+            If _destinationPathBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_destinationPathBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -54,8 +54,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property BrowseFileButton(ByVal idx As Integer) As Button
         Get
-            If _backupTable3.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable3(idx), Button)
+            If _browseFileButtons.ContainsKey(idx) = True Then
+                Return DirectCast(_browseFileButtons(idx), Button)
             Else
                 Return btnNothing
             End If
@@ -64,8 +64,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property ClearFileButton(ByVal idx As Integer) As Button
         Get
-            If _backupTable4.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable4(idx), Button)
+            If _clearFileButtons.ContainsKey(idx) = True Then
+                Return DirectCast(_clearFileButtons(idx), Button)
             Else
                 Return btnNothing
             End If
@@ -74,8 +74,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property BrowseDirButton(ByVal idx As Integer) As Button
         Get
-            If _backupTable8.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable8(idx), Button)
+            If _browseDirButtons.ContainsKey(idx) = True Then
+                Return DirectCast(_browseDirButtons(idx), Button)
             Else
                 Return btnNothing
             End If
@@ -84,8 +84,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property RunNowButton(ByVal idx As Integer) As Button
         Get
-            If _backupTable11.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable11(idx), Button)
+            If _runNowButtons.ContainsKey(idx) = True Then
+                Return DirectCast(_runNowButtons(idx), Button)
             Else
                 Return btnNothing
             End If
@@ -104,8 +104,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property NamingCombo(ByVal idx As Integer) As ComboBox
         Get
-            If _backupTable9.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable9(idx), ComboBox)
+            If _namingCombos.ContainsKey(idx) = True Then
+                Return DirectCast(_namingCombos(idx), ComboBox)
             Else
                 Return cboNothing
             End If
@@ -114,8 +114,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property IntervalCombo(ByVal idx As Integer) As ComboBox
         Get
-            If _backupTable10.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable10(idx), ComboBox)
+            If _intervalCombos.ContainsKey(idx) = True Then
+                Return DirectCast(_intervalCombos(idx), ComboBox)
             Else
                 Return cboNothing
             End If
@@ -124,8 +124,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property GetDateTextBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable12.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable12(idx), TextBox)
+            If _dateTextBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_dateTextBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -134,8 +134,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property GetSizeTextBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable13.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable13(idx), TextBox)
+            If _sizeTextBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_sizeTextBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -144,8 +144,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property GetVersionTextBox(ByVal idx As Integer) As TextBox
         Get
-            If _backupTable14.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable14(idx), TextBox)
+            If _versionTextBoxes.ContainsKey(idx) = True Then
+                Return DirectCast(_versionTextBoxes(idx), TextBox)
             Else
                 Return txtNothing
             End If
@@ -154,8 +154,8 @@ Partial Public Class frmAutoFileBackup
 
     Private ReadOnly Property FileNameLabel(ByVal idx As Integer) As Label
         Get
-            If _backupTable15.ContainsKey(idx) = True Then
-                Return DirectCast(_backupTable15(idx), Label)
+            If _fileNameLabels.ContainsKey(idx) = True Then
+                Return DirectCast(_fileNameLabels(idx), Label)
             Else
                 Return lblNothing
             End If
@@ -199,7 +199,7 @@ Partial Public Class frmAutoFileBackup
     End Property
 
     Public Sub InitializeForm(ByVal XMLFilePath_ As String)
-        _lastStatusMessage = XMLFilePath_
+        _settingsFilePath = XMLFilePath_
 
         Dim i As Integer
         For i = 0 To 9
@@ -207,55 +207,55 @@ Partial Public Class frmAutoFileBackup
             ' number, so one handler serves all ten slots.
             Dim txtItem As TextBox = DirectCast(Me.Controls("txtFileName" & CStr(i)), TextBox)
             txtItem.Tag = i
-            _backupTable1.Add(i, txtItem)
+            _sourceDisplayBoxes.Add(i, txtItem)
             txtItem = DirectCast(Me.Controls("txtFilePath" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Visible = False
-            _backupTable2.Add(i, txtItem)
-            _backupTable16.Add(txtItem.Name, txtItem)
+            _sourcePathBoxes.Add(i, txtItem)
+            _savedControls.Add(txtItem.Name, txtItem)
 
             txtItem = DirectCast(Me.Controls("txtToDirShort" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Text = DefaultFrequency
-            _backupTable6.Add(i, txtItem)
+            _destinationDisplayBoxes.Add(i, txtItem)
             txtItem = DirectCast(Me.Controls("txtToDir" & CStr(i)), TextBox)
             txtItem.Tag = i
             txtItem.Visible = False
-            _backupTable7.Add(i, txtItem)
-            _backupTable16.Add(txtItem.Name, txtItem)
+            _destinationPathBoxes.Add(i, txtItem)
+            _savedControls.Add(txtItem.Name, txtItem)
             txtItem = DirectCast(Me.Controls("txtLastModified" & CStr(i)), TextBox)
             txtItem.Tag = i
-            _backupTable12.Add(i, txtItem)
-            _backupTable16.Add(txtItem.Name, txtItem)
+            _dateTextBoxes.Add(i, txtItem)
+            _savedControls.Add(txtItem.Name, txtItem)
             txtItem = DirectCast(Me.Controls("txtLastFileSize" & CStr(i)), TextBox)
             txtItem.Tag = i
-            _backupTable13.Add(i, txtItem)
-            _backupTable16.Add(txtItem.Name, txtItem)
+            _sizeTextBoxes.Add(i, txtItem)
+            _savedControls.Add(txtItem.Name, txtItem)
             txtItem = DirectCast(Me.Controls("txtFileCount" & CStr(i)), TextBox)
             txtItem.Tag = i
-            _backupTable14.Add(i, txtItem)
+            _versionTextBoxes.Add(i, txtItem)
             Dim lblItem As Label = DirectCast(Me.Controls("lblNextBackup" & CStr(i)), Label)
             lblItem.Tag = i
-            _backupTable15.Add(i, lblItem)
-            _backupTable16.Add(lblItem.Name, lblItem)
+            _fileNameLabels.Add(i, lblItem)
+            _savedControls.Add(lblItem.Name, lblItem)
 
             Dim btnItem As Button = DirectCast(Me.Controls("btnBrowseFile" & CStr(i)), Button)
             btnItem.Tag = i
-            _backupTable3.Add(i, btnItem)
+            _browseFileButtons.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf BrowseFileClick
             btnItem = DirectCast(Me.Controls("btnClearFile" & CStr(i)), Button)
             btnItem.Tag = i
-            _backupTable4.Add(i, btnItem)
+            _clearFileButtons.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf ClearFileClick
             btnItem = DirectCast(Me.Controls("btnBrowseDir" & CStr(i)), Button)
             btnItem.Tag = i
             btnItem.Enabled = False
-            _backupTable8.Add(i, btnItem)
+            _browseDirButtons.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf BrowseDirClick
             btnItem = DirectCast(Me.Controls("btnBackup" & CStr(i)), Button)
             btnItem.Tag = i
             btnItem.Enabled = False
-            _backupTable11.Add(i, btnItem)
+            _runNowButtons.Add(i, btnItem)
             AddHandler btnItem.Click, AddressOf RunNowClick
 
             Dim cboItem As ComboBox = DirectCast(Me.Controls("cboAction" & CStr(i)), ComboBox)
@@ -267,7 +267,7 @@ Partial Public Class frmAutoFileBackup
             cboItem.Enabled = False
             AddHandler cboItem.SelectedIndexChanged, AddressOf ComboSelectionChanged
             _actionTable.Add(i, cboItem)
-            _backupTable16.Add(cboItem.Name, cboItem)
+            _savedControls.Add(cboItem.Name, cboItem)
 
             cboItem = DirectCast(Me.Controls("cboSuffix" & CStr(i)), ComboBox)
             cboItem.Items.Clear()
@@ -280,8 +280,8 @@ Partial Public Class frmAutoFileBackup
             cboItem.Tag = i
             cboItem.Enabled = False
             AddHandler cboItem.SelectedIndexChanged, AddressOf ComboSelectionChanged
-            _backupTable9.Add(i, cboItem)
-            _backupTable16.Add(cboItem.Name, cboItem)
+            _namingCombos.Add(i, cboItem)
+            _savedControls.Add(cboItem.Name, cboItem)
 
             cboItem = DirectCast(Me.Controls("cboFreq" & CStr(i)), ComboBox)
             cboItem.Items.Clear()
@@ -294,16 +294,16 @@ Partial Public Class frmAutoFileBackup
             cboItem.Tag = i
             cboItem.Enabled = False
             AddHandler cboItem.SelectedIndexChanged, AddressOf IntervalTextChanged
-            _backupTable10.Add(i, cboItem)
-            _backupTable16.Add(cboItem.Name, cboItem)
+            _intervalCombos.Add(i, cboItem)
+            _savedControls.Add(cboItem.Name, cboItem)
 
         Next
-        _backupTable16.Add(Me.txtLastDir.Name, txtLastDir)
-        _backupTable16.Add(Me.txtNextBackup.Name, txtNextBackup)
+        _savedControls.Add(Me.txtLastDir.Name, txtLastDir)
+        _savedControls.Add(Me.txtNextBackup.Name, txtNextBackup)
 
-        ' Only controls registered in _backupTable16 by name are read from and written to the XML
+        ' Only controls registered in _savedControls by name are read from and written to the XML
         ' file. The visible path boxes, the version boxes and the buttons are not registered.
-        ReadFormControlsFromXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        ReadFormControlsFromXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
 
         For i = 0 To 9
             ' Two days back makes every slot overdue unless the saved list supplies its time.
@@ -512,7 +512,7 @@ Partial Public Class frmAutoFileBackup
                 txtNextBackup.Text = txtNextBackup.Text & IIf(txtNextBackup.Text = "", "", "|") & Now.AddYears(-5).ToString(DateFormatFileSave)
             End If
         Next
-        WriteFormControlsToXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
         ' When Locked, closing only hides the form, so it and its timer stay alive. The settings
         ' are written either way.
         If Locked Then
@@ -543,7 +543,7 @@ Partial Public Class frmAutoFileBackup
         ResetSlot(idx)
         RefreshSlot(idx)
         _isUpdating = False
-        WriteFormControlsToXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
     End Sub
 
     Private Sub ClearFileClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -555,7 +555,7 @@ Partial Public Class frmAutoFileBackup
         ResetSlot(idx)
         RefreshSlot(idx)
         _isUpdating = False
-        WriteFormControlsToXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
     End Sub
 
     Private Sub BrowseDirClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -574,7 +574,7 @@ Partial Public Class frmAutoFileBackup
         ResetSlot(idx)
         RefreshSlot(idx)
         _isUpdating = False
-        WriteFormControlsToXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
     End Sub
 
     Private Sub IntervalTextChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -591,7 +591,7 @@ Partial Public Class frmAutoFileBackup
         ' Clearing the stored date and size makes the next check treat the file as changed.
         ResetSlot(idx)
         UpdateTimer()
-        WriteFormControlsToXML(_lastStatusMessage, _backupTable16, NameOf(frmAutoFileBackup), "")
+        WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
         _isUpdating = False
     End Sub
 

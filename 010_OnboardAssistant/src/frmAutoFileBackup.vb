@@ -9,7 +9,7 @@ Partial Public Class frmAutoFileBackup
 
 #Region " Variables "
     Public Event BringMainToFront As BringMainToFrontEventHandler
-    Private _lastStatusMessage As String
+    Private _settingsFilePath As String
 
     ' Constant Declarations
     Private Const _maxBackupSlots As Integer = 9
