@@ -33,7 +33,7 @@ Partial Public Class frmUDPtoVSpars
 #If TRIALMODE = 1 Then
         btnApplyChanges.Visible = False
 #End If
-        _vsparsMode = InitFile_
+        _initFile = InitFile_
         Call InitializeStripeControls()
         Call LoadPerfData()
 
@@ -114,7 +114,7 @@ Partial Public Class frmUDPtoVSpars
         Dim errMsg As String = ""
         ' Every control added above goes into the table passed here, so a control that is left out
         ' is not part of it.
-        Call ReadFormControlsFromXML(_vsparsMode, _lookupTable, AppState.frmUDP_VSP.FormName, errMsg)
+        Call ReadFormControlsFromXML(_initFile, _lookupTable, AppState.frmUDP_VSP.FormName, errMsg)
 
         ' Defaults are built only when nothing was restored for that mapping.
         If txtVarMapping_Dfw.Text = "" Then Call BuildTriggerMessage()

@@ -414,7 +414,7 @@ Partial Public Class frmUDPtoVSpars
         Dim strError As String = ""
         ' Settings are saved first, so they are written even when the close below is turned into a
         ' hide.
-        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strError)
+        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strError)
 
         ' While Locked, the close is cancelled and the form is only hidden. The timer and sockets
         ' keep running.
@@ -779,7 +779,7 @@ Partial Public Class frmUDPtoVSpars
         End If
 
         Dim strSaveError As String = ""
-        Call modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strSaveError)
+        Call modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strSaveError)
 
         btnApplyChanges.BackColor = System.Drawing.SystemColors.Control
 
@@ -864,7 +864,7 @@ Partial Public Class frmUDPtoVSpars
 
         Dim strError As String = ""
         ' Settings are saved before the stream is restarted with them.
-        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strError)
+        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strError)
 
         Call StopStream()
         Call ApplyChanges(True)

@@ -76,7 +76,7 @@ Partial Public Class frmUDPtoVSpars
 
 #Region " Class-level declarations "
 
-    Private _vsparsMode As String
+    Private _initFile As String
 
     ''' <summary>
     ''' Each socket field is Nothing until an instance is assigned, so use before that throws
