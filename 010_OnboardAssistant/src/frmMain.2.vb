@@ -20,7 +20,7 @@ Partial Public Class frmMain
     Private _culture As CultureInfo = _mainThread.CurrentCulture                ' The default culture information for the main thread
     Private _isPhaseRunning As Boolean = False
     Private _isCalibrating As Boolean = False
-    Private _currentText As String = ""
+    Private _currentManeuvre As String = ""
     Private _elapsedTicks As Long = 0
     Private _futureEventTimes As List(Of Date) = New List(Of Date)
     Private _isRunning As Boolean = False

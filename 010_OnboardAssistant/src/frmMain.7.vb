@@ -34,16 +34,16 @@ Partial Public Class frmMain
         ' When nothing matches, the loop leaves N at UBound + 1, which the fallback below relies
         ' on.
         For N = 0 To UBound(_maneuverTimings, 1)
-            If _currentText = _maneuverTimings(N).Title Then
+            If _currentManeuvre = _maneuverTimings(N).Title Then
                 Exit For
             End If
         Next
         ' Fall back to the first maneuvre if the current one is not in the list
         If N > UBound(_maneuverTimings, 1) Then
-            _currentText = _maneuverTimings(0).Title
+            _currentManeuvre = _maneuverTimings(0).Title
         End If
 
-        frmt.InitializeForm(_maneuverTimings, _currentText)
+        frmt.InitializeForm(_maneuverTimings, _currentManeuvre)
         frmt.StartPosition = FormStartPosition.CenterParent
         ' Cancel still saves changed timings but records no events.
         If frmt.ShowDialog(Me) = DialogResult.Cancel Then
@@ -56,7 +56,7 @@ Partial Public Class frmMain
             ' Everything needed is read from the form before it is disposed.
             evEvents = frmt.GetEvents()
             _maneuverTimings = frmt.ManeuvreTimings
-            _currentText = frmt.CurrentManeuvre
+            _currentManeuvre = frmt.CurrentManeuvre
             frmt.Dispose()
             ' Nothing means no events were produced, so no message is shown.
             If IsNothing(evEvents) Then
@@ -66,7 +66,7 @@ Partial Public Class frmMain
                     ' Save events
                     RecordEventDetailed(Nothing, evEvent, False)
                 Next
-                AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentText & ".")
+                AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentManeuvre & ".")
             End If
             AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.ConfigFilePath, _maneuverTimings, "")
             Me.Focus()
