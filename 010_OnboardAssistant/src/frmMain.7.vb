@@ -128,7 +128,7 @@ Partial Public Class frmMain
     ''' otherwise surface on the UI thread. The timer keeps ticking during the await, so another
     ''' call can begin before this one ends.
     ''' </summary>
-    Private Async Sub OnAsyncActionClick(sender As Object, e As EventArgs) Handles tmrCallMarineTrafficApi.Tick
+    Private Async Sub OnMarineTrafficTimerTick(sender As Object, e As EventArgs) Handles tmrCallMarineTrafficApi.Tick
         ' Update our postion for Adrena
         Try
             AppState.frmAis.boolAutoRun = True

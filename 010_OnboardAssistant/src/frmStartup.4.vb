@@ -414,7 +414,7 @@ Partial Public Class frmStartup
     ''' Handles clicking on sails listboxes.
     ''' If user changes, then update the "sailList" associated with our dataset
     ''' </summary>
-    Private Sub OnFormActivated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lsbMainsails.SelectedIndexChanged, lsbHeadsails.SelectedIndexChanged, lsbSpins.SelectedIndexChanged
+    Private Sub OnSailSelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lsbMainsails.SelectedIndexChanged, lsbHeadsails.SelectedIndexChanged, lsbSpins.SelectedIndexChanged
         ' While _isLoaded is False, selection changes from filling the list boxes do not rebuild
         ' the sail list.
         If Not _isLoaded Then
@@ -484,7 +484,7 @@ Partial Public Class frmStartup
     ''' Check Event File for Sail List already loaded by user and what they have onboard
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub OnOpenEventFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLoadSailListFromEventFile.Click
+    Private Sub OnLoadSailListFromEventFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLoadSailListFromEventFile.Click
 
         Dim EventFileName As String
 

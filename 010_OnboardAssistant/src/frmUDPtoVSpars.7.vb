@@ -88,12 +88,12 @@ Partial Public Class frmUDPtoVSpars
         UpdateControlStates()
     End Sub
 
-    Private Sub OnDfWPortChanged(sender As Object, e As EventArgs) Handles chkAutoTriggerEnabled.CheckedChanged
+    Private Sub OnAutoTriggerEnabledChanged(sender As Object, e As EventArgs) Handles chkAutoTriggerEnabled.CheckedChanged
         If _autoRefresh Then Exit Sub
         UpdateControlStates()
     End Sub
 
-    Private Sub OnDataNetPortChanged(sender As Object, e As EventArgs) Handles chkAT_GenericSailNames.CheckedChanged
+    Private Sub OnGenericSailNamesChanged(sender As Object, e As EventArgs) Handles chkAT_GenericSailNames.CheckedChanged
         If _autoRefresh Then Exit Sub
         UpdateControlStates()
     End Sub
