@@ -87,7 +87,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ValidateCorrectionTables(d As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
+    Private Sub ShowBoatDayConfig(d As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
 
         Dim iAns As Boolean = EditBoatDaySettings()
 
@@ -104,7 +104,7 @@ Partial Public Class frmMain
 
         End Try
     End Sub
-    Private Sub LockMainForm(d As Object, e As EventArgs) Handles mnuWriteXML.Click
+    Private Sub WriteEventsFile(d As Object, e As EventArgs) Handles mnuWriteXML.Click
         AppState.ErrorHandler.Message(StringTable.fv(39974), MessageTypeEnum.StatusUpdate)
         AppState.bWriteDataToXML(Me, True)
     End Sub

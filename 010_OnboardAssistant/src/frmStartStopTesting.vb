@@ -62,11 +62,11 @@ Public Class frmStartStopTesting
     End Sub
 
 
-    Private Sub StartStopHistoryForm(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub SetupForm(sender As Object, e As EventArgs) Handles Me.Load
 
     End Sub
 
-    Private Sub StartStopHistoryForm(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub LockForm(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' When Locked, closing only hides the form, so the same instance is reused and its fields
         ' persist between showings.
         If Locked Then

@@ -199,7 +199,7 @@ Partial Public Class frmUDPtoVSpars
         AppState.ErrorHandler.SetTextBox(txtMessage)
     End Sub
 
-    Private Sub MessageTextBoxMouseUp(sender As Object, e As MouseEventArgs) Handles txtMessage.MouseDown
+    Private Sub MessageTextBoxMouseDown(sender As Object, e As MouseEventArgs) Handles txtMessage.MouseDown
         AppState.ErrorHandler.SetTextBox(txtMessage)
     End Sub
 
