@@ -386,12 +386,12 @@ Partial Public Class clDataPoints
 
     End Function
 
-    Public Function ComputeCrossoverVariables_Thread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossoverElement), ByRef err As String) As Boolean
+    Public Function ComputeCrossoverVariables_Thread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossoverElements As List(Of clCrossoverElement), ByRef err As String) As Boolean
         'computes all crossover polar analysis variables (runs as thread)
 
         Me.CancelCalc = False
         err = ""
-        LogFileThread = New cComputeCrossoverVariables_Thread(Me, dcPerfVars, CrossydaRenements, eh)
+        LogFileThread = New cComputeCrossoverVariables_Thread(Me, dcPerfVars, CrossoverElements, eh)
         LogFileThread.StartThread()
         ' DoEvents keeps the UI processing progress updates and cancel input while this thread
         ' waits for the worker.
@@ -408,7 +408,7 @@ Partial Public Class clDataPoints
         Return err = ""
 
     End Function
-    Public Function ComputeCrossoverVariables_NotThread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossydaRenements As List(Of clCrossoverElement), ByRef ErrMsg As String, ByVal eh As clErrorHandling) As Boolean
+    Public Function ComputeCrossoverVariables_NotThread(ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal CrossoverElements As List(Of clCrossoverElement), ByRef ErrMsg As String, ByVal eh As clErrorHandling) As Boolean
         'computes all crossover polar analysis variables (runs as NOT thread)
 
         Try
@@ -426,10 +426,10 @@ Partial Public Class clDataPoints
                     ' The first comma-separated field of the formula names the crossover group.
                     Dim GroupName As String = Split(pv.CalculationFormula, CommaSep)(0)
                     Dim CrossElements As New List(Of clCrossoverElement)
-                    If CrossydaRenements.Count > 0 Then
-                        For i = 0 To CrossydaRenements.Count - 1
-                            If CrossydaRenements(i).GroupName = GroupName Then
-                                CrossElements.Add(CrossydaRenements(i).Clone)
+                    If CrossoverElements.Count > 0 Then
+                        For i = 0 To CrossoverElements.Count - 1
+                            If CrossoverElements(i).GroupName = GroupName Then
+                                CrossElements.Add(CrossoverElements(i).Clone)
                                 ' Each element in the group is cloned and its AllPoints filled
                                 ' with 50 Bezier curve points. Elements whose AllPoints is Nothing
                                 ' are skipped in the inside test.

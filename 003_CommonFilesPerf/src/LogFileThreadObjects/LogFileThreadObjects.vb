@@ -126,14 +126,14 @@ Public Class cComputeCrossoverVariables_Thread
   Private mdcPerfVars As Dictionary(Of String, PerformanceObjects.clPerfVariable)
 
   Public ThreadErrorMessage As String = ""
-  Private mCrossydaRenements As List(Of CommonFilesUtil.clCrossoverElement)
+  Private mCrossoverElements As List(Of CommonFilesUtil.clCrossoverElement)
   Private meh As CommonFilesUtil.clErrorHandling
-  Public Sub New(ByRef DataPoints_ As clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal CrossydaRenements_ As List(Of CommonFilesUtil.clCrossoverElement), ByVal eh_ As CommonFilesUtil.clErrorHandling)
+  Public Sub New(ByRef DataPoints_ As clDataPoints, ByVal dcPerfVars_ As Dictionary(Of String, PerformanceObjects.clPerfVariable), ByVal CrossoverElements_ As List(Of CommonFilesUtil.clCrossoverElement), ByVal eh_ As CommonFilesUtil.clErrorHandling)
     mDataPoints = DataPoints_
     mdcPerfVars = dcPerfVars_
     ' A missing list is replaced by an empty one, so the calculation always receives a list.
-    If IsNothing(CrossydaRenements_) Then CrossydaRenements_ = New List(Of CommonFilesUtil.clCrossoverElement)
-    mCrossydaRenements = CrossydaRenements_
+    If IsNothing(CrossoverElements_) Then CrossoverElements_ = New List(Of CommonFilesUtil.clCrossoverElement)
+    mCrossoverElements = CrossoverElements_
     meh = eh_
   End Sub
 
@@ -178,7 +178,7 @@ Public Class cComputeCrossoverVariables_Thread
     If Not (IsNothing(meh)) Then meh.SetProgressBarValue(0, 10)
     If Not (IsNothing(meh)) Then meh.Message(meh.GetCodeExecutionMillisec(True) / 1000 & " sec", clErrorHandling.MessageTypeEnum.TraceInfo)
     If Not (IsNothing(meh)) Then meh.Message("", clErrorHandling.MessageTypeEnum.NewSection)
-    Dim bSuccess As Boolean = mDataPoints.ComputeCrossoverVariables_NotThread(mdcPerfVars, mCrossydaRenements, ThreadErrorMessage, meh)
+    Dim bSuccess As Boolean = mDataPoints.ComputeCrossoverVariables_NotThread(mdcPerfVars, mCrossoverElements, ThreadErrorMessage, meh)
 
     If Not (IsNothing(meh)) Then meh.Message(meh.GetCodeExecutionMillisec(True) / 1000 & " sec", clErrorHandling.MessageTypeEnum.TraceInfo)
     If Not (IsNothing(meh)) Then meh.Message("", clErrorHandling.MessageTypeEnum.NewSection)

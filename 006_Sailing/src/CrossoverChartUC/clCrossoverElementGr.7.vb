@@ -95,7 +95,7 @@ Partial Public Class clCrossoverElementGr
     End Sub
 
     Private Sub TransformShape_Reset()
-        'Transform CrossydaRenement zurück zu original position
+        'Transform CrossoverElement zurück zu original position
         If IsNothing(BeforeTransformInitState) OrElse IsNothing(CtrlPt_tws) OrElse CtrlPt_tws.Length = 0 Then Exit Sub
 
         Try
