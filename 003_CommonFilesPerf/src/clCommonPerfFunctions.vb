@@ -10,11 +10,11 @@ Imports CommonFilesUtil
 ''' constructor.
 ''' </summary>
 Public Class clCommonPerfFunctions
-	Private bvh As clErrorHandling = Nothing
+	Private eh As clErrorHandling = Nothing
 	Public Sub New()
 	End Sub
 	Public Sub New(ByVal eh_ As clErrorHandling)
-		bvh = eh_
+		eh = eh_
 	End Sub
 
 	Public Function FillDefaultBSP_Bin(ByVal strFileName As String, ByVal intDefaultBSP_BinCoeff As Integer, ByRef DefaultPhases(,) As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable)) As Boolean
@@ -72,7 +72,7 @@ Public Class clCommonPerfFunctions
 		Catch ex As Exception
 			' Closes file number 1 in case it was left open. Errors from closing are ignored.
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default BSP/Bin file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default BSP/Bin file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function
@@ -126,7 +126,7 @@ Public Class clCommonPerfFunctions
 			Return Res
 
 		Catch ex As Exception
-			bvh.Message("Error searching for bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
+			eh.Message("Error searching for bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
 			Return Nothing
 		End Try
 	End Function
@@ -165,7 +165,7 @@ Public Class clCommonPerfFunctions
 			Return Res
 
 		Catch ex As Exception
-			bvh.Message("Error searching for Vmg bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
+			eh.Message("Error searching for Vmg bin phases: " & ex.Message, clErrorHandling.MessageTypeEnum.DebugInfo)
 			Return Nothing
 		End Try
 	End Function
@@ -174,7 +174,7 @@ Public Class clCommonPerfFunctions
 	''' For each bin: group the phases, thin them by minimum time, drop top and bottom phases,
 	''' average the rest, then add targets, table values and crossover sails.
 	''' </summary>
-	Public Function GetGroupedBinPhases(ByVal AllPhases() As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteriaPerBin(,) As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossydaRenement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase(,)()
+	Public Function GetGroupedBinPhases(ByVal AllPhases() As clPhase, ByVal TWSBins() As Double, ByVal TWABins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteriaPerBin(,) As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossoverElement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase(,)()
 		Dim Res(UBound(TWSBins), UBound(TWABins))() As clPhase
 		Dim i As Integer
 		Dim j As Integer
@@ -200,7 +200,7 @@ Public Class clCommonPerfFunctions
 		Try
 			For i = 0 To UBound(TWSBins)
 				' Goes from 0 to 100 over the loop. Example: 5 TWS bins report 0, 25, 50, 75, 100.
-				bvh.SetProgressBarValue((i * 100) / UBound(TWSBins))
+				eh.SetProgressBarValue((i * 100) / UBound(TWSBins))
 
 				For j = 0 To UBound(TWABins)
 					' Perf is the criterion unless the bin's setting is BSP, SOG or GeoSPD.
@@ -257,7 +257,7 @@ Public Class clCommonPerfFunctions
 							' ================ Computing
 							If minTimeBetweenPhasesSec > 0 Then
 								If Not phA.ApplyMinBufferTimeBetweenPhases(strCriteriaName, minTimeBetweenPhasesSec, err) Then
-									bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								End If
 							End If
 
@@ -273,13 +273,13 @@ Public Class clCommonPerfFunctions
 								If NumPhasesRemoveTop > 0 Or NumPhasesRemoveBot > 0 Then
 									err = ""
 									If Not phA.RemoveTopBot(strCriteriaName, NumPhasesRemoveTop, NumPhasesRemoveBot, err) Then
-										bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+										eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 									End If
 								End If
 
 								p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, TWABins, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 								If IsNothing(p) Then
-									bvh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 									Stop
 								Else
 									' add BSPBin
@@ -380,7 +380,7 @@ Public Class clCommonPerfFunctions
 										' containing the point adds its sails, so more than one
 										' element can be recommended.
 										Dim pt As New PointF(Math.Round(p.Value(kEtmsc_TWAbs)), p.Value(kEtmsc_TWS))
-										For Each elem As clCrossydaRenement In XOElements
+										For Each elem As clCrossoverElement In XOElements
 											If JalneRel.Geometry.PointIsInsidePolygon(elem.AllPoints, pt) Then
 												p.AddRecommendedCrossoverSails(elem.ElementName)
 											End If
@@ -420,7 +420,7 @@ Public Class clCommonPerfFunctions
 	''' VMG counterpart of GetGroupedBinPhases: phases are binned by TWS only, and one side, upwind
 	''' or downwind, is processed per call.
 	''' </summary>
-	Public Function GetGroupedAndBinnedVmgPhases(ByVal AllPhases() As clPhase, ByVal bUpwind As Boolean, ByVal TWSBins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteria As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossydaRenement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase()()
+	Public Function GetGroupedAndBinnedVmgPhases(ByVal AllPhases() As clPhase, ByVal bUpwind As Boolean, ByVal TWSBins() As Double, ByVal Polar As JalneRel.clPolar, ByVal PerfVarCriteria As PerfCriteriaEnum, ByVal dcPerfVars As Dictionary(Of String, clPerfVariable), ByVal bGrouping As Boolean, ByVal strGroupBy As String, ByVal bIgnoreMainsails As Boolean, ByVal bIgnoreStaysails As Boolean, ByVal bIgnoreReefs As Boolean, ByVal intRemoveTopNumPhases As Integer, ByVal intAverageNumPhases As Integer, ByVal intMinNumPhasesPerGroup As Integer, ByVal minTimeBetweenPhasesSec As Integer, ByVal bFindXOSail As Boolean, ByVal XOElements() As clCrossoverElement, ByVal bAverageFromListVar As Boolean, ByRef err As String) As clPhase()()
 		Dim i As Integer
 		Dim j As Integer
 		Dim strCriteriaName As String
@@ -460,7 +460,7 @@ Public Class clCommonPerfFunctions
 
 		Try
 			For i = 0 To UBound(TWSBins)
-				bvh.SetProgressBarValue((i * 100) / UBound(TWSBins))
+				eh.SetProgressBarValue((i * 100) / UBound(TWSBins))
 
 				' Stops early once every phase of the selected mode has been placed in a bin.
 				' Later bins keep their initial value.
@@ -511,7 +511,7 @@ Public Class clCommonPerfFunctions
 						' ================ Computing
 						If minTimeBetweenPhasesSec > 0 Then
 							If Not phA.ApplyMinBufferTimeBetweenPhases(strCriteriaName, minTimeBetweenPhasesSec, err) Then
-								bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+								eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 							End If
 						End If
 
@@ -525,7 +525,7 @@ Public Class clCommonPerfFunctions
 							If NumPhasesRemoveTop > 0 Or NumPhasesRemoveBot > 0 Then
 								err = ""
 								If Not phA.RemoveTopBot(strCriteriaName, NumPhasesRemoveTop, NumPhasesRemoveBot, err) Then
-									bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+									eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								End If
 							End If
 
@@ -533,7 +533,7 @@ Public Class clCommonPerfFunctions
 							' passed for averaging.
 							p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, New Double() {30, 60, 90, 120, 150}, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 							If IsNothing(p) Then
-								bvh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
+								eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
 								Stop
 							Else
 								' add BSPBin
@@ -618,7 +618,7 @@ Public Class clCommonPerfFunctions
 								p.Tag = kTWS & TWSBins(i) & kBin & IIf(bUpwind, kUpwind, kDownwind) & kBin & strGroup
 								If bFindXOSail And Not IsNothing(XOElements) Then
 									Dim pt As New PointF(Math.Round(p.Value(kEtmsc_TWAbs)), p.Value(kEtmsc_TWS))
-									For Each elem As clCrossydaRenement In XOElements
+									For Each elem As clCrossoverElement In XOElements
 										If JalneRel.Geometry.PointIsInsidePolygon(elem.AllPoints, pt) Then
 											p.AddRecommendedCrossoverSails(elem.ElementName)
 										End If
@@ -688,7 +688,7 @@ Public Class clCommonPerfFunctions
 
 		Catch ex As Exception
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default " & strPerfValName & " file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default " & strPerfValName & " file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function
@@ -757,7 +757,7 @@ Public Class clCommonPerfFunctions
 
 		Catch ex As Exception
 			Try : FileClose(1) : Catch ex2 As Exception : End Try
-			bvh.Message("Error reading default SailsUp file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
+			eh.Message("Error reading default SailsUp file:" & ex.Message, clErrorHandling.MessageTypeEnum.ErrorMessage)
 			Return False
 		End Try
 	End Function

@@ -1,6 +1,6 @@
 ' The report pieces call the same members under names of their own: the column number/letter
-' conversion of modExcelUtilities, the tack and sailing-mode colours of clExcelPerfReport.9 and the
-' unique-name counter of clExcelPerfReport.vb. These names hand on to them.
+' conversion of modExcelUtilities and the tack colour of clExcelPerfReport.9. These names hand on
+' to them.
 Imports CommonFilesPerf.PerformanceObjects
 Imports CommonFilesUtil
 
@@ -23,10 +23,6 @@ Partial Public Class clExcelPerfReport
     End Function
 
     Private Function AdrX(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
-    Private Function bwt(i As Integer) As String
         Return XLNumberToLetter(i)
     End Function
 
@@ -62,22 +58,6 @@ Partial Public Class clExcelPerfReport
         Return XLNumberToLetter(i)
     End Function
 
-    Private Function cnt(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
-    Private Function bwt(tack As TackEnum) As Color
-        Return GetTackColor(tack)
-    End Function
-
-    Private Function bwt(mode As SailingModeEnum) As Color
-        Return GetSailingModeColor(mode)
-    End Function
-
-    Private Function bwt(lastLetter As String) As String
-        Return GetXLLetterO(lastLetter)
-    End Function
-
     Private Function dcCol(s As String) As Integer
         Return XLLetterToNumber(s)
     End Function
@@ -89,7 +69,7 @@ Partial Public Class clExcelPerfReport
     ' clExcelPerfReport.17 names the report's error handler so.
     Private ReadOnly Property ErrHandler As clErrorHandling
         Get
-            Return bwr
+            Return eh
         End Get
     End Property
 
@@ -98,7 +78,7 @@ Partial Public Class clExcelPerfReport
     Private Function CreateRaceAnalysisSheet(ws As OfficeOpenXml.ExcelWorksheet, phases() As clPhase, iRow As Integer, title As String,
                                              opt As clPhaseReportOptions, bUpdateProgressBar As Boolean, ByRef err As String) As Boolean
         Try
-            Dim writer As New clCreatePhasesReport_Thread(opt, ws.Name, False, bwr)
+            Dim writer As New clCreatePhasesReport_Thread(opt, ws.Name, False, eh)
             writer.WritePhaseReportVariables_v2(ws, phases, iRow, title, opt, bUpdateProgressBar, opt.bShowGroupStatistics)
             Return True
         Catch ex As Exception

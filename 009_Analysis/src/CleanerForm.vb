@@ -5,7 +5,7 @@ Imports TenTec.Windows.iGridLib
 Partial Public Class CleanerForm
     Private mhtbData As Hashtable = New Hashtable
     Private gbolCleanAborted As Boolean = True
-    Private msndMain As StatusReporter
+    Private mReporter As StatusReporter
     Private gstrInputFilePath As String = ""
     Private gstrVarConfig As String = ""
     Private gstrTempFilePath As String = ""
@@ -22,7 +22,7 @@ Partial Public Class CleanerForm
     Private gstrSelectedBasePath As String = StringTable.jq(8343)
     Private gcrRunner As CleanerRunner
     Public Event Completed As CompletionHandler
-    Private gdctLabels_cbo As Generic.List(Of DataPlotForm) = New Generic.List(Of DataPlotForm)
+    Private glstPlotForms As Generic.List(Of DataPlotForm) = New Generic.List(Of DataPlotForm)
     Private gdctDF_Actions_cbo As Generic.Dictionary(Of Integer, ComboBox) = New Generic.Dictionary(Of Integer, ComboBox)
     Private gdctDF_Vars_cbo As Generic.Dictionary(Of Integer, ComboBox) = New Generic.Dictionary(Of Integer, ComboBox)
     Private gdctDF_Vars_Num As Generic.Dictionary(Of Integer, NumericUpDown) = New Generic.Dictionary(Of Integer, NumericUpDown)
@@ -50,15 +50,15 @@ Partial Public Class CleanerForm
     ''' </summary>
     Public Delegate Sub CompletionHandler()
 
-    Public Sub New(ByVal tmain As StatusReporter, ByVal tmain_strVarConfig As String, InputFilename As String, stroutputFolder As String)
+    Public Sub New(ByVal reporter As StatusReporter, ByVal strVarConfig As String, InputFilename As String, stroutputFolder As String)
 
         ' This call is required by the designer.
         InitializeComponent()
 
         ' Kept as given. None of the shown code checks it for Nothing.
-        msndMain = tmain
+        mReporter = reporter
         gstrInputFilePath = InputFilename
-        gstrVarConfig = tmain_strVarConfig
+        gstrVarConfig = strVarConfig
         ' The temp path comes from the output folder argument.
         gstrTempFilePath = stroutputFolder
 
@@ -298,9 +298,9 @@ Partial Public Class CleanerForm
         End Get
         Set(value As Integer)
             ' The magnitude and the sign are handled separately. The four parts from
-            ' ValueFormats.cdl are written in index order, and each is written only when it is
+            ' ValueFormats.SplitFlooredSeconds are written in index order, and each is written only when it is
             ' positive.
-            Dim intParts() As Integer = ValueFormats.cdl(CDbl(Math.Abs(value)))
+            Dim intParts() As Integer = ValueFormats.SplitFlooredSeconds(Math.Abs(value))
             txtShiftOutputTimeBy.Text = ""
             If intParts(0) > 0 Then
                 txtShiftOutputTimeBy.Text &= CStr(intParts(0)) & StringTable.jq(34830)
@@ -369,7 +369,7 @@ Partial Public Class CleanerForm
 
     Private Overloads Sub OnFormClosing(sender As Object, e As FormClosingEventArgs)
         If gcrRunner IsNot Nothing AndAlso Not gbolCleanAborted Then e.Cancel = True
-        For Each frm As DataPlotForm In gdctLabels_cbo
+        For Each frm As DataPlotForm In glstPlotForms
             frm.Close()
         Next
     End Sub
@@ -844,7 +844,7 @@ Partial Public Class CleanerForm
         frm.lblStats.Text = If(numbers.Count > 0, String.Format(Globalization.CultureInfo.InvariantCulture, "{0} values, min {1}, max {2}, mean {3:0.###}", numbers.Count, numbers.Min, numbers.Max, numbers.Average), "") &
                             If(texts.Count > 0, Environment.NewLine & String.Join(", ", texts.Select(Function(t) t.Key & " ×" & t.Value)), "")
         frm.lblStats.AutoSize = True
-        gdctLabels_cbo.Add(frm)
+        glstPlotForms.Add(frm)
         frm.Show(Me)
     End Sub
 

@@ -1,10 +1,10 @@
 Public Class CleanupForm
 
-    Private moParent As New StatusReporter
+    Private moReporter As New StatusReporter
     Private mbCancel As Boolean = True
 
     Private mlHash As New Hashtable
-    Private msTmpFile1 As String
+    Private msLogFile As String
     Private mbBusy As Boolean
 
 
@@ -12,16 +12,16 @@ Public Class CleanupForm
     ' Function: New
     '       New form
     '============================================================
-    Public Sub New(ByVal poParent As StatusReporter,
-                   ByVal psTmpFile1 As String)
+    Public Sub New(ByVal poReporter As StatusReporter,
+                   ByVal psLogFile As String)
 
         MyBase.New()
         InitializeComponent()
 
         ' The caller's reporter replaces the one made at declaration; passing Nothing leaves this
         ' field Nothing.
-        moParent = poParent
-        msTmpFile1 = psTmpFile1
+        moReporter = poReporter
+        msLogFile = psLogFile
 
         ' Attach only after InitializeComponent creates the controls; earlier, btnCleanUp and
         ' txtFileName would be Nothing.

@@ -6,8 +6,8 @@ Public Class WindLogForm
 
     Public Delegate Sub CleanUpHandler()
 
-    Private m_KASSEN As StatusReporter = New StatusReporter
-    Private m_EO As Boolean = True
+    Private m_Reporter As StatusReporter = New StatusReporter
+    Private m_IsOpen As Boolean = True
 
     Private m_EOVS_List As Collections.Hashtable = New Collections.Hashtable
     Private m_fn As String
@@ -17,12 +17,12 @@ Public Class WindLogForm
     ''' Load and Closing are attached here rather than with Handles, so removing these lines
     ''' detaches both handlers.
     ''' </summary>
-    Public Sub New(ByVal tasse As StatusReporter, ByVal FN As String)
+    Public Sub New(ByVal reporter As StatusReporter, ByVal FN As String)
         Call Me.InitializeComponent()
 
 
         ' Add any initialization after the InitializeComponent() call.
-        m_KASSEN = tasse
+        m_Reporter = reporter
         m_fn = FN
         AddHandler Me.Load, AddressOf WindLogForm_Load
         AddHandler Me.Closing, AddressOf WindLogForm_Closing
@@ -71,7 +71,7 @@ Public Class WindLogForm
     End Sub
 
     Private Sub WindLogForm_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs)
-        m_EO = False
+        m_IsOpen = False
     End Sub
 
 #End Region

@@ -87,7 +87,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ValidateCorrectionTables(d As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
+    Private Sub ShowBoatDayConfig(d As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
 
         Dim iAns As Boolean = EditBoatDaySettings()
 
@@ -99,12 +99,12 @@ Partial Public Class frmMain
     Private Sub OpenNotepadFile(d As Object, e As EventArgs) Handles mnuViewApplicationLog.Click
         Try
             ' Any failure to open the log is ignored, and no message is shown.
-            OpenNotepad(AppState.LastSentStatus)
+            OpenNotepad(AppState.LogFilePath)
         Catch ex As Exception
 
         End Try
     End Sub
-    Private Sub LockMainForm(d As Object, e As EventArgs) Handles mnuWriteXML.Click
+    Private Sub WriteEventsFile(d As Object, e As EventArgs) Handles mnuWriteXML.Click
         AppState.ErrorHandler.Message(StringTable.fv(39974), MessageTypeEnum.StatusUpdate)
         AppState.bWriteDataToXML(Me, True)
     End Sub
@@ -189,7 +189,7 @@ Partial Public Class frmMain
             Dim T As clSailsUp = AppState.Data.Events.GetSailsUpAtTime(dtNow)
 
             'Also save any manual entry values...
-            Dim ManualEntryVars As clManualEntryValues = AppState.Data.Events.GetManualEntryValuesAtDateTime(dtNow, AppState.PendingMessages)
+            Dim ManualEntryVars As clManualEntryValues = AppState.Data.Events.GetManualEntryValuesAtDateTime(dtNow, AppState.ManualEntryPerfVars)
 
             'Put a "New Bdcfg" event into the OLD file to mark the start of the new.
             Dim OldEv As New clEvent
@@ -537,7 +537,7 @@ Partial Public Class frmMain
 
                     Dim cCFD As New clConfigFile
                     Dim bSavedToConfig As Boolean = _
-                        cCFD.SaveSailInventoryToConfigFile(AppState.SharedText, _
+                        cCFD.SaveSailInventoryToConfigFile(AppState.ConfigFilePath, _
                                 AppState.Data.SailInventory.AllSails, otherError)
 
 

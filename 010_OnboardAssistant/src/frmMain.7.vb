@@ -34,29 +34,29 @@ Partial Public Class frmMain
         ' When nothing matches, the loop leaves N at UBound + 1, which the fallback below relies
         ' on.
         For N = 0 To UBound(_maneuverTimings, 1)
-            If _currentText = _maneuverTimings(N).Title Then
+            If _currentManeuvre = _maneuverTimings(N).Title Then
                 Exit For
             End If
         Next
         ' Fall back to the first maneuvre if the current one is not in the list
         If N > UBound(_maneuverTimings, 1) Then
-            _currentText = _maneuverTimings(0).Title
+            _currentManeuvre = _maneuverTimings(0).Title
         End If
 
-        frmt.InitializeForm(_maneuverTimings, _currentText)
+        frmt.InitializeForm(_maneuverTimings, _currentManeuvre)
         frmt.StartPosition = FormStartPosition.CenterParent
         ' Cancel still saves changed timings but records no events.
         If frmt.ShowDialog(Me) = DialogResult.Cancel Then
             If frmt.TimingsChanged Then
                 _maneuverTimings = frmt.ManeuvreTimings
-                AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.SharedText, _maneuverTimings, "")
+                AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.ConfigFilePath, _maneuverTimings, "")
             End If
             frmt.Dispose()
         Else
             ' Everything needed is read from the form before it is disposed.
             evEvents = frmt.GetEvents()
             _maneuverTimings = frmt.ManeuvreTimings
-            _currentText = frmt.CurrentManeuvre
+            _currentManeuvre = frmt.CurrentManeuvre
             frmt.Dispose()
             ' Nothing means no events were produced, so no message is shown.
             If IsNothing(evEvents) Then
@@ -66,9 +66,9 @@ Partial Public Class frmMain
                     ' Save events
                     RecordEventDetailed(Nothing, evEvent, False)
                 Next
-                AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentText & ".")
+                AppState.ShowFormMessage(Me, "Saved " & evEvents.Length & " event(s) to event file for maneuvre " & _currentManeuvre & ".")
             End If
-            AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.SharedText, _maneuverTimings, "")
+            AppState.Data.SaveManeuvreTimingsToXMLFile(AppState.ConfigFilePath, _maneuverTimings, "")
             Me.Focus()
             Me.BringToFront()
         End If
@@ -128,7 +128,7 @@ Partial Public Class frmMain
     ''' otherwise surface on the UI thread. The timer keeps ticking during the await, so another
     ''' call can begin before this one ends.
     ''' </summary>
-    Private Async Sub OnAsyncActionClick(sender As Object, e As EventArgs) Handles tmrCallMarineTrafficApi.Tick
+    Private Async Sub OnMarineTrafficTimerTick(sender As Object, e As EventArgs) Handles tmrCallMarineTrafficApi.Tick
         ' Update our postion for Adrena
         Try
             AppState.frmAis.boolAutoRun = True
@@ -401,7 +401,7 @@ Partial Public Class frmMain
 
         AppState.ErrorHandler.Message("TechnicalProblem Button", clErrorHandling.MessageTypeEnum.ObsScreen)
 
-        frmTechProbEv.InitializeForm(AppState.ConfigKeys)
+        frmTechProbEv.InitializeForm(AppState.TechnicalProblemTypes)
         frmTechProbEv.Visible = False
 
         Dim dr As DialogResult = frmTechProbEv.ShowDialog(Me)
@@ -441,9 +441,9 @@ Partial Public Class frmMain
         Dim dr As DialogResult = frmRaceEv.ShowDialog(Me)
 
         If frmRaceEv.Ok Then
-            Dim evrae As clEvent = frmRaceEv.GetEvent()
+            Dim evRace As clEvent = frmRaceEv.GetEvent()
 
-            If evrae.EventType = EventTypeEnum.RaceStartGun Then
+            If evRace.EventType = EventTypeEnum.RaceStartGun Then
                 ' We need to see if we have an Event of this race that is prior.
                 ' If so, we need to delete
                 Dim evEnd As clEvent = Nothing
@@ -452,14 +452,14 @@ Partial Public Class frmMain
                 For N As Integer = 0 To UBound(AppState.Data.Events.Ev, 1)
                     If AppState.Data.Events.Ev(N).EventType <> EventTypeEnum.RaceStartGun Then Continue For
 
-                    If AppState.Data.Events.Ev(N).RaceOrMarkNum <> evrae.RaceOrMarkNum Then Continue For
+                    If AppState.Data.Events.Ev(N).RaceOrMarkNum <> evRace.RaceOrMarkNum Then Continue For
                     ' It's the same number
                     If IsNothing(evEnd) Then
                         ' Start with lowest 
                         evEnd = AppState.Data.Events.Ev(N)
                     Else
                         ' Find closest to one being shown
-                        If Math.Abs(DateDiff(DateInterval.Second, AppState.Data.Events.Ev(N).DateTime, evrae.DateTime)) < Math.Abs(DateDiff(DateInterval.Second, evEnd.DateTime, evrae.DateTime)) Then
+                        If Math.Abs(DateDiff(DateInterval.Second, AppState.Data.Events.Ev(N).DateTime, evRace.DateTime)) < Math.Abs(DateDiff(DateInterval.Second, evEnd.DateTime, evRace.DateTime)) Then
                             evEnd = AppState.Data.Events.Ev(N)
                         End If
                     End If
@@ -479,16 +479,16 @@ Partial Public Class frmMain
                 End If
             End If
 
-            RecordEvent(Me, evrae)
+            RecordEvent(Me, evRace)
 
-            If evrae.EventType = EventTypeEnum.RaceStartGun Then
+            If evRace.EventType = EventTypeEnum.RaceStartGun Then
                 ' Need to show the Race Time if within the next 10 minutes
-                If Math.Abs(DateDiff(DateInterval.Minute, evrae.DateTime, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) < 10 Then
+                If Math.Abs(DateDiff(DateInterval.Minute, evRace.DateTime, Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) < 10 Then
                     _isRunning = True
                     lblRaceTime.Visible = True
-                    gdtRaceStartTime = evrae.DateTime
+                    gdtRaceStartTime = evRace.DateTime
                 End If
-            ElseIf evrae.EventType = EventTypeEnum.RaceFinish Then
+            ElseIf evRace.EventType = EventTypeEnum.RaceFinish Then
                 ' Stopping only halts counting. The label stays visible and the start time is kept
                 ' until the countdown is cleared.
                 _isRunning = False
@@ -697,7 +697,7 @@ Partial Public Class frmMain
 
         ' Manual-entry values are sent only while calibrating; otherwise Nothing is passed.
         If _isCalibrating Then
-            m_manualentryvalues = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.PendingMessages)
+            m_manualentryvalues = AppState.Data.Events.GetManualEntryValuesAtDateTime(Now, AppState.ManualEntryPerfVars)
             ' With no recorded values, each manual-entry variable falls back to its default. A
             ' numeric variable whose default is not a number gets 0.
             If IsNothing(m_manualentryvalues) Then

@@ -87,13 +87,13 @@ Partial Public Class frmMain
         ' ReDim Preserve to Length adds one slot: with 3 keys the array becomes 0..3 and the new
         ' key goes at index 3.
         If o.EventType = EventTypeEnum.TechnicalProblem Then
-            If Not AppState.ConfigKeys.Contains(o.Attribute) Then
-                If IsNothing(AppState.ConfigKeys) Then
-                    ReDim AppState.ConfigKeys(0)
+            If Not AppState.TechnicalProblemTypes.Contains(o.Attribute) Then
+                If IsNothing(AppState.TechnicalProblemTypes) Then
+                    ReDim AppState.TechnicalProblemTypes(0)
                 Else
-                    ReDim Preserve AppState.ConfigKeys(AppState.ConfigKeys.Length)
+                    ReDim Preserve AppState.TechnicalProblemTypes(AppState.TechnicalProblemTypes.Length)
                 End If
-                AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = o.Attribute
+                AppState.TechnicalProblemTypes(UBound(AppState.TechnicalProblemTypes)) = o.Attribute
             End If
         End If
 
@@ -160,29 +160,29 @@ Partial Public Class frmMain
         'If sailing then send UDP to ADRN
         'later in the code: updates to Expedition server
         If AppState.IsAdrenaOn AndAlso AppState.frmUDP_ADRN.AdrenaOn Then
-            Dim serverRound As String = ""
-            If e.TestSubject <> "" Then serverRound = e.TestSubject & ", "
-            serverRound = serverRound & e.Comments
+            Dim phaseComments As String = ""
+            If e.TestSubject <> "" Then phaseComments = e.TestSubject & ", "
+            phaseComments = phaseComments & e.Comments
             ' Any <BR> in the comments becomes a tab, so the only <BR> left in the message is the
             ' separator after the phase name. TestSubject "J2" with comments "up<BR>down" gives
             ' "J2, up<tab>down".
-            serverRound = serverRound.Replace("<BR>", vbTab)
-            serverRound = serverRound.Replace(vbCr, "")
-            serverRound = serverRound.Replace(QUOTE_PLACEHOLDER, ", ")
-            AppState.frmUDP_ADRN.SendUDP(SUBMIT_PHASE & e.PhaseName & "<BR>" & serverRound)
+            phaseComments = phaseComments.Replace("<BR>", vbTab)
+            phaseComments = phaseComments.Replace(vbCr, "")
+            phaseComments = phaseComments.Replace(QUOTE_PLACEHOLDER, ", ")
+            AppState.frmUDP_ADRN.SendUDP(SUBMIT_PHASE & e.PhaseName & "<BR>" & phaseComments)
         End If
 
         'report with sail number replaced with test subject
         If AppState.IsExpeditionOn AndAlso AppState.frmUDP_EXP.ExpeditionOn Then
-            Dim serverRound As String = ""
-            If e.TestSubject <> "" Then serverRound = e.TestSubject & ", "
-            serverRound = serverRound & e.Comments
-            serverRound = serverRound.Replace("<BR>", vbTab)
-            serverRound = serverRound.Replace(vbCr, "")
-            serverRound = serverRound.Replace(QUOTE_PLACEHOLDER, TRANSIENT_STATES)
+            Dim phaseComments As String = ""
+            If e.TestSubject <> "" Then phaseComments = e.TestSubject & ", "
+            phaseComments = phaseComments & e.Comments
+            phaseComments = phaseComments.Replace("<BR>", vbTab)
+            phaseComments = phaseComments.Replace(vbCr, "")
+            phaseComments = phaseComments.Replace(QUOTE_PLACEHOLDER, TRANSIENT_STATES)
             ' Unlike Adrena, Expedition gets the start time in SAMPLING_DATE_FORMAT instead of the
             ' phase name, and the placeholder becomes TRANSIENT_STATES instead of ", ".
-            AppState.frmUDP_EXP.SendUDP(SUBMIT_PHASE & e.StartTime.ToString(SAMPLING_DATE_FORMAT) & "<BR>" & serverRound)
+            AppState.frmUDP_EXP.SendUDP(SUBMIT_PHASE & e.StartTime.ToString(SAMPLING_DATE_FORMAT) & "<BR>" & phaseComments)
         End If
 
         AppState.bWriteDataToXML(Me, False)
@@ -388,7 +388,7 @@ Partial Public Class frmMain
             Case EventTypeEnum.TechnicalProblem
                 ' The known attributes are offered as choices. A newly typed one is appended after
                 ' Ok, so the later append in ReplaceEvent finds it already present.
-                frmTechProbEv.InitializeFormForUpdate(e, AppState.ConfigKeys)
+                frmTechProbEv.InitializeFormForUpdate(e, AppState.TechnicalProblemTypes)
 
                 frmTechProbEv.Visible = False
                 Dim result As DialogResult = frmTechProbEv.ShowDialog(Me)
@@ -398,13 +398,13 @@ Partial Public Class frmMain
                     newEvent = frmTechProbEv.GetEvent
                 End If
 
-                If Not AppState.ConfigKeys.Contains(newEvent.Attribute) Then
-                    If IsNothing(AppState.ConfigKeys) Then
-                        ReDim AppState.ConfigKeys(0)
+                If Not AppState.TechnicalProblemTypes.Contains(newEvent.Attribute) Then
+                    If IsNothing(AppState.TechnicalProblemTypes) Then
+                        ReDim AppState.TechnicalProblemTypes(0)
                     Else
-                        ReDim Preserve AppState.ConfigKeys(AppState.ConfigKeys.Length)
+                        ReDim Preserve AppState.TechnicalProblemTypes(AppState.TechnicalProblemTypes.Length)
                     End If
-                    AppState.ConfigKeys(UBound(AppState.ConfigKeys)) = newEvent.Attribute
+                    AppState.TechnicalProblemTypes(UBound(AppState.TechnicalProblemTypes)) = newEvent.Attribute
                 End If
 
             Case EventTypeEnum.SailsUp

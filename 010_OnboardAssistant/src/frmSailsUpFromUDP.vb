@@ -90,7 +90,7 @@ Public Class frmSailsUpFromUDP
         msIniFile = InitFile_
 
         'Initialise local error handler
-        Errs.Initialize("frmSailsUpFromUpd", Me.txtMessage, Nothing, Nothing, Nothing, Nothing, False, AppState.LastSentStatus, False)
+        Errs.Initialize("frmSailsUpFromUpd", Me.txtMessage, Nothing, Nothing, Nothing, Nothing, False, AppState.LogFilePath, False)
 
         'Logic for saving form controls entries
         mhashControls.Add(chkEnabled.Name, chkEnabled)
@@ -351,7 +351,7 @@ Public Class frmSailsUpFromUDP
         s &= String.Format("{0}If a sails up change is detected it will automatically created a sails-up change event and mark a new leg start{0}and no further changes will be automatically possible{0}", vbCrLf)
 
         ' The help file is overwritten each time rather than appended to.
-        AppServices.Computer.FileSystem.WriteAllText(asTmp, s, False)
+        My.Computer.FileSystem.WriteAllText(asTmp, s, False)
         OpenNotepad(asTmp)
     End Sub
 End Class

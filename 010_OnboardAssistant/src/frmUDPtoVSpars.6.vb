@@ -414,7 +414,7 @@ Partial Public Class frmUDPtoVSpars
         Dim strError As String = ""
         ' Settings are saved first, so they are written even when the close below is turned into a
         ' hide.
-        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strError)
+        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strError)
 
         ' While Locked, the close is cancelled and the form is only hidden. The timer and sockets
         ' keep running.
@@ -719,7 +719,7 @@ Partial Public Class frmUDPtoVSpars
 
             'update current mapping values from datagridview data
             For Each dgRow As DataGridViewRow In dgVarMapping.Rows
-                Dim AtoCIndye As String = dgRow.Cells(StringTable.ToEnglish(13201)).Value.ToString()
+                Dim rowLabel As String = dgRow.Cells(StringTable.ToEnglish(13201)).Value.ToString()
                 Dim VarMapping As String = dgRow.Cells(StringTable.ToEnglish(82854)).Value.ToString()
 
                 ' Only whole numbers from 0 to 1000 are kept. For example "12.5", "-1", "1001" and
@@ -733,7 +733,7 @@ Partial Public Class frmUDPtoVSpars
                     End If
                 End If
 
-                Dim sailVars_index As Integer = Array.IndexOf(_labels, AtoCIndye)
+                Dim sailVars_index As Integer = Array.IndexOf(_labels, rowLabel)
 
                 ' Rows whose label is not in _labels are skipped and left out of the mapping text.
                 If sailVars_index = -1 Then Continue For
@@ -743,7 +743,7 @@ Partial Public Class frmUDPtoVSpars
                     ' as the separator, rows (A, "12") and (B, "abc") give "A S 12 S B S"; an
                     ' unmapped label keeps its trailing separator.
                     txtVarMapping_Dfw.Text = String.Concat(txtVarMapping_Dfw.Text,
-                                                    IIf(txtVarMapping_Dfw.Text = "", "", StringTable.ToEnglish(11150)).ToString(), AtoCIndye, StringTable.ToEnglish(11150))
+                                                    IIf(txtVarMapping_Dfw.Text = "", "", StringTable.ToEnglish(11150)).ToString(), rowLabel, StringTable.ToEnglish(11150))
                     If modUtilities.IsNumeric(VarMapping) Then txtVarMapping_Dfw.Text = String.Concat(txtVarMapping_Dfw.Text, CStr(CInt(VarMapping)))
 
                     If VarMapping = "" Then
@@ -760,7 +760,7 @@ Partial Public Class frmUDPtoVSpars
                     End If
 
                 Else
-                    txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, IIf(txtVarMapping_Exp.Text = "", "", StringTable.ToEnglish(11150)).ToString(), AtoCIndye, StringTable.ToEnglish(11150))
+                    txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, IIf(txtVarMapping_Exp.Text = "", "", StringTable.ToEnglish(11150)).ToString(), rowLabel, StringTable.ToEnglish(11150))
                     If modUtilities.IsNumeric(VarMapping) Then txtVarMapping_Exp.Text = String.Concat(txtVarMapping_Exp.Text, CStr(CInt(VarMapping)))
 
                     If VarMapping = "" Then
@@ -779,7 +779,7 @@ Partial Public Class frmUDPtoVSpars
         End If
 
         Dim strSaveError As String = ""
-        Call modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strSaveError)
+        Call modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strSaveError)
 
         btnApplyChanges.BackColor = System.Drawing.SystemColors.Control
 
@@ -864,7 +864,7 @@ Partial Public Class frmUDPtoVSpars
 
         Dim strError As String = ""
         ' Settings are saved before the stream is restarted with them.
-        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_vsparsMode, _lookupTable, StringTable.ToEnglish(82778), strError)
+        Dim blResult As Boolean = modUtilities.WriteFormControlsToXML(_initFile, _lookupTable, StringTable.ToEnglish(82778), strError)
 
         Call StopStream()
         Call ApplyChanges(True)

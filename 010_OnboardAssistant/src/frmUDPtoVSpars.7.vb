@@ -88,12 +88,12 @@ Partial Public Class frmUDPtoVSpars
         UpdateControlStates()
     End Sub
 
-    Private Sub OnDfWPortChanged(sender As Object, e As EventArgs) Handles chkAutoTriggerEnabled.CheckedChanged
+    Private Sub OnAutoTriggerEnabledChanged(sender As Object, e As EventArgs) Handles chkAutoTriggerEnabled.CheckedChanged
         If _autoRefresh Then Exit Sub
         UpdateControlStates()
     End Sub
 
-    Private Sub OnDataNetPortChanged(sender As Object, e As EventArgs) Handles chkAT_GenericSailNames.CheckedChanged
+    Private Sub OnGenericSailNamesChanged(sender As Object, e As EventArgs) Handles chkAT_GenericSailNames.CheckedChanged
         If _autoRefresh Then Exit Sub
         UpdateControlStates()
     End Sub
@@ -199,7 +199,7 @@ Partial Public Class frmUDPtoVSpars
         AppState.ErrorHandler.SetTextBox(txtMessage)
     End Sub
 
-    Private Sub MessageTextBoxMouseUp(sender As Object, e As MouseEventArgs) Handles txtMessage.MouseDown
+    Private Sub MessageTextBoxMouseDown(sender As Object, e As MouseEventArgs) Handles txtMessage.MouseDown
         AppState.ErrorHandler.SetTextBox(txtMessage)
     End Sub
 

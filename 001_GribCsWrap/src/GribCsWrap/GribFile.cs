@@ -53,7 +53,7 @@ namespace GribCsWrap
       // If West is not below East, the range wraps across the longitude seam and is tested the
       // other way round.
       if (_West < _East) return (lon >= _West && lon <= _East);
-      else return (lon <= _West && lon >= _East);
+      else return (lon >= _West || lon <= _East);
     }
     #endregion
     #region Load definitions
@@ -81,8 +81,8 @@ namespace GribCsWrap
           _Rows = GRIB.DataMatrixYSize;
           long utcMin = long.MaxValue;
           long utcMax = long.MinValue;
-          List<string> jobU = new List<string> { EmbeddedData.GetString(1), EmbeddedData.GetString(8) };
-          List<string> jobV = new List<string> { EmbeddedData.GetString(17), EmbeddedData.GetString(24) };
+          List<string> labelsU = new List<string> { EmbeddedData.GetString(1), EmbeddedData.GetString(8) };
+          List<string> labelsV = new List<string> { EmbeddedData.GetString(17), EmbeddedData.GetString(24) };
           for (int i = 0; i < GRIB.RecordCount; i++)
           {
             GribRecord record = GRIB.GetRecord(i);
@@ -91,21 +91,20 @@ namespace GribCsWrap
             if (record.FirstFixedSurfaceValue == 10)
             {
               string str = record.getBandTypeLabel().ToUpper();
-              if (jobU.Contains(str) || jobV.Contains(str))
+              if (labelsU.Contains(str) || labelsV.Contains(str))
               {
                 // Keys are seconds on the time_t scale: the run time plus the forecast hour times
                 // 3600, so forecast hour 6 gives a key 21600 after the run time.
-                long key = GRIB.Runtime + (long)record.ForecastTime * 3600L;
+                long key = GRIB.Runtime + record.ForecastTime * 3600L;
                 if (key < utcMin) utcMin = key;
                 if (key > utcMax) utcMax = key;
                 if (!_Slice.ContainsKey(key))
                 {
-                  TimeSlice dataSlice = new TimeSlice(key);
-                  _Slice.Add(key, dataSlice);
+                  _Slice.Add(key, new TimeSlice(key));
                 }
                 // The U and V records with the same key share one slice, whichever one is read
                 // first.
-                if (jobU.Contains(str))
+                if (labelsU.Contains(str))
                   _Slice[key].SetU(record);
                 else
                   _Slice[key].SetV(record);
@@ -179,50 +178,50 @@ namespace GribCsWrap
         // Compute wind using bilinear interpolation
         double lat1 = Math.Max(Math.Floor(lat / _LatRes) * _LatRes, _South); // should never exceed grid
         double lat2 = Math.Min(Math.Ceiling(lat / _LatRes) * _LatRes, _North); // should never exceed grid
-        double lon1 = Math.Max(Math.Floor(lon / _LonRes) * _LonRes, _West); // should never exceed grid
-        double lon2 = Math.Min(Math.Ceiling(lon / _LonRes) * _LonRes, _East); // should never exceed grid
+        double lon1 = Math.Max(Math.Floor((lon < _West ? lon + 360 : lon) / _LonRes) * _LonRes, _West); // should never exceed grid
+        double lon2 = Math.Min(Math.Ceiling((lon < _West ? lon + 360 : lon) / _LonRes) * _LonRes, (_East < _West ? _East + 360 : _East)); // should never exceed grid
         // Row indexes count down from North, so a higher latitude gives a lower row.
         int iLat1 = (int)((_North - lat1) / _LatRes);
         int iLat2 = (int)((_North - lat2) / _LatRes);
         int iLon1 = (int)((lon1 - _West) / _LonRes);
         int iLon2 = (int)((lon2 - _West) / _LonRes);
 
-        double val, wspeed = double.NaN;
+        double val, wdir = double.NaN;
         double distLat = Geometry.CalcDist(lat2, lon, lat, lon);
         double distLatSpan = Geometry.CalcDist(lat1, lon, lat2, lon);
         double distLon = Geometry.CalcDist(lat, lon1, lat, lon);
         double distLonSpan = Geometry.CalcDist(lat, lon1, lat, lon2);
         double vBL, vBR, vTL, vTR;
         // Do UU first
-        vBL = _Slice[utc1].GetValuesU()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc1].GetValuesU()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc1].GetValuesU()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc1].GetValuesU()[_ix(iLat1, iLon2)];
+        vBL = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon2)];
         val = Interpolation.BilinearInterpolate(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // Then UV
-        vBL = _Slice[utc1].GetValuesV()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc1].GetValuesV()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc1].GetValuesV()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc1].GetValuesV()[_ix(iLat1, iLon2)];
-        wspeed = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
+        vBL = _Slice[utc1].GetDirections()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc1].GetDirections()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc1].GetDirections()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc1].GetDirections()[_ix(iLat1, iLon2)];
+        wdir = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // When the target falls exactly on one slice, no time interpolation is needed.
         if (utc1 == utc2)
-          return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wspeed, 1)) };
+          return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wdir, 1)) };
         // Then interpolate data at the other endpoint
-        vBL = _Slice[utc2].GetValuesU()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc2].GetValuesU()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc2].GetValuesU()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc2].GetValuesU()[_ix(iLat1, iLon2)];
+        vBL = _Slice[utc2].GetSpeeds()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc2].GetSpeeds()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc2].GetSpeeds()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc2].GetSpeeds()[_ix(iLat1, iLon2)];
         double val2 = Interpolation.BilinearInterpolate(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
-        vBL = _Slice[utc2].GetValuesV()[_ix(iLat2, iLon1)];
-        vBR = _Slice[utc2].GetValuesV()[_ix(iLat2, iLon2)];
-        vTL = _Slice[utc2].GetValuesV()[_ix(iLat1, iLon1)];
-        vTR = _Slice[utc2].GetValuesV()[_ix(iLat1, iLon2)];
-        double wspeed2 = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
+        vBL = _Slice[utc2].GetDirections()[_ix(iLat2, iLon1)];
+        vBR = _Slice[utc2].GetDirections()[_ix(iLat2, iLon2)];
+        vTL = _Slice[utc2].GetDirections()[_ix(iLat1, iLon1)];
+        vTR = _Slice[utc2].GetDirections()[_ix(iLat1, iLon2)];
+        double wdir2 = Interpolation.BilinearInterpolateAngle(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
         // Then tie the 2 endpoints together
-        val = Interpolation.LinearInterpolate((double)(utc - utc1), 0, utc2 - utc1, val, val2, true);
-        wspeed = Interpolation.LinearInterpolateAngle((double)(utc - utc1), 0, utc2 - utc1, wspeed, wspeed2, true);
-        return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wspeed, 1)) };
+        val = Interpolation.LinearInterpolate(utc - utc1, 0, utc2 - utc1, val, val2, true);
+        wdir = Interpolation.LinearInterpolateAngle(utc - utc1, 0, utc2 - utc1, wdir, wdir2, true);
+        return new double[] { Math.Round(val, 1), Angles.NormalizeDirection(Math.Round(wdir, 1)) };
       }
       catch (Exception)
       {
@@ -240,8 +239,8 @@ namespace GribCsWrap
       private GribRecord wxParamV;
       private float[] vU;
       private float[] vV;
-      private float[] vAux1;
-      private float[] vAux2;
+      private float[] vSpeed;
+      private float[] vDirection;
       private readonly long _Utc;
 
       public TimeSlice(long utc) { _Utc = utc; }

@@ -57,7 +57,7 @@ Public Class clCustomScatterPlotTrackColour
             Return pdblValuesArray
         End Get
         Set(ByVal value As Double())
-            pdblValuesArray = CType(value, Double())
+            pdblValuesArray = value
             ' Setting Nothing turns colouring off and restores standard plotting.
             pmyCustomColor.Enabled = Not IsNothing(pdblValuesArray)
         End Set
@@ -172,7 +172,7 @@ PlotAsUsual:
     ''' True only when each value is strictly greater than the one before. One value or an empty
     ''' array gives True, Nothing gives False.
     ''' </summary>
-    Private Function AllEqualInAscendingOrder(ByVal ar() As Double) As Boolean
+    Private Function AllInAscendingOrder(ByVal ar() As Double) As Boolean
         If IsNothing(ar) Then Return False
         If ar.Length = 1 Then Return True
 

@@ -14,8 +14,8 @@ Imports CommonFilesNI.clCustomScatterPlotMouseOver
 Imports CommonFilesNI.clCustomXYCursor
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
-    Inherits CommonFilesUtil.clCrossydaRenement
+Partial Public Class clCrossoverElementGr
+    Inherits CommonFilesUtil.clCrossoverElement
 
     Public Event RequestSaveAsXML As RequestSaveAsXMLEventHandler
     Public Event RequestDuplicateElement As RequestDuplicateElementEventHandler
@@ -25,8 +25,8 @@ Partial Public Class clCrossydaRenementGr
     Public Event ShapeChanged As ShapeChangedEventHandler
     Public Event AddUpdateInRenraNexProject As AddUpdateInRenraNexProjectEventHandler
 
-    Public Sub New(ByVal ElementName As String, ByVal GroupName_ As String, ByVal ElementType_ As ElementOrLineType, ByVal ElementColour As Color, ByVal bStraightLine_ As Boolean, ByVal CreatedBy_ As String, ByVal DateCreated_ As Date, ByVal grTrueWind_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal grPolar_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal grApparent_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal Polar_ As CommonFilesUtil.JalneRel.clPolar, ByVal NumPtsInCurve_ As Integer, ByVal tension_ As Double, ByVal eh_ As CommonFilesUtil.clErrorHandling, ByVal XMLFilePath_ As String, ByVal bXisTWA_ As Boolean, ByVal Alias_ As String, ByVal SailAreaX_ As Double, ByVal SailAreaUnits_ As String, ByVal bDisplaySailAreaInName_ As Boolean, ByVal SailWeightKg_ As Double, ByVal Comments_ As String, ByVal AddToGraph As Boolean, ByVal bRenraNexMenu As Boolean)
-        MyBase.New(ElementName, GroupName_, ElementType_, ElementColour, bStraightLine_, CreatedBy_, DateCreated_, Alias_, SailAreaX_, SailAreaUnits_, SailWeightKg_, Comments_, XMLFilePath_)
+    Public Sub New(ByVal ElementName As String, ByVal GroupName_ As String, ByVal ElementType_ As ElementOrLineType, ByVal ElementColour As Color, ByVal bStraightLine_ As Boolean, ByVal CreatedBy_ As String, ByVal DateCreated_ As Date, ByVal grTrueWind_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal grPolar_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal grApparent_ As NationalInstruments.UI.WindowsForms.ScatterGraph, ByVal Polar_ As CommonFilesUtil.JalneRel.clPolar, ByVal NumPtsInCurve_ As Integer, ByVal tension_ As Double, ByVal eh_ As CommonFilesUtil.clErrorHandling, ByVal XMLFilePath_ As String, ByVal bXisTWA_ As Boolean, ByVal Alias_ As String, ByVal SailArea_ As Double, ByVal SailAreaUnits_ As String, ByVal bDisplaySailAreaInName_ As Boolean, ByVal SailWeightKg_ As Double, ByVal Comments_ As String, ByVal AddToGraph As Boolean, ByVal bRenraNexMenu As Boolean)
+        MyBase.New(ElementName, GroupName_, ElementType_, ElementColour, bStraightLine_, CreatedBy_, DateCreated_, Alias_, SailArea_, SailAreaUnits_, SailWeightKg_, Comments_, XMLFilePath_)
 
         eh = eh_
         bRenraNex = bRenraNexMenu
@@ -95,8 +95,8 @@ Partial Public Class clCrossydaRenementGr
 
     End Sub
 
-    Public Function CloneGr() As clCrossydaRenementGr
-        Dim res As New clCrossydaRenementGr(MyBase.ElementName, GroupName, Type, Me.Colour, Me.bStraightLine, MyBase.CreatedBy, MyBase.DateCreated, grTrueWind, grPolar, grAppWind, Polar, Me.NumPtsInCurve, Me.tension, eh, Me.XMLFilePath, Me.bXisTWA, MyBase.AliasNamesString, SailArea, SailAreaUnits, Me.bDisplaySailAreaInName, SailWeightKg, MyBase.Comments, False, Me.bRenraNex)
+    Public Function CloneGr() As clCrossoverElementGr
+        Dim res As New clCrossoverElementGr(MyBase.ElementName, GroupName, Type, Me.Colour, Me.bStraightLine, MyBase.CreatedBy, MyBase.DateCreated, grTrueWind, grPolar, grAppWind, Polar, Me.NumPtsInCurve, Me.tension, eh, Me.XMLFilePath, Me.bXisTWA, MyBase.AliasNamesString, SailArea, SailAreaUnits, Me.bDisplaySailAreaInName, SailWeightKg, MyBase.Comments, False, Me.bRenraNex)
         ' The clone takes its shape from an XML round trip of this element. ShapePattern,
         ' LinePattern and LineWidth are set afterwards, so the source's values win over whatever
         ' FromXML leaves.
@@ -417,7 +417,7 @@ Partial Public Class clCrossydaRenementGr
         ' records.
         res.ptLabelPosition = New PointF(curLabel_T.XPosition, curLabel_T.YPosition)
         ' A new Font is built so the state does not share the label's Font instance.
-        res.LabelFontX = New Font(curLabel_T.LabelFont, curLabel_T.LabelFont.Style)
+        res.LabelFont = New Font(curLabel_T.LabelFont, curLabel_T.LabelFont.Style)
         res.LabelColour = curLabel_T.LabelForeColor
         res.BezierControlPointsVisible = BezierControlPointsVisible
         Return res

@@ -10,8 +10,8 @@ Imports CommonFilesNI
 Imports CommonFilesPerf
 
 Namespace CrossoverChartUC
-    Partial Public Class clCrossydaRenementGr
-        Inherits clCrossydaRenement
+    Partial Public Class clCrossoverElementGr
+        Inherits clCrossoverElement
 
 
         'Member Variables 'Graphs

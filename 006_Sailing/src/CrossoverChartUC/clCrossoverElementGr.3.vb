@@ -12,8 +12,8 @@ Imports NationalInstruments.UI
 Imports NationalInstruments.UI.WindowsForms
 
 Namespace CrossoverChartUC
-Partial Public Class clCrossydaRenementGr
-    Inherits clCrossydaRenement
+Partial Public Class clCrossoverElementGr
+    Inherits clCrossoverElement
 
 #Region "Variables"
 
