@@ -19,10 +19,11 @@ Public Module FormatHelpers
         End Sub
 
         ''' <summary>
-        ''' Loops bring any finite value into [0,360) before rounding, so -30 shows as 330 and 725
-        ''' as 5.
+        ''' The value is rounded first, then loops bring any finite value into [0,360), so -30 shows
+        ''' as 330 and 725 as 5.
         ''' </summary>
         Public Overrides Function FormatDouble(ByVal value As Double) As String
+            value = System.Math.Round(value, Me.decimals)
             While value < 0
                 value += 360
             End While
@@ -50,6 +51,7 @@ Public Module FormatHelpers
         ''' The range is (-180,180]: 190 shows as -170, and -180 itself shows as 180.
         ''' </summary>
         Public Overrides Function FormatDouble(ByVal value As Double) As String
+            value = System.Math.Round(value, Me.decimals)
             While value <= -180
                 value += 360
             End While
