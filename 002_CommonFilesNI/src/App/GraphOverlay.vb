@@ -176,8 +176,12 @@ Namespace App
                 If value <= 4 Then value = 4
                 If value > 100 Then value = 100
                 _labelFontSize = value
-                _LabelFontSmall = New Font(New FontFamily(EmbeddedResources.lj(507)), _labelFontSize, FontStyle.Regular, GraphicsUnit.Point)
-                _LabelFontBold = New Font(New FontFamily(EmbeddedResources.lj(507)), _labelFontSize + 2, FontStyle.Bold, GraphicsUnit.Point)
+                Dim oldSmall As Font = _LabelFontSmall
+                Dim oldBold As Font = _LabelFontBold
+                _LabelFontSmall = New Font(EmbeddedResources.lj(507), _labelFontSize, FontStyle.Regular, GraphicsUnit.Point)
+                _LabelFontBold = New Font(EmbeddedResources.lj(507), _labelFontSize + 2, FontStyle.Bold, GraphicsUnit.Point)
+                If oldSmall IsNot Nothing Then oldSmall.Dispose()
+                If oldBold IsNot Nothing Then oldBold.Dispose()
                 RaiseEvent StateChanged()
             End Set
         End Property
@@ -203,6 +207,7 @@ Namespace App
                 Return _sText
             End Get
             Set(ByVal value As String)
+                _sText = value
                 ' Any exception from the menu item is swallowed, so setting the caption never
                 ' throws.
                 Try
