@@ -411,9 +411,9 @@ Private labelText As String
             Dim labelPos As PointF
             Dim textBrush As Brush
 
-            ' The size is measured with line breaks turned into spaces, so it is that of one line.
-            ' DrawString below still draws the original text.
-            textSize = e.Graphics.MeasureString(labelText.Replace(ControlChars.NewLine, " "), CType(IIf(isHighlighted, highlightFont, defaultFont), Font))
+            ' The size is measured on the same text that DrawString below draws, line breaks
+            ' included.
+            textSize = e.Graphics.MeasureString(labelText, CType(IIf(isHighlighted, highlightFont, defaultFont), Font))
 
             center = New PointF(CSng(e.PointBounds.X + e.PointBounds.Width / 2), CSng(e.PointBounds.Y + e.PointBounds.Height / 2))
 
@@ -503,17 +503,25 @@ Private labelText As String
                         ' With square corners the fill covers only the text area, so padding
                         ' widens only the border frame. With rounded corners the fill uses the
                         ' padded frame.
-                        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(Math.Min(CInt((backOpacity * 255) / 100), 255), LabelBackColor)), New RectangleF(labelPos, textSize))
+                        Using backBrush As New SolidBrush(Color.FromArgb(Math.Min(CInt((backOpacity * 255) / 100), 255), LabelBackColor))
+                            e.Graphics.FillRectangle(backBrush, New RectangleF(labelPos, textSize))
+                        End Using
                     End If
                     If borderW > 0 AndAlso borderCol <> Color.Transparent AndAlso borderOpacity > 0 Then
-                        e.Graphics.DrawRectangle(New Pen(Color.FromArgb(Math.Min(CInt((borderOpacity * 255) / 100), 255), borderCol), borderW), frame)
+                        Using borderPen As New Pen(Color.FromArgb(Math.Min(CInt((borderOpacity * 255) / 100), 255), borderCol), borderW)
+                            e.Graphics.DrawRectangle(borderPen, frame)
+                        End Using
                     End If
                 Else
                     If (LabelBackColor <> Color.Transparent) AndAlso (backOpacity > 0) Then
-                        FillRoundedRectangle(e.Graphics, New SolidBrush(Color.FromArgb(Math.Min(CInt((backOpacity * 255) / 100), 255), LabelBackColor)), frame, radius)
+                        Using backBrush As New SolidBrush(Color.FromArgb(Math.Min(CInt((backOpacity * 255) / 100), 255), LabelBackColor))
+                            FillRoundedRectangle(e.Graphics, backBrush, frame, radius)
+                        End Using
                     End If
                     If borderW > 0 AndAlso borderCol <> Color.Transparent AndAlso borderOpacity > 0 Then
-                        DrawRoundedRectangle(e.Graphics, New Pen(Color.FromArgb(Math.Min(CInt((borderOpacity * 255) / 100), 255), borderCol), borderW), frame, radius)
+                        Using borderPen As New Pen(Color.FromArgb(Math.Min(CInt((borderOpacity * 255) / 100), 255), borderCol), borderW)
+                            DrawRoundedRectangle(e.Graphics, borderPen, frame, radius)
+                        End Using
                     End If
                 End If
 
@@ -523,6 +531,8 @@ Private labelText As String
                 ' coordinates again.
                 e.Graphics.ResetTransform()
             Catch ex As Exception
+            Finally
+                textBrush.Dispose()
             End Try
         End If
         ' Full appears in both lists, so it draws the label and then the image.
