@@ -13,8 +13,8 @@ Namespace App
         ''' </summary>
         Private mPointOpacity As Integer = 100 'Opacity of the point labels, specified in %
         ''' <summary>
-        ''' Must hold at least as many entries as plotted points, because OnBeforeDraw reads
-        ''' mPointLabels(n) for every mapped point outside any Try.
+        ''' May be shorter than the plotted points; points past its end get no label in
+        ''' OnBeforeDraw.
         ''' </summary>
         Private mPointLabels() As String = Nothing 'Labels to display for each point. This is indexed wrto the array index, NOT current cursor point number
 
@@ -68,6 +68,7 @@ Namespace App
                 ' and Nothing hides them. To keep them hidden, set PointLabelsVisible after
                 ' PointLabels.
                 mPointLabelsVisible = Not (IsNothing(mPointLabels))
+                Invalidate()
             End Set
         End Property
 
@@ -171,7 +172,7 @@ Namespace App
             Dim xp() As Double = GetXData()
             Dim yp() As Double = GetYData()
 
-            For n = 0 To points.Length - 1
+            For n = 0 To Math.Min(points.Length, mPointLabels.Length) - 1
                 ' Nothing compares equal to "" in Visual Basic, so Nothing entries are skipped
                 ' too. Points with NaN data get no label.
                 If (mPointLabels(n) = "") OrElse (Double.IsNaN(xp(n))) OrElse (Double.IsNaN(yp(n))) Then Continue For
