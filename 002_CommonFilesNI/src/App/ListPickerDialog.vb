@@ -9,8 +9,9 @@ Public Class ListPickerDialog
 
             '' first check if anything is selected
             If lsbListbox.SelectedItems.Count = 0 Then
-                ' With nothing selected, the first entry is returned, so an empty list has no
-                ' value to fall back on.
+                ' With nothing selected, the first entry is returned; an empty list returns
+                ' Nothing.
+                If Me.lsbListbox.Items.Count = 0 Then Return Nothing
                 Return CStr(Me.lsbListbox.Items(0))
             End If
             '' if its a multi select.... only find the first one
