@@ -70,6 +70,7 @@ Namespace App
 			End Get
 			Set(ByVal value As String())
 				pointLabelsValue = value
+				Invalidate()
 			End Set
 		End Property
 
@@ -181,7 +182,7 @@ Namespace App
 						Dim Graphx As Double = xData(i)
 						Dim Graphy As Double = yData(i)
 						' NaN coordinates leave a gap instead of a marker.
-						If Double.IsNaN(Graphx) OrElse Double.IsNaN(Graphy) Then Continue For
+						If Double.IsNaN(Graphx) OrElse Double.IsNaN(Graphy) Then br.Dispose() : Continue For
 						Dim mappedPoint As PointF = plot.[MapDataPoint](e.Bounds, Graphx, Graphy)
 						If (highlightOnMouseOverValue AndAlso highlightEnableValue) Or highlightedValue Then
 							' When highlighted, the marker grows by 2. A black ellipse 2 larger
@@ -190,15 +191,18 @@ Namespace App
 							pointDrawSize = New Size(pointDrawSize.Width + 2, pointDrawSize.Height + 2)
 							Dim highlightBounds As Size = New Size(pointDrawSize.Width + 2, pointDrawSize.Height + 2)
 							Dim highlightRectLocation As PointF = mappedPoint
-							highlightRectLocation.X -= highlightBounds.Height / 2
-							highlightRectLocation.Y -= highlightBounds.Width / 2
+							highlightRectLocation.X -= highlightBounds.Width / 2
+							highlightRectLocation.Y -= highlightBounds.Height / 2
 							Dim highlightBoundsRect As RectangleF = New RectangleF(highlightRectLocation, highlightBounds)
-							g.FillEllipse(New SolidBrush(Color.Black), highlightBoundsRect)
+							Using highlightBrush As New SolidBrush(Color.Black)
+								g.FillEllipse(highlightBrush, highlightBoundsRect)
+							End Using
 						End If
-						mappedPoint.X -= pointDrawSize.Height / 2
-						mappedPoint.Y -= pointDrawSize.Width / 2
+						mappedPoint.X -= pointDrawSize.Width / 2
+						mappedPoint.Y -= pointDrawSize.Height / 2
 						Dim boundsRect As New RectangleF(mappedPoint, pointDrawSize)
 						g.FillEllipse(br, boundsRect)
+						br.Dispose()
 					Next
 					' The markers were drawn here, so cancelling stops the base renderer drawing
 					' them again.
@@ -210,10 +214,9 @@ Namespace App
 			Dim mPoints() As PointF = MyBase.MapDataPoints(e.Bounds)
 			Dim xVals() As Double = MyBase.GetXData
 			Dim yVals() As Double = MyBase.GetYData
-			' Labels are indexed over all data points, not the clipped ones. PointLabels needs at
-			' least as many entries as there are data points. Empty labels and NaN coordinates are
-			' skipped.
-			For j As Integer = 0 To mPoints.Length - 1
+			' Labels are indexed over all data points, not the clipped ones. Points past the end of
+			' PointLabels get no label. Empty labels and NaN coordinates are skipped.
+			For j As Integer = 0 To Math.Min(mPoints.Length, pointLabelsValue.Length) - 1
 				If pointLabelsValue(j) = "" OrElse Double.IsNaN(xVals(j)) OrElse Double.IsNaN(yVals(j)) Then Continue For
 				Dim thisFont As Font
 				If IsNothing(pointLabelFontsValue) Then
@@ -506,13 +509,13 @@ Namespace App
 					If Not (Double.IsNaN(xData(i - 1)) OrElse Double.IsNaN(yData(i - 1)) OrElse Double.IsNaN(xData(i)) OrElse Double.IsNaN(yData(i))) Then
 						Dim segmentColor As Color = MyBase.LineColor
 						Dim theweight As Double
-						' The segment ending at point i takes its weight from ValuesArray(i + 1),
-						' clamped to the last entry. With 5 values (UBound 4), segments i = 3 and
-						' i = 4 both use entry 4.
-						If UBound(editValuesArrayValue) < i + 1 Then
+						' The segment ending at point i takes its weight from ValuesArray(i),
+						' clamped to the last entry. With 3 values (UBound 2), segments i = 2 to
+						' i = 4 all use entry 2.
+						If UBound(editValuesArrayValue) < i Then
 							theweight = editValuesArrayValue(UBound(editValuesArrayValue))
 						Else
-							theweight = editValuesArrayValue(i + 1)
+							theweight = editValuesArrayValue(i)
 						End If
 						' A NaN weight draws the segment black instead of asking the colour scale.
 						If Double.IsNaN(theweight) Then
@@ -528,6 +531,7 @@ Namespace App
 						' where it meets the next segment.
 						segmentPen.EndCap = System.Drawing.Drawing2D.LineCap.Round
 						e.Graphics.DrawLine(segmentPen, startPoint, endPoint)
+						segmentPen.Dispose()
 					End If
 					previousPoints = currentPoints
 				Next
@@ -584,14 +588,15 @@ Namespace App
 
 		Protected Overrides Sub OnBeforeDraw(ByVal e As BeforeDrawXYPlotEventArgs)
 
-			If Not changedThresholdValue Then
+			If Not changedThresholdValue OrElse IsNothing(editWeightValue) Then
 				MyBase.OnBeforeDraw(e)
 				Exit Sub
 			End If
 			Dim plot As XYPlot = e.Plot
 			Dim xData As Double() = Nothing
 			Dim yData As Double() = Nothing
-			plot.ClipDataPoints(xData, yData)
+			xData = MyBase.GetXData
+			yData = MyBase.GetYData
 			If IsNothing(xData) OrElse xData.Length = 0 Then
 				MyBase.OnBeforeDraw(e)
 				Exit Sub
@@ -607,9 +612,13 @@ Namespace App
 				Dim Graphx As Double = xData(i)
 				Dim Graphy As Double = yData(i)
 				Dim mappedPoint As PointF = plot.[MapDataPoint](e.Bounds, Graphx, Graphy)
+				If Not (mappedPoint.X >= e.Bounds.Left AndAlso mappedPoint.X <= e.Bounds.Right AndAlso mappedPoint.Y >= e.Bounds.Top AndAlso mappedPoint.Y <= e.Bounds.Bottom) Then Continue For
+				mappedPoint.X -= drawPointSize.Width / 2
+				mappedPoint.Y -= drawPointSize.Height / 2
 				Dim boundsRect As New RectangleF(mappedPoint, drawPointSize)
 				g.FillEllipse(br, boundsRect)
 			Next
+			br.Dispose()
 			' The filtered markers were drawn here, so the base marker drawing is cancelled.
 			e.Cancel = True
 		End Sub
@@ -657,6 +666,7 @@ Namespace App
 				' Assigning labels turns visibility back on whenever they are not Nothing. This
 				' overrides an earlier PointLabelsVisible = False.
 				editPointLabelsVisibleValue = Not IsNothing(editLabelsValue)
+				Invalidate()
 			End Set
 		End Property
 		Public Property PointLabelsVisible As Boolean
@@ -719,9 +729,9 @@ Namespace App
 			Dim mPoints() As PointF = MyBase.MapDataPoints(e.Bounds)
 			Dim xVals() As Double = MyBase.GetXData
 			Dim yVals() As Double = MyBase.GetYData
-			For j As Integer = 0 To mPoints.Length - 1
-				' As above, labels are indexed over all data points, so PointLabels needs one
-				' entry per point. Empty labels and NaN coordinates are skipped.
+			For j As Integer = 0 To Math.Min(mPoints.Length, editLabelsValue.Length) - 1
+				' As above, labels are indexed over all data points, and points past the end of
+				' PointLabels get no label. Empty labels and NaN coordinates are skipped.
 				If editLabelsValue(j) = "" OrElse Double.IsNaN(xVals(j)) OrElse Double.IsNaN(yVals(j)) Then Continue For
 				Dim thisFont As Font
 				If IsNothing(editPointLabelFontsValue) Then
