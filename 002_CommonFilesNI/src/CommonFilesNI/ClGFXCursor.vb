@@ -149,12 +149,16 @@ Public Class clGFXCursor
 
 		If MouseOver Then
 			If mvarLabelMouseOverBackgroundColour <> Color.Transparent Then
-				GFX.FillRectangle(New SolidBrush(mvarLabelMouseOverBackgroundColour), RectLabel)
+				Using bgBrush As New SolidBrush(mvarLabelMouseOverBackgroundColour)
+					GFX.FillRectangle(bgBrush, RectLabel)
+				End Using
 			End If
 			GFX.DrawString(Label, mvarLabelSelectedFont, mvarLabelBrush, RectLabel)
 		Else
 			If mvarLabelBackgroundColour <> Color.Transparent Then
-				GFX.FillRectangle(New SolidBrush(mvarLabelBackgroundColour), RectLabel)
+				Using bgBrush As New SolidBrush(mvarLabelBackgroundColour)
+					GFX.FillRectangle(bgBrush, RectLabel)
+				End Using
 			End If
 			GFX.DrawString(Label, mvarLabelFont, mvarLabelBrush, RectLabel)
 		End If
@@ -186,12 +190,12 @@ Public Class clGFXCursor
 					' edge.
 					RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X + RectLabelBKGnd.Width, RectLabelBKGnd.Y)
 				End If
-				If RectLabelBKGnd.Location.Y < RectLabelBKGnd.Top Then
-					RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X, RectLabelBKGnd.Top)
+				If RectLabelBKGnd.Location.Y < rectXYBoundsPix.Y Then
+					RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X, rectXYBoundsPix.Y)
 				ElseIf RectLabelBKGnd.Location.Y + RectLabelBKGnd.Height > rectXYBoundsPix.Y + rectXYBoundsPix.Height Then
 					' Aligns the box's bottom edge with the plot's bottom edge.
 					RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X, rectXYBoundsPix.Y + rectXYBoundsPix.Height - RectLabelBKGnd.Height)
-					If RectLabelBKGnd.Location.Y < RectLabelBKGnd.Top Then RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X, RectLabelBKGnd.Top)
+					If RectLabelBKGnd.Location.Y < rectXYBoundsPix.Y Then RectLabelBKGnd.Location = New PointF(RectLabelBKGnd.X, rectXYBoundsPix.Y)
 				End If
 			End If
 		End If
@@ -200,7 +204,9 @@ Public Class clGFXCursor
 		RectLabel.Location = New PointF(RectLabelBKGnd.X + Padding, RectLabelBKGnd.Y + Padding)
 
 		GFX.FillRectangle(mvarMouseOverLabelBackgroundBrush, RectLabelBKGnd)
-		GFX.DrawRectangle(New Pen(Color.Gray, 1.0F), RectLabelBKGnd.X, RectLabelBKGnd.Y, RectLabelBKGnd.Width, RectLabelBKGnd.Height)
+		Using borderPen As New Pen(Color.Gray, 1.0F)
+			GFX.DrawRectangle(borderPen, RectLabelBKGnd.X, RectLabelBKGnd.Y, RectLabelBKGnd.Width, RectLabelBKGnd.Height)
+		End Using
 		GFX.DrawString(MouseOverLabel, mvarMouseOverLabelFont, mvarMouseOverLabelBrush, RectLabel)
 
 	End Sub
@@ -399,6 +405,7 @@ Public Class clGFXCursor
 		If gr_.XAxes(0).Inverted Then ptVirtualPos.X = 1.0F - ptVirtualPos.X
 
 		ptVirtualPos.Y = (xyCoord.Y - rectXY_MinMax.Y) / rectXY_MinMax.Height
+		If gr_.YAxes(0).Inverted Then ptVirtualPos.Y = 1.0F - ptVirtualPos.Y
 
 		ptPixelPos = gr_.VirtualToPoint(ptVirtualPos)
 
