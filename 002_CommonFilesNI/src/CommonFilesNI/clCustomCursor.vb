@@ -283,8 +283,8 @@ Public Class clCustomCursor
     ''' </summary>
     Public Property LabelPadding() As Int32
         Set(ByVal Value As Int32)
-            If m_lblPadding < 0 Then m_lblPadding = 0
             m_lblPadding = Value
+            If m_lblPadding < 0 Then m_lblPadding = 0
             Invalidate()
         End Set
         Get
@@ -629,16 +629,30 @@ Public Class clCustomCursor
                 If m_BorderRadius = 0 Then
                     If MyBase.LabelBackColor <> Color.Transparent AndAlso m_bkgOpacity > 0 Then
                         'Transparent background colour
-                        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(Min(CInt(m_bkgOpacity * 255 / 100), 255), MyBase.LabelBackColor)), New Drawing.RectangleF(P_Adjusted, siz))
+                        Using bkgBrush As New SolidBrush(Color.FromArgb(Min(CInt(m_bkgOpacity * 255 / 100), 255), MyBase.LabelBackColor))
+                            e.Graphics.FillRectangle(bkgBrush, New Drawing.RectangleF(P_Adjusted, siz))
+                        End Using
                     End If
 
-                    If m_BorderWidth > 0 AndAlso m_BorderColour <> Color.Transparent AndAlso m_BorderOpacity > 0 Then e.Graphics.DrawRectangle(New Pen(Color.FromArgb(Min(CInt(m_BorderOpacity * 255 / 100), 255), m_BorderColour), m_BorderWidth), rect)
+                    If m_BorderWidth > 0 AndAlso m_BorderColour <> Color.Transparent AndAlso m_BorderOpacity > 0 Then
+                        Using borderPen As New Pen(Color.FromArgb(Min(CInt(m_BorderOpacity * 255 / 100), 255), m_BorderColour), m_BorderWidth)
+                            e.Graphics.DrawRectangle(borderPen, rect)
+                        End Using
+                    End If
                 Else
                     'Background
-                    If MyBase.LabelBackColor <> Color.Transparent AndAlso m_bkgOpacity > 0 Then FillRoundedRectangle(e.Graphics, New SolidBrush(Color.FromArgb(Min(CInt(m_bkgOpacity * 255 / 100), 255), MyBase.LabelBackColor)), rect, m_BorderRadius)
+                    If MyBase.LabelBackColor <> Color.Transparent AndAlso m_bkgOpacity > 0 Then
+                        Using bkgBrush As New SolidBrush(Color.FromArgb(Min(CInt(m_bkgOpacity * 255 / 100), 255), MyBase.LabelBackColor))
+                            FillRoundedRectangle(e.Graphics, bkgBrush, rect, m_BorderRadius)
+                        End Using
+                    End If
 
                     'Border
-                    If m_BorderWidth > 0 AndAlso m_BorderColour <> Color.Transparent AndAlso m_BorderOpacity > 0 Then DrawRoundedRectangle(e.Graphics, New Pen(Color.FromArgb(Min(CInt(m_BorderOpacity * 255 / 100), 255), m_BorderColour), m_BorderWidth), rect, m_BorderRadius)
+                    If m_BorderWidth > 0 AndAlso m_BorderColour <> Color.Transparent AndAlso m_BorderOpacity > 0 Then
+                        Using borderPen As New Pen(Color.FromArgb(Min(CInt(m_BorderOpacity * 255 / 100), 255), m_BorderColour), m_BorderWidth)
+                            DrawRoundedRectangle(e.Graphics, borderPen, rect, m_BorderRadius)
+                        End Using
+                    End If
                 End If
 
                 e.Graphics.DrawString(m_Label, If(m_highlighted, m_LabelFontHighlight, m_LabelFontDefault), textBrush, New PointF(P_Adjusted.X, P_Adjusted.Y))
@@ -648,6 +662,7 @@ Public Class clCustomCursor
             Catch
 
             End Try
+            textBrush.Dispose()
 
         End If
 
@@ -794,7 +809,7 @@ Public Class clCustomCursor
         End If
 
         'False by default, will be turned true if otherwise 
-        If m_DragDropping = True Then
+        If m_DragDropping = True OrElse e.Action = NationalInstruments.UI.Action.CursorMovePrimary Then
             If Not IsNothing(poly_Outside) Then
                 Dim P As PointF = New PointF(CType(e.XPosition, Single), CType(e.YPosition, Single))
 
@@ -937,16 +952,17 @@ Public Class clCustomCursor
         'This is useful for the overload of CursorMove which moves a cursor to another cursor!
         If (Not IsNothing(m_ShadowCursor)) AndAlso (Me IsNot m_ShadowCursor) Then
             If (m_ShadowCursor.XPosition <> Me.XPosition) Or (m_ShadowCursor.YPosition <> Me.YPosition) Then
+                'Shadow cursor is locked
+                Dim isLocked As Boolean = m_ShadowCursor.Locked
                 Try
-                    'Shadow cursor is locked
-                    Dim isLocked As Boolean = m_ShadowCursor.Locked
                     ' A Locked cursor returns from OnAfterMove at once, so the shadow is unlocked
                     ' for the move to let its own follow-up run. Its previous lock state is
                     ' restored afterwards.
                     m_ShadowCursor.Locked = False
                     m_ShadowCursor.MoveCursor(MyBase.XPosition, MyBase.YPosition)
-                    m_ShadowCursor.Locked = isLocked
                 Catch ex As Exception  'Some times: value is incorrect
+                Finally
+                    m_ShadowCursor.Locked = isLocked
                 End Try
             End If
         End If
