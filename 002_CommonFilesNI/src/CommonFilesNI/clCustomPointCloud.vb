@@ -83,6 +83,7 @@ Public Class clCustomPointCloud
         End Get
         Set(ByVal Value As String())
             pstrPointLabels = Value
+            Invalidate()
         End Set
     End Property
 
@@ -194,7 +195,7 @@ Public Class clCustomPointCloud
             Dim yCartesianPoint As Double = yCartesianData(intN)
 
             ' NaN coordinates mark gaps and are not drawn.
-            If Double.IsNaN(xCartesianPoint) OrElse Double.IsNaN(yCartesianPoint) Then Continue For
+            If Double.IsNaN(xCartesianPoint) OrElse Double.IsNaN(yCartesianPoint) Then cBrush.Dispose() : Continue For
 
             Dim cListLoc As PointF = plotUs.MapDataPoint(e.Bounds, (xCartesianPoint), (yCartesianPoint))
 
@@ -205,19 +206,22 @@ Public Class clCustomPointCloud
                 drawPointSize = New Size(PointSize.Width + 2, PointSize.Height + 2)
                 Dim backSquareSize As New Size(drawPointSize.Width + 2, drawPointSize.Height + 2)
                 Dim bottomLeftCorner As PointF = cListLoc
-                bottomLeftCorner.X = bottomLeftCorner.X - backSquareSize.Height / 2
-                bottomLeftCorner.Y = bottomLeftCorner.Y - backSquareSize.Width / 2
+                bottomLeftCorner.X = bottomLeftCorner.X - backSquareSize.Width / 2
+                bottomLeftCorner.Y = bottomLeftCorner.Y - backSquareSize.Height / 2
                 Dim bottomSquareRect As New RectangleF(bottomLeftCorner, backSquareSize)
-                G.FillEllipse(New System.Drawing.SolidBrush(Color.Black), bottomSquareRect)
+                G.FillEllipse(System.Drawing.Brushes.Black, bottomSquareRect)
             End If
 
-            cListLoc.X = cListLoc.X - drawPointSize.Height / 2
-            cListLoc.Y = cListLoc.Y - drawPointSize.Width / 2
+            cListLoc.X = cListLoc.X - drawPointSize.Width / 2
+            cListLoc.Y = cListLoc.Y - drawPointSize.Height / 2
             Dim rectPoints As New RectangleF(cListLoc, drawPointSize)
             G.FillEllipse(cBrush, rectPoints)
+            cBrush.Dispose()
         Next
+        cPen.Dispose()
 
         ' Skips the base drawing. Labels are drawn after both paths.
+        e.Cancel = True
         GoTo plotLabels
 
 PlotAsUsual:
@@ -232,7 +236,7 @@ plotLabels:
         Dim xCartesianValues() As Double = GetXData()
         Dim yCartesianValues() As Double = GetYData()
 
-        For n As Integer = 0 To pointsArray.Length - 1
+        For n As Integer = 0 To Math.Min(pointsArray.Length, pstrPointLabels.Length) - 1
             If pstrPointLabels(n) = "" OrElse Double.IsNaN(xCartesianValues(n)) OrElse Double.IsNaN(yCartesianValues(n)) Then Continue For
 
             'get the settings for this label/point
@@ -297,10 +301,16 @@ plotLabels:
         r.Size = New SizeF(sz.Width, sz.Height)
         Dim col As Color = Color.FromArgb(Math.Min(Opacity * 255 / 100, 255), bk)
         If pintLabelOpacity > 0 Then
-            e.FillRectangle(New SolidBrush(col), r)
-            e.DrawRectangle(New Pen(br), r.Left, r.Top, r.Width, r.Height)
+            Using bkBrush As New SolidBrush(col)
+                e.FillRectangle(bkBrush, r)
+            End Using
+            Using brPen As New Pen(br)
+                e.DrawRectangle(brPen, r.Left, r.Top, r.Width, r.Height)
+            End Using
         End If
-        e.DrawString(label, fnt, New SolidBrush(fr), r.Location)
+        Using frBrush As New SolidBrush(fr)
+            e.DrawString(label, fnt, frBrush, r.Location)
+        End Using
     End Sub
 
     ''' <summary>
