@@ -97,13 +97,13 @@ Public Class clCustomScatterPlotTrackColour
             If Double.IsNaN(xCartesianData(intN - 1)) OrElse Double.IsNaN(yCartesianData(intN - 1)) OrElse Double.IsNaN(xCartesianData(intN)) OrElse Double.IsNaN(yCartesianData(intN)) Then GoTo nxt
 
             Dim c As Color = MyBase.LineColor
-            ' Segment intN-1 to intN takes value intN+1, and past the end the last value. E.g. 5
-            ' points and 5 values give values 2,3,4,4 for the four segments. Indexed against the
+            ' Segment intN-1 to intN takes value intN, and past the end the last value. E.g. 5
+            ' points and 3 values give values 1,2,2,2 for the four segments. Indexed against the
             ' clipped data, and the array must not be empty.
-            If UBound(pdblValuesArray) < intN + 1 Then
+            If UBound(pdblValuesArray) < intN Then
                 dblT = pdblValuesArray(UBound(pdblValuesArray))
             Else
-                dblT = pdblValuesArray(intN + 1)
+                dblT = pdblValuesArray(intN)
             End If
             ' A NaN value draws a black segment.
             If Double.IsNaN(dblT) Then
@@ -111,12 +111,14 @@ Public Class clCustomScatterPlotTrackColour
             Else
                 c = pmyCustomColor.GetColor(dblT)
             End If
+            c = Color.FromArgb(CInt(c.A * intAlpha / 255), c)
             Dim p1 As PointF = plotUs.MapDataPoint(e.Bounds, pnt0.X, pnt0.Y)
             Dim p2 As PointF = plotUs.MapDataPoint(e.Bounds, pnt1.X, pnt1.Y)
             Dim p As New Pen(c, MyBase.LineWidth)
             ' Round end caps close the gaps at the joins between segments.
             p.EndCap = Drawing2D.LineCap.Round
             e.Graphics.DrawLine(p, p1, p2)
+            p.Dispose()
 nxt:
             pnt0 = pnt1
         Next
