@@ -51,6 +51,7 @@ Public Class clCustomScatterPlot_MouseOverPtLabels
             ' Assigning labels also turns display on, and assigning Nothing turns it off.
             g_PointLabels = Value
             g_bDisplayLabels = Not (IsNothing(g_PointLabels))
+            Invalidate()
         End Set
     End Property
 
@@ -128,9 +129,9 @@ Public Class clCustomScatterPlot_MouseOverPtLabels
         Dim bLabelBorderCol As Color
 
 
-        ' Labels are matched to points by index, so PointLabels needs an entry for every mapped
-        ' point. A point with a NaN X or Y gets no label.
-        For lPtIndex = 0 To aloPts.Length - 1
+        ' Labels are matched to points by index, so a mapped point past the end of PointLabels
+        ' gets no label. A point with a NaN X or Y gets no label.
+        For lPtIndex = 0 To Math.Min(aloPts.Length, g_PointLabels.Length) - 1
             ' Skip if label is empty string
             If g_PointLabels(lPtIndex) = "" OrElse Double.IsNaN(adX(lPtIndex)) OrElse Double.IsNaN(adY(lPtIndex)) Then Continue For
 
@@ -199,10 +200,12 @@ Public Class clCustomScatterPlot_MouseOverPtLabels
         Dim oAtColor As Color = Color.FromArgb(Math.Min(CInt(lOpacity * 255 / 100), 255), loBackCol)
         ' Alpha is Opacity scaled to 0..255. For example, 50 gives 50 * 255 / 100 = 127.5, which
         ' CInt rounds to 128.
-        e.FillRectangle(New SolidBrush(oAtColor), oLblRect)
-        ' draw the rectangle boundary
-        e.DrawRectangle(New Pen(loBorderCol), oLblRect.Left, oLblRect.Top, oLblRect.Width, oLblRect.Height)
-        e.DrawString(sLabel, oFnt, New SolidBrush(loForeCol), oLblRect.Location)
+        Using oFillBrush As New SolidBrush(oAtColor), oBorderPen As New Pen(loBorderCol), oTextBrush As New SolidBrush(loForeCol)
+            e.FillRectangle(oFillBrush, oLblRect)
+            ' draw the rectangle boundary
+            e.DrawRectangle(oBorderPen, oLblRect.Left, oLblRect.Top, oLblRect.Width, oLblRect.Height)
+            e.DrawString(sLabel, oFnt, oTextBrush, oLblRect.Location)
+        End Using
     End Sub
 End Class
 End Namespace
