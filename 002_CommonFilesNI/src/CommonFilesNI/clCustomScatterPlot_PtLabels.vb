@@ -52,6 +52,7 @@ Public Class clCustomScatterPlot_PtLabels
             ' Assigning labels also turns display on, and assigning Nothing turns it off.
             g_PointLabels = Value
             g_bDisplayLabels = Not (IsNothing(g_PointLabels))
+            Invalidate()
         End Set
     End Property
 
@@ -129,9 +130,9 @@ Public Class clCustomScatterPlot_PtLabels
         Dim bLabelBorderCol As Color
 
 
-        ' Labels are matched to points by index, so PointLabels needs an entry for every mapped
-        ' point. A point with a NaN X or Y gets no label.
-        For lPtIndex = 0 To aloPts.Length - 1
+        ' Labels are matched to points by index, so a mapped point past the end of PointLabels
+        ' gets no label. A point with a NaN X or Y gets no label.
+        For lPtIndex = 0 To Math.Min(aloPts.Length, g_PointLabels.Length) - 1
             ' Skip if label is empty string
             If g_PointLabels(lPtIndex) = "" OrElse Double.IsNaN(adX(lPtIndex)) OrElse Double.IsNaN(adY(lPtIndex)) Then Continue For
 
@@ -200,10 +201,16 @@ Public Class clCustomScatterPlot_PtLabels
         Dim oAtColor As Color = Color.FromArgb(Math.Min(CInt(lOpacity * 255 / 100), 255), loBackCol)
         ' Alpha is Opacity scaled to 0..255. For example, 50 gives 50 * 255 / 100 = 127.5, which
         ' CInt rounds to 128.
-        e.FillRectangle(New SolidBrush(oAtColor), oLblRect)
+        Using oFillBrush As New SolidBrush(oAtColor)
+            e.FillRectangle(oFillBrush, oLblRect)
+        End Using
         ' draw the rectangle boundary
-        e.DrawRectangle(New Pen(loBorderCol), oLblRect.Left, oLblRect.Top, oLblRect.Width, oLblRect.Height)
-        e.DrawString(sLabel, oFnt, New SolidBrush(loForeCol), oLblRect.Location)
+        Using oBorderPen As New Pen(loBorderCol)
+            e.DrawRectangle(oBorderPen, oLblRect.Left, oLblRect.Top, oLblRect.Width, oLblRect.Height)
+        End Using
+        Using oTextBrush As New SolidBrush(loForeCol)
+            e.DrawString(sLabel, oFnt, oTextBrush, oLblRect.Location)
+        End Using
     End Sub
 
 
