@@ -60,13 +60,12 @@ Public Class clCustomScatterPointsWeightPlot
 
     Protected Overrides Sub OnBeforeDraw(ByVal e As NationalInstruments.UI.BeforeDrawXYPlotEventArgs)
 
-        If Not pblnDefinedWeightRange Then GoTo PlotAsUsual
+        If Not pblnDefinedWeightRange OrElse IsNothing(pdblWeight) Then GoTo PlotAsUsual
 
         Dim plotUs As XYPlot = e.Plot
-        'get the cartesian data the user added, clipped at the visible axis ranges
-        Dim xCartesianData() As Double = Nothing
-        Dim yCartesianData() As Double = Nothing
-        plotUs.ClipDataPoints(xCartesianData, yCartesianData)
+        'get the cartesian data the user added; points outside the plot area are skipped below
+        Dim xCartesianData() As Double = GetXData()
+        Dim yCartesianData() As Double = GetYData()
 
         'only proceed if there is some data to plot
         If IsNothing(xCartesianData) OrElse xCartesianData.Length = 0 Then GoTo PlotAsUsual
@@ -79,20 +78,23 @@ Public Class clCustomScatterPointsWeightPlot
 
         For intN As Integer = 0 To xCartesianData.Length - 1
 
-            ' Weight is indexed by position in the clipped data and needs at least one entry per
-            ' visible point.
+            ' Weight is indexed by position in the data and needs at least one entry per point.
             If pdblWeight(intN) < pdblminWeight Or pdblWeight(intN) > pdblmaxWeight Then GoTo nxtP
 
             Dim xCartesianPoint As Double = xCartesianData(intN)
             Dim yCartesianPoint As Double = yCartesianData(intN)
 
             Dim cListLoc As PointF = plotUs.MapDataPoint(e.Bounds, (xCartesianPoint), (yCartesianPoint))
+            If cListLoc.X < e.Bounds.Left OrElse cListLoc.X > e.Bounds.Right OrElse cListLoc.Y < e.Bounds.Top OrElse cListLoc.Y > e.Bounds.Bottom Then GoTo nxtP
 
-            Dim RectPoints As New RectangleF(cListLoc, drawPointSize)
+            Dim RectPoints As New RectangleF(cListLoc.X - drawPointSize.Width / 2.0F, cListLoc.Y - drawPointSize.Height / 2.0F, drawPointSize.Width, drawPointSize.Height)
             G.FillEllipse(cBrush, RectPoints)
 
 nxtP:
         Next
+
+        cBrush.Dispose()
+        cPen.Dispose()
 
         ' Set after the custom drawing so the standard points are not drawn over it.
         e.Cancel = True 'stop the standard plotting
