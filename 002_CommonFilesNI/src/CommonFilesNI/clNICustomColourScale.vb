@@ -56,7 +56,8 @@ Namespace CommonFilesNI
 
         ' start on element 2, and finish at 2 from last....
         MyBase.Range = New NationalInstruments.UI.Range(arrVal(0), arrVal(UBound(arrVal)))
-        ' With only two points there is nothing between them, so ColorMap is left untouched.
+        ' With only two points there is nothing between them, so ColorMap is left empty.
+        MyBase.ColorMap.Clear()
         If UBound(arrCol) > 1 Then
             For i = 1 To ((UBound(arrCol)) - 1)
                 MyBase.ColorMap.Add(arrVal(i), arrCol(i))
@@ -278,6 +279,7 @@ Namespace CommonFilesNI
                 Return
             End If
             Dim arr() As Color = dlg.ColourScheme
+            dlg.Dispose()
             If IsNothing(arr) Then Exit Sub
             ' Each list colour sits at its own index. For example, 4 colours give range 0..3, with
             ' colours 0 and 3 as low and high and entries at 1 and 2.
