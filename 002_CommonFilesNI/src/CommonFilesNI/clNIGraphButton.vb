@@ -110,6 +110,7 @@ Public Class clNiGraphButton
         imgAtt = shadeImageBackColour(img, col)
         imgMouseOverAtt = shadeImageBackColour(imgMouseOver, col)
         imgClickAtt = shadeImageBackColour(imgClick, col)
+        hasMouseEntered = False
 
 
         ShapeFillStyle = NationalInstruments.UI.FillStyle.FromImage(imgAtt, NationalInstruments.UI.ImageAlignment.Center)
@@ -148,6 +149,8 @@ Public Class clNiGraphButton
             Next
         Next
 
+        Gr_.Dispose()
+        bmpdrawCpy_.Dispose()
         Return drawBmp_
     End Function
 
