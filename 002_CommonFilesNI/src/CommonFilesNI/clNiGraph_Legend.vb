@@ -30,6 +30,7 @@ Public Class clNiGraph_Legend
     Private mOffset As PointF = New PointF(0.0, 0.0)
 
     Private mDefaultOffset As PointF = PointF.Empty ' Default relative offset to top-right of graph (legend can shift down if exceed length vertically)
+    Private mDefaultOffsetSet As Boolean = False ' Default offset has been taken from a Draw
     Private mHighlighted As Boolean = False ' Legend currently highlighted (following move by user)
     Private mInitPosition As PointF = PointF.Empty
     Private mDragging As Boolean = False ' Dragging is in progress
@@ -140,11 +141,18 @@ Public Class clNiGraph_Legend
             mInitPosition = PointF.Empty
         End While
         ' The first offset seen while no default is held becomes the reset target. A zero offset
-        ' counts as empty, so a later Draw may replace that default.
-        If mDefaultOffset.IsEmpty Then mDefaultOffset = mOffset
+        ' is kept as the default once taken, so a later Draw does not replace it.
+        If Not mDefaultOffsetSet Then
+            mDefaultOffset = mOffset
+            mDefaultOffsetSet = True
+        End If
 
-        GFX.FillRectangle(New SolidBrush(Color.White), mBounds)
-        GFX.DrawRectangle(New Pen(Color.Black, If(mHighlighted, 2, 1)), New Rectangle(CInt(mBounds.X), CInt(mBounds.Y), CInt(mBounds.Width), CInt(mBounds.Height)))
+        Using bgBrush As New SolidBrush(Color.White)
+            GFX.FillRectangle(bgBrush, mBounds)
+        End Using
+        Using borderPen As New Pen(Color.Black, If(mHighlighted, 2, 1))
+            GFX.DrawRectangle(borderPen, New Rectangle(CInt(mBounds.X), CInt(mBounds.Y), CInt(mBounds.Width), CInt(mBounds.Height)))
+        End Using
 
         legendTopLeft.X += textGap
         legendTopLeft.Y += textGap
@@ -168,14 +176,18 @@ Public Class clNiGraph_Legend
                     Dim r As New Rectangle(CInt(legendTopLeft.X), CInt(legendTopLeft.Y), colourBoxDimensions.Width, boxLegendDimensions.Height)
                     Dim gradBrush As New LinearGradientBrush(r, clLower, clUpper, LinearGradientMode.Vertical)
                     GFX.FillRectangle(gradBrush, legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
+                    gradBrush.Dispose()
                     ' The band's bottom edge is drawn in the upper colour.
                     Dim linePen As New Pen(clUpper, 1)
                     GFX.DrawLine(linePen, New Point(CInt(legendTopLeft.X), CInt(legendTopLeft.Y + boxLegendDimensions.Height)), New Point(CInt(legendTopLeft.X + colourBoxDimensions.Width), CInt(legendTopLeft.Y + boxLegendDimensions.Height)))
+                    linePen.Dispose()
                     legendTopLeft.Y += boxHeight_Half
                 Else
                     ' Each discrete band takes the colour of its upper boundary, so mColours(0) is
                     ' never drawn in this mode.
-                    GFX.FillRectangle(New SolidBrush(mColours(af + 1)), legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
+                    Using bandBrush As New SolidBrush(mColours(af + 1))
+                        GFX.FillRectangle(bandBrush, legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
+                    End Using
                     GFX.DrawRectangle(Pens.Black, legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
                     legendTopLeft.Y += boxHeight_Half
                 End If
@@ -185,7 +197,9 @@ Public Class clNiGraph_Legend
             GFX.DrawString(mLabels(mLabels.Count - 1), mLabelFont, mTextBrush, New PointF(legendTopLeft.X + colourBoxDimensions.Width + textGap, legendTopLeft.Y + strokeHeight / 2))
         Else
             For af = 0 To mLabels.Count - 1
-                GFX.FillRectangle(New SolidBrush(mColours(af)), legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
+                Using swatchBrush As New SolidBrush(mColours(af))
+                    GFX.FillRectangle(swatchBrush, legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
+                End Using
                 GFX.DrawRectangle(Pens.Black, legendTopLeft.X, legendTopLeft.Y, colourBoxDimensions.Width, boxLegendDimensions.Height)
                 GFX.DrawString(mLabels(af), mLabelFont, mTextBrush, New PointF(legendTopLeft.X + colourBoxDimensions.Width + textGap, legendTopLeft.Y))
                 legendTopLeft.Y += boxLegendDimensions.Height
@@ -254,10 +268,9 @@ Public Class clNiGraph_Legend
             If value.X >= 100.0 Then value.X = 90.0
             If value.Y < 0.0 Then value.Y = 0.0
             If value.Y >= 100.0 Then value.Y = 50.0
-            ' The percentage is stored as an offset from the right-aligned, vertically centred
-            ' anchor. It is not stored as the top-left corner that the getter reports.
-            mOffset.X = mGraph.Width * value.X / 100.0F
-            mOffset.Y = mGraph.Height * value.Y / 100.0F
+            ' The percentage is the top-left corner that the getter reports. It is stored as an
+            ' offset from the right-aligned, vertically centred anchor.
+            TopLeft = New PointF(mGraph.Width * value.X / 100.0F, mGraph.Height * value.Y / 100.0F)
             RaiseEvent RequestRedraw()
         End Set
     End Property
@@ -272,8 +285,14 @@ Public Class clNiGraph_Legend
             If value <= 4.0 Then value = 4.0
             If value > 100.0 Then value = 100.0
             mFontPtSize = value
-            mLabelFont = New Font(New FontFamily(A.h.db(507)), mFontPtSize, FontStyle.Regular, GraphicsUnit.Point)
-            mHeaderFont = New Font(New FontFamily(A.h.db(507)), mFontPtSize + 2.0F, FontStyle.Bold, GraphicsUnit.Point)
+            Dim oldLabelFont As Font = mLabelFont
+            Dim oldHeaderFont As Font = mHeaderFont
+            Using ff As New FontFamily(A.h.db(507))
+                mLabelFont = New Font(ff, mFontPtSize, FontStyle.Regular, GraphicsUnit.Point)
+                mHeaderFont = New Font(ff, mFontPtSize + 2.0F, FontStyle.Bold, GraphicsUnit.Point)
+            End Using
+            If oldLabelFont IsNot Nothing Then oldLabelFont.Dispose()
+            If oldHeaderFont IsNot Nothing Then oldHeaderFont.Dispose()
             RaiseEvent RequestRedraw()
         End Set
     End Property
