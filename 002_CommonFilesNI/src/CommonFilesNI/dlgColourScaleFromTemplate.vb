@@ -192,13 +192,13 @@ Public Class dlgColourScaleFromTemplate
             ' Each bound is read separately. A missing attribute, unparsable text or a value
             ' outside plus or minus 10,000,000 leaves the designer default (0 or 10) in place.
             Try
-                Me.numMin.Value = CDec(root.Attribute("min").Value)
+                Me.numMin.Value = System.Xml.XmlConvert.ToDecimal(root.Attribute("min").Value)
             Catch ex As Exception
                 'attribute not found: continue
             End Try
 
             Try
-                Me.numMax.Value = CDec(root.Attribute("max").Value)
+                Me.numMax.Value = System.Xml.XmlConvert.ToDecimal(root.Attribute("max").Value)
             Catch ex As Exception
                 'attribute not found: continue
             End Try
@@ -555,7 +555,7 @@ Public Class dlgColourScaleFromTemplate
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnReset.Click
         'reset to default
-        coltable = {Color.White, Color.Cyan, Color.Lime, Color.Yellow, Color.Red}
+        coltable = {Color.LightGray, Color.Cyan, Color.Lime, Color.Yellow, Color.Red}
         setThermometers()
         For i As Integer = 0 To 4
             pm(i).BackColor = Me.coltable(i)
