@@ -19,7 +19,7 @@ Public Class dlgSelectColourScale
 
         ' Add any initialization after the InitializeComponent() call.
         m_colS_ = colS_
-        If IsNothing(m_colS_) OrElse UBound(m_colS_) = 0 Then
+        If IsNothing(m_colS_) OrElse UBound(m_colS_) < 0 Then
             pnlSchemes.Visible = False
             lblMessage.Visible = True
 
