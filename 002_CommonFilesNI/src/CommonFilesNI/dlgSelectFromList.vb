@@ -96,6 +96,7 @@ Public Class dlgSelectFromList
             nHighlight.Add(it)
         Next
 
+        If highlightBrush IsNot Brushes.Black Then highlightBrush.Dispose()
         highlightBrush = New SolidBrush(foreCol)
         ' Owner drawing starts only here, so DrawItem runs only after highlighting is set.
         lsbListbox.DrawMode = DrawMode.OwnerDrawFixed
@@ -107,7 +108,8 @@ Public Class dlgSelectFromList
 
     Public ReadOnly Property SelectedSingleItem As String
         Get
-            ' With nothing selected, the first entry is returned.
+            ' With nothing selected, the first entry is returned; an empty list returns Nothing.
+            If lsbListbox.Items.Count = 0 Then Return Nothing
             If lsbListbox.SelectedItems.Count = 0 Then
                 Return lsbListbox.Items(0)
             Else
@@ -214,6 +216,7 @@ Public Class dlgSelectFromList
 
     Private Sub lsbListbox_DrawItem(sender As Object, e As DrawItemEventArgs) Handles lsbListbox.DrawItem
         e.DrawBackground()
+        If e.Index < 0 Then Exit Sub
 
         If nHighlight.Contains(lsbListbox.Items(e.Index).ToString()) Then
 
@@ -226,6 +229,10 @@ Public Class dlgSelectFromList
         End If
 
         e.DrawFocusRectangle()
+    End Sub
+
+    Private Sub dlgSelectFromList_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If highlightBrush IsNot Brushes.Black Then highlightBrush.Dispose()
     End Sub
 End Class
 End Namespace
