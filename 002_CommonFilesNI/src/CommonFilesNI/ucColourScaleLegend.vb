@@ -61,7 +61,7 @@ Public Class ucColourScaleLegend
             thTrackColourScheme.ScalePosition = NumericScalePosition.Position90
             Dim width As Integer = 0
             ' Label1 is hidden and used only to measure text widths. With an empty ColorMap
-            ' nothing is measured and width stays 0.
+            ' only Minimum and Maximum are measured.
             If custCol_.ColorMap.Count > 0 Then
                 For ct As Integer = 0 To custCol_.ColorMap.Count - 1
                     Label1.Text = CStr(custCol_.ColorMap(ct).Value)
@@ -69,14 +69,14 @@ Public Class ucColourScaleLegend
                         width = Label1.Width
                     End If
                 Next
-                Label1.Text = CStr(custCol_.Range.Minimum)
-                If Label1.Width > width Then
-                    width = Label1.Width
-                End If
-                Label1.Text = CStr(custCol_.Range.Maximum)
-                If Label1.Width > width Then
-                    width = Label1.Width
-                End If
+            End If
+            Label1.Text = CStr(custCol_.Range.Minimum)
+            If Label1.Width > width Then
+                width = Label1.Width
+            End If
+            Label1.Text = CStr(custCol_.Range.Maximum)
+            If Label1.Width > width Then
+                width = Label1.Width
             End If
             If bShowLabel Then
                 width = width * 2 + 25
