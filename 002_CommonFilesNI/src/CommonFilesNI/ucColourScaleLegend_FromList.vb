@@ -91,6 +91,9 @@ Public Class ucColourScaleLegend_FromList
         _fields = fields_
         _hColSch = custCol_
 
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls(i).Dispose()
+        Next
         Me.Controls.Clear()
 
         If _bHorizontal Then
@@ -130,6 +133,7 @@ Public Class ucColourScaleLegend_FromList
 
                 totalHeight = totalHeight + thisLabel.Height
                 totalHeightData = totalHeightData + thisLabel.Height
+                totalWidthData = thisLabel.Width
 
             Else
                 Dim labThisWidth As Integer = thisLabel.Width
@@ -181,7 +185,7 @@ Public Class ucColourScaleLegend_FromList
                 totalWidth = totalWidth + thisLabel.Width
             Next
         End If
-        totalWidthData = totalWidth
+        totalWidthData = Math.Max(totalWidthData, totalWidth)
 
         Me.Height = totalHeightData
         Me.Width = totalWidthData
@@ -309,8 +313,8 @@ Public Class ucColourScaleLegend_FromList
                     If x.Left + x.Width > wd Then
                         wd = x.Left + x.Width
                     End If
-                    If x.Height > hg Then
-                        hg = x.Height
+                    If x.Top + x.Height > hg Then
+                        hg = x.Top + x.Height
                     End If
                 End If
             Next
