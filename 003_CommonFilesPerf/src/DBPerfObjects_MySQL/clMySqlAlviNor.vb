@@ -155,7 +155,7 @@ Namespace DBPerfObjects_MySQL
                 rvObj.DayStart = reader("DayStart")
                 rvObj.DayStop = reader("DayEnd")
                 rvObj.ConfigNum = 0
-                rvObj.dtDate = Date.Parse(rvObj.DayStart.ToString("MM/dd/yyyy"))
+                rvObj.dtDate = rvObj.DayStart.Date
                 Try
                     ' Only a true Racing value sets DayType; a missing or unreadable column leaves
                     ' it 0.
@@ -182,7 +182,7 @@ Namespace DBPerfObjects_MySQL
                 End If
                 DB.Close()
                 Dim rv As New QueryResult
-                rv.Success = True
+                rv.Success = False
                 rv.Value = New clBoatDay
                 rv.Message = ex.Message
                 rv.Query = cmd.CommandText
@@ -564,8 +564,8 @@ Namespace DBPerfObjects_MySQL
                                 rv.DnStbd += 1
                             End If
                         Catch ex As Exception
-                            Stop
-
+                            rv.Query -= 1
+                            RaiseEvent Message(ex.Message, msgtype)
                         End Try
                     End While
 
@@ -589,7 +589,7 @@ Namespace DBPerfObjects_MySQL
             Dim rvQR As QueryResult
 
             Try
-                Dim numPhasesQR As QueryResult = Await DB.ExecuteScalarAsync("SELECT COUNT(*) FROM " & sqlFrom & " WHERE " & sqlWhere)
+                Dim numPhasesQR As QueryResult = Await DB.ExecuteScalarAsync("SELECT COUNT(*) FROM " & sqlFrom & If(sqlWhere <> "", " WHERE " & sqlWhere, ""))
                 If Not numPhasesQR.Success Then
                     Throw New Exception("Failed to get number of records: " & numPhasesQR.Message)
                 End If
@@ -599,7 +599,7 @@ Namespace DBPerfObjects_MySQL
                 DB.Open()
                 cmd.Connection = DB.sqlConx
 
-                Dim sql As String = "SELECT DISTINCT " & sqlFrom
+                Dim sql As String = "SELECT DISTINCT * FROM " & sqlFrom
                 If sqlWhere <> "" Then
                     sql &= " WHERE " & sqlWhere
                 End If
@@ -709,20 +709,22 @@ Namespace DBPerfObjects_MySQL
                 Dim sql As String
                 Dim sqlPVs As String = "SELECT "
                 For Each pv As clPerfVariable In perfVars.Values
-                    sqlPVs &= String.Format("Average(tblGPS.[{0}]) AS [{1}], ", pv.AlviNor_DB_VariableName, pv.AlviNor_DB_VariableName)
+                    sqlPVs &= String.Format("AVG(tblGPS.`{0}`) AS `{1}`, ", pv.AlviNor_DB_VariableName, pv.AlviNor_DB_VariableName)
                 Next
 
                 ' Drops the trailing ", " left by the loop. perfVars must hold at least one
                 ' variable for the select list to be valid.
-                sqlPVs = sqlPVs.Substring(0, sqlPVs.Length - 2) & " FROM tblPhase INNER JOIN tblGPS ON tblPhase.idBoatDay = tblGPS.idBoatDay WHERE (((tblGPS.TimeUTC) >= [tblPhase].[StartTime]  And (tblGPS.TimeUTC) <= [tblPhase].[EndTime]"
+                sqlPVs = sqlPVs.Substring(0, sqlPVs.Length - 2) & " FROM tblGPS WHERE tblGPS.idBoatDay = @idBoatDay AND tblGPS.TimeUTC >= @StartTime AND tblGPS.TimeUTC <= @EndTime"
 
                 Dim cnt As Integer = phases.Count - 1
                 For idx As Integer = 0 To cnt
                     RaiseEvent ProgressPctg(idx, phases.Count)
-                    ' The end time is recomputed as StartTime plus Duration, and it must equal the
-                    ' stored tblPhase EndTime exactly for the phase row to match.
-                    sql = sqlPVs & String.Format(") AND ((tblPhase.BoatName)='{0}') AND ((tblPhase.StartTime)='{1}') AND ((tblPhase.EndTime)='{2}'))",
-                                         MySqlHelper.EscapeString(phases(idx).BoatName), DBDateTime(phases(idx).StartTime), DBDateTime(phases(idx).StartTime.AddSeconds(phases(idx).Duration)))
+                    ' The end time is computed as StartTime plus Duration.
+                    sql = sqlPVs
+                    cmd.Parameters.Clear()
+                    cmd.Parameters.AddWithValue("@idBoatDay", phases(idx).idBoatDay)
+                    cmd.Parameters.AddWithValue("@StartTime", phases(idx).StartTime)
+                    cmd.Parameters.AddWithValue("@EndTime", phases(idx).StartTime.AddSeconds(phases(idx).Duration))
                     cmd.CommandText = sql
                     reader = Await cmd.ExecuteReaderAsync
                     Await reader.ReadAsync
