@@ -188,7 +188,7 @@ Namespace DBPerfObjects_MySQL
                 SqlCmd.Parameters.AddWithValue("@BoatName", boatName)
                 ' The LIKE filter only narrows the candidates. The exact sail match is decided
                 ' field by field below.
-                SqlCmd.Parameters.AddWithValue("@OldSailPattern", "%" & oldSail & ",%")
+                SqlCmd.Parameters.AddWithValue("@OldSailPattern", "%" & oldSail & "%")
                 ' The attributes are collected and the reader is closed before any update runs,
                 ' because the connection cannot run other commands while a reader is open.
                 sqlRead = Await SqlCmd.ExecuteReaderAsync
