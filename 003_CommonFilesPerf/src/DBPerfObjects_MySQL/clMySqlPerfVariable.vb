@@ -70,7 +70,8 @@ Public Class clMySqlPerfVariable
 					PerfVar.HasPhaseMax = data("HasPhaseMax")
 					PerfVar.HasPhaseMin = data("HasPhaseMin")
 					PerfVar.HasPhaseStdDev = data("HasPhaseStdDev")
-					PerfVar.Comments = modUtilities.HTMLToCharCodes(data("Comments"))
+					PerfVar.Comments = ""
+					If IsDBNull(data("Comments")) = False Then PerfVar.Comments = modUtilities.HTMLToCharCodes(data("Comments"))
 					Exit While
 				End While
 			End If
