@@ -191,19 +191,19 @@ Namespace DBPerfObjects_MySQL
                     Return New QueryResult With {.Success = True, .AffectedRows = 0}
                 End If
 
-                sbVar.Append("idPhase,idBoatDay,BoatName,ConfigNum,PhaseName,SailingMode,PhaseTypeID,LegNum,RaceNum,PhaseTackID,BalanceType,")
+                sbVar.Append("idPhase,idBoatDay,PhaseName,BoatName,ConfigNum,PhaseStartTime,PhaseStopTime,Duration,SailingMode,PhaseTypeID,LegNum,RaceNum,PhaseTackID,BalanceType,")
                 sbVar.Append("PhaseMadeOnboard,TestSubject,TestRating,Comments,NumPoints,PointDensity,DistanceNm,")
                 sbVar.Append("GPS_E_Start,GPS_N_Start,GPS_E_Finish,GPS_N_Finish,Mainsail,MainsailReef,Headsail,Staysail,Spinnaker,")
-                sbVar.Append("PhaseStartTime,PhaseStopTime,Duration,TWS_Bin,TWA_Bin,BSP_Bin,SOG_Bin,GeoSPD,GeoHDG")
+                sbVar.Append("TWS_Bin,TWA_Bin,BSP_Bin,SOG_Bin,GeoSPD,GeoHDG")
 
                 For Each pv In dcPV.Values
                     If pv.Name = "GeoSPD" Or pv.Name = "GeoHDG" Then Continue For
 
-                    sbVar.Append(String.Format(",[{0}]", pv.Name))
+                    sbVar.Append(String.Format(",`{0}`", pv.Name))
                     If pv.IsNumeric Then
-                        If pv.HasPhaseMin Then sbVar.AppendFormat(",[{0}Min]", pv.Name)
-                        If pv.HasPhaseMax Then sbVar.AppendFormat(",[{0}Max]", pv.Name)
-                        If pv.HasPhaseStdDev Then sbVar.AppendFormat(",[{0}StdDev]", pv.Name)
+                        If pv.HasPhaseMin Then sbVar.AppendFormat(",`{0}Min`", pv.Name)
+                        If pv.HasPhaseMax Then sbVar.AppendFormat(",`{0}Max`", pv.Name)
+                        If pv.HasPhaseStdDev Then sbVar.AppendFormat(",`{0}StdDev`", pv.Name)
                     End If
                 Next
                 sbVar.Append(")")
@@ -232,6 +232,7 @@ Namespace DBPerfObjects_MySQL
                         End If
                     End If
 
+                    sbVal.Append("(")
                     sbVal.Append(String.Format("{0},", Ph(j).idPhase))
                     sbVal.Append(String.Format("{0},", idBoatDay))
                     sbVal.Append(String.Format("{0},", AddValueParameter(cmd, Ph(j).PhaseName)))
@@ -242,22 +243,12 @@ Namespace DBPerfObjects_MySQL
                     sbVal.Append(String.Format("{0},", Ph(j).Duration))
 
                     sbVal.Append(String.Format("{0},", CInt(Ph(j).SailingMode)))
-                    sbVal.Append(String.Format("{0},", AddValueParameter(cmd, Ph(j).SailingModeStr)))
                     sbVal.Append(String.Format("{0},", CInt(Ph(j).GetPhaseType)))
-                    sbVal.Append(String.Format("{0},", AddValueParameter(cmd, Ph(j).PhaseTypeToString)))
                     sbVal.Append(String.Format("{0},", Ph(j).LegNum))
                     sbVal.Append(String.Format("{0},", Ph(j).RaceNum))
                     sbVal.Append(String.Format("{0},", CInt(Ph(j).PhaseTack)))
-                    If Ph(j).PhaseTack = TackEnum.Port Then
-                        sbVal.Append("'P',")
-                    ElseIf Ph(j).PhaseTack = TackEnum.Stbd Then
-                        sbVal.Append("'S',")
-                    Else
-                        sbVal.Append("NULL,")
-                    End If
 
                     sbVal.Append(String.Format("{0},", CInt(Ph(j).BalanceType)))
-                    sbVal.Append(String.Format("'{0}',", Ph(j).BalanceType.ToString))
                     sbVal.Append(String.Format("{0},",
                                                IIf(Ph(j).PhaseMadeOnboard = True, 1, 0)))
                     sbVal.Append(String.Format("{0},", AddValueParameter(cmd, CommonFilesUtil.modUtilities.CharCodesToHTML(Ph(j).TestSubject))))
@@ -268,22 +259,22 @@ Namespace DBPerfObjects_MySQL
                     sbVal.Append(String.Format("{0},", AddValueParameter(cmd, CommonFilesUtil.modUtilities.CharCodesToHTML(sTruncatedComments))))
 
                     sbVal.Append(String.Format("{0},", Ph(j).NumPoints))
-                    sbVal.Append(String.Format("{0},", Ph(j).PointDensity))
+                    sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).PointDensity))
                     If Not Double.IsNaN(Ph(j).DistanceNm) Then
-                        sbVal.Append(String.Format("{0},", Ph(j).DistanceNm))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).DistanceNm))
                     Else
                         sbVal.Append("NULL,")
                     End If
 
                     If Not (Double.IsNaN(Ph(j).GPS_E_Start) Or Double.IsNaN(Ph(j).GPS_N_Start)) Then
-                        sbVal.Append(String.Format("{0},", Ph(j).GPS_E_Start))
-                        sbVal.Append(String.Format("{0},", Ph(j).GPS_N_Start))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).GPS_E_Start))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).GPS_N_Start))
                     Else
                         sbVal.Append("NULL,NULL,")
                     End If
                     If Not (Double.IsNaN(Ph(j).GPS_E_Finish) Or Double.IsNaN(Ph(j).GPS_N_Finish)) Then
-                        sbVal.Append(String.Format("{0},", Ph(j).GPS_E_Finish))
-                        sbVal.Append(String.Format("{0},", Ph(j).GPS_N_Finish))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).GPS_E_Finish))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Ph(j).GPS_N_Finish))
                     Else
                         sbVal.Append("NULL,NULL,")
                     End If
@@ -295,33 +286,33 @@ Namespace DBPerfObjects_MySQL
                     sbVal.Append(String.Format("{0},", AddValueParameter(cmd, Ph(j).SailsUp.Spinnaker)))
 
                     If Not Double.IsNaN(Ph(j).TWS_Bin) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).TWS_Bin, 1)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).TWS_Bin, 1)))
                     Else
                         sbVal.Append("NULL,")
                     End If
                     If Not Double.IsNaN(Ph(j).TWA_Bin) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).TWA_Bin, 1)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).TWA_Bin, 1)))
                     Else
                         sbVal.Append("NULL,")
                     End If
                     If Not Double.IsNaN(Ph(j).BSP_Bin) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).BSP_Bin, 2)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).BSP_Bin, 2)))
                     Else
                         sbVal.Append("NULL,")
                     End If
                     If Not Double.IsNaN(Ph(j).SOG_Bin) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).SOG_Bin, 2)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).SOG_Bin, 2)))
                     Else
                         sbVal.Append("NULL,")
                     End If
                     If Not Double.IsNaN(Ph(j).GeoSPD) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).GeoSPD, 2)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).GeoSPD, 2)))
                     Else
                         sbVal.Append("NULL,")
                     End If
 
                     If Not Double.IsNaN(Ph(j).GeoHDG) Then
-                        sbVal.Append(String.Format("{0},", Math.Round(Ph(j).GeoHDG, 1)))
+                        sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).GeoHDG, 1)))
                     Else
                         sbVal.Append("NULL,")
                     End If
@@ -333,27 +324,27 @@ Namespace DBPerfObjects_MySQL
                             If Double.IsNaN(Ph(j).Value(pv.Name)) OrElse Double.IsInfinity(Ph(j).Value(pv.Name)) Then
                                 sbVal.Append("NULL,")
                             Else
-                                sbVal.Append(String.Format("{0},", Math.Round(Ph(j).Value(pv.Name), pv.Decimals)))
+                                sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).Value(pv.Name), pv.Decimals)))
                             End If
                             If pv.HasPhaseMin = True Then
                                 If Double.IsNaN(Ph(j).Min(pv.Name)) OrElse Double.IsInfinity(Ph(j).Min(pv.Name)) Then
                                     sbVal.Append("NULL,")
                                 Else
-                                    sbVal.Append(String.Format("{0},", Math.Round(Ph(j).Min(pv.Name), pv.Decimals)))
+                                    sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).Min(pv.Name), pv.Decimals)))
                                 End If
                             End If
                             If pv.HasPhaseMax = True Then
                                 If Double.IsNaN(Ph(j).Max(pv.Name)) OrElse Double.IsInfinity(Ph(j).Max(pv.Name)) Then
                                     sbVal.Append("NULL,")
                                 Else
-                                    sbVal.Append(String.Format("{0},", Math.Round(Ph(j).Max(pv.Name), pv.Decimals)))
+                                    sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).Max(pv.Name), pv.Decimals)))
                                 End If
                             End If
                             If pv.HasPhaseStdDev = True Then
                                 If Double.IsNaN(Ph(j).StdDev(pv.Name)) OrElse Double.IsInfinity(Ph(j).StdDev(pv.Name)) Then
                                     sbVal.Append("NULL,")
                                 Else
-                                    sbVal.Append(String.Format("{0},", Math.Round(Ph(j).StdDev(pv.Name), pv.Decimals + 1)))
+                                    sbVal.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "{0},", Math.Round(Ph(j).StdDev(pv.Name), pv.Decimals + 1)))
                                 End If
                             End If
                         Else
@@ -361,12 +352,13 @@ Namespace DBPerfObjects_MySQL
                         End If
                     Next
 
+                    sbVal.Length = sbVal.Length - 1
                     sbVal.Append(")")
 
                     RecordsAffected = RecordsAffected + 1
 
                     If batchSize <= 0 OrElse (j + 1) Mod batchSize = 0 Then
-                        cmd.CommandText = String.Format("INSERT INTO {0}({1})VALUES{2}",
+                        cmd.CommandText = String.Format("INSERT INTO {0}({1}VALUES{2}",
                                                         phTableName, sbVar.ToString, sbVal.ToString)
                         Dim qryres = Await cmd.ExecuteNonQueryAsync
 
@@ -380,13 +372,13 @@ Namespace DBPerfObjects_MySQL
                 Next
 
                 If sbVal.Length > 0 Then
-                    Do While sbVal.Length > 0 And sbVal.Chars(sbVal.Length - 1) <> ")"
+                    Do While sbVal.Length > 0 And sbVal.Chars(sbVal.Length - 1) <> ","
                         sbVal.Length = sbVal.Length - 1
                     Loop
                     If sbVal.Length > 0 Then
                         sbVal.Length = sbVal.Length - 1
 
-                        cmd.CommandText = String.Format("INSERT INTO {0}({1})VALUES{2}",
+                        cmd.CommandText = String.Format("INSERT INTO {0}({1}VALUES{2}",
                                             phTableName, sbVar.ToString, sbVal.ToString)
                         Dim qryres = Await cmd.ExecuteNonQueryAsync
 
@@ -532,7 +524,7 @@ Namespace DBPerfObjects_MySQL
                 DB.Open()
 
                 cmd.Connection = DB.sqlConx
-                s = String.Format("SELECT Mainsail,MainsailReef,Headsail,Staysail FROM {0}", phaseTableName)
+                s = String.Format("SELECT Mainsail,MainsailReef,Headsail,Staysail,Spinnaker FROM {0}", phaseTableName)
                 cmd.CommandText = s
 
                 reader = Await cmd.ExecuteReaderAsync()
@@ -584,6 +576,7 @@ Namespace DBPerfObjects_MySQL
                             If sRes.Contains(sail) = False Then sRes.Add(sail)
 
                         Catch ex1 As Exception
+                            Throw
                         End Try
                     End While
                 End If
@@ -640,7 +633,7 @@ Namespace DBPerfObjects_MySQL
                 'build the list of the specified boat names in the "boats" parameter
                 For Each Boat In boats
                     If sBoats.Length > 0 Then sBoats &= ","
-                    sBoats = sBoats & String.Format("' {0} '", Boat.Replace("\", "\\").Replace("'", "''"))
+                    sBoats = sBoats & String.Format("'{0}'", Boat.Replace("\", "\\").Replace("'", "''"))
                 Next
 
                 DB.Open()
@@ -796,9 +789,12 @@ Namespace DBPerfObjects_MySQL
                         iReads = iReads + 1
                         RaiseEvent ProgressPctg(iReads, NumPh)
 
-                        Ph = ReadPhaseFromDbReader(reader, dcPerfVars, "")
+                        Dim readErr As String = ""
+                        Ph = ReadPhaseFromDbReader(reader, dcPerfVars, readErr)
                         If IsNothing(Ph) = False Then
                             Phases.Add(Ph)
+                        Else
+                            Throw New Exception(readErr)
                         End If
                     Loop
                 End If
@@ -884,10 +880,10 @@ Namespace DBPerfObjects_MySQL
                 rphase.SailsUp.Staysail = CStr(reader.Item("Staysail"))
                 rphase.SailsUp.Spinnaker = CStr(reader.Item("Spinnaker"))
 
-                rphase.TWS_Bin = CDbl(reader.Item("TWS_Bin"))
-                rphase.TWA_Bin = CDbl(reader.Item("TWA_Bin"))
-                rphase.BSP_Bin = CDbl(reader.Item("BSP_Bin"))
-                rphase.SOG_Bin = CDbl(reader.Item("SOG_Bin"))
+                rphase.TWS_Bin = If(IsDBNull(reader.Item("TWS_Bin")), Double.NaN, CDbl(reader.Item("TWS_Bin")))
+                rphase.TWA_Bin = If(IsDBNull(reader.Item("TWA_Bin")), Double.NaN, CDbl(reader.Item("TWA_Bin")))
+                rphase.BSP_Bin = If(IsDBNull(reader.Item("BSP_Bin")), Double.NaN, CDbl(reader.Item("BSP_Bin")))
+                rphase.SOG_Bin = If(IsDBNull(reader.Item("SOG_Bin")), Double.NaN, CDbl(reader.Item("SOG_Bin")))
 
                 If IsDBNull(reader.Item("GeoSPD")) = False Then
                     rphase.GeoSPD = CDbl(reader.Item("GeoSPD"))
@@ -1017,7 +1013,8 @@ Namespace DBPerfObjects_MySQL
                                 End If
                             End If
                         Catch ex As Exception
-                            Debugger.Break()
+                            phc.Query -= 1
+                            RaiseEvent ehMessage(ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.CriticalError)
                         End Try
                     End While
                 End If
@@ -1064,16 +1061,16 @@ Namespace DBPerfObjects_MySQL
                         sb.Append(",")
                     End If
                     If pv.VariableType = PerfVarTypeEnum.Text Or pv.VariableType = PerfVarTypeEnum.FromList Then
-                        sb.Append(String.Format("ADD[{0}]VARCHAR(20) NULL DEFAULT NULL ", pv.Name))
+                        sb.Append(String.Format("ADD `{0}` VARCHAR(20) NULL DEFAULT NULL ", pv.Name))
                         Description.Add(pv.Name)
                         RecordsAffected += 1
                     Else
-                        sb.Append(String.Format("ADD[{0}]DOUBLE NULL DEFAULT NULL ", pv.Name))
+                        sb.Append(String.Format("ADD `{0}` DOUBLE NULL DEFAULT NULL ", pv.Name))
                         RecordsAffected += 1
                         If pv.HasPhaseMin Then
                             If Description.Contains(pv.Name & "Min") = False Then
                                 If dcPerfVars.ContainsKey(pv.Name & "Min") = False Then
-                                    sb.Append(String.Format(",ADD[{0}Min]DOUBLE NULL DEFAULT NULL ", pv.Name))
+                                    sb.Append(String.Format(",ADD `{0}Min` DOUBLE NULL DEFAULT NULL ", pv.Name))
                                     Description.Add(pv.Name & "Min")
                                     RecordsAffected += 1
                                 End If
@@ -1082,7 +1079,7 @@ Namespace DBPerfObjects_MySQL
                         If pv.HasPhaseMax Then
                             If Description.Contains(pv.Name & "Max") = False Then
                                 If dcPerfVars.ContainsKey(pv.Name & "Max") = False Then
-                                    sb.Append(String.Format(",ADD[{0}Max]DOUBLE NULL DEFAULT NULL ", pv.Name))
+                                    sb.Append(String.Format(",ADD `{0}Max` DOUBLE NULL DEFAULT NULL ", pv.Name))
                                     Description.Add(pv.Name & "Max")
                                     RecordsAffected += 1
                                 End If
@@ -1091,7 +1088,7 @@ Namespace DBPerfObjects_MySQL
                         If pv.HasPhaseStdDev Then
                             If Description.Contains(pv.Name & "StdDev") = False Then
                                 If dcPerfVars.ContainsKey(pv.Name & "StdDev") = False Then
-                                    sb.Append(String.Format(",ADD[{0}StdDev]DOUBLE NULL DEFAULT NULL ", pv.Name))
+                                    sb.Append(String.Format(",ADD `{0}StdDev` DOUBLE NULL DEFAULT NULL ", pv.Name))
                                     Description.Add(pv.Name & "StdDev")
                                     RecordsAffected += 1
                                 End If
@@ -1117,7 +1114,7 @@ Namespace DBPerfObjects_MySQL
             Dim qr As QueryResult
 
             Try
-                Dim sql As String = String.Format("ALTER TABLE {0} CHANGE [{1}] [{2}] ", phaseTableName, oldPerfVar.Name, newName)
+                Dim sql As String = String.Format("ALTER TABLE {0} CHANGE `{1}` `{2}` ", phaseTableName, oldPerfVar.Name, newName)
                 If oldPerfVar.VariableType = PerfVarTypeEnum.Text Or oldPerfVar.VariableType = PerfVarTypeEnum.FromList Then
                     sql = sql & "VARCHAR(20) NULL DEFAULT NULL"
                 Else
@@ -1134,8 +1131,8 @@ Namespace DBPerfObjects_MySQL
 
                 'also rename variable for Min, Max, and StdDev
                 If oldPerfVar.IsNumeric AndAlso oldPerfVar.HasPhaseMin Then
-                    Dim sqlMin As String = sql.Replace(oldPerfVar.Name, oldPerfVar.Name & "Min")
-                    sqlMin = sqlMin.Replace(newName, newName & "Min")
+                    Dim sqlMin As String = sql.Replace(String.Format("CHANGE `{0}`", oldPerfVar.Name), String.Format("CHANGE `{0}Min`", oldPerfVar.Name))
+                    sqlMin = sqlMin.Replace(String.Format("` `{0}` ", newName), String.Format("` `{0}Min` ", newName))
 
                     qr = Await DB.ExecuteNonQueryAsync(sqlMin)
                     If qr.Success = False Then
@@ -1143,8 +1140,8 @@ Namespace DBPerfObjects_MySQL
                     End If
                 End If
                 If oldPerfVar.IsNumeric AndAlso oldPerfVar.HasPhaseMax Then
-                    Dim sqlMax As String = sql.Replace(oldPerfVar.Name, oldPerfVar.Name & "Max")
-                    sqlMax = sqlMax.Replace(newName, newName & "Max")
+                    Dim sqlMax As String = sql.Replace(String.Format("CHANGE `{0}`", oldPerfVar.Name), String.Format("CHANGE `{0}Max`", oldPerfVar.Name))
+                    sqlMax = sqlMax.Replace(String.Format("` `{0}` ", newName), String.Format("` `{0}Max` ", newName))
 
                     qr = Await DB.ExecuteNonQueryAsync(sqlMax)
                     If qr.Success = False Then
@@ -1152,8 +1149,8 @@ Namespace DBPerfObjects_MySQL
                     End If
                 End If
                 If oldPerfVar.IsNumeric AndAlso oldPerfVar.HasPhaseStdDev Then
-                    Dim sqlStdDev As String = sql.Replace(oldPerfVar.Name, oldPerfVar.Name & "StdDev")
-                    sqlStdDev = sqlStdDev.Replace(newName, newName & "StdDev")
+                    Dim sqlStdDev As String = sql.Replace(String.Format("CHANGE `{0}`", oldPerfVar.Name), String.Format("CHANGE `{0}StdDev`", oldPerfVar.Name))
+                    sqlStdDev = sqlStdDev.Replace(String.Format("` `{0}` ", newName), String.Format("` `{0}StdDev` ", newName))
 
                     qr = Await DB.ExecuteNonQueryAsync(sqlStdDev)
                     If qr.Success = False Then
@@ -1171,7 +1168,7 @@ Namespace DBPerfObjects_MySQL
             Dim qr As QueryResult
 
             Try
-                Dim sql As String = String.Format("ALTER TABLE {0} DROP [{1}]", phaseTableName, pv.Name)
+                Dim sql As String = String.Format("ALTER TABLE {0} DROP `{1}`", phaseTableName, pv.Name)
 
                 Dim errStr As String = ""
                 DB.Open(errStr)
@@ -1257,7 +1254,7 @@ Namespace DBPerfObjects_MySQL
                 sbSql.Append("SELECT idPhase")
                 If numericVariables.Count > 0 Then
                     For Each s In numericVariables
-                        sbSql.Append(String.Format(",[{0}]", s))
+                        sbSql.Append(String.Format(",`{0}`", s))
                     Next
                 End If
 
@@ -1323,7 +1320,7 @@ Namespace DBPerfObjects_MySQL
                     Return New QueryResult(True)
                 End If
 
-                Dim sqlUpdate As String = String.Format("UPDATE {0} SET [{1}]=", phaseTableName, variableToUpdate)
+                Dim sqlUpdate As String = String.Format("UPDATE {0} SET `{1}`=", phaseTableName, variableToUpdate)
 
                 Dim i = 0
                 For Each p As PhaseIdWithData In phs
