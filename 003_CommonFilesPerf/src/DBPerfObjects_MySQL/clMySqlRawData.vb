@@ -88,7 +88,7 @@ Namespace DBPerfObjects_MySQL
                     End Try
                 End If
 
-                If ToIdx <= FromIdx Then
+                If ToIdx < FromIdx Then
                     'nothing to do
                     Return New QueryResult With {.Success = True, .AffectedRows = 0}
 
@@ -138,10 +138,10 @@ Namespace DBPerfObjects_MySQL
                     sbValues.Append($", {Utils.DBDateTime(pts.DateTime(recordCounter))}")
                     sbValues.Append($", {CInt(pts.DatapointType(recordCounter))}")
                     sbValues.Append($", '{pts.DatapointType(recordCounter).ToString}'")
-                    sbValues.Append($", {pts.RaceNum(recordCounter)}")
                     sbValues.Append($", {pts.LegNum(recordCounter)}")
-                    sbValues.Append($", {pts.gps(recordCounter).Lat}")
-                    sbValues.Append($", {pts.gps(recordCounter).Lon}")
+                    sbValues.Append($", {pts.RaceNum(recordCounter)}")
+                    sbValues.Append($", {pts.gps(recordCounter).Lon.ToString(Globalization.CultureInfo.InvariantCulture)}")
+                    sbValues.Append($", {pts.gps(recordCounter).Lat.ToString(Globalization.CultureInfo.InvariantCulture)}")
                     sbValues.Append($", '{SqlText(pts.SailsUp(recordCounter).Mainsail)}'")
                     sbValues.Append($", {pts.SailsUp(recordCounter).MainsailReef}")
                     sbValues.Append($", '{SqlText(pts.SailsUp(recordCounter).Headsail)}'")
@@ -164,7 +164,7 @@ Namespace DBPerfObjects_MySQL
                                 decimals = pv.Decimals
                                 LowerBound = JalneRel.Misc.MathRound(CDbl(LowerBound), decimals)
 
-                                sbValues.Append($", {LowerBound}")
+                                sbValues.Append($", {LowerBound.ToString(Globalization.CultureInfo.InvariantCulture)}")
                             End If
                         Else
                             sbValues.Append($", '{SqlText(pts.Value(recordCounter, pv.Name).ToString)}'")
