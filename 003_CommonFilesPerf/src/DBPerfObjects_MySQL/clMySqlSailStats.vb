@@ -83,42 +83,42 @@ Public Class clMySqlSailStats
 					If Double.IsNaN(SailStats(count).TotalFlightHours) OrElse Double.IsInfinity(SailStats(count).TotalFlightHours) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).TotalFlightHours & ",")
+						SingleValueLine.Append(SailStats(count).TotalFlightHours.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).FlightHoursPort) OrElse Double.IsInfinity(SailStats(count).FlightHoursPort) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).FlightHoursPort & ",")
+						SingleValueLine.Append(SailStats(count).FlightHoursPort.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).FlightHoursStbd) OrElse Double.IsInfinity(SailStats(count).FlightHoursStbd) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).FlightHoursStbd & ",")
+						SingleValueLine.Append(SailStats(count).FlightHoursStbd.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).DistanceNM) OrElse Double.IsInfinity(SailStats(count).DistanceNM) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).DistanceNM & ",")
+						SingleValueLine.Append(SailStats(count).DistanceNM.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).DistanceNMPort) OrElse Double.IsInfinity(SailStats(count).DistanceNMPort) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).DistanceNMPort & ",")
+						SingleValueLine.Append(SailStats(count).DistanceNMPort.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).DistanceNMStbd) OrElse Double.IsInfinity(SailStats(count).DistanceNMStbd) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).DistanceNMStbd & ",")
+						SingleValueLine.Append(SailStats(count).DistanceNMStbd.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).avgTWS) OrElse Double.IsInfinity(SailStats(count).avgTWS) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).avgTWS.ToString("0.0") & ",")
+						SingleValueLine.Append(SailStats(count).avgTWS.ToString("0.0", Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 					If Double.IsNaN(SailStats(count).avgTWA) OrElse Double.IsInfinity(SailStats(count).avgTWA) Then
 						SingleValueLine.Append("null,")
 					Else
-						SingleValueLine.Append(SailStats(count).avgTWA.ToString("0.0") & ",")
+						SingleValueLine.Append(SailStats(count).avgTWA.ToString("0.0", Globalization.CultureInfo.InvariantCulture) & ",")
 					End If
 
 					SingleValueLine.Length -= 1
@@ -126,6 +126,7 @@ Public Class clMySqlSailStats
 
 					RecordCount += 1
 					If batchSize <= 0 OrElse (count + 1) Mod batchSize = 0 Then
+						SB.Length -= 1  'remove the final comma
 						cmd.CommandText = String.Format("insert into SailStats {0} values {1}",
 													sql.ToString, SB.ToString)
 						Await cmd.ExecuteNonQueryAsync
@@ -246,7 +247,7 @@ Public Class clMySqlSailStats
 			Dim lastDt As Date = lastDate.Value
 
 			DB.Close()
-			Dim FLDates() As Date = New Date() {DateTime.Parse(firstDt.ToString("MM/dd/yyyy")), DateTime.Parse(lastDt.ToString("MM/dd/yyyy"))}
+			Dim FLDates() As Date = New Date() {firstDt.Date, lastDt.Date}
 			Return New QueryResult With {.Success = True,
 			.Value = FLDates}
 		Catch ex As Exception
@@ -465,25 +466,29 @@ Public Class clMySqlSailStats
 			RaiseEvent Message("renaming sail to temp name in SailStats table", INFO Or DEBUG Or ERROR_)
 			Query = My.Resources.sqlRenameSailInSailStats
 			Dim result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "SailStats", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "SailStats", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlRenameSailInSailStatsToNew, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "SailStats", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "SailStats", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlUpdateCurrentSailInBoatsTable, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "Boats", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "Boats", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlRenameSailInPolarAnalysisParameters, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PolarAnalysisParameters", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PolarAnalysisParameters", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
@@ -491,25 +496,29 @@ Public Class clMySqlSailStats
 			RaiseEvent Message("renaming sail in performance summary table", INFO Or DEBUG Or ERROR_)
 			Query = String.Format(My.Resources.sqlUpdateSailInPerfSummaryTable, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PerformanceSummary", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PerformanceSummary", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlUpdateSailInPolarOptimizers, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PolarOptimizers", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "PolarOptimizers", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlRenameSailWindConditions, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "WindConditions", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "WindConditions", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlRenameSailWindFileIndex, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "WindFileIndex", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "WindFileIndex", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
@@ -517,7 +526,8 @@ Public Class clMySqlSailStats
 			RaiseEvent Message("Renaming sail in wind score simulations", INFO Or DEBUG Or ERROR_)
 			Query = String.Format(My.Resources.sqlUpdateWindScoreSims, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "polarscoresims", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "polarscoresims", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
@@ -525,25 +535,29 @@ Public Class clMySqlSailStats
 			RaiseEvent Message("Renaming sail in start line deployments", INFO Or DEBUG Or ERROR_)
 			Query = My.Resources.sqlSLDeployments
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "sldeployment", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "sldeployment", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlUpdateBoatStateSequences, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "BoatStateSeq", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "BoatStateSeq", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlUpdateSailInMessages, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "messages", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "messages", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
 			Query = String.Format(My.Resources.sqlUpdateSailInPastManeuvers, sqlNewSail, sqlOldSail, sqlBoatName)
 			result = Await DB.ExecuteNonQueryAsync(Query)
-			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "pastmaneuvers", Err))
+			If Not result.Success Then Throw New Exception(String.Format(My.Resources.sqlErrorRenaming, "pastmaneuvers", result.Message))
+			UpdateCount += 1
 
 			RaiseEvent ProgressPctg(UpdateCount, UPDATE_COUNT)
 
