@@ -158,11 +158,11 @@ Public Class clMySqlTackJibe
                 sb.Append("'" & SqlText(TJ(i).SailsUp.Spinnaker) & "',")
 
                 sb.Append(TJ(i).AvgTime & ",")
-                sb.Append(TJ(i).AvgBeforeAfterTWS & ",")
+                sb.Append(TJ(i).AvgBeforeAfterTWS.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                 sb.Append(TJ(i).TimeBeforeSeconds & ",")
                 sb.Append(TJ(i).TimeAfterSeconds & ",")
 
-                sb.Append(TJ(i).BSP_Min & ",")
+                sb.Append(TJ(i).BSP_Min.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
 
 
                 ' NaN is written as NULL, and RecordFromReader turns NULL back into NaN, so a
@@ -170,7 +170,7 @@ Public Class clMySqlTackJibe
                 For Each strVarTWS In strListTWS_TrueWindSpeedOverGround
                     If Not IsNothing(TJ(i).ValueBefore(strVarTWS)) Then
                         If Not Double.IsNaN(TJ(i).ValueBefore(strVarTWS)) Then
-                            sb.Append(TJ(i).ValueBefore(strVarTWS) & ",")
+                            sb.Append(CDbl(TJ(i).ValueBefore(strVarTWS)).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                         Else
                             sb.Append("NULL,")
                         End If
@@ -179,7 +179,7 @@ Public Class clMySqlTackJibe
                     End If
                     If Not IsNothing(TJ(i).ValueAfter(strVarTWS)) Then
                         If Not Double.IsNaN(TJ(i).ValueAfter(strVarTWS)) Then
-                            sb.Append(TJ(i).ValueAfter(strVarTWS) & ",")
+                            sb.Append(CDbl(TJ(i).ValueAfter(strVarTWS)).ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                         Else
                             sb.Append("NULL,")
                         End If
@@ -189,7 +189,7 @@ Public Class clMySqlTackJibe
                 Next
                 If Not IsNothing(TJ(i).TJAngleHDG) Then
                     If Not Double.IsNaN(TJ(i).TJAngleHDG) Then
-                        sb.Append(TJ(i).TJAngleHDG & ",")
+                        sb.Append(TJ(i).TJAngleHDG.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -198,7 +198,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).TJAngleCOG) Then
                     If Not Double.IsNaN(TJ(i).TJAngleCOG) Then
-                        sb.Append(TJ(i).TJAngleCOG & ",")
+                        sb.Append(TJ(i).TJAngleCOG.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -208,7 +208,7 @@ Public Class clMySqlTackJibe
 
                 If Not IsNothing(TJ(i).TJAngleTWA) Then
                     If Not Double.IsNaN(TJ(i).TJAngleTWA) Then
-                        sb.Append(TJ(i).TJAngleTWA & ",")
+                        sb.Append(TJ(i).TJAngleTWA.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -217,7 +217,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).TJAngleCSE) Then
                     If Not Double.IsNaN(TJ(i).TJAngleCSE) Then
-                        sb.Append(TJ(i).TJAngleCSE & ",")
+                        sb.Append(TJ(i).TJAngleCSE.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -226,7 +226,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).DistanceLost_m) Then
                     If Not Double.IsNaN(TJ(i).DistanceLost_m) Then
-                        sb.Append(TJ(i).DistanceLost_m & ",")
+                        sb.Append(TJ(i).DistanceLost_m.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -235,7 +235,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).DistanceLostGPS_m) Then
                     If Not Double.IsNaN(TJ(i).DistanceLostGPS_m) Then
-                        sb.Append(TJ(i).DistanceLostGPS_m & ",")
+                        sb.Append(TJ(i).DistanceLostGPS_m.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -244,7 +244,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).TimeRotation_Max) Then
                     If Not Double.IsNaN(TJ(i).TimeRotation_Max) Then
-                        sb.Append(TJ(i).TimeRotation_Max & ",")
+                        sb.Append(TJ(i).TimeRotation_Max.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -253,7 +253,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).Rotation_Max) Then
                     If Not Double.IsNaN(TJ(i).Rotation_Max) Then
-                        sb.Append(TJ(i).Rotation_Max & ",")
+                        sb.Append(TJ(i).Rotation_Max.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -271,7 +271,7 @@ Public Class clMySqlTackJibe
                 End If
                 If Not IsNothing(TJ(i).Rudder_Max) Then
                     If Not Double.IsNaN(TJ(i).Rudder_Max) Then
-                        sb.Append(TJ(i).Rudder_Max & ",")
+                        sb.Append(TJ(i).Rudder_Max.ToString(Globalization.CultureInfo.InvariantCulture) & ",")
                     Else
                         sb.Append("NULL,")
                     End If
@@ -365,7 +365,9 @@ Public Class clMySqlTackJibe
             If Not IsDBNull(DR("CSEAngle")) Then local.TJAngleCSE = DR("CSEAngle")
             If Not IsDBNull(DR("DistanceLost_m")) Then local.DistanceLost_m = DR("DistanceLost_m")
             If Not IsDBNull(DR("DistanceLostGPS_m")) Then local.DistanceLostGPS_m = DR("DistanceLostGPS_m")
+            If Not IsDBNull(DR("TimeRotation_Max")) Then local.TimeRotation_Max = DR("TimeRotation_Max")
             If Not IsDBNull(DR("Rotation_Max")) Then local.Rotation_Max = DR("Rotation_Max")
+            If Not IsDBNull(DR("TimeRudder_Max")) Then local.TimeRudder_Max = DR("TimeRudder_Max")
             If Not IsDBNull(DR("Rudder_Max")) Then local.Rudder_Max = DR("Rudder_Max")
 
             ' ErrMsg is read without a DBNull check, so a NULL there makes the whole record fail
