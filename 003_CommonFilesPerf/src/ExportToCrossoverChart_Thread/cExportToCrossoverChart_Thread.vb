@@ -85,6 +85,7 @@ Namespace ExportToCrossoverChart_Thread
                 End If
             End If
 
+            m_bStop = False
             th = New System.Threading.Thread(New ThreadStart(AddressOf ExportData))
             th.Start()
 
@@ -214,6 +215,7 @@ Err:                'Directory Is invalid such that no .wnd files exist Or all .
                 maxNumPoints = 0
 
                 For i = 0 To UBound(BINA.Ph)
+                    If m_bStop Then Throw New Exception("Export interrupted")
                     m_eh.SetProgressBarValue(i + 1, BINA.Ph.Length)
 
                     If m_bExportDatapoints = True Then
@@ -333,6 +335,7 @@ Err:                'Directory Is invalid such that no .wnd files exist Or all .
 
                 For i = 0 To UBound(dbTWS)
 
+                    If m_bStop Then Throw New Exception("Export interrupted")
                     ' Progress is updated every 100 rows, at i = 0, 100, 200 and so on.
                     If i Mod 100 = 0 Then m_eh.SetProgressBarValue(i + 1, dbTWS.Length)
 
