@@ -205,6 +205,7 @@ Public Module ExtractHiResData_Thread
 							If effPh >= UBound(Me.m_EndTimes) Then Exit For
 							effPh += 1
 							If m_bSkipLineBetweenPhases Then SW.WriteLine(My.Resources.rTh_LineInBlank)
+							If currDateTime_ < Me.m_StartTimes(effPh) Then Continue For
 						End If
 						row_ = ""
 						If Me.m_BravoOutputFile Then
