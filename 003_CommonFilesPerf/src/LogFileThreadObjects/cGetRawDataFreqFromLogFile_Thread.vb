@@ -115,6 +115,8 @@ Public Class cGetRawDataFreqFromLogFile_Thread
         Dim PreviousDateTime As Date
         Dim strError As String = ""
 
+        mDataFreqDistribution.Clear()
+        mDataFreq = 0
         eh.SetProgressBarValue(0)
         eh.Message("Determining Data Frequency from Raw Log File... ", MessageTypeEnum.Comment)
         eh.IncrementProgressBarValue(10)
@@ -158,8 +160,8 @@ Public Class cGetRawDataFreqFromLogFile_Thread
         strlineSplit = Split(strline, mFieldSeparator)
         Dim strerror2 As String = ""
         Dim dic As New Dictionary(Of String, CommonFilesPerf.PerformanceObjects.clPerfVariable)
-        ' And binds tighter than Or, so this reads as SameField Or (Expedition And Not Bravo).
-        If mIsDateTimeInSame_Field = True Or mIsDateAndTimeExpeditionFormat = True And mIsDateAndTimeBravoFormat = False Then
+        ' The combined field is located only when date and time share one field.
+        If mIsDateTimeInSame_Field = True Then
             dic.Add("DateTime", mPvDateTime)
         Else
             dic.Add("Date", mPvDate)
