@@ -780,6 +780,9 @@ Namespace LogFileThreadObjects
                             ElseIf pos_countdownmark > -1 Then
                                 If CountdownData.ContainsKey(dtRawValue) Then CountdownData.Remove(dtRawValue)
                                 CountdownData.Add(dtRawValue, Value(pos_countdown) & ":" & Value(pos_countdownmark))
+                            Else
+                                If CountdownData.ContainsKey(dtRawValue) Then CountdownData.Remove(dtRawValue)
+                                CountdownData.Add(dtRawValue, Value(pos_countdown))
                             End If
                         End If
 
@@ -899,6 +902,7 @@ ContinueNextLine:
                                                                dcAllVars, strError) = False Then
                                 NumInterpolated += 1
                                 intNumMissingLines -= 1
+                                DataPoints.RedimDatapoints(p - 1)
                                 If Not IsNothing(eh) Then eh.Message(strError, clErrorHandling.MessageTypeEnum.ErrorsOnly)
                             End If
                             dtNextLine = dtNextLine.AddSeconds(intRawDataFreqSeconds)
@@ -1001,7 +1005,7 @@ Finish:
         ''' <summary>
         ''' Call after Done. err receives ErrorMessage, which holds the failure reason.
         ''' </summary>
-        Public Sub GetResults(ByVal arrMissingPerfVars_ As List(Of String), ByRef err As String)
+        Public Sub GetResults(ByRef arrMissingPerfVars_ As List(Of String), ByRef err As String)
             arrMissingPerfVars_ = arrMissingPerfVars
             err = ErrorMessage
         End Sub
