@@ -259,7 +259,7 @@ skip1:
                                             ' the line, not just this variable. The name is sail
                                             ' prefix, variable, height and "%", e.g. height 25
                                             ' gives "...25%".
-                                            varnme = "Stripe Staysail " & Me.VSparVars_(j) & dcStripesMain(jt) & "%"
+                                            varnme = "Stripe Main " & Me.VSparVars_(j) & dcStripesMain(jt) & "%"
                                             metStripeSailType = VSparsSailType.Main
                                         ElseIf stripes.Contains("Jib") Then
                                             varnme = "Stripe Jib " & Me.VSparVars_(j) & dcStripesJib(jt) & "%"
