@@ -127,9 +127,9 @@ Public Class cTestLogFile_Thread
         Dim iPercentProblemTotal, iPercentProblemTotal_2 As Integer
         Dim LinesParsedArray() As String
 
-        myErrorHandler.Message("Loading started: " & IO.Path.GetFileName(myLogName), clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
-        myErrorHandler.Message("Reading log file...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen)
-        myErrorHandler.SetProgressBarValue(0, 10)
+        Message("Loading started: " & IO.Path.GetFileName(myLogName), clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Reading log file...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen)
+        SetProgressBarValue(0, 10)
 
         iNumLinesErrorLog = CountLinesInFile(myLogName, strErrMsg)
         If strErrMsg <> "" Then
@@ -137,15 +137,15 @@ Public Class cTestLogFile_Thread
             GoTo ExitPoint
         End If
 
-        myErrorHandler.Message("Number of lines in log file: " & CStr(iNumLinesErrorLog), clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Number of lines in log file: " & CStr(iNumLinesErrorLog), clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
 
-        myErrorHandler.Message("Reading labels...", clErrorHandling.MessageTypeEnum.WriteStatusBar)
+        Message("Reading labels...", clErrorHandling.MessageTypeEnum.WriteStatusBar)
         strErrMsg = ""
 
         Dim strLabelsInLog As String = ReadLabelsLine(myLogName, 0, 0, 0, strErrMsg)
         strLabelsInLog = strLabelsInLog.TrimEnd(" ")
-        myErrorHandler.Message("Labels in log", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
-        myErrorHandler.Message(strLabelsInLog, clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Labels in log", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message(strLabelsInLog, clErrorHandling.MessageTypeEnum.WriteToErrorLog)
 
         'If field delimiter isn't tab, will remove only if tab at end.
         If cLogConfig.FieldSeparator <> ControlChars.Tab Then strLabelsInLog = strLabelsInLog.TrimEnd(ControlChars.Tab)
@@ -173,7 +173,7 @@ Public Class cTestLogFile_Thread
         ' This fails when the date/time or required GPS labels are absent, or when mapping throws.
         ' Either way the run ends as fatal.
         If Not MapPerfVariablesFromLogLabels(LinesParsedArray, cLogConfig, MissingLogLabels, strErrMsg) Then
-            myErrorHandler.Message("Following labels not found in perf variable dictionary: " & strErrMsg & ".  Will use blank.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message("Following labels not found in perf variable dictionary: " & strErrMsg & ".  Will use blank.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
             GoTo ExitPoint
         End If
 
@@ -206,9 +206,9 @@ Public Class cTestLogFile_Thread
                 If Not (sLabel.IsManualEntry Or sLabel.IsCalculated) Then dcCalcTempVariables.Add(sLabel.Name, sLabel)
             Else
                 If sLabel.LabelInLog = "" Then
-                    myErrorHandler.Message("Variable label associated with " & sLabel.Name & " was not found in log file.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                    Message("Variable label associated with " & sLabel.Name & " was not found in log file.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
                 Else
-                    myErrorHandler.Message("Log variable " & sLabel.LabelInLog & " which is mapped to variable " & sLabel.Name & " was not found in log file.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                    Message("Log variable " & sLabel.LabelInLog & " which is mapped to variable " & sLabel.Name & " was not found in log file.", clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
                 End If
 
                 LabelsToRemove.Add(sLabel.Name)
@@ -280,7 +280,7 @@ Public Class cTestLogFile_Thread
 
         End If
 
-        myErrorHandler.Message("Parsing log...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Parsing log...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
         k = -1
         Dim ParsedLinesArray As New List(Of String)
         For Each line As String In IO.File.ReadLines(myLogName)
@@ -289,8 +289,8 @@ Public Class cTestLogFile_Thread
             ' dropped lines are in the raw count.
             If k Mod 100 = 0 Then
                 Dim percent As Integer = Math.Min(CInt(100.0 * k / iNumLinesErrorLog), 100)  '12/19/09
-                myErrorHandler.Message("Parsing log..." & CStr(percent) & "% complete.", clErrorHandling.MessageTypeEnum.WriteStatusBar)
-                myErrorHandler.SetProgressBarValue(k, iNumLinesErrorLog)
+                Message("Parsing log..." & CStr(percent) & "% complete.", clErrorHandling.MessageTypeEnum.WriteStatusBar)
+                SetProgressBarValue(k, iNumLinesErrorLog)
             End If
 
             If line <> "" Then
@@ -321,9 +321,9 @@ Public Class cTestLogFile_Thread
         ' checking loop can reach 100%.
         iNumLinesErrorLog = LinesParsedArray.Length  'This is important for percentage complete in later loops
 
-        myErrorHandler.Message("Lines of data after removing bad lines from log: " & CStr(iNumLinesErrorLog), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Lines of data after removing bad lines from log: " & CStr(iNumLinesErrorLog), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
 
-        myErrorHandler.Message("Checking log...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen)
+        Message("Checking log...", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen)
         k = -1
 
         canDateFormat = ""
@@ -351,13 +351,21 @@ Public Class cTestLogFile_Thread
         ' A previous position of 0,0 means no point has been accepted yet, so the movement check
         ' is skipped until one is.
         ReDim PrevCoords(1) : PrevCoords(0) = 0.0 : PrevCoords(1) = 0.0
+        Dim LastGPSColPosInLog As Integer = -1
+        If cLogConfig.HasGPS Then
+            If cLogConfig.bGPSLatLonInSameField Then
+                LastGPSColPosInLog = cLogConfig.pvGPSPos.PositionInLog
+            Else
+                LastGPSColPosInLog = Math.Max(cLogConfig.pvGPSLat.PositionInLog, cLogConfig.pvGPSLon.PositionInLog)
+            End If
+        End If
 
         For iLine As Integer = 0 To UBound(LinesParsedArray)
 
             If iLine Mod 100 = 0 Then
                 Dim percent As Integer = Math.Min(CInt(100.0 * iLine / iNumLinesErrorLog), 100)
-                myErrorHandler.Message("Checking log..." & CStr(percent) & "% complete.", clErrorHandling.MessageTypeEnum.WriteStatusBar)
-                myErrorHandler.SetProgressBarValue(iLine + 1, iNumLinesErrorLog)
+                Message("Checking log..." & CStr(percent) & "% complete.", clErrorHandling.MessageTypeEnum.WriteStatusBar)
+                SetProgressBarValue(iLine + 1, iNumLinesErrorLog)
             End If
 
             cLine = LinesParsedArray(iLine)
@@ -365,7 +373,7 @@ Public Class cTestLogFile_Thread
             canSonCutArray = Split(cLine, cLogConfig.FieldSeparator)
 
             ' Short lines are counted and skipped before any column is indexed.
-            If canSonCutArray.Length < LastColPosInLog Then
+            If canSonCutArray.Length <= LastColPosInLog OrElse canSonCutArray.Length <= Math.Max(DateColPosInLog, TimeColPosInLog) OrElse canSonCutArray.Length <= LastGPSColPosInLog Then
                 nNotEnoughColumns = nNotEnoughColumns + 1
                 Continue For
             End If
@@ -374,7 +382,7 @@ Public Class cTestLogFile_Thread
             ' reused for every later line.
             If canDateFormat = "" Then
                 canDateFormat = DetectDateFormat(canSonCutArray(DateColPosInLog), cLogConfig.bDateTimeInSameField, cLogConfig.bDateTimeExpedition, cLogConfig.bDateTimeBravo, cLogConfig.bAmericanDate)
-                myErrorHandler.Message("Date format detected in log: " & canDateFormat & ".", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                Message("Date format detected in log: " & canDateFormat & ".", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
             End If
 
             ' A new clDataPoints is built for every line.
@@ -390,7 +398,7 @@ Public Class cTestLogFile_Thread
                 ' invalid lines in a row are fatal. Scattered bad lines only add to NoDateTime.
                 If NoDateTimeInRow > 50 Then
                     strErrorMessage = "Too many lines in log file do not have a valid datetime error."
-                    myErrorHandler.Message("Line with a problem: " & LinesParsedArray(iLine), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                    Message("Line with a problem: " & LinesParsedArray(iLine), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
                     bViewErrorLog = True
                     GoTo ExitPoint
                 End If
@@ -444,7 +452,7 @@ Public Class cTestLogFile_Thread
                 ' is fatal. Near-zero points do not reset it.
                 If iPercentProblemTotal < 50 Then Continue For
                 strErrorMessage = "Too many lines in log file do not have a valid GPS point."
-                myErrorHandler.Message("Line with a problem: " & LinesParsedArray(iLine), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                Message("Line with a problem: " & LinesParsedArray(iLine), clErrorHandling.MessageTypeEnum.WriteToErrorLog)
                 bViewErrorLog = True
                 GoTo ExitPoint
 
@@ -525,45 +533,45 @@ Public Class cTestLogFile_Thread
 
         Next
 
-        myErrorHandler.Message("Correcting comma delimited format only." & vbCrLf & vbTab & "Checking glitches...", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message("Correcting comma delimited format only." & vbCrLf & vbTab & "Checking glitches...", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
 
         ' Each share is rounded to one decimal and reported at 1% or more. For example, 3 bad
         ' lines out of 250 gives 1.2% and is reported.
         dMathRound = JalneRel.Misc.MathRound(100 * NoDateTime / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains no valid datetime point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message(CStr(dMathRound) & "% of the log not including labels contains no valid datetime point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
             bViewErrorLog = True
         End If
 
         dMathRound = JalneRel.Misc.MathRound(100 * sOutOfOrder / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
             bViewErrorLog = True
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains out of order points at the beginning or point that are before start time," & vbCrLf &
+            Message(CStr(dMathRound) & "% of the log not including labels contains out of order points at the beginning or point that are before start time," & vbCrLf &
                 "such as offset and glitches at start of flight." & vbCrLf, clErrorHandling.MessageTypeEnum.WriteToErrorLog)
         End If
 
         dMathRound = JalneRel.Misc.MathRound(100 * NoGPSPoint / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
             bViewErrorLog = True
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains no point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message(CStr(dMathRound) & "% of the log not including labels contains no point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
         End If
 
         dMathRound = JalneRel.Misc.MathRound(100 * NoGPSLatLon / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains an out-of-limit point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message(CStr(dMathRound) & "% of the log not including labels contains an out-of-limit point.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
             bViewErrorLog = True
         End If
 
         dMathRound = JalneRel.Misc.MathRound(100 * iPercentProblemTotal_2 / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
             bViewErrorLog = True
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains points with coordinate movement that was too great.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message(CStr(dMathRound) & "% of the log not including labels contains points with coordinate movement that was too great.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
         End If
 
         dMathRound = JalneRel.Misc.MathRound(100 * nNotEnoughColumns / LinesParsedArray.Length, 1)
         If dMathRound >= 1 Then
             bViewErrorLog = True
-            myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains fewer than the " & CStr(LastColPosInLog) & " columns of data which is the last one needed to calculate calculated variables.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+            Message(CStr(dMathRound) & "% of the log not including labels contains fewer than the " & CStr(LastColPosInLog) & " columns of data which is the last one needed to calculate calculated variables.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
         End If
 
         If arrPercentagesOver1.Count <> 0 Then
@@ -574,16 +582,16 @@ Public Class cTestLogFile_Thread
                 ' reported.
                 If dMathRound > 1 Then '3/31/11
 
-                    myErrorHandler.Message(CStr(dMathRound) & "% of the log not including labels contains values which aren't numeric for column " & sKey, clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+                    Message(CStr(dMathRound) & "% of the log not including labels contains values which aren't numeric for column " & sKey, clErrorHandling.MessageTypeEnum.WriteToErrorLog)
                     bViewErrorLog = True
 
                 End If
             Next
         End If
 
-        myErrorHandler.Message(CStr(k + 1) & " good lines of " & CStr(LinesParsedArray.Length) & " in log file loaded.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
-        myErrorHandler.SetProgressBarValue(100, 100)
-        myErrorHandler.Message("Loading finished.", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        Message(CStr(k + 1) & " good lines of " & CStr(LinesParsedArray.Length) & " in log file loaded.", clErrorHandling.MessageTypeEnum.WriteToErrorLog)
+        SetProgressBarValue(100, 100)
+        Message("Loading finished.", clErrorHandling.MessageTypeEnum.WriteStatusBar Or clErrorHandling.MessageTypeEnum.WriteToScreen Or clErrorHandling.MessageTypeEnum.WriteToErrorLog)
 
         ' Both flags are set after all messages, and IsRunning is cleared last, so a caller
         ' polling IsRunning reads final results through GetResults.
