@@ -152,13 +152,13 @@ Namespace LogFileThreadObjects
                             ' FieldSeparator is.
                             str = DataPoints.DateTime(i).ToString("M/dd/yyyy") & "," & DataPoints.DateTime(i).ToString("HH:mm:ss")
                         Else
-                            str = DataPoints.DateTime(i).ToString("yyyy/dd/MM") & "," & DataPoints.DateTime(i).ToString("HH:mm:ss")
+                            str = DataPoints.DateTime(i).ToString("yyyy/MM/dd") & "," & DataPoints.DateTime(i).ToString("HH:mm:ss")
                         End If
                     Else
                         If ConfigSettings.bAmericanDate Then
                             str = DataPoints.DateTime(i).ToString("M/dd/yyyy") & ConfigSettings.FieldSeparator & DataPoints.DateTime(i).ToString("HH:mm:ss")
                         Else
-                            str = DataPoints.DateTime(i).ToString("yyyy/dd/MM") & ConfigSettings.FieldSeparator & DataPoints.DateTime(i).ToString("HH:mm:ss")
+                            str = DataPoints.DateTime(i).ToString("yyyy/MM/dd") & ConfigSettings.FieldSeparator & DataPoints.DateTime(i).ToString("HH:mm:ss")
                         End If
                     End If
                     If ConfigSettings.bGPSLatLonInSameField Then
@@ -183,6 +183,7 @@ Namespace LogFileThreadObjects
                                 str &= ConfigSettings.FieldSeparator
                             End If
                         Catch ex As Exception
+                            str &= ConfigSettings.FieldSeparator
                         End Try
                     Next
                     fWriter.WriteLine(str)
