@@ -78,6 +78,7 @@ Public Class cLoadPolar_Thread
             Select Case iPolarFileType
                 Case PolarFileFormatEnum.GB3
                     Dim bRet As Boolean = d.PerfPolar.ReadFileSailingPerformance(PolarFile, UpDn, Err)
+                    If Not bRet Then Throw New Exception(Err)
                     ' True unless both iUp and iDn are -1, and passed on to Initialize.
                     bWarnings = Not (d.PerfPolar.iUp = -1 And d.PerfPolar.iDn = -1)
                     ' A non-empty UpDn is treated as an error for GB3 and DECKMAN only, not for
@@ -87,21 +88,25 @@ Public Class cLoadPolar_Thread
                     End If
 
                 Case PolarFileFormatEnum.DECKMAN
-                    d.PerfPolar.ReadFileDeckman(PolarFile, UpDn, Err)
+                    If Not d.PerfPolar.ReadFileDeckman(PolarFile, UpDn, Err) Then Throw New Exception(Err)
                     bWarnings = Not (d.PerfPolar.iUp = -1 And d.PerfPolar.iDn = -1)
                     If UpDn <> "" Then
                         Throw New Exception(UpDn)
                     End If
                 Case PolarFileFormatEnum.OCS
                     Dim bRet As Boolean = d.PerfPolar.ReadFileExpedition(PolarFile, UpDn, Err)
+                    If Not bRet Then Throw New Exception(Err)
                     bWarnings = Not (d.PerfPolar.iUp = -1 And d.PerfPolar.iDn = -1)
                 Case PolarFileFormatEnum.ADRENA
                     Dim b As Boolean = d.PerfPolar.ReadFileAdrena(PolarFile, Err)
+                    If Not b Then Throw New Exception(Err)
                     bWarnings = False
                 Case Else
                     Throw New Exception("Invalid Polar File Type")
             End Select
 
+        Catch ex As System.Threading.ThreadAbortException
+            Exit Sub
         Catch ex As Exception
             eh.Message("Error reading polar file. " & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.Notification_ReloadingPerformancePolar)
             RaiseEvent Done(True)
