@@ -91,8 +91,7 @@ Public Class clCalibration
             err = ""
             Dim xDoc As New XDocument
             If filepath = "" Then Throw New Exception(gc(34965))
-            ' The existing file is removed before the new document is built.
-            If IO.File.Exists(filepath) Then IO.File.Delete(filepath)
+            ' The existing file is removed only after the new document is built.
             xDoc.AddFirst(New XElement(gc(117685)))
             ' FirstNode is the root element just added above.
             Dim xElRoot As XElement = xDoc.FirstNode()
@@ -104,6 +103,7 @@ Public Class clCalibration
                     xElCalibs.Add(calibs(i).ToXml)
                 Next
             End If
+            If IO.File.Exists(filepath) Then IO.File.Delete(filepath)
             xDoc.Save(filepath)
             Return True
         Catch ex As Exception
@@ -189,7 +189,7 @@ Public Class clCalibration
                     End If
                     'add to summary
                     Dim fmt As String = gc(118544)
-                    If dtTimeFilterCheck0.Day <> dtTimeFilterCheck1.Day Then fmt = gc(118561) & fmt
+                    If dtTimeFilterCheck0.Date <> dtTimeFilterCheck1.Date Then fmt = gc(118561) & fmt
                     CalibrationSummary &= gc(118584) & calib.calibs(i).dtFrom.ToString(fmt) & gc(63226) & calib.calibs(i).dtTo.ToString(fmt) & gc(971)
                 End If
 
@@ -379,12 +379,12 @@ Public Class clCalibrationStep
         If Not IsNothing(Values) Then
             xElStep.Add(New XAttribute(gc(118890), String.Join(gc(7612), Values)))
         Else
-            xElStep.Add(New XAttribute(gc(118890), String.Join(gc(118903), Values)))
+            xElStep.Add(New XAttribute(gc(118890), String.Join(gc(118903), New Double() {})))
         End If
         If Not IsNothing(Corrections) Then
             xElStep.Add(New XAttribute(gc(118910), String.Join(gc(7612), Corrections)))
         Else
-            xElStep.Add(New XAttribute(gc(118910), String.Join(gc(118933), Values)))
+            xElStep.Add(New XAttribute(gc(118910), String.Join(gc(118933), New Double() {})))
         End If
         If ConditionFormula <> "" Then xElStep.Add(New XAttribute(gc(118940), modUtilities.CharCodesToHTML(ConditionFormula)))
         If dtFrom <> Nothing Then xElStep.Add(New XAttribute(gc(118959), dtFrom.ToString(gc(11076))))
