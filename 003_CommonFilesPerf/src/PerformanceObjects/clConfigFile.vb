@@ -132,7 +132,7 @@ Namespace PerformanceObjects
             'initilaize
 
             If Not File.Exists(xmlFilePath) Then
-                Return 10.0
+                Return 15.0
             End If
 
             Try
@@ -343,7 +343,7 @@ Namespace PerformanceObjects
 
                 '<VSpars-handling>
                 mysubelement = myroot.Element("VSpars-Sail-Handling")
-                If mysubelement.Attributes("Main-Stripes").Any Or mysubelement.Attributes("Main-Stripes").Any Or mysubelement.Attributes("Main-Stripes").Any Then
+                If mysubelement.Attributes("Main-Stripes").Any Or mysubelement.Attributes("Jib-Stripes").Any Or mysubelement.Attributes("Spin-Stripes").Any Then
                     If mysubelement.Attributes("Main-Stripes").Any Then
                         '<Main-Stripes>1,2,3,4,5</Main-Stripes>
                         arr = Split(mysubelement.Attribute("Main-Stripes").Value.ToString, ",")
@@ -431,7 +431,7 @@ Namespace PerformanceObjects
 
 
                 Else
-                    ' Without a Main-Stripes attribute, stripes come from a nested element of the
+                    ' Without any stripe attribute, stripes come from a nested element of the
                     ' same name that holds <stripe> children. This is the layout SaveVSparsConfig
                     ' writes.
                     If Not mysubelement.Elements("VSpars-Sail-Handling").Any Then
