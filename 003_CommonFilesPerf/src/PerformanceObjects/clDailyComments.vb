@@ -110,7 +110,7 @@ Public Class clDailyComments
         ' Unlike MergeString, this loop keeps every remaining entry of both tab-separated lists
         ' without checking for ones already present.
         NewDaily.SailsUsed = ""
-        Dim arr() As String = Split((Me.SailsUsed & vbTab & OtherDC.SailsUsed).Replace(vbLf, "").Replace(vbNewLine, ""), vbTab)
+        Dim arr() As String = Split((Me.SailsUsed & vbTab & OtherDC.SailsUsed).Replace(vbNewLine, "").Replace(vbLf, ""), vbTab)
         arr = StringArray_RemoveEmptyString(arr)
         If Not IsNothing(arr) Then
             If arr.Length > 0 Then
@@ -436,7 +436,8 @@ Public Class clDailyComments
                 Select Case elemName
                     Case g_DailyCommentsSchema.DateElementName
                         Try
-                            dtDate = CDate(elem.Attribute(g_DailyCommentsSchema.DateElementAttributeName).Value)
+                            Dim sDate As String = elem.Attribute(g_DailyCommentsSchema.DateElementAttributeName).Value
+                            If Not DateTime.TryParseExact(sDate, "yyyyMMdd", Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, dtDate) Then dtDate = CDate(sDate)
                         Catch ex As Exception
                             dtDate = Now
                         End Try
