@@ -76,7 +76,7 @@ Namespace PerformanceObjects
 
                     '' does boat have the sail in his inventory?
                     If SailInventory.HasSail(sn(i)) = False Then
-                        RaiseMessage(gc("WARNING:  At ") & cEvents.Ev(i).DateTimeStr & gc(", there is a SailUp event member, ") & sn(i) & gc(" that does not exist in the Current Sails Inventory. No sail stats availables for this member."), clErrorHandling.MessageTypeEnum.WarningsErrors)
+                        RaiseMessage(gc("WARNING:  At ") & FirstSailsUpTimeStr(cEvents, sn(i)) & gc(", there is a SailUp event member, ") & sn(i) & gc(" that does not exist in the Current Sails Inventory. No sail stats availables for this member."), clErrorHandling.MessageTypeEnum.WarningsErrors)
                     Else
                         '' if sail is a staysail, load it with FlightHoursAsStaysail
                         If SailInventory.GetSail(sn(i)).SailType.IsStaysail = True Then
@@ -130,6 +130,7 @@ Namespace PerformanceObjects
                 End If
             End If
             c.Add(ev)
+            If b Then c.Ev = System.Array.FindAll(c.Ev, Function(x As clEvent) x.DateTime >= dtStart AndAlso x.DateTime <= dtStop)
 
             ' Without per sail-up stats, every boundary shares one attribute, so sail changes no
             ' longer group the segments.
@@ -357,7 +358,7 @@ skipa1:
                                 d.DistanceNM += rn
                                 ' A negative value counts as port, zero or positive as starboard.
                                 ' Hours are summed in seconds here and converted below.
-                                If DataPoints.Value(j, gc(PerfVars.dblHdg)) < 0 Then d.FlightHoursPort += DateDiff(DateInterval.Second, DataPoints.DateTime(j - 1), DataPoints.DateTime(j)) : d.DistanceNMPort += rn Else d.FlightHoursStbd += DateDiff(DateInterval.Second, DataPoints.DateTime(j - 1), DataPoints.DateTime(j)) : d.DistanceNMStbd += rn
+                                If DataPoints.TWA(j) < 0 Then d.FlightHoursPort += DateDiff(DateInterval.Second, DataPoints.DateTime(j - 1), DataPoints.DateTime(j)) : d.DistanceNMPort += rn Else d.FlightHoursStbd += DateDiff(DateInterval.Second, DataPoints.DateTime(j - 1), DataPoints.DateTime(j)) : d.DistanceNMStbd += rn
                             End If
                         Next
 
@@ -626,6 +627,16 @@ skipa1:
             RaiseMessage(gc("Done computing sails stats"), clErrorHandling.MessageTypeEnum.Messages_On_Screen)
             Return mySails
 
+        End Function
+
+        Private Function FirstSailsUpTimeStr(cEvents As clEvents, sName As String) As String
+            If IsNothing(cEvents.Ev) Then Return ""
+            For Each e As clEvent In cEvents.Ev
+                If e.EventType = EventTypeEnum.SailsUp AndAlso Not IsNothing(e.SailsUp) Then
+                    If e.SailsUp.Mainsail = sName OrElse e.SailsUp.Headsail = sName OrElse e.SailsUp.Staysail = sName OrElse e.SailsUp.Spinnaker = sName Then Return e.DateTimeStr
+                End If
+            Next
+            Return ""
         End Function
 
 #End Region
