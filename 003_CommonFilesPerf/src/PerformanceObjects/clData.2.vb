@@ -118,7 +118,7 @@ Partial Public Class clData
                 ' the Catch below and drops the whole phase with a message.
                 For Each SubElement In PhaseElement.Elements
                     Select Case SubElement.Name.ToString.ToLower
-                        Case "boat" : Phase.BoatName = CStr(CDate(SubElement.Attribute("value").Value))
+                        Case "boat" : Phase.BoatName = CStr(SubElement.Attribute("value").Value)
 
                         Case "phasetype"
                             ' The reset makes the file's phase type replace any types set by the
@@ -278,10 +278,10 @@ Bye:
                 dtStart(UBound(dtStart)) = _dtStart
 
                 'one more element for the stop time
-                ReDim Preserve dtStop(dtStart.Length)
+                ReDim Preserve dtStop(UBound(dtStart))
                 dtStop(UBound(dtStop)) = _dtStart.AddSeconds(i)
 
-                ReDim Preserve sailingMode(dtStart.Length)
+                ReDim Preserve sailingMode(UBound(dtStart))
                 sailingMode(UBound(dtStop)) = CType(sm, SailingModeEnum)
 
             Catch ex As Exception
