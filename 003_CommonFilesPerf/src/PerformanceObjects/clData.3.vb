@@ -170,9 +170,9 @@ Partial Public Class clData
             End Try
         Next
         If IsNothing(ReadTackJibesFromXMLFile) = False Then
-            ' The second pass runs only when two or more events were read, so a lone event is
-            ' returned without this rounding of its timing values and without sorting.
-            If ReadTackJibesFromXMLFile.Length > 1 Then
+            ' The second pass runs whenever at least one event was read, so a lone event also
+            ' gets this rounding of its timing values.
+            If ReadTackJibesFromXMLFile.Length >= 1 Then
                 Dim iClTackJibes As New clTackJibes
                 Dim tjs() As clTackJibe = ReadTackJibesFromXMLFile
                 For ic = 0 To UBound(tjs)
@@ -290,12 +290,14 @@ Partial Public Class clData
                 Catch ex As Exception
                     Continue For
                 End Try
-                ' Events outside DayStart..DayStop are skipped at this point without any message.
-                ' A MinValue bound is not applied.
-                If DayStart <> DateTime.MinValue AndAlso iClMarkRounding.DateTime < DayStart Then
+                ' Events outside DayStart..DayStop are skipped at this point with a message, only
+                ' when bExcludeMarkRoundingsOutsideBoatDay is set. A MinValue bound is not applied.
+                If bExcludeMarkRoundingsOutsideBoatDay AndAlso DayStart <> DateTime.MinValue AndAlso iClMarkRounding.DateTime < DayStart Then
+                    ErrMsg = ErrMsg & IIf(ErrMsg <> "", ChrW(10), "") & "MarkRounding at " & iClMarkRounding.DateTimeStr & " is before the start of the Boat Day, skipping."
                     Continue For
                 End If
-                If DayStop <> DateTime.MinValue AndAlso iClMarkRounding.DateTime > DayStop Then
+                If bExcludeMarkRoundingsOutsideBoatDay AndAlso DayStop <> DateTime.MinValue AndAlso iClMarkRounding.DateTime > DayStop Then
+                    ErrMsg = ErrMsg & IIf(ErrMsg <> "", ChrW(10), "") & "MarkRounding at " & iClMarkRounding.DateTimeStr & " is after the end of the Boat Day, skipping."
                     Continue For
                 End If
                 ' A missing IsTopMark attribute throws into the outer handler, so the item is
