@@ -98,12 +98,13 @@ Partial Public Class clData
         For Each xel As XElement In xelACs.Elements("chartfocus")
 
             Dim AC As New clAudioVideo
+            Dim itemErr As String = ""
             ' An item that fails to load is skipped. Items with a repeated FileName keep the first
             ' one and report the rest.
-            If Not AC.FromXml(xel, err) Then
+            If Not AC.FromXml(xel, itemErr) Then
                 'there was an error moving from XML
                 err = err & IIf(err <> "", vbCrLf, "") & _
-                       "Error getting audiovideo info from file: " & AC.FileName & ": " & err
+                       "Error getting audiovideo info from file: " & AC.FileName & ": " & itemErr
             Else
                 'add the sail to the list
                 If dcReturn.ContainsKey(AC.FileName) Then
