@@ -396,9 +396,9 @@ Partial Public Class clData
 			'************************************************************
 
 			'Process does not save changes unless new information
-			If Not IsNothing(TackJibes) Then
+			If Not IsNothing(TackJibes_) Then
 				Dim errMsg As String = ""
-				If Not SaveTackJibesToXMLFile(XMLFilePath, TackJibes.TJ, TackJibes.deletedTJ, errMsg) Then
+				If Not SaveTackJibesToXMLFile(XMLFilePath, TackJibes_.TJ, TackJibes_.deletedTJ, errMsg) Then
 					Throw New Exception("Error 030 - Saving the Tack/Jibe Information to the XML file - " & errMsg)
 				End If
 			End If
@@ -617,47 +617,47 @@ Partial Public Class clData
 			Elem = New XElement("BoatName")
 			' Re-added elements go to the end of the root, so their position in the file changes
 			' after each update.
-			att = New XAttribute("Data", BoatDay.BoatName)
+			att = New XAttribute("Data", BtD.BoatName)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("ConfigNum")
-			att = New XAttribute("Data", BoatDay.ConfigNum)
+			att = New XAttribute("Data", BtD.ConfigNum)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("Date")
-			att = New XAttribute("Data", Format(BoatDay.dtDate, "dd-MMM-yy"))
+			att = New XAttribute("Data", Format(BtD.dtDate, "dd-MMM-yy"))
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("BoatDayDescription")
-			att = New XAttribute("Data", CharCodesToHTML(BoatDay.BoatDayDescription))
+			att = New XAttribute("Data", CharCodesToHTML(BtD.BoatDayDescription))
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("Location")
-			att = New XAttribute("Data", BoatDay.Location)
+			att = New XAttribute("Data", BtD.Location)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("CrewWeight")
-			att = New XAttribute("Data", BoatDay.CrewWeight)
+			att = New XAttribute("Data", BtD.CrewWeight)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("ExtraWeight")
-			att = New XAttribute("Data", BoatDay.ExtraWeight)
+			att = New XAttribute("Data", BtD.ExtraWeight)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("BoatDayType")
-			att = New XAttribute("Data", CInt(BoatDay.DayType))
+			att = New XAttribute("Data", CInt(BtD.DayType))
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
 			Elem = New XElement("BoatDayTypeStr")
-			att = New XAttribute("Data", BoatDay.DayTypeStr)
+			att = New XAttribute("Data", BtD.DayTypeStr)
 			Elem.Add(att)
 			rootElement.Add(Elem)
 
