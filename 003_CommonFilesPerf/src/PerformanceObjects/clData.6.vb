@@ -17,6 +17,7 @@ Partial Public Class clData
 
         ' -- If the file already exist exists, remove all Phases first
         '    Otherwise create the XMLFile
+        Try
         If File.Exists(XMLFilePath) Then
             xmlDoc = XDocument.Load(XMLFilePath)
             xmlRoot = xmlDoc.Root
@@ -34,7 +35,6 @@ Partial Public Class clData
             xmlRoot = xmlDoc.Root
         End If
 
-        Try
 
 
             Dim xmlPhases As XElement
@@ -195,11 +195,11 @@ Partial Public Class clData
             If File.Exists(XMLFilePath) Then
                 xmlDoc = XDocument.Load(XMLFilePath)
                 xmlRoot = xmlDoc.Root
-                ' Only the live tack/gybe list is removed here. The deleted-entries list is not
-                ' removed by this code.
+                ' Both the live tack/gybe list and the deleted-entries list are removed here.
                 If xmlRoot.Elements(STR_TackJibeListRoot).Any() Then
                     xmlRoot.Elements(STR_TackJibeListRoot).Remove()
                 End If
+                xmlRoot.Elements(STR_DeletedTackJibeListRoot).Remove()
             Else
                 xmlDoc = New XDocument
                 xmlDoc.AddFirst(New XElement(STR_XMLRaceRoot))
@@ -312,8 +312,8 @@ Partial Public Class clData
         Dim xmlRoot As XElement
 
 
-        ' There is no Try in this function, so load and save errors reach the caller as
-        ' exceptions. In that case err stays empty.
+        ' Load and save errors set err and return False.
+        Try
         If File.Exists(XMLFilePath) Then
             xmlDoc = XDocument.Load(XMLFilePath)
             xmlRoot = xmlDoc.Root
@@ -345,6 +345,10 @@ Partial Public Class clData
 
         xmlDoc.Save(XMLFilePath)
         Return True
+        Catch ex As Exception
+            err = ex.Message
+            Return False
+        End Try
 
     End Function
 
@@ -387,6 +391,7 @@ Partial Public Class clData
 
         ' -- If the file already exist exists, remove all Marks first
         '    Otherwise create the XMLFile
+        Try
         If File.Exists(XMLFilePath) Then
             xmlDoc = XDocument.Load(XMLFilePath)
             xmlRoot = xmlDoc.Root
@@ -401,7 +406,6 @@ Partial Public Class clData
             xmlRoot = xmlDoc.Root
         End If
 
-        Try
             Dim xmlMarksRoot As XElement
 
             ' -- Write  all Marks
@@ -495,7 +499,12 @@ NextMark:
         ' -- If the file already exist exists, remove all timings first
         '    Otherwise create the XMLFile
         If File.Exists(XMLFilePath) Then
-            xmlDoc = XDocument.Load(XMLFilePath)
+            Try
+                xmlDoc = XDocument.Load(XMLFilePath)
+            Catch ex As Exception
+                err = ex.Message
+                Return False
+            End Try
             xmlRoot = xmlDoc.Root
             Try
                 ' When no timing section exists, First throws. The empty Catch lets the save
