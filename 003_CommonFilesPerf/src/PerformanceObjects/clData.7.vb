@@ -127,7 +127,12 @@ Namespace PerformanceObjects
             err = ""
 
             If IO.File.Exists(XMLFilePath) = True Then
-                xDoc = XDocument.Load(XMLFilePath)
+                Try
+                    xDoc = XDocument.Load(XMLFilePath)
+                Catch exLoadFile As Exception
+                    err = LANG_ERR_INVALID_XML_FILE & exLoadFile.Message
+                    Return False
+                End Try
                 xRoot = xDoc.Root
                 Try
                     ' Drop existing data: remove existing sailsup to node
@@ -437,6 +442,7 @@ Namespace PerformanceObjects
 
                 If bDisplayBoatConfig = True And IsNothing(cBoatConfig) = True Then
                     RaiseEvent Message(MSG_MAIN_PARAM_CONFIG_NOT_DEFINED, clErrorHandling.MessageTypeEnum.ErrorWarning Or clErrorHandling.MessageTypeEnum.LogFileOnly)
+                    bDisplayBoatConfig = False
                 End If
 
                 ' Display labels
@@ -447,9 +453,11 @@ Namespace PerformanceObjects
                     strLine = strLine & VarDate_Time & COL_DELIM
                     If bDisplaySailsUp = True Then strLine = strLine & "SailsUpTo" & COL_DELIM
                     ' Add 1 line for each selected variable
-                    For Each oVar In arrVars
-                        strLine = strLine & IIf(bUseLogFileVarNames = True, oVar.LabelInLog, oVar.Name) & COL_DELIM
-                    Next
+                    If IsNothing(arrVars) = False Then
+                        For Each oVar In arrVars
+                            strLine = strLine & IIf(bUseLogFileVarNames = True, oVar.LabelInLog, oVar.Name) & COL_DELIM
+                        Next
+                    End If
 
                     If bDisplayBoatConfig = True Then
                         strLine = strLine & "Hull" & vbTab
@@ -474,7 +482,7 @@ Namespace PerformanceObjects
 
                     strLine = ""
                     If bDisplayBoatName = True Then strLine = PTS.BoatName(i) & COL_DELIM
-                    strLine = strLine & Format(PTS.DateTime(i), DateFormat & " ")
+                    strLine = strLine & Format(PTS.DateTime(i), DateFormat) & COL_DELIM
                     If bDisplaySailsUp = True Then strLine = strLine & PTS.SailsUp(i).Label & COL_DELIM
                     If IsNothing(arrVars) = False AndAlso arrVars.Length > 0 Then
 
@@ -488,7 +496,7 @@ Namespace PerformanceObjects
                             ElseIf oVar.VariableType <> PerfVarTypeEnum.NULLSTRINGTYPE Then
                                 If oVar.VariableType = PerfVarTypeEnum.GPSPos Then
                                     strLine = strLine & Format(JalneRel.LatLong.DegToGPSPos(PTS.GPS_N(i)), "0.000") & "' "
-                                    strLine = strLine & Format(JalneRel.LatLong.DegToGPSPos(PTS.GPS_E(i)), "0.000") & """"
+                                    strLine = strLine & Format(JalneRel.LatLong.DegToGPSPos(PTS.GPS_E(i)), "0.000") & """" & COL_DELIM
                                 Else
                                     If oVar.IsNumeric Then
                                         ' A value that cannot be rounded still writes an empty
