@@ -75,9 +75,10 @@ Partial Public Class clData
             End If
 
 
-            ' This only reports; the save continues.
+            ' This only reports; the save continues without the configuration columns.
             If bDisplayBoatConfig And IsNothing(cBoatConfig) Then
                 RaiseEvent Message("Input boat config object is empty", MessageTypeEnum.ErrorMessage)
+                bDisplayBoatConfig = False
             End If
 
             ' The header row is written only when bDisplayLabels is True. bUseLogFileVarNames then
@@ -93,7 +94,7 @@ Partial Public Class clData
                 OutStr = OutStr & "Start,Duration,"
 
 
-                For Each cPerfVar In cPerfVarAr
+                For Each cPerfVar In If(cPerfVarAr, New clPerfVariable() {})
                     OutStr = OutStr & IIf(bUseLogFileVarNames, cPerfVar.LabelInLog, cPerfVar.Name) & ","
                 Next
                 If bDisplayBoatConfig Then
@@ -221,14 +222,15 @@ Partial Public Class clData
 
 
             ' An existing file keeps its root and all its other children. Only the first child
-            ' named Boat, if any, is removed before the new elements are appended.
+            ' named CrewListList, if any, is removed before the new elements are appended, and any
+            ' AllCrewMembers child is replaced when a full crew list is given.
             If System.IO.File.Exists(XMLFilePath) Then
                 xdoc = Xml.Linq.XDocument.Load(XMLFilePath)
 
                 'Remove existing boat name crew list
                 root = xdoc.Root
-                If root.Elements("Boat").Any Then
-                    CLElem = root.Elements("Boat").First
+                If root.Elements("CrewListList").Any Then
+                    CLElem = root.Elements("CrewListList").First
                     CLElem.Remove()
                 End If
             Else    'Start a new file
@@ -321,6 +323,7 @@ Partial Public Class clData
 
             'Add the full crew list
             If Not IsNothing(AllCrew) AndAlso AllCrew.Length Then
+                Xml.Linq.Extensions.Remove(root.Elements("AllCrewMembers"))
                 CrewElem = New Xml.Linq.XElement("AllCrewMembers")
                 ' The full list is a child of the root, not of the CrewListList element.
                 root.Add(CrewElem)
@@ -386,7 +389,8 @@ Partial Public Class clData
 
             bt.TWS_avg = bt.TWS_avg * SecDiff
             bt.BSP_avg = bt.BSP_avg * SecDiff
-            bt.TWD_avg = bt.TWD_avg * SecDiff
+            Dim TWDSin As Double = Sin(bt.TWD_avg * PI / 180) * SecDiff
+            Dim TWDCos As Double = Cos(bt.TWD_avg * PI / 180) * SecDiff
 
             For i As Integer = 1 To UBound(BtD)
                 ' InStr is a substring test, so a description already contained in the combined
@@ -408,13 +412,14 @@ Partial Public Class clData
                 'TWS, BSP and TWD are weighted averages, based upon the length of each boat day.
                 bt.BSP_avg += BtD(i).BSP_avg * SecDiff
                 bt.TWS_avg += BtD(i).TWS_avg * SecDiff
-                bt.TWD_avg += BtD(i).TWD_avg * SecDiff
+                TWDSin += Sin(BtD(i).TWD_avg * PI / 180) * SecDiff
+                TWDCos += Cos(BtD(i).TWD_avg * PI / 180) * SecDiff
 
             Next
 
             bt.BSP_avg = bt.BSP_avg / TotSec
             bt.TWS_avg = bt.TWS_avg / TotSec
-            bt.TWD_avg = bt.TWD_avg / TotSec
+            bt.TWD_avg = (Atan2(TWDSin, TWDCos) * 180 / PI + 360) Mod 360
 
             Return bt
 
@@ -527,7 +532,7 @@ Partial Public Class clData
                     If Events.Ev(i).SailsUp.Mainsail = "" Then
                         msg = msg & "*Sail up event for " & Events.Ev(i).Name & ", " & Events.Ev(i).DateTimeStr & "  Enter 'None' if sailing without a mainsail." & vbCrLf
                     End If
-                    If Events.Ev(i).SailsUp.Mainsail = "" And Events.Ev(i).SailsUp.MainsailReef <> 0 Then
+                    If bs.Mainsail = "" And Events.Ev(i).SailsUp.MainsailReef <> 0 Then
                         msg = msg & "*Mainsail reef event found at " & Events.Ev(i).Name & ", " & Events.Ev(i).DateTimeStr & " without a mainsail in any sail up event previous to the reef.  Add a sail up event." & vbCrLf
                     End If
                     ' Flying a spinnaker together with a headsail requires a staysail entry in the
@@ -606,11 +611,12 @@ Partial Public Class clData
                         If StartCount <> FinishCount Then
                             msg = msg & "*Race event - date: " & e.DateTimeStr & ", race start gun found prior to previous race ending, EventName: " & e.Name & e.Attribute & vbCrLf
                             StartCount += 1
-                            FinishCount = -IIf(StartCount = 1, 1, 0)
+                            FinishCount = StartCount - 1
                         Else
                             StartCount += 1
                         End If
                         LastRaceStartNum = e.RaceOrMarkNum
+                        LastRaceMarkNum = 0
                     ElseIf e.EventType = EventTypeEnum.RaceMark Then
                         MarkCount += 1
                         ' The attribute must be numeric once "MARK" is removed case-insensitively,
@@ -620,7 +626,7 @@ Partial Public Class clData
                         Else
 
                             If e.RaceOrMarkNum < LastRaceMarkNum Then
-                                If e.RaceOrMarkNum > 0 AndAlso LastRaceMarkNum = e.RaceOrMarkNum Then
+                                If e.RaceOrMarkNum > 0 Then
                                     If Not e.Attribute.Contains("=") Then
                                         msg = msg & "*Race event - date: " & e.DateTimeStr & ", EventName: " & e.Name & " - race mark may be a repeat because it is out of order - if a repeat please modify with character '=' at the end example mark1_1=" & vbCrLf
                                     End If
