@@ -88,8 +88,9 @@ Partial Public Class clData
             Next i
             Return ErrorMessages
         Catch ex As Exception
+            ErrorMessages = ErrorMessages & IIf(ErrorMessages <> "", vbCrLf, "") & ex.Message & vbCrLf
         End Try
-        ' Reached only after an exception, returning the messages from phases checked before it.
+        ' Reached only after an exception, returning the messages from phases checked before it, followed by the exception message.
         Return ErrorMessages
     End Function
 
