@@ -86,7 +86,7 @@ Partial Public Class clData
                     End If
 
                     If eventType = "MK Test Stop" Then
-                        eventType = "MK_Test_Start"
+                        eventType = "MK_Test_Stop"
                         If xmlEvent.Attributes(XMLContentKey).Any Then
                             If IsNothing(xmlEvent.Attribute(XMLContentKey)) OrElse xmlEvent.Attribute(XMLContentKey).Value = "" Then
                                 xmlEvent.Attribute(XMLContentKey).Remove()
