@@ -31,16 +31,16 @@ Namespace PerformanceObjects
             xGroup = New XElement("PolyStyle")
             xElinner = New XElement("color")
             ' The "40" prefix is the alpha byte, 64 of 255, so the fill is about a quarter opaque.
-            ' For Color.Red this gives "40ff0000".
-            xElinner.SetValue("40" & String.Format("{0:X2}{1:X2}{2:X2}", Me.Colour.R, Me.Colour.G, Me.Colour.B).ToLower)
+            ' For Color.Red this gives "400000ff".
+            xElinner.SetValue("40" & String.Format("{0:X2}{1:X2}{2:X2}", Me.Colour.B, Me.Colour.G, Me.Colour.R).ToLower)
             xGroup.Add(xElinner)
             xStyle.Add(xGroup)
 
 
             xGroup = New XElement("IconStyle")
             xElinner = New XElement("color")
-            ' The "ff" prefix gives an opaque icon. For Color.Red this gives "ffFF0000".
-            xElinner.SetValue("ff" & String.Format("{0:X2}{1:X2}{2:X2}", Me.Colour.R, Me.Colour.G, Me.Colour.B))
+            ' The "ff" prefix gives an opaque icon. For Color.Red this gives "ff0000FF".
+            xElinner.SetValue("ff" & String.Format("{0:X2}{1:X2}{2:X2}", Me.Colour.B, Me.Colour.G, Me.Colour.R))
             xGroup.Add(xElinner)
             xEl = New XElement("scale")
             ' LineWidth is reused as the icon scale.
@@ -52,7 +52,7 @@ Namespace PerformanceObjects
         End Function
 
         Public Function ToXml_PlaceMark() As XElement
-            Dim xPlaceMark As New XElement("PlaceMark")
+            Dim xPlaceMark As New XElement("Placemark")
 
             Dim xEl As XElement
             Dim xElinner As XElement
@@ -79,7 +79,7 @@ Namespace PerformanceObjects
             ' Each point is written as longitude,latitude,altitude and points are separated by
             ' spaces. With bottom lat 50.1, lon -1.2 and top lat 50.2, lon -1.1 this gives
             ' "-1.2,50.1,0 -1.1,50.2,0 ".
-            xEl2.SetValue(Me.dblLonBot & "," & Me.dblLatBot & ",0 " & Me.dblLonTop & "," & Me.dblLatTop & ",0 ")
+            xEl2.SetValue(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},0 {2},{3},0 ", Me.dblLonBot, Me.dblLatBot, Me.dblLonTop, Me.dblLatTop))
             xElinner.Add(xEl2)
 
 
@@ -88,7 +88,7 @@ Namespace PerformanceObjects
 
             xEl2 = New XElement("coordinates")
             ' The line string holds only the top point.
-            xEl2.SetValue(Me.dblLonTop & "," & Me.dblLatTop & ",0 ")
+            xEl2.SetValue(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},0 ", Me.dblLonTop, Me.dblLatTop))
             xElinner.Add(xEl2)
 
             Return xPlaceMark
