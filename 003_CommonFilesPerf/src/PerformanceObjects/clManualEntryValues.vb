@@ -64,14 +64,15 @@ Namespace PerformanceObjects
         End Property
 
         ''' <summary>
-        ''' Always writes to the non-numeric store, even for "12". If the name already holds a
-        ''' number it ends up in both stores, and Value still returns the number.
+        ''' Always writes to the non-numeric store, even for "12". A number already held under the
+        ''' name is dropped, so Value returns the new entry.
         ''' </summary>
         Public WriteOnly Property ValueFromList(ByVal ManEntryVarName As String) As String
             Set(ByVal val As String)
                 If IsNothing(val) Then
                     Return
                 End If
+                Me.dicNumericValues.Remove(ManEntryVarName)
                 If Me.dicNonNumericValues.ContainsKey(ManEntryVarName) Then
                     Try
                         Me.dicNonNumericValues(ManEntryVarName) = val
@@ -309,9 +310,8 @@ Namespace PerformanceObjects
         ''' </summary>
         ''' <remarks></remarks>
         Public Function EqualTo(ByVal prfVal As clManualEntryValues) As Boolean
-            ' The check only goes one way: names present only in prfVal don't make the result
-            ' False, so an empty instance equals anything. A Nothing prfVal throws unless this
-            ' instance is empty.
+            ' The check goes both ways: names present only in prfVal make the result False. A
+            ' Nothing prfVal throws unless this instance is empty.
             If Me.dicNumericValues.Count > 0 Then
                 For Each key In Me.dicNumericValues.Keys
                     If Not prfVal.HasVariable(key) Then
@@ -328,6 +328,14 @@ Namespace PerformanceObjects
                         Return False
                     End If
                     If prfVal(key) <> Me(key) Then
+                        Return False
+                    End If
+                Next
+            End If
+            Dim otherVars() As String = If(IsNothing(prfVal), Nothing, prfVal.GetVariables())
+            If Not IsNothing(otherVars) Then
+                For Each key In otherVars
+                    If Not Me.HasVariable(key) Then
                         Return False
                     End If
                 Next
