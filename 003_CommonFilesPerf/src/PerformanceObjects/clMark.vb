@@ -310,7 +310,7 @@ Public Class clMark
         If xMrk.Attributes("LAT").Any And xMrk.Attributes("LON").Any Then
 
             Try
-                gps = New JalneRel.LatLong.PointLatLon(Double.Parse(xMrk.Attribute("LAT").Value), Double.Parse(xMrk.Attribute("LON").Value))
+                gps = New JalneRel.LatLong.PointLatLon(Double.Parse(xMrk.Attribute("LAT").Value, System.Globalization.CultureInfo.InvariantCulture), Double.Parse(xMrk.Attribute("LON").Value, System.Globalization.CultureInfo.InvariantCulture))
             Catch ex As Exception
                 GoTo try_gps_pos
             End Try
