@@ -171,6 +171,7 @@ Public Class clMarkRounding
             RawDataFreq = intRawDataFreq_
 
             ErrMsg = ""
+            bComputationsOk = False
 
             ' Snaps each duration to a whole number of sample periods. Math.Round rounds halves to
             ' even: AvgTime_ 5 at freq 2 gives 2.5, then 2, then 4 s. AvgTime_ 7 gives 3.5, then
@@ -228,7 +229,7 @@ Public Class clMarkRounding
             End If
 
             'set indices enter/exit maneuver
-            iAfter0 = -1 : iBefore1 = -1
+            iAfter0 = -1 : iBefore1 = -1 : iDuring0 = -1 : iDuring1 = -1
             ' Window layout with AvgTime 10, TimeBefore 30 and TimeAfter 40 around t: before is
             ' t-40..t-30 (inclusive), during is strictly between t-30 and t+30, and after is
             ' t+30..t+40 (inclusive).
@@ -258,8 +259,8 @@ Public Class clMarkRounding
                 If PTS.DateTime(i) >= mDateTimeAfter.AddSeconds(-AvgTime) And PTS.DateTime(i) <= mDateTimeAfter Then
                     If iAfter0 = -1 Then iAfter0 = i
                     iExitManeuver += 1
-                    If Me.IsTopMark And PTS.SailingMode(i) = SailingModeEnum.Reaching Then jReaching += 1
-                    If Not Me.IsTopMark And PTS.SailingMode(i) = SailingModeEnum.BroadReaching Then jBroadReaching += 1
+                    If Me.IsTopMark And PTS.SailingMode(i) = SailingModeEnum.BroadReaching Then jBroadReaching += 1
+                    If Not Me.IsTopMark And PTS.SailingMode(i) = SailingModeEnum.Reaching Then jReaching += 1
                 End If
             Next
 
@@ -499,9 +500,8 @@ Public Class clMarkRounding
 
         Dim bEndRotFound As Boolean = False, ip3 As Integer
         ' The end is the last point before the first sign change or zero in rotation, scanning
-        ' from iBefore0. NaN products never match. The ip2 > ip3 check below rejects an end found
-        ' before the start.
-        For i As Integer = iBefore0 To iAfter1
+        ' from the start of rotation. NaN products never match.
+        For i As Integer = ip2 + 1 To iAfter1
             If Pts.Rotation(i - 1) * Pts.Rotation(i) <= 0 Then bEndRotFound = True : ip3 = i - 1 : Exit For
         Next
         If Not bEndRotFound Then Return "End of rotation not found"
@@ -549,7 +549,7 @@ Public Class clMarkRounding
         If vars.Count = 0 Then Exit Sub
         Try
             If iBefore0 = -1 Or iBefore1 = -1 Then Exit Sub
-            If iBefore0 = -1 Or iBefore1 = -1 Then Exit Sub
+            If iAfter0 = -1 Or iAfter1 = -1 Then Exit Sub
             Dim AvgBefore_ As JalneRel.clAverage
             For i = 0 To vars.Count - 1
                 If dcPerfVars_.ContainsKey(vars(i)) Then
@@ -709,19 +709,19 @@ Public Class clMarkRounding
                     ' The counters record which variable failed most often, for the message.
                     WandsFound = True
                     If opt.LimitVariation_BSP Then
-                        bspVarFound = Math.Min(bspVarFound, BspMax - BspMin)
+                        bspVarFound = Math.Max(bspVarFound, BspMax - BspMin)
                         If BspMax - BspMin > bspLimit Then bspNbPtsBad += 1 : WandsFound = False
                     End If
                     If opt.LimitVariation_HDG Then
-                        hdgVarFound = Math.Min(hdgVarFound, hdgMax - hdgMin)
+                        hdgVarFound = Math.Max(hdgVarFound, hdgMax - hdgMin)
                         If hdgMax - hdgMin > hdgLimit Then hdgNbPtsBad += 1 : WandsFound = False
                     End If
                     If opt.LimitVariation_TWA Then
-                        twaVarFound = Math.Min(twaVarFound, TwaMax - TwaMin)
+                        twaVarFound = Math.Max(twaVarFound, TwaMax - TwaMin)
                         If TwaMax - TwaMin > twaLimit Then twaNbPtsBad += 1 : WandsFound = False
                     End If
                     If opt.LimitVariation_VmgPctg Then
-                        vmgPctgVarFound = Math.Min(vmgPctgVarFound, VmgPctgMax - VmgPctgMin)
+                        vmgPctgVarFound = Math.Max(vmgPctgVarFound, VmgPctgMax - VmgPctgMin)
                         If VmgPctgMax - VmgPctgMin > vmgPctgLimit Then vmgPctgNbPtsBad += 1 : WandsFound = False
                     End If
                     If WandsFound Then
@@ -841,19 +841,19 @@ Public Class clMarkRounding
                 Next
                 WandsFound = True
                 If opt.LimitVariation_BSP Then
-                    bspVarFoundAfter = Math.Min(bspVarFoundAfter, BspMax - BspMin)
+                    bspVarFoundAfter = Math.Max(bspVarFoundAfter, BspMax - BspMin)
                     If BspMax - BspMin > bspLimit Then bspNbPtsBad += 1 : WandsFound = False
                 End If
                 If opt.LimitVariation_HDG Then
-                    hdgVarFoundAfter = Math.Min(hdgVarFoundAfter, hdgMax - hdgMin)
+                    hdgVarFoundAfter = Math.Max(hdgVarFoundAfter, hdgMax - hdgMin)
                     If hdgMax - hdgMin > hdgLimit Then hdgNbPtsBad += 1 : WandsFound = False
                 End If
                 If opt.LimitVariation_TWA Then
-                    twaVarFoundAfter = Math.Min(twaVarFoundAfter, TwaMax - TwaMin)
+                    twaVarFoundAfter = Math.Max(twaVarFoundAfter, TwaMax - TwaMin)
                     If TwaMax - TwaMin > twaLimit Then twaNbPtsBad += 1 : WandsFound = False
                 End If
                 If opt.LimitVariation_VmgPctg Then
-                    vmgPctgVarFoundAfter = Math.Min(vmgPctgVarFoundAfter, vmgPctgMax - vmgPctgMin)
+                    vmgPctgVarFoundAfter = Math.Max(vmgPctgVarFoundAfter, vmgPctgMax - vmgPctgMin)
                     If vmgPctgMax - vmgPctgMin > vmgPctgLimit Then vmgPctgNbPtsBad += 1 : WandsFound = False
                 End If
                 If WandsFound Then
