@@ -149,6 +149,7 @@ Public Class clMarkRoundings
 
                 Else
                     ' no more data available for 3 rawDataTimeIntervals
+                    twa2 = Math.Abs(PTS.TWA(i))
                 End If
 
                 dt1 = PTS.DateTime(i)
@@ -283,7 +284,7 @@ Public Class clMarkRoundings
         Dim topMrs As Integer = 0
         Dim botMrs As Integer = 0
         For Each r In erl
-            If Not IsNothing(eh) Then eh.SetProgressBarValue(i + 1, erl.Count)
+            If Not IsNothing(eh) Then eh.SetProgressBarValue(erl.IndexOf(r) + 1, erl.Count)
 
             Dim rounding As New clMarkRounding
             rounding.iRounding = r.iroundingApprox
@@ -474,6 +475,13 @@ Public Class clMarkRoundings
         End Try
     End Function
 
+    Private Shared Function StripMsg(ByVal s As String, ByVal msg As String) As String
+        If Not s.Contains(msg) Then Return s
+        s = s.Replace(msg & " | ", "").Replace(msg, "")
+        If s.EndsWith(" | ") Then s = s.Substring(0, s.Length - 3)
+        Return s
+    End Function
+
     Public Sub UpdateSails(ByVal events As clEvents)
         If IsNothing(MR) Then Exit Sub
         If MR.Length = 0 Then Exit Sub
@@ -488,10 +496,10 @@ Public Class clMarkRoundings
                 rounding.SailsUpBefore = events.GetSailsUpAtTime(rounding.DateTime.AddSeconds(0 - rounding.TimeBeforeSeconds - rounding.AvgTime))
                 rounding.RemoveErrCode(MarkRoundingErrorEnum.NoSailsUp)
                 ' Old messages are stripped first so repeated calls do not stack the same text.
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No sails up before! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No HS up before! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No SS up before! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No MS up before! ", "")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No sails up before! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No HS up before! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No SS up before! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No MS up before! ")
                 If rounding.SailsUpBefore.Headsail = "" And rounding.SailsUpBefore.Staysail = "" And rounding.SailsUpBefore.Spinnaker = "" Then
                     rounding.AddErrCode(MarkRoundingErrorEnum.NoSailsUp)
                     ' The new message goes in front of any existing text, joined with " | ". It
@@ -501,11 +509,11 @@ Public Class clMarkRoundings
 
                 ' Update sails after MR. 
                 rounding.SailsUpAfter = events.GetSailsUpAtTime(rounding.DateTime.AddSeconds(rounding.TimeAfterSeconds))
-                rounding.RemoveErrCode(MarkRoundingErrorEnum.NoSailsUp)
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No sails up after! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No HS up after! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No SS up after! ", "")
-                rounding.ErrMsg = rounding.ErrMsg.Replace($"No MS up after! ", "")
+                If Not (rounding.SailsUpBefore.Headsail = "" And rounding.SailsUpBefore.Staysail = "" And rounding.SailsUpBefore.Spinnaker = "") Then rounding.RemoveErrCode(MarkRoundingErrorEnum.NoSailsUp)
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No sails up after! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No HS up after! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No SS up after! ")
+                rounding.ErrMsg = StripMsg(rounding.ErrMsg, $"No MS up after! ")
                 If rounding.SailsUpAfter.Headsail = "" And rounding.SailsUpAfter.Staysail = "" And rounding.SailsUpAfter.Spinnaker = "" Then
                     rounding.AddErrCode(MarkRoundingErrorEnum.NoSailsUp)
                     rounding.ErrMsg = IIf(rounding.SailsUpAfter.Mainsail = "", "No MS up after! ", "No HS up after! ") & IIf(rounding.ErrMsg = "", "", " | " + rounding.ErrMsg)
