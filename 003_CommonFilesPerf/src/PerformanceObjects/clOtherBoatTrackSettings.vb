@@ -128,11 +128,14 @@ Public Class clOtherBoatTrackSettings
             Dim el As XElement
             Try
                 TrackName = HTMLToCharCodes(xInput.Attribute("n").Value)
-                BoatLabelVisible = CBool(xInput.Attribute("bLblV").Value)
             Catch ex As Exception
                 TrackName = "Boat"
-                BoatLabelVisible = False
                 err = "Could not read the number of the boat, setting to Boat"
+            End Try
+            Try
+                BoatLabelVisible = CBool(xInput.Attribute("bLblV").Value)
+            Catch ex As Exception
+                BoatLabelVisible = False
             End Try
 
             Try
@@ -401,12 +404,12 @@ Public Class clOtherBoatTrackSettings
                         WindArrowVisible = False
                     End If
                     WindArrowLabelType = ArrowLabelDisplayType.None
-                    ' The label type stays None unless the attribute text equals an enum name in
-                    ' lower case.
+                    ' The label type stays None unless the attribute text matches an enum name,
+                    ' ignoring case.
                     If Not IsNothing(el.Attribute("Label")) Then
                         Dim labelTypeStr As String = el.Attribute("Label").Value
                         For Each atp As ArrowLabelDisplayType In System.Enum.GetValues(GetType(ArrowLabelDisplayType))
-                            If atp.ToString.ToLower = labelTypeStr Then
+                            If atp.ToString.ToLower = labelTypeStr.ToLower Then
                                 WindArrowLabelType = atp
                                 Exit For
                             End If
@@ -431,7 +434,7 @@ Public Class clOtherBoatTrackSettings
                     If Not IsNothing(el.Attribute("Label")) Then
                         Dim labelTypeStr As String = el.Attribute("Label").Value
                         For Each atp As ArrowLabelDisplayType In System.Enum.GetValues(GetType(ArrowLabelDisplayType))
-                            If atp.ToString.ToLower = labelTypeStr Then
+                            If atp.ToString.ToLower = labelTypeStr.ToLower Then
                                 HDGArrowLabelType = atp
                                 Exit For
                             End If
@@ -451,7 +454,7 @@ Public Class clOtherBoatTrackSettings
                     If Not IsNothing(el.Attribute("Label")) Then
                         Dim labelTypeStr As String = el.Attribute("Label").Value
                         For Each atp As ArrowLabelDisplayType In System.Enum.GetValues(GetType(ArrowLabelDisplayType))
-                            If atp.ToString.ToLower = labelTypeStr Then
+                            If atp.ToString.ToLower = labelTypeStr.ToLower Then
                                 CogArrowLabelType = atp
                                 Exit For
                             End If
@@ -619,7 +622,7 @@ Public Class clOtherBoatTrackSettings
                     Try
                         el = New XElement(PerfConstants.PERF_VARS_OTHERBOAT(ib).ToLower & "Var")
                         xOutput.Add(el)
-                        attr = New XAttribute(PerfConstants.PERF_VARS_OTHERBOAT(ib).ToLower & "Label", Me.GetLabel(PerfConstants.PERF_VARS_OTHERBOAT(ib)))
+                        attr = New XAttribute(PerfConstants.PERF_VARS_OTHERBOAT(ib).ToLower & "Label", CharCodesToHTML(Me.GetLabel(PerfConstants.PERF_VARS_OTHERBOAT(ib))))
                         el.Add(attr)
                     Catch ex As Exception
                     End Try
