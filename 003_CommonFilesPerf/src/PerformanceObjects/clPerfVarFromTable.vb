@@ -145,7 +145,7 @@ Public Class clPerfVarFromTable
     ''' format that FromText reads back.
     ''' </summary>
     Public Function ToText() As String
-        ToText = "TableType" & Me.TableType.ToString
+        ToText = "TableType:" & Me.TableType.ToString
         If Not IsNothing(Me.PredictVarNames) Then
             For j = 0 To UBound(Me.PredictVarNames)
                 ToText = ToText & vbTab & "PredictVarName" & j & ":" & Me.PredictVarNames(j)
@@ -181,8 +181,8 @@ Public Class clPerfVarFromTable
 
             If Not HardLinkFile Then
                 If Not IsNothing(Me.PredictVarValues2D) AndAlso Me.PredictVarValues2D.Length >= 2 Then
-                    ToText = ToText & vbTab & "PredictVarValues1D:" & String.Join(",", Me.PredictVarValues2D(0))
-                    ToText = ToText & vbTab & "PredictVarValues2D1:" & String.Join(",", Me.PredictVarValues2D(1))
+                    ToText = ToText & vbTab & "PredictVarValues0:" & String.Join(",", Me.PredictVarValues2D(0))
+                    ToText = ToText & vbTab & "PredictVarValues1:" & String.Join(",", Me.PredictVarValues2D(1))
                 End If
                 Dim sTable2D As String = ""
                 If Not IsNothing(Me.Table2D) Then
@@ -192,7 +192,7 @@ Public Class clPerfVarFromTable
                                 If Not IsNothing(Me.Table2D(j)(j1)) Then
                                     sTable2D &= CStr(Me.Table2D(j)(j1))
                                 End If
-                                If j1 < UBound(Me.Table2D(j)) Then sTable2D &= vbTab
+                                If j1 < UBound(Me.Table2D(j)) Then sTable2D &= ","
                             Next
                             If j < UBound(Me.Table2D) Then
                                 sTable2D &= vbLf
@@ -200,7 +200,7 @@ Public Class clPerfVarFromTable
                         End If
                     Next
                     If sTable2D <> "" Then
-                        ToText = ToText & vbTab & "Table2D" & sTable2D
+                        ToText = ToText & vbTab & "Table2D:" & sTable2D
                     End If
                 End If
             End If
@@ -362,9 +362,9 @@ Public Class clPerfVarFromTable
                                 Me.HardLinkFile = CBool(keyVal(1))
                             Case "interpolation"
                                 If keyVal(1).ToLower = "linear" Then
-                                    Me.bIsLinearInterpolation = False
-                                Else
                                     Me.bIsLinearInterpolation = True
+                                Else
+                                    Me.bIsLinearInterpolation = False
                                 End If
                             Case "extrapolation"
                                 If keyVal(1).ToLower = "constant" Then
@@ -407,7 +407,7 @@ Public Class clPerfVarFromTable
                                     Dim rows() As String = Split(keyVal(1), vbLf)
                                     ReDim Me.Table2D(UBound(rows))
                                     For j2 = 0 To UBound(rows)
-                                        Dim cols() As String = Split(rows(j2), vbTab)
+                                        Dim cols() As String = Split(rows(j2), ",")
                                         ReDim Preserve Me.Table2D(j2)(UBound(cols))
                                         For j3 = 0 To UBound(cols)
                                             ' A single non-numeric cell fails the whole parse with
@@ -628,7 +628,7 @@ Public Class clPerfVarFromTable
             Next
 
             'verify data continuity
-            If IsNothing(Me.Table2D) OrElse Me.Table2D.Length < 3 Then Throw New Exception("File must have at least two numeric rows")
+            If IsNothing(Me.Table2D) OrElse Me.Table2D.Length < 2 Then Throw New Exception("File must have at least two numeric rows")
             Return True
         Catch ex As Exception
             err = ex.Message
