@@ -53,7 +53,7 @@ Namespace PerformanceObjects
                     ' element exists but lacks the separator attribute, reading Value throws and
                     ' the separator falls back to a tab.
                     xeSettings = xdcSettings.Root.Element(PerfConstants.CFG_FILE_FIELDS)
-                    If Not IsNothing(xeSettings) Then
+                    If bReadFieldDelimiter AndAlso Not IsNothing(xeSettings) Then
                         FieldSeparator = xeSettings.Attribute(PerfConstants.CFG_FILE_FIELD_SEPARATOR).Value
                     End If
                 Catch ex As Exception
@@ -112,7 +112,7 @@ Namespace PerformanceObjects
                         xeSetChild = xeSettings.Element(PerfConstants.CFG_FILE_DATE)
                         ' The date element is checked for the Bravo flag only when the time
                         ' element did not set it, so either element can turn it on.
-                        If Not bDateTimeBravo Then
+                        If Not bDateTimeBravo AndAlso Not IsNothing(xeSetChild) Then
                             If xeSetChild.Attributes(PerfConstants.CFG_FILE_NS_BRAVO).Any Then
                                 Try
                                     bDateTimeBravo = CBool(xeSetChild.Attribute(PerfConstants.CFG_FILE_NS_BRAVO).Value)
@@ -575,8 +575,8 @@ Namespace PerformanceObjects
                         gpsspeedvar.CalculationOrder = 1
                         gpsspeedvar.CalculationFormula = ""
                         gpsspeedvar.IsPhaseVariable = True
-                        gpsspeedvar.VariableType = PerfVarTypeEnum.Angle360
-                        gpsspeedvar.Units = PerfConstants.PERF_VAR_UNIT_DEGREE
+                        gpsspeedvar.VariableType = PerfVarTypeEnum.Scalar
+                        gpsspeedvar.Units = PerfConstants.PERF_VAR_UNIT_KNOT
 
                         gpsspeedvar.SignDependsOnTack = False
                         gpsspeedvar.InvertSign = False
