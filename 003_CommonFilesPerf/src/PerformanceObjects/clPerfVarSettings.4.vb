@@ -83,6 +83,9 @@ Namespace PerformanceObjects
                 ' Ok at this stage, we've built a dictionnary of labels that we already have, but cleaned up for easier comparison
 
                 ' Looks for date time first
+                Me.pvDateTime = New clPerfVariable
+                Me.pvDate = New clPerfVariable
+                Me.pvTime = New clPerfVariable
                 For Each lab In dcLabelsInLog.Keys
                     ' Aliases are compared to the cleaned key, so an alias matches only if it is
                     ' written in the same lower-case, accent-free form. Only the first matching
@@ -384,8 +387,8 @@ skipGPStoDefault:
                         v.CalculationFormula = ""
                         v.IsPhaseVariable = True
                         v.VariableType = PerfVarTypeEnum.Scalar
-                        v.Units = "°"
-                        v.SignDependsOnTack = True
+                        v.Units = "kt"
+                        v.SignDependsOnTack = False
                         v.InvertSign = False
                         v.Decimals = 1
                         v.Comments = ""
@@ -405,7 +408,7 @@ skipGPStoDefault:
                         v.CalculationType = CalculatedPerfVarType.ReadInLog
                         v.CalculationFormula = ""
                         v.IsPhaseVariable = True
-                        v.VariableType = PerfVarTypeEnum.Scalar
+                        v.VariableType = PerfVarTypeEnum.Angle360
                         v.Units = "°"
                         v.SignDependsOnTack = False
                         v.InvertSign = False
@@ -498,7 +501,7 @@ skipGPStoDefault:
                     Case "VMGc"
                         v.CalculationType = CalculatedPerfVarType.Formula
                         v.CalculationFormula = "Cbsp*cos(deg2rad(cwa))"
-                        v.CalculationOrder = 1
+                        v.CalculationOrder = 3
                         v.IsPhaseVariable = True
                         v.VariableType = PerfVarTypeEnum.Scalar
                         v.Units = "kt"
@@ -591,8 +594,8 @@ skipGPStoDefault:
                         v.CalculationType = CalculatedPerfVarType.ReadInLog
                         v.CalculationFormula = ""
                         v.IsPhaseVariable = True
-                        v.VariableType = PerfVarTypeEnum.Scalar
-                        v.Units = "kt"
+                        v.VariableType = PerfVarTypeEnum.Angle360
+                        v.Units = "°"
                         v.SignDependsOnTack = False
                         v.InvertSign = False
                         v.Decimals = 2
