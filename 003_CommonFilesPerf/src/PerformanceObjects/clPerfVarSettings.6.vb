@@ -205,11 +205,10 @@ Partial Public Class clPerfVarSettings
                             Exit For
                         End If
                     Next
-                    ' Only the first variable per missing label is recorded. A second variable
-                    ' with the same missing label stays in dcPerfVars with its PositionInLog
-                    ' untouched.
-                    If Not bFound And Not dcLogVariables.ContainsKey(pv.LabelInLog) Then
-                        dcLogVariables.Add(pv.LabelInLog, pv)
+                    ' Every variable with a missing label is recorded, keyed by label and name
+                    ' so that variables sharing a label are all kept, sorted by label first.
+                    If Not bFound And Not dcLogVariables.ContainsKey(pv.LabelInLog & vbTab & pv.Name) Then
+                        dcLogVariables.Add(pv.LabelInLog & vbTab & pv.Name, pv)
                     End If
                 End If
             Next
