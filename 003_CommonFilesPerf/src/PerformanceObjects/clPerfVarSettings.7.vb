@@ -62,11 +62,11 @@ Partial Public Class clPerfVarSettings
             End If
 
             'Find fields corresponding to GPSLat and GPSLon perfVars
-            pvGPSPos.PositionInLog = -1
+            If Not IsNothing(pvGPSPos) Then pvGPSPos.PositionInLog = -1
             ' Positions are reset so that a column missing from this file is reported instead of
             ' keeping an older value.
-            pvGPSLat.PositionInLog = -1
-            pvGPSLon.PositionInLog = -1
+            If Not IsNothing(pvGPSLat) Then pvGPSLat.PositionInLog = -1
+            If Not IsNothing(pvGPSLon) Then pvGPSLon.PositionInLog = -1
 
             Dim iCounter As Integer = 0
             iCount = UBound(strLabels)
@@ -125,7 +125,7 @@ Partial Public Class clPerfVarSettings
                         If currentline.Contains(pvGPSLat.LabelInLog) Or currentline.Contains(pvGPSLon.LabelInLog) Then GoTo Rowwithbadgps
                     End If
                     'It's not a label line - try to parse it
-                    If lineCounter >= lineMax Then
+                    If lineCounter <= lineMax Then
                         Try
                             strLine = Split(currentline, Me.FieldSeparator)
                             If bGPSLatLonInSameField Then
@@ -316,8 +316,9 @@ Rowwithbadgps:
                         Throw New Exception("Invalid GPS position '" & strPos & "'")
                     End If
                 Catch ex As Exception
-                    ' Every failure inside this Try, including the column check, is reported with
+                    ' Every failure inside this Try, except the column check, is reported with
                     ' this one message.
+                    If pvGPSPos.PositionInLog < 0 Or pvGPSPos.PositionInLog > UBound(strFields) Then Throw
                     Throw New Exception("Invalid GPS position '" & strFields(pvGPSPos.PositionInLog) & "'")
                 End Try
             Else
@@ -333,6 +334,7 @@ Rowwithbadgps:
                         Throw New Exception("Invalid GPS latitude '" & strLatValue & "'")
                     End If
                 Catch ex As Exception
+                    If pvGPSLat.PositionInLog < 0 Or pvGPSLat.PositionInLog > UBound(strFields) Then Throw
                     Throw New Exception("Invalid GPS latitude '" & strFields(pvGPSLat.PositionInLog) & "'")
                 End Try
 
@@ -349,6 +351,7 @@ Rowwithbadgps:
                         Throw New Exception("Invalid GPS longitude '" & strLonValue & "'")
                     End If
                 Catch ex As Exception
+                    If pvGPSLon.PositionInLog < 0 Or pvGPSLon.PositionInLog > UBound(strFields) Then Throw
                     Throw New Exception("Invalid GPS longitude '" & strFields(pvGPSLon.PositionInLog) & "'")
                 End Try
             End If
@@ -545,7 +548,7 @@ Rowwithbadgps:
                 End If
             Next
 
-            strErrors = strErrors.TrimEnd(ControlChars.Cr)
+            strErrors = strErrors.TrimEnd(ControlChars.Cr, ControlChars.Lf)
             strResult = strErrors
         Catch ex As Exception
             FileClose(1)
