@@ -309,6 +309,7 @@ Namespace PerformanceObjects
                     Next
                     fields = modUtilities.StringArray_RemoveDuplicates(fields)
                     fields = modUtilities.StringArray_RemoveEmptyString(fields)
+                    If fields.Length = 0 Then fields = {"INVALID Calculation Formula"}
                     CalculationFormula = fields(0)
                     If fields.Length > 1 Then
                         For i As Integer = 1 To UBound(fields)
@@ -571,7 +572,7 @@ Namespace PerformanceObjects
                     VariableType = PerfVarTypeEnum.FromList
                 ElseIf VariableType = PerfVarTypeEnum.Scalar Or VariableType = PerfVarTypeEnum.DiscreteInt Then
                     'handle case where scalar has default value of "average"
-                    Dim tmpFields() As String = TextFields()
+                    Dim tmpFields() As String = Split(CalculationFormula, clPerformanceLog.XML_TEXTFIELD_SEPARATOR)
                     If Not IsNothing(tmpFields) AndAlso tmpFields.Length >= 2 Then
                         For it As Integer = 0 To UBound(tmpFields)
                             If Not Information.IsNumeric(tmpFields(it)) Then
@@ -605,6 +606,7 @@ ContinueTmpFields:
                     Next
                     sFields = modUtilities.StringArray_RemoveDuplicates(sFields)
                     sFields = modUtilities.StringArray_RemoveEmptyString(sFields)
+                    If sFields.Length = 0 Then sFields = {"INVALID Calculation Formula"}
                     CalculationFormula = sFields(0)
                     If sFields.Length > 1 Then
                         For i As Integer = 1 To UBound(sFields)
@@ -645,7 +647,7 @@ ContinueTmpFields:
                 Dim disCalc As New clPerfVarDiscretize
                 Dim msgErr As String = ""
                 If disCalc.FromPerfVar(Me, msgErr) = False Then
-                    msgErr = err
+                    err = msgErr
                 End If
             End If
 
