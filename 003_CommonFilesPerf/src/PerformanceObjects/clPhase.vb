@@ -1452,10 +1452,13 @@ Public Class clPhase
                 pvTbl = pv.PerfVarFromTable
                 Dim InputVals() As Double
                 ReDim InputVals(UBound(pvTbl.PredictVarNames))
+                Dim bNaNInput As Boolean = False
                 Try
                     For i As Integer = 0 To UBound(pvTbl.PredictVarNames)
                         If Double.IsNaN(Me.Value(pvTbl.PredictVarNames(i))) Then
                             Me.Average(pv.Name) = Double.NaN
+                            bNaNInput = True
+                            Exit For
                         Else
                             InputVals(i) = CDbl(Me.Value(pvTbl.PredictVarNames(i)))
                             If pvTbl.PredictVarAbs(i) Then
@@ -1463,6 +1466,7 @@ Public Class clPhase
                             End If
                         End If
                     Next
+                    If bNaNInput Then Continue For
 
                     ' TableType 0 is a one-dimensional table and reads only the first input.
                     If pvTbl.TableType = 0 Then
@@ -1637,7 +1641,7 @@ Public Class clPhase
             End If
 
             Dim vals As New Generic.List(Of String)
-            For i1 As Integer = PtIndx_Start + 1 To PtIndx_Stop
+            For i1 As Integer = PtIndx_Start To PtIndx_Stop
                 Dim val As String = PTS.Value(i1, pv.Name)
                 If Not String.IsNullOrEmpty(val) Then
                     vals.Add(val)
@@ -1700,6 +1704,7 @@ Public Class clPhase
             End If
 
             tTest = Me.dtEnd
+            bOffsetExists = False
             If Not PTS.PointExists(Me.dtEnd) Then
                 For i As Integer = 1 To 60
                     If PTS.PointExists(dtEnd.AddSeconds(i)) Then
@@ -1935,6 +1940,7 @@ Public Class clPhase
         ' This local LegNum shadows the field, so Me.LegNum is needed when storing the result.
         Dim LegNum As Integer
         Dim bDogLeg As Boolean = False
+        Dim raceStep0 As Integer = -1
 
         If IsNothing(Ev) Then Exit Sub
         If Ev.Length = 0 Then Exit Sub
@@ -1969,6 +1975,7 @@ Public Class clPhase
                 If Ev(y).EventType = EventTypeEnum.RaceStartGun Then
                     If StartTime >= Ev(y).DateTime.AddSeconds(-300) And StartTime < Ev(y).DateTime Then
                         race = Ev(y).RaceOrMarkNum
+                        raceStep0 = race
                         LegNum = 0
                         bDogLeg = False
                     End If
@@ -1998,11 +2005,11 @@ Public Class clPhase
                             End If
                         End If
                     ElseIf Ev(k).EventType = EventTypeEnum.RaceFinish Then
-                        ' A finish before StartTime leaves the phase outside any race until a
-                        ' later start gun.
-                        race = -1
+                        ' A finish before StartTime leaves the phase outside any race unless
+                        ' step 0 found an upcoming start gun.
+                        race = raceStep0
                         bDogLeg = False
-                        LegNum = -1
+                        LegNum = If(raceStep0 = -1, -1, 0)
                     End If
                 End If
             Next
