@@ -421,7 +421,8 @@ Partial Public Class clPhases
             ' if first and second group value are null, third one will prevail
             If (GroupPhasesBy2 <> PhasesGroupByEnum.None) And GroupPhasesBy = PhasesGroupByEnum.None Then
                 GroupPhasesBy = GroupPhasesBy2
-                GroupPhasesBy2 = PhasesGroupByEnum.None
+                GroupPhasesBy2 = GroupPhasesBy3
+                GroupPhasesBy3 = PhasesGroupByEnum.None
             End If
 
             ' if not required to group phases by
@@ -460,6 +461,9 @@ Partial Public Class clPhases
 
                 ' SubGroup each group of the previous datatable
                 Dim tempDic3 As Dictionary(Of String, clPhase()) = SubGroupPhases(tempDic(groupName), GroupPhasesBy2, err)
+                If err <> "" Then
+                    Throw New Exception("clPhases.GetGroupedPhases()" & vbCrLf & "  - " & err)
+                End If
 
                 ' Avoid adding empty arrays
                 If tempDic3.Count <> 0 Then
@@ -496,6 +500,9 @@ Partial Public Class clPhases
             For Each groupName In tempDic2.Keys
 
                 Dim tempDic3 As Dictionary(Of String, clPhase()) = SubGroupPhases(tempDic2(groupName), GroupPhasesBy3, err)
+                If err <> "" Then
+                    Throw New Exception("clPhases.GetGroupedPhases()" & vbCrLf & "  - " & err)
+                End If
 
                 ' Avoid adding empty arrays
                 If tempDic3.Count <> 0 Then
@@ -535,8 +542,7 @@ Partial Public Class clPhases
 
     ''' <summary>
     ''' Splits Phs into labelled arrays in the order of Labels and leaves out empty groups. Nothing
-    ''' input returns an empty dictionary. Errors return an empty dictionary with err set, except a
-    ''' failure reading a sails label, which returns Nothing with err empty.
+    ''' input returns an empty dictionary. Errors return an empty dictionary with err set.
     ''' </summary>
     Private Function SubGroupPhases(Phs() As clPhase, GroupPhasesBy As PhasesGroupByEnum, ByRef err As String) As Dictionary(Of String, clPhase())
 
@@ -557,6 +563,7 @@ Partial Public Class clPhases
                         cSailingMode_CloseHauled,
                         cSailingMode_CloseReaching,
                         cSailingMode_Reaching,
+                        SailingModeEnum.Downwind.ToString,
                         LEGEND_Phase_SailingMode_NotDefined
                     }
 
@@ -591,7 +598,8 @@ Partial Public Class clPhases
                             If Not tempListOfLabels.Contains(tempLab) Then tempListOfLabels.Add(tempLab)
                         Next
                     Catch ex As Exception
-                        Return Nothing
+                        err = ex.Message
+                        Return New Dictionary(Of String, clPhase())
                     End Try
 
                     If tempListOfLabels.Count = 0 Then
@@ -1359,11 +1367,10 @@ NextIteration:
 
             For i = 0 To UBound(Phases)
 
-                ' Only the weighted path reads PhTime; totTime sums the durations for the final
-                ' division.
+                ' Only the weighted path reads PhTime; totTime sums the durations of the kept
+                ' phases for the final division.
                 If bWeightByDuration Then
                     PhTime = Phases(i).Duration
-                    totTime += PhTime
                 End If
 
                 ' TackEnum is combined as bit flags here: a phase counts when its tack shares a
@@ -1407,6 +1414,7 @@ NextIteration:
                     End If
                     ' NumPhase counts only phases that passed the filters; it becomes NumPhInAvg.
                     NumPhase += 1
+                    If bWeightByDuration Then totTime += PhTime
 
                     ' With no requested sails, the first phase's sails seed the result. Any field
                     ' that differs in a later phase becomes cReportDatesNotConsistent, or -1 for
@@ -1509,7 +1517,7 @@ NextIteration:
                                 ' duration when weighting. It is not a pooled deviation. Example:
                                 ' 0.4 and 0.6 give 1.0 / 2 = 0.5.
                                 If bComputeMinMax Then
-                                    If i = 0 Then
+                                    If NumPhase = 1 Then
                                         Try
                                             splPh.Min(fv.Name) = Phases(i).Min(fv.Name)
                                             splPh.Max(fv.Name) = Phases(i).Max(fv.Name)
@@ -1606,7 +1614,7 @@ NextIteration:
                                 ' Normalize by total time
                                 splPh.StdDev(pv.Name) = splPh.StdDev(pv.Name) / totTime
                             Else
-                                splPh.StdDev(pv.Name) = splPh.StdDev(pv.Name) / Phases.Length
+                                splPh.StdDev(pv.Name) = splPh.StdDev(pv.Name) / NumPhase
                             End If
 
                         Catch ex As Exception
@@ -1912,7 +1920,7 @@ NextIteration:
             If String.IsNullOrEmpty(ph_.Value(pv.Name)) Then Continue For
 
             ' Sorting runs only when a value was actually added.
-            If Not pv.TextFields.Contains(ph_.Value(pv.Name)) Then
+            If IsNothing(pv.TextFields) OrElse Not pv.TextFields.Contains(ph_.Value(pv.Name)) Then
                 pv.AddTextField(ph_.Value(pv.Name))
 
                 ' Run sort function on discrete values
