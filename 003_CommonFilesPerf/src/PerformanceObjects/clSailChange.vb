@@ -155,7 +155,6 @@ Namespace PerformanceObjects
                     Next
                 End If
 
-                .dcPerfVars = Me.dcPerfVars
                 If Me.dcValues_Before.Count > 0 Then
                     For Each s As String In Me.dcValues_Before.Keys
                         .dcValues_Before.Add(s, Me.dcValues_Before(s))
@@ -341,6 +340,7 @@ Namespace PerformanceObjects
                 Me._TimeAfter = TimeAfterSeconds_
                 Me.HasTack = False
                 Me.HasJibe = False
+                Me.bComputationsOk = False
 
                 ' The three windows hang off DateTime. Example: DateTime 12:00:00,
                 ' TimeBeforeSeconds 60, TimeAfterSeconds 90 and AvgTime 30 give a before window of
@@ -394,6 +394,8 @@ Namespace PerformanceObjects
 
                 iAfter0 = -1
                 iBefore1 = -1
+                iDuring0 = -1
+                iDuring1 = -1
 
                 For i = iBefore0 To iAfter1
                     ' Tacks and gybes are matched by exact timestamp equality with a recorded
@@ -650,8 +652,8 @@ Namespace PerformanceObjects
                 End Try
 
 
-                ' This is set only when every step completed. The early returns above leave it as
-                ' it was.
+                ' This is set only when every step completed. The early returns above leave it
+                ' False.
                 Me.bComputationsOk = True
                 Return True
 
@@ -683,9 +685,9 @@ Namespace PerformanceObjects
             Loop
 
             If bValid Then
-                Me.ErrMsg = "EV_ERROR_INVALID" & Me.ErrMsg
-            Else
                 Me.ErrMsg = "EV_ERROR_USER_VALID" & Me.ErrMsg
+            Else
+                Me.ErrMsg = "EV_ERROR_INVALID" & Me.ErrMsg
             End If
         End Sub
 
@@ -709,7 +711,7 @@ Namespace PerformanceObjects
 
             Try
                 If Me.iBefore0 = -1 OrElse Me.iBefore1 = -1 Then Exit Sub
-                If Me.iBefore0 = -1 OrElse Me.iBefore1 = -1 Then Exit Sub
+                If Me.iAfter0 = -1 OrElse Me.iAfter1 = -1 Then Exit Sub
 
                 For i As Integer = 0 To vars.Count - 1
                     If dcPerfVars_.ContainsKey(vars(i)) Then
