@@ -48,12 +48,12 @@ Public Class clSailLog
         NewSailLog.CreatedBy = CreatedBy
         NewSailLog.Comments = Comments
         NewSailLog.HasPhoto = HasPhoto
+        NewSailLog.HasPerfData = HasPerfData
         ' Photo paths are copied only when HasPhoto is set; otherwise the clone keeps empty
         ' strings.
         If HasPhoto Then
             NewSailLog.PhotoPath = PhotoPath
             NewSailLog.PhotoThumbPath = PhotoThumbPath
-            NewSailLog.HasPerfData = HasPerfData
         End If
         ' Readings are copied only when this entry's HasPerfData is set; otherwise every clone
         ' reading stays NaN.
