@@ -241,7 +241,7 @@ Public Class clSailingTest
             If xEl.Elements("testcompleted").Any Then
                 TestCompleted = CType(xEl.Elements("testcompleted").First.Attribute("Value").Value, Boolean)
             Else
-                TestCompleted = True
+                TestCompleted = False
             End If
 
             If xEl.Elements("headoftest").Any Then
