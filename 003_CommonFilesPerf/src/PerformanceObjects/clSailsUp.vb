@@ -126,7 +126,7 @@ Public Class clSailsUp
                 strX = strX & [IIf](strX = "", "", " + ") & Spinnaker
             ElseIf Headsail <> "" Then
                 strX = strX & [IIf](strX = "", "", " + ") & Headsail
-            Else
+            ElseIf Staysail <> "" Then
                 strX = strX & [IIf](strX = "", "", " + ") & Staysail
             End If
         End If
