@@ -365,12 +365,13 @@ Namespace PerformanceObjects
             Dim np As Integer
             Try
                 ' The manoeuvre time is snapped to the sample grid. iTack on 396 is looked up with
-                ' the unrounded argument.
+                ' the rounded time.
                 Me.DateTime = CommonFilesUtil.modUtilities.RoundSeconds(TackJibeDateTime, intRawDataFreq_)
                 Me.RawDataFreq = intRawDataFreq_
                 Me.IsValidCalib = True
                 Me.IsValidPerf = True
                 Me.ErrMsg = ""
+                Me.bComputationsOk = False
 
                 Me.IsTack = IsTack 'If false, this is a jibe
 
@@ -422,7 +423,7 @@ Namespace PerformanceObjects
                     End If
                     AvgTWDBefore = AvgBefore.GetAverage()
 
-                    AvgBefore = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Angle360)
+                    AvgBefore = New JalneRel.clAverage(JalneRel.VariableTypeEnum.Scalar)
                     AvgTWSBefore = -1
                     arV = PTS.GetValuesArrayBetweenDateTimes(PerfConstants.TWS, Me.DateTimeBefore.AddSeconds(-Me.AvgTime + Me.RawDataFreq), Me.DateTimeBefore)
                     If Not IsNothing(arV) Then
@@ -437,7 +438,7 @@ Namespace PerformanceObjects
                 Me.iTack = -1 : Me.iBefore0 = -1 : Me.iBefore1 = -1 : Me.iDuring0 = -1 : Me.iDuring1 = -1 : Me.iAfter0 = -1 : Me.iAfter1 = -1
 
                 'Set index of tack or jibe
-                Me.iTack = PTS.GetPtIndexFromDateTime(TackJibeDateTime)
+                Me.iTack = PTS.GetPtIndexFromDateTime(Me.DateTime)
 
                 'Get the index of "before" values. 
                 Me.iBefore0 = PTS.GetPtIndexFromDateTime(Me.DateTimeBefore.AddSeconds(-Me.AvgTime))
@@ -564,7 +565,7 @@ Namespace PerformanceObjects
 
                             Me.IsValidCalib = False : Me.IsValidPerf = False
                             Me.ErrMsg = LTXT.TACKJIBE_NOT_ENOUGH_POINTS_BEFORE & " " & key & SEP1 & LTXT.TACKJIBE_NOT_ENOUGH_POINTS_HAVE_DATA_BEFORE
-                            Me.AddErrCode(TackJibeErrorEnum.NotEnoughPointsAfter)
+                            Me.AddErrCode(TackJibeErrorEnum.NotEnoughPointsBefore)
                             Return False
                         End If
 
@@ -755,7 +756,7 @@ Namespace PerformanceObjects
                 'Check to verify that this time diff is within range
                 If Math.Abs(CInt(tAfter / RawDataFreq) - (iAfter1 - iAfter0)) > 3 Then
                     Me.ErrMsg = LTXT.TACKJIBE_CANNOT_COMPUTE_SOME_VALUES_NOT_ENOUGH
-                    Me.AddErrCode(TackJibeErrorEnum.NotEnoughPointsBefore)
+                    Me.AddErrCode(TackJibeErrorEnum.NotEnoughPointsAfter)
                 End If
 
                 Dim BeforeTWATrue As Double = Math.Abs(Me.ValueBefore(PerfConstants.TWA_or_AWA))
@@ -979,7 +980,7 @@ Namespace PerformanceObjects
                     End If
                 End If
 
-                ' Set only when every step above succeeded. Early returns leave it unchanged.
+                ' Set only when every step above succeeded. Early returns leave it False.
                 Me.bComputationsOk = True
 
                 Return True
