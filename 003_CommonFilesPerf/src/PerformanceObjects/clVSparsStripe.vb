@@ -252,18 +252,20 @@ Public Class clVSparsStripe
             ' The name is matched case-insensitively against the enum names, and only the four
             ' listed types are accepted.
             Dim strType As String = xEl.Attributes("sail").First.Value.ToString.ToLower
+            Dim bSailFound As Boolean = False
             For Each s As VSparsSailType In [Enum].GetValues(GetType(VSparsSailType))
                 If s.ToString.ToLower = strType Then
                     Select Case s
                         Case VSparsSailType.Foresail, VSparsSailType.Main, VSparsSailType.Reacher, VSparsSailType.Spinnaker
                             SailType = s
+                            bSailFound = True
                         Case Else
                             Throw New Exception("Sail type " & s & " not handled by clSparStripe.fromXML")
                     End Select
                     Exit For
                 End If
             Next
-            If Me.SailType = Nothing Then Throw New Exception("Sail type " & strType & " not handled by clSparStripe.fromXML")
+            If Not bSailFound Then Throw New Exception("Sail type " & strType & " not handled by clSparStripe.fromXML")
 
             '// Stripe num
             Me.StripeNum = xEl.Attributes("stripeNum").First.Value
@@ -271,7 +273,7 @@ Public Class clVSparsStripe
             If xEl.Attributes("heightPctg").Any Then
                 Try
                     ' An unreadable height falls back to 0 instead of failing the load.
-                    Me.HeightPctg = xEl.Attributes("heightPctg").First.Value
+                    Me.HeightPctg = System.Xml.XmlConvert.ToDouble(xEl.Attributes("heightPctg").First.Value)
                 Catch ex As Exception
                     Me.HeightPctg = 0
                 End Try
@@ -288,14 +290,14 @@ Public Class clVSparsStripe
                             ' or "" from ResetFilters, so the load still returns True.
                             Try
                                 ' Me(i) is the lower limit through the default property.
-                                Me(i) = xEl.Elements("Filters").First.Elements(PerfConstants.VSPARS_STRIPE_PROP(i).ToLower).First.Attributes("lowerLimit").First.Value
+                                Me(i) = System.Xml.XmlConvert.ToDouble(xEl.Elements("Filters").First.Elements(PerfConstants.VSPARS_STRIPE_PROP(i).ToLower).First.Attributes("lowerLimit").First.Value)
                             Catch ex As Exception
 
                             End Try
                         End If
                         If xEl.Elements("Filters").First.Elements(PerfConstants.VSPARS_STRIPE_PROP(i).ToLower).First.Attributes("upperLimit").Any Then
                             Try
-                                Me.MaxValueFilter(i) = xEl.Elements("Filters").First.Elements(PerfConstants.VSPARS_STRIPE_PROP(i).ToLower).First.Attributes("upperLimit").First.Value
+                                Me.MaxValueFilter(i) = System.Xml.XmlConvert.ToDouble(xEl.Elements("Filters").First.Elements(PerfConstants.VSPARS_STRIPE_PROP(i).ToLower).First.Attributes("upperLimit").First.Value)
                             Catch ex As Exception
 
                             End Try
