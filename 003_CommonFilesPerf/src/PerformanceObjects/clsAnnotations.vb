@@ -160,7 +160,7 @@ Public Class clAnnotations
                 annot.FontUnderline = False
             End Try
             Try
-                annot.FontSize = CSng(xElmB.Attribute(gc(116999)).Value) '<ANNOTATION FontSize="8.25"
+                annot.FontSize = Single.Parse(xElmB.Attribute(gc(116999)).Value, System.Globalization.CultureInfo.InvariantCulture) '<ANNOTATION FontSize="8.25"
             Catch
                 ' This fallback is 8.25, not the class default of 12.
                 annot.FontSize = 8.25
@@ -195,7 +195,7 @@ Public Class clAnnotations
 
             Try
                 ' Both offsets must parse, otherwise both reset to 50,50.
-                annot.ptLabelOffsetPix = New PointF(xElmB.Attribute(gc(117016)).Value, xElmB.Attribute(gc(117031)).Value) '<ptLabelOffsetPix_X="1.513881E-05" ptLabelOffsetPix_Y="0">
+                annot.ptLabelOffsetPix = New PointF(Single.Parse(xElmB.Attribute(gc(117016)).Value, System.Globalization.CultureInfo.InvariantCulture), Single.Parse(xElmB.Attribute(gc(117031)).Value, System.Globalization.CultureInfo.InvariantCulture)) '<ptLabelOffsetPix_X="1.513881E-05" ptLabelOffsetPix_Y="0">
             Catch
                 annot.ptLabelOffsetPix = New PointF(50, 50)
             End Try
