@@ -349,9 +349,15 @@ Namespace PerformanceObjects
                 doc.Root.Add(BoatDayElem)
 
                 'write options
-                If IsNothing(dcConfigs) Then Return True
+                If IsNothing(dcConfigs) Then
+                    BoatDayElem.Remove()
+                    doc.Save(XMLFilePath)
+                    Return True
+                End If
                 If dcConfigs.Count = 0 Then
                     'only remove
+                    BoatDayElem.Remove()
+                    doc.Save(XMLFilePath)
                     Return True
                 End If
                 For Each key As String In dcConfigs.Keys
@@ -419,6 +425,8 @@ Namespace PerformanceObjects
                 'write options
                 If IsNothing(dcConfigs) OrElse dcConfigs.Count = 0 Then
                     'only remove
+                    BoatDayElem.Remove()
+                    doc.Save(XMLFilePath)
                     Return True
                 End If
                 For Each key As String In dcConfigs.Keys
@@ -487,12 +495,11 @@ Namespace PerformanceObjects
                     ' older files. For example, long="10" with LengthUnit="m" gives 32.8084 ft.
                     BoatLengthFt = CType(BoatPropertiesElem.Attribute("longfoot").Value, Double)
                 Else
-                    ' If "LengthUnit" is absent, reading its Value throws. The catch then returns
-                    ' False with err set, while BoatLengthFt already holds the unconverted "long"
-                    ' value.
+                    ' If "LengthUnit" is absent, the "long" value is taken as feet.
                     BoatLengthFt = CType(BoatPropertiesElem.Attribute("long").Value, Double)
                     'Check for boat length unit, convert to feet in case that it is meters
-                    If BoatPropertiesElem.Attribute("LengthUnit").Value = "m" Then
+                    If BoatPropertiesElem.Attribute("LengthUnit") IsNot Nothing AndAlso
+                        BoatPropertiesElem.Attribute("LengthUnit").Value = "m" Then
                         'the default is FT so convert the one from the previous version
                         BoatLengthFt = BoatLengthFt * 3.28084
                     End If
