@@ -957,7 +957,7 @@ Public NotInheritable Class WebReport
                                             Dim isPolar As Boolean = maxshapesizepixels.HasValue
 
                                             For Each p In ln.data
-                                                If p.x Is Nothing OrElse p.y Is Nothing Then
+                                                If Not isPolar AndAlso (p.x Is Nothing OrElse p.y Is Nothing) Then
                                                     Continue For
                                                 End If
                                                 If isPolar Then
@@ -1003,9 +1003,9 @@ Public NotInheritable Class WebReport
                                             For n = 0 To maxpts - 1
                                                 ' New points are spaced evenly in index units.
                                                 ' Example: 1000 kept points and maxpts 200 give a
-                                                ' step of 1000 / 199 ≈ 5.03, so n = 100 samples at
-                                                ' about 502.5.
-                                                Dim a = CDbl(n) * t.Count / (maxpts - 1)
+                                                ' step of 999 / 199 ≈ 5.02, so n = 100 samples at
+                                                ' about 502.0.
+                                                Dim a = CDbl(n) * (t.Count - 1) / (maxpts - 1)
                                                 Dim xnew = xinterp.Eval(a)
                                                 Dim ynew = yinterp.Eval(a)
                                                 If isPolar Then
@@ -1121,7 +1121,7 @@ Public NotInheritable Class WebReport
                                     Dim xnew As New List(Of Double)
                                     Dim ynew As New List(Of Double)
                                     For n = 0 To maxpts - 1
-                                        Dim a = CDbl(n) * t.Count / (maxpts - 1)
+                                        Dim a = CDbl(n) * (t.Count - 1) / (maxpts - 1)
                                         xnew.Add(xinterp.Eval(a))
                                         ynew.Add(yinterp.Eval(a))
 
@@ -1795,7 +1795,7 @@ Public NotInheritable Class WebReport
                                             Dim isPolar As Boolean = maxshapesizepixels.HasValue
 
                                             For Each p In ln.data
-                                                If p.x Is Nothing OrElse p.y Is Nothing Then
+                                                If Not isPolar AndAlso (p.x Is Nothing OrElse p.y Is Nothing) Then
                                                     Continue For
                                                 End If
                                                 If isPolar Then
@@ -1833,8 +1833,8 @@ Public NotInheritable Class WebReport
                                             Dim tnew As New List(Of WebReport.WRPoint)
                                             For n = 0 To maxpts - 1
                                                 ' Example: 1000 kept points and a target of 200 give
-                                                ' a step of about 5.03 index units.
-                                                Dim a = CDbl(n) * t.Count / (maxpts - 1)
+                                                ' a step of about 5.02 index units.
+                                                Dim a = CDbl(n) * (t.Count - 1) / (maxpts - 1)
                                                 Dim xnew = xinterp.Eval(a)
                                                 Dim ynew = yinterp.Eval(a)
                                                 If isPolar Then
@@ -1933,7 +1933,7 @@ Public NotInheritable Class WebReport
                                     Dim xnew As New List(Of Double)
                                     Dim ynew As New List(Of Double)
                                     For n = 0 To maxpts - 1
-                                        Dim a = CDbl(n) * t.Count / (maxpts - 1)
+                                        Dim a = CDbl(n) * (t.Count - 1) / (maxpts - 1)
                                         xnew.Add(xinterp.Eval(a))
                                         ynew.Add(yinterp.Eval(a))
 
