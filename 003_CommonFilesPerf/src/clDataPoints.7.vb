@@ -415,6 +415,7 @@ Partial Public Class clDataPoints
             Me.CancelCalc = False
             ErrMsg = ""
 
+            If IsNothing(eh) Then eh = Me.eh
             If (Not Me.HasDataPoints) Then Return True
 
             For Each pv As clPerfVariable In dcPerfVars.Values
