@@ -353,6 +353,7 @@ Partial Public Class clDataPoints
                     For Each key In checkHash(k).Keys
                     Next
                     err &= (IIf(err = "", "", vbNewLine) & "-- <" & v(k) & "> is " & tmpPerfVar.CalculationType.ToString & " with a dominant value: " & (key / 10))
+                    hasWarn = True
                 Else
                     For Each key In checkHash(k).Keys
                         tmp2HT = checkHash(k)(key)
