@@ -112,7 +112,8 @@ Partial Public Class clDataPoints
 
         Try
             If IsNothing(ph) Then
-                Return -1
+                err = "No phases supplied."
+                Return False
             End If
 
             Dim twsBinBounds() As Double = Nothing
