@@ -508,8 +508,8 @@ Public Class clDatapointsSubset
             If bTWAb Then TWA_Bin(i) = modUtilities.GetBin(Me.TWA(i), TWABins, TWABin_Bounds)
             If bBSPb Then
                 If bBinByTwsOnly Then
-                    ' This branch passes the BSP reading where the other branch passes TWA_Bin(i).
-                    BSP_Bin(i) = modUtilities.ComputeBSP_Bin(Me.Value(i, "TWD"), Me.Value(i, "TWA"), Me.Value(i, "BSP"), TWS_Bin(i), Me.Value(i, "BSP"), Polar)
+                    ' This branch passes the TWA reading where the other branch passes TWA_Bin(i).
+                    BSP_Bin(i) = modUtilities.ComputeBSP_Bin(Me.Value(i, "TWD"), Me.Value(i, "TWA"), Me.Value(i, "BSP"), TWS_Bin(i), Me.Value(i, "TWA"), Polar)
                 Else
                     BSP_Bin(i) = modUtilities.ComputeBSP_Bin(Me.Value(i, "TWD"), Me.Value(i, "TWA"), Me.Value(i, "BSP"), TWS_Bin(i), TWA_Bin(i), Polar)
                 End If
