@@ -50,6 +50,7 @@ Partial Public Class clExcelBinReport_Thread
         Dim i, j, k As Integer
         Dim intProgressbarCentile As Integer = 10
         Dim binPhases(UBound(TWSBins), UBound(TWABins))() As clPhase
+        Dim newFile As ExcelPackage = Nothing
         Try
 
             ' need to set the current thread culture to US as numbers written to excel will be wrong in other cultures
@@ -88,7 +89,7 @@ Partial Public Class clExcelBinReport_Thread
             End If
 
             ' Declare new workbook
-            Dim newFile As New ExcelPackage
+            newFile = New ExcelPackage
             Dim workbook As ExcelWorkbook = newFile.Workbook ' workbook is an Excel document
             workbook.Properties.Title = "test"
 
@@ -123,6 +124,7 @@ Partial Public Class clExcelBinReport_Thread
             '*******************************************************************
             ' Now we have binPhases, backfill all the performance variables
             '*******************************************************************
+            If IsNothing(binPhases) Then Throw New Exception("Error in group by auto fill. Ensure the algebraic calculations in the group by list are valid as order of calculation is important." & vbCrLf & strGroupByValueErrors)
             For Each pVar As PerformanceObjects.clPerfVariable In perfVars1.Values
                 If pVar.IsFromTable Then
                     Dim xPVar As PerformanceObjects.clPerfVarFromTable = pVar.PerfVarFromTable
@@ -242,7 +244,7 @@ Partial Public Class clExcelBinReport_Thread
                             ' must hold the very values in TWSBins and TWABins.
                             If (inputPh(k).TWS_Bin = TWSBins(i) And inputPh(k).TWA_Bin = TWABins(j)) Then
                                 If strBinCount(i, j) = "" Then
-                                    strBinCount(i, j) = "#"
+                                    strBinCount(i, j) = "1"
                                 Else
                                     strBinCount(i, j) = CInt(strBinCount(i, j)) + 1
                                 End If
@@ -550,6 +552,7 @@ Partial Public Class clExcelBinReport_Thread
             '********************************************
             newFile.SaveAs(New FileInfo(_strOutputFile))
             newFile.Dispose()
+            newFile = Nothing
 
             ' Success is set only after SaveAs has returned.
             blGetDataOk = True
@@ -561,6 +564,8 @@ Partial Public Class clExcelBinReport_Thread
             strGetDataError = ex.Message
             blGetDataOk = False
 
+        Finally
+            If Not IsNothing(newFile) Then newFile.Dispose()
         End Try
 
         ' This keeps the normal path from falling into the interrupt block below.
