@@ -24,6 +24,7 @@ Partial Public Class clExcelBinReport_Thread
         ' This array is replaced by the grouping result before it is read; the sizing here has no
         ' effect on the output.
         Dim phOneBin(UBound(TWSBins))() As clPhase
+        Dim ExcelFile As ExcelPackage = Nothing
         Try
             ' Number-to-text conversions on this worker thread follow this culture instead of the
             ' machine's culture.
@@ -51,7 +52,6 @@ Partial Public Class clExcelBinReport_Thread
                 Exit Sub
             End If
 
-            Dim ExcelFile As ExcelPackage
             Dim ExcelWkBk As ExcelWorkbook
             Dim ExcelWkSht As ExcelWorksheet
 
@@ -650,6 +650,7 @@ SkipTableValue:
 
             ExcelFile.SaveAs(New IO.FileInfo(strWorkFilePath))
             ExcelFile.Dispose()
+            ExcelFile = Nothing
             bWorkThreadSuccess = True
             ' Exit Sub here stops a completed run from falling into the interrupt block after End
             ' Try.
@@ -660,6 +661,8 @@ SkipTableValue:
             strWorkErrorMessage = ex.Message
             bWorkThreadSuccess = False
             Exit Sub
+        Finally
+            If ExcelFile IsNot Nothing Then ExcelFile.Dispose()
         End Try
         ' This point is reached only through Exit Try when bInterrupt is set. An exception returns
         ' earlier from the Catch, so it never shows this message.
