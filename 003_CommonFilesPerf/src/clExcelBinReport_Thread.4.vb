@@ -365,9 +365,9 @@ Partial Public Class clExcelBinReport_Thread
                         HeadingForEachBin(aw, awa) = ""
 
                         If Not IsNothing(gridElement(aw, awa)) Then
-                            ' The label flags are fixed here, so BaseOnSailsUp has no effect on
-                            ' the colour lookup or the text.
-                            Dim sLabel As String = gridElement(aw, awa)(0).SailsUp.Label(False, True, True)
+                            ' The first label flag follows BaseOnSailsUp, for both the colour
+                            ' lookup and the text.
+                            Dim sLabel As String = gridElement(aw, awa)(0).SailsUp.Label(Not BaseOnSailsUp, True, True)
                             If SelectedMaxScale.ContainsKey(sLabel) Then
                                 BackgroundColorFirstSailForEachBin(aw, awa) = SelectedMaxScale(sLabel)
                             Else
@@ -378,7 +378,7 @@ Partial Public Class clExcelBinReport_Thread
                             ' the two leading sails.
                             Dim sLabel2 As String = ""
                             If gridElement(aw, awa).Length > 1 Then
-                                sLabel2 = gridElement(aw, awa)(1).SailsUp.Label(False, True, True)
+                                sLabel2 = gridElement(aw, awa)(1).SailsUp.Label(Not BaseOnSailsUp, True, True)
                                 ' An empty second label gets no colour, even if the scale has an
                                 ' entry for "".
                                 If sLabel2 <> "" And SelectedMaxScale.ContainsKey(sLabel2) Then
@@ -414,7 +414,7 @@ Partial Public Class clExcelBinReport_Thread
                                     End If
                                     Try
                                         If ValueFieldName = bpB Then
-                                            FinalString = FinalString & gridElement(aw, awa)(inx).SailsUp.Label(False, True, True)
+                                            FinalString = FinalString & gridElement(aw, awa)(inx).SailsUp.Label(Not BaseOnSailsUp, True, True)
                                         Else
                                             FinalString = FinalString & gridElement(aw, awa)(inx).Value(ValueFieldName)
                                         End If
