@@ -402,6 +402,7 @@ Namespace CommonFilesNI
             Public Overrides Function FormatDouble(value As Double) As String
                 ' The label is wrapped into [0, 360). For example -30 shows as 330 and 725 shows
                 ' as 5.
+                value = System.Math.Round(value, Me.decimalsAllowed)
                 Do While value < 0
                     value += 360
                 Loop
@@ -421,6 +422,7 @@ Namespace CommonFilesNI
             Public Overrides Function FormatDouble(value As Double) As String
                 ' The label is wrapped into (-180, 180]. For example 190 shows as -170 and -180
                 ' shows as 180.
+                value = System.Math.Round(value, Me.decimalsAllowed)
                 Do While value <= -180
                     value += 360
                 Loop
