@@ -71,6 +71,14 @@ Public Class CursorTests
     End Sub
 
     <Fact>
+    Public Sub FirstDragStepIntoANoGoZoneIsRefused()
+        cursor.SetNoGoZoneInsidePolygone = New PointF() {New PointF(12, 6), New PointF(18, 6), New PointF(18, 10), New PointF(12, 10)}
+        graph.Drag(cursor, New PointF(15, 8))
+        Assert.Equal(10.0, cursor.XPosition)
+        Assert.Equal(5.0, cursor.YPosition)
+    End Sub
+
+    <Fact>
     Public Sub DragRestrictedToALineEndsOnIt()
         cursor.RestrictCursorDragDropToLine(New PointF(0, 0), New PointF(40, 20))
         graph.Drag(cursor, New PointF(20, 0))
@@ -110,3 +118,4 @@ Public Class CursorTests
         Assert.Equal(1, leaves)
     End Sub
 End Class
+
