@@ -119,3 +119,27 @@ Public Class CursorTests
     End Sub
 End Class
 
+''' <summary>A point cloud whose drawing a test can run on a bitmap.</summary>
+Friend Class PaintablePointCloud
+    Inherits clCustomPointCloud
+
+    Public Sub Paint(g As Graphics, bounds As Rectangle)
+        OnBeforeDraw(New BeforeDrawXYPlotEventArgs(g, bounds, Me))
+    End Sub
+End Class
+
+Public Class PlotTests
+    Public Sub New()
+        XDisplay.Ready()
+    End Sub
+
+    <Fact>
+    Public Sub PointCloudWithFewerLabelsThanPointsPaints()
+        Dim cloud As New PaintablePointCloud
+        cloud.PlotXY(New Double() {1, 2, 3}, New Double() {1, 2, 3})
+        cloud.PointLabels = New String() {"Tack"}
+        Using bmp As New Bitmap(200, 200), g = Graphics.FromImage(bmp)
+            cloud.Paint(g, New Rectangle(0, 0, 200, 200))
+        End Using
+    End Sub
+End Class
