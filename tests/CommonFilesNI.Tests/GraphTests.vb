@@ -142,4 +142,14 @@ Public Class PlotTests
             cloud.Paint(g, New Rectangle(0, 0, 200, 200))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MarkerOnAnInvertedYAxisSitsAtItsValue()
+        Dim graph As New DraggableGraph With {.Size = New Size(450, 330)}
+        graph.YAxes(0).Inverted = True
+        Dim marker As New clGFXCursor With {.xyCoord = New PointF(2, 2)}
+        marker.RecomputePixelPosition(graph, New RectangleF(0, 0, 10, 10))
+        ' With Y inverted, 2 of 0..10 sits 80 % up the plot area.
+        Assert.True(marker.HitTest(graph.VirtualToPoint(New PointF(0.2F, 0.8F))))
+    End Sub
 End Class
