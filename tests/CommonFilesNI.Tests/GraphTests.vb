@@ -152,4 +152,10 @@ Public Class PlotTests
         ' With Y inverted, 2 of 0..10 sits 80 % up the plot area.
         Assert.True(marker.HitTest(graph.VirtualToPoint(New PointF(0.2F, 0.8F))))
     End Sub
+
+    <Fact>
+    Public Sub AngleLabelsStayInTheirRange()
+        Assert.Equal("0", New modNIUtils.clNI_CustomFormatString360(0).FormatDouble(359.6))
+        Assert.Equal("180", New modNIUtils.clNI_CustomFormatString180(0).FormatDouble(-179.6))
+    End Sub
 End Class
