@@ -104,6 +104,7 @@ Public Class dlgSelectFromList
         For Each item As String In items
             SelList.Add(item)
         Next
+        If HighLightBrush IsNot Brushes.Black Then HighLightBrush.Dispose()
         HighLightBrush = New SolidBrush(foreCol)
         ' DrawItem runs only in owner-draw mode, so the colour is used only after this call.
         lsbListbox.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed
@@ -233,5 +234,9 @@ Public Class dlgSelectFromList
     Private Sub lsbListbox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lsbListbox.SelectedIndexChanged
         If bFirst Then Exit Sub
         OK_Button.Enabled = lsbListbox.SelectedItems.Count > 0
+    End Sub
+
+    Private Sub dlgSelectFromList_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If HighLightBrush IsNot Brushes.Black Then HighLightBrush.Dispose()
     End Sub
 End Class
