@@ -158,4 +158,21 @@ Public Class PlotTests
         Assert.Equal("0", New modNIUtils.clNI_CustomFormatString360(0).FormatDouble(359.6))
         Assert.Equal("180", New modNIUtils.clNI_CustomFormatString180(0).FormatDouble(-179.6))
     End Sub
+
+    <Fact>
+    Public Sub PointsBeyondTheLabelsStillDraw()
+        Dim graph As New ScatterGraph With {.Size = New Size(300, 200)}
+        graph.XAxes(0).Range = New Range(0, 10)
+        graph.YAxes(0).Range = New Range(0, 10)
+        Dim plain As New clCustomScatterPlot_PtLabels, hover As New clCustomScatterPlot_MouseOverPtLabels
+        For Each p As ScatterPlot In {plain, hover}
+            graph.Plots.Add(p)
+            p.PlotXY(New Double() {2, 5, 8}, New Double() {2, 5, 8})
+        Next
+        plain.PointLabels = {"a", "b"}
+        hover.PointLabels = {"a", "b"}
+        Using bmp As New Bitmap(300, 200)
+            graph.DrawToBitmap(bmp, New Rectangle(0, 0, 300, 200))
+        End Using
+    End Sub
 End Class
