@@ -128,4 +128,15 @@ Public Class ColourScaleTests
             dlg.Close()
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OneSchemeIsOfferedForSelection()
+        Dim cs = Scale(0, 10, Color.Blue, Color.Red, True)
+        Using dlg As New dlgSelectColourScale({cs})
+            dlg.Show()
+            AllControls(dlg).OfType(Of Button).Single(Function(b) b.Text = "Select").PerformClick()
+            Assert.Same(cs, dlg.GetColourScheme)
+        End Using
+    End Sub
+
 End Class
