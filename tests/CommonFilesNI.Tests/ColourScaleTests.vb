@@ -139,4 +139,26 @@ Public Class ColourScaleTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TemplateBoundsSavedOnOkLoadBackInACommaCulture()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "TemplateSettings.xml")
+        Call New XDocument(New XElement("settings")).Save(file)
+        Using dlg As New dlgColourScaleFromTemplate(file, "")
+            dlg.Show()
+            AllControls(dlg).OfType(Of NumericUpDown).Single(Function(n) n.Name = "numMin").Value = 1.5D
+            AllControls(dlg).OfType(Of NumericUpDown).Single(Function(n) n.Name = "numMax").Value = 12.5D
+            AllControls(dlg).OfType(Of Button).Single(Function(b) b.Name = "btnOk").PerformClick()
+        End Using
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Using dlg As New dlgColourScaleFromTemplate(file, "")
+                Dim cs = dlg.GetColourScheme
+                Assert.Equal(1.5, cs.Range.Minimum)
+                Assert.Equal(12.5, cs.Range.Maximum)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class
