@@ -38,6 +38,7 @@ Partial Public Class clExcelPerfReport
                         ByRef err As String) As String
 
 
+        Dim p As ExcelPackage = Nothing
         Try
 
             ' A Nothing or empty sail array is rejected here because a zero Length converts to
@@ -62,7 +63,7 @@ Partial Public Class clExcelPerfReport
             Dim TempFile As String = GetTmpFile(".xlsx")
 
 
-            Dim p As New ExcelPackage
+            p = New ExcelPackage
             Dim wb As ExcelWorkbook = p.Workbook
             wb.Properties.Title = "Reports"
 
@@ -333,6 +334,7 @@ Partial Public Class clExcelPerfReport
 
 
         Catch ex As Exception
+            If Not IsNothing(p) Then p.Dispose()
             err = ex.Message
             Return ""
         End Try
@@ -341,6 +343,7 @@ Partial Public Class clExcelPerfReport
 
     Public Function CreateDataStatsReport(ByVal CS() As clDataStats, ByVal err As String) As String
 
+        Dim p As ExcelPackage = Nothing
         Try
             If IsNothing(CS) Then
                 err = "Charting data arrat is empty"
@@ -360,7 +363,7 @@ Partial Public Class clExcelPerfReport
             ' General declarations
             '*****************************************************************************
 
-            Dim p As New ExcelPackage
+            p = New ExcelPackage
             Dim wb As ExcelWorkbook = p.Workbook
             wb.Properties.Title = "Scatter Stats"
 
@@ -494,6 +497,7 @@ Partial Public Class clExcelPerfReport
 
 
         Catch ex As Exception
+            If Not IsNothing(p) Then p.Dispose()
             err = ex.Message
             Return ""
         End Try
