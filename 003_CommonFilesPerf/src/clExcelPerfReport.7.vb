@@ -333,6 +333,7 @@ Partial Public Class clExcelPerfReport
             Return strFileName
 
         Catch ex As Exception
+            If Not (IsNothing(ExPkg)) Then ExPkg.Dispose()
             err = ex.Message
             Return ""
         End Try
