@@ -51,6 +51,7 @@ Partial Public Class clExcelPerfReport
     Dim dTotalS As Double
     Dim i As Integer
     Dim j As Integer
+    Dim excel As OfficeOpenXml.ExcelPackage = Nothing
     Try
       ' Forces en-US so the implicit Double-to-String conversions below write "." as the decimal
       ' separator.
@@ -96,7 +97,7 @@ Partial Public Class clExcelPerfReport
       Next
 
       Dim filename As String = GetTmpFile("twstwazones")
-      Dim excel As New OfficeOpenXml.ExcelPackage
+      excel = New OfficeOpenXml.ExcelPackage
       Dim wb As ExcelWorkbook = excel.Workbook
       wb.Properties.Title = "WindSpeed-WindAngle zones Performance Report"
       Dim ws As ExcelWorksheet = wb.Worksheets.Add("WindSpeed-WindAngleZones")
@@ -192,6 +193,7 @@ Partial Public Class clExcelPerfReport
 
     Catch ex As Exception
       ' Any failure, including save, leaves no path; callers check err or the empty return.
+      If Not IsNothing(excel) Then excel.Dispose()
       err = ex.Message
       CreateTWS_TWA_Report = ""
     End Try
