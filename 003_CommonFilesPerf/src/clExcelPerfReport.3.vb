@@ -9,13 +9,14 @@ Partial Public Class clExcelPerfReport
   ''' message.
   ''' </summary>
   Public Function CreateDailyCommentsReport(ByVal d As clData, dtFrom As Date, dtTo As Date, imgScreenShot As Image, ByRef err As String) As String
+    Dim package As OfficeOpenXml.ExcelPackage = Nothing
     Try
       err = ""
       Dim sFileName As String = GetTmpFile(gc(176796))
       ' Changes the calling thread's culture, which stays set after this function returns.
       System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(gc(175468))
 
-      Dim package As New OfficeOpenXml.ExcelPackage
+      package = New OfficeOpenXml.ExcelPackage
       Dim wb As OfficeOpenXml.ExcelWorkbook = package.Workbook
       wb.Properties.Title = gc(176807)
 
@@ -48,6 +49,7 @@ Partial Public Class clExcelPerfReport
 
       Return sFileName
     Catch ex As Exception
+      If Not IsNothing(package) Then package.Dispose()
       err = ex.Message
       Return ""
     End Try
