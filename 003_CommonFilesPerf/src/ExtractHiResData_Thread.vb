@@ -58,6 +58,7 @@ Public Module ExtractHiResData_Thread
 			End If
 
 			Me.IsRunning = True
+			Me.m_Interrupted = False
 			Dim tsOpStart As New System.Threading.ThreadStart(AddressOf DoStuffThread)
 			th = New System.Threading.Thread(tsOpStart)
 			th.Start()
@@ -170,6 +171,7 @@ Public Module ExtractHiResData_Thread
 				Dim effPh As Integer = 0
 				For Each sLine_ In System.IO.File.ReadLines(Me.m_ExtractFilePath)
 					nLines += 1
+					If Me.m_Interrupted Then Throw New Exception(My.Resources.rTh_AbortExtra)
 					' Progress is reported every 100 lines against the count made before reading.
 					If (nLines Mod 100 = 0) Then Me.m_ErrorHandler.SetProgressBarValue(nLines, nLinesEstimated)
 					' Any line holding the date or time label text is skipped, so repeated header
