@@ -490,7 +490,7 @@ Partial Public Class clDataPoints
                     CDbl(Value(i, A.VariableName.AWS_)),
                     CDbl(Value(i, A.VariableName.BSP_)),
                     TWS_Bin(i),
-                    CDbl(Value(i, A.VariableName.BSP_)),
+                    TWA(i),
                     Polar)
                 Else
                     BSP_Bin(i) = CommonFilesUtil.modUtilities.ComputeBSP_Bin(
