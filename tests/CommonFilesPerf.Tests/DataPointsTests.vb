@@ -35,4 +35,15 @@ Public Class DataPointsTests
         Assert.Equal({1, 2, 3}, Enumerable.Range(0, 3).Select(Function(i) dp.RaceNum(i)).ToArray)
         Assert.Equal(1, dp.GetClosestPointIndexBefore(#6/15/2024 10:15:00 AM#))
     End Sub
+
+    ''' <summary>
+    ''' No phases fill nothing, so the fill reports failure.
+    ''' </summary>
+    <Fact>
+    Public Sub FillFromNoPhasesFails()
+        Dim dp As New CommonFilesPerf.clDataPoints(New Dictionary(Of String, clPerfVariable), New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.False(dp.FillFromPhases(Nothing, Nothing, Nothing, Nothing, False, False, err))
+        Assert.Equal(0, dp.NumDataPoints)
+    End Sub
 End Class
