@@ -452,13 +452,14 @@ Namespace PerformanceObjects
             Return lSC.ToArray
         End Function
         ''' <summary>
-        ''' Writes the SailChanges_ argument, not this instance's SC. Loading an existing file
-        ''' happens outside the Try, so its exceptions reach the caller instead of err.
+        ''' Writes the SailChanges_ argument, not this instance's SC. An existing file that cannot
+        ''' be loaded sets err and returns False.
         ''' </summary>
         Public Function SaveSailChangesToXMLFile(ByVal XMLFilePath As String, ByVal SailChanges_ As clSailChanges, ByRef err As String) As Boolean
             err = ""
             Dim xdoc As XDocument
             Dim xroot As XElement
+            Try
             If File.Exists(XMLFilePath) Then
                 xdoc = XDocument.Load(XMLFilePath)
                 xroot = xdoc.Root
@@ -474,7 +475,6 @@ Namespace PerformanceObjects
                 xroot = xdoc.Root
             End If
 
-            Try
                 If Not IsNothing(SailChanges_) Then
                     If Not IsNothing(SailChanges_.SC) AndAlso SailChanges_.SC.Length > 0 Then
                         Dim xSC As New XElement("SailChanges")
