@@ -186,4 +186,23 @@ Public Class EventsFileTests
         Assert.Single(evs)
         Assert.StartsWith("Error reading an event: ", err)
     End Sub
+
+    ''' <summary>
+    ''' The daily comments keep their day through the events file, and merged sail lists written
+    ''' with Windows line ends keep no stray carriage return.
+    ''' </summary>
+    <Fact>
+    Public Sub DailyCommentsKeepTheirDayAndMergeSails()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.dtDate = #6/15/2024#
+        d.BoatDay.DailyComments = New clDailyComments With {.dtDate = #6/15/2024#, .DayGoals = "modes"}
+        Dim p = TempFile("comments.xml")
+        Assert.True(d.SaveEventsFileXML(p))
+        Dim err As String = ""
+        Assert.Equal(#6/15/2024#, New clData(New clErrorHandling).ReadDailyCommentsFromXMLFile(p, err).dtDate)
+
+        Dim merged = New clDailyComments With {.SailsUsed = "M1" & vbCrLf & vbTab & "J1"}.MergeWith(New clDailyComments With {.SailsUsed = "A2"})
+        Assert.Equal("M1" & vbTab & "J1" & vbTab & "A2", merged.SailsUsed)
+    End Sub
+
 End Class
