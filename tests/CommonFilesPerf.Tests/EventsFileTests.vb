@@ -205,4 +205,37 @@ Public Class EventsFileTests
         Assert.Equal("M1" & vbTab & "J1" & vbTab & "A2", merged.SailsUsed)
     End Sub
 
+    ''' <summary>
+    ''' A second tack/jibe save replaces the deleted list; a lone tack read at a 5 s rate gets its
+    ''' timing rounded like several; a phase naming its boat is read; a save into a damaged file
+    ''' reports the error.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibesAndPhasesOfTheEventsFile()
+        Dim d As New clData(New clErrorHandling)
+        Dim p = TempFile("tj.xml")
+        Dim err As String = ""
+        Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:00:00 AM#, .IsTack = True, .TimeBeforeSeconds = 13, .TimeAfterSeconds = 20, .AvgTime = 2}
+        Assert.True(d.SaveTackJibesToXMLFile(p, {tj}, {#6/15/2024 10:30:00 AM#}, err), err)
+        Assert.True(d.SaveTackJibesToXMLFile(p, {tj}, {#6/15/2024 11:00:00 AM#}, err), err)
+        Assert.Equal({#11:00:00 AM#.TimeOfDay}, d.ReadDeletedTackJibesFromXMLFile(p, 1, err).Select(Function(t) t.TimeOfDay))
+
+        Dim read = d.ReadTackJibesFromXMLFile(p, Date.MinValue, Date.MinValue, Nothing, 5, err)
+        Assert.Single(read)
+        Assert.Equal({15, 20, 5}, {read(0).TimeBeforeSeconds, read(0).TimeAfterSeconds, read(0).AvgTime})
+
+        d.BoatDay.dtDate = #6/15/2024#
+        Assert.True(d.SavePhasesToXMLFile(p, {New clPhase(#6/15/2024 10:10:00 AM#, #6/15/2024 10:12:00 AM#, Nothing)}, err), err)
+        Dim x = XDocument.Load(p)
+        x.Root.Element("Phases").Element("Phase").Add(New XElement("boat", New XAttribute("value", "Boat1")))
+        x.Save(p)
+        Dim phs = d.ReadPhasesFromXMLFile(p, err)
+        Assert.Equal("", err)
+        Assert.Equal("Boat1", phs.Single.BoatName)
+
+        File.WriteAllText(p, "<PerformanceData><Phases>")
+        Assert.False(d.SavePhasesToXMLFile(p, Nothing, err))
+        Assert.NotEqual("", err)
+    End Sub
+
 End Class
