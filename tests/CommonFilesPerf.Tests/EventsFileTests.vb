@@ -238,4 +238,33 @@ Public Class EventsFileTests
         Assert.NotEqual("", err)
     End Sub
 
+    ''' <summary>
+    ''' The race checks: marks restart with each race, a race whose finish is missing is reported
+    ''' once and the next race's finish is not a double finish, a mark out of order is reported;
+    ''' a bottom mark rounding counts as a bottom mark rounding.
+    ''' </summary>
+    <Fact>
+    Public Sub RaceChecksAndMarkRoundings()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.DayType = DayTypeEnum.Racing
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim check = Function(evs As (EventTypeEnum, String)())
+                        d.Events = New clEvents
+                        For i = 0 To evs.Length - 1
+                            d.Events.Add(Ev(t0.AddMinutes(i), evs(i).Item1, evs(i).Item2))
+                        Next
+                        Return d.CheckRaceLegEvents()
+                    End Function
+        Assert.Equal("", check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceMark, "2"), (EventTypeEnum.RaceFinish, "1"),
+                                (EventTypeEnum.RaceStartGun, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "2")}))
+        Dim msg = check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceStartGun, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "2")})
+        Assert.Contains("prior to previous race ending", msg)
+        Assert.DoesNotContain("already been finished", msg)
+        Assert.Contains("out of order", check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceMark, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "1")}))
+
+        d.MarkRoundings = New clMarkRoundings
+        d.MarkRoundings.Add(New clMarkRounding With {.DateTime = t0, .IsTopMark = False})
+        Assert.True(d.HasMarkRoundings(False))
+        Assert.False(d.HasMarkRoundings(True))
+    End Sub
 End Class
