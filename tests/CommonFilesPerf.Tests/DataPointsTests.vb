@@ -66,4 +66,56 @@ Public Class DataPointsTests
         Dim xo As New Dictionary(Of String, clPerfVariable) From {{"XO", New clPerfVariable With {.Name = "XO", .CalculationType = CalculatedPerfVarType.Crossover, .CalculationFormula = "Group1"}}}
         Assert.True(dp.ComputeCrossoverVariables_NotThread(xo, New List(Of CommonFilesUtil.clCrossoverElement), err, Nothing), err)
     End Sub
+
+    Private Shared Function ThreePoints(ByRef pvs As Dictionary(Of String, clPerfVariable)) As CommonFilesPerf.clDataPoints
+        pvs = New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phs As New List(Of clPhase)
+        For i = 0 To 2
+            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#.AddMinutes(10 * i), #6/15/2024 10:02:00 AM#.AddMinutes(10 * i), pvs)
+            ph.Average("TWS") = 10 + i
+            ph.Average("TWA") = 40 + i
+            ph.PhaseTack = If(i = 1, TackEnum.Port, TackEnum.Stbd)
+            phs.Add(ph)
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.FillFromPhases(phs.ToArray, Nothing, Nothing, Nothing, False, False, err), err)
+        Return dp
+    End Function
+
+    ''' <summary>
+    ''' Each row of the raw data file has the header's columns, also when the boat configuration
+    ''' asked for is missing.
+    ''' </summary>
+    <Fact>
+    Public Sub RawDataFileRowsKeepTheHeaderColumns()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
+        Dim d As New clData(New CommonFilesUtil.clErrorHandling) With {.dcPerfVars = pvs}
+        Dim p = IO.Path.Combine(IO.Path.GetTempPath(), "CommonFilesPerfTests_raw.csv")
+        Assert.True(d.SaveRawDataFile(p, dp, {"TWS", "TWA"}, False, False, False, True, Nothing, False, True, "HH:mm:ss"))
+        Dim lines = IO.File.ReadAllLines(p)
+        Assert.Equal(4, lines.Length)
+        Assert.Equal("10:10:00,11,-41", lines(2))
+        Assert.All(lines, Sub(l) Assert.Equal(3, l.Split(","c).Length))
+    End Sub
+
+    ''' <summary>
+    ''' The sail stats count the time on port tack, where the true wind angle is negative.
+    ''' </summary>
+    <Fact>
+    Public Sub SailStatsSplitPortAndStarboardByWindAngle()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim d As New clData(New CommonFilesUtil.clErrorHandling) With {.DataPoints = ThreePoints(pvs), .dcPerfVars = pvs}
+        d.BoatDay.DayStart = #6/15/2024 10:00:00 AM#
+        d.BoatDay.DayStop = #6/15/2024 10:20:00 AM#
+        Dim err As String = ""
+        Dim st = d.ComputeSailingStats(False, 36000, New clEvents, Nothing, Nothing, err)
+        Assert.Equal("", err)
+        Assert.Equal(1 / 6, st.Single.FlightHoursPort, 6)
+        Assert.Equal(1 / 6, st.Single.FlightHoursStbd, 6)
+    End Sub
 End Class
