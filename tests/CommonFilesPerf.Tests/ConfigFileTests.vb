@@ -126,4 +126,25 @@ Public Class ConfigFileTests
         Assert.True(inv.ReadSailInventoryFromXMLFile(p, False, types, err))
         Assert.Equal("Kite", inv.GetSailType("X9").Name)
     End Sub
+
+    ''' <summary>
+    ''' VSpars stripes given as attributes are read for the jib and spinnaker also without mainsail
+    ''' stripes; a calibration step without values or corrections is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub VSparsStripesAndCalibrationSteps()
+        Dim p = TempFile("vspars.xml")
+        File.WriteAllText(p, "<Config><VSpars-Sail-Handling Jib-Stripes=""1,2"" Spin-Stripes=""3"" /></Config>")
+        Dim st = New clConfigFile().ReadVSparsConfig(p, "")
+        Assert.Equal({VSparsSailType.Jib, VSparsSailType.Jib, VSparsSailType.Spin}, st.Select(Function(s) s.SailType).ToArray)
+        Assert.Equal({1, 2, 3}, st.Select(Function(s) s.StripeNum).ToArray)
+
+        Dim c = TempFile("calib.xml")
+        Dim cal As New clCalibration With {.calibs = {New clCalibrationStep With {.VarName = "BSP"}}}
+        Dim err As String = ""
+        Assert.True(cal.ToXmlFile(c, err), err)
+        Dim back As New clCalibration
+        Assert.True(back.FromXmlFile(c, False, err), err)
+        Assert.Equal("BSP", back.calibs.Single.VarName)
+    End Sub
 End Class
