@@ -147,4 +147,21 @@ Public Class ConfigFileTests
         Assert.True(back.FromXmlFile(c, False, err), err)
         Assert.Equal("BSP", back.calibs.Single.VarName)
     End Sub
+
+    ''' <summary>
+    ''' A 2D table variable is written to its formula text and read back with its type, axes, cells
+    ''' and interpolation.
+    ''' </summary>
+    <Fact>
+    Public Sub TableVariableTextRoundTrip()
+        Dim t As New clPerfVarFromTable With {.TableType = clPerfVarFromTable.TableTypeEnum.Table2D, .PredictVarNames = {"TWS", "TWA"},
+                                              .Table2D = {New Double() {1, 2, 3}, New Double() {4, 5, 6}}}
+        t.PredictVarValues2D = {New Double() {10, 20}, New Double() {40, 90, 140}}
+        Dim r As New clPerfVarFromTable, err As String = ""
+        Assert.True(r.FromText(t.ToText, err), err)
+        Assert.Equal(clPerfVarFromTable.TableTypeEnum.Table2D, r.TableType)
+        Assert.Equal(t.PredictVarValues2D, r.PredictVarValues2D)
+        Assert.Equal(t.Table2D, r.Table2D)
+        Assert.True(r.bIsLinearInterpolation)
+    End Sub
 End Class
