@@ -164,4 +164,20 @@ Public Class ConfigFileTests
         Assert.Equal(t.Table2D, r.Table2D)
         Assert.True(r.bIsLinearInterpolation)
     End Sub
+
+    ''' <summary>
+    ''' A manual-entry list variable without entries is still written; a discretize variable with a
+    ''' bad formula is refused on reading, a good one read.
+    ''' </summary>
+    <Fact>
+    Public Sub EmptyListIsWrittenAndBadDiscretizeRefused()
+        Dim v As New clPerfVariable With {.Name = "Sail", .CalculationType = CalculatedPerfVarType.ManualEntry, .VariableType = PerfVarTypeEnum.FromList, .CalculationFormula = ""}
+        Assert.Equal("Sail", v.ToXElement().Attribute("Name").Value)
+        Dim d As New clPerfVariable With {.Name = "TWSd", .CalculationType = CalculatedPerfVarType.Discretize, .VariableType = PerfVarTypeEnum.Scalar, .CalculationFormula = "Discretize(TWS)"}
+        Dim err As String = ""
+        Assert.False(New clPerfVariable().FromXElement(d.ToXElement(), err))
+        Assert.NotEqual("", err)
+        d.CalculationFormula = "Discretize(TWS,0;5;10)"
+        Assert.True(New clPerfVariable().FromXElement(d.ToXElement(), err), err)
+    End Sub
 End Class
