@@ -180,4 +180,16 @@ Public Class ConfigFileTests
         d.CalculationFormula = "Discretize(TWS,0;5;10)"
         Assert.True(New clPerfVariable().FromXElement(d.ToXElement(), err), err)
     End Sub
+
+    ''' <summary>
+    ''' Another boat's track settings written before the label flag keep their track name.
+    ''' </summary>
+    <Fact>
+    Public Sub OtherBoatTrackNameWithoutLabelFlag()
+        Dim x = New clOtherBoatTrackSettings With {.TrackName = "Boat 2"}.ToXML("OtherBoat")
+        x.Attribute("bLblV").Remove()
+        Dim r As New clOtherBoatTrackSettings, err As String = ""
+        r.FromXML(x, err)
+        Assert.Equal("Boat 2", r.TrackName)
+    End Sub
 End Class
