@@ -36,4 +36,21 @@ Public Class BoatDayFileTests
         Assert.Contains("no daystart", err)
         Assert.Equal(#6/15/2024 5:30:00 PM#, bd.DayStop)
     End Sub
+
+    ''' <summary>
+    ''' A mark written and read back under a culture with a decimal comma keeps its position.
+    ''' </summary>
+    <Fact>
+    Public Sub MarkKeepsItsPositionUnderADecimalComma()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Dim m As New clMark With {.Name = "Top", .gps = New JalneRel.LatLong.PointLatLon(50.123456, -1.5)}
+            Dim r As New clMark
+            r.FromXML(m.ToXML())
+            Assert.Equal({50.123456, -1.5}, {r.gps.Lat, r.gps.Lon})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Class
