@@ -118,4 +118,32 @@ Public Class DataPointsTests
         Assert.Equal(1 / 6, st.Single.FlightHoursPort, 6)
         Assert.Equal(1 / 6, st.Single.FlightHoursStbd, 6)
     End Sub
+
+    ''' <summary>
+    ''' A mark rounding after a straight leg: the rotation runs from the first point turning at
+    ''' 1 deg/s or more before the rounding to the last one turning after it.
+    ''' </summary>
+    <Fact>
+    Public Sub MarkRoundingRotationAfterAStraightLeg()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Heading", "TWA", "Rudder"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim phs As New List(Of clPhase)
+        For i = 0 To 29
+            ' Straight at 0 deg, a turn of 10 deg/s from 10 s to 18 s, then straight at 80 deg.
+            Dim ph As New clPhase(t0.AddSeconds(i), t0.AddSeconds(i + 1), pvs)
+            ph.Average("Heading") = 10 * Math.Min(Math.Max(i - 10, 0), 8)
+            ph.Average("TWA") = 45
+            ph.Average("Rudder") = 0
+            phs.Add(ph)
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.FillFromPhases(phs.ToArray, Nothing, Nothing, Nothing, False, False, err), err)
+        Dim mr As New clMarkRounding With {.DateTime = t0.AddSeconds(14), .iBefore0 = 2, .iAfter1 = 27}
+        Assert.Equal("", mr.Rotation_Calculations(dp))
+        Assert.Equal({-5, 5}, {mr.TimeStartRotation, mr.TimeEndRotation})
+    End Sub
 End Class
