@@ -267,4 +267,33 @@ Public Class EventsFileTests
         Assert.True(d.HasMarkRoundings(False))
         Assert.False(d.HasMarkRoundings(True))
     End Sub
+
+    ''' <summary>
+    ''' A manual entry that adds a value to the one before is kept, a repeat dropped; a value picked
+    ''' from a list replaces a number held under the same name. Sails missing before a mark rounding
+    ''' stay flagged when sails are up after it, and updating twice gives the same message.
+    ''' </summary>
+    <Fact>
+    Public Sub ManualEntriesAndMarkRoundingSailsFollowTheEvents()
+        Dim e As New clEvents
+        e.Add({Ev(#6/15/2024 10:20:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,"),
+               Ev(#6/15/2024 10:30:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,Crew:Bob,"),
+               Ev(#6/15/2024 10:40:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,Crew:Bob,")})
+        e.RemoveConsecutiveSameManEntry()
+        Assert.Equal({#6/15/2024 10:20:00 AM#, #6/15/2024 10:30:00 AM#}, e.Ev.Select(Function(x) x.DateTime).ToArray)
+        Dim mv As New clManualEntryValues
+        mv("Sail") = "1"
+        mv.ValueFromList("Sail") = "J2"
+        Assert.Equal("J2", mv("Sail"))
+
+        e.Add(Ev(#6/15/2024 11:00:10 AM#, EventTypeEnum.SailsUp, "M1,J2,,"))
+        Dim mr As New clMarkRounding With {.DateTime = #6/15/2024 11:00:00 AM#, .AvgTime = 10, .ErrMsg = "x"}
+        mr.TimeBeforeSeconds = 30
+        mr.TimeAfterSeconds = 30
+        Dim mrs As New clMarkRoundings With {.MR = {mr}}
+        mrs.UpdateSails(e)
+        mrs.UpdateSails(e)
+        Assert.True(mr(MarkRoundingErrorEnum.NoSailsUp))
+        Assert.Equal("No MS up before!  | x", mr.ErrMsg)
+    End Sub
 End Class
