@@ -192,4 +192,17 @@ Public Class ConfigFileTests
         r.FromXML(x, err)
         Assert.Equal("Boat 2", r.TrackName)
     End Sub
+
+    ''' <summary>
+    ''' A mainsail VSpars stripe is read back from the XML it writes.
+    ''' </summary>
+    <Fact>
+    Public Sub VSparsMainStripeRoundTrips()
+        Dim s As New clVSparsStripe With {.SailType = VSparsSailType.Main, .StripeNum = 2, .HeightPctg = 37.5}
+        Dim r As New clVSparsStripe With {.SailType = VSparsSailType.Reacher}
+        Assert.True(r.FromXML(s.ToXml()))
+        Assert.Equal(VSparsSailType.Main, r.SailType)
+        Assert.Equal(2, r.StripeNum)
+        Assert.Equal(37.5, r.HeightPctg)
+    End Sub
 End Class
