@@ -53,4 +53,21 @@ Public Class BoatDayFileTests
             Threading.Thread.CurrentThread.CurrentCulture = culture
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Saving an empty boat-day configuration to the events file removes the one saved before.
+    ''' </summary>
+    <Fact>
+    Public Sub EmptyBoatDayConfigRemovesTheSavedOne()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.BoatName = "Boat1"
+        d.BoatDay.dtDate = #6/15/2024#
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_boatdaycfg.xml")
+        Assert.True(d.SaveEventsFileXML(p))
+        Dim err As String = ""
+        Assert.True(d.SaveBoatDayConfigToEventFile(p, New Dictionary(Of String, String) From {{"Keel", "Deep"}}, err), err)
+        Assert.Equal("Deep", d.ReadBoatDayConfigsFromEventFile(p, Nothing, err)("Keel"))
+        Assert.True(d.SaveBoatDayConfigToEventFile(p, New Dictionary(Of String, String), err), err)
+        Assert.False(d.ReadBoatDayConfigsFromEventFile(p, Nothing, err).ContainsKey("Keel"))
+    End Sub
 End Class
