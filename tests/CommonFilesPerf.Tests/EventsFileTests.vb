@@ -296,4 +296,50 @@ Public Class EventsFileTests
         Assert.True(mr(MarkRoundingErrorEnum.NoSailsUp))
         Assert.Equal("No MS up before!  | x", mr.ErrMsg)
     End Sub
+
+    ''' <summary>
+    ''' Grouping levels given second and third keep both (tack, then sailing mode), and downwind
+    ''' phases get a group of their own.
+    ''' </summary>
+    <Fact>
+    Public Sub PhasesGroupByLaterLevelsAndDownwind()
+        Dim phs As New clPhases(Nothing)
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim specs = {(TackEnum.Port, SailingModeEnum.Downwind), (TackEnum.Port, SailingModeEnum.Reaching), (TackEnum.Stbd, SailingModeEnum.Downwind)}
+        For i = 0 To specs.Length - 1
+            Dim ph As New clPhase(t0.AddMinutes(5 * i), t0.AddMinutes(5 * i + 2), Nothing)
+            ph.PhaseTack = specs(i).Item1
+            ph.SailingMode = specs(i).Item2
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim g = phs.GetGroupedPhases(PhasesGroupByEnum.None, PhasesGroupByEnum.Tack, PhasesGroupByEnum.SailingMode, err)
+        Assert.Equal("", err)
+        Assert.Equal({"Port - Reaching", "Port - Downwind", "Stbd - Downwind"}, g.Keys.ToArray)
+    End Sub
+    ''' <summary>
+    ''' Averaging port phases only, weighted by duration: a starboard phase first in the list is
+    ''' left out of the total time, the min and max and the mean deviation.
+    ''' </summary>
+    <Fact>
+    Public Sub AveragePhaseOfOneTackIgnoresTheOtherTack()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA", "BSP"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        Dim phs As New List(Of clPhase)
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        For Each s In {(TackEnum.Stbd, 120, 8.0), (TackEnum.Port, 60, 6.0), (TackEnum.Port, 60, 10.0)}
+            Dim ph As New clPhase(t0, t0.AddSeconds(s.Item2), pvs) With {.PhaseTack = s.Item1}
+            t0 = t0.AddMinutes(5)
+            ph.Average("TWS") = 12.0 : ph.Average("TWA") = 40.0 : ph.Average("BSP") = s.Item3
+            ph.Min("BSP") = s.Item3 - 1 : ph.Max("BSP") = s.Item3 + 1 : ph.StdDev("BSP") = s.Item3 / 20
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim avg = New clPhases(pvs).GetAvgPhase(phs.ToArray, pvs, TackEnum.Port, {8.0, 12.0, 16.0}, {40.0, 90.0, 150.0}, Nothing, True, False, "", True, err)
+        Assert.Equal("", err)
+        Assert.Equal(2, avg.NumPhInAvg)
+        Assert.Equal({8.0, 5.0, 11.0, 0.4}, {CDbl(avg.Average("BSP")), avg.Min("BSP"), avg.Max("BSP"), Math.Round(avg.StdDev("BSP"), 6)})
+    End SubEnd Class
 End Class
