@@ -341,5 +341,20 @@ Public Class EventsFileTests
         Assert.Equal("", err)
         Assert.Equal(2, avg.NumPhInAvg)
         Assert.Equal({8.0, 5.0, 11.0, 0.4}, {CDbl(avg.Average("BSP")), avg.Min("BSP"), avg.Max("BSP"), Math.Round(avg.StdDev("BSP"), 6)})
+    End Sub
+    ''' <summary>
+    ''' A phase starting shortly before the gun of the next race, after an earlier race finished,
+    ''' belongs to that next race (leg 0), as before the first race of the day.
+    ''' </summary>
+    <Fact>
+    Public Sub PhaseBeforeTheNextGunAfterAFinishTakesTheNextRace()
+        Dim e As New clEvents
+        e.Add({Ev(#6/15/2024 10:00:00 AM#, EventTypeEnum.RaceStartGun, "1"),
+               Ev(#6/15/2024 10:50:00 AM#, EventTypeEnum.RaceFinish, "1"),
+               Ev(#6/15/2024 11:00:00 AM#, EventTypeEnum.RaceStartGun, "2")})
+        Dim ph As New clPhase(#6/15/2024 10:57:00 AM#, #6/15/2024 10:59:00 AM#, Nothing)
+        ph.UpdateRaceAndLegNum(e)
+        Assert.Equal(2, ph.RaceNum)
+        Assert.Equal(0, ph.LegNum)
     End SubEnd Class
 End Class
