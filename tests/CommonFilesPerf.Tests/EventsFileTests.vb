@@ -317,6 +317,7 @@ Public Class EventsFileTests
         Assert.Equal("", err)
         Assert.Equal({"Port - Reaching", "Port - Downwind", "Stbd - Downwind"}, g.Keys.ToArray)
     End Sub
+
     ''' <summary>
     ''' Averaging port phases only, weighted by duration: a starboard phase first in the list is
     ''' left out of the total time, the min and max and the mean deviation.
@@ -342,6 +343,7 @@ Public Class EventsFileTests
         Assert.Equal(2, avg.NumPhInAvg)
         Assert.Equal({8.0, 5.0, 11.0, 0.4}, {CDbl(avg.Average("BSP")), avg.Min("BSP"), avg.Max("BSP"), Math.Round(avg.StdDev("BSP"), 6)})
     End Sub
+
     ''' <summary>
     ''' A phase starting shortly before the gun of the next race, after an earlier race finished,
     ''' belongs to that next race (leg 0), as before the first race of the day.
@@ -356,5 +358,13 @@ Public Class EventsFileTests
         ph.UpdateRaceAndLegNum(e)
         Assert.Equal(2, ph.RaceNum)
         Assert.Equal(0, ph.LegNum)
-    End SubEnd Class
+    End Sub
+
+    ''' <summary>
+    ''' A mainsail alone is labelled by its name only, without a separator for the missing sails.
+    ''' </summary>
+    <Fact>
+    Public Sub SailsLabelOfAMainsailAloneHasNoSeparator()
+        Assert.Equal("M1", New clSailsUp With {.Mainsail = "M1"}.Label(True, True, False))
+    End Sub
 End Class
