@@ -113,7 +113,8 @@ Public Class dlgSelectFromList
 
     ReadOnly Property SelectedSingleItem As String
         Get
-            ' With nothing selected, this falls back to the first entry.
+            ' With nothing selected, this falls back to the first entry; an empty list gives Nothing.
+            If lsbListbox.Items.Count = 0 Then Return Nothing
             If lsbListbox.SelectedItems.Count = 0 Then Return lsbListbox.Items(0)
             Return lsbListbox.SelectedItems(0)
         End Get
