@@ -104,6 +104,7 @@ Public Class dlgSelectFromList
         For Each item As String In items
             SelList.Add(item)
         Next
+        If HighLightBrush IsNot Brushes.Black Then HighLightBrush.Dispose()
         HighLightBrush = New SolidBrush(foreCol)
         ' DrawItem runs only in owner-draw mode, so the colour is used only after this call.
         lsbListbox.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed
@@ -112,7 +113,8 @@ Public Class dlgSelectFromList
 
     ReadOnly Property SelectedSingleItem As String
         Get
-            ' With nothing selected, this falls back to the first entry.
+            ' With nothing selected, this falls back to the first entry; an empty list gives Nothing.
+            If lsbListbox.Items.Count = 0 Then Return Nothing
             If lsbListbox.SelectedItems.Count = 0 Then Return lsbListbox.Items(0)
             Return lsbListbox.SelectedItems(0)
         End Get
@@ -233,5 +235,9 @@ Public Class dlgSelectFromList
     Private Sub lsbListbox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lsbListbox.SelectedIndexChanged
         If bFirst Then Exit Sub
         OK_Button.Enabled = lsbListbox.SelectedItems.Count > 0
+    End Sub
+
+    Private Sub dlgSelectFromList_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If HighLightBrush IsNot Brushes.Black Then HighLightBrush.Dispose()
     End Sub
 End Class

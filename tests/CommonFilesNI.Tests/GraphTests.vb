@@ -71,6 +71,14 @@ Public Class CursorTests
     End Sub
 
     <Fact>
+    Public Sub FirstDragStepIntoANoGoZoneIsRefused()
+        cursor.SetNoGoZoneInsidePolygone = New PointF() {New PointF(12, 6), New PointF(18, 6), New PointF(18, 10), New PointF(12, 10)}
+        graph.Drag(cursor, New PointF(15, 8))
+        Assert.Equal(10.0, cursor.XPosition)
+        Assert.Equal(5.0, cursor.YPosition)
+    End Sub
+
+    <Fact>
     Public Sub DragRestrictedToALineEndsOnIt()
         cursor.RestrictCursorDragDropToLine(New PointF(0, 0), New PointF(40, 20))
         graph.Drag(cursor, New PointF(20, 0))
@@ -108,5 +116,63 @@ Public Class CursorTests
         Assert.Null(current)
         Assert.Equal(1, overs)
         Assert.Equal(1, leaves)
+    End Sub
+End Class
+
+''' <summary>A point cloud whose drawing a test can run on a bitmap.</summary>
+Friend Class PaintablePointCloud
+    Inherits clCustomPointCloud
+
+    Public Sub Paint(g As Graphics, bounds As Rectangle)
+        OnBeforeDraw(New BeforeDrawXYPlotEventArgs(g, bounds, Me))
+    End Sub
+End Class
+
+Public Class PlotTests
+    Public Sub New()
+        XDisplay.Ready()
+    End Sub
+
+    <Fact>
+    Public Sub PointCloudWithFewerLabelsThanPointsPaints()
+        Dim cloud As New PaintablePointCloud
+        cloud.PlotXY(New Double() {1, 2, 3}, New Double() {1, 2, 3})
+        cloud.PointLabels = New String() {"Tack"}
+        Using bmp As New Bitmap(200, 200), g = Graphics.FromImage(bmp)
+            cloud.Paint(g, New Rectangle(0, 0, 200, 200))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MarkerOnAnInvertedYAxisSitsAtItsValue()
+        Dim graph As New DraggableGraph With {.Size = New Size(450, 330)}
+        graph.YAxes(0).Inverted = True
+        Dim marker As New clGFXCursor With {.xyCoord = New PointF(2, 2)}
+        marker.RecomputePixelPosition(graph, New RectangleF(0, 0, 10, 10))
+        ' With Y inverted, 2 of 0..10 sits 80 % up the plot area.
+        Assert.True(marker.HitTest(graph.VirtualToPoint(New PointF(0.2F, 0.8F))))
+    End Sub
+
+    <Fact>
+    Public Sub AngleLabelsStayInTheirRange()
+        Assert.Equal("0", New modNIUtils.clNI_CustomFormatString360(0).FormatDouble(359.6))
+        Assert.Equal("180", New modNIUtils.clNI_CustomFormatString180(0).FormatDouble(-179.6))
+    End Sub
+
+    <Fact>
+    Public Sub PointsBeyondTheLabelsStillDraw()
+        Dim graph As New ScatterGraph With {.Size = New Size(300, 200)}
+        graph.XAxes(0).Range = New Range(0, 10)
+        graph.YAxes(0).Range = New Range(0, 10)
+        Dim plain As New clCustomScatterPlot_PtLabels, hover As New clCustomScatterPlot_MouseOverPtLabels
+        For Each p As ScatterPlot In {plain, hover}
+            graph.Plots.Add(p)
+            p.PlotXY(New Double() {2, 5, 8}, New Double() {2, 5, 8})
+        Next
+        plain.PointLabels = {"a", "b"}
+        hover.PointLabels = {"a", "b"}
+        Using bmp As New Bitmap(300, 200)
+            graph.DrawToBitmap(bmp, New Rectangle(0, 0, 300, 200))
+        End Using
     End Sub
 End Class

@@ -126,4 +126,83 @@ Public Class ConfigFileTests
         Assert.True(inv.ReadSailInventoryFromXMLFile(p, False, types, err))
         Assert.Equal("Kite", inv.GetSailType("X9").Name)
     End Sub
+
+    ''' <summary>
+    ''' VSpars stripes given as attributes are read for the jib and spinnaker also without mainsail
+    ''' stripes; a calibration step without values or corrections is saved.
+    ''' </summary>
+    <Fact>
+    Public Sub VSparsStripesAndCalibrationSteps()
+        Dim p = TempFile("vspars.xml")
+        File.WriteAllText(p, "<Config><VSpars-Sail-Handling Jib-Stripes=""1,2"" Spin-Stripes=""3"" /></Config>")
+        Dim st = New clConfigFile().ReadVSparsConfig(p, "")
+        Assert.Equal({VSparsSailType.Jib, VSparsSailType.Jib, VSparsSailType.Spin}, st.Select(Function(s) s.SailType).ToArray)
+        Assert.Equal({1, 2, 3}, st.Select(Function(s) s.StripeNum).ToArray)
+
+        Dim c = TempFile("calib.xml")
+        Dim cal As New clCalibration With {.calibs = {New clCalibrationStep With {.VarName = "BSP"}}}
+        Dim err As String = ""
+        Assert.True(cal.ToXmlFile(c, err), err)
+        Dim back As New clCalibration
+        Assert.True(back.FromXmlFile(c, False, err), err)
+        Assert.Equal("BSP", back.calibs.Single.VarName)
+    End Sub
+
+    ''' <summary>
+    ''' A 2D table variable is written to its formula text and read back with its type, axes, cells
+    ''' and interpolation.
+    ''' </summary>
+    <Fact>
+    Public Sub TableVariableTextRoundTrip()
+        Dim t As New clPerfVarFromTable With {.TableType = clPerfVarFromTable.TableTypeEnum.Table2D, .PredictVarNames = {"TWS", "TWA"},
+                                              .Table2D = {New Double() {1, 2, 3}, New Double() {4, 5, 6}}}
+        t.PredictVarValues2D = {New Double() {10, 20}, New Double() {40, 90, 140}}
+        Dim r As New clPerfVarFromTable, err As String = ""
+        Assert.True(r.FromText(t.ToText, err), err)
+        Assert.Equal(clPerfVarFromTable.TableTypeEnum.Table2D, r.TableType)
+        Assert.Equal(t.PredictVarValues2D, r.PredictVarValues2D)
+        Assert.Equal(t.Table2D, r.Table2D)
+        Assert.True(r.bIsLinearInterpolation)
+    End Sub
+
+    ''' <summary>
+    ''' A manual-entry list variable without entries is still written; a discretize variable with a
+    ''' bad formula is refused on reading, a good one read.
+    ''' </summary>
+    <Fact>
+    Public Sub EmptyListIsWrittenAndBadDiscretizeRefused()
+        Dim v As New clPerfVariable With {.Name = "Sail", .CalculationType = CalculatedPerfVarType.ManualEntry, .VariableType = PerfVarTypeEnum.FromList, .CalculationFormula = ""}
+        Assert.Equal("Sail", v.ToXElement().Attribute("Name").Value)
+        Dim d As New clPerfVariable With {.Name = "TWSd", .CalculationType = CalculatedPerfVarType.Discretize, .VariableType = PerfVarTypeEnum.Scalar, .CalculationFormula = "Discretize(TWS)"}
+        Dim err As String = ""
+        Assert.False(New clPerfVariable().FromXElement(d.ToXElement(), err))
+        Assert.NotEqual("", err)
+        d.CalculationFormula = "Discretize(TWS,0;5;10)"
+        Assert.True(New clPerfVariable().FromXElement(d.ToXElement(), err), err)
+    End Sub
+
+    ''' <summary>
+    ''' Another boat's track settings written before the label flag keep their track name.
+    ''' </summary>
+    <Fact>
+    Public Sub OtherBoatTrackNameWithoutLabelFlag()
+        Dim x = New clOtherBoatTrackSettings With {.TrackName = "Boat 2"}.ToXML("OtherBoat")
+        x.Attribute("bLblV").Remove()
+        Dim r As New clOtherBoatTrackSettings, err As String = ""
+        r.FromXML(x, err)
+        Assert.Equal("Boat 2", r.TrackName)
+    End Sub
+
+    ''' <summary>
+    ''' A mainsail VSpars stripe is read back from the XML it writes.
+    ''' </summary>
+    <Fact>
+    Public Sub VSparsMainStripeRoundTrips()
+        Dim s As New clVSparsStripe With {.SailType = VSparsSailType.Main, .StripeNum = 2, .HeightPctg = 37.5}
+        Dim r As New clVSparsStripe With {.SailType = VSparsSailType.Reacher}
+        Assert.True(r.FromXML(s.ToXml()))
+        Assert.Equal(VSparsSailType.Main, r.SailType)
+        Assert.Equal(2, r.StripeNum)
+        Assert.Equal(37.5, r.HeightPctg)
+    End Sub
 End Class

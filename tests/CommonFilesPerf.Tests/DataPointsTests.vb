@@ -35,4 +35,115 @@ Public Class DataPointsTests
         Assert.Equal({1, 2, 3}, Enumerable.Range(0, 3).Select(Function(i) dp.RaceNum(i)).ToArray)
         Assert.Equal(1, dp.GetClosestPointIndexBefore(#6/15/2024 10:15:00 AM#))
     End Sub
+
+    ''' <summary>
+    ''' No phases fill nothing, so the fill reports failure.
+    ''' </summary>
+    <Fact>
+    Public Sub FillFromNoPhasesFails()
+        Dim dp As New CommonFilesPerf.clDataPoints(New Dictionary(Of String, clPerfVariable), New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.False(dp.FillFromPhases(Nothing, Nothing, Nothing, Nothing, False, False, err))
+        Assert.Equal(0, dp.NumDataPoints)
+    End Sub
+
+    ''' <summary>
+    ''' Without a handler passed in, the crossover run reports through the data points' own one:
+    ''' a crossover variable whose group has no element is skipped and the run succeeds.
+    ''' </summary>
+    <Fact>
+    Public Sub CrossoverRunWithoutHandlerSkipsAnUndefinedGroup()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs)
+        ph.Average("TWS") = 10
+        ph.Average("TWA") = 40
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.FillFromPhases({ph}, Nothing, Nothing, Nothing, False, False, err), err)
+        Dim xo As New Dictionary(Of String, clPerfVariable) From {{"XO", New clPerfVariable With {.Name = "XO", .CalculationType = CalculatedPerfVarType.Crossover, .CalculationFormula = "Group1"}}}
+        Assert.True(dp.ComputeCrossoverVariables_NotThread(xo, New List(Of CommonFilesUtil.clCrossoverElement), err, Nothing), err)
+    End Sub
+
+    Private Shared Function ThreePoints(ByRef pvs As Dictionary(Of String, clPerfVariable)) As CommonFilesPerf.clDataPoints
+        pvs = New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phs As New List(Of clPhase)
+        For i = 0 To 2
+            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#.AddMinutes(10 * i), #6/15/2024 10:02:00 AM#.AddMinutes(10 * i), pvs)
+            ph.Average("TWS") = 10 + i
+            ph.Average("TWA") = 40 + i
+            ph.PhaseTack = If(i = 1, TackEnum.Port, TackEnum.Stbd)
+            phs.Add(ph)
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.FillFromPhases(phs.ToArray, Nothing, Nothing, Nothing, False, False, err), err)
+        Return dp
+    End Function
+
+    ''' <summary>
+    ''' Each row of the raw data file has the header's columns, also when the boat configuration
+    ''' asked for is missing.
+    ''' </summary>
+    <Fact>
+    Public Sub RawDataFileRowsKeepTheHeaderColumns()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
+        Dim d As New clData(New CommonFilesUtil.clErrorHandling) With {.dcPerfVars = pvs}
+        Dim p = IO.Path.Combine(IO.Path.GetTempPath(), "CommonFilesPerfTests_raw.csv")
+        Assert.True(d.SaveRawDataFile(p, dp, {"TWS", "TWA"}, False, False, False, True, Nothing, False, True, "HH:mm:ss"))
+        Dim lines = IO.File.ReadAllLines(p)
+        Assert.Equal(4, lines.Length)
+        Assert.Equal("10:10:00,11,-41", lines(2))
+        Assert.All(lines, Sub(l) Assert.Equal(3, l.Split(","c).Length))
+    End Sub
+
+    ''' <summary>
+    ''' The sail stats count the time on port tack, where the true wind angle is negative.
+    ''' </summary>
+    <Fact>
+    Public Sub SailStatsSplitPortAndStarboardByWindAngle()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim d As New clData(New CommonFilesUtil.clErrorHandling) With {.DataPoints = ThreePoints(pvs), .dcPerfVars = pvs}
+        d.BoatDay.DayStart = #6/15/2024 10:00:00 AM#
+        d.BoatDay.DayStop = #6/15/2024 10:20:00 AM#
+        Dim err As String = ""
+        Dim st = d.ComputeSailingStats(False, 36000, New clEvents, Nothing, Nothing, err)
+        Assert.Equal("", err)
+        Assert.Equal(1 / 6, st.Single.FlightHoursPort, 6)
+        Assert.Equal(1 / 6, st.Single.FlightHoursStbd, 6)
+    End Sub
+
+    ''' <summary>
+    ''' A mark rounding after a straight leg: the rotation runs from the first point turning at
+    ''' 1 deg/s or more before the rounding to the last one turning after it.
+    ''' </summary>
+    <Fact>
+    Public Sub MarkRoundingRotationAfterAStraightLeg()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Heading", "TWA", "Rudder"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim phs As New List(Of clPhase)
+        For i = 0 To 29
+            ' Straight at 0 deg, a turn of 10 deg/s from 10 s to 18 s, then straight at 80 deg.
+            Dim ph As New clPhase(t0.AddSeconds(i), t0.AddSeconds(i + 1), pvs)
+            ph.Average("Heading") = 10 * Math.Min(Math.Max(i - 10, 0), 8)
+            ph.Average("TWA") = 45
+            ph.Average("Rudder") = 0
+            phs.Add(ph)
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.FillFromPhases(phs.ToArray, Nothing, Nothing, Nothing, False, False, err), err)
+        Dim mr As New clMarkRounding With {.DateTime = t0.AddSeconds(14), .iBefore0 = 2, .iAfter1 = 27}
+        Assert.Equal("", mr.Rotation_Calculations(dp))
+        Assert.Equal({-5, 5}, {mr.TimeStartRotation, mr.TimeEndRotation})
+    End Sub
 End Class

@@ -186,4 +186,185 @@ Public Class EventsFileTests
         Assert.Single(evs)
         Assert.StartsWith("Error reading an event: ", err)
     End Sub
+
+    ''' <summary>
+    ''' The daily comments keep their day through the events file, and merged sail lists written
+    ''' with Windows line ends keep no stray carriage return.
+    ''' </summary>
+    <Fact>
+    Public Sub DailyCommentsKeepTheirDayAndMergeSails()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.dtDate = #6/15/2024#
+        d.BoatDay.DailyComments = New clDailyComments With {.dtDate = #6/15/2024#, .DayGoals = "modes"}
+        Dim p = TempFile("comments.xml")
+        Assert.True(d.SaveEventsFileXML(p))
+        Dim err As String = ""
+        Assert.Equal(#6/15/2024#, New clData(New clErrorHandling).ReadDailyCommentsFromXMLFile(p, err).dtDate)
+
+        Dim merged = New clDailyComments With {.SailsUsed = "M1" & vbCrLf & vbTab & "J1"}.MergeWith(New clDailyComments With {.SailsUsed = "A2"})
+        Assert.Equal("M1" & vbTab & "J1" & vbTab & "A2", merged.SailsUsed)
+    End Sub
+
+    ''' <summary>
+    ''' A second tack/jibe save replaces the deleted list; a lone tack read at a 5 s rate gets its
+    ''' timing rounded like several; a phase naming its boat is read; a save into a damaged file
+    ''' reports the error.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibesAndPhasesOfTheEventsFile()
+        Dim d As New clData(New clErrorHandling)
+        Dim p = TempFile("tj.xml")
+        Dim err As String = ""
+        Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:00:00 AM#, .IsTack = True, .TimeBeforeSeconds = 13, .TimeAfterSeconds = 20, .AvgTime = 2}
+        Assert.True(d.SaveTackJibesToXMLFile(p, {tj}, {#6/15/2024 10:30:00 AM#}, err), err)
+        Assert.True(d.SaveTackJibesToXMLFile(p, {tj}, {#6/15/2024 11:00:00 AM#}, err), err)
+        Assert.Equal({#11:00:00 AM#.TimeOfDay}, d.ReadDeletedTackJibesFromXMLFile(p, 1, err).Select(Function(t) t.TimeOfDay))
+
+        Dim read = d.ReadTackJibesFromXMLFile(p, Date.MinValue, Date.MinValue, Nothing, 5, err)
+        Assert.Single(read)
+        Assert.Equal({15, 20, 5}, {read(0).TimeBeforeSeconds, read(0).TimeAfterSeconds, read(0).AvgTime})
+
+        d.BoatDay.dtDate = #6/15/2024#
+        Assert.True(d.SavePhasesToXMLFile(p, {New clPhase(#6/15/2024 10:10:00 AM#, #6/15/2024 10:12:00 AM#, Nothing)}, err), err)
+        Dim x = XDocument.Load(p)
+        x.Root.Element("Phases").Element("Phase").Add(New XElement("boat", New XAttribute("value", "Boat1")))
+        x.Save(p)
+        Dim phs = d.ReadPhasesFromXMLFile(p, err)
+        Assert.Equal("", err)
+        Assert.Equal("Boat1", phs.Single.BoatName)
+
+        File.WriteAllText(p, "<PerformanceData><Phases>")
+        Assert.False(d.SavePhasesToXMLFile(p, Nothing, err))
+        Assert.NotEqual("", err)
+    End Sub
+
+    ''' <summary>
+    ''' The race checks: marks restart with each race, a race whose finish is missing is reported
+    ''' once and the next race's finish is not a double finish, a mark out of order is reported;
+    ''' a bottom mark rounding counts as a bottom mark rounding.
+    ''' </summary>
+    <Fact>
+    Public Sub RaceChecksAndMarkRoundings()
+        Dim d As New clData(New clErrorHandling)
+        d.BoatDay.DayType = DayTypeEnum.Racing
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim check = Function(evs As (EventTypeEnum, String)())
+                        d.Events = New clEvents
+                        For i = 0 To evs.Length - 1
+                            d.Events.Add(Ev(t0.AddMinutes(i), evs(i).Item1, evs(i).Item2))
+                        Next
+                        Return d.CheckRaceLegEvents()
+                    End Function
+        Assert.Equal("", check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceMark, "2"), (EventTypeEnum.RaceFinish, "1"),
+                                (EventTypeEnum.RaceStartGun, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "2")}))
+        Dim msg = check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceStartGun, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "2")})
+        Assert.Contains("prior to previous race ending", msg)
+        Assert.DoesNotContain("already been finished", msg)
+        Assert.Contains("out of order", check({(EventTypeEnum.RaceStartGun, "1"), (EventTypeEnum.RaceMark, "2"), (EventTypeEnum.RaceMark, "1"), (EventTypeEnum.RaceFinish, "1")}))
+
+        d.MarkRoundings = New clMarkRoundings
+        d.MarkRoundings.Add(New clMarkRounding With {.DateTime = t0, .IsTopMark = False})
+        Assert.True(d.HasMarkRoundings(False))
+        Assert.False(d.HasMarkRoundings(True))
+    End Sub
+
+    ''' <summary>
+    ''' A manual entry that adds a value to the one before is kept, a repeat dropped; a value picked
+    ''' from a list replaces a number held under the same name. Sails missing before a mark rounding
+    ''' stay flagged when sails are up after it, and updating twice gives the same message.
+    ''' </summary>
+    <Fact>
+    Public Sub ManualEntriesAndMarkRoundingSailsFollowTheEvents()
+        Dim e As New clEvents
+        e.Add({Ev(#6/15/2024 10:20:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,"),
+               Ev(#6/15/2024 10:30:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,Crew:Bob,"),
+               Ev(#6/15/2024 10:40:00 AM#, EventTypeEnum.ManualEntry, "TWS:12,Crew:Bob,")})
+        e.RemoveConsecutiveSameManEntry()
+        Assert.Equal({#6/15/2024 10:20:00 AM#, #6/15/2024 10:30:00 AM#}, e.Ev.Select(Function(x) x.DateTime).ToArray)
+        Dim mv As New clManualEntryValues
+        mv("Sail") = "1"
+        mv.ValueFromList("Sail") = "J2"
+        Assert.Equal("J2", mv("Sail"))
+
+        e.Add(Ev(#6/15/2024 11:00:10 AM#, EventTypeEnum.SailsUp, "M1,J2,,"))
+        Dim mr As New clMarkRounding With {.DateTime = #6/15/2024 11:00:00 AM#, .AvgTime = 10, .ErrMsg = "x"}
+        mr.TimeBeforeSeconds = 30
+        mr.TimeAfterSeconds = 30
+        Dim mrs As New clMarkRoundings With {.MR = {mr}}
+        mrs.UpdateSails(e)
+        mrs.UpdateSails(e)
+        Assert.True(mr(MarkRoundingErrorEnum.NoSailsUp))
+        Assert.Equal("No MS up before!  | x", mr.ErrMsg)
+    End Sub
+
+    ''' <summary>
+    ''' Grouping levels given second and third keep both (tack, then sailing mode), and downwind
+    ''' phases get a group of their own.
+    ''' </summary>
+    <Fact>
+    Public Sub PhasesGroupByLaterLevelsAndDownwind()
+        Dim phs As New clPhases(Nothing)
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        Dim specs = {(TackEnum.Port, SailingModeEnum.Downwind), (TackEnum.Port, SailingModeEnum.Reaching), (TackEnum.Stbd, SailingModeEnum.Downwind)}
+        For i = 0 To specs.Length - 1
+            Dim ph As New clPhase(t0.AddMinutes(5 * i), t0.AddMinutes(5 * i + 2), Nothing)
+            ph.PhaseTack = specs(i).Item1
+            ph.SailingMode = specs(i).Item2
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim g = phs.GetGroupedPhases(PhasesGroupByEnum.None, PhasesGroupByEnum.Tack, PhasesGroupByEnum.SailingMode, err)
+        Assert.Equal("", err)
+        Assert.Equal({"Port - Reaching", "Port - Downwind", "Stbd - Downwind"}, g.Keys.ToArray)
+    End Sub
+
+    ''' <summary>
+    ''' Averaging port phases only, weighted by duration: a starboard phase first in the list is
+    ''' left out of the total time, the min and max and the mean deviation.
+    ''' </summary>
+    <Fact>
+    Public Sub AveragePhaseOfOneTackIgnoresTheOtherTack()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA", "BSP"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        Dim phs As New List(Of clPhase)
+        Dim t0 = #6/15/2024 10:00:00 AM#
+        For Each s In {(TackEnum.Stbd, 120, 8.0), (TackEnum.Port, 60, 6.0), (TackEnum.Port, 60, 10.0)}
+            Dim ph As New clPhase(t0, t0.AddSeconds(s.Item2), pvs) With {.PhaseTack = s.Item1}
+            t0 = t0.AddMinutes(5)
+            ph.Average("TWS") = 12.0 : ph.Average("TWA") = 40.0 : ph.Average("BSP") = s.Item3
+            ph.Min("BSP") = s.Item3 - 1 : ph.Max("BSP") = s.Item3 + 1 : ph.StdDev("BSP") = s.Item3 / 20
+            phs.Add(ph)
+        Next
+        Dim err As String = ""
+        Dim avg = New clPhases(pvs).GetAvgPhase(phs.ToArray, pvs, TackEnum.Port, {8.0, 12.0, 16.0}, {40.0, 90.0, 150.0}, Nothing, True, False, "", True, err)
+        Assert.Equal("", err)
+        Assert.Equal(2, avg.NumPhInAvg)
+        Assert.Equal({8.0, 5.0, 11.0, 0.4}, {CDbl(avg.Average("BSP")), avg.Min("BSP"), avg.Max("BSP"), Math.Round(avg.StdDev("BSP"), 6)})
+    End Sub
+
+    ''' <summary>
+    ''' A phase starting shortly before the gun of the next race, after an earlier race finished,
+    ''' belongs to that next race (leg 0), as before the first race of the day.
+    ''' </summary>
+    <Fact>
+    Public Sub PhaseBeforeTheNextGunAfterAFinishTakesTheNextRace()
+        Dim e As New clEvents
+        e.Add({Ev(#6/15/2024 10:00:00 AM#, EventTypeEnum.RaceStartGun, "1"),
+               Ev(#6/15/2024 10:50:00 AM#, EventTypeEnum.RaceFinish, "1"),
+               Ev(#6/15/2024 11:00:00 AM#, EventTypeEnum.RaceStartGun, "2")})
+        Dim ph As New clPhase(#6/15/2024 10:57:00 AM#, #6/15/2024 10:59:00 AM#, Nothing)
+        ph.UpdateRaceAndLegNum(e)
+        Assert.Equal(2, ph.RaceNum)
+        Assert.Equal(0, ph.LegNum)
+    End Sub
+
+    ''' <summary>
+    ''' A mainsail alone is labelled by its name only, without a separator for the missing sails.
+    ''' </summary>
+    <Fact>
+    Public Sub SailsLabelOfAMainsailAloneHasNoSeparator()
+        Assert.Equal("M1", New clSailsUp With {.Mainsail = "M1"}.Label(True, True, False))
+    End Sub
 End Class
