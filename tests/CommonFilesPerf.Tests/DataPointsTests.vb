@@ -53,16 +53,9 @@ Public Class DataPointsTests
     ''' </summary>
     <Fact>
     Public Sub CrossoverRunWithoutHandlerSkipsAnUndefinedGroup()
-        Dim pvs As New Dictionary(Of String, clPerfVariable)
-        For Each n In {"TWS", "TWA"}
-            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
-        Next
-        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs)
-        ph.Average("TWS") = 10
-        ph.Average("TWA") = 40
-        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
         Dim err As String = ""
-        Assert.True(dp.FillFromPhases({ph}, Nothing, Nothing, Nothing, False, False, err), err)
         Dim xo As New Dictionary(Of String, clPerfVariable) From {{"XO", New clPerfVariable With {.Name = "XO", .CalculationType = CalculatedPerfVarType.Crossover, .CalculationFormula = "Group1"}}}
         Assert.True(dp.ComputeCrossoverVariables_NotThread(xo, New List(Of CommonFilesUtil.clCrossoverElement), err, Nothing), err)
     End Sub
