@@ -11,23 +11,8 @@ Public Class DataPointsTests
     ''' </summary>
     <Fact>
     Public Sub PointsFilledFromPhasesReadBackThroughEveryPiece()
-        Dim pvs As New Dictionary(Of String, clPerfVariable)
-        For Each n In {"TWS", "TWA", "BSP"}
-            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
-        Next
-        Dim phs As New List(Of clPhase)
-        For i = 0 To 2
-            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#.AddMinutes(10 * i), #6/15/2024 10:02:00 AM#.AddMinutes(10 * i), pvs)
-            ph.Average("TWS") = 10 + i
-            ph.Average("TWA") = 40 + i
-            ph.Average("BSP") = 6.5
-            ph.RaceNum = i + 1
-            ph.PhaseTack = If(i = 1, TackEnum.Port, TackEnum.Stbd)
-            phs.Add(ph)
-        Next
-        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
-        Dim err As String = ""
-        Assert.True(dp.FillFromPhases(phs.ToArray, Nothing, Nothing, Nothing, False, False, err), err)
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
         Assert.Equal(3, dp.NumDataPoints)
         Assert.Equal({#6/15/2024 10:00:00 AM#, #6/15/2024 10:10:00 AM#, #6/15/2024 10:20:00 AM#}, Enumerable.Range(0, 3).Select(Function(i) dp.DateTime(i)).ToArray)
         Assert.Equal({10.0, 11.0, 12.0}, Enumerable.Range(0, 3).Select(Function(i) CDbl(dp.Value(i, "TWS"))).ToArray)
@@ -70,6 +55,7 @@ Public Class DataPointsTests
             Dim ph As New clPhase(#6/15/2024 10:00:00 AM#.AddMinutes(10 * i), #6/15/2024 10:02:00 AM#.AddMinutes(10 * i), pvs)
             ph.Average("TWS") = 10 + i
             ph.Average("TWA") = 40 + i
+            ph.RaceNum = i + 1
             ph.PhaseTack = If(i = 1, TackEnum.Port, TackEnum.Stbd)
             phs.Add(ph)
         Next
