@@ -356,9 +356,9 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Value = 25
                 oConFmt.HighValue.Color = Color.Salmon
 
-                ' The two arguments are separate cells, the first and the last data rows. With
-                ' header row 12 and three entries the text is "AVERAGE(F13, F15)".
-                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                ' The argument is the range from the first to the last data row. With
+                ' header row 12 and three entries the text is "AVERAGE(F13:F15)".
+                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                    bGetExcelColumnName(iSailsUpCol),
                                                                                    (iHeaderRow + 1).ToString,
                                                                                    bGetExcelColumnName(iSailsUpCol),
@@ -421,7 +421,7 @@ Partial Public Class clExcelPerfReport
 
                 ' iCol 0, 1, 2 walks right to left over Diff, Stbd and Port.
                 For iCol As Integer = 0 To 2
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                      (iHeaderRow + 1).ToString,
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
@@ -482,7 +482,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Color = Color.Salmon
 
                 For iCol As Integer = 0 To 2
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
@@ -511,7 +511,7 @@ Partial Public Class clExcelPerfReport
               If bLast = True Then
                 poCalibSheet.Cells(iHeaderRow, iSailsUpCol - iNumCols, iRowNum + 1, iSailsUpCol).Style.Numberformat.Format = "0.0"
                 For iCol As Integer = 0 To iNumCols
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                      (iHeaderRow + 1).ToString,
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
@@ -534,7 +534,7 @@ Partial Public Class clExcelPerfReport
               If bLast = True Then
                 poCalibSheet.Cells(iHeaderRow, iSailsUpCol - iNumCols, iRowNum + 1, iSailsUpCol).Style.Numberformat.Format = "0.0"
                 For iCol As Integer = 0 To iNumCols
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                      (iHeaderRow + 1).ToString,
                                                                                      bGetExcelColumnName(iSailsUpCol - iCol),
@@ -570,7 +570,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Value = 2
                 oConFmt.HighValue.Color = Color.Salmon
 
-                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                    bGetExcelColumnName(iSailsUpCol),
                                                                                    (iHeaderRow + 1).ToString,
                                                                                    bGetExcelColumnName(iSailsUpCol),
@@ -653,7 +653,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Color = Color.Salmon
 
                 For iCol As Integer = 0 To 2
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
@@ -711,7 +711,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Color = Color.Salmon
 
                 For iCol As Integer = 0 To 2
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
@@ -749,7 +749,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Value = 25
                 oConFmt.HighValue.Color = Color.Salmon
 
-                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                poCalibSheet.Cells(iRowNum + 1, iSailsUpCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol),
@@ -810,7 +810,7 @@ Partial Public Class clExcelPerfReport
                 oConFmt.HighValue.Color = Color.Salmon
 
                 For iCol As Integer = 0 To 2
-                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                  poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
@@ -889,7 +889,7 @@ Partial Public Class clExcelPerfReport
               poCalibSheet.Cells(iHeaderRow, CInt(dRowLoss), iHeaderRow, CInt(dColTJAngle)).Style.Font.Bold = True
               poCalibSheet.Cells(iHeaderRow, CInt(dRowLoss), iRowNum + 1, CInt(dColTJAngle)).Style.Numberformat.Format = "0.0"
               For iCol As Integer = CInt(dRowLoss) To CInt(dColTJAngle)
-                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iCol),
@@ -947,7 +947,7 @@ Partial Public Class clExcelPerfReport
               oConFmt.HighValue.Color = Color.Salmon
 
               For iCol As Integer = dColD1 To dCol4
-                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iCol),
@@ -1027,7 +1027,7 @@ Partial Public Class clExcelPerfReport
 
                     poCalibSheet.Cells(iHeaderRow, iSailsUpCol - 2, iRowNum + 1, iSailsUpCol).Style.Numberformat.Format = sFMT
                     For iCol As Integer = 0 To 2
-                      poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                      poCalibSheet.Cells(iRowNum + 1, iSailsUpCol - iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iSailsUpCol - iCol),
@@ -1052,7 +1052,7 @@ Partial Public Class clExcelPerfReport
             ' Port "3 + 4" is TWA BTM port plus or minus C1, plus or minus four times Min Height.
             ' With TWA 40, C1 = 2 and Min Height 0.5, the plus form gives 40 + 2 + 2 = 44 and the
             ' minus form gives 40 - 2 - 2 = 36.
-            If bMHUOffset = True Then
+            If bMHUOffset = True AndAlso iMHU > 0 Then
               If poCalibOptions.MHUOffsetIncreasesAWA = True AndAlso iMHU > 0 Then
                 poCalibSheet.Cells(iRowNum, iSailsUpCol).Formula = String.Format("{0}{1}+{2}{3}+(4*{4}{5})",
                                                      bGetExcelColumnName(iTWA_BTM_Port), iRowNum.ToString,
@@ -1138,7 +1138,7 @@ Partial Public Class clExcelPerfReport
 
             ' The stbd formulas use the opposite signs to port. With the same numbers as the port
             ' case, the plus-flag case gives 40 - 2 - 2 = 36.
-            If bMHUOffset = True Then
+            If bMHUOffset = True AndAlso iMHU > 0 Then
               If poCalibOptions.MHUOffsetIncreasesAWA = True And iMHU > 0 Then
                 poCalibSheet.Cells(iRowNum, iSailsUpCol).Formula = String.Format("{0}{1}-{2}{3}-(4*{4}{5})",
                                                      bGetExcelColumnName(iTWA_BTM_Stbd), iRowNum.ToString,
@@ -1248,7 +1248,7 @@ Partial Public Class clExcelPerfReport
               ' the summary for each side: "3 + 4" goes to AV Gap, Min Err to AV Err and "7 - 5"
               ' to AV Spread. D1, D2 and D3 feed the same three columns of the Port - Stbd row.
               For iCol As Integer = dCol3Plus4 To iColD3
-                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}, {2}{3})",
+                poCalibSheet.Cells(iRowNum + 1, iCol).Formula = String.Format("AVERAGE({0}{1}:{2}{3})",
                                                                                        bGetExcelColumnName(iCol),
                                                                                        (iHeaderRow + 1).ToString,
                                                                                        bGetExcelColumnName(iCol),
