@@ -142,9 +142,9 @@ Partial Public Class clExcelPerfReport
             lColTackLabel += 1
             ws.Cells(ColLetter(lColTackLabel) & lRow).Value = "Race Leg"
             lColTackLabel += 1
-            ws.Cells(ColLetter(lColTackLabel) & lRow).Value = "SailsUp Label After"
-            lColTackLabel += 1
             ws.Cells(ColLetter(lColTackLabel) & lRow).Value = "SailsUp Label Before"
+            lColTackLabel += 1
+            ws.Cells(ColLetter(lColTackLabel) & lRow).Value = "SailsUp Label After"
             ' Each edge spans the header row, one row per rounding, and the means row. For
             ' example, with the header on row 4 and 3 roundings it covers rows 4 to 8.
             DrawXLLeftEdge(ws, lRow, lColTackLabel + 1, lRow + lMRs.Length + 1, ExcelBorderStyle.Thick, Color.Black)
@@ -388,10 +388,10 @@ Partial Public Class clExcelPerfReport
                         ' The diff formula is written only when both raw values exist. It refers
                         ' to the two cells just written, so it works on the unwrapped, rounded
                         ' values.
-                        If Not Double.IsNaN(lMRs(lMR).ValueBefore(CO.ExtraMRCalibVars(lcol))) And Not Double.IsNaN(lMRs(lMR).ValueAfter(CO.ExtraMRCalibVars(lcol))) Then
+                        If Not lRef.IsTextValue AndAlso Not Double.IsNaN(lMRs(lMR).ValueBefore(CO.ExtraMRCalibVars(lcol))) And Not Double.IsNaN(lMRs(lMR).ValueAfter(CO.ExtraMRCalibVars(lcol))) Then
                             ws.Cells(ColLetter(lColTackLabel) & lRow).Formula = CONSTABSOLUTIONVALUE & ColLetter(lColTackLabel - 1) & lRow & "-" & ColLetter(lColTackLabel - 2) & lRow
                         End If
-                        lColTackLabel += 1
+                        If Not lRef.IsTextValue Then lColTackLabel += 1
                     Next lcol
                 End If
                 ' The error code always goes in the column after the last variable column.
