@@ -53,8 +53,8 @@ Partial Public Class clExcelPerfReport
 
         Call Message("Exporting enabled Sail Changes to the Excel Performance report", CommonFilesUtil.clErrorHandling.MessageTypeEnum.Debug)
 
-        ' Any exception ends the export of the remaining tables and skips the column auto-fit
-        ' without reporting anything.
+        ' Any exception ends the export of the remaining tables and skips the column auto-fit,
+        ' and its text is passed to Message.
         Try
 
           For Each sKey As String In SailChangesDict.Keys
@@ -443,7 +443,7 @@ Partial Public Class clExcelPerfReport
           Next
 
         Catch ex As Exception
-
+          Call Message("Exporting Sail Changes to the Excel Performance report stopped early: " & ex.Message, CommonFilesUtil.clErrorHandling.MessageTypeEnum.Debug)
         End Try
 
       End If
