@@ -451,7 +451,7 @@ Partial Public Class clExcelPerfReport
 									' Each column from DebTack up to, but not including, c gets a
 									' formula over the block's rows, from r_begin down to the last
 									' data row.
-									ws.Cells(ColLetter(n) & CStr(r)).Formula = "=Moyenne(" + ColLetter(n) & CStr(r_begin) +
+									ws.Cells(ColLetter(n) & CStr(r)).Formula = "=AVERAGE(" + ColLetter(n) & CStr(r_begin) +
 														"" + ":" + "" + ColLetter(n) & CStr(r - 1) + ")"
 								Next
 
