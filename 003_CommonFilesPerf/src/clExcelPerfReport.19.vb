@@ -278,9 +278,9 @@ Partial Public Class clExcelPerfReport
             ws.Cells(strRange).Style.Border.Right.Style = ExcelBorderStyle.Medium
 
             For c As Integer = 0 To UBound(labels)
-                ' Each column box runs from row R to R + UBound(value), which is the full first
-                ' dimension of value, whatever numRows is.
-                ws.Cells(ExcelColName(c + 1) & R & ":" & ExcelColName(c + 1) & R + UBound(value)).Style.Border.BorderAround(ExcelBorderStyle.Medium)
+                ' Each column box runs from row R to R + numRows - 1, which is the last data
+                ' row of the table.
+                ws.Cells(ExcelColName(c + 1) & R & ":" & ExcelColName(c + 1) & R + numRows - 1).Style.Border.BorderAround(ExcelBorderStyle.Medium)
             Next
 
             For c As Integer = 1 To labels.Length
