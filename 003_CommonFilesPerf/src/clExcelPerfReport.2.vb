@@ -22,8 +22,8 @@ Partial Public Class clExcelPerfReport
                                                         ByVal bProgressbar As Boolean, _
                                                         ByRef strMessage As String) As Boolean
 
-        Dim DurationCol As Integer = 0
-        Dim TackJibesCol As Integer = 0
+        Dim DurationCol As Integer = -1
+        Dim TackJibesCol As Integer = -1
 
         ' This changes the culture of the calling thread for the rest of its life, not just for
         ' this method. All later CStr conversions and string concatenations on this thread use
@@ -605,11 +605,11 @@ Partial Public Class clExcelPerfReport
                     If Not barrPhaseConsidered.Contains(tmp) Then
                         barrPhaseConsidered.Add(tmp)
                     Else
-                        ws.Cells(AlphabetOnly(DurationCol + 1) & RowOffset).Value = ""
-                        ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Value = ""
+                        If DurationCol <> -1 Then ws.Cells(AlphabetOnly(DurationCol + 1) & RowOffset).Value = ""
+                        If TackJibesCol <> -1 Then ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Value = ""
                     End If
 
-                    ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Style.Numberformat.Format = "[<10]0.00;0.00" 'format(s00.00) for when value is less than 10
+                    If TackJibesCol <> -1 Then ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Style.Numberformat.Format = "[<10]0.00;0.00" 'format(s00.00) for when value is less than 10
                 End If
 
                 'Populate Comments column, if applicable
