@@ -179,6 +179,7 @@ Partial Public Class clExcelPerfReport
 
             ' Set before Start so a caller polling IsRunning sees True straight away.
             IsRunning = True
+            Interrupt_ = False
 
             th = New Threading.Thread(AddressOf CreatePhaseSummary)
 
@@ -215,7 +216,7 @@ Partial Public Class clExcelPerfReport
         ''' case.
         ''' </summary>
         Private Sub CreatePhaseSummary()
-            Dim eps As New OfficeOpenXml.ExcelPackage
+            Dim eps As OfficeOpenXml.ExcelPackage = Nothing
             m_ThreadSuccessfull = False
             m_ThreadError = ""
             Try
@@ -229,6 +230,7 @@ Partial Public Class clExcelPerfReport
                 'generate report
                 If IsNothing(opt.dcPhGroup) OrElse opt.dcPhGroup.Count = 0 OrElse IsNothing(opt.arrGroupLabels) Then
                     eh.Message("No phases to report", clErrorHandling.MessageTypeEnum.ErrorsAndWarnings)
+                    IsRunning = False
                     Exit Sub
                 Else
                     ' Groups that are missing, Nothing or empty are removed from dcPhGroup. lsOfPh
@@ -243,11 +245,12 @@ Partial Public Class clExcelPerfReport
                     Next
                     If lsOfPh.Count = 0 Then
                         eh.Message("No phases to report", clErrorHandling.MessageTypeEnum.ErrorsAndWarnings)
+                        IsRunning = False
                         Exit Sub
                     End If
                     ' Labels are rebuilt only when the counts differ. For example, labels A,B,C
                     ' with B empty leave dcPhGroup with A,C, so the labels become A,C.
-                    If opt.arrGroupLabels.Count <> opt.dcPhGroup.Count Then
+                    If opt.arrGroupLabels.Count <> lsOfPh.Count Then
                         opt.arrGroupLabels = lsOfPh.ToArray.ToList
                     End If
                 End If
