@@ -691,12 +691,12 @@ Partial Public Class clExcelPerfReport
                             dcLegs.Add(sLegLabel)
                         Else
                             'Empty duration and numtackjibe cells
-                            oSheet.Cells(AToZ(iColDuration + 1) & CStr(iNextFreeRow)).Value = ""
-                            oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Value = ""
+                            If opts.ShowDuration Then oSheet.Cells(AToZ(iColDuration + 1) & CStr(iNextFreeRow)).Value = ""
+                            If opts.ShowNumTackJibes Then oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Value = ""
                         End If
                         ' The tack/jibe count number format is applied on every row of a leg
                         ' report, including blanked ones.
-                        oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = gcTranslation.gc(30389)
+                        If opts.ShowNumTackJibes Then oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = gcTranslation.gc(30389)
                     End If
 
                     ' Report Options - Comments cell height fix
