@@ -377,7 +377,7 @@ Partial Public Class clExcelPerfReport
                                 ' arrTotal needs at least as many entries as arrGroupsOmni. With
                                 ' fewer, the outer Catch is reached and the summary is left partly
                                 ' written.
-                                wks.Cells(GetColumnName(iVar + 1) & (SummaryStats_2x2)).Formula = "=COUNTIFS(" & GetColumnName(iVar + 1) & arrTotal(i)
+                                wks.Cells(GetColumnName(iVar + 1) & (SummaryStats_2x2)).Formula = "=" & GetColumnName(iVar + 1) & arrTotal(i)
                                 wks.Cells(GetColumnName(iVar + 1) & (SummaryStats_2x2)).Style.Numberformat.Format = DecimalsToNumberFormat(arrFirstBoatnumDecimals(iVar))
                                 If arrFirstBoatIsMinOrMax(iVar) Then
                                     wks.Cells(GetColumnName(iVar + 1) & (SummaryStats_2x2)).Style.Font.Italic = True
