@@ -123,10 +123,12 @@ Partial Public Class clExcelPerfReport
             rowNo = rowNo + 1 + IIf(rowTop = rowNo, 1, 0)
 
             ws.Cells("A" & rowNo).Value = "Sails used"
-            ws.Cells("B" & rowNo).Value = d.BoatDay.DailyComments.SailsUsed.Replace("*Pre-Reg", ".. PreRegular")
+            If Not IsNothing(d.BoatDay.DailyComments) Then
+                ws.Cells("B" & rowNo).Value = d.BoatDay.DailyComments.SailsUsed.Replace("*Pre-Reg", ".. PreRegular")
+            End If
             DrawXLFrame(ws, rowNo, 1, rowNo, XLLetterToNumber("D"), Excel.ExcelBorderStyle.Thick, System.Drawing.Color.Black)
 
-            If (d.CrewList.TotalCrewWeight + d.CrewList.ExtraCrewWeight + d.BoatDay.ExtraWeight + d.SailList.TotalWeight) > 0 Then
+            If (d.CrewList.TotalCrewWeight + d.CrewList.ExtraCrewWeight + d.BoatDay.ExtraWeight + If(IsNothing(d.SailList), 0, d.SailList.TotalWeight)) > 0 Then
                 rowNo = rowNo + 2
                 rowTop = rowNo
 
@@ -257,7 +259,7 @@ Partial Public Class clExcelPerfReport
                     If BlockRowNo = rowNo Then rowNo = rowNo + 1
 
                     ws.Cells("A" & rowNo).Value = "Calibration Quality"
-                    ws.Cells("B" & rowNo).Value = "'" & CStr(d.BoatDay.DailyComments.CalibrationQuality)
+                    ws.Cells("B" & rowNo).Value = CStr(d.BoatDay.DailyComments.CalibrationQuality)
                     rowNo = rowNo + 1
                 End If
 
@@ -392,7 +394,7 @@ Partial Public Class clExcelPerfReport
             ws.Cells("C" & rowNo).Style.Numberformat.Format = "0%"
             ws.Cells("B" & rowNo & ":C" & rowNo).Style.HorizontalAlignment = Excel.ExcelHorizontalAlignment.Center
 
-            If d.HasEvents(PerformanceObjects.EventTypeEnum.StartTesting) Then
+            If d.HasEvents(PerformanceObjects.EventTypeEnum.RaceStartGun) Then
                 rowNo = rowNo + 1
                 ws.Cells("A" & rowNo).Value = "Racing"
                 totalSecs = 0
