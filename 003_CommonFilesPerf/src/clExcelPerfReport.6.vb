@@ -92,10 +92,10 @@ Partial Public Class clExcelPerfReport
                     ws = wb.Worksheets.Add(sheetName)
                     PhotoSheets.Add(sheetName)
                     ws.Cells("A2").Style.Font.Bold = True
-                    ws.Cells("A3").Value = "Boat:"
+                    ws.Cells("A1").Value = "Boat:"
 
                     ws.Cells("B" & CStr(1)).Value = BoatName
-                    ws.Cells("A4").Value = "Event Comments:"
+                    ws.Cells("A2").Value = "Event Comments:"
                     ' Comment lines go in column B from row 2, one per CRLF-separated line. Three
                     ' lines fill B2:B4 and leave rw at 5. Blank comments take B2 only, so rw is 3.
                     If bAllPhotoes.Ev(p).Comments = "" Then
@@ -191,20 +191,20 @@ Partial Public Class clExcelPerfReport
 
                     If bAllPhotoes.Ev(p).HasValidPhotoPath Then
                         Try
-                            ' The image is opened once only to read its size, then disposed.
+                            ' The image is opened once only to read its size and add it to the sheet, then disposed.
                             Dim oImage As System.Drawing.Image = System.Drawing.Image.FromFile(bAllPhotoes.Ev(p).PhotoPath)
                             Dim w As Integer = oImage.Width
                             Dim h As Integer = oImage.Height
-                            oImage.Dispose()
                             ' Scales to a height of 500 keeping the aspect ratio, e.g. 1000x2000
                             ' becomes 250x500.
                             If h > 500 Then
                                 w = CInt((CDbl(w) * 500) / CDbl(h))
                                 h = 500
                             End If
-                            Dim objPicture As OfficeOpenXml.Drawing.ExcelPicture = ws.Drawings.AddPicture(colIndexToColumn("2"), System.Drawing.Image.FromFile(bAllPhotoes.Ev(p).PhotoPath))
+                            Dim objPicture As OfficeOpenXml.Drawing.ExcelPicture = ws.Drawings.AddPicture(colIndexToColumn("2"), oImage)
                             objPicture.SetPosition(1, 0, ColumnIndexFromName("H"), 0)
                             objPicture.SetSize(w, h)
+                            oImage.Dispose()
                         Catch ex As Exception
 
                         End Try
@@ -279,7 +279,7 @@ Partial Public Class clExcelPerfReport
                             End If
 
                         Else
-                            ws.Cells(colIndexToColumn(perfStart - 1) & CStr(rw)).Value = "No Data"
+                            ws.Cells(colIndexToColumn(perfStart) & CStr(rw)).Value = "No Data"
                         End If
 
                         For c = 1 To PerfVarOrder.Length + perfStart
