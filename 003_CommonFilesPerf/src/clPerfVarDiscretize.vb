@@ -122,7 +122,7 @@ Public Class clPerfVarDiscretize
 
             For i = 0 To UBound(tab)
                 If Not IsNumeric(tab(i)) Then Throw New Exception("Invalid calcul formual for Discretize perfvar type")
-                Me.Steps.Add(tab(i))
+                Me.Steps.Add(Double.Parse(tab(i), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture))
             Next
 
             '// To be sure
@@ -135,6 +135,8 @@ Public Class clPerfVarDiscretize
             '// ToAbs flage
             If UBound(args) >= 2 AndAlso args(2) = PerformanceObjects.clCappaFormula.ABS_DISCRETIZE Then
                 Me.Abs = True
+            Else
+                Me.Abs = False
             End If
 
             Return True
@@ -168,7 +170,7 @@ Public Class clPerfVarDiscretize
         ' The prefix written is the DISCRETIZE constant, while FromPerfVar accepts only the
         ' literal "Discretize(", so reading this formula back needs them to match.
         pv.CalculationFormula =
-            $"{PerformanceObjects.clCappaFormula.DISCRETIZE}({Me.DiscretizedVar},{String.Join(";", Me.Steps)}{IIf(Me.Abs = True, "," & PerformanceObjects.clCappaFormula.ABS_DISCRETIZE, "")})"
+            $"{PerformanceObjects.clCappaFormula.DISCRETIZE}({Me.DiscretizedVar},{String.Join(";", Me.Steps.Select(Function(s) s.ToString(System.Globalization.CultureInfo.InvariantCulture)))}{IIf(Me.Abs = True, "," & PerformanceObjects.clCappaFormula.ABS_DISCRETIZE, "")})"
         pv.Comments = Me.comments
         Return pv
     End Function
