@@ -351,8 +351,8 @@ Public Class dlgAddCalculatedVariable
             Return PerfVar
         End Get
         Set(ByVal value As clPerfVariable)
-            ' Checking a mode radio below runs its handlers when they are not suspended. These can
-            ' replace the name, decimals and units set above.
+            ' Handlers are suspended while the mode is set below, so the name and decimals set above
+            ' are kept. HandlerDoCalc at the end can still replace the units.
             txtVarName.Text = value.Name
             Try
                 numCalcOrder.Value = value.CalculationOrder
@@ -360,9 +360,14 @@ Public Class dlgAddCalculatedVariable
 
             End Try
 
-            If value.CalculationType = CalculatedPerfVarType.Average Then
-                cboVarType.SelectedIndex = cboVarType.Items.IndexOf(value.VariableType.ToString)
-            End If
+            Select Case value.VariableType
+                Case PerfVarTypeEnum.Angle180
+                    cboVarType.SelectedIndex = cboVarType.Items.IndexOf("Angle (180)")
+                Case PerfVarTypeEnum.Angle360
+                    cboVarType.SelectedIndex = cboVarType.Items.IndexOf("Angle (360)")
+                Case Else
+                    cboVarType.SelectedIndex = cboVarType.Items.IndexOf("Scalar")
+            End Select
 
             cboDecimals.SelectedIndex = cboDecimals.Items.IndexOf(CStr(value.Decimals))
 
@@ -370,6 +375,9 @@ Public Class dlgAddCalculatedVariable
             SetUnits(value.Units)
 
             chkGhostVariable.Checked = chkGhostVariable.Enabled And value.IsGhost
+
+            Dim bWasSuspended As Boolean = mbSuspendEventHandlers
+            mbSuspendEventHandlers = True
 
             If value.CalculationType = CalculatedPerfVarType.Average Then
                 rdbAvg.Checked = True
@@ -401,6 +409,8 @@ Public Class dlgAddCalculatedVariable
 
                 End Try
             End If
+
+            mbSuspendEventHandlers = bWasSuspended
 
             txtComments.Text = value.Comments
 
