@@ -104,7 +104,7 @@ Public Class dlgAddDiscretizedVariable
             txtVariableName.Text = pv_.Name
 
             ' A saved variable that is no longer listed falls back to the first entry.
-            cboVar.SelectedIndex = 0
+            If cboVar.Items.Count > 0 Then cboVar.SelectedIndex = 0
             If cboVar.Items.Contains(pv_.DiscretizedVar) Then cboVar.SelectedIndex = cboVar.Items.IndexOf(pv_.DiscretizedVar)
 
             chkVarAbs.Checked = pv_.Abs
