@@ -105,6 +105,8 @@ Public Class dlgAddManualEntryVariable
         Select Case cboVarType.Text
             Case My.Resources.ENTER_VALUE_MANUALLY_AT_TIME_OF_PER 'Scalar
                 txtNote.Visible = False
+                numDefaultValue.Minimum = -100000
+                numDefaultValue.Maximum = 100000
             Case My.Resources.ENTER_VALUE_IN_DEGREES_180_TO_180_A 'Angle 180
                 txtNote.Text = My.Resources.ENTER_VALUE_AS_A_COMPASS_BEARING_N_0__N18
                 ' The value is reset before the range is narrowed. Otherwise NumericUpDown would
@@ -573,7 +575,7 @@ Public Class dlgAddManualEntryVariable
 
         ' Confirmation is asked only when more than 2 options would be lost.
         If lsvField.Items.Count > 2 Then
-            Dim b = MsgBox(My.Resources.THIS_WILL_DELETE_THE_CURRENT_FIELD_INFORM, MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question)
+            Dim b = MsgBox(My.Resources.THIS_WILL_DELETE_THE_CURRENT_FIELD_INFORM, MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
             If b = MsgBoxResult.Cancel Then Exit Sub
         End If
         lsvField.Items.Clear()
