@@ -61,6 +61,7 @@ Public Class dlgBoatDayConfig_ManagePropertiesAndFields
         If IsNothing(dcAllConfigs_) OrElse dcAllConfigs_.Count = 0 Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Me.Close()
+            Return
         End If
         mdcAllConfigs = dcAllConfigs_
 
@@ -128,6 +129,7 @@ Public Class dlgBoatDayConfig_ManagePropertiesAndFields
         If IsNothing(dcAllConfigs_) OrElse dcAllConfigs_.Count = 0 Then
             Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Me.Close()
+            Return
         End If
         mdcAllConfigs = dcAllConfigs_
         mbNoBadValuesToWorryAbout = bIgnoreValue_NotSet_
