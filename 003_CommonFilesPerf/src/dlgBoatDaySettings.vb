@@ -61,7 +61,9 @@ Public Class dlgBoatDaySettings
         Else
             lblConfigNum.Text = CStr(inputBoatDay.ConfigNum)
         End If
-        numConfigNum.Value = CInt(lblConfigNum.Text)
+        If (inputBoatDay.ConfigNum >= numConfigNum.Minimum AndAlso inputBoatDay.ConfigNum <= numConfigNum.Maximum) Then
+            numConfigNum.Value = inputBoatDay.ConfigNum
+        End If
         lblBoatName.Text = inputBoatDay.BoatName
         lblDate.Text = Format(inputBoatDay.dtDate, DATE_FORMAT_FOR_DISP)
 
@@ -200,7 +202,7 @@ Public Class dlgBoatDaySettings
     Private Function UpdateClassVariables() As Boolean
         Try
             'all class variables are reset and links are broken from the objects (where necessary)
-            ehLocal.Message("UpdateClassVariables ...", clErrorHandling.MessageTypeEnum.Error)
+            ehLocal.Message("UpdateClassVariables ...", clErrorHandling.MessageTypeEnum.Log)
 
             inputBoatDay.Location = cboLocation.Text
 
@@ -753,6 +755,10 @@ Public Class dlgBoatDaySettings
             Dim dcInventory As Dictionary(Of String, String()) = Me.BoatDayConfigInventory
             Dim dcCurrentConfig As Dictionary(Of String, String) = Me.BoatDayConfig
             Dim dcFileConfig As Dictionary(Of String, String) = dt.ReadBoatDayConfigsFromEventFile(strFileName, dcInventory, strErrorLine)
+            If (strErrorLine <> "") Then
+                ehLocal.Message("Error loading BoatDay properties from file. " & strErrorLine, clErrorHandling.MessageTypeEnum.Read_Error)
+                Exit Sub
+            End If
 
             'add the file's property values to the inventory
             For Each strKey As String In dcFileConfig.Keys
@@ -795,7 +801,7 @@ Public Class dlgBoatDaySettings
             Call lsbBoatDayConfigProp_Initialize(dcFileConfig, dcInventory)
 
         Catch ex As Exception
-
+            ehLocal.Message("Error loading BoatDay properties from file. " & vbCrLf & ex.Message, clErrorHandling.MessageTypeEnum.Read_Error)
         End Try
     End Sub
 
@@ -828,6 +834,7 @@ Public Class dlgBoatDaySettings
         dlgList.ValidChars = strValidChars
 
         If (dlgList.ShowDialog() = Windows.Forms.DialogResult.Cancel) Then
+            dlgList.Dispose()
             Exit Sub
         End If
 
@@ -1022,6 +1029,7 @@ Public Class dlgBoatDaySettings
         Dim dlgList As New CommonFilesUtil.dlgSelectFromList(arlCurList, (New String() {""}).ToList(), True, True, "Edit Field Name List [" & strProperty)
         dlgList.ValidChars = strValidChars
         If (dlgList.ShowDialog() = Windows.Forms.DialogResult.Cancel) Then
+            dlgList.Dispose()
             Exit Sub
         End If
 
@@ -1105,6 +1113,7 @@ Public Class dlgBoatDaySettings
         dlgDelete.InitializeDeleteProperty(arlNewList.ToArray())
 
         If (dlgDelete.ShowDialog() = Windows.Forms.DialogResult.Cancel) Then
+            dlgDelete.Dispose()
             Exit Sub
         End If
 
@@ -1118,7 +1127,7 @@ Public Class dlgBoatDaySettings
             Exit Sub
         End If
 
-        Dim strButtons As MsgBoxStyle = MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question
+        Dim strButtons As MsgBoxStyle = MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical
         Dim userSelection As MsgBoxResult = MsgBox("Deleting the property, '" & strDeleteProperty & "', cannot be undone." & vbCrLf & vbCrLf & "Press 'OK' to proceed.", strButtons, "Delete property")
         If (userSelection = MsgBoxResult.Cancel) Then
             Exit Sub
@@ -1174,8 +1183,10 @@ Public Class dlgBoatDaySettings
 
         If (inputBoatDay.DailyComments.HasComments()) Then
             Dim ResponseComments As MsgBoxResult = MsgBox("Adding Daily Comments. Continue?" & vbCrLf & vbCrLf & "Previous Daily Comments already exist. Existing daily comments will be appended if new comments are added." & vbCrLf & vbCrLf & "To overwrite current comments, first clear the edit boxes using the ""Tools"" menu.", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNoCancel)
-            ' Only No clears the form and replaces the comments. Yes and Cancel both append.
-            If (ResponseComments = MsgBoxResult.No) Then
+            ' Only No clears the form and replaces the comments. Yes appends and Cancel stops.
+            If (ResponseComments = MsgBoxResult.Cancel) Then
+                Exit Sub
+            ElseIf (ResponseComments = MsgBoxResult.No) Then
                 'erase daily comments
                 Call ClearAllFields()
                 bAppend = False
@@ -1185,10 +1196,10 @@ Public Class dlgBoatDaySettings
         End If
 
         Try
-            strDefaultFolder = ofdOpenFile.FileName
+            strDefaultFolder = Path.GetDirectoryName(ofdOpenFile.FileName)
 
             Dim dt As New clData(Nothing)
-            dcDailyComments = dt.ReadDailyCommentsFromXMLFile(strDefaultFolder, strErrorLine)
+            dcDailyComments = dt.ReadDailyCommentsFromXMLFile(ofdOpenFile.FileName, strErrorLine)
             If (strErrorLine <> "" OrElse IsNothing(dcDailyComments)) Then
                 ehLocal.Message("Error loading daily comments. Comments not found or file not found. " & vbCrLf & strErrorLine, clErrorHandling.MessageTypeEnum.File_Error)
                 Exit Sub
