@@ -28,6 +28,7 @@ Public Class dlgCrossoverChartExportSettings
         mhTable.Add(rdbBSP_targ.Name, rdbBSP_targ)
         mhTable.Add(chkAppend.Name, chkAppend)
         mhTable.Add(chkIgnoreStaysails.Name, chkIgnoreStaysails)
+        mhTable.Add(chkIgnoreReefs.Name, chkIgnoreReefs)
         mhTable.Add(chkOpenFileWhenDone.Name, chkOpenFileWhenDone)
         mhTable.Add(dtpPhasesBetweenTime1.Name, dtpPhasesBetweenTime1)
         mhTable.Add(dtpPhasesBetweenTime2.Name, dtpPhasesBetweenTime2)
