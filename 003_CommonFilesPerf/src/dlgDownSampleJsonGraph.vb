@@ -26,9 +26,9 @@ Public Class dlgDownSampleJsonGraph
             End If
 
             AdjustEnabled()
-            ' The height is recomputed only when a set is disabled, so enabling a set leaves the
-            ' current height as it is.
-            If Not value Then AdjustFormHeight()
+            ' The height is recomputed whenever a set is enabled or disabled, so the form fits the
+            ' panels that are shown.
+            AdjustFormHeight()
             _Inited = False
         End Set
     End Property
@@ -45,7 +45,7 @@ Public Class dlgDownSampleJsonGraph
             End If
 
             AdjustEnabled()
-            If Not value Then AdjustFormHeight()
+            AdjustFormHeight()
             _Inited = False
         End Set
     End Property
@@ -62,7 +62,7 @@ Public Class dlgDownSampleJsonGraph
             End If
 
             AdjustEnabled()
-            If Not value Then AdjustFormHeight()
+            AdjustFormHeight()
             _Inited = False
         End Set
     End Property
@@ -74,6 +74,16 @@ Public Class dlgDownSampleJsonGraph
                 .DownSample = chkDownsampleSeries.Checked
                 .Pctg = CDbl(numDownsampleSeries_pctg.Value)
                 .MinNumPoints = CInt(numDownsampleSeries_minpoints.Value)
+            End With
+            With result.Lines
+                .DownSample = chkDownsampleLines.Checked
+                .Pctg = CDbl(numDownsampleLines_pctg.Value)
+                .MinNumPoints = CInt(numDownsampleLines_minpoints.Value)
+            End With
+            With result.Shapes
+                .DownSample = chkDownsampleShapes.Checked
+                .Pctg = CDbl(numDownsampleShapes_pctg.Value)
+                .MinNumPoints = CInt(numDownsampleShapes_minpoints.Value)
             End With
             Return result
         End Get
