@@ -337,7 +337,7 @@ Public Class dlgDownSamplePhases
         Next
         Me.txtLargetsGroup.Text = intMax
 
-        Me.txtRemaining.Text = $"{totSampled} of { _dPhases.Count } = {Math.Round(100 * totSampled / _dPhases.Count, 1)}%"
+        Me.txtRemaining.Text = $"{totSampled} of { _dPhases.Count } = {If(_dPhases.Count = 0, 0.0, Math.Round(100 * totSampled / _dPhases.Count, 1))}%"
     End Sub
     ''' <summary>
     ''' Draws its own random sample, so the ids need not match the phases counted in the Results
