@@ -15,6 +15,7 @@ Public Class dlgFromTableTester
         If mPvft.InitializeInterpolation(errmsg) = False Then
             Dim res = MsgBox("Cannot initialize interpolation information: " + errmsg, MsgBoxStyle.Exclamation, "Table Tester")
             Me.Close()
+            Exit Sub
         End If
         mdtTable.Columns.Add("Variable", GetType(String))
         ' Stored as text so the grid accepts any entry; the numeric check happens when values are
