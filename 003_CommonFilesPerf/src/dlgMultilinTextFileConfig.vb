@@ -51,10 +51,10 @@ Public Class dlgMultilinTextFileConfig
             Me.txtFilePath.Text = sStatus
             Exit Sub
         End If
-        ' The count is capped at the smaller of 4 and ColumnCount - 1, so one column is always
+        ' The count is capped at the smaller of 5 and ColumnCount - 1, so one column is always
         ' left over for the output. For example, 3 columns allow 2 predictors and 10 columns allow
-        ' 4.
-        Me.numCountPredictiveVar.Maximum = Math.Min(_MaxCountPredictiveVars - 1, Me.dgFile.ColumnCount - 1)
+        ' 5.
+        Me.numCountPredictiveVar.Maximum = Math.Min(_MaxCountPredictiveVars, Me.dgFile.ColumnCount - 1)
         For i As Integer = 0 To _MaxCountPredictiveVars - 1
             DirectCast(Me.numPredictiveVarCol(i), UpDownBase).BackColor = _aColorsForCols(i)
             Me.numPredictiveVarCol(i).Maximum = Me.dgFile.ColumnCount
@@ -66,7 +66,7 @@ Public Class dlgMultilinTextFileConfig
 
         If Not IsNothing(mclUserMade.PredictVarLabelsInFile) Then
             ' The count comes from the stored labels, capped at five.
-            Me.numCountPredictiveVar.Value = Math.Min(mclUserMade.PredictVarLabelsInFile.Length, _MaxCountPredictiveVars)
+            Me.numCountPredictiveVar.Value = Math.Max(Me.numCountPredictiveVar.Minimum, Math.Min(CDec(Math.Min(mclUserMade.PredictVarLabelsInFile.Length, _MaxCountPredictiveVars)), Me.numCountPredictiveVar.Maximum))
 
             If Not IsNothing(mclUserMade.PredictVarLabelsInFile) Then
                 If (Me.dgFile.RowCount > 0) Then
@@ -196,7 +196,7 @@ Public Class dlgMultilinTextFileConfig
     Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numPredictiveVarCol(i).Value - 1)).Value.ToString() = "" OrElse
     Not IsNumeric(Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numPredictiveVarCol(i).Value - 1)).Value.ToString()) Then
                         'end of file (except for blank lines) (check only numbers for 2nd row down)
-                        If Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numPredictiveVarCol(i).Value - 1)).Value <> NoneEntry Then
+                        If Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numPredictiveVarCol(i).Value - 1)).Value.ToString() <> NoneEntry Then
                             ' Grid rows leave out file lines whose first field is empty, so this
                             ' line number counts grid rows, not lines in the file.
                             sError = "Val for Label Var #" & Me.numPredictiveVarCol(i).Value &
@@ -234,7 +234,7 @@ Public Class dlgMultilinTextFileConfig
     Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numOutputVarCol.Value - 1)).Value.ToString() = "" OrElse
     Not IsNumeric(Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numOutputVarCol.Value - 1)).Value.ToString()) Then
                     'end of file (except for blank lines) (check only numbers for 2nd row down)
-                    If Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numOutputVarCol.Value - 1)).Value <> NoneEntry Then
+                    If Me.dgFile.Rows(iRowCntLines).Cells(CInt(Me.numOutputVarCol.Value - 1)).Value.ToString() <> NoneEntry Then
                         sError = "Val for Output Var Col #" & Me.numOutputVarCol.Value &
                         " in line #" & (iRowCntLines + 1) & " is not valid (must be number)."
                         Return False
