@@ -18,12 +18,18 @@ Public Class dlgSailCrossoverAssociation
         Dim xoElementNames() As String
         Dim xoElementsDict As Dictionary(Of String, clCrossoverElement)
 
+        Dim err As String = ""
         Try
-            XOElements = ReadXOElementsFromXMLFile(XOFile, "")
+            XOElements = ReadXOElementsFromXMLFile(XOFile, err)
         Catch ex As Exception
+            err = ex.Message
         End Try
+        If err <> "" Then
+            MsgBox("Could not read crossover file: " & err, MsgBoxStyle.Exclamation)
+            OK_Button.Enabled = False
+        End If
 
-        If XOElements.Count = 1 Then Exit Sub
+        If XOElements.Count = 0 Then Exit Sub
 
         'Populate the crossover sail assignment listbox with crossover elements suitable for this sail
 
