@@ -39,16 +39,23 @@ Public Class dlgSelectDBConxString
             Else
                 ConxString = "Data Source=~SERVER~; Initial Catalog=~DATABASE~; Trusted_Connection=True;Connection Timeout=250;"
             End If
-            ' Entered values are inserted as typed, with no quoting, and replaced in this order.
+            ' Entered values are inserted as typed, quoted only when needed, and replaced in this order.
             ' In the trusted branch the login and password replacements find nothing.
-            ConxString = ConxString.Replace("~SERVER~", cboServerName.Text)
-            ConxString = ConxString.Replace("~DATABASE~", txtDatabaseName.Text)
-            ConxString = ConxString.Replace("~LOGIN~", txtLogin.Text)
-            ConxString = ConxString.Replace("~PASSWORD~", txtPassword.Text)
+            ConxString = ConxString.Replace("~SERVER~", QuoteConxValue(cboServerName.Text))
+            ConxString = ConxString.Replace("~DATABASE~", QuoteConxValue(txtDatabaseName.Text))
+            ConxString = ConxString.Replace("~LOGIN~", QuoteConxValue(txtLogin.Text))
+            ConxString = ConxString.Replace("~PASSWORD~", QuoteConxValue(txtPassword.Text))
 
             Return ConxString
         End Get
     End Property
+
+    Private Shared Function QuoteConxValue(ByVal Value As String) As String
+        If Value.IndexOfAny(New Char() {";"c, "="c, "'"c, """"c}) < 0 AndAlso Value.Trim() = Value Then
+            Return Value
+        End If
+        Return """" & Value.Replace("""", """""") & """"
+    End Function
 
     Public ReadOnly Property MSSQLServerName As String
         Get
