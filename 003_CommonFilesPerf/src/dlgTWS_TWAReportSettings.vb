@@ -290,6 +290,10 @@ Public Class dlgTWS_TWAReportSettings
             chkStatsPerSail.Checked = False
             chkStatsPerSail.Enabled = False
             ddcSails.Enabled = False
+        ElseIf ddcSails.ItemsCount = 0 Then
+            chkStatsPerSail.Checked = False
+            chkStatsPerSail.Enabled = False
+            ddcSails.Enabled = False
         Else
             chkStatsPerSail.Enabled = True
             If txtSelSails.Text <> "" Then
@@ -553,7 +557,11 @@ Public Class dlgTWS_TWAReportSettings
         xelFirst.Add(xDoc.Elements("Forms").First)
 
         ' Now save out the doc to a file
-        xdocToSave.Save(sfdSaveFile.FileName)
+        Try
+            xdocToSave.Save(sfdSaveFile.FileName)
+        Catch ex As Exception
+            MsgBox("Error saving file: " & ex.Message, MsgBoxStyle.Critical, "Error")
+        End Try
     End Sub
 
 
