@@ -89,6 +89,9 @@ Public Class dlgVSparsDataFilter
         ' deselect.
         dg.MultiSelect = False
         dg.AllowUserToOrderColumns = False
+        For Each col As DataGridViewColumn In dg.Columns
+            col.SortMode = DataGridViewColumnSortMode.NotSortable
+        Next
         dg.AlternatingRowsDefaultCellStyle.BackColor = Color.LightGray
         Dim i As Integer
 
@@ -158,9 +161,9 @@ Public Class dlgVSparsDataFilter
                 If Not IsDBNull(dg.Rows(i).Cells(1).Value) Then
                     str = dg.Rows(i).Cells(1).Value
 
-                    ' Text is normalised to a comma separator before IsNumeric and CDbl, which
-                    ' parse with the current culture.
-                    str = str.Replace(".", ",")
+                    ' Text is normalised to the current culture's decimal separator before
+                    ' IsNumeric and CDbl, which parse with the current culture.
+                    str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                     If str <> "" Then
 
                         If IsNumeric(str) Then
@@ -173,7 +176,7 @@ Public Class dlgVSparsDataFilter
 
                 If Not IsDBNull(dg.Rows(i).Cells(2).Value) Then
                     str = dg.Rows(i).Cells(2).Value
-                    str = str.Replace(".", ",")
+                    str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                     If str <> "" Then
                         If IsNumeric(str) Then
 
@@ -207,9 +210,9 @@ Public Class dlgVSparsDataFilter
 
             If Not IsDBNull(dgMain.Rows(i).Cells(1).Value) Then
                 str = dgMain.Rows(i).Cells(1).Value
-                ' The same "." to "," replacement as in GetFilter, so any text accepted here also
-                ' passes IsNumeric there.
-                str = str.Replace(".", ",")
+                ' The same "." to decimal separator replacement as in GetFilter, so any text
+                ' accepted here also passes IsNumeric there.
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Main Grid, Property : " & dgMain.Rows(i).Cells(0).Value & " (Min Value)", MsgBoxStyle.Exclamation)
@@ -220,7 +223,7 @@ Public Class dlgVSparsDataFilter
 
             If Not IsDBNull(dgMain.Rows(i).Cells(2).Value) Then
                 str = dgMain.Rows(i).Cells(2).Value
-                str = str.Replace(".", ",")
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Main Grid, Property : " & dgMain.Rows(i).Cells(0).Value & " (Max Value)", MsgBoxStyle.Exclamation)
@@ -243,7 +246,7 @@ Public Class dlgVSparsDataFilter
             ' -----------jib
             If Not IsDBNull(dgJib.Rows(i).Cells(1).Value) Then
                 str = dgJib.Rows(i).Cells(1).Value
-                str = str.Replace(".", ",")
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Jib Grid, Property : " & dgJib.Rows(i).Cells(0).Value & " (Min Value)", MsgBoxStyle.Exclamation)
@@ -254,7 +257,7 @@ Public Class dlgVSparsDataFilter
 
             If Not IsDBNull(dgJib.Rows(i).Cells(2).Value) Then
                 str = dgJib.Rows(i).Cells(2).Value
-                str = str.Replace(".", ",")
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Jib Grid, Property : " & dgJib.Rows(i).Cells(0).Value & " (Max Value)", MsgBoxStyle.Exclamation)
@@ -279,7 +282,7 @@ Public Class dlgVSparsDataFilter
 
             If Not IsDBNull(dgSpin.Rows(i).Cells(1).Value) Then
                 str = dgSpin.Rows(i).Cells(1).Value
-                str = str.Replace(".", ",")
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Spin Grid, Property : " & dgSpin.Rows(i).Cells(0).Value & " (Min Value)", MsgBoxStyle.Exclamation)
@@ -290,7 +293,7 @@ Public Class dlgVSparsDataFilter
 
             If Not IsDBNull(dgSpin.Rows(i).Cells(2).Value) Then
                 str = dgSpin.Rows(i).Cells(2).Value
-                str = str.Replace(".", ",")
+                str = str.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
                 If str <> "" Then
                     If Not IsNumeric(str) Then
                         MsgBox("Bad numeric format Spin Grid, Property : " & dgSpin.Rows(i).Cells(0).Value & " (Max Value)", MsgBoxStyle.Exclamation)
