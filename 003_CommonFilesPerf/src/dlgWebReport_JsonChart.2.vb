@@ -277,6 +277,7 @@ Partial Public Class dlgWebReport_JsonChart
             numChartOrientation_Custom.Enabled = rdbChartOrientation_Custom.Checked
 
             rdbDrawBoat_AtScale.Checked = value.drawboatatscale
+            rdbDrawBoat_Fixedsize.Checked = Not value.drawboatatscale
             If Not value.drawboatatscale Then
                 Try
                     ' The catch covers a pixel size outside the NumericUpDown range, which leaves
@@ -403,10 +404,6 @@ Partial Public Class dlgWebReport_JsonChart
                 cboTackGybe_MinTimeBetween.SelectedIndex = 0
             End If
 
-            ' This runs before the saved tack/gybe mappings below are merged into
-            ' _tackgybecolours.
-            TackGybeShowColours()
-
             If Not IsNothing(value.eventcolourmapping) Then
                 If value.eventcolourmapping.Count > 0 Then
                     ' A saved mapping replaces any colour already held under the same name. Names
@@ -433,6 +430,10 @@ Partial Public Class dlgWebReport_JsonChart
                     Next
                 End If
             End If
+
+            ' This runs after the saved tack/gybe mappings above are merged into
+            ' _tackgybecolours.
+            TackGybeShowColours()
 
             ' _feedbackOnChange stays True while the controls are being filled and is only cleared
             ' here at the end.
