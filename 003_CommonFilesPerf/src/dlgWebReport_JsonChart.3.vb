@@ -269,6 +269,11 @@ Partial Public Class dlgWebReport_JsonChart
 
       Dim col As iGCol
 
+      ' The columns are built only once.
+      If igVars.Cols.Count > 0 Then
+         Exit Sub
+      End If
+
       igVars.BeginUpdate()
       col = igVars.Cols.Add("Variable", "Variable")
       col.CellStyle.TextAlign = TenTec.Windows.iGridLib.iGContentAlignment.MiddleLeft
