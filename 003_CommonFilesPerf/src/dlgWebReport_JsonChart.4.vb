@@ -47,13 +47,13 @@ Partial Public Class dlgWebReport_JsonChart
         For x = 0 To _Events.Ev.Count - 1
             Dim event1 = _Events.Ev(x)
             If event1.EventType = EventTypeEnum.ManualEntry Then
-                ' Here <= also takes a manual entry that rounds exactly to d as the starting
-                ' state.
+                ' Here <= also takes a manual entry that rounds exactly to d, but it is then
+                ' cleared, as the main loop adds it.
                 If RoundSeconds(event1.DateTime, ts) <= d Then
                     manual_atstart = event1.Copy
                     manual_atstart.DateTime = RoundSeconds(event1.DateTime, ts)
                 End If
-                If RoundSeconds(event1.DateTime, ts) = d Then sailsup_atstart = Nothing  'if an event occurs right at the start then, sailsup_atstart defaults as nothing
+                If RoundSeconds(event1.DateTime, ts) = d Then manual_atstart = Nothing  'if an event occurs right at the start then, manual_atstart defaults as nothing
                 If RoundSeconds(event1.DateTime, ts) > d Then Exit For
             End If
         Next
@@ -126,20 +126,20 @@ Partial Public Class dlgWebReport_JsonChart
                         If String.IsNullOrEmpty(ev.Attribute) And String.IsNullOrEmpty(ev.Comments) Then Exit Select
                         boatevent.label.text &= ": "
                         If String.IsNullOrEmpty(ev.Attribute) = False Then
-                            boatevent.label.text &= ", " & ev.Attribute
+                            boatevent.label.text &= ev.Attribute
                         End If
                         If String.IsNullOrEmpty(ev.Comments) = False Then
-                            boatevent.label.text &= ", " & ev.Comments
+                            boatevent.label.text &= If(String.IsNullOrEmpty(ev.Attribute), "", ", ") & ev.Comments
                         End If
                     Case EventTypeEnum.GoodBalance
                         boatevent.label.text = ev.EventType.ToString
                         If String.IsNullOrEmpty(ev.Attribute) And String.IsNullOrEmpty(ev.Comments) Then Exit Select
                         boatevent.label.text &= ": "
                         If String.IsNullOrEmpty(ev.Attribute) = False Then
-                            boatevent.label.text &= ", " & ev.Attribute
+                            boatevent.label.text &= ev.Attribute
                         End If
                         If String.IsNullOrEmpty(ev.Comments) = False Then
-                            boatevent.label.text &= ", " & ev.Comments
+                            boatevent.label.text &= If(String.IsNullOrEmpty(ev.Attribute), "", ", ") & ev.Comments
                         End If
 
                     Case EventTypeEnum.RaceStartGun
@@ -395,15 +395,23 @@ Partial Public Class dlgWebReport_JsonChart
                                     End If
                                 Else
                                     ' Each window resets the shared averager before use.
-                                    Dim avg As clAverage = IIf(perfData.type = "valueAxis", avgAngle180, avgAngle360)
+                                    Dim avg As clAverage = IIf(perfData.type = "angle180Axis", avgAngle180, avgAngle360)
                                     avg.Reset()
+                                    Dim sum As Double = 0
+                                    Dim cnt As Integer = 0
                                     For j = indx1 To indx2
                                         ' NaN points are left out of the average. A window of only
                                         ' NaN points gives NaN.
                                         If d.Datapoints.IsNaN(j, perfData.label) Then Continue For
-                                        avg.AddValue(d.Datapoints.Value(j, perfData.label))
+                                        If perfData.type = "valueAxis" Then
+                                            sum += d.Datapoints.Value(j, perfData.label)
+                                            cnt += 1
+                                        Else
+                                            avg.AddValue(d.Datapoints.Value(j, perfData.label))
+                                        End If
                                     Next
                                     Dim mean As Double = Double.NaN
+                                    If cnt > 0 Then mean = Math.Round(sum / cnt, perfData.decimals.Value)
                                     If avg.NumPoints > 0 Then
                                         mean = avg.GetAverage
                                         ' The averaged angle is wrapped back into the axis range
@@ -441,7 +449,7 @@ Partial Public Class dlgWebReport_JsonChart
     ''' seconds" gives 30. Text that CInt cannot read returns 1.
     ''' </summary>
     Private Function itimeToTimeSpan(val As String) As Integer
-        If String.IsNullOrEmpty(val) Then val = "00:30"
+        If String.IsNullOrEmpty(val) Then val = "30"
         Try
             Dim multiplyTimeInChart = 1
             ' "seconds" is checked first, so text that names seconds keeps a multiplier of 1 even
