@@ -41,7 +41,7 @@ Partial Public Class dlgWebReport_JsonChart
                 endTime = endTime.AddSeconds(CDbl((0 - stepSeconds)))
             End If
             Dim dateTime As System.DateTime = Me.aqk
-            If ((System.DateTime.Compare(dateTime, startTime) < 0) OrElse (System.DateTime.Compare(endTime, Me.ead) > 0)) Then
+            If ((System.DateTime.Compare(dateTime, startTime) < 0) OrElse (System.DateTime.Compare(dateTime, endTime) > 0)) Then
                 dateTime = startTime
             End If
             dateTime = modUtilities.RoundSeconds(dateTime, stepSeconds)
@@ -93,7 +93,7 @@ Partial Public Class dlgWebReport_JsonChart
                 jsonChart.gridlinesspacing_m = New System.Nullable(Of Double)(System.Convert.ToDouble(Me.numGridlines_Step.Value))
                 Select Case Me.cboGridlines_Step_units.Text
                     Case "yards"
-                        jsonChart.gridlinesspacing_m = 0.3047999902464003 * jsonChart.gridlinesspacing_m
+                        jsonChart.gridlinesspacing_m = 0.9144 * jsonChart.gridlinesspacing_m
                     Case "boatlengths"
                         ' The boat length in feet, converted to metres, is multiplied by the
                         ' count; for example, a 40 ft boat at 2 lengths gives 40 × 0.3048 × 2
@@ -172,9 +172,10 @@ Partial Public Class dlgWebReport_JsonChart
                 While startIndex <= lastIndex - 1 AndAlso System.DateTime.Compare(Me.aqe.DateTime(startIndex), time.AddSeconds(CDbl((0 - stepSeconds)) / 2)) < 0
                     startIndex += 1
                 End While
-                ' The first sample at or after the window start lies beyond the window end, so
-                ' this step has no data and is skipped without output.
-                If System.DateTime.Compare(Me.aqe.DateTime(startIndex), time.AddSeconds(CDbl(stepSeconds) / 2)) >= 0 Then
+                ' If the first sample at or after the window start lies beyond the window end,
+                ' or no sample remains at or after the window start, this step has no data and
+                ' is skipped without output.
+                If System.DateTime.Compare(Me.aqe.DateTime(startIndex), time.AddSeconds(CDbl(stepSeconds) / 2)) >= 0 OrElse System.DateTime.Compare(Me.aqe.DateTime(startIndex), time.AddSeconds(CDbl((0 - stepSeconds)) / 2)) < 0 Then
                     time = time.AddSeconds(CDbl(stepSeconds))
                 Else
                     endIndex = startIndex
@@ -378,10 +379,10 @@ Partial Public Class dlgWebReport_JsonChart
                     End If
                 End If
             Next
-            ' With two or fewer chosen variables, TWA_deg/tws_kts pairs are appended until
+            ' With three or fewer chosen variables, TWA_deg/tws_kts pairs are appended until
             ' there are at least five entries. For example, 1 chosen gives 1 → 3 → 5 entries,
             ' 0 gives 0 → 2 → 4 → 6, and 2 gives 2 → 4 → 6.
-            If (graphableVariables.Count <= 2) Then
+            If (graphableVariables.Count <= 3) Then
                 While (graphableVariables.Count <= 4)
                     graphableVariables.Add("TWA_deg")
                     graphableVariables.Add("tws_kts")
