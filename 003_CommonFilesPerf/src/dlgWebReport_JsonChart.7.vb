@@ -62,7 +62,7 @@ Partial Public Class dlgWebReport_JsonChart
                 Thread.Sleep(100)
 
 
-                Dim obj_SaveFileDialog As New System.Windows.Forms.SaveFileDialog
+                Using obj_SaveFileDialog As New System.Windows.Forms.SaveFileDialog
 
                 If Not String.IsNullOrEmpty(mDirectory) Then
                     obj_SaveFileDialog.InitialDirectory = mDirectory
@@ -90,6 +90,7 @@ Partial Public Class dlgWebReport_JsonChart
 
                 Me.Cursor = Cursors.Default
                 modUtilities.OpenNotepad(strFilename)
+                End Using
             End If
 
             'Save Parameters
@@ -102,6 +103,8 @@ Partial Public Class dlgWebReport_JsonChart
             End Try
         Catch ex As System.Exception
             Me.Cursor = Cursors.Default
+            Me.tbcMain.Enabled = True
+            Me.tbcMain.Invalidate()
             oErrorHandler.Message(String.Format(gc("stExportingToGPSFail"), gc("stJson"), ex.Message), clErrorHandling.MessageTypeEnum.Serious)
         End Try
 
