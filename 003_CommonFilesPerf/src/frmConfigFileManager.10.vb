@@ -240,8 +240,8 @@ Partial Public Class frmConfigFileManager
 
             ' Columns("Name") returns Nothing when the grid has no such column, so the sort is
             ' skipped rather than failing.
-            If IsNothing(dgCalcVars.Columns("Name")) = False Then
-                dgCalcVars.Sort(dgCalcVars.Columns("Name"), ListSortDirection.Ascending)
+            If IsNothing(dgOtherVars.Columns("Name")) = False Then
+                dgOtherVars.Sort(dgOtherVars.Columns("Name"), ListSortDirection.Ascending)
             End If
         End If
 
