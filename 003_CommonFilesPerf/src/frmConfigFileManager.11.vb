@@ -124,6 +124,7 @@ XitHere:
             ' matching row.
             For ipInt As Integer = 0 To dgOtherVars.RowCount - 1
                 If Not ipInt = pintRow Then
+                    If IsDBNull(dgOtherVars.Rows(ipInt).Cells(C.VarName).Value) Then Continue For
                     If lstr.ToLower = CStr(dgOtherVars.Rows(ipInt).Cells(C.VarName).Value).ToLower Then
                         s = s & " duplicates the name of a row below."
                     End If
