@@ -496,6 +496,9 @@ ChkUnique_g_dgSailInventory:
         Try
             ' add the default event list when the table is missing or nearly empty
             If IsNothing(oTable) OrElse oTable.Count < 2 Then
+                If IsNothing(oTable) Then
+                    oTable = New Dictionary(Of String, String())
+                End If
                 If Not oTable.ContainsKey(PerfConstants.CONST_ALL_EVENTS) Then
                     Dim othrArr1 As String() = {"AutoCalibrate", "RunBottomDepth", "Go", "TimerBeep"}
                     oTable.Add(PerfConstants.CONST_ALL_EVENTS, othrArr1)
