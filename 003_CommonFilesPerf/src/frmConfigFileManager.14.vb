@@ -422,9 +422,12 @@ Partial Public Class frmConfigFileManager
                     Next
                 End If
             End If
-            ' If there was any error, the method returns before bki is changed and before the
-            ' success message.
+            ' If there was any error, the method returns before the success message. bki is
+            ' changed first only when some sails were added.
             If importErrors <> "" Then
+                If importedSails.Count > 0 AndAlso Not bjf Then
+                    bki = False
+                End If
                 bjb.Message(A.j.gc(107584) & importErrors, MessageTypeEnum.Display Or MessageTypeEnum.WriteToLog Or MessageTypeEnum.Information)
                 Exit Sub
             End If
