@@ -253,7 +253,7 @@ Partial Public Class frmConfigFileManager
         Dim sTmpFile As String = ""
 
         ' --- save dialogue settings and test
-        If Not Me.FillSettingsFromForm(tpStart, sTmpFile) Then
+        If Not Me.FillSettingsFromForm(tpStart, sError) Then
             ' Shows the tab where saving failed, when one was reported.
             If Not IsNothing(tpStart) Then tbcTabControl.SelectedTab = tpStart
             EH.Message(sError, clErrorHandling.MessageTypeEnum.Failure)
@@ -334,21 +334,27 @@ Partial Public Class frmConfigFileManager
         End Try
         ' Creates or truncates the scratch file picked above.
         Dim file_writer As StreamWriter = File.CreateText(sFile)
-        FileOpen(1, ofdOpenFile.FileName, OpenMode.Input, OpenAccess.Read)
-        Dim iLine As Integer = 0
-        ' The counter runs 0 to 20, so at most 21 lines are copied, fewer for a shorter log.
-        Do While Not EOF(1) And iLine <= 20
-            Dim sLine As String = LineInput(1)
-            file_writer.WriteLine(sLine)
-            iLine = iLine + 1
-        Loop
-        ' A failure on close is ignored; the lines are already copied.
         Try
-            FileClose(1)
-        Catch
+            FileOpen(1, ofdOpenFile.FileName, OpenMode.Input, OpenAccess.Read)
+            Dim iLine As Integer = 0
+            ' The counter runs 0 to 20, so at most 21 lines are copied, fewer for a shorter log.
+            Do While Not EOF(1) And iLine <= 20
+                Dim sLine As String = LineInput(1)
+                file_writer.WriteLine(sLine)
+                iLine = iLine + 1
+            Loop
+        Catch ex As Exception
+            EH.Message(ex.Message, clErrorHandling.MessageTypeEnum.Error)
+            Exit Sub
+        Finally
+            ' A failure on close is ignored; the lines are already copied.
+            Try
+                FileClose(1)
+            Catch
+            End Try
+            file_writer.Close()
+            file_writer.Dispose()
         End Try
-        file_writer.Close()
-        file_writer.Dispose()
 
         System.Threading.Thread.Sleep(100)
         OpenNotepad(sFile)
@@ -507,7 +513,7 @@ Partial Public Class frmConfigFileManager
         Me.bBeingOpened = False
     End Sub
 
-    Private Sub Handles_DayNight(ByVal sender As Object, ByVal e As EventArgs) Handles chkKV_VMC.CheckedChanged
+    Private Sub Handles_DayNight(ByVal sender As Object, ByVal e As EventArgs) Handles chkKV_DayNight.CheckedChanged, chkKV_VMC.CheckedChanged
         If Me.bLoadingAnySettingsAndFillingControls Then Exit Sub
         Me.numKV_DayNightUtcOffset.Enabled = Me.chkKV_DayNight.Checked
         Me.bBeingOpened = False
