@@ -127,7 +127,7 @@ Private Sub blo(ByVal d As Dictionary(Of String, clPerfVariable))
                 ' this method adds items to it.
                 cbo.SelectedIndex = 0
                 ' bkn is neither created nor cleared here, so it must exist before this call.
-                bkn.Add(strVarName, cbo)
+                bkn.Item(strVarName) = cbo
             End If
         End If
     Next
