@@ -136,7 +136,7 @@ GoOnWithCrossover:
         If (bPerfVar_ManEntry And mbManEntryVariables And dgManualEntryVars.RowCount > 0) Then
             For Each crRow As DataGridViewRow In dgManualEntryVars.Rows
                 If crRow.Index <> dgManualEntryVars.NewRowIndex Then
-                    If Not IsDBNull(crRow.Cells(C(4006)).Value) Then
+                    If Not IsDBNull(crRow.Cells(C(4006)).Value) AndAlso Not IsNothing(crRow.Cells(C(4006)).Value) Then
                         If Not crRow.Cells(C(4006)).Value.ToString = "" Then
                             lReturn.Add(crRow.Cells(C(4006)).Value.ToString)
                         End If
