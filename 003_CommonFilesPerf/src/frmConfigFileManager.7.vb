@@ -222,6 +222,7 @@ Partial Public Class frmConfigFileManager
             ' reported together.
             If Not b_OK Then
                 s = s & vbCrLf & sail.SailName & ": Sail type not in config file; this sail ignored"
+                Continue For
             End If
 
             Try
@@ -486,6 +487,7 @@ Partial Public Class frmConfigFileManager
                 End If
                 perf_vars.Add(pv)
             Catch ex As Exception
+                m_ErrorHandler.Message("Row " & (iRow + 1).ToString & ": invalid value.  Did not add to variable collection.", clErrorHandling.MessageTypeEnum.Executable)
             End Try
         Next iRow
 
