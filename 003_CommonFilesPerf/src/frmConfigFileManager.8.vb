@@ -200,7 +200,7 @@ Partial Public Class frmConfigFileManager
                 ' case is caught and reported instead of stopping the load.
                 Me.numBoatLength.Value = BoatLengthM
             Catch ex As Exception
-                errMsg &= "Errors during display of boat properties.." & ErrMsg2 & ControlChars.CrLf
+                errMsg &= "Errors during display of boat properties.." & ex.Message & ControlChars.CrLf
             End Try
 
         End If
@@ -836,12 +836,12 @@ Partial Public Class frmConfigFileManager
             Me.m_ManualEntryVars_configData.Rows.Add(row)
 
         Catch ex As Exception
-
+            errMsg &= vbCrLf & "  (erreur de logiciel) variable '" & pv.LabelInLog & "': " & ex.Message
+            Return False
         End Try
 
 
-        ' True is returned also when an exception occurred inside the Try. Only a duplicate name
-        ' returns False.
+        ' False is returned for a duplicate name or when an exception occurred inside the Try.
         Return True
 
     End Function
