@@ -100,7 +100,10 @@ Partial Public Class frmConfigFileManager
                         ' before the table is touched. Yes keeps the first 400 and goes on.
                         If dict_AllReadFromIniFile.Count >= 400 Then
                             bjb.Message(A.j.gc(96957), clErrorHandling.MessageTypeEnum.ErreurDev)
-                            If MsgBox(A.j.gc(97032) & 400 & A.j.gc(97186), MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation) = MsgBoxResult.No Then Exit Sub
+                            If MsgBox(A.j.gc(97032) & 400 & A.j.gc(97186), MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation) = MsgBoxResult.No Then
+                                Me.Cursor = Cursors.Default
+                                Exit Sub
+                            End If
                             Exit For
                         End If
                         If Not dict_AllReadFromIniFile.ContainsKey(i_PerfVariable.LabelInLog) Then dict_AllReadFromIniFile.Add(i_PerfVariable.LabelInLog, i_PerfVariable)
@@ -170,6 +173,7 @@ Partial Public Class frmConfigFileManager
                     Stop
                 End Try
             Next
+            dgOtherVars.ResumeLayout(False)
         Catch ex As Exception
             Stop
         End Try
@@ -191,6 +195,7 @@ Partial Public Class frmConfigFileManager
             For i_indexRow As Integer = 0 To dgOtherVars.RowCount - 1
                 blo(i_indexRow, l_MerdeIlYADesDoublons)
             Next i_indexRow
+            dgOtherVars.ResumeLayout(False)
         End If
 
         currencyManagerO_dgOtherVars.ResumeBinding()
