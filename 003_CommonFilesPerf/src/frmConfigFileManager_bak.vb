@@ -325,7 +325,7 @@ Partial Public Class frmConfigFileManager
         ' The old row for this variable is taken out of dtOtherVars before the edited one is
         ' added, so the name is not listed twice. Only the first match is removed, and Exit For
         ' stops the For Each from going on over rows it has just changed.
-        If dtOtherVars.Rows.Count > 0 Then
+        If dtOtherVars.Rows.Count > 0 AndAlso Not IsNothing(perfVarExisting) Then
             Dim foundRow As DataRow
             For Each dr As DataRow In dtOtherVars.Rows
                 If dr(msNameColumnName) = perfVarExisting.Name Then
@@ -552,7 +552,7 @@ Partial Public Class frmConfigFileManager
             ' The sail colour is drawn only in column index 3, so the colour column must stay at
             ' that position.
             If e.RowIndex = -1 Or e.ColumnIndex <> 3 Then Exit Sub
-            If IsDBNull(dgSailInventory.Rows(e.RowIndex).Cells(msNameColumnName)) = False Then
+            If IsDBNull(dgSailInventory.Rows(e.RowIndex).Cells(msNameColumnName).Value) = False AndAlso IsNothing(dgSailInventory.Rows(e.RowIndex).Cells(msNameColumnName).Value) = False Then
                 Dim sSail As String = dgSailInventory.Rows(e.RowIndex).Cells(msNameColumnName).Value.ToString
                 If sSailCodesColor.ContainsKey(sSail) = False Then
                     Try
