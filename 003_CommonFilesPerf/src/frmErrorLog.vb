@@ -12,6 +12,7 @@ Partial Public Class frmErrorLog
         ' Runs after InitializeComponent has loaded the resource icon, so the caller's icon
         ' replaces it.
         Me.Icon = ico
+        Me.KeyPreview = True
 
     End Sub
     Public ReadOnly Property txtErrorLog() As TextBox
