@@ -93,7 +93,8 @@ Public Module modExcelPerfReportTools
         Dim lastValueColumn As Integer
 
         ' Sets en-US so IsNumeric and number output use "." as the decimal separator. The culture
-        ' is not restored, so it remains on the calling thread after return.
+        ' of the calling thread is restored before return.
+        Dim savedCulture As System.Globalization.CultureInfo = CurrentThread.CurrentCulture
         CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
         If IsNothing(perfCriteriaPerBin) Then
@@ -162,6 +163,14 @@ LeftColumnFound:
             Next
 RightColumnFound:
             cEndTableLowerLocal = Math.Min(jColScan, UBound(TWA_BIN))
+
+            ' When every value is empty, the full table is kept.
+            If rStartTableUpperLocal > rEndTableLowerLocal OrElse cStartTableLowerLocal > cEndTableLowerLocal Then
+                rStartTableUpperLocal = 0
+                rEndTableLowerLocal = UBound(TWS_BIN)
+                cStartTableLowerLocal = 0
+                cEndTableLowerLocal = UBound(TWA_BIN)
+            End If
 
         Else
             rStartTableUpperLocal = 0
@@ -333,7 +342,7 @@ RightColumnFound:
 
                             If Not IsNothing(CellBackColour(i, j)) Then
 
-                                If CellBackColour(i, j).Name <> "255, 255, 255" Then
+                                If CellBackColour(i, j).ToArgb() <> Color.White.ToArgb() Then
 
                                     If CellBackColour(i, j) <> Color.Transparent Then
 
@@ -341,7 +350,7 @@ RightColumnFound:
                                             If Not IsNothing(CellBackColour2(i, j)) Then
                                                 If CellBackColour2(i, j) <> Color.Transparent Then
                                                     ' gradient fill
-                                                    If CellBackColour2(i, j).Name = "255, 255, 255" Then
+                                                    If CellBackColour2(i, j).ToArgb() = Color.White.ToArgb() Then
                                                         ' if the second color is white then ignore it
                                                     ElseIf CellBackColour(i, j) = Color.Transparent Then
                                                         ' ignore it
@@ -485,7 +494,7 @@ skip12345:
                 Catch ex As Exception
                     ' An error on one cell skips the rest of its formatting and its RetVal update;
                     ' the loop carries on with the next cell.
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End Try
 
             Next
@@ -554,6 +563,8 @@ skip12345:
 
         Catch ex As Exception
         End Try
+
+        CurrentThread.CurrentCulture = savedCulture
 
         Return RetVal
 
