@@ -21,9 +21,11 @@ Public Module modExcelUtilities
 
             Try
                 Dim sKey As String = regKey & i & "\excel\registration"
-                If Not IsNothing(Microsoft.Win32.Registry.CurrentUser.OpenSubKey(regKey & i & "\excel\registration", False)) Then
-                    iVersion = Math.Max(iVersion, i)
-                End If
+                Using rk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(regKey & i & "\excel\registration", False)
+                    If Not IsNothing(rk) Then
+                        iVersion = Math.Max(iVersion, i)
+                    End If
+                End Using
             Catch ex As Exception
             End Try
 
@@ -306,12 +308,12 @@ Public Module modExcelUtilities
     Public Function DecimalsToNumberFormat(intDecimals As Integer) As String
 
         If intDecimals = 0 Then
-            ' For example, 2 decimals gives "#.##".
-            Return "#"
+            ' For example, 2 decimals gives "0.00".
+            Return "0"
         Else
-            Dim sPlaces As String = "#."
+            Dim sPlaces As String = "0."
             For i As Int16 = 1 To intDecimals
-                sPlaces = sPlaces & "#"
+                sPlaces = sPlaces & "0"
             Next i
             Return sPlaces
         End If
