@@ -109,13 +109,17 @@ Public Class ucAverageDataDisplay
         End If
 
         ' Fillin background
-        e.Graphics.FillRectangle(New SolidBrush(Me._LabelBackgroundColour), rectLabel)
-        If avgVis(1) Then e.Graphics.FillRectangle(New SolidBrush(Me._AvgValueBackgroundColours(1)), rectAvg(1))
-        If avgVis(2) Then e.Graphics.FillRectangle(New SolidBrush(Me._AvgValueBackgroundColours(2)), rectAvg(2))
+        Using bgBrush As New SolidBrush(Me._LabelBackgroundColour)
+            e.Graphics.FillRectangle(bgBrush, rectLabel)
+            bgBrush.Color = Me._AvgValueBackgroundColours(1)
+            If avgVis(1) Then e.Graphics.FillRectangle(bgBrush, rectAvg(1))
+            bgBrush.Color = Me._AvgValueBackgroundColours(2)
+            If avgVis(2) Then e.Graphics.FillRectangle(bgBrush, rectAvg(2))
+        End Using
 
-        e.Graphics.DrawRectangle(New Pen(Color.Black, 1), rectLabel.X, rectLabel.Y, rectLabel.Width, rectLabel.Height)
-        If avgVis(1) Then e.Graphics.DrawRectangle(New Pen(Color.Black, 1), rectAvg(1).X, rectAvg(1).Y, rectAvg(1).Width, rectAvg(1).Height)
-        If avgVis(2) Then e.Graphics.DrawRectangle(New Pen(Color.Black, 1), rectAvg(2).X, rectAvg(2).Y, rectAvg(2).Width, rectAvg(2).Height)
+        e.Graphics.DrawRectangle(Pens.Black, rectLabel.X, rectLabel.Y, rectLabel.Width, rectLabel.Height)
+        If avgVis(1) Then e.Graphics.DrawRectangle(Pens.Black, rectAvg(1).X, rectAvg(1).Y, rectAvg(1).Width, rectAvg(1).Height)
+        If avgVis(2) Then e.Graphics.DrawRectangle(Pens.Black, rectAvg(2).X, rectAvg(2).Y, rectAvg(2).Width, rectAvg(2).Height)
 
         ' Draw label
         If Me._Label <> "" Then
@@ -220,10 +224,11 @@ Public Class ucAverageDataDisplay
                 size = Math.Min(Math.Max(size, 5), 200)
                 ' Non-average values are drawn italic and underlined. Setting ValueDisplayType
                 ' requests a reflow, so this font is rebuilt when the type changes.
+                Me._ValueFont.Dispose()
                 If Me.ValueDisplayType = ValueDisplayTypeEnum.Average Then
-                    Me._ValueFont = New Font(New FontFamily("Microsoft sans serif"), size, FontStyle.Regular, GraphicsUnit.Point)
+                    Me._ValueFont = New Font("Microsoft sans serif", size, FontStyle.Regular, GraphicsUnit.Point)
                 Else
-                    Me._ValueFont = New Font(New FontFamily("Microsoft sans serif"), size, FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
+                    Me._ValueFont = New Font("Microsoft sans serif", size, FontStyle.Italic Or FontStyle.Underline, GraphicsUnit.Point)
                 End If
                 ' Only visible cells update their cached size.
                 If avgVis(1) Then
