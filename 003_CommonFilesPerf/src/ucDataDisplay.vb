@@ -52,8 +52,12 @@ Public Class ucDataDisplay
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
 
-        e.Graphics.FillRectangle(New SolidBrush(pBackColour), Me.ClientRectangle)
-        e.Graphics.DrawRectangle(New Pen(Color.Black, 1.0F), Me.ClientRectangle)
+        Using bg As New SolidBrush(pBackColour)
+            e.Graphics.FillRectangle(bg, Me.ClientRectangle)
+        End Using
+        Using border As New Pen(Color.Black, 1.0F)
+            e.Graphics.DrawRectangle(border, Me.ClientRectangle)
+        End Using
 
         ' In VB a Nothing string compares equal to "", so a label set to Nothing is skipped like
         ' an empty one.
@@ -86,6 +90,7 @@ Public Class ucDataDisplay
                 ' Fonts never go below 5 points, however small the tile.
                 pts = Math.Max(pts, 5)
 
+                pLabelFont.Dispose()
                 pLabelFont = New Font(New FontFamily("Arial"), pts, FontStyle.Regular, GraphicsUnit.Point)
                 pMeasuredLabelFont = e.Graphics.MeasureString(pLabel, pLabelFont)
             End If
@@ -93,7 +98,9 @@ Public Class ucDataDisplay
 
             ' The label's vertical centre sits at half its own height, so it hugs the top edge
             ' rather than its band.
-            e.Graphics.DrawString(pLabel, pLabelFont, New SolidBrush(pLabelColour), New PointF(CSng(Me.Width / 2), CSng(pMeasuredLabelFont.Height / 2)), sf)
+            Using lb As New SolidBrush(pLabelColour)
+                e.Graphics.DrawString(pLabel, pLabelFont, lb, New PointF(CSng(Me.Width / 2), CSng(pMeasuredLabelFont.Height / 2)), sf)
+            End Using
         End If
 
         If pValue <> "" Then
@@ -118,14 +125,19 @@ Public Class ucDataDisplay
                     pts = CSng(pts * ch / sz2.Height)
                 End If
                 pts = Math.Max(pts, 5)
+                pValueFont.Dispose()
                 pValueFont = New Font(New FontFamily("Arial"), pts, FontStyle.Regular, GraphicsUnit.Point)
                 pMeasuredValueFont = e.Graphics.MeasureString(pValue, pValueFont)
             End If
 
             ' The value is centred in the lower band. At 0.4 that is 0.4 + 0.6/2 = 0.7 of the
             ' height, which is y = 70 on a 100-high tile.
-            e.Graphics.DrawString(pValue, pValueFont, New SolidBrush(pValueColour), New PointF(CSng(Me.Width / 2), CSng(Me.Height * (pLabelTopValue + (1 - pLabelTopValue) / 2))), sf)
+            Using vb As New SolidBrush(pValueColour)
+                e.Graphics.DrawString(pValue, pValueFont, vb, New PointF(CSng(Me.Width / 2), CSng(Me.Height * (pLabelTopValue + (1 - pLabelTopValue) / 2))), sf)
+            End Using
         End If
+
+        sf.Dispose()
 
         'Finally, set the invalidate flag to false so we don't end up in a loop
         pInvalidate = False
