@@ -98,7 +98,7 @@ Public Class ColourSchemeNumeric
          values = New List(Of Double)
          colours = New List(Of Color)
 
-         values.Add(Double.Parse(xEl.Attribute("low").Value))
+         values.Add(Double.Parse(xEl.Attribute("low").Value, System.Globalization.CultureInfo.InvariantCulture))
          Dim x As String = xEl.Attribute("low_colour").Value
          ' Colours hold either an HTML "#" form or a Win32 integer.
          If x.Contains("#") Then
@@ -109,7 +109,7 @@ Public Class ColourSchemeNumeric
          'Intermediate values and colours
          If xEl.Elements("intermediate").Any AndAlso xEl.Elements("intermediate").First().Elements("pair").Any Then
             For Each xa In xEl.Elements("intermediate").First.Elements("pair")
-               values.Add(Double.Parse(xa.Attribute("value").Value))
+               values.Add(Double.Parse(xa.Attribute("value").Value, System.Globalization.CultureInfo.InvariantCulture))
                x = xa.Attribute("intermediate_colour").Value
                If x.Contains("#") Then
                   colours.Add(FromHtmlColour(x))
@@ -119,7 +119,7 @@ Public Class ColourSchemeNumeric
             Next
          End If
 
-         values.Add(Double.Parse(xEl.Attribute("high").Value))
+         values.Add(Double.Parse(xEl.Attribute("high").Value, System.Globalization.CultureInfo.InvariantCulture))
          x = xEl.Attribute("hi_colour").Value
          If x.Contains("#") Then
             colours.Add(FromHtmlColour(x))
@@ -142,11 +142,9 @@ Public Class ColourSchemeNumeric
          xAtt = New XAttribute("id", Name)
          xEl.Add(xAtt)
 
-         ' Enabled is written only when True.
-         If Enabled Then
-            xAtt = New XAttribute("enabled", Enabled)
-            xEl.Add(xAtt)
-         End If
+         ' Enabled is written whether True or False.
+         xAtt = New XAttribute("enabled", Enabled)
+         xEl.Add(xAtt)
 
          ' Empty lists throw here, so Nothing is returned.
          xAtt = New XAttribute("low", values(0))
