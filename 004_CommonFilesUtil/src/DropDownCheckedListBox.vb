@@ -726,6 +726,7 @@ Public Class DropDownCheckedListBox
 
         'If All None is present - the first two items will be selected automatically as the ddl loses focus
         '   We want to give the user the ability to deselect each item as required therefore this is blocked here
+        Do_Not_Trigger_Change_Event_After_Populating_All_None_Items = True
         If chkListBox.Items.Count >= 1 Then
             If chkListBox.GetItemCheckState(0) = CheckState.Checked Then
                 chkListBox.SetItemChecked(0, False)
@@ -736,6 +737,7 @@ Public Class DropDownCheckedListBox
                 chkListBox.SetItemChecked(1, False)
             End If
         End If
+        Do_Not_Trigger_Change_Event_After_Populating_All_None_Items = False
 
     End Sub
 
