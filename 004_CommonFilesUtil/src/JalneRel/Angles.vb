@@ -91,7 +91,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 * weight1 + v2 * weight2) / (weight1 + weight2)
         Else
-            Dim res As Double = (v1 * weight1 + (v2 + 360) * weight2) / (weight1 + weight2)
+            Dim res As Double = (v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2)
             Return Angle360(res)
         End If
     End Function
@@ -110,7 +110,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 * weight1 + v2 * weight2) / (weight1 + weight2)
         Else
-            Dim res As Double = (v1 * weight1 + (v2 + 360) * weight2) / (weight1 + weight2)
+            Dim res As Double = (v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2)
             Return Angle180(res)
         End If
     End Function
