@@ -59,7 +59,7 @@ Public Module Misc
     Public Function NumberOfDecimals(ByVal number As Double) As Integer
         ' Invariant culture keeps "." as the separator under any locale. Trailing zeros are not
         ' printed, so 2.50 counts 1 decimal.
-        Dim str As String = number.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        Dim str As String = number.ToString("0." & New String("#"c, 340), System.Globalization.CultureInfo.InvariantCulture)
         Dim idx As Integer = str.IndexOf(".")
         If idx = -1 Then
             Return 0
