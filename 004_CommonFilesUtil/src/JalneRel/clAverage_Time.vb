@@ -100,6 +100,9 @@ Namespace JalneRel
                         avgSin += valSin
                         numpnt += 1
                     Next
+                    If numpnt = 0 Then
+                        Return Double.NaN
+                    End If
                     avgX = Math.Atan2(avgSin, avgCos)
                     If _VariableType = VariableTypeEnum.vt180 Then
                         avg = Angle180(RadToDeg(avgX))
