@@ -21,7 +21,7 @@ Public Class clConstrainedSpline
         Clone = New clConstrainedSpline
         Clone.x_ = Me.x_.Clone
         Clone.y_ = Me.y_.Clone
-        Clone.g_ = Me.g_.Clone
+        If Not IsNothing(Me.g_) Then Clone.g_ = Me.g_.Clone
         Clone.nx_ = Me.nx_
     End Function
 
@@ -109,6 +109,7 @@ endif1:
             ' This replaces the 1.0E+30 placeholder. End slope = 1.5*chord - (other slope)/2,
             ' which makes the second derivative zero at the end point. Example: chord 2 and other
             ' slope 1 give 2.5.
+            If (khi = n) Then rr(1) = (y_(khi) - y_(khi - 1)) / (delt(x_(khi), x_(khi - 1)))
             rr(0) = 1.5 * (y_(khi) - y_(khi - 1)) / (delt(x_(khi), x_(khi - 1))) - (rr(1)) / 2.0
         End If
         If (khi = n) Then
@@ -187,6 +188,7 @@ endif1:
         '        end functions to get derivatives
 
         If (klo = 0) Then
+            If (khi = n) Then rr(1) = (y_(khi) - y_(khi - 1)) / (delt(x_(khi), x_(khi - 1)))
             rr(0) = 1.5 * (y_(khi) - y_(khi - 1)) / (delt(x_(khi), x_(khi - 1))) - (rr(1)) / 2.0
         End If
         If (khi = n) Then
