@@ -139,7 +139,7 @@ Public Class clContourDetection
                         Else
                             ReDim Preserve ContorniTemp(ContorniTemp.Length)
                         End If
-                        ContorniTemp(UBound(ContorniTemp)) = New PointF(PuntoCorrente.X, PuntoCorrente.Y)
+                        ContorniTemp(UBound(ContorniTemp)) = New PointF(PuntoIniziale.X, PuntoIniziale.Y)
                         Exit Do
                     End If
                 End If
@@ -191,8 +191,10 @@ Public Class clContourDetection
         Dim Operazione As Double
         Dim Direzione As Integer
         Dim DirGrad As PointF
+        Dim VarPrec As Double = Double.PositiveInfinity
+        Dim PuntoPrec As PointF
 
-        ' The loop ends only within tolerance or where the gradient vanishes.
+        ' The loop ends within tolerance, where the gradient vanishes, or when a step no longer moves the point.
         Do
             Operazione = cPol.Eval(LevelAtt.X, LevelAtt.Y)
             VarExp = level - Operazione
@@ -205,7 +207,11 @@ Public Class clContourDetection
                 'cambio di segno: si dimezza il passo di avvicinamento
                 Tasso_di_Avvicinamento = Tasso_di_Avvicinamento / 2
                 Direzione = Math.Sign(VarExp)
+            ElseIf Math.Abs(VarExp) >= VarPrec Then
+                'nessun avvicinamento: si dimezza il passo
+                Tasso_di_Avvicinamento = Tasso_di_Avvicinamento / 2
             End If
+            VarPrec = Math.Abs(VarExp)
 
             DirGrad = GetDirection(LevelAtt, cPol)
             If Math.Abs(DirGrad.X) + Math.Abs(DirGrad.Y) < 0.001 Then
@@ -213,8 +219,12 @@ Public Class clContourDetection
             End If
             ' This moves uphill along the unit gradient when f is below level, and downhill when
             ' it is above.
+            PuntoPrec = LevelAtt
             LevelAtt.X = LevelAtt.X + (DirGrad.X * Tasso_di_Avvicinamento) * Direzione
             LevelAtt.Y = LevelAtt.Y + (DirGrad.Y * Tasso_di_Avvicinamento) * Direzione
+            If LevelAtt = PuntoPrec Then
+                Exit Do
+            End If
 
         Loop
 
