@@ -51,6 +51,11 @@ Public Class clInterpLine
         ' radialBasis.Clone copies its data and coefficient arrays, so refitting either line
         ' leaves the other unchanged.
         If Not IsNothing(radialBasis) Then Clone.radialBasis = radialBasis.Clone
+        ' Linear and ConstrainedSpline copies are refitted from copies of the source data.
+        If (type = InterpolationTypeEnum.Linear OrElse type = InterpolationTypeEnum.ConstrainedSpline) _
+            AndAlso Not IsNothing(X) AndAlso Not IsNothing(Y) AndAlso X.Length > 0 Then
+            Clone.XYData(CType(X.Clone, Double()), CType(Y.Clone, Double()))
+        End If
     End Function
     ''' <summary>
     ''' Starts the interpolation object by computing the coeff
