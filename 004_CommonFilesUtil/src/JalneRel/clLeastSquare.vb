@@ -53,6 +53,7 @@ Namespace JalneRel
 
                 For i = 0 To numPts
                     XS(i, 0) = 1.0
+                    XT(0) += 1.0
                 Next
                 For j = 1 To 2 * k
                     For i = 0 To numPts
@@ -295,10 +296,10 @@ Namespace JalneRel
             If _k < 1 Then
                 Return Poly.PolyValDeriv(x)
             Else
-                ' The derivative is taken with respect to the normalized x.
+                ' The derivative is taken with respect to the normalized x, then scaled to raw x.
                 Dim xn As Double = xNormalize(x)
                 For i As Integer = 0 To _k
-                    yOut += _betaOut(i) * ChebyshevDeriv(xn, i)
+                    yOut += _betaOut(i) * ChebyshevDeriv(xn, i) * 2.0 / (_xMax - _xMin)
                 Next
             End If
 
@@ -480,7 +481,7 @@ Namespace JalneRel
         End Function
 
         Public Function EvalDeriv(x As Double) As Double
-            If _k < 1 Then
+            If _k < 2 Then
                 Return Poly.PolyValDeriv(x)
             Else
                 Return _spline.EvalDeriv(x)
@@ -642,7 +643,7 @@ Namespace JalneRel
         End Function
 
         Public Function EvalDeriv(x As Double) As Double
-            If _k < 1 Then
+            If _k < 2 Then
                 Return Poly.PolyValDeriv(x)
             Else
                 Return _rdb.EvalDeriv(x)
