@@ -389,13 +389,13 @@ Public Class clLinearInterp2D
         End If
         If Not IsNothing(Z) Then
             ReDim s.Z(UBound(Z))
+            Array.Copy(Z, s.Z, Z.Length)
             Dim ii As Integer
             For ii = 0 To UBound(Z)
                 If IsNothing(Z(ii)) Then Continue For
                 ReDim s.Z(ii)(UBound(Z(ii)))
                 Array.Copy(Z(ii), s.Z(ii), Z(ii).Length)
             Next
-            Array.Copy(Z, s.Z, Z.Length)
         End If
         s._extrapolType = _extrapolType
 
