@@ -20,8 +20,8 @@ Public Class clLinearInterpolation
 #Region "Constructor and Methods"
     Public Function Clone() As clLinearInterpolation
         Clone = New clLinearInterpolation
-        Clone.X = Me.X.Clone
-        Clone.Y = Me.Y.Clone
+        If Me.X IsNot Nothing Then Clone.X = Me.X.Clone
+        If Me.Y IsNot Nothing Then Clone.Y = Me.Y.Clone
         If Me.deriv IsNot Nothing Then Clone.deriv = Me.deriv.Clone
         Clone.isAngle_ = Me.isAngle_
         Clone.constantOutsideBounds_ = Me.constantOutsideBounds_
