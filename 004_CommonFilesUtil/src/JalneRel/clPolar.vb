@@ -672,6 +672,21 @@ Public Class clPolar
             ' y = BSP·cos(TWA). With a target of 150° at 8 kn and 6 kn at 180°, the ends are (4,
             ' -6.93) and (0, -6).
             If bStraightLineAfterVmgDown Then
+                If Not bTargsInPolar Then
+                    ' The targets need KP lines, so lines from the current values are built first.
+                    For j As Integer = 0 To 180
+                        KP(j) = New clInterpLine(mInterpolationType)
+                        Dim x(UBound(TWS) + 1), y(UBound(TWS) + 1) As Double
+                        For k As Integer = 1 To TWS.Length
+                            x(k) = TWS(k - 1) : y(k) = vals(k - 1)(j)
+                        Next
+                        KP(j).XYData(x, y)
+                    Next
+                    bPolarInitialized = True
+                    Dim bT As Boolean = ComputeSplineUpDownTargets(False, err)
+                    bPolarInitialized = False
+                    If Not bT Then err = Lang.Translation(148) & err : Return False
+                End If
                 For i As Integer = 0 To UBound(TWS)
                     Dim vmgDntwa As Double = DnTWATarget.Eval(TWS(i))
                     ' Targets above 170° are left unchanged. This also keeps ptVmg.X away from
@@ -795,7 +810,7 @@ Public Class clPolar
         ' Ends at 180° on minus the last BSP, which equals the VMG there when the last angle is
         ' 180°.
         dt1 = {dt, -dblVmgY(UBound(dblVmgY))}
-        d0 = 3 * (dt + dblVmgY(UBound(dblVmgY))) / (2 * (180 - dvmg0))
+        d0 = 3 * (-dblVmgY(UBound(dblVmgY)) - dt) / (2 * (180 - dv))
         vspl(UBound(vspl)).XYData(dvmg1, dt1, 0, d0)
         '
         vspl(UBound(vspl) - 1) = New clSpline
@@ -902,7 +917,6 @@ Public Class clPolar
         If bAfterUp Then
             For i As Integer = CInt(twaUp) + 1 To iLastAfterUp
                 vmg(i) = SmoothStep(i, CInt(twaUp), iLastAfterUp, vmgUp, vmgLastAfterUp)
-                vmg(i) = vmgUp + (vmgUp - vmgLastAfterUp) * (i - CInt(twaUp)) / (iLastAfterUp - CInt(twaUp))
                 bsp(i) = vmg(i) / Cos(i * PI / 180)
             Next
         End If
@@ -1154,6 +1168,9 @@ Public Class clPolar
     Function GetTWSDeriv(ByVal dblTWS As Double, ByVal dblTWA As Double) As Double
         ' safety checks
         Dim twal As Double = Math.Floor(Math.Abs(dblTWA))
+        If dblTWS < 0 Then dblTWS = 0
+        ' Above the extrapolation limit BSP is held constant, so its TWS derivative is 0.
+        If mbHasMaxTWSForExtrapolation = True AndAlso dblTWS > mdblMaxTWSForExtrapolation Then Return 0
 
         If twal = dblTWA Then
             Return KP(CInt(dblTWA)).EvalDeriv(dblTWS)
@@ -1163,9 +1180,6 @@ Public Class clPolar
         While twal > 180 : twal -= 1 : End While
 
         Dim twah As Double = Math.Min(twal + 1, 180)
-        If dblTWS < 0 Then dblTWS = 0
-        ' Above the extrapolation limit BSP is held constant, so its TWS derivative is 0.
-        If mbHasMaxTWSForExtrapolation = True AndAlso dblTWS > mdblMaxTWSForExtrapolation Then Return 0
         '
         Dim d0 As Double = KP(CInt(twal)).EvalDeriv(dblTWS)
         Dim d1 As Double = KP(CInt(twah)).EvalDeriv(dblTWS)
@@ -1310,10 +1324,10 @@ Public Class clPolar
             ' returned with the message in err.
             Dim upact As Double = 0, dnact As Double = 181
             For i As Integer = 0 To UBound(TWS)
-                Dim val As Double = Me.UpTWATarget.Eval(TWS(0))
+                Dim val As Double = Me.UpTWATarget.Eval(TWS(i))
                 If val > upact Then upact = val
 
-                val = Me.DnTWATarget.Eval(TWS(0))
+                val = Me.DnTWATarget.Eval(TWS(i))
                 If val < dnact Then dnact = val
             Next
 
