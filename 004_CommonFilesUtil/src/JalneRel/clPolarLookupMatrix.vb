@@ -25,6 +25,10 @@ Namespace JalneRel
                 If Not pol.bPolarInitialized Then Throw New Exception(t.ex(11453))
                 If twsStep_ <= 0 Then Throw New Exception(t.ex(11498))
                 If twsMax_ <= twsStep_ Then Throw New Exception(t.ex(11498))
+                If twaStep_ <= 0 Then Throw New Exception(t.ex(11531))
+                ' The angle step must divide 180 exactly, so the last line falls on 180. A step of
+                ' 7 is rejected.
+                If 180 / twaStep_ <> CInt(180 / twaStep_) Then Throw New Exception(t.ex(11564))
                 ' Snaps the top wind speed to a whole number of steps, never above twsMax_.
                 ' Example: twsMax_ 31, step 2 gives 31/2 = 15.5, which rounds to even as 16, so
                 ' 32; that exceeds 31 and drops to 30.
@@ -32,10 +36,6 @@ Namespace JalneRel
                 If twsMax > twsMax_ Then twsMax -= twsStep_
                 twsStep = twsStep_
                 nTWS_Rows = CInt(twsMax / twsStep)
-                If twaStep_ <= 0 Then Throw New Exception(t.ex(11531))
-                ' The angle step must divide 180 exactly, so the last line falls on 180. A step of
-                ' 7 is rejected.
-                If 180 / twaStep_ <> CInt(180 / twaStep_) Then Throw New Exception(t.ex(11564))
                 twaStep = twaStep_
                 nTWA_Lines = CInt(180 / twaStep)
                 ' ReDim bounds are inclusive, so index 0 holds wind speed 0 and the last index
