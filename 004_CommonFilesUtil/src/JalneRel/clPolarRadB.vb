@@ -31,6 +31,7 @@ Public Class clPolarRadB
         mVal = Nothing
         mTWA = Nothing
         Interp = Nothing
+        b3DInterpolationDone = False
     End Sub
 
     ''' <summary>
@@ -249,6 +250,7 @@ Public Class clPolarRadB
             j = 0
             ' Clears earlier points, because AddValue only appends.
             Reset()
+            bLoaded = False
             While IsNothing(spl) = False AndAlso spl.Length > 0
                 '12/04/2010 Dec file can end with ";" empty fields
                 If modUtilities.IsNumeric(spl(0)) = False Then GoTo Jump_EOF
@@ -403,6 +405,7 @@ Jump_EOF:
         strMat = modUtilities.ReadTxtFile_BinFile(FilePath, FieldSeparator, dblTWS_BIN, dblTWA_BIN, bFirstRowIsTWA, bTWS_Asc, bTWA_Asc, Err)
         ' A non-empty Err or a missing matrix both count as failure, and bLoaded stays False.
         If Err <> "" OrElse IsNothing(strMat) Then GoTo Jump_Error
+        Reset()
 
         ' Row i belongs to wind-speed bin i and column j to angle bin j.
         For i = 0 To UBound(dblTWS_BIN)
@@ -453,6 +456,7 @@ Jump_Error:
 
         strMat = modUtilities.ReadTxtFile_BinFile(FilePath, fieldSeparator, dblTWS_BIN, dblTWA_BIN, bFirstRowIsTWA, bTWS_Asc, bTWA_Asc, Err)
         If Err <> "" OrElse IsNothing(strMat) Then GoTo Jump_Error
+        Reset()
 
         For i = 0 To UBound(dblTWS_BIN)
             For j = 0 To UBound(dblTWA_BIN)
