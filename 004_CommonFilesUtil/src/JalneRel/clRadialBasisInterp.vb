@@ -35,10 +35,10 @@ Public Class clRadialBasisInterp
 
         ' The arrays are copied, so refitting either object leaves the other unchanged. Mx is not
         ' copied; XYData creates a new one on each fit.
-        Clone.coeffs = coeffs.Clone
-        Clone.X = X.Clone
-        Clone.Y = Y.Clone
-        Clone.interpMatrix = interpMatrix.Clone
+        If Not IsNothing(coeffs) Then Clone.coeffs = coeffs.Clone
+        If Not IsNothing(X) Then Clone.X = X.Clone
+        If Not IsNothing(Y) Then Clone.Y = Y.Clone
+        If Not IsNothing(interpMatrix) Then Clone.interpMatrix = interpMatrix.Clone
         Clone.constTerm = constTerm
         Clone.lineTerm = lineTerm
         Clone.rbfType = rbfType
@@ -108,6 +108,7 @@ Public Class clRadialBasisInterp
 
         err = ""
         ' The inputs are copied, so later changes to the caller's arrays do not alter the fit.
+        coeffs = Nothing
         X = X_.Clone
         Y = Y_.Clone
         ' X and Y must have the same length.
@@ -139,11 +140,11 @@ Public Class clRadialBasisInterp
             ReDim interpMatrix(UBound(X) + 2, UBound(X) + 2)
             For i = 0 To UBound(X) + 2
                 For j = i To UBound(X) + 2
-                    ' The diagonal holds only the smoothing term. For ThinPlate, Biharmonic3D and
-                    ' Triharmonic3D, rbf at zero distance is 0 as well.
+                    ' The diagonal holds rbf at zero distance plus the smoothing term. For ThinPlate,
+                    ' Biharmonic3D and Triharmonic3D, rbf at zero distance is 0.
                     If i = j Then
-                        interpMatrix(i, j) = 0
-                        If lambda > 0 Then interpMatrix(i, j) = lam2 * lambda 'Add the smoothing factor in the diagonal elements
+                        If i <= UBound(X) Then interpMatrix(i, j) = rbf(X(i), X(j)) Else interpMatrix(i, j) = 0
+                        If lambda > 0 Then interpMatrix(i, j) += lam2 * lambda 'Add the smoothing factor in the diagonal elements
                     ElseIf i > UBound(X) Then
                         interpMatrix(i, j) = 0
                     ElseIf j <= UBound(X) Then
@@ -240,15 +241,15 @@ Public Class clRadialBasisInterp
         Dim c As Double = (a - b) ^ 2
         Dim z As Double = Sqrt(c)
         ' xx is the sign of a - b, so each case is the derivative in r multiplied by dr/da.
-        Dim xx As Double = (a - b) / z
+        Dim xx As Double = If(z = 0, 0, (a - b) / z)
         Select Case rbfType
             Case RadialBasicFunctionTypeEnum.ThinPlate
                 ' d/dr of r^2*ln r is 2r*ln r + r. The guard keeps Log away from 0, as in rbf.
                 If c < 0.00000000001 Then rbfD = 0 Else rbfD = xx * (2 * z * Log(z) + z)
             Case RadialBasicFunctionTypeEnum.MultiQuadratic
-                rbfD = xx * 2 * z / rbf(c)
+                rbfD = xx * z / rbf(c)
             Case RadialBasicFunctionTypeEnum.Gaussian
-                rbfD = -xx * 2 * z * rbf(c)
+                rbfD = -xx * 2 * z * lambda * lambda * rbf(c)
             Case RadialBasicFunctionTypeEnum.Biharmonic3D
                 ' d/dr of r is 1.
                 rbfD = xx
