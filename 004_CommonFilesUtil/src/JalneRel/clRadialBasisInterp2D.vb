@@ -116,11 +116,12 @@ Namespace JalneRel
 
             If (UBound(Xin) <> UBound(Yin)) Or (UBound(Xin) <> UBound(Zin)) Then
                 err = API.Language.GetString("l3647") ' "Wrong dimension relationship between arrays."
+                coeff = Nothing
                 Return False
             End If
 
             Me.rbasType = rbFuncType_
-            ' The sign of c is ignored. Values up to 1e-8 count as zero, which leaves a zero
+            ' The sign of c is ignored. Values up to 1e-8 count as zero, which adds nothing to the
             ' diagonal.
             Me.cParam = Math.Abs(cFactor_)
             Dim i, j As Integer
@@ -149,7 +150,7 @@ Namespace JalneRel
                 ReDim Me.M(UBound(Xin) + 3, UBound(Xin) + 3)
 
                 For i = 0 To UBound(Xin) + 3
-                    RaiseEvent ProgressPctg(i + 1, UBound(Xin) + 3)
+                    RaiseEvent ProgressPctg(i + 1, UBound(Xin) + 4)
 
                     For j = i To UBound(Xin) + 3
                         If i > UBound(Xin) Then
@@ -158,7 +159,7 @@ Namespace JalneRel
                             M(i, j) = 0.0
                         ElseIf i = j Then
                             ' phi function when points i and j match
-                            M(i, j) = factC2
+                            M(i, j) = Phi(0.0) + factC2
                         ElseIf j <= UBound(Xin) Then
                             ' phi function for the radial part
                             M(i, j) = Phi(Xin(i), Yin(i), Xin(j), Yin(j))
@@ -206,6 +207,7 @@ Namespace JalneRel
                 ' Any exception raised while building or solving is returned through err, and the
                 ' function returns False.
                 err = ex.Message
+                coeff = Nothing
                 Return False
             End Try
         End Function
@@ -244,7 +246,7 @@ Namespace JalneRel
             Dim dist As Double = Math.Sqrt(dist2)
             ' dy is dr/dX1 = (X1 − X2)/r. Each case multiplies it by the kernel's derivative with
             ' respect to r.
-            Dim dy As Double = (X1 - X2) / dist
+            Dim dy As Double = If(dist > 0.0, (X1 - X2) / dist, 0.0)
             Select Case rbasType
                 Case RadialBasicFunctionTypeEnum.ThinPlate
                     If dist2 < 0.00000000001 Then Return 0.0
@@ -252,10 +254,10 @@ Namespace JalneRel
                     Return dy * (2 * dist * Math.Log(dist) + dist)
 
                 Case RadialBasicFunctionTypeEnum.MultiQuadratic
-                    Return dy * 2 * dist / Phi(dist2)
+                    Return dy * dist / Phi(dist2)
 
                 Case RadialBasicFunctionTypeEnum.Gaussian
-                    Return -dy * 2 * dist * Phi(dist2)
+                    Return -dy * 2 * dist * cParam * cParam * Phi(dist2)
 
                 Case RadialBasicFunctionTypeEnum.Biharmonic3D
                     Return dy
@@ -385,6 +387,9 @@ Namespace JalneRel
             End If
 
             x.rbasType = Me.rbasType
+            x.baseA = Me.baseA
+            x.baseB = Me.baseB
+            x.baseC = Me.baseC
             x.cParam = Me.cParam
             x.extrapolationType = Me.extrapolationType
 
