@@ -45,6 +45,7 @@ Public Module PhotoFunctions
     ''' Reads the last-modified date, with Date.MinValue returned on failure.
     ''' </summary>
     Public Function GetImageDateModified(PicFile As String, ByRef err As String) As Date
+        err = ""
         Dim Bx As Drawing.Bitmap = Nothing
         Try
             Bx = New Drawing.Bitmap(PicFile)
