@@ -254,7 +254,7 @@ Public Class clCrossoverLine
             Try
                 If xEl.Elements("createdby").Any Then
                     el = xEl.Element("createdby")
-                    strCreatedBy = CharCodesToHTML(el.Attribute("value").Value)
+                    strCreatedBy = HTMLToCharCodes(el.Attribute("value").Value)
                 End If
             Catch ex As Exception
                 strCreatedBy = ""
