@@ -531,7 +531,7 @@ ExitSub:
             Next
         Next
 
-        Return 100 * numInSail / nTotal
+        Return 100 * numInSail / (CDbl(ptsTWS + 1) * CDbl(ptsTWA + 1))
 
     End Function
 
