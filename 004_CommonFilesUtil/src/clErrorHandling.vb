@@ -443,7 +443,7 @@ Public Class clErrorHandling
                 mLabel.Invoke(th, New Object() {messageType})
             Catch ex As Exception
             End Try
-        ElseIf ((messageType And MessageTypeEnum.ProgressBar) > 0) Then
+        ElseIf ((messageType And MessageTypeEnum.ProgressBar) > 0) AndAlso ((messageType And (MessageTypeEnum.TextBox Or MessageTypeEnum.Label)) = 0) Then
             If Not IsNothing(mProgressBar) Then
                 SetProgressBarControlValue(0)
             End If
@@ -696,7 +696,7 @@ Public Class clErrorHandling
             End If
         End If
 
-        If Not IsNothing(mToolStripProgressBar) Then
+        If IsNothing(mProgressBar) AndAlso Not IsNothing(mToolStripProgressBar) Then
             If (mToolStripProgressBar.Value + val > mToolStripProgressBar.Maximum) Then
                 SetProgressBarValue(0)
             Else
