@@ -115,6 +115,7 @@ Public Class clUPDSocket
                 thrListener.Resume()
             End If
             RaiseEvent UDP_Info(A.t.ex(15613) & ListenPort_)
+            Return True
 
         Catch ex As Exception
             RaiseEvent UDP_Error(A.t.ex(15704) & ex.Message.ToString)
@@ -172,11 +173,9 @@ Public Class clUPDSocket
 
     Sub CloseUDPListener()
         Try
-            ' The thread is stopped before its socket is closed below, so Receive is not left
-            ' waiting on a closed socket.
+            ' The thread is asked to stop before its socket is closed below. Closing the socket ends
+            ' a waiting Receive, so the stop then takes effect.
             If Not IsNothing(thrListener) Then
-                thrListener.Suspend()
-                System.Threading.Thread.Sleep(50)
                 thrListener.Abort()
                 System.Threading.Thread.Sleep(50)
             End If
@@ -398,7 +397,7 @@ Public Class clErrorHandlingSimple
                 Dim Temp = Me.objLabel.Invoke(d, New Object() {messageType})
             Catch ex As System.Exception
             End Try
-        ElseIf (messageType And MessageTypeEnum.ProgressBar) > 0 Then
+        ElseIf (messageType And MessageTypeEnum.ProgressBar) > 0 AndAlso IsNothing(objProgressBar) = False AndAlso objProgressBar.InvokeRequired Then
             If IsNothing(objProgressBar) = False AndAlso objProgressBar.InvokeRequired Then
                 Dim d As New ehClearCallback(AddressOf Clear)
                 Try
@@ -411,6 +410,9 @@ Public Class clErrorHandlingSimple
                 If (messageType And MessageTypeEnum.TextBox) And Not objTextBox Is Nothing Then    'clear text box if necessary
                     objTextBox.Clear()
                     objTextBox.Refresh()
+                End If
+                If (messageType And MessageTypeEnum.ProgressBar) > 0 Then
+                    SetProgressBarValue(0)
                 End If
                 If (messageType And MessageTypeEnum.Label) > 0 Then
                     If Not objLabel Is Nothing Then
@@ -555,13 +557,21 @@ Public Class clErrorHandlingSimple
 
         If Not IsNothing(objToolStripProgressBar) Then
 
-            Try
-                If pctg < 0 Then pctg = 0
-                If pctg > 100 Then pctg = 100
-                objToolStripProgressBar.Value = pctg
-                If bAutoShowHide Then objToolStripProgressBar.Visible = (pctg <> 0)
-            Catch ex As System.Exception
-            End Try
+            If objToolStripProgressBar.Control.InvokeRequired Then
+                Dim d As New ehProgressBarCallback(AddressOf SetProgressBarValue)
+                Try
+                    Dim temp = objToolStripProgressBar.Control.Invoke(d, New Object() {pctg})
+                Catch ex As System.Exception
+                End Try
+            Else
+                Try
+                    If pctg < 0 Then pctg = 0
+                    If pctg > 100 Then pctg = 100
+                    objToolStripProgressBar.Value = pctg
+                    If bAutoShowHide Then objToolStripProgressBar.Visible = (pctg <> 0)
+                Catch ex As System.Exception
+                End Try
+            End If
 
         End If
 
@@ -603,7 +613,7 @@ Public Class clErrorHandlingSimple
             End If
         End If
 
-        If Not IsNothing(objToolStripProgressBar) Then
+        If IsNothing(objProgressBar) AndAlso Not IsNothing(objToolStripProgressBar) Then
 
             If objToolStripProgressBar.Value + val > objToolStripProgressBar.Maximum Then
                 SetProgressBarValue(0)
