@@ -110,7 +110,7 @@ Public Class clShapeOrLineStyle
             'Do nothing, stays at default value
         End Try
         Try
-            Me.LabelFontSize = CSng(xEl.Attributes(xAttributeLabelFontSize).First.Value)
+            Me.LabelFontSize = System.Xml.XmlConvert.ToSingle(xEl.Attributes(xAttributeLabelFontSize).First.Value)
         Catch ex As Exception
             'Do nothing, stays at default value
         End Try
