@@ -66,11 +66,12 @@ Public Class dlgCopyToClipboardResize
             Exit Sub
         End Try
         ' The value is rounded to one decimal to match the control's DecimalPlaces.
-        Me.numPctg.Value = Math.Round(initPctg_, 1)
+        Dim pctg As Decimal = CDec(Math.Round(initPctg_, 1))
         'just in case
-        If (Me.numPctg.Value < 10) Or (Me.numPctg.Value > 1000) Then
-            Me.numPctg.Value = 100
+        If (pctg < Me.numPctg.Minimum) Or (pctg > Me.numPctg.Maximum) Then
+            pctg = 100
         End If
+        Me.numPctg.Value = pctg
 
         'initialize variables used to convert from dpi -- '2.54 cm = 1 in; (2.54 cm / ?)
         Try
