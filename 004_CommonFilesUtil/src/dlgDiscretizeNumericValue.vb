@@ -13,7 +13,7 @@ Public Class dlgDiscretizeNumericValue
       res(0) = numFrom.Value
 
       i = 0
-      While (res(i) + numStep.Value <= numTo.Value)
+      While (JalneRel.Misc.MathRound(res(i) + numStep.Value, _decimals) <= numTo.Value)
 
         i = i + 1
         ReDim Preserve res(i)
@@ -23,7 +23,7 @@ Public Class dlgDiscretizeNumericValue
       If chkAndTo2.Checked Then
         ' A later range always starts exactly at the previous end. For example, from 0 to 10 with
         ' step 3 gives 0; 3; 6; 9, so 10 is added before stepping on with numStep2.
-        If res(i) < numTo.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo.Value
