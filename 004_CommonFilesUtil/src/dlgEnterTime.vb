@@ -35,7 +35,7 @@ Public Class dlgEnterTime
                 numH.Value = temp(0)
                 numM.Value = temp(1)
                 numS.Value = temp(2)
-                If _AllowNegative AndAlso value < 0 Then chkMinus.Checked = True
+                chkMinus.Checked = (_AllowNegative AndAlso value < 0)
 
             Catch ex As Exception
                 ' Any failure, such as hours above numH's Maximum, leaves the entry at zero.
