@@ -115,7 +115,7 @@ Partial Class dlgFilterFormulaBuilder
         Me.cboOperator.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cboOperator.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboOperator.FormattingEnabled = True
-        Me.cboOperator.Items.AddRange(New Object() {"=", "<>", "<=", ">", ">="})
+        Me.cboOperator.Items.AddRange(New Object() {"=", "<>", "<", "<=", ">", ">="})
         Me.cboOperator.Location = New System.Drawing.Point(410, 141)
         Me.cboOperator.Name = "cboOperator"
         Me.cboOperator.Size = New System.Drawing.Size(34, 21)
