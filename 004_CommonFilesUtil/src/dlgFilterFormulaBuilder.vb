@@ -93,7 +93,7 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
             For i = 0 To UBound(AvailableVariable)
                 cboAddVariable.Items.Add(AvailableVariable(i))
             Next
-            cboAddVariable.SelectedIndex = 0
+            If cboAddVariable.Items.Count > 0 Then cboAddVariable.SelectedIndex = 0
         End If
 
         AutosizeComboBoxDropDown(cboAddVariable)
