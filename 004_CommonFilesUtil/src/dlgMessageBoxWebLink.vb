@@ -69,8 +69,13 @@ Public Class dlgMessageBoxWebLink
 
     Private Sub lnkWeb_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
         ' LinkData holds the strUrl given to the constructor.
-        Dim startInfo As ProcessStartInfo = New ProcessStartInfo(e.Link.LinkData.ToString)
-        Dim sp As Process = Process.Start(startInfo)
+        Try
+            Dim startInfo As ProcessStartInfo = New ProcessStartInfo(e.Link.LinkData.ToString)
+            Dim sp As Process = Process.Start(startInfo)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        End Try
         System.Threading.Thread.Sleep(300)
 
         If m_bCloseOnClickLink Then
