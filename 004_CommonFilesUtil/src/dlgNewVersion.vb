@@ -7,8 +7,8 @@ Public Class dlgNewVersion
     ''' text in the designer breaks them.
     ''' </summary>
     Public Sub Initialize(ByVal ProductName As String, ByVal CurrentVersion As String, ByVal LatestVersion As String, ByVal url As String)
-        lblText.Text = lblText.Text.Replace("SysMaster", ProductName)
         lblText.Text = lblText.Text.Replace("Current version of SysMaster is x.", CurrentVersion)
+        lblText.Text = lblText.Text.Replace("SysMaster", ProductName)
         lblText.Text = lblText.Text.Replace("x.x.x.x", LatestVersion)
         m_Url = url
         lnkLabel.Text = url
