@@ -38,10 +38,9 @@ Public Class dlgSelectFromList
         If IsNothing(selItems) Then selItems = New List(Of String)
         btnAdd.Visible = bAllowAddItem
         btnDelete.Visible = bAllowDeleteItem
-        ' With no items, the rest of the setup is skipped and OK stays disabled.
+        ' With no items, OK starts disabled.
         If IsNothing(AllItems) OrElse (AllItems.Count = 0) Then
             OK_Button.Enabled = False
-            Return
         End If
         btnAll.Visible = Not SingleSelection
         btnNone.Visible = Not SingleSelection
@@ -74,7 +73,7 @@ Public Class dlgSelectFromList
             End If
         Next
         ' In single mode with no match, the first sorted entry is selected so OK starts enabled.
-        If SingleSelection And (lsbListbox.SelectedItems.Count = 0) Then lsbListbox.SetSelected(0, True)
+        If SingleSelection AndAlso (lsbListbox.Items.Count > 0) AndAlso (lsbListbox.SelectedItems.Count = 0) Then lsbListbox.SetSelected(0, True)
         bFirst = False
         OK_Button.Enabled = (lsbListbox.SelectedItems.Count > 0)
     End Sub
