@@ -46,7 +46,7 @@ Partial Class frmDataHistogram
         ChartArea1.AxisY.Enabled = System.Windows.Forms.DataVisualization.Charting.AxisEnabled.[True]
         ChartArea1.AxisY.TextOrientation = System.Windows.Forms.DataVisualization.Charting.TextOrientation.Rotated270
         ChartArea1.AxisY.Title = "frequency"
-        ChartArea1.AxisY.TitleFont = New System.Drawing.Font("Segoe UI Semibold", 1.0!)
+        ChartArea1.AxisY.TitleFont = New System.Drawing.Font("Segoe UI Semibold", 12.0!)
         ChartArea1.Name = "ChartArea1"
         Me.Chart1.ChartAreas.Add(ChartArea1)
         Legend1.Docking = System.Windows.Forms.DataVisualization.Charting.Docking.Bottom
