@@ -95,7 +95,7 @@ Public Class frmDataHistogram
             With Chart1.Series(0)
                 .Name = varname_
             End With
-            Chart1.Series(varname_).XValueType = DataVisualization.Charting.ChartValueType.Double
+            Chart1.Series(varname_).XValueType = DataVisualization.Charting.ChartValueType.String
             ' Bars are spaced by row index, so gaps between values leave no empty space on the
             ' axis.
             Chart1.Series(varname_).IsXValueIndexed = True
