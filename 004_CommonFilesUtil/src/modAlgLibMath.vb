@@ -276,17 +276,16 @@ Public Module modAlgLibMath
                 alglib.clusterizerrunahc(s, rep)
                 alglib.clusterizergetkclusters(rep, NumClusters, cidx, cz)
 
-                Dim dic As New Dictionary(Of Integer, List(Of System.Drawing.PointF))
+                Dim dic As New Dictionary(Of Integer, List(Of Integer))
                 ' cidx has one entry per row of ds, in the same order.
                 For i As Integer = 0 To UBound(cidx)
                     If Not dic.ContainsKey(cidx(i)) Then
-                        dic.Add(cidx(i), New List(Of System.Drawing.PointF))
+                        dic.Add(cidx(i), New List(Of Integer))
                     End If
-                    Dim ptF As New System.Drawing.PointF(ds(i, 0), ds(i, 1))
-                    dic(cidx(i)).Add(ptF)
+                    dic(cidx(i)).Add(i)
                 Next
 
-                Dim dic2 As New Dictionary(Of Integer, PointF)
+                Dim dic2 As New Dictionary(Of Integer, Tuple(Of Double, Double))
                 Dim dicCount As New Dictionary(Of Integer, Integer)
                 ' Keyed by cluster mean, so clusters with equal mean X or Y share a key and all
                 ' are kept in its list.
@@ -296,13 +295,13 @@ Public Module modAlgLibMath
                     If dic(Key).Count = 0 Then Continue For
                     Dim avX As New clAverage(VariableTypeEnum.vtScalar)
                     Dim avY As New clAverage(VariableTypeEnum.vtScalar)
-                    For Each pt As PointF In dic(Key)
-                        avX.AddValue(pt.X)
-                        avY.AddValue(pt.Y)
+                    For Each idx As Integer In dic(Key)
+                        avX.AddValue(ds(idx, 0))
+                        avY.AddValue(ds(idx, 1))
                     Next
                     Dim dblX As Double = avX.GetAverage
                     Dim dblY As Double = avY.GetAverage
-                    dic2.Add(Key, New PointF(dblX, dblY))
+                    dic2.Add(Key, Tuple.Create(dblX, dblY))
                     dicCount.Add(Key, avX.NumPoints)
                     If Not dicX.ContainsKey(dblX) Then dicX.Add(dblX, New List(Of Integer))
                     dicX(dblX).Add(Key)
@@ -337,11 +336,11 @@ Public Module modAlgLibMath
                 For i As Integer = 0 To lst.Count - 1
                     Dim iKey As Integer = lst(i)
                     If bNormalizeData Then
-                        Me.X(i) = denormalize(dic2(iKey).X, RawVals(0), RawVals(1))
-                        Me.Y(i) = denormalize(dic2(iKey).Y, NormalizeY(0), NormalizeY(1))
+                        Me.X(i) = denormalize(dic2(iKey).Item1, RawVals(0), RawVals(1))
+                        Me.Y(i) = denormalize(dic2(iKey).Item2, NormalizeY(0), NormalizeY(1))
                     Else
-                        Me.X(i) = dic2(iKey).X
-                        Me.Y(i) = dic2(iKey).Y
+                        Me.X(i) = dic2(iKey).Item1
+                        Me.Y(i) = dic2(iKey).Item2
                     End If
                     Me.NumPoints(i) = dicCount(iKey)
                 Next
