@@ -219,8 +219,8 @@ Public Class ColourSchemeFromList
     Function ToXml(itemTag As String) As XElement
         Dim xTop As New XElement(itemTag)
         xTop.Add(New XAttribute(A.t.ex(16185), Name))
-        ' The attribute is written only when the scheme is enabled.
-        If Enabled Then xTop.Add(New XAttribute(A.t.ex(34322), Enabled))
+        ' The attribute is written whether or not the scheme is enabled.
+        xTop.Add(New XAttribute(A.t.ex(34322), Enabled))
         If 0 < Mappings.Count Then
             For Each tm In Mappings
                 Dim xMap As New XElement(A.t.ex(34337))
