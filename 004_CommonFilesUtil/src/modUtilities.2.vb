@@ -375,7 +375,7 @@ Partial Public Module modUtilities
         Try
             ' Starting from the current DropDownWidth means the width only ever grows.
             Dim nMaxDropDownWidth As Integer = cbo.DropDownWidth
-            Dim g As Graphics = cbo.CreateGraphics()
+            Using g As Graphics = cbo.CreateGraphics()
             Dim fnt As Font = cbo.Font
             ' The scroll bar width is added only when there are more items than MaxDropDownItems,
             ' because only then does the drop-down show a scroll bar.
@@ -388,6 +388,7 @@ Partial Public Module modUtilities
                 nCurrStringLength = CInt(g.MeasureString(sItem, fnt).Width) + scrollBarWidth
                 If nMaxDropDownWidth < nCurrStringLength Then nMaxDropDownWidth = nCurrStringLength
             Next sItem
+            End Using
             cbo.DropDownWidth = nMaxDropDownWidth
             cbo.SelectionLength = 0 ' removes selected text
         Catch ex As System.Exception
@@ -404,13 +405,14 @@ Partial Public Module modUtilities
             ' Starting from the current ColumnWidth means the width only grows; each item gets a
             ' 10-pixel margin.
             Dim nMaxColumnWidth As Integer = lsb.ColumnWidth
-            Dim g As Graphics = lsb.CreateGraphics()
+            Using g As Graphics = lsb.CreateGraphics()
             Dim fnt As Font = lsb.Font
             Dim nCurrStringLength As Integer
             For Each sItem As String In lsb.Items
                 nCurrStringLength = CInt(g.MeasureString(sItem, fnt).Width) + 10
                 If nMaxColumnWidth < nCurrStringLength Then nMaxColumnWidth = nCurrStringLength
             Next sItem
+            End Using
             lsb.ColumnWidth = nMaxColumnWidth
         Catch ex As System.Exception
         End Try
@@ -426,15 +428,20 @@ Partial Public Module modUtilities
             Dim myFont As Font = New Font(control.Font.FontFamily, 6, control.Font.Style)
             Dim stringSize As SizeF = graphic.MeasureString(control.Text, myFont)
             If stringSize.Width = 0 Then
+                myFont.Dispose()
                 Return control.Font
             End If
 
             While stringSize.Width < control.Width - padding AndAlso stringSize.Height < control.Height - padding
-                myFont = New Font(myFont.FontFamily, myFont.Size + 0.5F, myFont.Style)
+                Dim oldFont As Font = myFont
+                myFont = New Font(oldFont.FontFamily, oldFont.Size + 0.5F, oldFont.Style)
+                oldFont.Dispose()
                 stringSize = graphic.MeasureString(control.Text, myFont)
             End While
 
-            myFont = New Font(myFont.FontFamily, myFont.Size - 0.5F, myFont.Style)
+            Dim lastFont As Font = myFont
+            myFont = New Font(lastFont.FontFamily, lastFont.Size - 0.5F, lastFont.Style)
+            lastFont.Dispose()
             Return myFont
 
         Catch ex As System.Exception
@@ -461,7 +468,6 @@ Partial Public Module modUtilities
         in_string = in_string.Replace("&nbsp;", " ")
         in_string = in_string.Replace("&quot;", Chr(34))
         in_string = in_string.Replace("&#039;", "'")
-        in_string = in_string.Replace("&amp;", "&")
         in_string = in_string.Replace("&lt;", "<")
         in_string = in_string.Replace("&gt;", ">")
         in_string = in_string.Replace("&#8242;", "'")
@@ -473,6 +479,7 @@ Partial Public Module modUtilities
         in_string = in_string.Replace("&#160;", "'")
         in_string = in_string.Replace("&#x20;", "'")
         in_string = in_string.Replace("&#x27;", "'")
+        in_string = in_string.Replace("&amp;", "&")
         Return in_string
     End Function
     Public Function CharCodesToHTML(iString As String) As String
@@ -520,6 +527,7 @@ Partial Public Module modUtilities
             ' Quotes keep a path that contains spaces as a single argument.
             ps.Arguments = Chr(34) & FileName & Chr(34)
             Dim strRepl As String = ps.Arguments.Replace("""""", Chr(34))
+            ps.Arguments = strRepl
             ps.UseShellExecute = True
             Dim p As Process = Process.Start(ps)
         Catch ex As System.Exception
@@ -555,7 +563,7 @@ Partial Public Module modUtilities
         Try
             ps.FileName = "C:\Program Files\Windows NT\Accessories\wordpad.exe"
             ps.Arguments = Chr(34) & FileName & Chr(34)
-            ps.Arguments.Replace("""""", Chr(34))
+            ps.Arguments = ps.Arguments.Replace("""""", Chr(34))
             ps.UseShellExecute = True
             Dim p As Process = Process.Start(ps)
             Return True
