@@ -7,7 +7,7 @@ Partial Public Module modUtilities
         Dim MyProcessStartInfo As New ProcessStartInfo
 
         Try
-            MyProcessStartInfo.Arguments = Chr(34) + BatchFileName + Chr(34)
+            MyProcessStartInfo.FileName = BatchFileName
             MyProcessStartInfo.UseShellExecute = True
             Dim MyProcess As Process = Process.Start(MyProcessStartInfo)
             RunBatchFile = True
@@ -74,6 +74,7 @@ Partial Public Module modUtilities
             If Not dcDest.ContainsKey(key) Then
                 dcDest.Add(key, dcSrc(key).Copy)
             Else
+                If IsNothing(dcDest(key)) AndAlso Not IsNothing(dcSrc(key)) Then dcDest(key) = New ColourSchemeFromList(dcSrc(key))
                 AddOrUpdateColourSchemesFromList(dcSrc(key), dcDest(key))
             End If
         Next
@@ -333,8 +334,8 @@ Partial Public Module modUtilities
 
         paragraph = paragraph.Replace(vbCr, " ")                                              'vbCr carriage return
         paragraph = paragraph.Replace(vbLf, vbCrLf)                                           'vbLf line feed
-        While paragraph.Contains("crlfcrlfcrlf")
-            paragraph = paragraph.Replace("crlfcrlfcrlf", vbCrLf)
+        While paragraph.Contains(vbCrLf & vbCrLf & vbCrLf)
+            paragraph = paragraph.Replace(vbCrLf & vbCrLf & vbCrLf, vbCrLf)
         End While
 
         Dim intTokens() As String = Split(paragraph, vbCrLf)
@@ -354,7 +355,7 @@ Partial Public Module modUtilities
         Next
 
         If Not tmpString = "" Then
-            FormatedString = FormatedString & vbCr & RemoveFirstLastSpecialCharacter(tmpString, vbCrLf)
+            FormatedString = FormatedString & vbCr & RemoveFirstLastSpecialCharacter(tmpString, strArr)
         End If
 
         FormatedString = RemoveFirstLastSpecialCharacter(FormatedString, strArr)
@@ -399,11 +400,11 @@ Partial Public Module modUtilities
 
     Public Function AddSpacesBefore(ByVal str As String, ByVal TotalLength As Integer) As String
         If str.Length >= TotalLength Then
-            Return Mid(str, TotalLength)
+            Return Mid(str, 1, TotalLength)
         End If
 
         While str.Length < TotalLength
-            str = vbCrLf & str
+            str = " " & str
         End While
 
         Return str
