@@ -136,7 +136,7 @@ Partial Public Module modUtilities
             Return New Date()
         End If
 
-        Dim dDate As Date = GetFormattedDate(sDate, strFormat, err).AddSeconds(dblSubSeconds)
+        Dim dDate As Date = GetFormattedDate(sDate, strFormat, err)
         If dDate = New Date() Then
             err = "Error: invalid date format '" & strDateTime & "' for format " & strFormat
             Return New Date()
@@ -157,7 +157,7 @@ Partial Public Module modUtilities
             dDate.Hour = 12 Then
             dDate = dDate.AddHours(-12)
         End If
-        Return dDate
+        Return dDate.AddSeconds(dblSubSeconds)
     End Function
     Public Function MonthNameToNumber(ByVal val As String) As Integer
         ' Matches the first three letters, ignoring case, so "Sept" and "September" both give 9.
@@ -183,15 +183,14 @@ Partial Public Module modUtilities
     Public Function GetBravoDateTime(ByVal strDate As String, ByVal strTime As String, ByVal bShowMilliSec As Boolean, ByRef err As String) As Date
         ' Same packed layout as the third epoch format in GetFormattedDateTime, but the time keeps
         ' its decimal part only when bShowMilliSec is set.
-        strDate = CleanupDate(strDate)
-        If strDate.Length = 6 Then strDate = "20" + strDate
-
         strTime = CleanupDate(strTime)
         Dim subSeconds As String = ""
         Try
             If strDate.Contains(GLOBALS.DECIMAL_SYMBOL) Then
                 strDate = Split(strDate, GLOBALS.DECIMAL_SYMBOL)(0)
             End If
+            strDate = CleanupDate(strDate)
+            If strDate.Length = 6 Then strDate = "20" + strDate
             If strTime.Contains(GLOBALS.DECIMAL_SYMBOL) Then
                 If bShowMilliSec Then
                     subSeconds = GLOBALS.DECIMAL_SYMBOL + Split(strTime, GLOBALS.DECIMAL_SYMBOL)(1)
@@ -255,7 +254,7 @@ Partial Public Module modUtilities
         ElseIf InStr(LCase(value), GLOBALS.DATETIME_MINUTES) > 0 Then
             min = CDbl(Split(value, GLOBALS.DATETIME_MINUTES)(0))
             sec = CLng(min) \ 100
-            Return (sec * 60 * 60 + min - sec * 100 * 60)
+            Return (sec * 60 * 60 + (min - sec * 100) * 60)
         End If
         Return 0
     End Function
@@ -280,7 +279,7 @@ Partial Public Module modUtilities
         ' Minutes are not folded into hours, so 3725 gives "62:05". The sign is taken off first
         ' and put back in front of the whole text.
         Dim m As Double = CLng(Math.Abs(value)) \ 60
-        Dim s As Double = Math.Abs(value) - (m * 60)
+        Dim s As Double = CLng(Math.Abs(value)) - (m * 60)
         Dim a As String = Format(m, "00") + ":" + Format(s, "00")
         If bTrim Then a = SimplifyHourMinuteSecondsString(a)
         Return IIf(value < 0, "-", "") + a
@@ -460,7 +459,9 @@ Partial Public Module modUtilities
         ' A lone "0" or ":" becomes "0".
         If val.Length = 1 Then Return CStr(0)
 
-        Return SimplifyHourMinuteSecondsString(val.TrimStart("0"c).TrimStart(":"c))
+        Dim trimmed As String = val.TrimStart("0"c).TrimStart(":"c)
+        If trimmed = "" Then Return CStr(0)
+        Return SimplifyHourMinuteSecondsString(trimmed)
     End Function
     ''' <summary>
     ''' Returns {days, hours, minutes, seconds, sign}. The first four are magnitudes and sign is 1
