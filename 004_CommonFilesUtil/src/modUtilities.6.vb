@@ -97,7 +97,7 @@ Partial Public Module modUtilities
         Else
             For indice = 0 To UBound(listDirectory)
                 ' Si le répertoire recensé est différent de Reports/ alors il est compté , il peut contenir des photos. Normalement les Reports ne contiennent aucune photos
-                If InStr(listDirectory(indice), "Reports/") = 0 Then
+                If System.IO.Path.GetFileName(listDirectory(indice)) <> "Reports" Then
                     num_pictures_in_subfolders += CountPicturesInFolder(listDirectory(indice))
                 End If
             Next
@@ -191,10 +191,9 @@ Partial Public Module modUtilities
         If IsNothing(text) Then Return 0
         If text = "" Then Return 0
 
-        ' c is used as a regular expression pattern, not as a literal character. The two-character
-        ' text \t becomes the escape \x09. A real tab character such as vbTab passes through
-        ' unchanged and matches itself.
-        c = c.Replace("\t", "\x09")
+        ' c is matched as literal text, not as a regular expression pattern. The two-character
+        ' text \t stands for a tab. A real tab character such as vbTab matches itself.
+        c = Regex.Escape(c.Replace("\t", vbTab))
         Dim rx As System.Text.RegularExpressions.Regex = New System.Text.RegularExpressions.Regex(c)
         Return rx.Matches(text).Count
     End Function
@@ -210,9 +209,12 @@ Partial Public Module modUtilities
             Dim Num_Tabs As Integer = CountCharacterInFile(FileName, vbTab, MaxNumLines, err)
             Dim Num_SemiColumns As Integer = CountCharacterInFile(FileName, ";", MaxNumLines, err)
             Dim Num_Points As Integer = CountCharacterInFile(FileName, ".", MaxNumLines, err)
+            If Num_Commas < 0 Or Num_Tabs < 0 Or Num_SemiColumns < 0 Or Num_Points < 0 Then
+                Throw New Exception(If(err = "", "Unable to read file", err))
+            End If
 
-            ' A failed count is -1, and err keeps only the message of the last call. With all four
-            ' at -1 the Else branch applies and True is still returned. Tab wins when it beats
+            ' A failed count is -1, and err keeps only the message of the last call. A failed
+            ' count makes the function return False. Tab wins when it beats
             ' semicolons and also beats either commas or points. Example: 10 tabs, 2 semicolons,
             ' 30 commas and 5 points give a tab field delimiter and a comma decimal delimiter,
             ' because 30 > 5. Ties fall through to comma and point.
@@ -539,21 +541,22 @@ Partial Public Module modUtilities
                 Dim FileToDeleteLst As New List(Of FileInfo)
                 ' Copy files.
                 For Each SourceFile In SourceDir.GetFiles()
-                    ' With Overwrite False an existing destination file is kept, yet the source
-                    ' file is still added for deletion below.
+                    ' With Overwrite False an existing destination file is kept, and the source
+                    ' file is then left in place.
                     If Overwrite Then
                         SourceFile.CopyTo(System.IO.Path.Combine(DestinationDir.FullName, SourceFile.Name), True)
+                        FileToDeleteLst.Add(SourceFile)
                     Else
                         If Not File.Exists(System.IO.Path.Combine(DestinationDir.FullName, SourceFile.Name)) Then
                             Dim dest As FileInfo = SourceFile.CopyTo(System.IO.Path.Combine(DestinationDir.FullName, SourceFile.Name), False)
+                            FileToDeleteLst.Add(SourceFile)
                         End If
                     End If
-                    FileToDeleteLst.Add(SourceFile)
 
                 Next
 
                 ' Deletion starts only after every file at this level was copied, so a failed copy
-                ' leaves this level's sources in place. Source folders are emptied but never
+                ' leaves this level's sources in place. Source folders are never
                 ' removed.
                 If FileToDeleteLst.Count > 0 Then
                     For Each FileToDelete In FileToDeleteLst
