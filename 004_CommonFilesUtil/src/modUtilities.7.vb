@@ -493,17 +493,21 @@ Partial Public Module modUtilities
 
         'create some image attributes
         Dim attributes As New Imaging.ImageAttributes()
+        Try
 
-        'set the color matrix attribute
-        attributes.SetColorMatrix(colorMatrix)
+            'set the color matrix attribute
+            attributes.SetColorMatrix(colorMatrix)
 
-        'draw the original image on the new image
-        'using the grayscale color matrix
-        g.DrawImage(original, New Rectangle(0, 0, original.Width, original.Height),
-           0, 0, original.Width, original.Height, GraphicsUnit.Pixel, attributes)
+            'draw the original image on the new image
+            'using the grayscale color matrix
+            g.DrawImage(original, New Rectangle(0, 0, original.Width, original.Height),
+               0, 0, original.Width, original.Height, GraphicsUnit.Pixel, attributes)
 
-        'dispose the Graphics object
-        g.Dispose()
+        Finally
+            attributes.Dispose()
+            'dispose the Graphics object
+            g.Dispose()
+        End Try
         ' The caller owns the returned bitmap and must dispose of it.
         Return newBitmap
     End Function
