@@ -646,7 +646,7 @@ Partial Public Module modUtilities
 
     Public Function CloneImage(ByVal img As Bitmap) As Bitmap
         If IsNothing(img) Then Return Nothing
-        Dim bmData As System.Drawing.Imaging.BitmapData = img.LockBits(New Rectangle(New System.Drawing.Point(0, 0), img.Size), Drawing.Imaging.ImageLockMode.WriteOnly, Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bmData As System.Drawing.Imaging.BitmapData = img.LockBits(New Rectangle(New System.Drawing.Point(0, 0), img.Size), Drawing.Imaging.ImageLockMode.ReadOnly, Drawing.Imaging.PixelFormat.Format24bppRgb)
         ' Stride rounds each row up to four bytes: a width of 10 at 3 bytes per pixel gives 30
         ' bytes and a stride of 32, so Stride * Height covers the padding.
         Dim Size As Long = bmData.Stride * img.Height
@@ -706,6 +706,7 @@ Partial Public Module modUtilities
             g.InterpolationMode = Drawing2D.InterpolationMode.High
 
             g.DrawImage(bm_source, 0, 0, newImage.Width + 1, newImage.Height + 1)
+            g.Dispose()
             Return newImage
 
         Catch ex As Exception
