@@ -31,6 +31,8 @@ Partial Public Module modUtilities
                 bitDest.SetPixel(x, y, pix)
             Next y
         Next x
+        grDest.Dispose()
+        bitSrc.Dispose()
         Return bitDest
     End Function
 
@@ -332,7 +334,7 @@ Partial Public Module modUtilities
                     ' A stop with a missing attribute, an unparsable number or a component outside
                     ' 0-255 throws and is skipped without notice.
                     Try
-                        Dim sVal As Double = CDbl(xElem.Attribute("SVal").Value)
+                        Dim sVal As Double = System.Xml.XmlConvert.ToDouble(xElem.Attribute("SVal").Value)
                         ' When a value appears twice, the first stop read wins.
                         If iCol.ContainsKey(sVal) Then Continue For 'No duplicates
 
@@ -403,13 +405,16 @@ Partial Public Module modUtilities
             'https://stackoverflow.com/questions/28286794/the-request-was-aborted-could-not-create-ssl-tls-secure-channel-despite-setti
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
             Dim Req = DirectCast(Net.WebRequest.Create("https://sourceforge.net/projects/canum2/best_release.json"), Net.HttpWebRequest)
-            Dim Resp = Req.GetResponse
-            Dim RespStream As Stream = Resp.GetResponseStream
-            Dim iSR = New StreamReader(RespStream, System.Text.Encoding.ASCII)
-            XML_def = iSR.ReadToEnd
+            Using Resp = Req.GetResponse
+                Using RespStream As Stream = Resp.GetResponseStream
+                    Using iSR = New StreamReader(RespStream, System.Text.Encoding.ASCII)
+                        XML_def = iSR.ReadToEnd
 
-            iSR.Close()
-            RespStream.Close()
+                        iSR.Close()
+                        RespStream.Close()
+                    End Using
+                End Using
+            End Using
 
             'Extract Final Versions
             Dim txt As String = XML_def
