@@ -130,7 +130,7 @@ Partial Public Module modUtilities
                             cmb = ctrl
                             ' A drop-down list can only show one of its items, so the stored value
                             ' is matched to an item index. With no match, the current selection
-                            ' stays. Editable combos take the text as stored.
+                            ' stays. Editable combos take the stored text, decoded.
                             If cmb.DropDownStyle = ComboBoxStyle.DropDownList Then
                                 Dim iIndex As Integer
                                 Try
@@ -140,7 +140,7 @@ Partial Public Module modUtilities
                                 End Try
                             Else
                                 Try
-                                    cmb.Text = value
+                                    cmb.Text = HTMLToCharCodes(value)
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -312,14 +312,14 @@ Partial Public Module modUtilities
                     xRoot.Add(newSub)
                     xRoot = newSub
                 Next
-                If Not IsNothing(xRoot) AndAlso xRoot.Elements(cFORM).Any Then
-                    Try
-                        ' Earlier form elements under the target node are removed first, so the
-                        ' node keeps only the form written now.
-                        xRoot.Elements(cFORM).Remove()
-                    Catch ex As Exception
-                    End Try
-                End If
+            End If
+            If Not IsNothing(xRoot) AndAlso xRoot.Elements(cFORM).Any Then
+                Try
+                    ' Earlier form elements under the target node are removed first, so the
+                    ' node keeps only the form written now.
+                    xRoot.Elements(cFORM).Remove()
+                Catch ex As Exception
+                End Try
             End If
             sTemp = ""
             xNew = GetFormControlsXMLElement(hshControls, sTemp)
