@@ -72,6 +72,9 @@ Public Class ucColourScheme_FromList_Legend
         End If
 
         ' Every label is rebuilt on each update, so no earlier layout survives.
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            Me.Controls(i).Dispose()
+        Next
         Me.Controls.Clear()
 
         ' Label-at-top only affects the horizontal layout. The vertical layout always puts the
@@ -336,7 +339,7 @@ Public Class ucColourScheme_FromList_Legend
 
         Dim rectCopy As New Rectangle
 
-        ' Width runs to the rightmost label edge, and height is the tallest label.
+        ' Width runs to the rightmost label edge, and height runs to the lowest label edge.
         If mp_bHorizontal Then
             rectCopy.Location = New Point(0, 0)
 
@@ -348,8 +351,8 @@ Public Class ucColourScheme_FromList_Legend
                     If ctrl.Left + ctrl.Width > w Then
                         w = ctrl.Left + ctrl.Width
                     End If
-                    If ctrl.Height > h Then
-                        h = ctrl.Height
+                    If ctrl.Top + ctrl.Height > h Then
+                        h = ctrl.Top + ctrl.Height
                     End If
 
 
