@@ -37,6 +37,7 @@ Public Class ucDuration_HMS
             If seconds < mp_iMinimumSeconds Then seconds = mp_iMinimumSeconds
             If mp_iIncrementSeconds > 1 Then
                 seconds = CInt(JalneRel.Misc.MathRoundClosest(seconds, mp_iIncrementSeconds))
+                If seconds < mp_iMinimumSeconds Then seconds += mp_iIncrementSeconds
             End If
 
             ' A spinner Value outside its Minimum or Maximum throws. Spinners assigned before the
@@ -68,6 +69,10 @@ Public Class ucDuration_HMS
             ' and minutes.
             Select Case mp_iIncrementSeconds
                 Case 1
+                    numSec.Increment = 1
+                    numSec.Enabled = True
+                    numMin.Increment = 1
+                    numMin.Enabled = True
                     Exit Property
                 Case Is < 60
                     numSec.Increment = mp_iIncrementSeconds
