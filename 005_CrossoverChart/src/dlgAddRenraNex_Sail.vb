@@ -99,7 +99,7 @@ Public Class dlgAddRenraNex_Sail
             End If
 
 
-            If sailtype = modRenraNexModels.NSSailType.Upwind Then
+            If sailtype = modRenraNexModels.NSSailType.Upwind Or sailtype = modRenraNexModels.NSSailType.Reaching Then
                 newSail.LL = Convert.ToDouble(Me.numLuffLength.Value)
                 newSail.LP = Convert.ToDouble(Me.numLP.Value)
             End If
