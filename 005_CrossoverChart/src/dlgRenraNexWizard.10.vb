@@ -7,8 +7,8 @@ Imports CommonFilesUtil
 Partial Public Class dlgRenraNexWizard
 
   ''' <summary>
-  ''' Writes the default sail data to disk, then loads it as a new project. Any exception only
-  ''' restores the cursor, so no message is shown.
+  ''' Writes the default sail data to disk, then loads it as a new project. Any exception
+  ''' restores the cursor and shows the error message.
   ''' </summary>
   Private Sub SaveAndLoadProject(sender As Object, e As EventArgs) Handles mnuNew_Default.Click
     Try
@@ -53,7 +53,7 @@ Partial Public Class dlgRenraNexWizard
       doc.AddFirst(root)
 
       ' XDocument.Save overwrites any existing file at this fixed path. If the folder does not
-      ' exist, it throws and the catch below ends the command silently.
+      ' exist, it throws and the catch below reports the error.
       Dim sfile = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\RenraNexPricing\Data\NSDefaults.xml"
       doc.Save(sfile)
 
@@ -99,6 +99,7 @@ Partial Public Class dlgRenraNexWizard
 
     Catch ex As Exception
       Cursor = Cursors.Default
+      _errorHandler.Message("There was an error importing from file:" & vbNewLine & ex.Message, MessageTypeEnum.RedX)
     End Try
   End Sub
 
