@@ -148,6 +148,7 @@ Partial Class dlgRenraNexWizard
                     picNeedsLoadPolar.Visible = False
                 End If
             Else
+                _lastSavedPath = ""
                 txtPolar.Text = ""
                 txtPolar.BackColor = Color.Salmon
                 ttToolTip.SetToolTip(txtPolar, Embedded.ResourceHolder.sk(5330))
