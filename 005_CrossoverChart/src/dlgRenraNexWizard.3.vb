@@ -401,6 +401,7 @@ Partial Class dlgRenraNexWizard
     End Sub
 
     Private Sub FillSailRow(sailType As modRenraNexModels.NSSailType, sail As modRenraNexModels.clNSSail)
+        Dim updateBegun As Boolean = False
         Try
             ' A blank name cannot be matched to a row, so the fill is skipped.
             If IsNothing(sail) OrElse sail.name = "" Then
@@ -414,6 +415,7 @@ Partial Class dlgRenraNexWizard
             If rowIndex = -1 Then Return
 
             Me(sailType).BeginUpdate()
+            updateBegun = True
             With Me(sailType).Rows(rowIndex)
                 .Cells(ResourceHolder.sk(5422)).Value = sail.selected
                 .Cells(ResourceHolder.sk(5531)).Value = sail.[alias]
@@ -521,6 +523,7 @@ Partial Class dlgRenraNexWizard
             End With
             Me(sailType).EndUpdate()
         Catch ex As Exception
+            If updateBegun Then Me(sailType).EndUpdate()
         End Try
     End Sub
 End Class
