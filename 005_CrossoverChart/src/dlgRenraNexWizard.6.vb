@@ -428,7 +428,7 @@ Partial Public Class dlgRenraNexWizard
                                 xy0(iPt) = New System.Drawing.PointF(xy(0), xy(1))
                             Next
 
-                            s0.trgTws = s0.trgTws / xy0.Count
+                            s0.trgTws = xy0.Sum(Function(p) CDbl(p.X)) / xy0.Count
                         Case NSSailType.Reaching, NSSailType.Downwind
                             Dim dAws As Double = s0.maxAws - s0.minAws
                             Dim dAwa As Double = s0.maxAwa - s0.minAwa
