@@ -72,7 +72,7 @@ Partial Public Class dlgRenraNexWizard
     'Now load the selection dialog...
     Dim dlg As New dlgSelectFromList(lists, "", False, False, String.Format("Select a target AWS value [{0:0.0}kts] from these active line Sets:", Math.Round(targAws, 1)))
     dlg.StartPosition = FormStartPosition.CenterParent
-    If (dlg.ShowDialog = DialogResult.Cancel) Then Exit Sub
+    If (dlg.ShowDialog = DialogResult.Cancel) Then dlg.Dispose() : Exit Sub
 
     '-----------------------------------------------------------------------------
     'Now determine which sail name the user selected
@@ -87,11 +87,16 @@ Partial Public Class dlgRenraNexWizard
         Dim sails As String = CStr(Me(sail).Rows(c).Cells(Me.Main).Value)
         Dim toppingliftSails As String = CStr(Me(sail).Rows(c).Cells(Me.Topping).Value)
 
-        ' A row matches if the selection equals its topping name, its main name, or
-        ' "topping/main". Enum order decides the winner, so a duplicate combination resolves to
+        ' A row matches if the selection equals the display name built for it in the list above.
+        ' Enum order decides the winner, so a duplicate combination resolves to
         ' the first table that holds it.
-        If (dlg.SelectedSingleItem = toppingliftSails) Or (dlg.SelectedSingleItem = sails) _
-            Or (dlg.SelectedSingleItem = String.Format("{0}/{1}", toppingliftSails, sails)) Then
+        Dim combination As String = toppingliftSails
+        If String.IsNullOrEmpty(combination) Then
+          combination = sails
+        ElseIf (sails <> toppingliftSails) Then
+          combination += String.Format("/{0}", sails)
+        End If
+        If (dlg.SelectedSingleItem = combination) Then
           sailOut = c
           sailIn = sail
           Exit For
@@ -101,6 +106,7 @@ Partial Public Class dlgRenraNexWizard
       ' Leave the outer enum loop as soon as a row has been matched.
       If (sailOut >= 0) Then Exit For
     Next
+    dlg.Dispose()
     If sailOut = -1 Then Exit Sub
 
     ' The tab is switched before the edit so the changed row is on screen.
@@ -122,6 +128,7 @@ Partial Public Class dlgRenraNexWizard
       ' The grid data changed, so the form must be saved.
       NeedsSaving = True
     Catch ex As Exception
+      _errorHandler.Message(ex.Message, clErrorHandling.MessageTypeEnum.mtWarning)
 
     End Try
   End Sub
@@ -190,7 +197,7 @@ Partial Public Class dlgRenraNexWizard
     items.Sort()
     Dim dlg As New dlgSelectFromList(items, "", False, False, String.Format("Select a target AWA value [{0:0.0}kts] from these active line sets:", Math.Round(targAwa, 1)))
     dlg.StartPosition = FormStartPosition.CenterParent
-    If (dlg.ShowDialog = DialogResult.Cancel) Then Exit Sub
+    If (dlg.ShowDialog = DialogResult.Cancel) Then dlg.Dispose() : Exit Sub
 
     '-----------------------------------------------------------------------------
     'Now determine which sail name the user selected
@@ -210,6 +217,7 @@ Partial Public Class dlgRenraNexWizard
         Exit For
       End If
     Next
+    dlg.Dispose()
     If sailOut = -1 Then Exit Sub
 
     Try
@@ -222,6 +230,7 @@ Partial Public Class dlgRenraNexWizard
 
       NeedsSaving = True
     Catch ex As Exception
+      _errorHandler.Message(ex.Message, clErrorHandling.MessageTypeEnum.mtWarning)
 
     End Try
   End Sub
