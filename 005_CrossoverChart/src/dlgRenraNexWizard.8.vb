@@ -210,10 +210,11 @@ Partial Public Class dlgRenraNexWizard
                 End If
                 Dim caption = CStr(Me(_currentSailType).Rows(e.RowIndex).Cells(ResourceHolder.GetString(5531)).Value)
                 If String.IsNullOrEmpty(caption) Then caption = CStr(Me(_currentSailType).Rows(e.RowIndex).Cells(ResourceHolder.GetString(5522)).Value) 'use the type instead
-                Dim editor = New dlgRenraNex_StyleEditor(caption, _currentSailType <> NSSailType.UpwindReef) With {.Style = style _
+                Using editor = New dlgRenraNex_StyleEditor(caption, _currentSailType <> NSSailType.UpwindReef) With {.Style = style _
                     , .StartPosition = FormStartPosition.CenterParent}
-                If editor.ShowDialog = DialogResult.Cancel Then Exit Sub
-                style = editor.Style
+                    If editor.ShowDialog = DialogResult.Cancel Then Exit Sub
+                    style = editor.Style
+                End Using
                 ' The swatch colour and the XML are both updated, so the cell shows the style that
                 ' will be stored.
                 Me(_currentSailType).Rows(e.RowIndex).Cells(ResourceHolder.GetString(6141)).BackColor = style.Colour
@@ -328,6 +329,7 @@ Partial Public Class dlgRenraNexWizard
                     If Not saved Then _
                         _errorHandler.Message(ResourceHolder.GetString(10968) & errorMessage, clErrorHandling.MessageTypeEnum.vgErrorContinue)
                 End With
+                If Not saved Then Exit Sub
                 AbsoluteProjectFilePath = sfdSave.FileName
                 NeedsSaving = False
         End Select
@@ -382,6 +384,7 @@ Partial Public Class dlgRenraNexWizard
         End If
         ' A project opened from a template gets no file path, so the next save asks for a new file
         ' instead of overwriting the template.
+        Dim previousProjectFilePath = AbsoluteProjectFilePath
         If sender Is mnuNew_FromTemplate Then
             AbsoluteProjectFilePath = ""
         Else
@@ -389,6 +392,7 @@ Partial Public Class dlgRenraNexWizard
         End If
         loaded = LoadProject(loadedProject, errorMessage)
         If Not loaded Then
+            AbsoluteProjectFilePath = previousProjectFilePath
             Me.Cursor = Cursors.Default
             _errorHandler.Message(ResourceHolder.GetString(11307) & errorMessage, clErrorHandling.MessageTypeEnum.vgErrorContinue)
             Exit Sub
