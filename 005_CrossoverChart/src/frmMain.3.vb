@@ -169,7 +169,7 @@ Partial Public Class frmMain
                     ' which is the length of ".initial.xo". For "C:\a.initial.xo" (15 chars),
                     ' Mid(s, 5) gives ".initial.xo". Such files are never auto-loaded at startup,
                     ' even when passed on the command line.
-                    If Path.GetExtension(StartupXMLFile(0)).ToLower() = ".xo" AndAlso Mid(StartupXMLFile(0), StartupXMLFile(0).Length - 10).ToLower() <> ".initial.xo" Then
+                    If Path.GetExtension(StartupXMLFile(0)).ToLower() = ".xo" AndAlso Mid(StartupXMLFile(0), Math.Max(1, StartupXMLFile(0).Length - 10)).ToLower() <> ".initial.xo" Then
                         ChartControl.ProcessNewXMLFile(StartupXMLFile(0), False)
                         ChartControl.CurrentXMLFilePath = StartupXMLFile(0)
                         ' Puts the startup file first in the recent list. Replace blanks out its
@@ -223,18 +223,21 @@ Partial Public Class frmMain
 
         Try
             'Check if ".xo" filetype is registered in Windows and linked to this app or not
-            If Not IsNothing(My.Computer.Registry.ClassesRoot.OpenSubKey(".xo")) AndAlso Not IsNothing(My.Computer.Registry.ClassesRoot.GetValue(".xo")) Then
+            Dim Existing_xo_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey(".xo")
+            If Not IsNothing(Existing_xo_key) Then Existing_xo_key.Close()
+            If Not IsNothing(Existing_xo_key) AndAlso Not IsNothing(My.Computer.Registry.ClassesRoot.GetValue(".xo")) Then
                 My.Computer.Registry.ClassesRoot.Close()
             Else        'Register ".xo" file type is not found in Windows' registry
                 ' OpenSubKey without the writable flag only tests whether the key exists. The
                 ' writable handle is opened next.
-                If IsNothing(My.Computer.Registry.ClassesRoot.OpenSubKey(".xo")) Then My.Computer.Registry.ClassesRoot.CreateSubKey(".xo")
+                If IsNothing(Existing_xo_key) Then My.Computer.Registry.ClassesRoot.CreateSubKey(".xo").Close()
 
                 Dim CurrentUser_xo_key As Microsoft.Win32.RegistryKey
                 CurrentUser_xo_key = My.Computer.Registry.ClassesRoot.OpenSubKey(".xo", True)
 
                 ' Empty name: this sets the key's default value.
                 CurrentUser_xo_key.SetValue("", Application.StartupPath & " Display and Simulation Configuration file", Microsoft.Win32.RegistryValueKind.[String])
+                CurrentUser_xo_key.Close()
                 My.Computer.Registry.ClassesRoot.Close()
             End If
         Catch ex As Exception
@@ -302,6 +305,9 @@ Partial Public Class frmMain
         Dim reason As String = ""
         ' Writes the same global.xod that SetUpMainForm reads, including txtRecentXO built above.
         Dim bSaved As Boolean = modUtilities.WriteFormControlsToXML(_projectFilePath & sCrossoverDirName & "global.xod", _formControls, sXMLFormControlsList, reason)
+        If Not bSaved Then
+            _errorHandler.Message("Failed to save form controls values to XML file." & reason, clErrorHandling.MessageTypeEnum.Warning)
+        End If
 
         If Not IsNothing(ChartControl) Then
             Try
