@@ -65,7 +65,7 @@ Partial Public Class frmMain
                     tlist.Add(stype.ToString)
                 Next
 
-                Dim typeDialog As New dlgSelectFromList(tlist, "", False, False, ResourceHolder.sk(20003))
+                Using typeDialog As New dlgSelectFromList(tlist, "", False, False, ResourceHolder.sk(20003))
                 typeDialog.ListFontSize = 22
                 typeDialog.StartPosition = FormStartPosition.CenterScreen
                 ' Cancelling abandons the whole add, and no sail is created.
@@ -81,6 +81,7 @@ Partial Public Class frmMain
                         Exit For
                     End If
                 Next
+                End Using
             End If
 
             ' A new sail uses the incoming name as both name and alias, so a later call with the
