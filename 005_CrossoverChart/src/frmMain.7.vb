@@ -552,6 +552,7 @@ Partial Public Class frmMain
 		If (ChartControl.HasElements = False) Then
 			answer = MsgBox(ResourceHolder.sk(31048), _
 			MsgBoxStyle.Exclamation, ResourceHolder.sk(31135))
+			If Not ChartControl.HasLines Then Exit Sub
 		End If
 		If (ChartControl.HasPolar = False) Then
 			answer = MsgBox(ResourceHolder.sk(31196), _
@@ -738,7 +739,7 @@ Partial Public Class frmMain
 	ByVal e As System.EventArgs) _
 			Handles mnuTools_MastHeight.Click
 		Try
-			Dim conversionDialog As New dlgMastHeightConversion(_projectFilePath + ResourceHolder.sk(18026), ResourceHolder.sk(31727))
+			Using conversionDialog As New dlgMastHeightConversion(_projectFilePath + ResourceHolder.sk(18026), ResourceHolder.sk(31727))
 			If conversionDialog.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
 				Exit Sub
 			End If
@@ -750,6 +751,7 @@ Partial Public Class frmMain
 			conversionDialog.Dispose()
 
 			ChartControl.ApplyTwsCorrection(factor)
+			End Using
 
 		Catch ex As Exception
 			_errorHandler.Message(ResourceHolder.sk(31926) + ex.Message, clErrorHandling.MessageTypeEnum.ErrorEncountered2)
