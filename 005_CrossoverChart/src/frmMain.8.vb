@@ -38,6 +38,7 @@ Partial Public Class frmMain
         End If
 
         Dim Result As DialogResult = AboutBox.ShowDialog()
+        AboutBox.Dispose()
     End Sub
     Private Sub ActivateLicense(sender As Object, e As EventArgs) Handles mnuHelp_EnterNewLicense.Click
         ' The prompt is seeded with the current owner, and its first argument is "V" plus the
@@ -92,7 +93,7 @@ Partial Public Class frmMain
             ' The cursor is restored before any dialog appears. It is reset again below and in the
             ' Catch, so it never stays busy.
             Cursor = Cursors.Default
-            ' A null result, an error text or a missing version key all fall through silently.
+            ' A null result, an error text or a missing version key are reported in the Else below.
             If Not IsNothing(onlineversions) AndAlso errormessage = "" AndAlso onlineversions.ContainsKey(GC.gc_varnameVERSIONongithub) = True Then
                 ' By processing everything this way, makes future hardcoding of parts of the version lessened.
                 Dim arr_String() As String
@@ -103,7 +104,7 @@ Partial Public Class frmMain
                 arr_String = Split(onlineversions(GC.gc_varnameVERSIONongithub), ".")
                 Try
                     ' This uses implicit String to Integer conversion. A non-numeric part throws,
-                    ' and the Catch leaves the method without any message or log clear.
+                    ' and the Catch reports it and leaves the method without a log clear.
                     arr_Int(0) = arr_String(0)
                     arr_Int(1) = arr_String(1)
                     If arr_String.Length >= 3 Then
@@ -112,6 +113,7 @@ Partial Public Class frmMain
                         arr_Int(2) = 0
                     End If
                 Catch ex As Exception
+                    _errorHandler.Message("Online version information could not be read. " & ex.Message, clErrorHandling.MessageTypeEnum.ViaBoxAndLogNoCancel)
                     Exit Sub
                 End Try
                 ' Then compare
@@ -135,6 +137,7 @@ Partial Public Class frmMain
                 End If
             Else
                 ' Nothing was returned. Something must have gone wrong.
+                _errorHandler.Message(If(errormessage <> "", errormessage, "Online version information could not be read."), clErrorHandling.MessageTypeEnum.ViaBoxAndLogNoCancel)
             End If
 
             Cursor = Cursors.Default
@@ -161,9 +164,10 @@ Partial Public Class frmMain
     End Sub
     Private Sub OpenErrorLog(sender As Object, e As EventArgs) Handles mnuHelp_ViewAppLog.Click
         Try
-            ' If the log cannot be opened, the error is swallowed without notice.
+            ' If the log cannot be opened, the error is shown to the user.
             OpenNotepad(_errorHandler.ErrorLogPath)
         Catch ex As Exception
+            MsgBox("Error opening the application log: " & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
     ''' <summary>
