@@ -608,6 +608,12 @@ Public Module modRenraNexModels
             Return ColorTranslator.ToHtml(Color.FromArgb(o.ToArgb()))
         End Function
 
+        Private Shared Function InvariantDouble(ByVal a As XAttribute) As Double
+            Dim v As Double
+            If Not IsNothing(a) AndAlso Double.TryParse(a.Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, v) Then Return v
+            Return Double.NaN
+        End Function
+
         ''' <summary>
         ''' Values that are NaN are left out, and each attribute is written only for the sail types
         ''' that use it. Target values are written only in apparent-wind mode.
@@ -712,20 +718,20 @@ Public Module modRenraNexModels
                 Else
                     [alias] = name
                 End If
-                If xSL.Attributes(NameOf(sailArea)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(sailArea)).Value) Then sailArea = CDbl(xSL.Attribute(NameOf(sailArea)).Value) Else sailArea = Double.NaN
+                If xSL.Attributes(NameOf(sailArea)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(sailArea)))) Then sailArea = InvariantDouble(xSL.Attribute(NameOf(sailArea))) Else sailArea = Double.NaN
 
                 If wm = NSWindMode.ApparentWind Then
-                    If xSL.Attributes(NameOf(minAws)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(minAws)).Value) Then minAws = xSL.Attribute(NameOf(minAws)).Value
-                    If type <> NSSailType.UpwindReef AndAlso xSL.Attributes(NameOf(maxAws)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(maxAws)).Value) Then maxAws = xSL.Attribute(NameOf(maxAws)).Value
-                    If (type = NSSailType.Upwind Or type = NSSailType.Reaching) AndAlso xSL.Attributes(NameOf(targAws)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(targAws)).Value) Then targAws = xSL.Attribute(NameOf(targAws)).Value
-                    If xSL.Attributes(NameOf(minAwa)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(minAwa)).Value) Then minAwa = xSL.Attribute(NameOf(minAwa)).Value
-                    If xSL.Attributes(NameOf(maxAwa)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(maxAwa)).Value) Then maxAwa = xSL.Attribute(NameOf(maxAwa)).Value
-                    If (type = NSSailType.Reaching Or type = NSSailType.Downwind) AndAlso xSL.Attributes(NameOf(targAwa)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(targAwa)).Value) Then targAwa = xSL.Attribute(NameOf(targAwa)).Value
+                    If xSL.Attributes(NameOf(minAws)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(minAws)))) Then minAws = InvariantDouble(xSL.Attribute(NameOf(minAws)))
+                    If type <> NSSailType.UpwindReef AndAlso xSL.Attributes(NameOf(maxAws)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(maxAws)))) Then maxAws = InvariantDouble(xSL.Attribute(NameOf(maxAws)))
+                    If (type = NSSailType.Upwind Or type = NSSailType.Reaching) AndAlso xSL.Attributes(NameOf(targAws)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(targAws)))) Then targAws = InvariantDouble(xSL.Attribute(NameOf(targAws)))
+                    If xSL.Attributes(NameOf(minAwa)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(minAwa)))) Then minAwa = InvariantDouble(xSL.Attribute(NameOf(minAwa)))
+                    If xSL.Attributes(NameOf(maxAwa)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(maxAwa)))) Then maxAwa = InvariantDouble(xSL.Attribute(NameOf(maxAwa)))
+                    If (type = NSSailType.Reaching Or type = NSSailType.Downwind) AndAlso xSL.Attributes(NameOf(targAwa)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(targAwa)))) Then targAwa = InvariantDouble(xSL.Attribute(NameOf(targAwa)))
                 Else 'True Wind Wind
-                    If xSL.Attributes(NameOf(minAws)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(minAws)).Value) Then minTws = xSL.Attribute(NameOf(minAws)).Value
-                    If type <> NSSailType.UpwindReef AndAlso xSL.Attributes(NameOf(maxAws)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(maxAws)).Value) Then maxTws = xSL.Attribute(NameOf(maxAws)).Value
-                    If xSL.Attributes(NameOf(minAwa)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(minAwa)).Value) Then minTwa = xSL.Attribute(NameOf(minAwa)).Value
-                    If xSL.Attributes(NameOf(maxAwa)).Any AndAlso IsNumeric(xSL.Attribute(NameOf(maxAwa)).Value) Then maxTwa = xSL.Attribute(NameOf(maxAwa)).Value
+                    If xSL.Attributes(NameOf(minAws)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(minAws)))) Then minTws = InvariantDouble(xSL.Attribute(NameOf(minAws)))
+                    If type <> NSSailType.UpwindReef AndAlso xSL.Attributes(NameOf(maxAws)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(maxAws)))) Then maxTws = InvariantDouble(xSL.Attribute(NameOf(maxAws)))
+                    If xSL.Attributes(NameOf(minAwa)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(minAwa)))) Then minTwa = InvariantDouble(xSL.Attribute(NameOf(minAwa)))
+                    If xSL.Attributes(NameOf(maxAwa)).Any AndAlso Not Double.IsNaN(InvariantDouble(xSL.Attribute(NameOf(maxAwa)))) Then maxTwa = InvariantDouble(xSL.Attribute(NameOf(maxAwa)))
                 End If
 
                 ' Reef sails have no upper wind limit, so any max read earlier is discarded.
