@@ -159,9 +159,10 @@ Public Class clCreateLinesFromTable
             Dim pts() As PointF
 
             X0 = dblMin
-            ' dblStep must be positive or the loop never ends. X0 grows by repeated addition, so
-            ' with a step of 0.1 the last level can land just above dblMax and be skipped.
-            While X0 <= dblMax
+            Dim intLevel As Integer = 0
+            ' dblStep must be positive or the loop never ends. Each level is computed from its
+            ' index, and dblMax is compared with a small tolerance so that rounding keeps the last level.
+            While X0 <= dblMax + dblStep * 0.000001
                 ' Whole levels are keyed without decimals ("BSP_6"), others with one decimal
                 ' ("BSP_6.5"). Levels that differ only past the first decimal share a key.
                 strFormat = CStr(IIf(MathRound(X0, 0) <> X0, "0.0", "0"))
@@ -211,7 +212,8 @@ Public Class clCreateLinesFromTable
                 ElseIf IsNothing(pts) Then
                     eh.Message("Error while creating line  " & strVarVal & ":" & vbCrLf & strError, clErrorHandling.MessageTypeEnum.Info)
                 End If
-                X0 += dblStep
+                intLevel += 1
+                X0 = dblMin + intLevel * dblStep
             End While
             eh.Message("Done.", clErrorHandling.MessageTypeEnum.Info)
             eh.SetProgressBarValue(100)
