@@ -365,8 +365,6 @@ Partial Friend Class clCrossoverLineGr
         End Try
         strLineName = NewLineName
 
-        XMLFilePath = ""
-
         'Change the labels
         curLabel_T.Label = LineName
         curLabel_P.Label = LineName
