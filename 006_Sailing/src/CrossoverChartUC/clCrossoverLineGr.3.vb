@@ -147,7 +147,7 @@ Partial Friend Class clCrossoverLineGr
             AddHandler curCtrlPt_T(iPt).AfterDragDropCursor, AddressOf BezierPointAfterDragDropCursor                                'for Drag and Drop
 
             curCtrlPt_P(iPt) = New clCustomCursor
-            grPolar.Cursors.Add(curCtrlPt_P(iPt))
+            If Not IsNothing(grPolar) Then grPolar.Cursors.Add(curCtrlPt_P(iPt))
             curCtrlPt_P(iPt).HorizontalCrosshairMode = CursorCrosshairMode.None
             curCtrlPt_P(iPt).PointStyle = PointStyle.SolidCircle
             curCtrlPt_P(iPt).SnapMode = CursorSnapMode.Floating
