@@ -255,10 +255,10 @@ Namespace CrossoverChartUC
                 End If
                 If Not IsNothing(curLabel_A) And Not IsNothing(grAppWind) And Not IsApparentWindLine() Then
                     curLabel_A.Visible = value
-                    If IsApparentWindLine() Then
-                        pltBezierPlot_A.Visible = False
-                        curLabel_P.Visible = False
-                    End If
+                End If
+                If IsApparentWindLine() Then
+                    If Not IsNothing(pltBezierPlot_A) Then pltBezierPlot_A.Visible = False
+                    If Not IsNothing(curLabel_P) Then curLabel_P.Visible = False
                 End If
             End Set
         End Property
@@ -292,7 +292,7 @@ Namespace CrossoverChartUC
             If bXisTWA Then
                 SetLabelPosition(twa_, tws_)
             Else
-                SetLabelPosition(tws_, twa_)
+                SetLabelPosition(twa_, tws_)
             End If
         End Sub
 
@@ -410,7 +410,7 @@ Namespace CrossoverChartUC
             bsp = Math.Sqrt(px * px + py * py)
             ' Avoids dividing by a near-zero py.
             If Math.Abs(py) < 0.01 Then
-                twa = CDbl(IIf(py > 0, 0, 180))
+                twa = CDbl(IIf(Math.Abs(px) < 0.01, IIf(py > 0, 0, 180), 90))
             Else
                 twa = 180 / Math.PI * Math.Atan(px / py)
                 If twa < 0 Then twa += 180
