@@ -159,9 +159,9 @@ Partial Friend Class clCrossoverLineGr
 
         Dim LinePattern_ As String 'Used for reading values
 
-        ' A call for a different line name returns True without reading the file, and this line
+        ' A call for a different line name returns False without reading the file, and this line
         ' stays unchanged.
-        If LineName_ <> LineName Then Return True
+        If LineName_ <> LineName Then Return False
 
         Try
 
