@@ -225,6 +225,7 @@ Partial Friend Class clCrossoverLineGr
 
         Try
 
+            If bXisTWA = False Then deg = -deg
             Dim cos_theta = Cos(deg * PI / 180)
             Dim sin_theta = Sin(deg * PI / 180)
             Dim x As Double
@@ -255,7 +256,6 @@ Partial Friend Class clCrossoverLineGr
                 CtrlPt_twa(i) /= twaRange
 
                 'Rotate the point
-                If bXisTWA = False Then deg = -deg
                 ' The rotation formulas treat TWA as x and TWS as y.
                 x = CtrlPt_twa(i)
                 y = CtrlPt_tws(i)
