@@ -241,7 +241,7 @@ Public Class clCrossoverNote
 
             If Not IsNothing(ListViewItem) Then
                 Try
-                    ListViewItem.ImageIndex = value
+                    ListViewItem.ImageIndex = intImgIndex
                 Catch ex As Exception
                 End Try
             End If
@@ -369,8 +369,8 @@ Public Class clCrossoverNote
             ' ImageIndex, TWS and TWA are required, and a missing or unparsable one returns False
             ' with earlier values already applied.
             Me.ImageIndex = CInt(xEl.Attribute("imageindex").Value)
-            Me.TWS = CDbl(xEl.Attribute("tws").Value)
-            Me.TWA = CDbl(xEl.Attribute("twa").Value)
+            Me.TWS = Xml.XmlConvert.ToDouble(xEl.Attribute("tws").Value)
+            Me.TWA = Xml.XmlConvert.ToDouble(xEl.Attribute("twa").Value)
             Try
                 ' A missing or bad visible attribute defaults to shown.
                 Me.Visible = CBool(xEl.Attribute("visible").Value)
@@ -424,6 +424,8 @@ Public Class clCrossoverNote
             ' collected in AfterMove and committed on drop.
             dblInitTWS = Me.TWS
             dblInitTWA = Me.TWA
+            dblNewTWS = Me.TWS
+            dblNewTWA = Me.TWA
             ' The display mode is switched for the drag and restored to always-showing on drop.
             curNote_T.CursorDisplayMode = CommonFilesNI.CursorDisplayModeEnum.ShowingIfDragging
         End If
@@ -456,6 +458,8 @@ Public Class clCrossoverNote
         If curNote_P.DragDropping Then
             dblInitTWS = Me.TWS
             dblInitTWA = Me.TWA
+            dblNewTWS = Me.TWS
+            dblNewTWA = Me.TWA
             curNote_P.CursorDisplayMode = CommonFilesNI.CursorDisplayModeEnum.ShowingIfDragging
         End If
     End Sub
@@ -475,7 +479,7 @@ Public Class clCrossoverNote
             Dim dblTWS As Double = Math.Sqrt(e.XPosition * e.XPosition + e.YPosition * e.YPosition)
             Dim dblTWA As Double
             If Math.Abs(e.YPosition) < 0.01 Then
-                dblTWA = IIf(e.YPosition > 0, 0, 180)
+                dblTWA = 90
             Else
                 dblTWA = 180 / Math.PI * Math.Atan(e.XPosition / e.YPosition)
                 ' The folded angle always stays within 0 to 180 degrees.
