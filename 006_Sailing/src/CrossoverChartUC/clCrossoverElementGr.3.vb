@@ -39,8 +39,8 @@ Partial Public Class clCrossoverElementGr
         Me.LinePattern = state.LinePattern
         Me.ShapeOpacity = state.ShapeOpacity
         Me.LineWidth = state.LineWidth
-        DrawBezierCurve(Me.bStraightLine)
         DrawBezierControlPoints()
+        DrawBezierCurve(Me.bStraightLine)
 
         ' Visibility is applied after DrawBezierControlPoints because that call deletes and
         ' recreates every cursor, so anything set on the old cursors would be lost.
@@ -503,6 +503,11 @@ Partial Public Class clCrossoverElementGr
             ReDim CtrlPt_Y(UBound(bezpts))
 
             ReDim strControlPointLabels(UBound(bezpts))
+            If Not IsNothing(fntControlPointLabels) Then
+                For Each f As Font In fntControlPointLabels
+                    If Not IsNothing(f) Then f.Dispose()
+                Next
+            End If
             ReDim fntControlPointLabels(UBound(bezpts))
             ReDim colControlPointLabels(UBound(bezpts))
 
