@@ -289,7 +289,7 @@ Partial Public Class clCrossoverElementGr
         ' The centre can fall outside a non-convex outline, so a point found inside the shape is
         ' used instead.
         If Not PointIsInsideBezier(PtCentre.Y, PtCentre.X) Then PtCentre = GetPointInConvexShape(True)
-        If IsNothing(PtCentre) Then Exit Sub
+        If IsNothing(PtCentre) OrElse PtCentre.IsEmpty Then Exit Sub
         SetLabelPosition(PtCentre.X, PtCentre.Y)
 
     End Sub
@@ -335,7 +335,7 @@ Partial Public Class clCrossoverElementGr
                 curLabel_A.MoveCursor(aws, awa)
             End If
             curLabel_A.Visible = vis
-        Else
+        ElseIf Not IsNothing(curLabel_A) Then
             ' Without a polar the apparent position cannot be computed, so the label is hidden
             ' instead of being left at an old position.
             curLabel_A.Visible = False
@@ -353,7 +353,7 @@ Partial Public Class clCrossoverElementGr
         ' TWS is the distance of the polar point from the origin.
         tws = Math.Sqrt(px * px + py * py)
         If Math.Abs(py) < 0.01 Then
-            twa = IIf(py > 0, 0, 180)
+            twa = IIf(Math.Abs(px) < 0.01, IIf(py > 0, 0, 180), 90)
         Else
             twa = (180 / Math.PI) * Math.Atan(px / py)
             ' Negative arctangent results are folded into 0..180. For example, px 5 and py -5 give
@@ -391,7 +391,7 @@ Partial Public Class clCrossoverElementGr
                 curLabel_A.MoveCursor(aws, awa)
             End If
             curLabel_A.Visible = vis
-        Else
+        ElseIf Not IsNothing(curLabel_A) Then
             curLabel_A.Visible = False
         End If
     End Sub
@@ -431,7 +431,7 @@ Partial Public Class clCrossoverElementGr
         If twalabel >= twaMin And twalabel <= twaMax And twslabel >= twsMin And twslabel <= twsMax Then Exit Sub    'Label in view.
         'Otherwise it's possible that the whole element is out of view. Check whether this is the case.
         Dim BelowView As Boolean = True, LeftOfView As Boolean = True, AboveView As Boolean = True, RightOfView As Boolean = True
-        For i As Integer = 1 To UBound(CtrlPt_tws)
+        For i As Integer = 0 To UBound(CtrlPt_tws)
             If CtrlPt_tws(i) < twsMax Then AboveView = False
             If CtrlPt_tws(i) > twsMin Then BelowView = False
             If CtrlPt_twa(i) < twaMax Then RightOfView = False
