@@ -44,6 +44,7 @@ Partial Public Class clCrossoverElementGr
         If deg = 0 OrElse IsNothing(CtrlPt_tws) OrElse CtrlPt_tws.Length = 0 Then Exit Sub
 
         Try
+            If bXisTWA = False Then deg = -deg
             dCos = Cos(deg * PI / 180)
             dSin = Sin(deg * PI / 180)
 
@@ -69,7 +70,6 @@ Partial Public Class clCrossoverElementGr
                 CtrlPt_tws(y) = CtrlPt_tws(y) / dRngTWS
                 CtrlPt_twa(y) = CtrlPt_twa(y) / dRngTWA
 
-                If bXisTWA = False Then deg = -deg
                 dTmpX = CtrlPt_twa(y)
                 dTmpY = CtrlPt_tws(y)
                 CtrlPt_twa(y) = dCos * dTmpX - dSin * dTmpY
@@ -389,9 +389,9 @@ Partial Public Class clCrossoverElementGr
             ' On the Y axis the angle is 0 above the origin and 180 at or below it.
             dTWA = CDbl(IIf(y > 0, 0, 180))
         Else
-            ' Angle is measured from the +Y axis towards +X. Example: x=3, y=4 gives TWS 5 and TWA
+            ' Angle is measured from the +Y axis towards either side. Example: x=3, y=4 gives TWS 5 and TWA
             ' 90-53.13 = 36.87; x=5, y=0 gives 90.
-            dTWA = 90 - 180 / PI * Atan(y / x)
+            dTWA = 90 - 180 / PI * Atan(y / Abs(x))
         End If
 
         Dim ptResult As New PointF(CSng(dTWS), CSng(dTWA))
