@@ -355,7 +355,7 @@ Partial Public Class frmOptions
         If File.Exists(sfdSaveFile.FileName) Then File.Delete(sfdSaveFile.FileName)
 
         strError = ""
-        Polar.SaveAsSailingPerformancePolar(sfdSaveFile.FileName, strError)
+        res = Polar.SaveAsSailingPerformancePolar(sfdSaveFile.FileName, strError)
         If Not res Then
             eh.Message("ERROR while saving ORC polar in SailingPerformance format:" & vbCrLf & strError, clErrorHandling.MessageTypeEnum.Error)
             Exit Sub
@@ -443,7 +443,7 @@ Partial Public Class frmOptions
         If File.Exists(sfdSaveFile.FileName) Then File.Delete(sfdSaveFile.FileName)
 
         strError = ""
-        Polar.SaveAsSailingPerformancePolar(sfdSaveFile.FileName, strError)
+        res = Polar.SaveAsSailingPerformancePolar(sfdSaveFile.FileName, strError)
         If Not res Then
             eh.Message("ERROR while saving VPP polar in SailingPerformance format:" & vbCrLf & strError, clErrorHandling.MessageTypeEnum.Error)
             Exit Sub
