@@ -182,9 +182,8 @@ Partial Public Class clExcelPerfReport
 
             For m = 0 To numRows - 1
                 For n = 0 To UBound(labels)
-                    ' This tests the background array, not foreColour. The font colour is applied
-                    ' only when the background is not a default text colour.
-                    If colour(m, n) <> SystemColors.WindowText And colour(m, n) <> Color.Black Then
+                    ' The font colour is applied only when it is not a default text colour.
+                    If foreColour(m, n) <> SystemColors.WindowText And foreColour(m, n) <> Color.Black Then
                         ExWs.Cells(ColumnLetter(n + 1) & (m + 2)).Style.Font.Color.SetColor(foreColour(m, n))
                     End If
                     ' Cells whose background is the window or white colour are left without a
