@@ -400,7 +400,7 @@ Partial Public Class clExcelPerfReport
 
                             ' Every phase adds its label and start date as ddMMyy, so repeated
                             ' sail sets stay visible here.
-                            StrText(twsBin, twaBin) = IIf(StrText(twsBin, twaBin) = "", "", StrText(twsBin, twaBin) & ", ") & NextSail & " (" & PhasesAtOneTWABin(cnt).StartTime.ToString("ddMMyy")
+                            StrText(twsBin, twaBin) = IIf(StrText(twsBin, twaBin) = "", "", StrText(twsBin, twaBin) & ", ") & NextSail & " (" & PhasesAtOneTWABin(cnt).StartTime.ToString("ddMMyy") & ")"
 
                         Next
                     End If
