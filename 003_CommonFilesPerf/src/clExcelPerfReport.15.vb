@@ -52,6 +52,7 @@ Partial Public Class clExcelPerfReport
     Dim i As Integer
     Dim j As Integer
     Dim excel As OfficeOpenXml.ExcelPackage = Nothing
+    Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
     Try
       ' Forces en-US so the implicit Double-to-String conversions below write "." as the decimal
       ' separator.
@@ -196,6 +197,8 @@ Partial Public Class clExcelPerfReport
       If Not IsNothing(excel) Then excel.Dispose()
       err = ex.Message
       CreateTWS_TWA_Report = ""
+    Finally
+      System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
     End Try
   End Function
 #End Region
