@@ -10,10 +10,11 @@ Partial Public Class clExcelPerfReport
   ''' </summary>
   Public Function CreateDailyCommentsReport(ByVal d As clData, dtFrom As Date, dtTo As Date, imgScreenShot As Image, ByRef err As String) As String
     Dim package As OfficeOpenXml.ExcelPackage = Nothing
+    Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
     Try
       err = ""
       Dim sFileName As String = GetTmpFile(gc(176796))
-      ' Changes the calling thread's culture, which stays set after this function returns.
+      ' Changes the calling thread's culture until this function returns.
       System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(gc(175468))
 
       package = New OfficeOpenXml.ExcelPackage
@@ -52,6 +53,8 @@ Partial Public Class clExcelPerfReport
       If Not IsNothing(package) Then package.Dispose()
       err = ex.Message
       Return ""
+    Finally
+      System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
     End Try
   End Function
 
