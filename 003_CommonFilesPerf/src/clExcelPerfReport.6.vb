@@ -34,9 +34,10 @@ Partial Public Class clExcelPerfReport
         Dim bAllPhotoes As New clEvents
         Dim phPerf As clPhase
         Dim package As ExcelPackage
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
-            ' Switches the whole calling thread to en-US, so month names in sheet names and all
-            ' later formatting on this thread use that culture.
+            ' Switches the calling thread to en-US until return, so month names in sheet names
+            ' use that culture.
             Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
             Dim Filename As String = GetTmpFile("PhotoReport")
             eh.Message("Creating Perf Photo Report", clErrorHandling.MessageTypeEnum.ToUser)
@@ -312,6 +313,8 @@ Partial Public Class clExcelPerfReport
             End If
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
 
