@@ -42,9 +42,10 @@ Partial Public Class clExcelPerfReport
 
     Public Function CreateRaceLegReport(opt As clPhaseReportOptions, ByRef err As String) As Boolean
         Dim excel_PackageXcl As ExcelPackage = Nothing
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
             err = ""
-            ' Sets the whole calling thread to en-US, and it stays that way after return. The "/"
+            ' Sets the calling thread to en-US until return. The "/"
             ' in the date formats below is the culture's date separator, so this fixes it to "/".
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
             eh.Message("Create Race Report", 128)
@@ -114,6 +115,8 @@ Partial Public Class clExcelPerfReport
             err = ex.Message
 
             Return False
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
     End Function
 
