@@ -33,6 +33,7 @@ Partial Public Class clExcelPerfReport
 	) As String
 
 		Dim eP As ExcelPackage = Nothing
+		Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 		Try
 			ErrHandler.StartCodeExecutionTimer()
 
@@ -41,7 +42,7 @@ Partial Public Class clExcelPerfReport
 				err = sys.GetStr()
 				Return ("")
 			End If
-			' The culture is set on the calling thread and is not restored after return.
+			' The culture is set on the calling thread until return.
 			Thread.CurrentThread.CurrentCulture = New CultureInfo(sys.GetStr())
 			err = ""
 
@@ -508,6 +509,8 @@ Partial Public Class clExcelPerfReport
 
 			err = ex.Message
 			Return ("")
+		Finally
+			System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
 		End Try
 	End Function
 
