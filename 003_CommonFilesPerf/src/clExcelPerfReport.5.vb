@@ -19,11 +19,12 @@ Partial Public Class clExcelPerfReport
 
 #Region " Daily Comments "
     Public Function DailyComments_AddEventsSheet(ByVal d As clData, ByVal dtFrom As Date, ByVal dtTo As Date, ws As ExcelWorksheet) As Boolean
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
             Dim oManualEntry As clManualEntryValues = Nothing
             Dim oTJ As clTackJibe = Nothing
             ' Sets this thread to en-US so the month name and time text built below, and
-            ' IsNumeric/CDbl, follow en-US rules. The setting stays on the thread after return.
+            ' IsNumeric/CDbl, follow en-US rules. The caller's culture is restored on return.
             Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
             ' With no events, only this message is written: no header and no rows. The result
             ' still counts as success.
@@ -122,6 +123,8 @@ Partial Public Class clExcelPerfReport
             ' Any failure is reported and returns False, and the sheet may be partly written.
             mcEH.Message("Error in Daily Comments Add Events Sheet: " & ex.Message, clErrorHandling.MessageTypeEnum.ErrMsgBoxAndStatus)
             Return False
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Function
