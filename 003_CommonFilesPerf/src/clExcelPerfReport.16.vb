@@ -39,6 +39,7 @@ Partial Public Class clExcelPerfReport
 
 
         Dim p As ExcelPackage = Nothing
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
 
             ' A Nothing or empty sail array is rejected here because a zero Length converts to
@@ -49,8 +50,8 @@ Partial Public Class clExcelPerfReport
                 Return ""
             End If
 
-            ' en-US keeps decimal points in the written numbers. The culture is not restored,
-            ' so the calling thread keeps en-US after this returns.
+            ' en-US keeps decimal points in the written numbers. The caller's culture is
+            ' restored on return.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
             eh.Message("Creating Excel Workbook for Performance Report", MessageTypeEnum.Debug)
             eh.SetProgressBarValue(0)
@@ -337,6 +338,8 @@ Partial Public Class clExcelPerfReport
             If Not IsNothing(p) Then p.Dispose()
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Function
@@ -344,6 +347,7 @@ Partial Public Class clExcelPerfReport
     Public Function CreateDataStatsReport(ByVal CS() As clDataStats, ByVal err As String) As String
 
         Dim p As ExcelPackage = Nothing
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
             If IsNothing(CS) Then
                 err = "Charting data arrat is empty"
@@ -500,6 +504,8 @@ Partial Public Class clExcelPerfReport
             If Not IsNothing(p) Then p.Dispose()
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Function
