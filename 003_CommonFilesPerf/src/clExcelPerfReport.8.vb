@@ -20,6 +20,7 @@ Partial Public Class clExcelPerfReport
     ''' </summary>
     Public Function CreateCalibrationReport(opt As CommonFilesPerf.PerformanceObjects.clCalibrationReportOptions, ByRef err As String) As String
         Dim pkgExcel As ExcelPackage = Nothing
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
             err = ""
 
@@ -45,9 +46,8 @@ Partial Public Class clExcelPerfReport
             ' setup document
             Dim file As String = CommonFilesUtil.modUtilities.GetTmpFile("xlsx")
 
-            ' This switches the calling thread to en-US and does not switch it back. The month
-            ' name written into the date cell, and any later formatting on this thread, follow
-            ' that culture.
+            ' This switches the calling thread to en-US until return. The month name written
+            ' into the date cell follows that culture.
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
 
 
@@ -585,6 +585,8 @@ Partial Public Class clExcelPerfReport
             End If
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
     End Function
 
