@@ -33,6 +33,7 @@ Partial Public Class clExcelPerfReport
         Dim j As Integer
         Dim row As Integer = 1
 
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
 
             ' Empty or missing comments return before err is cleared, so this message is what the
@@ -113,6 +114,8 @@ Partial Public Class clExcelPerfReport
             If Not IsNothing(excelPack) Then excelPack.Dispose()
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
 
