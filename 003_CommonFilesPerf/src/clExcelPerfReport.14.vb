@@ -21,10 +21,10 @@ Partial Public Class clExcelPerfReport
         Dim dtSails() As clSail
         eh.SetProgressBarValue(0)
         Dim package As ExcelPackage
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
             err = ""
-            ' Fixes month abbreviations in the dd-MMM-yy strings; the culture stays set on this
-            ' thread after the call returns.
+            ' Fixes month abbreviations in the dd-MMM-yy strings until the call returns.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
             sTmpFile = modUtilities.GetTmpFile(".xlsx")
 
@@ -199,6 +199,8 @@ Partial Public Class clExcelPerfReport
             If Not IsNothing(package) Then package.Dispose()
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
     End Function
 
@@ -208,6 +210,7 @@ Partial Public Class clExcelPerfReport
         Dim sTmpFile As String
         eh.SetProgressBarValue(0)
 
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
         Dim package As ExcelPackage
         Try
@@ -289,6 +292,8 @@ Partial Public Class clExcelPerfReport
 
             err = ex.Message
             Return ""
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Function
