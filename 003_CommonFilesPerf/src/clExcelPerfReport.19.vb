@@ -24,7 +24,8 @@ Partial Public Class clExcelPerfReport
         Dim s(,) As String = Nothing
 
         ' The culture is set before any CStr or CDbl, so numbers use "." as the decimal point. The
-        ' setting stays on the thread after this method returns.
+        ' caller's culture is restored on return.
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         CurrentThread.CurrentCulture = New CultureInfo("en-us")
 
         Try
@@ -147,6 +148,8 @@ Partial Public Class clExcelPerfReport
             ' Errors are reported through eh and not rethrown, so the caller gets no sign that
             ' the report failed.
             eh.Message("ManualEntryVarBinReport error: " & ex.Message, clErrorHandling.MessageTypeEnum.Critical)
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Sub
@@ -161,6 +164,7 @@ Partial Public Class clExcelPerfReport
         ' err is cleared first, so on success the caller always sees "".
         err = ""
 
+        Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         Try
 
             ' The labels check is the only input check made before the workbook is built.
@@ -311,6 +315,8 @@ Partial Public Class clExcelPerfReport
 
             Return False
 
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
         End Try
 
     End Function
