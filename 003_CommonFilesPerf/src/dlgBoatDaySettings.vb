@@ -206,7 +206,7 @@ Public Class dlgBoatDaySettings
 
             inputBoatDay.Location = cboLocation.Text
 
-            inputBoatDay.ConfigNum = CInt(lblConfigNum.Text)
+            If (lblConfigNum.Text <> "") Then inputBoatDay.ConfigNum = CInt(lblConfigNum.Text)
 
             inputBoatDay.CrewWeight = Convert.ToDouble(numCrewWeight.Value)
             inputBoatDay.ExtraWeight = Convert.ToDouble(numExtraWeight.Value)
