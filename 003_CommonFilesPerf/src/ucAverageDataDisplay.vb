@@ -149,14 +149,17 @@ Public Class ucAverageDataDisplay
                     size *= (trgtHeight) / newSize.Height
                 End If
                 size = Math.Max(size, 5)
-                Me._LabelFont = New Font(New FontFamily("Microsoft sans serif"), size, FontStyle.Regular, GraphicsUnit.Point)
+                Me._LabelFont.Dispose()
+                Me._LabelFont = New Font("Microsoft sans serif", size, FontStyle.Regular, GraphicsUnit.Point)
                 Me._LabelSize = e.Graphics.MeasureString(lbl, Me._LabelFont)
             End If
-            e.Graphics.DrawString(lbl, _
-                                  Me._LabelFont, _
-                                  New SolidBrush(Me._LabelFontColour), _
-                                  New PointF(rectLabel.Width / 2, Me._LabelSize.Height / 2), _
-                                  drawFormat)
+            Using lblBrush As New SolidBrush(Me._LabelFontColour)
+                e.Graphics.DrawString(lbl, _
+                                      Me._LabelFont, _
+                                      lblBrush, _
+                                      New PointF(rectLabel.Width / 2, Me._LabelSize.Height / 2), _
+                                      drawFormat)
+            End Using
         End If
 
 
@@ -240,20 +243,24 @@ Public Class ucAverageDataDisplay
             End If
             If avgVis(1) Then
                 If Me._AvgValues(1) <> "" Then
-                    e.Graphics.DrawString(Me._AvgValues(1), _
-                                          Me._ValueFont, _
-                                          New SolidBrush(Me._AvgValueFontColours(1)), _
-                                          New PointF(rectAvg(1).X + rectAvg(1).Width / 2, rectAvg(1).Y + rectAvg(1).Height / 2), _
-                                          drawFormat)
+                    Using valBrush As New SolidBrush(Me._AvgValueFontColours(1))
+                        e.Graphics.DrawString(Me._AvgValues(1), _
+                                              Me._ValueFont, _
+                                              valBrush, _
+                                              New PointF(rectAvg(1).X + rectAvg(1).Width / 2, rectAvg(1).Y + rectAvg(1).Height / 2), _
+                                              drawFormat)
+                    End Using
                 End If
             End If
             If avgVis(2) Then
                 If Me._AvgValues(2) <> "" Then
-                    e.Graphics.DrawString(Me._AvgValues(2), _
-                                          Me._ValueFont, _
-                                          New SolidBrush(Me._AvgValueFontColours(2)), _
-                                          New PointF(rectAvg(2).X + rectAvg(2).Width / 2, rectAvg(2).Y + rectAvg(2).Height / 2), _
-                                          drawFormat)
+                    Using valBrush As New SolidBrush(Me._AvgValueFontColours(2))
+                        e.Graphics.DrawString(Me._AvgValues(2), _
+                                              Me._ValueFont, _
+                                              valBrush, _
+                                              New PointF(rectAvg(2).X + rectAvg(2).Width / 2, rectAvg(2).Y + rectAvg(2).Height / 2), _
+                                              drawFormat)
+                    End Using
                 End If
             End If
         End If
