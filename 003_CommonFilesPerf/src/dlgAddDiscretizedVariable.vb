@@ -82,7 +82,7 @@ Public Class dlgAddDiscretizedVariable
                 Dim sSteps = Split(txtVarStep.Text, ",")
                 For ip = 0 To UBound(sSteps)
                     If IsNumeric(sSteps(ip)) Then
-                        Dim y As Double = sSteps(ip)
+                        Dim y As Double = Double.Parse(sSteps(ip), System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture)
                         If chkVarAbs.Checked Then y = Math.Abs(y)
                         If steps.Contains(y) = False Then steps.Add(y)
                     End If
@@ -110,7 +110,7 @@ Public Class dlgAddDiscretizedVariable
             chkVarAbs.Checked = pv_.Abs
             txtComments.Text = pv_.comments
 
-            txtVarStep.Text = String.Join(",", pv_.Steps)
+            txtVarStep.Text = String.Join(",", pv_.Steps.Select(Function(s) s.ToString(System.Globalization.CultureInfo.InvariantCulture)))
 
             bFirstLoading = False
 
@@ -240,7 +240,7 @@ Public Class dlgAddDiscretizedVariable
 
         dlg.StartPosition = FormStartPosition.CenterParent
         If dlg.ShowDialog <> DialogResult.Cancel Then
-            txtVarStep.Text = String.Join(",", dlg.Values)
+            txtVarStep.Text = String.Join(",", dlg.Values.Select(Function(v) v.ToString(System.Globalization.CultureInfo.InvariantCulture)))
             Dim msg As String = ""
             checkAllInfo(msg)
         End If
