@@ -501,21 +501,27 @@ Partial Public Class frmConfigFileManager
         End Try
         ' Creates or truncates the scratch file picked above.
         Dim file_writer As StreamWriter = File.CreateText(sFile)
-        FileOpen(1, ofdOpenFile.FileName, OpenMode.Input, OpenAccess.Read)
-        Dim iLine As Integer = 0
-        ' The counter runs 0 to 20, so at most 21 lines are copied, fewer for a shorter log.
-        Do While Not EOF(1) And iLine <= 20
-            Dim sLine As String = LineInput(1)
-            file_writer.WriteLine(sLine)
-            iLine = iLine + 1
-        Loop
-        ' A failure on close is ignored; the lines are already copied.
         Try
-            FileClose(1)
-        Catch
+            FileOpen(1, ofdOpenFile.FileName, OpenMode.Input, OpenAccess.Read)
+            Dim iLine As Integer = 0
+            ' The counter runs 0 to 20, so at most 21 lines are copied, fewer for a shorter log.
+            Do While Not EOF(1) And iLine <= 20
+                Dim sLine As String = LineInput(1)
+                file_writer.WriteLine(sLine)
+                iLine = iLine + 1
+            Loop
+        Catch ex As Exception
+            myErrorHandler.Message(ex.Message, clErrorHandling.MessageTypeEnum.Error)
+            Exit Sub
+        Finally
+            ' A failure on close is ignored; the lines are already copied.
+            Try
+                FileClose(1)
+            Catch
+            End Try
+            file_writer.Close()
+            file_writer.Dispose()
         End Try
-        file_writer.Close()
-        file_writer.Dispose()
 
         System.Threading.Thread.Sleep(100)
         OpenNotepad(sFile)
