@@ -75,6 +75,7 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
         MyBase.New()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        Me.KeyPreview = True
 
     End Sub
 
