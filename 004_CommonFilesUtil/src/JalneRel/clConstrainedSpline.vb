@@ -19,8 +19,8 @@ Public Class clConstrainedSpline
 
     Public Function Clone() As clConstrainedSpline
         Clone = New clConstrainedSpline
-        Clone.x_ = Me.x_.Clone
-        Clone.y_ = Me.y_.Clone
+        If Not IsNothing(Me.x_) Then Clone.x_ = Me.x_.Clone
+        If Not IsNothing(Me.y_) Then Clone.y_ = Me.y_.Clone
         If Not IsNothing(Me.g_) Then Clone.g_ = Me.g_.Clone
         Clone.nx_ = Me.nx_
     End Function
