@@ -21,9 +21,9 @@ Public Class clSpline
 #Region "Constructor and Methods"
     Public Function Clone() As clSpline
         Clone = New clSpline
-        Clone.xa_ = xa_.Clone
-        Clone.ya_ = ya_.Clone
-        Clone.y2a_ = y2a_.Clone
+        If Not IsNothing(xa_) Then Clone.xa_ = xa_.Clone
+        If Not IsNothing(ya_) Then Clone.ya_ = ya_.Clone
+        If Not IsNothing(y2a_) Then Clone.y2a_ = y2a_.Clone
         Clone.n_ = n_
         Clone.yp1_ = yp1_
         Clone.ypn_ = ypn_
