@@ -30,6 +30,13 @@ Public Class PolarTests
         Assert.InRange(between, 8.0, 11.2)
         Assert.Equal(p.Eval(20, 90), p.Eval(30, 90), 6)
     End Sub
+    <Fact>
+    Public Sub TwsSlopeIsZeroAboveTheExtrapolationLimit()
+        Dim err As String = ""
+        Dim p = LoadedPolar(err)
+        Assert.True(p IsNot Nothing, err)
+        Assert.Equal(0.0, p.GetTWSDeriv(30, 90))
+    End Sub
 End Class
 
 Public Class WindTests
