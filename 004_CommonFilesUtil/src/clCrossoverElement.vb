@@ -557,9 +557,8 @@ ExitSub:
             If IsNothing(strCreatedBy) Then strCreatedBy = ""
             Dim xElSavedBy As XElement = New XElement("savedby")
             xEl.Add(xElSavedBy)
-            ' savedby is encoded with HTMLToCharCodes here and decoded with CharCodesToHTML in
-            ' FromXML. Comments use the two calls the other way round, so each field must be read
-            ' with the inverse of its write call.
+            ' savedby is written through HTMLToCharCodes here and read back through it in FromXML,
+            ' so a name that holds character codes is decoded rather than encoded again.
             xAtt = New XAttribute("value", modUtilities.HTMLToCharCodes(strCreatedBy))
             xElSavedBy.Add(xAtt)
 
@@ -766,7 +765,7 @@ ExitSub:
             Try
                 If xEl.Elements("savedby").Any Then
                     xElChild = CType(xEl.Element("savedby"), XElement)
-                    strCreatedBy = modUtilities.CharCodesToHTML(xElChild.Attribute("value").Value)
+                    strCreatedBy = modUtilities.HTMLToCharCodes(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
                 strCreatedBy = ""
