@@ -29,7 +29,7 @@ Public Class dlgDiscretizeNumericValue
           res(i) = numTo.Value
         End If
 
-        While (res(i) + numStep2.Value <= numTo2.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep2.Value, _decimals) <= numTo2.Value)
 
           i = i + 1
           ReDim Preserve res(i)
@@ -40,13 +40,13 @@ Public Class dlgDiscretizeNumericValue
       End If
 
       If chkAndTo3.Checked Then
-        If res(i) < numTo2.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo2.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo2.Value
         End If
 
-        While (res(i) + numStep3.Value <= numTo3.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep3.Value, _decimals) <= numTo3.Value)
 
           i = i + 1
           ReDim Preserve res(i)
@@ -57,13 +57,13 @@ Public Class dlgDiscretizeNumericValue
       End If
 
       If chkAndTo4.Checked Then
-        If res(i) < numTo3.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo3.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo3.Value
         End If
 
-        While (res(i) + numStep4.Value <= numTo4.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep4.Value, _decimals) <= numTo4.Value)
 
           i = i + 1
           ReDim Preserve res(i)
