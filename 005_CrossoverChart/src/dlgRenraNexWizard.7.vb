@@ -211,8 +211,13 @@ Partial Public Class dlgRenraNexWizard
       Dim sails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Main).Value)
       Dim toppingliftSails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Topping).Value)
 
-      If (dlg.SelectedSingleItem = toppingliftSails) Or (dlg.SelectedSingleItem = sails) _
-          Or (dlg.SelectedSingleItem = String.Format("{0}/{1}", toppingliftSails, sails)) Then
+      Dim combination As String = toppingliftSails
+      If String.IsNullOrEmpty(combination) Then
+        combination = sails
+      ElseIf (sails <> toppingliftSails) Then
+        combination += String.Format("/{0}", sails)
+      End If
+      If (dlg.SelectedSingleItem = combination) Then
         sailOut = c
         Exit For
       End If
