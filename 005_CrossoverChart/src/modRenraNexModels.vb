@@ -761,17 +761,17 @@ Public Module modRenraNexModels
                 End If
 
                 If type = NSSailType.Upwind Then
-                    If xSL.Attributes(NameOf(midCamber)).Any Then midCamber = xSL.Attribute(NameOf(midCamber)).Value
+                    If xSL.Attributes(NameOf(midCamber)).Any Then midCamber = CDbl(xSL.Attribute(NameOf(midCamber)))
                 End If
                 If type <> NSSailType.UpwindReef Then
-                    If xSL.Attributes(NameOf(miterDepth)).Any Then miterDepth = xSL.Attribute(NameOf(miterDepth)).Value
+                    If xSL.Attributes(NameOf(miterDepth)).Any Then miterDepth = CDbl(xSL.Attribute(NameOf(miterDepth)))
                 End If
                 If type = NSSailType.Upwind Or type = NSSailType.Reaching Then
-                    If xSL.Attributes(NameOf(LL)).Any Then LL = xSL.Attribute(NameOf(LL)).Value
-                    If xSL.Attributes(NameOf(LP)).Any Then LP = xSL.Attribute(NameOf(LP)).Value
+                    If xSL.Attributes(NameOf(LL)).Any Then LL = CDbl(xSL.Attribute(NameOf(LL)))
+                    If xSL.Attributes(NameOf(LP)).Any Then LP = CDbl(xSL.Attribute(NameOf(LP)))
                 End If
                 If type = NSSailType.Upwind Then
-                    If xSL.Attributes(NameOf(adjustedModulous)).Any Then adjustedModulous = xSL.Attribute(NameOf(adjustedModulous)).Value
+                    If xSL.Attributes(NameOf(adjustedModulous)).Any Then adjustedModulous = CDbl(xSL.Attribute(NameOf(adjustedModulous)))
                 End If
                 If type <> NSSailType.UpwindReef Then
                     If xSL.Attributes(NameOf(loadShare)).Any Then loadShare = xSL.Attribute(NameOf(loadShare)).Value
