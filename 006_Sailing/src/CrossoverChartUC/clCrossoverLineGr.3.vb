@@ -369,6 +369,11 @@ Partial Friend Class clCrossoverLineGr
 
         'Control point labels
         ReDim strControlPointLabels(UBound(aBezierPoints))              'array of PER Labels
+        If Not IsNothing(fntControlPointLabels) Then
+            For Each f As Font In fntControlPointLabels
+                If Not IsNothing(f) Then f.Dispose()
+            Next
+        End If
         ReDim fntControlPointLabels(UBound(aBezierPoints))              'array of PER Label fonts
         ReDim colControlPointLabels(UBound(aBezierPoints))              'array of PER Label colours
 
