@@ -198,7 +198,7 @@ Partial Public Class clCrossoverElementGr
 
             'Then Polar
             curCtrlPt_P(i) = New clCustomCursor
-            grPolar.Cursors.Add(curCtrlPt_P(i))
+            If Not IsNothing(grPolar) Then grPolar.Cursors.Add(curCtrlPt_P(i))
             curCtrlPt_P(i).HorizontalCrosshairMode = CursorCrosshairMode.None
             curCtrlPt_P(i).PointStyle = PointStyle.SolidCircle
             curCtrlPt_P(i).SnapMode = CursorSnapMode.Floating
