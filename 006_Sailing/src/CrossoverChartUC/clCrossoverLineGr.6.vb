@@ -177,7 +177,7 @@ Partial Friend Class clCrossoverLineGr
         Try
 
             'Check if the line name is correct
-            If LineName_ <> LineName Then Return True
+            If LineName_ <> LineName Then Return False
 
             'xml
             Dim Doc As XDocument
