@@ -412,7 +412,7 @@ Namespace CrossoverChartUC
             If Math.Abs(py) < 0.01 Then
                 twa = CDbl(IIf(Math.Abs(px) < 0.01, IIf(py > 0, 0, 180), 90))
             Else
-                twa = 180 / Math.PI * Math.Atan(px / py)
+                twa = 180 / Math.PI * Math.Atan(Math.Abs(px) / py)
                 If twa < 0 Then twa += 180
             End If
 
