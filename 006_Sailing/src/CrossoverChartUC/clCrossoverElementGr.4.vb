@@ -355,7 +355,7 @@ Partial Public Class clCrossoverElementGr
         If Math.Abs(py) < 0.01 Then
             twa = IIf(Math.Abs(px) < 0.01, IIf(py > 0, 0, 180), 90)
         Else
-            twa = (180 / Math.PI) * Math.Atan(px / py)
+            twa = (180 / Math.PI) * Math.Atan(Math.Abs(px) / py)
             ' Negative arctangent results are folded into 0..180. For example, px 5 and py -5 give
             ' -45, which becomes 135.
             If twa < 0 Then twa += 180
