@@ -481,7 +481,7 @@ Public Class clCrossoverNote
             If Math.Abs(e.YPosition) < 0.01 Then
                 dblTWA = 90
             Else
-                dblTWA = 180 / Math.PI * Math.Atan(e.XPosition / e.YPosition)
+                dblTWA = 180 / Math.PI * Math.Atan(Math.Abs(e.XPosition) / e.YPosition)
                 ' The folded angle always stays within 0 to 180 degrees.
                 If dblTWA < 0 Then dblTWA = dblTWA + 180
             End If
