@@ -367,7 +367,8 @@ Public Class clCreateLinesFromTable
             Dim StrErr As String = ""
             eh.Message("Initializing interpolation...", clErrorHandling.MessageTypeEnum.Info)
             Dim X As Double = dblMin
-            While X <= dblMax 'Loop over all the values of the "isoline"
+            Dim intLevel As Integer = 0
+            While X <= dblMax + dblStep * 0.000001 'Loop over all the values of the "isoline"
                 Dim strFormat As String = CStr(IIf(MathRound(X, 0) <> X, "0.0", "0"))
                 strVarVal = strVarName & "_" & Format(X, strFormat)
                 ' A Boolean mask indexed (TWS bin, TWA bin).
@@ -375,7 +376,7 @@ Public Class clCreateLinesFromTable
                 For i As Integer = 0 To UBound(dblTWSBins)
                     For j As Integer = 0 To UBound(dblTWABins)
                         ' Exact Double equality, so each level must equal a stored table value. A
-                        ' level built by adding a fractional step, such as 0.1, may miss by
+                        ' level built from a fractional step, such as 0.1, may miss by
                         ' rounding and find no cells.
                         If cPolar.Eval(dblTWSBins(i), dblTWABins(j)) = X Then dblSubTable(i, j) = True
                     Next j
@@ -480,7 +481,8 @@ Public Class clCreateLinesFromTable
                         hshLines.Add(strVarVal, PtsToConvert)
                     End If
                 End If
-                X += dblStep
+                intLevel += 1
+                X = dblMin + intLevel * dblStep
             End While
             eh.Message("Done.", clErrorHandling.MessageTypeEnum.Info)
             eh.SetProgressBarValue(100)
