@@ -272,8 +272,8 @@ Partial Friend Class clCrossoverLineGr
                 'Label position
                 Try
                     xSub = x.Element("labelposition")
-                    TWA_ = CDbl(xSub.Attribute("twa").Value)
-                    TWS_ = CDbl(xSub.Attribute("tws").Value)
+                    TWA_ = Xml.XmlConvert.ToDouble(xSub.Attribute("twa").Value)
+                    TWS_ = Xml.XmlConvert.ToDouble(xSub.Attribute("tws").Value)
                     bLabelPosition_OK = True
                 Catch ex As Exception
                     bLabelPosition_OK = False
@@ -289,7 +289,7 @@ Partial Friend Class clCrossoverLineGr
                     LabelSize_ = 0
 
                     Try
-                        LabelSize_ = CSng(xSub.Attribute("size").Value)
+                        LabelSize_ = Xml.XmlConvert.ToSingle(xSub.Attribute("size").Value)
                     Catch ex As Exception
 
                     End Try
@@ -354,8 +354,8 @@ Partial Friend Class clCrossoverLineGr
                         ' twa.
                         ReDim Preserve CtrlPt_twa(UBound(CtrlPt_tws))
 
-                        CtrlPt_tws(UBound(CtrlPt_tws)) = CDbl(xPrn.Attribute("tws").Value)
-                        CtrlPt_twa(UBound(CtrlPt_twa)) = CDbl(xPrn.Attribute("twa").Value)
+                        CtrlPt_tws(UBound(CtrlPt_tws)) = Xml.XmlConvert.ToDouble(xPrn.Attribute("tws").Value)
+                        CtrlPt_twa(UBound(CtrlPt_twa)) = Xml.XmlConvert.ToDouble(xPrn.Attribute("twa").Value)
 
                     Next
 
@@ -398,7 +398,7 @@ Partial Friend Class clCrossoverLineGr
                 Try
                     xSub = x.Element("linewidth") ' Return 2.0 if not found
                     ' Any parse failure also gives width 2.
-                    LineWidth = CSng(xSub.Attribute("val").Value)
+                    LineWidth = Xml.XmlConvert.ToSingle(xSub.Attribute("val").Value)
                 Catch ex As Exception
                     LineWidth = 2
                 End Try
