@@ -304,7 +304,7 @@ Partial Friend Class clCrossoverLineGr
 
                     labelSize = 0
                     Try
-                        labelSize = CSng(el.Attribute("size").Value)
+                        labelSize = Xml.XmlConvert.ToSingle(el.Attribute("size").Value)
                     Catch ex As Exception
                         'Do nothing
                     End Try
@@ -359,8 +359,8 @@ Partial Friend Class clCrossoverLineGr
 
                     For Each el In ln.Element("bezierpoints").Elements("point")
 
-                        ln_awa = CDbl(el.Attribute("awa").Value)
-                        ln_aws = CDbl(el.Attribute("aws").Value)
+                        ln_awa = Xml.XmlConvert.ToDouble(el.Attribute("awa").Value)
+                        ln_aws = Xml.XmlConvert.ToDouble(el.Attribute("aws").Value)
                         ' The interpolator is evaluated at (aws, awa) to give the third argument
                         ' that GetTWS and GetTWA need, mirroring how the save uses pol.Eval at
                         ' (tws, twa).
@@ -399,7 +399,7 @@ Partial Friend Class clCrossoverLineGr
                 'linewidth
                 Try
                     el = ln.Element("linewidth")
-                    LineWidth = CSng(el.Attribute("val").Value)
+                    LineWidth = Xml.XmlConvert.ToSingle(el.Attribute("val").Value)
                 Catch ex As Exception
                     LineWidth = 2
                 End Try
