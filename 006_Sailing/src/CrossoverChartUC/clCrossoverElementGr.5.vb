@@ -157,8 +157,8 @@ Partial Public Class clCrossoverElementGr
                         xe_v = xeEl.Element("labelposition")
                         ' The stored position is used only when
                         ' both attributes parse; otherwise the label is reset further down.
-                        labelTwa = CDbl(xe_v.Attribute("twa").Value)
-                        labelTws = CDbl(xe_v.Attribute("tws").Value)
+                        labelTwa = Xml.XmlConvert.ToDouble(xe_v.Attribute("twa").Value)
+                        labelTws = Xml.XmlConvert.ToDouble(xe_v.Attribute("tws").Value)
                         fOK_label = True
                     Catch ex As Exception
 
@@ -178,7 +178,7 @@ Partial Public Class clCrossoverElementGr
                         fntstyle = FontStyle.Regular
                     Else
                         fntsize = 8.25
-                        If (xe_v.Attributes("size").Any) Then fntsize = xe_v.Attribute("size").Value
+                        If (xe_v.Attributes("size").Any) Then fntsize = Xml.XmlConvert.ToSingle(xe_v.Attribute("size").Value)
                         ' Sizes outside 6 to 24 points fall back to 8.25. An unparsable size
                         ' reaches the outer Catch, which also resets the style.
                         If fntsize < 6 Or fntsize > 24 Then fntsize = 8.25
@@ -265,7 +265,7 @@ Partial Public Class clCrossoverElementGr
                     xe_v = xeEl.Element("linewidth")
 
                     If (Not IsNothing(xe_v)) AndAlso xe_v.Attributes("val").Any Then
-                        LineWidth = CSng(xe_v.Attribute("val").Value)
+                        LineWidth = Xml.XmlConvert.ToSingle(xe_v.Attribute("val").Value)
                     Else
                         LineWidth = 2
                     End If
