@@ -66,8 +66,8 @@ Partial Public Class clCrossoverElementGr
                     End If
 
                     For Each childEle In ele.Element("bezierpoints").Elements("point")
-                        Dim dAWA As Double = childEle.Attribute("awa").Value
-                        Dim dAWS As Double = childEle.Attribute("aws").Value
+                        Dim dAWA As Double = Xml.XmlConvert.ToDouble(childEle.Attribute("awa").Value)
+                        Dim dAWS As Double = Xml.XmlConvert.ToDouble(childEle.Attribute("aws").Value)
                         ' Each saved point is in apparent wind. The interpolated value at (AWS,
                         ' AWA) is the third input needed to convert it to TWS and TWA, each
                         ' rounded to one decimal.
@@ -102,7 +102,7 @@ Partial Public Class clCrossoverElementGr
 
                         fLabelFontSize = 8.25
                         If childEle.Attributes("size").Any Then
-                            fLabelFontSize = CSng(childEle.Attribute("size").Value)
+                            fLabelFontSize = Xml.XmlConvert.ToSingle(childEle.Attribute("size").Value)
                         End If
                         ' Sizes outside 6 to 16 points fall back to 8.25.
                         If fLabelFontSize < 6 Or fLabelFontSize > 16 Then fLabelFontSize = 8.25
@@ -180,7 +180,7 @@ Partial Public Class clCrossoverElementGr
                     'line width
                     childEle = ele.Element("linewidth")
                     If Not IsNothing(childEle) AndAlso childEle.Attributes("val").Any Then
-                        Me.LineWidth = childEle.Attribute("val").Value
+                        Me.LineWidth = Xml.XmlConvert.ToSingle(childEle.Attribute("val").Value)
                     Else
                         Me.LineWidth = 2.0
                     End If
