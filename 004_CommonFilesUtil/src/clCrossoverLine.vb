@@ -332,8 +332,8 @@ Public Class clCrossoverLine
 
                         ' A missing or non-numeric attribute throws and leaves both arrays
                         ' holding only the points read so far.
-                        CtrlPt_tws(UBound(CtrlPt_tws)) = CDbl(el.Attribute("tws").Value)
-                        CtrlPt_twa(UBound(CtrlPt_twa)) = CDbl(el.Attribute("twa").Value)
+                        CtrlPt_tws(UBound(CtrlPt_tws)) = System.Xml.XmlConvert.ToDouble(el.Attribute("tws").Value)
+                        CtrlPt_twa(UBound(CtrlPt_twa)) = System.Xml.XmlConvert.ToDouble(el.Attribute("twa").Value)
 
                     Next el
 
