@@ -774,7 +774,7 @@ ExitSub:
             Try
                 If xEl.Elements("sailarea").Any Then
                     xElChild = CType(xEl.Element("sailarea"), XElement)
-                    dblSailArea = CDbl(xElChild.Attribute("value").Value)
+                    dblSailArea = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                     strSailAreaUnits = xElChild.Attribute("units").Value
                     ' Any unit string other than the metric or imperial constant is stored as
                     ' metric.
@@ -790,7 +790,7 @@ ExitSub:
             Try
                 If xEl.Elements("sailweight").Any Then
                     xElChild = CType(xEl.Element("sailweight"), XElement)
-                    dblSailWeightKg = CDbl(xElChild.Attribute("value").Value)
+                    dblSailWeightKg = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
                 dblSailWeightKg = 0
@@ -877,8 +877,8 @@ ExitSub:
                         ' Both arrays grow together so each index holds one TWS/TWA pair. The
                         ' pairs keep document order, which is the order the curve is built from.
                         ReDim Preserve CtrlPt_twa(UBound(CtrlPt_tws))
-                        CtrlPt_tws(UBound(CtrlPt_tws)) = CDbl(xElChild.Attribute("TWS").Value)
-                        CtrlPt_twa(UBound(CtrlPt_twa)) = CDbl(xElChild.Attribute("TWA").Value)
+                        CtrlPt_tws(UBound(CtrlPt_tws)) = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("TWS").Value)
+                        CtrlPt_twa(UBound(CtrlPt_twa)) = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("TWA").Value)
                     Next
 
                 Catch ex As Exception
