@@ -371,8 +371,6 @@ Public Class clCrossoverElement
             XMLFilePath = ""
         End Try
         strElementName = NewElementName
-        ' XMLFilePath always ends up empty, so a renamed element is no longer tied to its file.
-        Me.XMLFilePath = ""
     End Sub
 
     ''' <summary>
