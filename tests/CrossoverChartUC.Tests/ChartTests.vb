@@ -256,4 +256,58 @@ Public Class ChartTests
             Assert.Null(boat())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub LinesFromATableKeepTheLastLevelOfAFractionalStep()
+        Dim path As String = IO.Path.Combine(folder, "heel.txt")
+        Dim rows As New List(Of String) From {"!Expedition polar"}
+        For Each speed In {6, 10, 14, 18}
+            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 1000))))
+        Next
+        IO.File.WriteAllLines(path, rows)
+        ' Levels 1.0, 1.1 and 1.2 in steps of a tenth.
+        Assert.Equal(3, chart.AddLinesFromTable(path, CommonFilesUtil.JalneRel.PolarFileFormatEnum.eExpedition, "heel", 1, 1.2, 0.1, 10, False))
+        Assert.Equal({"heel_1", "heel_1.1", "heel_1.2"}, chart.tvLines.Nodes("heel").Nodes.Cast(Of TreeNode).Select(Function(nd) nd.Text).OrderBy(Function(t) t).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub UndoPutsBackADeletedControlPoint()
+        chart.grTrueWind.Size = New Size(500, 400)
+        Dim el = chart.AddNewElement("J1", "", CommonFilesUtil.modCrossoverUtilities.ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
+        el.BezierControlPointsVisible = True
+        ' The second control point is picked as a right click on it picks it (without opening its menu), then Delete.
+        Dim point = chart.grTrueWind.Cursors.First(Function(c) CStr(c.Tag) = "Element;BezierPoint;J1;1")
+        GetType(CrossoverChartUC.clCrossoverElementGr).GetField("curSelectedCtrlPt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(el, point)
+        el.mnuDeleteBezierControlPoint.PerformClick()
+        Assert.Equal(3, chart.GetElementControlPoints("J1").Count)
+
+        chart.mnuUndo_Click()
+        Assert.Equal(TWS, chart.GetElementControlPoints("J1").Select(Function(p) CDbl(p.X)))
+        Assert.Equal(4, chart.grTrueWind.Cursors.Cast(Of NationalInstruments.UI.XYCursor).Count(Function(c) CStr(c.Tag).StartsWith("Element;BezierPoint;J1;")))
+    End Sub
+
+    <Fact>
+    Public Sub ChartWithANoteLoadsBackOnACommaCulture()
+        chart.AddNewElement("J1", "Jibs", CommonFilesUtil.modCrossoverUtilities.ElementOrLineType.NewElement, Color.Red, False, {8.5, 12, 16, 12}, TWA)
+        chart.AddNewLine("Reef", "", CommonFilesUtil.modCrossoverUtilities.ElementOrLineType.NewLine, Color.Blue, False, {10.5, 15, 20}, {40, 80, 120})
+        Dim doc As XDocument = chart.GetChartXML()
+        ' A note as the chart writes it: decimals with a dot.
+        doc.Root.Element("notes").Add(New XElement("note", New XAttribute("imageindex", 0), New XAttribute("tws", 12.5), New XAttribute("twa", 95.0),
+                                                   New XAttribute("visible", True), New XAttribute("datecreated", "2024-05-01 10:30"), "reef"))
+        Dim path As String = IO.Path.Combine(folder, "chart.xo")
+        doc.Save(path)
+        chart.CloseCurrentCrossover(False)
+
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(chart.ProcessNewXMLFile(path, False))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim note = chart.GetChartXML().Root.Element("notes").Elements("note").Single()
+        Assert.Equal("12.5", note.Attribute("tws").Value)
+        Assert.Equal("95", note.Attribute("twa").Value)
+        Assert.Equal(doc.ToString(), chart.GetChartXML().ToString())
+    End Sub
 End Class
