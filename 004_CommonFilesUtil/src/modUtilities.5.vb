@@ -267,7 +267,7 @@ Partial Public Module modUtilities
         ' Inverse of the seconds branch of PerfMinutesToSeconds. For example, 90 gives "0130"
         ' followed by the suffix.
         Dim m As Double = CLng(value) \ 60
-        Dim s As Double = value - (m * 60)
+        Dim s As Double = CLng(value) - (m * 60)
         Return Format(m, "00") + Format(s, "00") + GLOBALS.DATETIME_SECONDS
     End Function
     Public Function SecondsToMinuteSecondsString(ByVal value As Double) As String
