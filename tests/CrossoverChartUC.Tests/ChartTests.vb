@@ -208,12 +208,7 @@ Public Class ChartTests
     <Fact>
     Public Sub LinesOfAVariableFromATable()
         ' Heel in degrees at TWS 6-18 and TWA 40-150 (an Expedition table: TWS, then TWA/value pairs).
-        Dim path As String = IO.Path.Combine(folder, "heel.txt")
-        Dim rows As New List(Of String) From {"!Expedition polar"}
-        For Each speed In {6, 10, 14, 18}
-            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 100))))
-        Next
-        IO.File.WriteAllLines(path, rows)
+        Dim path As String = HeelTable(100)
         Dim n As Integer = chart.AddLinesFromTable(path, JalneRel.PolarFileFormatEnum.eExpedition, "heel", 5, 15, 5, 10, False)
         Assert.Equal(3, n)
         Assert.True(chart.HasLines)
@@ -259,12 +254,7 @@ Public Class ChartTests
 
     <Fact>
     Public Sub LinesFromATableKeepTheLastLevelOfAFractionalStep()
-        Dim path As String = IO.Path.Combine(folder, "heel.txt")
-        Dim rows As New List(Of String) From {"!Expedition polar"}
-        For Each speed In {6, 10, 14, 18}
-            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / 1000))))
-        Next
-        IO.File.WriteAllLines(path, rows)
+        Dim path As String = HeelTable(1000)
         ' Levels 1.0, 1.1 and 1.2 in steps of a tenth.
         Assert.Equal(3, chart.AddLinesFromTable(path, CommonFilesUtil.JalneRel.PolarFileFormatEnum.eExpedition, "heel", 1, 1.2, 0.1, 10, False))
         Assert.Equal({"heel_1", "heel_1.1", "heel_1.2"}, chart.tvLines.Nodes("heel").Nodes.Cast(Of TreeNode).Select(Function(nd) nd.Text).OrderBy(Function(t) t).ToArray())
@@ -310,4 +300,15 @@ Public Class ChartTests
         Assert.Equal("95", note.Attribute("twa").Value)
         Assert.Equal(doc.ToString(), chart.GetChartXML().ToString())
     End Sub
+
+    ''' <summary>An Expedition table of heel at TWS 6-18 and TWA 40-150 (TWS, then TWA/value pairs), TWS * (180 - TWA) / divisor.</summary>
+    Private Function HeelTable(divisor As Integer) As String
+        Dim path As String = IO.Path.Combine(folder, "heel.txt")
+        Dim rows As New List(Of String) From {"!Expedition polar"}
+        For Each speed In {6, 10, 14, 18}
+            rows.Add(speed & String.Concat({40, 60, 90, 120, 150}.Select(Function(angle) vbTab & angle & vbTab & (speed * (180 - angle) / divisor))))
+        Next
+        IO.File.WriteAllLines(path, rows)
+        Return path
+    End Function
 End Class
