@@ -33,6 +33,7 @@ Partial Public Class clExcelPerfReport
 	) As String
 
 		Dim eP As ExcelPackage = Nothing
+		Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 		Try
 			ErrHandler.StartCodeExecutionTimer()
 
@@ -41,7 +42,7 @@ Partial Public Class clExcelPerfReport
 				err = sys.GetStr()
 				Return ("")
 			End If
-			' The culture is set on the calling thread and is not restored after return.
+			' The culture is set on the calling thread until return.
 			Thread.CurrentThread.CurrentCulture = New CultureInfo(sys.GetStr())
 			err = ""
 
@@ -451,7 +452,7 @@ Partial Public Class clExcelPerfReport
 									' Each column from DebTack up to, but not including, c gets a
 									' formula over the block's rows, from r_begin down to the last
 									' data row.
-									ws.Cells(ColLetter(n) & CStr(r)).Formula = "=Moyenne(" + ColLetter(n) & CStr(r_begin) +
+									ws.Cells(ColLetter(n) & CStr(r)).Formula = "=AVERAGE(" + ColLetter(n) & CStr(r_begin) +
 														"" + ":" + "" + ColLetter(n) & CStr(r - 1) + ")"
 								Next
 
@@ -508,6 +509,8 @@ Partial Public Class clExcelPerfReport
 
 			err = ex.Message
 			Return ("")
+		Finally
+			System.Threading.Thread.CurrentThread.CurrentCulture = prevCulture
 		End Try
 	End Function
 

@@ -371,8 +371,6 @@ Public Class clCrossoverElement
             XMLFilePath = ""
         End Try
         strElementName = NewElementName
-        ' XMLFilePath always ends up empty, so a renamed element is no longer tied to its file.
-        Me.XMLFilePath = ""
     End Sub
 
     ''' <summary>
@@ -531,7 +529,7 @@ ExitSub:
             Next
         Next
 
-        Return 100 * numInSail / nTotal
+        Return 100 * numInSail / (CDbl(ptsTWS + 1) * CDbl(ptsTWA + 1))
 
     End Function
 
@@ -557,9 +555,8 @@ ExitSub:
             If IsNothing(strCreatedBy) Then strCreatedBy = ""
             Dim xElSavedBy As XElement = New XElement("savedby")
             xEl.Add(xElSavedBy)
-            ' savedby is encoded with HTMLToCharCodes here and decoded with CharCodesToHTML in
-            ' FromXML. Comments use the two calls the other way round, so each field must be read
-            ' with the inverse of its write call.
+            ' savedby is written through HTMLToCharCodes here and read back through it in FromXML,
+            ' so a name that holds character codes is decoded rather than encoded again.
             xAtt = New XAttribute("value", modUtilities.HTMLToCharCodes(strCreatedBy))
             xElSavedBy.Add(xAtt)
 
@@ -766,7 +763,7 @@ ExitSub:
             Try
                 If xEl.Elements("savedby").Any Then
                     xElChild = CType(xEl.Element("savedby"), XElement)
-                    strCreatedBy = modUtilities.CharCodesToHTML(xElChild.Attribute("value").Value)
+                    strCreatedBy = modUtilities.HTMLToCharCodes(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
                 strCreatedBy = ""
@@ -775,7 +772,7 @@ ExitSub:
             Try
                 If xEl.Elements("sailarea").Any Then
                     xElChild = CType(xEl.Element("sailarea"), XElement)
-                    dblSailArea = CDbl(xElChild.Attribute("value").Value)
+                    dblSailArea = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                     strSailAreaUnits = xElChild.Attribute("units").Value
                     ' Any unit string other than the metric or imperial constant is stored as
                     ' metric.
@@ -791,7 +788,7 @@ ExitSub:
             Try
                 If xEl.Elements("sailweight").Any Then
                     xElChild = CType(xEl.Element("sailweight"), XElement)
-                    dblSailWeightKg = CDbl(xElChild.Attribute("value").Value)
+                    dblSailWeightKg = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
                 dblSailWeightKg = 0
@@ -878,8 +875,8 @@ ExitSub:
                         ' Both arrays grow together so each index holds one TWS/TWA pair. The
                         ' pairs keep document order, which is the order the curve is built from.
                         ReDim Preserve CtrlPt_twa(UBound(CtrlPt_tws))
-                        CtrlPt_tws(UBound(CtrlPt_tws)) = CDbl(xElChild.Attribute("TWS").Value)
-                        CtrlPt_twa(UBound(CtrlPt_twa)) = CDbl(xElChild.Attribute("TWA").Value)
+                        CtrlPt_tws(UBound(CtrlPt_tws)) = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("TWS").Value)
+                        CtrlPt_twa(UBound(CtrlPt_twa)) = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("TWA").Value)
                     Next
 
                 Catch ex As Exception

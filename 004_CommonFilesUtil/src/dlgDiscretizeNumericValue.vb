@@ -13,7 +13,7 @@ Public Class dlgDiscretizeNumericValue
       res(0) = numFrom.Value
 
       i = 0
-      While (res(i) + numStep.Value <= numTo.Value)
+      While (JalneRel.Misc.MathRound(res(i) + numStep.Value, _decimals) <= numTo.Value)
 
         i = i + 1
         ReDim Preserve res(i)
@@ -23,13 +23,13 @@ Public Class dlgDiscretizeNumericValue
       If chkAndTo2.Checked Then
         ' A later range always starts exactly at the previous end. For example, from 0 to 10 with
         ' step 3 gives 0; 3; 6; 9, so 10 is added before stepping on with numStep2.
-        If res(i) < numTo.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo.Value
         End If
 
-        While (res(i) + numStep2.Value <= numTo2.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep2.Value, _decimals) <= numTo2.Value)
 
           i = i + 1
           ReDim Preserve res(i)
@@ -40,13 +40,13 @@ Public Class dlgDiscretizeNumericValue
       End If
 
       If chkAndTo3.Checked Then
-        If res(i) < numTo2.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo2.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo2.Value
         End If
 
-        While (res(i) + numStep3.Value <= numTo3.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep3.Value, _decimals) <= numTo3.Value)
 
           i = i + 1
           ReDim Preserve res(i)
@@ -57,13 +57,13 @@ Public Class dlgDiscretizeNumericValue
       End If
 
       If chkAndTo4.Checked Then
-        If res(i) < numTo3.Value Then
+        If JalneRel.Misc.MathRound(res(i), _decimals) < numTo3.Value Then
           i = i + 1
           ReDim Preserve res(i)
           res(i) = numTo3.Value
         End If
 
-        While (res(i) + numStep4.Value <= numTo4.Value)
+        While (JalneRel.Misc.MathRound(res(i) + numStep4.Value, _decimals) <= numTo4.Value)
 
           i = i + 1
           ReDim Preserve res(i)

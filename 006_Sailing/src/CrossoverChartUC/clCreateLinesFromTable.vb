@@ -159,9 +159,10 @@ Public Class clCreateLinesFromTable
             Dim pts() As PointF
 
             X0 = dblMin
-            ' dblStep must be positive or the loop never ends. X0 grows by repeated addition, so
-            ' with a step of 0.1 the last level can land just above dblMax and be skipped.
-            While X0 <= dblMax
+            Dim intLevel As Integer = 0
+            ' dblStep must be positive or the loop never ends. Each level is computed from its
+            ' index, and dblMax is compared with a small tolerance so that rounding keeps the last level.
+            While X0 <= dblMax + dblStep * 0.000001
                 ' Whole levels are keyed without decimals ("BSP_6"), others with one decimal
                 ' ("BSP_6.5"). Levels that differ only past the first decimal share a key.
                 strFormat = CStr(IIf(MathRound(X0, 0) <> X0, "0.0", "0"))
@@ -211,7 +212,8 @@ Public Class clCreateLinesFromTable
                 ElseIf IsNothing(pts) Then
                     eh.Message("Error while creating line  " & strVarVal & ":" & vbCrLf & strError, clErrorHandling.MessageTypeEnum.Info)
                 End If
-                X0 += dblStep
+                intLevel += 1
+                X0 = dblMin + intLevel * dblStep
             End While
             eh.Message("Done.", clErrorHandling.MessageTypeEnum.Info)
             eh.SetProgressBarValue(100)
@@ -365,7 +367,8 @@ Public Class clCreateLinesFromTable
             Dim StrErr As String = ""
             eh.Message("Initializing interpolation...", clErrorHandling.MessageTypeEnum.Info)
             Dim X As Double = dblMin
-            While X <= dblMax 'Loop over all the values of the "isoline"
+            Dim intLevel As Integer = 0
+            While X <= dblMax + dblStep * 0.000001 'Loop over all the values of the "isoline"
                 Dim strFormat As String = CStr(IIf(MathRound(X, 0) <> X, "0.0", "0"))
                 strVarVal = strVarName & "_" & Format(X, strFormat)
                 ' A Boolean mask indexed (TWS bin, TWA bin).
@@ -373,7 +376,7 @@ Public Class clCreateLinesFromTable
                 For i As Integer = 0 To UBound(dblTWSBins)
                     For j As Integer = 0 To UBound(dblTWABins)
                         ' Exact Double equality, so each level must equal a stored table value. A
-                        ' level built by adding a fractional step, such as 0.1, may miss by
+                        ' level built from a fractional step, such as 0.1, may miss by
                         ' rounding and find no cells.
                         If cPolar.Eval(dblTWSBins(i), dblTWABins(j)) = X Then dblSubTable(i, j) = True
                     Next j
@@ -478,7 +481,8 @@ Public Class clCreateLinesFromTable
                         hshLines.Add(strVarVal, PtsToConvert)
                     End If
                 End If
-                X += dblStep
+                intLevel += 1
+                X = dblMin + intLevel * dblStep
             End While
             eh.Message("Done.", clErrorHandling.MessageTypeEnum.Info)
             eh.SetProgressBarValue(100)

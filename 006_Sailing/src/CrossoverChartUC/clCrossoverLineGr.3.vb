@@ -147,7 +147,7 @@ Partial Friend Class clCrossoverLineGr
             AddHandler curCtrlPt_T(iPt).AfterDragDropCursor, AddressOf BezierPointAfterDragDropCursor                                'for Drag and Drop
 
             curCtrlPt_P(iPt) = New clCustomCursor
-            grPolar.Cursors.Add(curCtrlPt_P(iPt))
+            If Not IsNothing(grPolar) Then grPolar.Cursors.Add(curCtrlPt_P(iPt))
             curCtrlPt_P(iPt).HorizontalCrosshairMode = CursorCrosshairMode.None
             curCtrlPt_P(iPt).PointStyle = PointStyle.SolidCircle
             curCtrlPt_P(iPt).SnapMode = CursorSnapMode.Floating
@@ -369,6 +369,11 @@ Partial Friend Class clCrossoverLineGr
 
         'Control point labels
         ReDim strControlPointLabels(UBound(aBezierPoints))              'array of PER Labels
+        If Not IsNothing(fntControlPointLabels) Then
+            For Each f As Font In fntControlPointLabels
+                If Not IsNothing(f) Then f.Dispose()
+            Next
+        End If
         ReDim fntControlPointLabels(UBound(aBezierPoints))              'array of PER Label fonts
         ReDim colControlPointLabels(UBound(aBezierPoints))              'array of PER Label colours
 
