@@ -45,8 +45,13 @@ Public Class ColumnMappingForm
                 Try
                     Dim message As String = ""
                     Dim bLoadedOK As Boolean = ColumnMapLoader.LoadTextFileDataHT(Me.mVTFilename, mDataHT, Me.mSelectedSheetName, message)
+                    If (Not bLoadedOK) Then
+                        MessageBox.Show("The column mappings could not be fully loaded." & Environment.NewLine & message,
+                                        "Column Mapping", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    End If
                 Catch ex As Exception
-
+                    MessageBox.Show("The column mappings could not be fully loaded." & Environment.NewLine & ex.Message,
+                                    "Column Mapping", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End Try
             End If
         End If
