@@ -218,21 +218,21 @@ Partial Public Class PlotAnnotation
                     ' White or Transparent would vanish on the chart, so those colours draw the
                     ' outline black. Any other colour is forced to alpha 255, so a translucent
                     ' element colour never fades the line itself.
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLnFl_T, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLnFl_T, StyledPlot).LineColor = Color.Black
                     End If
                 End If
                 If Not IsNothing(fPlLnFl_P) Then
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLnFl_P, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLnFl_P, StyledPlot).LineColor = Color.Black
                     End If
                 End If
                 If Not IsNothing(fPlLn_T) Then
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLn_T, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLn_T, StyledPlot).LineColor = Color.Black
@@ -536,7 +536,7 @@ Partial Public Class PlotAnnotation
                 ' setter.
                 If Not IsNothing(fPlLnFl_T) Then
                     CType(fPlLnFl_T, StyledPlot).LineWidth = fWidthDefault
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLnFl_T, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLnFl_T, StyledPlot).LineColor = Color.Black
@@ -544,7 +544,7 @@ Partial Public Class PlotAnnotation
                 End If
                 If Not IsNothing(fPlLnFl_P) Then
                     CType(fPlLnFl_P, StyledPlot).LineWidth = fWidthDefault
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLnFl_P, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLnFl_P, StyledPlot).LineColor = Color.Black
@@ -552,7 +552,7 @@ Partial Public Class PlotAnnotation
                 End If
                 If Not IsNothing(fPlLn_T) Then
                     CType(fPlLn_T, StyledPlot).LineWidth = fWidthDefault
-                    If Me.Color <> Color.White AndAlso mColor <> Color.Transparent Then
+                    If Me.Color.ToArgb() <> Color.White.ToArgb() AndAlso mColor <> Color.Transparent Then
                         CType(fPlLn_T, StyledPlot).LineColor = Color.FromArgb(255, mColor.R, mColor.G, mColor.B)
                     Else
                         CType(fPlLn_T, StyledPlot).LineColor = Color.Black
