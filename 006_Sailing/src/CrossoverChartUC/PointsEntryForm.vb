@@ -93,8 +93,7 @@ Partial Public Class PointsEntryForm
             If (Me.dgPoints.RowCount = 0) Then Return Nothing
             Dim retPts(Me.dgPoints.RowCount - 1) As System.Drawing.PointF
 
-            ' A cell that fails to convert ends the loop. That point and all later ones stay
-            ' (0,0). With "abc" in row 3 of 5, points 3 to 5 are (0,0).
+            ' OK_Button_Click lets no cell through that fails to convert.
             Try
                 For i = 0 To Me.dgPoints.RowCount - 1
                     retPts(i) = New System.Drawing.PointF(CSng(CDbl(Me.dgPoints.Rows(i).Cells.Item(Global.My.Resources.PASTEPTS_XCOL).Value)), CSng(CDbl(Me.dgPoints.Rows(i).Cells.Item(Global.My.Resources.PASTEPTS_YCOL).Value)))
@@ -112,6 +111,10 @@ Partial Public Class PointsEntryForm
     End Property
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If Not dgPoints.Rows.Cast(Of DataGridViewRow)().All(Function(r) IsNumeric(r.Cells(0).Value) AndAlso IsNumeric(r.Cells(1).Value)) Then
+            MsgBox("Each point needs two numbers.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
