@@ -149,14 +149,14 @@ Namespace CrossoverChartUC
         Private ReadOnly Property LowerRatio As Double
             Get
                 Dim span As Object = Maximum - Minimum
-                Return CDbl(If(span = 0, Value, Value / span))
+                Return CDbl(If(span = 0, Value, (Value - Minimum) / span))
             End Get
         End Property
 
         Private ReadOnly Property UpperRatio As Double
             Get
                 Dim span As Object = Maximum - Minimum
-                Return CDbl(If(span = 0, Value, UpperValue / span))
+                Return CDbl(If(span = 0, UpperValue, (UpperValue - Minimum) / span))
             End Get
         End Property
 
@@ -275,7 +275,7 @@ Namespace CrossoverChartUC
             CallByName(tickBounds, ResourceLoader.GetString(5408), CallType.Method, 0, 15)
 
             'Draw the tick marks and background track
-            TrackBarRenderer.DrawVerticalTrack(e.Graphics, trackBounds)
+            TrackBarRenderer.DrawHorizontalTrack(e.Graphics, trackBounds)
             ' One tick for each whole value, both ends included. For example, a range of 0 to 10
             ' draws 11 ticks.
             TrackBarRenderer.DrawHorizontalTicks(e.Graphics, tickBounds, Maximum - Minimum + 1, VisualStyles.EdgeStyle.Etched)
