@@ -34,7 +34,7 @@ Public Module WeightConversion
             ' cells parse as it.
             If sortDirection = SortOrder.Ascending Then
                 If (IsNumeric(STR1)) And (IsNumeric(Str2)) Then
-                    Return Val(STR1).CompareTo(Val(Str2))
+                    Return CDbl(STR1).CompareTo(CDbl(Str2))
                 ElseIf ((IsDate(STR1)) And (IsDate(Str2))) Then
                     Return Date.Parse(STR1).CompareTo(Date.Parse(Str2))
                 Else : Return String.Compare(STR1, Str2)
@@ -43,7 +43,7 @@ Public Module WeightConversion
                 ' Descending order swaps the operands rather than negating the result, so the same
                 ' three tests apply.
                 If (IsNumeric(STR1)) And (IsNumeric(Str2)) Then
-                    Return Val(Str2).CompareTo(Val(STR1))
+                    Return CDbl(Str2).CompareTo(CDbl(STR1))
                 ElseIf ((IsDate(STR1)) And (IsDate(Str2))) Then
                     Return Date.Parse(Str2).CompareTo(Date.Parse(STR1))
                 Else : Return String.Compare(Str2, STR1)
