@@ -22,7 +22,7 @@ Public Class clBoolFunctionParser
             Dim s As String = Formula_.Replace(StringTable.jq(32625), StringTable.jq(32628)).Replace(StringTable.jq(32637), StringTable.jq(32640)).Replace(StringTable.jq(32651), StringTable.jq(32654)) _
                 .Replace(StringTable.jq(21064), StringTable.jq(32663)).Replace(StringTable.jq(32674), StringTable.jq(3711)).Replace(StringTable.jq(32677), StringTable.jq(3716))
 
-            Return Formula_
+            Return s
         End Get
 
         Set(ByVal value As String)
@@ -114,7 +114,7 @@ Public Class clBoolFunctionParser
     ''' </summary>
     Public Function GetVariables(ByVal origVariableNames() As String) As String()
         Dim orderVariables() As String = ReorderAlphabetically(Variables_)
-        if IsNothing(origVariableNames) then
+        if IsNothing(origVariableNames) OrElse IsNothing(orderVariables) then
             Return orderVariables
         End If
 
@@ -147,7 +147,7 @@ Public Class clBoolFunctionParser
         ReDim UndeclaredVariables(UBound(Variables_))
         Dim iCntUndecl As Integer = -1
         For i As Integer = 0 To UBound(Variables_)
-            If Not AllVariableNames.Contains(Variables_(i)) Then
+            If Not AllVariableNames.Contains(Variables_(i), StringComparer.CurrentCultureIgnoreCase) Then
                 iCntUndecl += 1
                 UndeclaredVariables(iCntUndecl) = Variables_(i)
             End If
@@ -408,7 +408,7 @@ Public Class clBoolFunctionParser
 
         Dim dummy As String
         Dim strArr1(0 To UBound(strArr)) As String
-        strArr1 = strArr
+        Array.Copy(strArr, strArr1, strArr.Length)
         For j As Integer = LBound(strArr1) To UBound(strArr1)
             For i As Integer = LBound(strArr1) To UBound(strArr1) - 1
                 If strArr1(i).ToUpper > strArr1(i + 1).ToUpper Then
