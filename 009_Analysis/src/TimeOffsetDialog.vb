@@ -99,17 +99,23 @@ Partial Public Class TimeOffsetDialog
                         num_d.Value = 0
                     End If
                     value = value - num_d.Value * 86400
+                Else
+                    num_d.Value = 0
                 End If
 
                 'Set hour
                 If value >= 3600 Then
                     num_h.Value = CLng(value) \ 3600
                     value = value - num_h.Value * 3600
+                Else
+                    num_h.Value = 0
                 End If
                 'Set minute
                 If value >= 60 Then
                     num_m.Value = CLng(value) \ 60
                     value = value - num_m.Value * 60
+                Else
+                    num_m.Value = 0
                 End If
                 'Set second
                 num_s.Value = CDec(value)
