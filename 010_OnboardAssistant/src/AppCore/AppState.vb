@@ -166,7 +166,7 @@ Friend Module AppState
     ''' the disable and the matching re-enable must run on the same thread.
     ''' </summary>
     Public Declare Function Wow64DisableWow64FsRedirection Lib "kernel32" (ByRef OldValue As Long) As Boolean
-    Public Declare Function Wow64EnableWow64FsRedirection Lib "kernel32" (ByRef OldValue As Long) As Boolean
+    Public Declare Function Wow64EnableWow64FsRedirection Lib "kernel32" (ByVal OldValue As Boolean) As Boolean
 #End Region
 
 #Region "Licence state"
