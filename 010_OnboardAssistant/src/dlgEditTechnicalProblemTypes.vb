@@ -66,6 +66,7 @@ Public Class dlgEditTechnicalProblemTypes
 
     Private Sub dlgEditTechnicalProblemTypes_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim hasFocus As Boolean = txtTypes.Focus
+        Me.ActiveControl = txtTypes
     End Sub
 
 
