@@ -154,6 +154,7 @@ Public Class frmBalanceEvent
 
         'Process results from dlgAddTime
         If oTimeForm.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            oTimeForm.Dispose()
             Exit Sub
         Else
             Me.dtpDateTime.Value = oTimeForm.DateTime
