@@ -95,6 +95,7 @@ Public Class frmCalibrationEvent
         D.DateTime = dtpDateTime.Value
         D.StartPosition = FormStartPosition.CenterParent
         If D.ShowDialog() = DialogResult.Cancel Then
+            D.Dispose()
         Else
             dtpDateTime.Value = D.DateTime
             D.Dispose()
