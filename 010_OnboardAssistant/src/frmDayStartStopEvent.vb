@@ -81,6 +81,7 @@ Public Class frmDayStartStopEvent
         dSetClockDlg.StartPosition = FormStartPosition.CenterParent
         ' On Cancel the picker keeps its previous value.
         If dSetClockDlg.ShowDialog = DialogResult.Cancel Then
+            dSetClockDlg.Dispose()
             Return
         End If
         dtpDateTime.Value = dSetClockDlg.DateTime
