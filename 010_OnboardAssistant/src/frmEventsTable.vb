@@ -168,7 +168,7 @@ Public Class frmEventsTable
         ' ignored.
         If Not idx_selected < 0 Then
             Try
-                dgEvents.Rows(idx_selected).Selected = True
+                dgEvents.Rows(UBound(AppState.Data.Events.Ev) - idx_selected).Selected = True
             Catch ex As Exception
             End Try
 
