@@ -399,6 +399,7 @@ Public Class frmManualEntryEvent
         dlg.StartPosition = FormStartPosition.CenterParent
         Dim res = dlg.ShowDialog
         If res = DialogResult.Cancel Then
+            dlg.Dispose()
             Exit Sub
         End If
         dtpDateTime.Value = dlg.DateTime
