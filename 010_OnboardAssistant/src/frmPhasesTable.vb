@@ -67,6 +67,11 @@ Public Class frmPhasesTable
         column = tblPhases.Columns.Add(kstrColComments, System.Type.GetType("System.String"))
         column = tblPhases.Columns.Add(kstrColTestSubject, System.Type.GetType("System.String"))
 
+        'Remove icon columns left from an earlier setup so they are not added twice
+        If dgPhase.Columns.Contains("Mouse4.ico") Then dgPhase.Columns.Remove("Mouse4.ico")
+        If dgPhase.Columns.Contains("Delete.ico") Then dgPhase.Columns.Remove("Delete.ico")
+        If dgPhase.Columns.Contains(kstrColOnboardEditIndex) Then dgPhase.Columns.Remove(kstrColOnboardEditIndex)
+
         'Fill the phases table
         Me.dgPhase.DataSource = tblPhases
 
