@@ -65,7 +65,7 @@ Public Class frmPhotoEvent
                         rdbMainsail.Checked = True
                     ElseIf cs.SailType.Group = SailGroupEnum.Spinnaker Then
                         rdbSpinnaker.Checked = True
-                    ElseIf cs.SailType.Group = SailGroupEnum.Spinnaker Then
+                    ElseIf cs.SailType.Group = SailGroupEnum.Headsail Then
                         If cs.SailType.IsStaysail Then
                             rdbStaysail.Checked = True
                         Else
@@ -270,6 +270,7 @@ Public Class frmPhotoEvent
         dlg.DateTime = dtpDateTime.Value
         dlg.StartPosition = FormStartPosition.CenterParent
         If dlg.ShowDialog = DialogResult.Cancel Then
+            dlg.Dispose()
             Exit Sub
         End If
         Me.dtpDateTime.Value = dlg.DateTime
