@@ -70,7 +70,7 @@ Public Class frmRaceEvent
                             End If
                         Else
                             ' Mark 3 normally ends the sequence, and Finish is suggested.
-                            If Ev.RaceOrMarkNum = 3 And Not Ev.IsDogLeg AndAlso GetMarkIsDogLeg(1, evs) Then
+                            If Ev.RaceOrMarkNum = 3 And Not Ev.IsDogLeg AndAlso GetMarkIsDogLeg(Ev.RaceOrMarkNum, evs) Then
                                 rdbRaceMark.Checked = True
                                 lblRaceOrMark.Text = "Mark Number"
                                 chkDogLeg.Enabled = True
@@ -78,7 +78,7 @@ Public Class frmRaceEvent
                                 chkDogLeg.Checked = True
                             Else
                                 rdbRaceFinish.Checked = True
-                                Try : cboRaceNum.SelectedIndex = cboRaceNum.Items.IndexOf(Ev.Attribute) : Catch ex As Exception : End Try
+                                Try : cboRaceNum.SelectedIndex = cboRaceNum.Items.IndexOf(GetRacesFinishedBeforeDateTime(dtpDateTime.Value, evs).ToString) : Catch ex As Exception : End Try
 
                             End If
 
@@ -221,9 +221,9 @@ Public Class frmRaceEvent
                     If evs.Ev(i).DateTime > d Then
                         Exit For
                     ElseIf evs.Ev(i).EventType = CommonFilesPerf.PerformanceObjects.EventTypeEnum.RaceMark Then
-                        LastRaceOrMarkNum = evs.Ev(i).RaceOrMarkNum + 1
+                        LastRaceOrMarkNum = evs.Ev(i).RaceOrMarkNum
                     Else
-                        LastRaceOrMarkNum = 1
+                        LastRaceOrMarkNum = 0
                     End If
                 Next
 
@@ -364,8 +364,8 @@ Public Class frmRaceEvent
         If ch.ShowDialog = Windows.Forms.DialogResult.Cancel Then
         Else
             dtpDateTime.Value = ch.DateTime
-            ch.Dispose()
         End If
+        ch.Dispose()
 
     End Sub
     Private Sub btnStart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStart.Click, btn5min.Click, btn4min.Click, btn1min.Click
@@ -389,6 +389,7 @@ Public Class frmRaceEvent
         ' The radio is checked before the number is set because, when the radio changes, its
         ' handler sets the mark number from NextRaceOrMarkNum and clears the dog leg.
         rdbRaceMark.Checked = True
+        chkDogLeg.Checked = False
         If sender Is btnMark1 Then
             Try : cboMarkNum.SelectedIndex = cboMarkNum.Items.IndexOf((1).ToString) : Catch ex As Exception : End Try
         ElseIf sender Is btnMark2 Then
