@@ -10,12 +10,13 @@ Public Class frmStartStopTesting
 
 
     Public Overloads Sub InitializeForm()
-        InitializeForm("")
+        InitializeForm(False)
     End Sub
 
     Public Overloads Sub InitializeForm(bStartTesting As Boolean)
         dtpDateTime.Value = Now
         bUpdateEvent = False
+        txtComments.Text = ""
         If bStartTesting Then
             rdbStartTesting.Checked = True
         Else
@@ -31,6 +32,11 @@ Public Class frmStartStopTesting
         currentEvent = oldEv
         dtpDateTime.Value = currentEvent.DateTime
         bUpdateEvent = True
+        If currentEvent.EventType = EventTypeEnum.StartTesting Then
+            rdbStartTesting.Checked = True
+        Else
+            rdbStopTesting.Checked = True
+        End If
         txtComments.Text = currentEvent.Comments
         txtComments.Focus()
         Ok = False
