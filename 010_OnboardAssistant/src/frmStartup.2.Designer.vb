@@ -173,7 +173,7 @@ Partial Class frmStartup
         'dtpBtD_Date
         '
         Me.dtpBtD_Date.CustomFormat = "Short"
-        Me.dtpBtD_Date.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtpBtD_Date.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtpBtD_Date.Location = New System.Drawing.Point(349, 40)
         Me.dtpBtD_Date.Name = "dtpBtD_Date"
         Me.dtpBtD_Date.Size = New System.Drawing.Size(106, 20)
