@@ -110,6 +110,7 @@ Partial Public Class frmStartup
 
         Dim g As Graphics = Me.CreateGraphics()
         Dim dpiX As Double = g.DpiX
+        g.Dispose()
 
         If dpiX <> DpiFor100Percent Then
             ErrorHandler.Message(modUtilities.msDpi_Not_100_Per, clErrorHandling.MessageTypeEnum.normal)
