@@ -120,7 +120,7 @@ Partial Public Class frmStartup
             If Not OK Then
                 If strCalibrationVersion <> My.Resources.S_007 Then
                     ErrorHandler.Message(strCalibrationVersion, CommonFilesUtil.clErrorHandling.MessageTypeEnum.StandardAlert)
-                    epErrorProvider.SetError(lblConfigFile, strErrorMessage)
+                    epErrorProvider.SetError(lblConfigFile, strCalibrationVersion)
                     Exit Sub
                 End If
             End If
