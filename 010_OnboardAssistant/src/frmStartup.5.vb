@@ -213,8 +213,8 @@ Partial Public Class frmStartup
             ' Convert to major, minor and build #
             ' ---------------------------------------------------------------------------------------
             Try
-                ' Fewer than two parts or a non-numeric part throws here, and the catch exits with
-                ' no message. The cursor has already been reset by then.
+                ' Fewer than two parts or a non-numeric part throws here, and the catch reports it
+                ' and exits. The cursor has already been reset by then.
                 version_online(0) = CInt(s_online_versions(0))
                 version_online(1) = CInt(s_online_versions(1))
                 If s_online_versions.Length >= 3 Then
@@ -223,6 +223,7 @@ Partial Public Class frmStartup
                     version_online(2) = 0
                 End If
             Catch ex As Exception
+                Dim iMsg As MsgBoxResult = MsgBox("There was a problem trying to check for updates:" & ex.Message, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly)
                 Exit Sub
             End Try
 
