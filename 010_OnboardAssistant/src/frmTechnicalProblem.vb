@@ -37,9 +37,9 @@ Public Class frmTechnicalProblem
             For i = 0 To v_strTechPBTypes.Count - 1
                 Dim idx As Integer = cboTechnicalProblem.Items.Add(v_strTechPBTypes(i))
             Next
-            cboTechnicalProblem.SelectedText = ""
+            cboTechnicalProblem.SelectedIndex = iEmptyIndex
         Catch ex As Exception
-
+            AppState.ErrorHandler.Message("Error filling technical problem types. " & ex.Message, clErrorHandling.MessageTypeEnum.Crash)
         End Try
         ' Reset so a reused instance does not carry an earlier confirmation.
         Ok = False
@@ -74,7 +74,7 @@ Public Class frmTechnicalProblem
         Next
         ' Only the preselection is guarded, so the comments below still load if it fails.
         Try
-            cboTechnicalProblem.SelectedText = oEvent.Attribute
+            cboTechnicalProblem.SelectedItem = oEvent.Attribute
         Catch ex As Exception
         End Try
         txtComments.Text = oEvent.Comments
@@ -176,10 +176,12 @@ Public Class frmTechnicalProblem
         dlgEditTechnicalProblemTypes.StartPosition = FormStartPosition.CenterParent
         ' Cancel leaves both the list and the configuration unchanged.
         If dlgEditTechnicalProblemTypes.ShowDialog() = Windows.Forms.DialogResult.Cancel Then
+            dlgEditTechnicalProblemTypes.Dispose()
             Exit Sub
         End If
 
         Dim strTechnicalProblemTypes As String() = dlgEditTechnicalProblemTypes.TechnicalProblemTypes
+        dlgEditTechnicalProblemTypes.Dispose()
         If IsNothing(strTechnicalProblemTypes) Then
             Exit Sub
         End If
