@@ -309,6 +309,10 @@ Public Class frmUDPtoAdrena
         ' Listening starts before the test message, which asks the other end to send to this
         ' receive port.
         Dim res As Boolean = UDP.UDP_Listen(CInt(RcvPort))
+        If Not res Then
+            err = "Unable to listen on port " & RcvPort
+            Return False
+        End If
         System.Threading.Thread.Sleep(100)
         SendUDP("Test Connection: Please Send " & txtRcvIP.Text & ":" & RcvPort)
         Return True
@@ -344,6 +348,8 @@ Public Class frmUDPtoAdrena
             Dim tmp As DateTime = Now
             eUDP_Send(tmp.ToString("HH:mm:ss") & " Sent: " & msg)
         Catch ex As Exception
+            AppState.ErrorHandler.Message("Send failed: " & ex.Message, clErrorHandling.MessageTypeEnum.Errors)
+            eUDP_Info("Send failed: " & ex.Message)
         End Try
     End Sub
 
