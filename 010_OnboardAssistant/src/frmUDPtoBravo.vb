@@ -59,7 +59,7 @@ Public Class frmUDPtoBravo
     Public ReadOnly Property HasPerf() As Boolean
         Get
             'RBS Data Pack
-            Return chkPerfDataVspars.Checked AndAlso chkAWA.Checked Or chkBSP.Checked Or chkHEEL.Checked
+            Return chkPerfDataVspars.Checked AndAlso (chkAWA.Checked Or chkBSP.Checked Or chkHEEL.Checked)
         End Get
     End Property
 #End Region
@@ -535,16 +535,16 @@ Public Class frmUDPtoBravo
             ' left unchanged.
             Dim bSu As Boolean = mrbspClient.SetSetting(c_sDefaultRBSWindTableSpdName, CDbl(gSailChangeFromOBA._windAngle))
             Dim bAn As Boolean = mrbspClient.SetSetting(c_sDefaultRBSWindTableAngName, CDbl(gSailChangeFromOBA._windSpeed))
+            If Not (bSu AndAlso bAn) Then Throw New Exception("The RBS did not accept the wind table settings.")
 
             AppState.ErrorHandler.Message("Wind table settings set in the RBS. OBA sets up."" ", clErrorHandling.MessageTypeEnum.MSG_IMPORTANT)
+            ' The snapshot is taken only once both settings were accepted, so a failed send is
+            ' tried again on the next match.
+            mSailChangeFromOBALatestReceived = New WindTableRow(gSailChangeFromOBA)
         Catch ex As Exception
             AppState.ErrorHandler.Message("Couldn't set Bravo wind table settings: " & ex.Message, clErrorHandling.MessageTypeEnum.MSG_STANDARD)
             ShowMessage("Couldn't set Bravo wind table settings.")
         End Try
-
-        ' The snapshot is taken even when SetSetting threw. A failed send is therefore not
-        ' repeated for the same row until a different row has been matched.
-        mSailChangeFromOBALatestReceived = New WindTableRow(gSailChangeFromOBA)
     End Sub
 #End Region
 #Region "Reset UDP"
@@ -1294,16 +1294,16 @@ Public Class frmUDPtoBravo
     End Sub
 
     Private Sub btnGetCurrWindTables_Click(sender As Object, e As System.EventArgs) Handles btnGetCurrWindTables.Click
-        ' Both rows at -1 means no wind table row has been matched since the form was created.
+        ' Both rows at -1 means no wind table row has been set in the RBS since the form was created.
         If IsNothing(mSailChangeFromOBALatestReceived) OrElse
             mSailChangeFromOBALatestReceived._windSpeed < 0 And mSailChangeFromOBALatestReceived._windAngle < 0 Then
             ShowMessage(c_sCouldNotUpdateWind)
             Exit Sub
         End If
-        ShowMessage(c_sReceivedSpdActual & CStr(mSailChangeFromOBALatestReceived._windSpeed))
-        ShowMessage(c_sReceivedAngActual & CStr(mSailChangeFromOBALatestReceived._windAngle))
-        AppState.ErrorHandler.Message(c_sOBARequestsSpdAngSetting & CStr(mSailChangeFromOBALatestReceived._windSpeed) & "/" &
-          CStr(mSailChangeFromOBALatestReceived._windAngle), clErrorHandling.MessageTypeEnum.MSG_STANDARD)
+        ShowMessage(c_sReceivedSpdActual & CStr(mSailChangeFromOBALatestReceived._windAngle))
+        ShowMessage(c_sReceivedAngActual & CStr(mSailChangeFromOBALatestReceived._windSpeed))
+        AppState.ErrorHandler.Message(c_sOBARequestsSpdAngSetting & CStr(mSailChangeFromOBALatestReceived._windAngle) & "/" &
+          CStr(mSailChangeFromOBALatestReceived._windSpeed), clErrorHandling.MessageTypeEnum.MSG_STANDARD)
     End Sub
 
 #End Region
@@ -1360,7 +1360,7 @@ Public Class frmUDPtoBravo
                 msgT &= "OBA Sail Name: " & IIf(cg._sailName = "", "<Mainsail Only>", cg._sailName) & ", Mainsail Reef: " & IIf(cg._reefLevel < 0, "<Not Used>", cg._reefLevel)
             End If
             msgT &= ", Wind Table Speed row: " & cg._windAngle
-            msgT &= ", Wind Table Angle row: " & cg._windAngle
+            msgT &= ", Wind Table Angle row: " & cg._windSpeed
         Next
 
         msgT &= vbNewLine
