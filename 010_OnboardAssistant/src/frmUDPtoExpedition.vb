@@ -213,6 +213,11 @@ Public Class frmUDPtoExpedition
             AddHandler _UDP.UDP_Error, AddressOf Me.UDP_APP_ERROR
             AddHandler _UDP.UDP_Info, AddressOf Me.UDP_INFORM
             Dim bOk As Boolean = _UDP.UDP_Listen(Me.RcvPort)
+            If Not bOk Then
+                Me.epErrorProvider.SetError(Me.numSendPort, "Receive port could not be opened.")
+                err = "Receive port could not be opened."
+                Return False
+            End If
             ' Pause 100 ms after opening the listener before the clientready notice goes out.
             System.Threading.Thread.Sleep(100)
 
@@ -254,7 +259,8 @@ Public Class frmUDPtoExpedition
             Me._UDP.UDP_Send(SendIP, SendPort, msg)
             Me.UDP_PERFORMANCE_INFORM(Now.ToString("[hh:mm:ss]") & " - To Expedition:  " & msg)
         Catch ex As Exception
-
+            AppState.ErrorHandler.Message("Failed to send message. " & ex.Message, clErrorHandling.MessageTypeEnum.FAULT)
+            UDP_STATUS_INFORM("Failed to send message. " & ex.Message)
         End Try
     End Sub
     Private Sub UDP_PERFORMANCE_INFORM(ByVal d As String)
