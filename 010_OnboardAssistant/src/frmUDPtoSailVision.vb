@@ -233,6 +233,16 @@ Public Class frmUDPtoSailVision
 		AddHandler m_keepAlive.DataArrival, AddressOf Data_Arrival
 		AddHandler m_keepAlive.UDP_Error, AddressOf UDP_Error
 		Dim resultConxFromGPS As Boolean = m_keepAlive.UDP_Listen(txtRcvPort.Text)
+		If Not resultConxFromGPS Then
+			RemoveHandler m_keepAlive.UDP_Error, AddressOf UDP_Error
+			RemoveHandler m_keepAlive.DataArrival, AddressOf Data_Arrival
+			Dim failedSocket As clUPDSocket = m_keepAlive
+			m_keepAlive = Nothing
+			failedSocket.Close()
+			Me.epErrorProvider.SetError(txtRcvPort, "Could not open the rcv port")
+			msgErr = "Could not open the rcv port"
+			Return False
+		End If
 		' These two sleeps block the calling thread for 200 ms before the start message.
 		Thread.Sleep(100)
 
@@ -255,15 +265,19 @@ Public Class frmUDPtoSailVision
         ' Nothing.
         SendUDP("@STOP-TM#")
         Thread.Sleep(200)
+      Catch ex As Exception
 
+      End Try
+
+      Try
         RemoveHandler m_keepAlive.UDP_Error, AddressOf UDP_Error
         RemoveHandler m_keepAlive.DataArrival, AddressOf Data_Arrival
         m_keepAlive.Close()
-
-        ' Any exception is swallowed; m_keepAlive is cleared only when every step above succeeds.
-        m_keepAlive = Nothing
       Catch ex As Exception
 
+      Finally
+        ' Any exception is swallowed; m_keepAlive is cleared even when a step above fails.
+        m_keepAlive = Nothing
       End Try
 
     End If
