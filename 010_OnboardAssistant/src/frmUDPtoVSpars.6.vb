@@ -554,11 +554,15 @@ Partial Public Class frmUDPtoVSpars
 
                 ' WriteLogFile runs only when the file is missing. After that every frame is
                 ' appended.
-                If Not File.Exists(_logFilePath) Then Call WriteLogFile()
-                My.Computer.FileSystem.WriteAllText(_logFilePath, strLine & StringTable.ToEnglish(2120), True)
+                Try
+                    If Not File.Exists(_logFilePath) Then Call WriteLogFile()
+                    My.Computer.FileSystem.WriteAllText(_logFilePath, strLine & StringTable.ToEnglish(2120), True)
 
-                If Me.Visible And (btnShowHideMessage.Text = StringTable.ToEnglish(12926)) And chkFreeze.Checked = False Then _
-                    Call AppState.ErrorHandler.Message(StringTable.ToEnglish(85641), clErrorHandling.MessageTypeEnum.USER_INFO)
+                    If Me.Visible And (btnShowHideMessage.Text = StringTable.ToEnglish(12926)) And chkFreeze.Checked = False Then _
+                        Call AppState.ErrorHandler.Message(StringTable.ToEnglish(85641), clErrorHandling.MessageTypeEnum.USER_INFO)
+                Catch exLog As Exception
+
+                End Try
             End If
 
             'forward the stripe data to DfW
@@ -794,7 +798,7 @@ Partial Public Class frmUDPtoVSpars
         '--------------------------------------------------------------------
         'Description: Reset the DfW or Exp variable mapping
         '--------------------------------------------------------------------
-        If MsgBox(StringTable.ToEnglish(85965), MsgBoxStyle.OkCancel Or MsgBoxStyle.Critical Or MsgBoxStyle.Question) = MsgBoxResult.Cancel Then Exit Sub
+        If MsgBox(StringTable.ToEnglish(85965), MsgBoxStyle.OkCancel Or MsgBoxStyle.Question) = MsgBoxResult.Cancel Then Exit Sub
 
         If rdbData_DfW.Checked Then
             Call BuildTriggerMessage()
