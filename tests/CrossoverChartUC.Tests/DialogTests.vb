@@ -81,6 +81,29 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub TypedCoordinateThatIsNoNumberKeepsTheDialogOpen()
+        Dim stayedOpen As Boolean
+        Dim box As New Timer With {.Interval = 50}
+        AddHandler box.Tick, Sub() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso Not TypeOf f Is PointsEntryForm)?.Close()
+        WhenOpen(Of PointsEntryForm)(Sub(dlg)
+                                         Dim vals(,) As String = {{"8", "50"}, {"12", "4o"}, {"16", "60"}, {"12", "80"}}
+                                         For i As Integer = 0 To 3
+                                             dlg.dgPoints.Rows(i).Cells(0).Value = vals(i, 0)
+                                             dlg.dgPoints.Rows(i).Cells(1).Value = vals(i, 1)
+                                         Next
+                                         box.Start()
+                                         dlg.OK_Button.PerformClick()
+                                         stayedOpen = dlg.DialogResult = DialogResult.None
+                                         dlg.dgPoints.Rows(1).Cells(1).Value = "40"
+                                         dlg.OK_Button.PerformClick()
+                                     End Sub)
+        chart.MenuAddNewElement("J2", ElementOrLineType.NewElement, True, False)
+        box.Stop()
+        Assert.True(stayedOpen)
+        Assert.Equal(New Single() {50, 40, 60, 80}, chart.GetElementControlPoints("J2").Select(Function(p) p.Y))
+    End Sub
+
+    <Fact>
     Public Sub CrossoverTableNamesTheSailsOfEachBin()
         ' J1 covers TWS 6-14 / TWA 40-70, A2 covers TWS 10-20 / TWA 60-120. With these bins the
         ' TWS bins span 0-6, 6-10, 10-14, 14-32 and the TWA bins 0-37.5, 37.5-72.5, 72.5-110, 110-180.
