@@ -125,7 +125,7 @@ Partial Public Class clCrossoverElementGr
                     ' White and transparent lines are drawn black. Any other colour has its alpha
                     ' forced to 255, so ARGB(128, 255, 0, 0) draws as opaque red. Control points
                     ' below get colour_ with its alpha unchanged.
-                    If Me.Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                    If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                         pltBezierPlot_T.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                     Else
                         pltBezierPlot_T.LineColor = Color.Black
@@ -133,7 +133,7 @@ Partial Public Class clCrossoverElementGr
                 End If
 
                 If IsNothing(pltBezierPlot_P) = False Then
-                    If Me.Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                    If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                         pltBezierPlot_P.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                     Else
                         pltBezierPlot_P.LineColor = Color.Black
@@ -142,7 +142,7 @@ Partial Public Class clCrossoverElementGr
 
 
                 If IsNothing(pltBezierPlot_A) = False Then
-                    If Me.Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                    If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                         pltBezierPlot_A.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                     Else
                         pltBezierPlot_A.LineColor = Color.Black

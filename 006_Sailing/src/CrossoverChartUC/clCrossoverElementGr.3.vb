@@ -391,7 +391,7 @@ Partial Public Class clCrossoverElementGr
         pltBezierPlot_T.LineWidth = 2
         ' The outline uses the element colour at full alpha. White or transparent elements get a
         ' black outline so it stays visible.
-        If Me.Colour <> Color.White AndAlso Me.colour_ <> Color.Transparent Then
+        If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso Me.colour_ <> Color.Transparent Then
             pltBezierPlot_T.LineColor = Color.FromArgb(255, Me.colour_.R, Me.colour_.G, Me.colour_.B)
         Else
             pltBezierPlot_T.LineColor = Color.Black
@@ -426,7 +426,7 @@ Partial Public Class clCrossoverElementGr
         pltBezierPlot_P.FillBase = XYPlotFillBase.OrdinateAxis
         pltBezierPlot_P.FillMode = PlotFillMode.ToBase
         pltBezierPlot_P.LineWidth = 2
-        If Me.Colour <> Color.White AndAlso Me.colour_ <> Color.Transparent Then
+        If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso Me.colour_ <> Color.Transparent Then
             pltBezierPlot_P.LineColor = Color.FromArgb(255, Me.colour_.R, Me.colour_.G, Me.colour_.B)
         Else
             pltBezierPlot_P.LineColor = Color.Black
@@ -447,7 +447,7 @@ Partial Public Class clCrossoverElementGr
         pltBezierPlot_A.FillBase = XYPlotFillBase.OrdinateAxis
         pltBezierPlot_A.FillMode = PlotFillMode.ToBase
         pltBezierPlot_A.LineWidth = 2
-        If Me.Colour <> Color.White AndAlso Me.colour_ <> Color.Transparent Then
+        If Me.Colour.ToArgb() <> Color.White.ToArgb() AndAlso Me.colour_ <> Color.Transparent Then
             pltBezierPlot_A.LineColor = Color.FromArgb(255, Me.colour_.R, Me.colour_.G, Me.colour_.B)
         Else
             pltBezierPlot_A.LineColor = Color.Black

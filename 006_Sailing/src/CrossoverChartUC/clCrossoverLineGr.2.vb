@@ -204,17 +204,17 @@ Partial Friend Class clCrossoverLineGr
                 ' alpha SHAPE_OPACITY * 255 = 255, so any alpha in the value is dropped, e.g.
                 ' (128, 200, 0, 0) becomes (255, 200, 0, 0). Control points below still get the
                 ' colour unchanged.
-                If Not Colour = Color.White AndAlso colour_ <> Color.Transparent Then
+                If Not Colour.ToArgb() = Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                     pltBezierPlot_T.LineColor = Color.FromArgb(SHAPE_OPACITY * 255, colour_.R, colour_.G, colour_.B)
                 Else
                     pltBezierPlot_T.LineColor = Color.Black
                 End If
-                If Not Colour = Color.White AndAlso colour_ <> Color.Transparent Then
+                If Not Colour.ToArgb() = Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                     pltBezierPlot_P.LineColor = Color.FromArgb(SHAPE_OPACITY * 255, colour_.R, colour_.G, colour_.B)
                 Else
                     pltBezierPlot_P.LineColor = Color.Black
                 End If
-                If Not Colour = Color.White AndAlso colour_ <> Color.Transparent Then
+                If Not Colour.ToArgb() = Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                     pltBezierPlot_A.LineColor = Color.FromArgb(SHAPE_OPACITY * 255, colour_.R, colour_.G, colour_.B)
                 Else
                     pltBezierPlot_A.LineColor = Color.Black

@@ -282,7 +282,7 @@ Partial Friend Class clCrossoverLineGr
         pltBezierPlot_T.FillMode = PlotFillMode.None
         pltBezierPlot_T.LineWidth = 2
         ' Uses an opaque copy of the line colour. White or transparent falls back to black.
-        If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+        If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
             pltBezierPlot_T.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
         Else
             pltBezierPlot_T.LineColor = Color.Black
@@ -311,7 +311,7 @@ Partial Friend Class clCrossoverLineGr
         If Not IsNothing(grPolar) Then pltBezierPlot_P.YAxis = grPolar.YAxes(0)
         pltBezierPlot_P.FillMode = PlotFillMode.None
         pltBezierPlot_P.LineWidth = 2
-        If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+        If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
             pltBezierPlot_P.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
         Else
             pltBezierPlot_P.LineColor = Color.Black
@@ -329,7 +329,7 @@ Partial Friend Class clCrossoverLineGr
         If Not IsNothing(grAppWind) Then pltBezierPlot_A.YAxis = grAppWind.YAxes(0)
         pltBezierPlot_A.FillMode = PlotFillMode.None
         pltBezierPlot_A.LineWidth = 2
-        If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+        If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
             pltBezierPlot_A.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
         Else
             pltBezierPlot_A.LineColor = Color.Black

@@ -173,7 +173,7 @@ Namespace CrossoverChartUC
                             pltBezierPlot_T.LineWidth = linewidth_
                             ' A white or transparent line colour is restored as black. Any other
                             ' colour is restored fully opaque (alpha 255), whatever alpha it had.
-                            If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                            If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                                 pltBezierPlot_T.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                             Else
                                 pltBezierPlot_T.LineColor = Color.Black
@@ -181,7 +181,7 @@ Namespace CrossoverChartUC
                         End If
                         If Not IsNothing(pltBezierPlot_P) Then
                             pltBezierPlot_P.LineWidth = linewidth_
-                            If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                            If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                                 pltBezierPlot_P.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                             Else
                                 pltBezierPlot_P.LineColor = Color.Black
@@ -189,7 +189,7 @@ Namespace CrossoverChartUC
                         End If
                         If Not IsNothing(pltBezierPlot_A) Then
                             pltBezierPlot_A.LineWidth = linewidth_
-                            If Colour <> Color.White AndAlso colour_ <> Color.Transparent Then
+                            If Colour.ToArgb() <> Color.White.ToArgb() AndAlso colour_ <> Color.Transparent Then
                                 pltBezierPlot_A.LineColor = Color.FromArgb(255, colour_.R, colour_.G, colour_.B)
                             Else
                                 pltBezierPlot_A.LineColor = Color.Black
