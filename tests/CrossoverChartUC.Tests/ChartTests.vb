@@ -63,6 +63,13 @@ Public Class ChartTests
     End Sub
 
     <Fact>
+    Public Sub WhiteElementPickedAsRgbIsOutlinedBlack()
+        ' White as the colour dialog or a colour scheme gives it, built from its R, G and B.
+        Dim el = chart.AddNewElement("J1", "", ElementOrLineType.NewElement, Color.FromArgb(255, 255, 255), False, TWS, TWA)
+        Assert.Equal(Color.Black.ToArgb, el.pltBezierPlot_T.LineColor.ToArgb)
+    End Sub
+
+    <Fact>
     Public Sub SavedChartLoadsBackEqual()
         chart.AddNewElement("J1", "Jibs", ElementOrLineType.NewElement, Color.Red, False, TWS, TWA)
         chart.AddNewElement("A2", "", ElementOrLineType.NewElement, Color.Green, True, {10, 14, 18}, {100, 120, 140})
