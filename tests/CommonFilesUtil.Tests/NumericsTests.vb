@@ -185,4 +185,18 @@ Public Class FormulaParserTests
         b.Formula = "TWS>10 AND TWA<90"
         Assert.NotEqual("", b.CheckFormula)
     End Sub
+
+    <Fact>
+    Public Sub BoolParserListingVariablesKeepsLongNamesWhole()
+        Dim b As New clBoolFunctionParser
+        b.Formula = "(TWA_Target<50) AND (TWA<40)"
+        Assert.Equal(New String() {"TWA", "TWA_Target"}, b.GetVariables({"TWA", "TWA_Target"}))
+        b("TWA") = 35
+        b("TWA_Target") = 45
+        Dim err As String = ""
+        Assert.True(b.Evaluate(err), err)
+        b = New clBoolFunctionParser
+        b.Formula = "TRUE"
+        Assert.Null(b.GetVariables({"TWA"}))
+    End Sub
 End Class

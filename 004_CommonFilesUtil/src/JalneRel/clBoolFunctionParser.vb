@@ -179,7 +179,7 @@ Namespace JalneRel
             formulaLocalCase = SortVariables(varNames)
 
             ' Without a list, the names come back uppercase and in alphabetical order.
-            If IsNothing(origVariableNames) Then Return formulaLocalCase
+            If IsNothing(origVariableNames) OrElse IsNothing(formulaLocalCase) Then Return formulaLocalCase
 
             ReDim localCase(UBound(origVariableNames))
             For i = 0 To UBound(origVariableNames)
@@ -530,9 +530,7 @@ Namespace JalneRel
 
             Dim retValue(UBound(items)) As String
 
-            ' As in eQsort, items is sorted in place. GetVariables passes the field varNames, so
-            ' that array is left in alphabetical order rather than longest first.
-            retValue = items
+            Array.Copy(items, retValue, items.Length)
 
             Dim i, j As Integer
             Dim aux As String
