@@ -24,7 +24,7 @@ Public Class dlgFilterFormulaTester
 
         ' Rows are listed alphabetically. When the result is Nothing no rows are added, and the
         ' grid shows only the two column headers.
-        Dim vars() As String = StringArray_ReorderAlphabetically(formula_.Variables)
+        Dim vars() As String = formula_.GetVariables(Nothing)
 
         If Not IsNothing(vars) Then
 
