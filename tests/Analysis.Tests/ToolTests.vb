@@ -203,6 +203,15 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub TimeOffsetReadsBackASmallerOffsetSetAfterALargerOne()
+        Using dlg As New TimeOffsetDialog
+            dlg.OffsetSeconds = 90061
+            dlg.OffsetSeconds = -30
+            Assert.Equal(-30.0, dlg.OffsetSeconds)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MergeJoinsLogsOnTheirSharedTimeColumns()
         Dim a As String = WriteLog("m1.csv", "Date,Time,BSP", "2023-06-01,12:00:01,6.6", "2023-06-01,12:00:00,6.5")
         Dim b As String = WriteLog("m2.csv", "Date,Time,TWS,BSP", "2023-06-01,12:00:00,12,9", "2023-06-01,12:00:02,13,7")
