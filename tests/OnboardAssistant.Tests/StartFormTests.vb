@@ -178,6 +178,17 @@ Public Class StartFormTests
     End Sub
 
     <Fact>
+    Public Sub AConfigurationFileThatCannotBeReadIsMarked()
+        Dim frm = NewStartForm()
+        frm.txtConfigFilePath.Text = Path.Combine(Folder, "gone.xml")
+        Using New DialogDriver(Press("Yes")) ' no sails chosen: start anyway; the alert is closed
+            SailingDayTests.Click(frm.btnDone)
+        End Using
+        Assert.Contains("gone.xml", frm.epErrorProvider.GetError(frm.lblConfigFile))
+        frm.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ManageSailsOpensOnADayWithoutAStart()
         Dim frm = NewStartForm()
         ' A day with a stop and no start (a day without a stop is mended with frmMain's Manage sails).
