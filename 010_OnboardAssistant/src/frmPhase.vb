@@ -1017,7 +1017,7 @@ Public Class frmPhase
         dlgTime.StartPosition = FormStartPosition.CenterParent
         Dim res As DialogResult = dlgTime.ShowDialog()
         ' The picker changes only when the dialog is confirmed.
-        If res = DialogResult.Cancel Then Return
+        If res = DialogResult.Cancel Then dlgTime.Dispose() : Return
 
         dtpStartDateTime.Value = dlgTime.DateTime
         dlgTime.Dispose()
@@ -1032,7 +1032,7 @@ Public Class frmPhase
         dlgTime.Format = "H:mm:ss     "
         dlgTime.StartPosition = FormStartPosition.CenterParent
         Dim res As DialogResult = dlgTime.ShowDialog()
-        If res = DialogResult.Cancel Then Return
+        If res = DialogResult.Cancel Then dlgTime.Dispose() : Return
 
         dtpDuration.Value = dlgTime.DateTime
         dlgTime.Dispose()
