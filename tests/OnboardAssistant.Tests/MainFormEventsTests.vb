@@ -4,8 +4,8 @@ Imports CommonFilesPerf.PerformanceObjects
 Imports OnboardAssistant
 
 ''' <summary>
-''' Calibration, Manage Sails, the event buttons' labels and the sails-up favourites, from the main
-''' form as the start builds it; its dialogs are answered as a user answers them.
+''' Calibration, race and photo events, Manage Sails, the event buttons' labels and the sails-up
+''' favourites, from the main form as the start builds it; its dialogs are answered as a user answers them.
 ''' </summary>
 Public Class MainFormEventsTests
 
@@ -130,6 +130,50 @@ Public Class MainFormEventsTests
                 Assert.Equal({"Upwind J2"}, shown)
                 Assert.Equal("J2", AppState.SailsUpQuickAccessList.Single().SailsUp.Headsail)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheRaceFormOffersTheRunningRaceAfterMarkThreeAndAQuickMarkIsNoDogLeg()
+        Using day As New OnboardDay()
+            ' Race 2, its mark 1 rounded with a dog leg, then plain marks 2 and 3.
+            Dim attrs As String() = {"2", "1", "1D", "2", "3"}
+            For i As Integer = 0 To 4
+                AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(i - 30), .EventType = If(i = 0, EventTypeEnum.RaceStartGun, EventTypeEnum.RaceMark), .Attribute = attrs(i)})
+            Next
+            Dim offered As String() = Nothing
+            Using WhenShown(Of frmRaceEvent)(Sub(f)
+                                                 Dim finish As String = If(f.rdbRaceFinish.Checked, f.cboRaceNum.Text, "")
+                                                 f.rdbRaceMark.Checked = True
+                                                 offered = {finish, f.cboMarkNum.Text}
+                                                 SailingDayTests.Click(f.btnCancel)
+                                             End Sub)
+                SailingDayTests.Click(day.Main.btnRaceEvent)
+            End Using
+            Assert.Equal({"2", "4"}, offered)
+
+            ' A second lap's plain mark 1 makes the form offer mark 1's dog leg; the quick Mark 1 button logs a plain mark 1.
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-20), .EventType = EventTypeEnum.RaceMark, .Attribute = "1"})
+            Using WhenShown(Of frmRaceEvent)(Sub(f) SailingDayTests.Click(f.btnMark1))
+                SailingDayTests.Click(day.Main.btnRaceEvent)
+            End Using
+            Assert.Equal("1", ReadBack().Last().Attribute)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditingAPhotoOfAHeadsailKeepsItsHeadsail()
+        Using day As New OnboardDay()
+            AppState.Data.SailList.AddSail(New clSail With {.SailName = "J2", .SailType = New clSailType With {.Group = SailGroupEnum.Headsail}})
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-10), .EventType = EventTypeEnum.SailsUp, .Attribute = "M1,J2"})
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-5), .EventType = EventTypeEnum.PhotoEvent, .Attribute = "J2"})
+            Using WhenShown(Of frmPhotoEvent)(Sub(f)
+                                                  f.txtComments.Text = "leech"
+                                                  SailingDayTests.Click(f.btnOk)
+                                              End Sub)
+                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(1)})
+            End Using
+            Assert.Equal({"J2", "leech"}, ReadBack().Where(Function(e) e.EventType = EventTypeEnum.PhotoEvent).Select(Function(e) {e.Attribute, e.Comments}).Single())
         End Using
     End Sub
 
