@@ -36,6 +36,9 @@ Public Class frmEventsTable
         Dim sail_col As DataColumn = dtEvents.Columns.Add("Name", System.Type.GetType("System.String"))
         Dim chk As DataColumn = dtEvents.Columns.Add("Attribute", System.Type.GetType("System.String"))
         Dim chp As DataColumn = dtEvents.Columns.Add("Comments", System.Type.GetType("System.String"))
+        If dgEvents.Columns.Contains("edit") Then dgEvents.Columns.Remove("edit")
+        If dgEvents.Columns.Contains("del") Then dgEvents.Columns.Remove("del")
+        If dgEvents.Columns.Contains("icon") Then dgEvents.Columns.Remove("icon")
         dgEvents.DataSource = dtEvents
 
         Dim imgcol As New DataGridViewImageColumn()
