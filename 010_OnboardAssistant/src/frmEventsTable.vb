@@ -411,8 +411,9 @@ Public Class frmEventsTable
         dlgSelect.Mask = exportEventMask
         dlgSelect.StartPosition = FormStartPosition.CenterParent
         Dim dlgResponse As DialogResult = dlgSelect.ShowDialog(Me)
-        If dlgResponse = DialogResult.Cancel Then Exit Sub
+        If dlgResponse = DialogResult.Cancel Then dlgSelect.Dispose() : Exit Sub
         exportEventMask = dlgSelect.Mask
+        dlgSelect.Dispose()
         ' An empty selection exports nothing and resets the mask, so the chooser opens with every
         ' type selected next time.
         If exportEventMask = 0 Then exportEventMask = &HFFFF : Exit Sub
