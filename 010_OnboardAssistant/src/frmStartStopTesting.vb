@@ -24,6 +24,7 @@ Public Class frmStartStopTesting
         End If
 
         Dim bb As Boolean = txtComments.Focus
+        ActiveControl = txtComments
         ' Reset because a hidden form is reused; Ok becomes True only through btnOk.
         Ok = False
     End Sub
@@ -39,6 +40,7 @@ Public Class frmStartStopTesting
         End If
         txtComments.Text = currentEvent.Comments
         txtComments.Focus()
+        ActiveControl = txtComments
         Ok = False
     End Sub
 
