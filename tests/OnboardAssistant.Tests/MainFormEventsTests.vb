@@ -177,4 +177,69 @@ Public Class MainFormEventsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AStopTestingStartsWithNoCommentsAndAnEditedStartStaysAStart()
+        Using day As New OnboardDay()
+            Dim answer = Function(comments As String) WhenShown(Of frmStartStopTesting)(Sub(f)
+                                                                                             If comments IsNot Nothing Then f.txtComments.Text = comments
+                                                                                             SailingDayTests.Click(f.btnOk)
+                                                                                         End Sub)
+            Using answer("engine")
+                SailingDayTests.Click(day.Main.btnStartTesting)
+            End Using
+            Using answer(Nothing)
+                SailingDayTests.Click(day.Main.btnStopTesting)
+            End Using
+            ' The form was last set to stop when the start event is edited.
+            Using answer("engine off")
+                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+            End Using
+            Dim evs As clEvent() = ReadBack()
+            Assert.Equal({EventTypeEnum.StartTesting, EventTypeEnum.StopTesting}, evs.Select(Function(x) x.EventType).ToArray())
+            Assert.Equal({"engine off", ""}, evs.Select(Function(x) x.Comments).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheEventsTableKeepsTheClickedEventSelectedSoDeleteTakesThatOne()
+        Using day As New OnboardDay(), table As New frmEventsTable
+            For Each strComments As String In {"first", "second", "third"}
+                AppState.Data.Events.Add(New clEvent With {.DateTime = Now, .EventType = EventTypeEnum.MiscEvent, .Comments = strComments})
+            Next
+            table.Initialize(AppState.ErrorHandler)
+            table.UpdateEventsTable_ThreadSafe()
+            ' The rows are newest first: the user clicks the bottom row, the first event, and the table refreshes.
+            Dim args As New DataGridViewCellEventArgs(table.dgEvents.Columns("Comments").Index, 2)
+            GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(table.dgEvents, New Object() {args})
+            table.UpdateEventsTable_ThreadSafe()
+            Dim deleted As clEvent = Nothing
+            AddHandler table.DeleteEvent, Sub(f, ev) deleted = ev
+            SailingDayTests.Click(table.btnDelete)
+            Assert.Equal("first", deleted.Comments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
+        Using day As New OnboardDay()
+            Dim strType As String = Nothing
+            Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                        f.cboTechnicalProblem.SelectedIndex = 1
+                                                        strType = f.cboTechnicalProblem.Text
+                                                        SailingDayTests.Click(f.btnOk)
+                                                    End Sub)
+                SailingDayTests.Click(day.Main.btnTechnicalProblem)
+            End Using
+            For Each strComments As String In {"once", "twice"}
+                Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                            f.txtComments.Text = strComments
+                                                            SailingDayTests.Click(f.btnOk)
+                                                        End Sub)
+                    GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+                End Using
+            Next
+            Assert.Equal(strType, ReadBack().Single().Attribute)
+        End Using
+    End Sub
+
 End Class
