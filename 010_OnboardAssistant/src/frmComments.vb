@@ -30,6 +30,7 @@ Public Class frmComments
 
 
         txtComments.Focus()
+        ActiveControl = txtComments
         ' Reset so a reused instance does not report an earlier Ok.
         Ok = False
     End Sub
@@ -41,6 +42,7 @@ Public Class frmComments
         _bEditMode = True
         txtComments.Text = _oldEvent.Comments
         txtComments.Focus()
+        ActiveControl = txtComments
 
         Ok = False
     End Sub
