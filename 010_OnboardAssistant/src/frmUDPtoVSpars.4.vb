@@ -366,7 +366,12 @@ Partial Public Class frmUDPtoVSpars
 
         If chkRcvVSparsData.Checked Then
             AddHandler _sendSocket.DataArrival, AddressOf udpCOM_DataArrival
-            _sendSocket.UDP_Listen(CInt(numRcvPort.Value))     'Bind port, the number is the source port
+            If Not _sendSocket.UDP_Listen(CInt(numRcvPort.Value)) Then     'Bind port, the number is the source port
+                epErrorProvider.SetError(numRcvPort, "Receive port could not be opened")
+                ErrMsg = "Receive port could not be opened"
+                Call CloseSockets()
+                Return False
+            End If
             Threading.Thread.Sleep(100)
 
             ' The log file is started again on every apply while both receiving and logging are
@@ -388,7 +393,12 @@ Partial Public Class frmUDPtoVSpars
         If (rdbSendNMEA_VSPARS.Checked Or rdbSendNMEA_TRIGGERS.Checked) And rdbData_UDP.Checked Then
             AddHandler _rcvSocket.UDP_Error, AddressOf udpSocket_UDP_Error
             AddHandler _rcvSocket.DataArrival, AddressOf udpCOM_NoStripe_DataArrival
-            _rcvSocket.UDP_Listen(CInt(numData_PerfUDP.Value))
+            If Not _rcvSocket.UDP_Listen(CInt(numData_PerfUDP.Value)) Then
+                epErrorProvider.SetError(numData_PerfUDP, "Receive port could not be opened")
+                ErrMsg = "Receive port could not be opened"
+                Call CloseSockets()
+                Return False
+            End If
             Threading.Thread.Sleep(100)
         End If
 
