@@ -33,6 +33,13 @@ Public Class LinkTests
             Assert.True(OnboardDay.WaitFor(Function() peer.Received.Any(Function(m) m.StartsWith(gstrAdrenaUDP_Prefix)), 5000))
             Assert.Contains(gstrAdrenaUDP_Prefix & "M1,0,J2,,", peer.Received)
             adrena.CloseConx()
+
+            ' A receive port another program holds fails the reset.
+            Using taken As New Net.Sockets.UdpClient() With {.ExclusiveAddressUse = True}
+                taken.Client.Bind(New Net.IPEndPoint(Net.IPAddress.Loopback, adrena.RcvPort))
+                Assert.False(adrena.ResetUDP(err))
+            End Using
+            adrena.CloseConx()
         End Using
     End Sub
 
