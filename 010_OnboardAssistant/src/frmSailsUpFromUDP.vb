@@ -137,7 +137,11 @@ Public Class frmSailsUpFromUDP
             AddHandler oSocket.DataArrival, AddressOf Me.oSocket_DataArrival
 
             'Start listening for UDP data
-            oSocket.UDP_Listen(CInt(numListenPort.Value))
+            If Not oSocket.UDP_Listen(CInt(numListenPort.Value)) Then
+                err = "Unable to listen on port " & numListenPort.Value
+                CloseConx()
+                Return False
+            End If
 
             ResetUDP = True
         Catch ex As Exception
