@@ -154,6 +154,7 @@ Partial Public Class frmMain
 
         Dim d1 As DialogResult
         d1 = f.ShowDialog
+        f.Dispose()
     End Sub
     Private Sub StartNewEventFile(d As Object, e As EventArgs) Handles mnuNewBtDCfg.Click
 

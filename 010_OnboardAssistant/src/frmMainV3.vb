@@ -555,6 +555,7 @@ Partial Public Class frmMain
         frmPh.InitializeFormForUpdate(AppState.SailVisionEnabled, AppState.AdrenaEnabled, AppState.ExpRunning, d)
         frmPh.SailsUp = d.SailsUp  'Update 16 Nov 2011 to add sail number
         Dim result As DialogResult = frmPh.ShowDialog()
+        frmPh.Dispose()
 
         AppState.ErrorHandler.Message("NewPhaseForm end handler", MessageTypeEnum.Debug)
 

@@ -142,6 +142,7 @@ Partial Public Class frmStartup
             frm.Initialize(comments, strCopyright, strVersion, AppState.StatusText, IsRegistered, 0, AppState.StartTime, "dlgAbout.lblWarning.Visible", Icon)
         End If
         Dim ret As DialogResult = frm.ShowDialog
+        frm.Dispose()
     End Sub
 
 
