@@ -11,6 +11,7 @@ Public Class frmCalibrationEvent
         mUpdateEv = False
         txtComments.Text = ""
         Call txtComments.Focus()
+        ActiveControl = txtComments
         ' Ok is reset because a hidden, reused instance may still hold true from an earlier OK.
         Ok = False
     End Sub
@@ -20,6 +21,7 @@ Public Class frmCalibrationEvent
         mUpdateEv = True
         txtComments.Text = OE.Comments
         Call txtComments.Focus()
+        ActiveControl = txtComments
         Ok = False
     End Sub
     ''' <summary>
