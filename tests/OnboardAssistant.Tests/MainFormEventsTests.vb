@@ -4,8 +4,9 @@ Imports CommonFilesPerf.PerformanceObjects
 Imports OnboardAssistant
 
 ''' <summary>
-''' Calibration, race and photo events, Manage Sails, the event buttons' labels and the sails-up
-''' favourites, from the main form as the start builds it; its dialogs are answered as a user answers them.
+''' Calibration, race, photo, testing and technical-problem events, the events table, Manage Sails, the
+''' event buttons' labels and the sails-up favourites, from the main form as the start builds it; its
+''' dialogs are answered as a user answers them.
 ''' </summary>
 Public Class MainFormEventsTests
 
@@ -29,6 +30,11 @@ Public Class MainFormEventsTests
         Return New clData(AppState.ErrorHandler).ReadEventsFromXMLFile(AppState.Data.EventsFilePath, False, Nothing, Nothing, New List(Of String), msg)
     End Function
 
+    ''' <summary>Modify Events hands an event to the main form's edit path.</summary>
+    Private Shared Sub EditEvent(ByVal main As frmMain, ByVal ev As clEvent)
+        GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, ev})
+    End Sub
+
     Private Shared Function FavouriteButtons(ByVal f As frmSailsUpEvent) As List(Of Button)
         Return f.flpFavourites.Controls.OfType(Of Button)().ToList()
     End Function
@@ -51,7 +57,7 @@ Public Class MainFormEventsTests
                                                         f.txtComments.Text = "BSP table"
                                                         SailingDayTests.Click(f.btnOk)
                                                     End Sub)
-                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+                EditEvent(day.Main, AppState.Data.Events.Ev(0))
             End Using
             Assert.Equal("BSP table", ReadBack().Single().Comments)
         End Using
@@ -171,7 +177,7 @@ Public Class MainFormEventsTests
                                                   f.txtComments.Text = "leech"
                                                   SailingDayTests.Click(f.btnOk)
                                               End Sub)
-                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(1)})
+                EditEvent(day.Main, AppState.Data.Events.Ev(1))
             End Using
             Assert.Equal({"J2", "leech"}, ReadBack().Where(Function(e) e.EventType = EventTypeEnum.PhotoEvent).Select(Function(e) {e.Attribute, e.Comments}).Single())
         End Using
@@ -192,7 +198,7 @@ Public Class MainFormEventsTests
             End Using
             ' The form was last set to stop when the start event is edited.
             Using answer("engine off")
-                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+                EditEvent(day.Main, AppState.Data.Events.Ev(0))
             End Using
             Dim evs As clEvent() = ReadBack()
             Assert.Equal({EventTypeEnum.StartTesting, EventTypeEnum.StopTesting}, evs.Select(Function(x) x.EventType).ToArray())
@@ -235,7 +241,7 @@ Public Class MainFormEventsTests
                                                             f.txtComments.Text = strComments
                                                             SailingDayTests.Click(f.btnOk)
                                                         End Sub)
-                    GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+                    EditEvent(day.Main, AppState.Data.Events.Ev(0))
                 End Using
             Next
             Assert.Equal(strType, ReadBack().Single().Attribute)
