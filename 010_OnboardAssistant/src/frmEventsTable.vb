@@ -36,6 +36,9 @@ Public Class frmEventsTable
         Dim sail_col As DataColumn = dtEvents.Columns.Add("Name", System.Type.GetType("System.String"))
         Dim chk As DataColumn = dtEvents.Columns.Add("Attribute", System.Type.GetType("System.String"))
         Dim chp As DataColumn = dtEvents.Columns.Add("Comments", System.Type.GetType("System.String"))
+        If dgEvents.Columns.Contains("edit") Then dgEvents.Columns.Remove("edit")
+        If dgEvents.Columns.Contains("del") Then dgEvents.Columns.Remove("del")
+        If dgEvents.Columns.Contains("icon") Then dgEvents.Columns.Remove("icon")
         dgEvents.DataSource = dtEvents
 
         Dim imgcol As New DataGridViewImageColumn()
@@ -168,7 +171,7 @@ Public Class frmEventsTable
         ' ignored.
         If Not idx_selected < 0 Then
             Try
-                dgEvents.Rows(idx_selected).Selected = True
+                dgEvents.Rows(UBound(AppState.Data.Events.Ev) - idx_selected).Selected = True
             Catch ex As Exception
             End Try
 
@@ -408,8 +411,9 @@ Public Class frmEventsTable
         dlgSelect.Mask = exportEventMask
         dlgSelect.StartPosition = FormStartPosition.CenterParent
         Dim dlgResponse As DialogResult = dlgSelect.ShowDialog(Me)
-        If dlgResponse = DialogResult.Cancel Then Exit Sub
+        If dlgResponse = DialogResult.Cancel Then dlgSelect.Dispose() : Exit Sub
         exportEventMask = dlgSelect.Mask
+        dlgSelect.Dispose()
         ' An empty selection exports nothing and resets the mask, so the chooser opens with every
         ' type selected next time.
         If exportEventMask = 0 Then exportEventMask = &HFFFF : Exit Sub

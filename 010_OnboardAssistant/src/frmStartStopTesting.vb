@@ -10,12 +10,13 @@ Public Class frmStartStopTesting
 
 
     Public Overloads Sub InitializeForm()
-        InitializeForm("")
+        InitializeForm(False)
     End Sub
 
     Public Overloads Sub InitializeForm(bStartTesting As Boolean)
         dtpDateTime.Value = Now
         bUpdateEvent = False
+        txtComments.Text = ""
         If bStartTesting Then
             rdbStartTesting.Checked = True
         Else
@@ -23,6 +24,7 @@ Public Class frmStartStopTesting
         End If
 
         Dim bb As Boolean = txtComments.Focus
+        ActiveControl = txtComments
         ' Reset because a hidden form is reused; Ok becomes True only through btnOk.
         Ok = False
     End Sub
@@ -31,8 +33,14 @@ Public Class frmStartStopTesting
         currentEvent = oldEv
         dtpDateTime.Value = currentEvent.DateTime
         bUpdateEvent = True
+        If currentEvent.EventType = EventTypeEnum.StartTesting Then
+            rdbStartTesting.Checked = True
+        Else
+            rdbStopTesting.Checked = True
+        End If
         txtComments.Text = currentEvent.Comments
         txtComments.Focus()
+        ActiveControl = txtComments
         Ok = False
     End Sub
 

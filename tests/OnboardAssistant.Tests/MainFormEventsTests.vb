@@ -4,8 +4,9 @@ Imports CommonFilesPerf.PerformanceObjects
 Imports OnboardAssistant
 
 ''' <summary>
-''' Calibration, Manage Sails, the event buttons' labels and the sails-up favourites, from the main
-''' form as the start builds it; its dialogs are answered as a user answers them.
+''' Calibration, race, photo, testing and technical-problem events, the events table, Manage Sails, the
+''' event buttons' labels and the sails-up favourites, from the main form as the start builds it; its
+''' dialogs are answered as a user answers them.
 ''' </summary>
 Public Class MainFormEventsTests
 
@@ -29,6 +30,11 @@ Public Class MainFormEventsTests
         Return New clData(AppState.ErrorHandler).ReadEventsFromXMLFile(AppState.Data.EventsFilePath, False, Nothing, Nothing, New List(Of String), msg)
     End Function
 
+    ''' <summary>Modify Events hands an event to the main form's edit path.</summary>
+    Private Shared Sub EditEvent(ByVal main As frmMain, ByVal ev As clEvent)
+        GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, ev})
+    End Sub
+
     Private Shared Function FavouriteButtons(ByVal f As frmSailsUpEvent) As List(Of Button)
         Return f.flpFavourites.Controls.OfType(Of Button)().ToList()
     End Function
@@ -51,7 +57,7 @@ Public Class MainFormEventsTests
                                                         f.txtComments.Text = "BSP table"
                                                         SailingDayTests.Click(f.btnOk)
                                                     End Sub)
-                GetType(frmMain).GetMethod("EditEvent", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {Nothing, AppState.Data.Events.Ev(0)})
+                EditEvent(day.Main, AppState.Data.Events.Ev(0))
             End Using
             Assert.Equal("BSP table", ReadBack().Single().Comments)
         End Using
@@ -130,6 +136,115 @@ Public Class MainFormEventsTests
                 Assert.Equal({"Upwind J2"}, shown)
                 Assert.Equal("J2", AppState.SailsUpQuickAccessList.Single().SailsUp.Headsail)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheRaceFormOffersTheRunningRaceAfterMarkThreeAndAQuickMarkIsNoDogLeg()
+        Using day As New OnboardDay()
+            ' Race 2, its mark 1 rounded with a dog leg, then plain marks 2 and 3.
+            Dim attrs As String() = {"2", "1", "1D", "2", "3"}
+            For i As Integer = 0 To 4
+                AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(i - 30), .EventType = If(i = 0, EventTypeEnum.RaceStartGun, EventTypeEnum.RaceMark), .Attribute = attrs(i)})
+            Next
+            Dim offered As String() = Nothing
+            Using WhenShown(Of frmRaceEvent)(Sub(f)
+                                                 Dim finish As String = If(f.rdbRaceFinish.Checked, f.cboRaceNum.Text, "")
+                                                 f.rdbRaceMark.Checked = True
+                                                 offered = {finish, f.cboMarkNum.Text}
+                                                 SailingDayTests.Click(f.btnCancel)
+                                             End Sub)
+                SailingDayTests.Click(day.Main.btnRaceEvent)
+            End Using
+            Assert.Equal({"2", "4"}, offered)
+
+            ' A second lap's plain mark 1 makes the form offer mark 1's dog leg; the quick Mark 1 button logs a plain mark 1.
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-20), .EventType = EventTypeEnum.RaceMark, .Attribute = "1"})
+            Using WhenShown(Of frmRaceEvent)(Sub(f) SailingDayTests.Click(f.btnMark1))
+                SailingDayTests.Click(day.Main.btnRaceEvent)
+            End Using
+            Assert.Equal("1", ReadBack().Last().Attribute)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditingAPhotoOfAHeadsailKeepsItsHeadsail()
+        Using day As New OnboardDay()
+            AppState.Data.SailList.AddSail(New clSail With {.SailName = "J2", .SailType = New clSailType With {.Group = SailGroupEnum.Headsail}})
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-10), .EventType = EventTypeEnum.SailsUp, .Attribute = "M1,J2"})
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now.AddMinutes(-5), .EventType = EventTypeEnum.PhotoEvent, .Attribute = "J2"})
+            Using WhenShown(Of frmPhotoEvent)(Sub(f)
+                                                  f.txtComments.Text = "leech"
+                                                  SailingDayTests.Click(f.btnOk)
+                                              End Sub)
+                EditEvent(day.Main, AppState.Data.Events.Ev(1))
+            End Using
+            Assert.Equal({"J2", "leech"}, ReadBack().Where(Function(e) e.EventType = EventTypeEnum.PhotoEvent).Select(Function(e) {e.Attribute, e.Comments}).Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AStopTestingStartsWithNoCommentsAndAnEditedStartStaysAStart()
+        Using day As New OnboardDay()
+            Dim answer = Function(comments As String) WhenShown(Of frmStartStopTesting)(Sub(f)
+                                                                                             If comments IsNot Nothing Then f.txtComments.Text = comments
+                                                                                             SailingDayTests.Click(f.btnOk)
+                                                                                         End Sub)
+            Using answer("engine")
+                SailingDayTests.Click(day.Main.btnStartTesting)
+            End Using
+            Using answer(Nothing)
+                SailingDayTests.Click(day.Main.btnStopTesting)
+            End Using
+            ' The form was last set to stop when the start event is edited.
+            Using answer("engine off")
+                EditEvent(day.Main, AppState.Data.Events.Ev(0))
+            End Using
+            Dim evs As clEvent() = ReadBack()
+            Assert.Equal({EventTypeEnum.StartTesting, EventTypeEnum.StopTesting}, evs.Select(Function(x) x.EventType).ToArray())
+            Assert.Equal({"engine off", ""}, evs.Select(Function(x) x.Comments).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheEventsTableKeepsTheClickedEventSelectedSoDeleteTakesThatOne()
+        Using day As New OnboardDay(), table As New frmEventsTable
+            For Each strComments As String In {"first", "second", "third"}
+                AppState.Data.Events.Add(New clEvent With {.DateTime = Now, .EventType = EventTypeEnum.MiscEvent, .Comments = strComments})
+            Next
+            table.Initialize(AppState.ErrorHandler)
+            table.UpdateEventsTable_ThreadSafe()
+            ' The rows are newest first: the user clicks the bottom row, the first event, and the table refreshes.
+            Dim args As New DataGridViewCellEventArgs(table.dgEvents.Columns("Comments").Index, 2)
+            GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(table.dgEvents, New Object() {args})
+            table.UpdateEventsTable_ThreadSafe()
+            Dim deleted As clEvent = Nothing
+            AddHandler table.DeleteEvent, Sub(f, ev) deleted = ev
+            SailingDayTests.Click(table.btnDelete)
+            Assert.Equal("first", deleted.Comments)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
+        Using day As New OnboardDay()
+            Dim strType As String = Nothing
+            Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                        f.cboTechnicalProblem.SelectedIndex = 1
+                                                        strType = f.cboTechnicalProblem.Text
+                                                        SailingDayTests.Click(f.btnOk)
+                                                    End Sub)
+                SailingDayTests.Click(day.Main.btnTechnicalProblem)
+            End Using
+            For Each strComments As String In {"once", "twice"}
+                Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                            f.txtComments.Text = strComments
+                                                            SailingDayTests.Click(f.btnOk)
+                                                        End Sub)
+                    EditEvent(day.Main, AppState.Data.Events.Ev(0))
+                End Using
+            Next
+            Assert.Equal(strType, ReadBack().Single().Attribute)
         End Using
     End Sub
 
