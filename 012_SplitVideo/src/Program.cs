@@ -170,8 +170,7 @@ namespace SplitVideo
                     Console.WriteLine("\r\n");
 
                     Console.WriteLine("Press 'o' to open this web page or any other key to exit.");
-                    var kh = Console.ReadKey();
-                    if (kh.Key == ConsoleKey.O)
+                    if (Console.ReadKey().Key == ConsoleKey.O)
                     {
                         OpenBrowser("https://www.wikihow.com/Install-FFmpeg-on-Windows");
                     }
