@@ -181,10 +181,9 @@ namespace Tortedex.GribCS
                 else
                 {
                     Grib1.Grib1Data data = new Grib1Data(gribFile);
-                    Grib1.IGrib1Record g1Rec = _grib1Record;
                     // The decimal scale and the bitmap flag from the product section decide how
                     // the raw values are unpacked.
-                    values = data.getData(g1Rec.DataOffset, g1Rec.PDS.DecimalScale, g1Rec.PDS.bmsExists());
+                    values = data.getData(_grib1Record.DataOffset, _grib1Record.PDS.DecimalScale, _grib1Record.PDS.bmsExists());
                 }
                 gribFile.Close();
             }
