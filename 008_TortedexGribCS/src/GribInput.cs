@@ -25,21 +25,21 @@ namespace Tortedex.GribCS
         /// <summary>
         /// The target grib full path
         /// </summary>
-        private string _gribFs;
+        private string _gribPath;
 
 
         /// <summary>
         /// Initializes the GribInput object with Grib2.Grib2Input input
         /// </summary>
         /// <param name="input">Grib2.Grib2Input object</param>
-        /// <param name="gribFs">Full path to the target file</param>
-        public GribInput(Grib2Input input, string gribFs)
+        /// <param name="gribPath">Full path to the target file</param>
+        public GribInput(Grib2Input input, string gribPath)
         {
             // Exactly one of the two input fields is set by each constructor, and every member
             // below branches on whether the edition 2 input is null.
             this._grib2Input = input;
             _grib1Input = null;
-            _gribFs = gribFs;
+            _gribPath = gribPath;
         }
 
 
@@ -47,12 +47,12 @@ namespace Tortedex.GribCS
         /// Initializes the GribInput object with Grib1.Grib1Input input
         /// </summary>
         /// <param name="input">Grib1.Grib1Input object</param>
-        /// <param name="gribFs">Full path to the target file</param>
-        public GribInput(Grib1Input input, string gribFs)
+        /// <param name="gribPath">Full path to the target file</param>
+        public GribInput(Grib1Input input, string gribPath)
         {
             this._grib1Input = input;
             _grib2Input = null;
-            _gribFs = gribFs;
+            _gribPath = gribPath;
         }
 
 
@@ -66,8 +66,8 @@ namespace Tortedex.GribCS
         /// Currently supports versions P1 and P2
         /// </summary>
         /// <param name="stream">The stream of binary data</param>
-        /// <param name="gribFs">Full path to the target file</param>
-        public GribInput(FileStream stream, string gribFs)
+        /// <param name="gribPath">Full path to the target file</param>
+        public GribInput(FileStream stream, string gribPath)
         {
             try
             {
@@ -77,7 +77,7 @@ namespace Tortedex.GribCS
                 grib2In.Scan(false, false);
                 _grib2Input = grib2In;
                 _grib1Input = null;
-                _gribFs = gribFs;
+                _gribPath = gribPath;
             }
             catch (Exception)
             {
@@ -90,7 +90,7 @@ namespace Tortedex.GribCS
                 grib1In.scan(false, false);
                 _grib2Input = null;
                 _grib1Input = grib1In;
-                _gribFs = gribFs;
+                _gribPath = gribPath;
             }
         }
 
@@ -230,9 +230,9 @@ namespace Tortedex.GribCS
             // A new wrapper is built on every call, so two calls with the same index return
             // different objects.
             if (_grib2Input != null)
-                return new GribRecord(_grib2Input.GetRecord(i), _gribFs);
+                return new GribRecord(_grib2Input.GetRecord(i), _gribPath);
             else
-                return new GribRecord(_grib1Input.GetRecord(i), _gribFs);
+                return new GribRecord(_grib1Input.GetRecord(i), _gribPath);
         }
     }
 }

@@ -28,26 +28,26 @@ namespace Tortedex.GribCS
         /// Path of the file the record came from; values are read by reopening this file rather
         /// than keeping a stream open.
         /// </summary>
-        string _gribFs;
+        string _gribPath;
 
 
         /// <summary>
         /// Initilaizes the grib record
         /// </summary>
         /// <param name="record">Grib record from which to pull the data</param>
-        /// <param name="gribFs">Full path to the target file</param>
-        public GribRecord(Grib2.IGrib2Record record, string gribFs)
+        /// <param name="gribPath">Full path to the target file</param>
+        public GribRecord(Grib2.IGrib2Record record, string gribPath)
         {
             this._grib2Record = record;
             _grib1Record = null;
-            _gribFs = gribFs;
+            _gribPath = gribPath;
         }
 
-        public GribRecord(Grib1.IGrib1Record record, string gribFs)
+        public GribRecord(Grib1.IGrib1Record record, string gribPath)
         {
             this._grib1Record = record;
             _grib2Record = null;
-            _gribFs = gribFs;
+            _gribPath = gribPath;
         }
 
         /// <summary>
@@ -161,7 +161,7 @@ namespace Tortedex.GribCS
 
             // A new read-only stream is opened on every call, so each call pays for reading the
             // file again.
-            using (System.IO.FileStream gribFile = new FileStream(_gribFs, FileMode.Open, FileAccess.Read))
+            using (System.IO.FileStream gribFile = new FileStream(_gribPath, FileMode.Open, FileAccess.Read))
             {
                 if (_grib2Record != null)
                 {
