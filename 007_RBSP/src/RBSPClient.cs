@@ -208,8 +208,7 @@ namespace RBSP
 			// that issued requests.
 			if (RefreshedVarsChanged != null)
 			{
-				SVEventArgs a = new SVEventArgs(varList, timestamp);
-				RefreshedVarsChanged(this, a);
+				RefreshedVarsChanged(this, new SVEventArgs(varList, timestamp));
 			}
 		}
 		#endregion

@@ -155,8 +155,7 @@ namespace RBSP
 			// resets it, so waiting consumers must reset it themselves once the queue is drained.
 			queueHandle = new ManualResetEvent(false);
 
-			ThreadStart ts = new ThreadStart(this.DecoderWorker);
-			decoderThread = new Thread( ts);
+			decoderThread = new Thread( new ThreadStart(this.DecoderWorker));
 			// Background so a still-running decoder never keeps the process alive on exit.
 			decoderThread.IsBackground = true;
 			decoderThread.Name = "RBSP Decoder thread";

@@ -46,8 +46,7 @@ namespace RBSP
             threadRunning = false;
             queue = q;
             queueHandle = new ManualResetEvent(false);
-            ThreadStart threadEntry = new ThreadStart(EncoderWorker);
-            encoderThread = new Thread(threadEntry);
+            encoderThread = new Thread(new ThreadStart(EncoderWorker));
             encoderThread.IsBackground = true;
             encoderThread.Name = "RBSP Encoder thread";
             // The thread starts at once, so the worker is already waiting on the handle before any
