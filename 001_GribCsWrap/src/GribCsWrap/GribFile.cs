@@ -192,13 +192,13 @@ namespace GribCsWrap
         double distLon = Geometry.CalcDist(lat, lon1, lat, lon);
         double distLonSpan = Geometry.CalcDist(lat, lon1, lat, lon2);
         double vBL, vBR, vTL, vTR;
-        // Do UU first
+        // Do the speeds first
         vBL = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon1)];
         vBR = _Slice[utc1].GetSpeeds()[_ix(iLat2, iLon2)];
         vTL = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon1)];
         vTR = _Slice[utc1].GetSpeeds()[_ix(iLat1, iLon2)];
         val = Interpolation.BilinearInterpolate(distLat, 0, distLatSpan, distLon, 0, distLonSpan, vBL, vTL, vBR, vTR, true);
-        // Then UV
+        // Then the directions
         vBL = _Slice[utc1].GetDirections()[_ix(iLat2, iLon1)];
         vBR = _Slice[utc1].GetDirections()[_ix(iLat2, iLon2)];
         vTL = _Slice[utc1].GetDirections()[_ix(iLat1, iLon1)];
