@@ -750,10 +750,10 @@ ExitSub:
                 ' Accepts either a datesaved or a datecreated node; datesaved wins when both
                 ' exist. An unparsable date becomes Now.
                 If xEl.Elements("datesaved").Any Then
-                    xElChild = CType(xEl.Element("datesaved"), XElement)
+                    xElChild = xEl.Element("datesaved")
                     dtDateCreated = CDate(xElChild.Attribute("value").Value)
                 ElseIf xEl.Elements("datecreated").Any Then
-                    xElChild = CType(xEl.Element("datecreated"), XElement)
+                    xElChild = xEl.Element("datecreated")
                     dtDateCreated = CDate(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
@@ -762,7 +762,7 @@ ExitSub:
 
             Try
                 If xEl.Elements("savedby").Any Then
-                    xElChild = CType(xEl.Element("savedby"), XElement)
+                    xElChild = xEl.Element("savedby")
                     strCreatedBy = modUtilities.HTMLToCharCodes(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
@@ -771,7 +771,7 @@ ExitSub:
 
             Try
                 If xEl.Elements("sailarea").Any Then
-                    xElChild = CType(xEl.Element("sailarea"), XElement)
+                    xElChild = xEl.Element("sailarea")
                     dblSailArea = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                     strSailAreaUnits = xElChild.Attribute("units").Value
                     ' Any unit string other than the metric or imperial constant is stored as
@@ -787,7 +787,7 @@ ExitSub:
 
             Try
                 If xEl.Elements("sailweight").Any Then
-                    xElChild = CType(xEl.Element("sailweight"), XElement)
+                    xElChild = xEl.Element("sailweight")
                     dblSailWeightKg = System.Xml.XmlConvert.ToDouble(xElChild.Attribute("value").Value)
                 End If
             Catch ex As Exception
@@ -796,7 +796,7 @@ ExitSub:
 
             Try
                 If xEl.Elements("aliases").Any Then
-                    xElChild = CType(xEl.Element("aliases"), XElement)
+                    xElChild = xEl.Element("aliases")
                     strAlias = xElChild.Attribute("value").Value
                     strAlias = modUtilities.RemoveIllegalCharacters(strAlias, modUtilities.legalElementSpecialChars)
                     strAlias = modUtilities.RemoveFirstLastSpecialCharacter(strAlias, modUtilities.chDelimeter2)
@@ -810,7 +810,7 @@ ExitSub:
 
             Try
                 If xEl.Elements("comments").Any Then
-                    xElChild = CType(xEl.Element("comments"), XElement)
+                    xElChild = xEl.Element("comments")
                     ' Decoded with the inverse of the call used when comments are written.
                     strComments = modUtilities.HTMLToCharCodes(xElChild.Attribute("value").Value)
                 End If
@@ -821,7 +821,7 @@ ExitSub:
             'visibility
             If xEl.Elements("visible").Any Then
                 Try
-                    xElChild = CType(xEl.Element("visible"), XElement)
+                    xElChild = xEl.Element("visible")
                     Visible = CBool(xElChild.Attribute("value").Value)
                 Catch ex As Exception
                     Visible = True
@@ -830,7 +830,7 @@ ExitSub:
                 ' Accepts a capitalised Visible node as well. With neither node the lookup throws
                 ' and Visible becomes True.
                 Try
-                    xElChild = CType(xEl.Element("Visible"), XElement)
+                    xElChild = xEl.Element("Visible")
                     Visible = CBool(xElChild.Attribute("value").Value)
                 Catch ex As Exception
                     Visible = True
@@ -839,7 +839,7 @@ ExitSub:
 
 
             Try
-                xElChild = CType(xEl.Element("color"), XElement)
+                xElChild = xEl.Element("color")
                 colour_ = Color.FromArgb(255, CInt(xElChild.Attribute("R").Value), CInt(xElChild.Attribute("G").Value), CInt(xElChild.Attribute("B").Value))
             Catch ex As Exception
                 ' Without a readable colour node the colour comes from the element name, and Red

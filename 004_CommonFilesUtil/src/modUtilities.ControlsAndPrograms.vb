@@ -42,7 +42,7 @@ Partial Public Module modUtilities
                         Dim frm As Form = CType(xCtrl, Form)
                         ' The original state is kept so that it can be put back once the bounds
                         ' have been read.
-                        Dim ws As FormWindowState = CType(frm.WindowState, FormWindowState)
+                        Dim ws As FormWindowState = frm.WindowState
                         ' A minimized or maximized form reports minimized or maximized bounds, so
                         ' the form is set to Normal before Top, Left, Height and Width are read,
                         ' and the restored bounds are what gets saved.

@@ -578,7 +578,7 @@ Partial Public Module modUtilities
             ' Days are split off only above 24 hours, so exactly 86400 seconds is written as 24
             ' hours.
             If arr(0) > 24 Then
-                ts += (CStr(CInt(arr(0) \ 24)) + " days ")
+                ts += (CStr(arr(0) \ 24) + " days ")
                 arr(0) = arr(0) Mod 24
             End If
             If arr(0) > 0 Then

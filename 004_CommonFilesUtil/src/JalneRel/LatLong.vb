@@ -266,11 +266,11 @@ Public Module LatLong
 
         iTemp = Math.Abs(a)
 
-        iHR = CInt(iTemp \ 3600)
-        iTemp = CInt(iTemp - (iHR * 3600))
-        iMN = CInt(iTemp \ 60)
+        iHR = iTemp \ 3600
+        iTemp = iTemp - (iHR * 3600)
+        iMN = iTemp \ 60
 
-        iSC = CInt(iTemp - (iMN * 60))
+        iSC = iTemp - (iMN * 60)
 
         secondsToTime = Format(iHR, "0#") & ":" & Format(iMN, "0#") & ":" & Format(iSC, "0#")
 

@@ -158,7 +158,7 @@ Public Class clContourDetection
             ' This is integer division, so the result can hold more points than asked: 250 points
             ' with 100 requested gives a stride of 2 and 125 points. A request of zero throws
             ' here, and the catch returns Nothing.
-            Dim passoDecimazione As Integer = CInt(ContorniTemp.Length \ NumPointsOnResultContour)
+            Dim passoDecimazione As Integer = ContorniTemp.Length \ NumPointsOnResultContour
             For i = 0 To UBound(ContorniTemp) Step passoDecimazione
                 If IsNothing(ContorniV) Then
                     ReDim ContorniV(0)

@@ -662,8 +662,8 @@ Public Class clPolar
             ' Initialize still returns True. Only the last mismatch message remains.
             If bTargsInPolar Then
                 For i As Integer = 1 To UBound(iUpIdx)
-                    If CInt(iUpIdx(i)) <> CInt(iUpIdx(0)) Then err = Lang.Translation(149)
-                    If CInt(iDnIdx(i)) <> CInt(iDnIdx(0)) Then err = Lang.Translation(150)
+                    If iUpIdx(i) <> iUpIdx(0) Then err = Lang.Translation(149)
+                    If iDnIdx(i) <> iDnIdx(0) Then err = Lang.Translation(150)
                 Next
             End If
 
@@ -857,7 +857,7 @@ Public Class clPolar
                     ' example, 75° evaluates the blend spline at 0.5.
                     a = dSpprolo.Eval((CDbl(i) - targetpt1) / (90 - targetpt1))
                 Else
-                    a = dSpprolo.Eval((CDbl(targetpt2) - i) / (CDbl(targetpt2) - 90))
+                    a = dSpprolo.Eval((targetpt2 - i) / (targetpt2 - 90))
                 End If
                 newTable(i) = a * v0 + (1 - a) * v1
                 newVmgTable(i) = newTable(i) * Cos(Angles.DegToRad(i))
