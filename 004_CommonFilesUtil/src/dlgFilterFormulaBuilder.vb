@@ -287,8 +287,7 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
 
         With txtFormula
             Dim p As Integer = txtFormula.SelectionStart
-            Dim t As String = txtFormula.Text.Insert(p, NewText)
-            txtFormula.Text = t
+            txtFormula.Text = txtFormula.Text.Insert(p, NewText)
             txtFormula.SelectionStart = p + NewText.Length
         End With
 
@@ -313,8 +312,7 @@ Public Class dlgFilterFormulaBuilder : Inherits Form
 
         With txtFormula
             Dim p As Integer = txtFormula.SelectionStart
-            Dim i As String = txtFormula.Text.Insert(p, NewText)
-            txtFormula.Text = i
+            txtFormula.Text = txtFormula.Text.Insert(p, NewText)
             txtFormula.SelectionStart = p + NewText.Length
         End With
 

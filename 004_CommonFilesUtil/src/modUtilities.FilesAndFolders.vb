@@ -404,8 +404,7 @@ Partial Public Module modUtilities
             ' Separates file name from path, and last folder
             Dim FileName As String = Split(RelativeFilePath, "\..")(UBound(Split(RelativeFilePath, "\..")))
             Dim RelDirName As String = RelativeFilePath.Replace("\.." & FileName, "")
-            Dim Abs As String = GetAbsoluteDirectoryPath(RelDirName, RelativeToDir)
-            Return Abs & "\" & FileName
+            Return GetAbsoluteDirectoryPath(RelDirName, RelativeToDir) & "\" & FileName
         Catch ex As Exception
         End Try
         Return RelativeFilePath

@@ -82,8 +82,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 + v2) / 2
         Else
-            Dim res As Double = (v1 + v2 + 360) / 2
-            Return Angle360(res)
+            Return Angle360((v1 + v2 + 360) / 2)
         End If
     End Function
 
@@ -91,8 +90,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 * weight1 + v2 * weight2) / (weight1 + weight2)
         Else
-            Dim res As Double = (v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2)
-            Return Angle360(res)
+            Return Angle360((v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2))
         End If
     End Function
 
@@ -101,8 +99,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 + v2) / 2
         Else
-            Dim res As Double = (v1 + v2 + 360) / 2
-            Return Angle180(res)
+            Return Angle180((v1 + v2 + 360) / 2)
         End If
     End Function
 
@@ -110,8 +107,7 @@ Public Module Angles
         If Math.Abs(v1 - v2) < 180 Then
             Return (v1 * weight1 + v2 * weight2) / (weight1 + weight2)
         Else
-            Dim res As Double = (v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2)
-            Return Angle180(res)
+            Return Angle180((v1 * weight1 + v2 * weight2 + 360 * If(v1 < v2, weight1, weight2)) / (weight1 + weight2))
         End If
     End Function
 

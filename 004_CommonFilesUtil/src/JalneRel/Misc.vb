@@ -64,8 +64,7 @@ Public Module Misc
         If idx = -1 Then
             Return 0
         End If
-        Dim sDec = str.Substring(idx + 1)
-        Return sDec.Length
+        Return str.Substring(idx + 1).Length
     End Function
 
     Public Function MathRoundClosest(ByVal val As Double, ByVal roundStep As Double) As Double

@@ -439,8 +439,7 @@ POINT_OK:
         ' gives about 14.14.
         Dim x As Double = TWS * Math.Sin(t)
         Dim y As Double = TWS * Math.Cos(t) + BSP
-        Dim s As Double = System.Math.Sqrt(x * x + y * y)
-        Return s
+        Return System.Math.Sqrt(x * x + y * y)
     End Function
 
     ''' <summary>
@@ -486,8 +485,7 @@ POINT_OK:
         Dim x As Double = AWS * Math.Sin(t)
         ' AWA 45, AWS 14.14, BSP 10 gives about 10, undoing the GetAWS example.
         Dim y As Double = AWS * Math.Cos(t) - BSP
-        Dim s As Double = System.Math.Sqrt(x * x + y * y)
-        Return s
+        Return System.Math.Sqrt(x * x + y * y)
     End Function
 
     ''' <summary>

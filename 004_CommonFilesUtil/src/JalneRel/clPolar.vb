@@ -1100,8 +1100,7 @@ Public Class clPolar
         vala = KP(CInt(Math.Ceiling(dblAngle))).Eval(dblTWS)
         ' interpolate from TWA
         Dim dblRatio As Double = dblAngle - Math.Floor(dblAngle)
-        Dim dblBSP As Double = valb * (1 - dblRatio) + dblRatio * vala
-        Return dblBSP
+        Return valb * (1 - dblRatio) + dblRatio * vala
     End Function
     '
     Public Function LinearInterpolation(ByVal dblTWS As Double, ByVal dblTWA As Double, ByRef err As String) As Double
@@ -1136,8 +1135,7 @@ Public Class clPolar
             Dim r2 As Double = val21 + (val22 - val21) * (dblTWA - TWAarr(int_TWA(0) - 1)) / (TWAarr(int_TWA(0)) - TWAarr(int_TWA(0) - 1))
             ' Blends along TWS: 11 kn between rows at 10 and 12 kn gives the midpoint of r1 and
             ' r2.
-            Dim res As Double = r1 + (r2 - r1) * (dblTWS - TWS()(int_TWS(0) - 1)) / (TWS()(int_TWS(0)) - TWS()(int_TWS(0) - 1))
-            Return res
+            Return r1 + (r2 - r1) * (dblTWS - TWS()(int_TWS(0) - 1)) / (TWS()(int_TWS(0)) - TWS()(int_TWS(0) - 1))
         Catch ex As Exception
             err = ex.Message
             Return Double.NaN

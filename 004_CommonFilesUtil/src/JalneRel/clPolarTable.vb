@@ -78,8 +78,7 @@ Public Class clPolarTable
  Default Public ReadOnly Property TWA(ByVal tws As Double) As Double()
   Get
    If Not m_dicTWSIndex.ContainsKey(tws) Then Return Nothing
-   Dim i As Integer = m_dicTWSIndex(tws)
-   Return Me.TWAi(i)
+   Return Me.TWAi(m_dicTWSIndex(tws))
   End Get
  End Property
 
@@ -919,8 +918,7 @@ NextTWSRow:
     Dim lstBSP As List(Of Double) = New List(Of Double)
     For iCol As Integer = 0 To UBound(astrItems)
      If String.IsNullOrEmpty(astrItems(iCol)) OrElse Not modUtilities.IsNumeric(astrItems(iCol)) Then Throw New Exception(String.Format("", astrItems(iCol), iRow + 2, dblTwa))
-     Dim dblBsp As Double = CDbl(astrItems(iCol))
-     lstBSP.Add(dblBsp)
+     lstBSP.Add(CDbl(astrItems(iCol)))
     Next
     If lstBSP.Count <> lstTWS.Count Then Throw New Exception(String.Format("", IIf(lstBSP.Count > lstTWS.Count, "", ""), iRow + 2, dblTwa))
 
