@@ -338,20 +338,20 @@ Partial Public Module modUtilities
             paragraph = paragraph.Replace(vbCrLf & vbCrLf & vbCrLf, vbCrLf)
         End While
 
-        Dim intTokens() As String = Split(paragraph, vbCrLf)
-        If IsNothing(intTokens) Then Return ""
+        Dim strLines() As String = Split(paragraph, vbCrLf)
+        If IsNothing(strLines) Then Return ""
 
         Dim tmpString As String = ""
         Dim FormatedString As String = ""
 
-        For i As Integer = 0 To UBound(intTokens)
-            If intTokens(i) = "" OrElse intTokens(i) = Chr(0) Then Continue For
+        For i As Integer = 0 To UBound(strLines)
+            If strLines(i) = "" OrElse strLines(i) = Chr(0) Then Continue For
 
-            If tmpString.Length + intTokens(i).Length + 1 >= ParagraphLength Then
+            If tmpString.Length + strLines(i).Length + 1 >= ParagraphLength Then
                 FormatedString = FormatedString & vbCr & RemoveFirstLastSpecialCharacter(tmpString, strArr)
                 tmpString = ""
             End If
-            tmpString = tmpString & vbCrLf & intTokens(i)
+            tmpString = tmpString & vbCrLf & strLines(i)
         Next
 
         If Not tmpString = "" Then

@@ -328,7 +328,7 @@ Partial Public Module modUtilities
 
             If (From elem In xCS.Elements Where elem.Name = "SVC").Any Then
                 'check has at least 2 elements...
-                Dim iCol As Dictionary(Of Double, Color) = New Dictionary(Of Double, Color)
+                Dim dicValueColour As Dictionary(Of Double, Color) = New Dictionary(Of Double, Color)
 
                 For Each xElem As XElement In xCS.Elements("SVC")
                     ' A stop with a missing attribute, an unparsable number or a component outside
@@ -336,13 +336,13 @@ Partial Public Module modUtilities
                     Try
                         Dim sVal As Double = System.Xml.XmlConvert.ToDouble(xElem.Attribute("SVal").Value)
                         ' When a value appears twice, the first stop read wins.
-                        If iCol.ContainsKey(sVal) Then Continue For 'No duplicates
+                        If dicValueColour.ContainsKey(sVal) Then Continue For 'No duplicates
 
                         Dim col As Color = Color.FromArgb(255,
                                                           CInt(xElem.Attribute("R").Value),
                                                           CInt(xElem.Attribute("G").Value),
                                                           CInt(xElem.Attribute("B").Value))
-                        iCol.Add(sVal, col)
+                        dicValueColour.Add(sVal, col)
                     Catch ex As Exception
 
                     End Try
@@ -350,7 +350,7 @@ Partial Public Module modUtilities
 
                 ' Fewer than two usable stops resets to the blue-to-red 0..1 default. With no SVC
                 ' elements at all, the current stops are left unchanged.
-                If iCol.Count < 2 Then
+                If dicValueColour.Count < 2 Then
                     'add defaults
                     sValueArray = {0.0, 1.0}.ToList
                     cColourArray = {Color.Blue, Color.Red}.ToList
@@ -358,10 +358,10 @@ Partial Public Module modUtilities
                 End If
 
                 'fine - let's rebuild
-                sValueArray = iCol.Keys.ToList() : sValueArray.Sort()
+                sValueArray = dicValueColour.Keys.ToList() : sValueArray.Sort()
                 cColourArray = New List(Of Color)
                 For Each isVal In sValueArray
-                    cColourArray.Add(iCol.Item(isVal))
+                    cColourArray.Add(dicValueColour.Item(isVal))
                 Next
             End If
 

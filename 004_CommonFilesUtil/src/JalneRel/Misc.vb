@@ -183,35 +183,35 @@ Public Module Misc
     ''' <summary>
     ''' riordina con funzione ricorsiva un array in ordine crescente
     ''' </summary>
-    ''' <param name="dblArr"></param>
+    ''' <param name="intArr"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function ReorderArray(dblArr() As Integer) As Integer()
-        If IsNothing(dblArr) OrElse dblArr.Length <= 1 Then Return dblArr
+    Public Function ReorderArray(intArr() As Integer) As Integer()
+        If IsNothing(intArr) OrElse intArr.Length <= 1 Then Return intArr
 
-        Dim dblPiv As Integer = dblArr(0)
+        Dim intPiv As Integer = intArr(0)
         Dim arrLE() As Integer = Nothing
         Dim arrGR() As Integer = Nothing
 
-        For i As Integer = 1 To UBound(dblArr)
-            If dblArr(i) >= dblPiv Then
+        For i As Integer = 1 To UBound(intArr)
+            If intArr(i) >= intPiv Then
                 If IsNothing(arrGR) Then
                     ReDim arrGR(0)
                 Else
                     ReDim Preserve arrGR(arrGR.Length)
                 End If
-                arrGR(UBound(arrGR)) = dblArr(i)
+                arrGR(UBound(arrGR)) = intArr(i)
             Else
                 If IsNothing(arrLE) Then
                     ReDim arrLE(0)
                 Else
                     ReDim Preserve arrLE(arrLE.Length)
                 End If
-                arrLE(UBound(arrLE)) = dblArr(i)
+                arrLE(UBound(arrLE)) = intArr(i)
             End If
         Next i
 
-        Return ConcatArray(ReorderArray(arrLE), dblPiv, ReorderArray(arrGR))
+        Return ConcatArray(ReorderArray(arrLE), intPiv, ReorderArray(arrGR))
     End Function
 
 

@@ -132,7 +132,7 @@ Namespace JalneRel
 
                 ' Sorts the vector of names so the longest names will not cause errors when
                 ' iterating and replacing the variables names
-                Me.varNames = eQsort(Me.varNames)
+                Me.varNames = SortLongestFirst(Me.varNames)
 
                 ' A new formula has to be checked again on the next Evaluate.
                 CheckedBeforeEval = False
@@ -264,7 +264,7 @@ Namespace JalneRel
                 If IsNothing(varNames) = False Then
                     Dim i As Integer
                     For i = 0 To UBound(varNames)
-                        ' Relies on varNames being ordered longest first (see eQsort). The Double
+                        ' Relies on varNames being ordered longest first (see SortLongestFirst). The Double
                         ' is converted to text by the default conversion before it replaces the
                         ' name.
                         auxFormula = auxFormula.Replace(varNames(i), Me.Value(varNames(i)))
@@ -492,7 +492,7 @@ Namespace JalneRel
         End Function
 
         ''' <summary>Função de ordenação dos nomes das variáveis, dos mais compridos para os mais curtos</summary>
-        Private Function eQsort(ByVal items() As String) As String()
+        Private Function SortLongestFirst(ByVal items() As String) As String()
             ' Bubble sort with the longest name first. Evaluate and CheckFormula replace names
             ' with plain String.Replace, so with names A and AB, replacing A first would turn AB
             ' into 5B when A is 5.
