@@ -19,7 +19,7 @@ Public Class DropDownCheckedListBox
 
         btnDropdown.Image = imlImageList.Images("DownArrow.ico")
 
-        DL_Size = 6 'current size of control drop down list
+        DL_Size = DL_Default_Size 'current size of control drop down list
         Dropdown_is_open = False  'starts with drop down list closed
         Ignore_Events = False
 
