@@ -674,7 +674,7 @@ ExitSub:
             ' If several savedelement nodes share the name, each is applied in turn and the last
             ' one wins.
             For Each xEl In xRoot.Element("crossoverobjects").Elements("savedelement")
-                If xEl.Attribute("name").Value.ToString <> ElementName_ Then Continue For
+                If xEl.Attribute("name").Value <> ElementName_ Then Continue For
                 If Not FromXML(xEl, bReadControlPoints, err) Then
                     Throw New Exception(err)
                 End If
@@ -719,7 +719,7 @@ ExitSub:
 
             Try
                 If xEl.Attributes("group").Any Then
-                    strGroupName = xEl.Attribute("group").Value.ToString
+                    strGroupName = xEl.Attribute("group").Value
                 Else
                     strGroupName = modCrossoverUtilities.strDefaultGroupName
                 End If
@@ -733,7 +733,7 @@ ExitSub:
             Type = modCrossoverUtilities.ElementOrLineType.NotSet
             Try
                 If xEl.Attributes("elementtype").Any Then
-                    Dim strType As String = xEl.Attribute("elementtype").Value.ToString
+                    Dim strType As String = xEl.Attribute("elementtype").Value
 
                     For Each elType As modCrossoverUtilities.ElementOrLineType In [Enum].GetValues(GetType(modCrossoverUtilities.ElementOrLineType))
                         If elType.ToString.ToLower = strType.ToLower Then

@@ -171,7 +171,7 @@ Public Class clCrossoverLine
             ' the final values. An entry without a name attribute throws, and the method
             ' returns False.
             For Each xEle In xRoot.Element("BoatSailClasses").Elements("BoatSailClass")
-                If xEle.Attribute("name").Value.ToString <> strLineName Then Continue For
+                If xEle.Attribute("name").Value <> strLineName Then Continue For
                 ' FromXML has already filled err. Throwing passes the same message to the
                 ' outer handler.
                 If Not FromXML(xEle, bReadControlPoints, err) Then Throw New Exception(err)
@@ -217,7 +217,7 @@ Public Class clCrossoverLine
 
             Dim el As XElement
             Try
-                If xEl.Attributes("group").Any Then strGroupName = xEl.Attribute("group").Value.ToString Else strGroupName = "<None>"
+                If xEl.Attributes("group").Any Then strGroupName = xEl.Attribute("group").Value Else strGroupName = "<None>"
                 If strGroupName = "" Then strGroupName = "<None>"
             Catch ex As Exception
                 strGroupName = "<None>"
@@ -228,7 +228,7 @@ Public Class clCrossoverLine
             Type = ElementOrLineType.NotSet
             Try
                 If xEl.Attributes("type").Any Then
-                    Dim stp As String = xEl.Attribute("type").Value.ToString
+                    Dim stp As String = xEl.Attribute("type").Value
                     For Each pt As ElementOrLineType In [Enum].GetValues(GetType(ElementOrLineType))
                         If pt.ToString.ToLower = stp.ToLower Then Type = pt : Exit For
                     Next

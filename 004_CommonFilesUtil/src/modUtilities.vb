@@ -223,7 +223,7 @@ Partial Public Module modUtilities
                                     ' still apply.
                                     For Each xsub As XElement In cxle.Elements(cITM)
                                         Try
-                                            lst.SetSelected(lst.Items.IndexOf(xsub.Attribute(cVALUE).Value.ToString), True)
+                                            lst.SetSelected(lst.Items.IndexOf(xsub.Attribute(cVALUE).Value), True)
                                         Catch ex As Exception
                                         End Try
                                     Next
