@@ -23,7 +23,7 @@ Namespace CommonFilesNI
     ''' and low colour, the last gives the maximum and high colour, and any points between go into
     ''' ColorMap. Colours are read as opaque RGB. Throws if the points element is missing or empty.
     ''' </summary>
-    Private Sub cp(e As XElement)
+    Private Sub FromXMLOlderLayout(e As XElement)
         Dim arrVal() As Double ' allow a bit of validation here....
         Dim arrCol() As Color
         Enabled = CBool(e.Attribute(A.h.db(699)).Value)
@@ -69,7 +69,7 @@ Namespace CommonFilesNI
         Try
             ' check if it's the older version....
             If xEl.Attributes(A.h.db(748)).Any Then
-                cp(xEl)
+                FromXMLOlderLayout(xEl)
                 Return
             End If
             Name = xEl.Attribute(A.h.db(714)).Value
