@@ -59,8 +59,8 @@ Public Class dlgColourScaleFromTemplate
 
         'initialise the colours
         For i As Integer = 0 To 4
-            Me.pm(i).BackColor = Me.coltable(i)
-            AddHandler pm(i).Click, AddressOf chooseColour
+            Me.ColourButton(i).BackColor = Me.coltable(i)
+            AddHandler ColourButton(i).Click, AddressOf chooseColour
         Next
         Me.HighlightThermometer(Me.th2Colour_i)
 
@@ -545,10 +545,10 @@ Public Class dlgColourScaleFromTemplate
         With Me
             Dim i As Integer = CType(temp, Integer)
             If i < 0 Or i > 4 Then Exit Sub
-            dlgColor.Color = pm(i).BackColor
+            dlgColor.Color = ColourButton(i).BackColor
             If dlgColor.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
             coltable(i) = dlgColor.Color
-            pm(i).BackColor = dlgColor.Color
+            ColourButton(i).BackColor = dlgColor.Color
             setThermometers()
         End With
     End Sub
@@ -558,7 +558,7 @@ Public Class dlgColourScaleFromTemplate
         coltable = {Color.LightGray, Color.Cyan, Color.Lime, Color.Yellow, Color.Red}
         setThermometers()
         For i As Integer = 0 To 4
-            pm(i).BackColor = Me.coltable(i)
+            ColourButton(i).BackColor = Me.coltable(i)
         Next
 
     End Sub
@@ -567,7 +567,7 @@ Public Class dlgColourScaleFromTemplate
     ''' Out-of-range indices return the hidden btnNothing, never Nothing, so callers can set
     ''' BackColor without a null check.
     ''' </summary>
-    Private ReadOnly Property pm(ByVal index As Integer) As Button
+    Private ReadOnly Property ColourButton(ByVal index As Integer) As Button
         Get
             Select Case index
                 Case 0 : Return btnCol0
