@@ -553,7 +553,7 @@ Public Class dlgColourScaleFromTemplate
         End With
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnReset.Click
+    Private Sub btnReset_Click(sender As Object, e As EventArgs) Handles btnReset.Click
         'reset to default
         coltable = {Color.LightGray, Color.Cyan, Color.Lime, Color.Yellow, Color.Red}
         setThermometers()

@@ -101,7 +101,7 @@ Public Class dlgSelectColourScale
 
 #Region "Form/Control Event Methods"
 
-    Private Sub okButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         '********************************************************************************************
         '* This method closes the dialog without an OK (return a value of False).                    *
         '********************************************************************************************
