@@ -196,11 +196,11 @@ Namespace CommonFilesNI
             ' Fewer than two mappings cannot supply both range ends, so the scale is left
             ' unchanged.
             If IsNothing(j.mapping) OrElse j.mapping.Count < 2 Then Exit Sub
-            Name = CStr(j.name)
+            Name = j.name
             Enabled = False
             If j.enabled.HasValue Then Enabled = j.enabled.Value
-            VariableName = CStr(j.variable)
-            Filename = CStr(j.filename)
+            VariableName = j.variable
+            Filename = j.filename
             ' we're trusting the names in this case!
             ' sort - just in case--for some reason the order is wrong.
             j.mapping = j.mapping.OrderBy(Function(F) F.value).ToList
