@@ -33,8 +33,7 @@ Public Class dlgColourScaleFromFile
 
             errStr = ""
 
-            Dim xdoc As XDocument = XDocument.Load(xmlFile)
-            Dim scales() As clNICustomColourScale = FindColourScalesFromXML(xdoc.Root)
+            Dim scales() As clNICustomColourScale = FindColourScalesFromXML(XDocument.Load(xmlFile).Root)
 
             ' The file name is only recorded when the file holds exactly one scale.
             If Not IsNothing(scales) AndAlso scales.Length = 1 Then 'set the filename

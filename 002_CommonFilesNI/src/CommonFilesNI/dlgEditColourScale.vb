@@ -254,8 +254,7 @@ Public Class dlgEditColourScale
         m_DefaultFolderPath = Path.GetDirectoryName(ofdOpenFile.FileName)
 
         'instantiate the colour scheme form
-        Dim Filename As String = ofdOpenFile.FileName
-        Dim FormFile As New dlgColourScaleFromFile(Filename)
+        Dim FormFile As New dlgColourScaleFromFile(ofdOpenFile.FileName)
         If FormFile.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
             FormFile.Dispose()
             Exit Sub
@@ -291,8 +290,7 @@ Public Class dlgEditColourScale
         Dim Doc As New XDocument
         Doc.AddFirst(New XElement("ColourSchemeFile"))
         ' Goes through GetColourScheme so the saved file holds the current name and variables.
-        Dim ColComponent As XElement = GetColourScheme.ToXML("Colour_Scheme")
-        Doc.Root.Add(ColComponent)
+        Doc.Root.Add(GetColourScheme.ToXML("Colour_Scheme"))
         Doc.Save(sfdSaveFile.FileName)
         ' Only the file name is kept. The next save pre-fills that name, and the folder comes from
         ' m_DefaultFolderPath.
