@@ -137,7 +137,7 @@ PlotAsUsual:
         Return Math.Sqrt(Math.Pow(p1.X, 2) + Math.Pow(p1.Y, 2))
     End Function
 
-    Private Function PoincareVector(ByVal p0 As PointF, ByVal p1 As PointF, ByVal lambda As Double) As PointF
+    Private Function VectorBetween(ByVal p0 As PointF, ByVal p1 As PointF, ByVal lambda As Double) As PointF
         Dim pE As New PointF(p1.X - p0.X, p1.Y - p0.Y)
         Return pE
     End Function
