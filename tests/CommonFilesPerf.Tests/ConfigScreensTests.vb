@@ -5,7 +5,7 @@ Imports CommonFilesPerf.PerformanceObjects
 
 ''' <summary>
 ''' The configuration screens the onboard assistant opens: frmConfigFileManager and
-''' dlgBoatDaySettings, built and fed as 010's start-up form does (frmStartup.4).
+''' dlgBoatDaySettings, built and fed as 010's start-up form does (frmStartup.BoatDaySetup).
 ''' </summary>
 Public Class ConfigScreensTests
     Private Shared Function TempFile(name As String, content As String) As String
