@@ -308,7 +308,7 @@ Public Class frmUDPtoAdrena
         AddHandler UDP.UDP_Info, AddressOf txtMessage_Info
         ' Listening starts before the test message, which asks the other end to send to this
         ' receive port.
-        Dim res As Boolean = UDP.UDP_Listen(CInt(RcvPort))
+        Dim res As Boolean = UDP.UDP_Listen(RcvPort)
         If Not res Then
             err = "Unable to listen on port " & RcvPort
             Return False
