@@ -12,7 +12,7 @@ Partial Public Class frmAutoFileBackup
     Private _settingsFilePath As String
 
     ' Constant Declarations
-    Private Const _maxBackupSlots As Integer = 9
+    Private Const _lastSlotIndex As Integer = 9
 
 #End Region
 
