@@ -202,7 +202,7 @@ Partial Public Class frmAutoFileBackup
         _settingsFilePath = XMLFilePath_
 
         Dim i As Integer
-        For i = 0 To 9
+        For i = 0 To _lastSlotIndex
             ' Controls are found by name with the slot number appended. The Tag on each holds that
             ' number, so one handler serves all ten slots.
             Dim txtItem As TextBox = DirectCast(Me.Controls("txtFileName" & CStr(i)), TextBox)
@@ -305,7 +305,7 @@ Partial Public Class frmAutoFileBackup
         ' file. The visible path boxes, the version boxes and the buttons are not registered.
         ReadFormControlsFromXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
 
-        For i = 0 To 9
+        For i = 0 To _lastSlotIndex
             ' Two days back makes every slot overdue unless the saved list supplies its time.
             _nextBackupTimes(i) = Now.AddDays(-2)
         Next
@@ -317,7 +317,7 @@ Partial Public Class frmAutoFileBackup
             ' default.
             Try
                 timelist = Split(txtNextBackup.Text, "|")
-                For i = 0 To 9
+                For i = 0 To _lastSlotIndex
                     _nextBackupTimes(i) = CDate(timelist(i))
                 Next
             Catch ex As Exception
@@ -325,7 +325,7 @@ Partial Public Class frmAutoFileBackup
             End Try
         End If
 
-        For i = 0 To 9
+        For i = 0 To _lastSlotIndex
             ' ResetSlot clears the label and the stored date and size, so RefreshSlot must follow
             ' to refill the label and the enabled states from the restored paths. The first check
             ' after loading therefore treats each file as changed.
@@ -486,7 +486,7 @@ Partial Public Class frmAutoFileBackup
     End Function
 
     Private Sub UpdateTimer()
-        For idx As Integer = 0 To 9
+        For idx As Integer = 0 To _lastSlotIndex
             If ValidControlSet(idx) = True Then
                 ' Ticks every second while at least one slot is valid. With none valid, the timer
                 ' is stopped.
@@ -505,7 +505,7 @@ Partial Public Class frmAutoFileBackup
     Private Sub SaveSettingsOnClosing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.Closing
         'Save the XML on close to make sure we always have an on-disk copy of the current backup times
         txtNextBackup.Text = ""
-        For i As Integer = 0 To 9
+        For i As Integer = 0 To _lastSlotIndex
             If ValidControlSet(i) = True Then
                 txtNextBackup.Text = txtNextBackup.Text & IIf(txtNextBackup.Text = "", "", "|") & _nextBackupTimes(i).ToString(DateFormatFileSave)
             Else

@@ -46,7 +46,7 @@ Partial Public Class frmAutoFileBackup
         ' Slots 0 to 9 are read, so both arrays need at least ten elements.
         Try
             'Loop through each backup slot and do any backup that is due
-            For iIndex = 0 To 9
+            For iIndex = 0 To _lastSlotIndex
                 If ValidControlSet(iIndex) Then
                     If (dtNow.Ticks - _nextBackupTimes(iIndex).Ticks) >= 0 Then
                         RetMessage = ""

@@ -27,8 +27,8 @@ Partial Public Class frmAutoFileBackup
     ''' Declared with an upper bound of 9, so each array holds ten slots, indexed 0 to 9. Unset
     ''' entries read as Date.MinValue and 0 seconds.
     ''' </summary>
-    Dim _nextBackupTimes(9) As Date
-    Dim _intervalSeconds(9) As Integer
+    Dim _nextBackupTimes(_lastSlotIndex) As Date
+    Dim _intervalSeconds(_lastSlotIndex) As Integer
     Dim _dateTextBoxes As New Hashtable
     Dim _sizeTextBoxes As New Hashtable
     Dim _versionTextBoxes As New Hashtable
