@@ -980,7 +980,7 @@ Public Class frmUDPtoBravo
 
         '''''''''''''''''''''''''''''''
         ' BRAVO SAILS
-        For iBrv As Integer = 1 To 12
+        For iBrv As Integer = 1 To c_iNumSails
             Dim chk As CheckBox = CType(pnlBravoSails_Values.Controls($"chkBravoSailEnabled_{iBrv}"), CheckBox)
             Dim txtBravoName As TextBox = CType(pnlBravoSails_Values.Controls($"txtBravoName_{iBrv}"), TextBox)
             Dim txtObaSailName As TextBox = CType(pnlBravoSails_Values.Controls($"txtObaSailname_{iBrv}"), TextBox)
@@ -1195,7 +1195,7 @@ Public Class frmUDPtoBravo
                         End If
                     Else
                         ' Go through the different row numbers, looking for one that changed to 1
-                        For iBravoSailNum As Integer = 1 To 12
+                        For iBravoSailNum As Integer = 1 To c_iNumSails
                             If Not (mlst(iBravoSailNum).IsActive) Then Continue For ' skip to the next one
                             If k <> mlst(iBravoSailNum).SailCode Then Continue For ' skip to next one
                             ' A fore-sail variable counts only when its value is exactly 1. Any
