@@ -226,7 +226,7 @@ Public Class frmEventsTable
 
     End Sub
 
-    Private Sub frmEventsTable_Closing(d As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub frmEventsTable_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         'don't really close, just hide
         If Locked Then
             Visible = False
@@ -235,15 +235,15 @@ Public Class frmEventsTable
         RaiseEvent BringMainToFront()
     End Sub
 
-    Private Sub frmEventsTable_KeyUp(d As Object, e As KeyEventArgs) Handles Me.KeyUp         'Check if the pressed key is Escape
+    Private Sub frmEventsTable_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp         'Check if the pressed key is Escape
         If (e.KeyCode = Keys.Escape) Then Me.Close()
     End Sub
 
-    Private Sub btnClose_Click(d As Object, e As EventArgs) Handles btnClose.Click
+    Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub
 
-    Private Sub btnDelete_Click(d As Object, e As EventArgs) Handles btnDelete.Click
+    Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
         'delete currently selected event. 
         If dgEvents.SelectedRows.Count = 0 Then Exit Sub
         Try
@@ -253,7 +253,7 @@ Public Class frmEventsTable
         End Try
     End Sub
 
-    Private Sub btnModify_Click(d As Object, e As EventArgs) Handles btnModify.Click
+    Private Sub btnModify_Click(sender As Object, e As EventArgs) Handles btnModify.Click
         'modify currently selected event. 
 
         If dgEvents.SelectedRows.Count = 0 Then Exit Sub
@@ -276,7 +276,7 @@ Public Class frmEventsTable
         End Try
     End Sub
 
-    Private Sub dgEvents_CellFormatting(d As Object,
+    Private Sub dgEvents_CellFormatting(sender As Object,
                                         e As DataGridViewCellFormattingEventArgs) Handles dgEvents.CellFormatting
         ' A row index of -1 is the header row.
         If e.RowIndex < 0 Then Exit Sub
@@ -318,7 +318,7 @@ Public Class frmEventsTable
         End Select
     End Sub
 
-    Private Sub dgEvents_CellContentClick(d As Object, e As DataGridViewCellEventArgs) Handles dgEvents.CellContentClick
+    Private Sub dgEvents_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgEvents.CellContentClick
         ' Blocks re-entry while a handler raised from here is still running. Every exit path must
         ' clear the flag again.
         If changing_me Then Exit Sub
@@ -351,7 +351,7 @@ Public Class frmEventsTable
     End Sub
 
 
-    Private Sub dgEvents_CellDouble(d As Object, e As DataGridViewCellEventArgs) Handles dgEvents.CellDoubleClick
+    Private Sub dgEvents_CellDouble(sender As Object, e As DataGridViewCellEventArgs) Handles dgEvents.CellDoubleClick
         If changing_me Then Exit Sub
         changing_me = True
         Try
@@ -367,7 +367,7 @@ Public Class frmEventsTable
         End Try
         changing_me = False
     End Sub
-    Private Sub dgEvents_CellToolTipTextNeeded(d As Object, e As DataGridViewCellToolTipTextNeededEventArgs) _
+    Private Sub dgEvents_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs) _
         Handles dgEvents.CellToolTipTextNeeded
         If f_Initializing Then Exit Sub
 
@@ -385,7 +385,7 @@ Public Class frmEventsTable
     End Sub
 
 
-    Private Sub dgEvents_Resize(d As Object, e As EventArgs) Handles dgEvents.Resize
+    Private Sub dgEvents_Resize(sender As Object, e As EventArgs) Handles dgEvents.Resize
         Try
             If IsNothing(dgEvents) Then Exit Sub
             If dgEvents.Columns.Count = 0 Then Exit Sub
@@ -404,7 +404,7 @@ Public Class frmEventsTable
     ''' </summary>
     Public Property exportEventMask As Integer = &HFFFF
 
-    Private Sub btnExport_Click(d As Object, e As EventArgs) Handles btnExport.Click
+    Private Sub btnExport_Click(sender As Object, e As EventArgs) Handles btnExport.Click
         If Not AppState.Data.HasEvents Then Exit Sub
 
         Dim dlgSelect As New dlgSelectEventType

@@ -14,43 +14,43 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub TriggerWtpCorrectionClick(d As Object, e As EventArgs) Handles btnTCPtoWTP_WindTable.Click
+    Private Sub TriggerWtpCorrectionClick(sender As Object, e As EventArgs) Handles btnTCPtoWTP_WindTable.Click
         mnuWTPCorrection.PerformClick()
     End Sub
 
-    Private Sub ShowWindSpeedTableFile(d As String)
+    Private Sub ShowWindSpeedTableFile(strFile As String)
 
         ' Shows only the file name; a missing file shows placeholder text instead of a stale name.
-        If File.Exists(d) Then
-            txtCurCorWindSpeedTable.Text = Path.GetFileName(d)
+        If File.Exists(strFile) Then
+            txtCurCorWindSpeedTable.Text = Path.GetFileName(strFile)
         Else
             txtCurCorWindSpeedTable.Text = StringTable.fv(19289)
         End If
 
     End Sub
 
-    Private Sub ShowWindAngleTableFile(d As String)
+    Private Sub ShowWindAngleTableFile(strFile As String)
 
-        If File.Exists(d) Then
-            txtCurCorWindAngleTable.Text = Path.GetFileName(d)
+        If File.Exists(strFile) Then
+            txtCurCorWindAngleTable.Text = Path.GetFileName(strFile)
         Else
             txtCurCorWindAngleTable.Text = StringTable.fv(19289)
         End If
 
     End Sub
 
-    Private Sub RefreshWindAngleDisplay(d As Boolean)
+    Private Sub RefreshWindAngleDisplay(bActive As Boolean)
         Call UpdateWindTableLayout()
     End Sub
 
-    Private Sub SyncInfoPanelMenuChecked(d As Object, e As EventArgs) Handles mnuView.DropDownOpening
+    Private Sub SyncInfoPanelMenuChecked(sender As Object, e As EventArgs) Handles mnuView.DropDownOpening
         ' Read when the menu opens so the check mark always matches the actual panel state.
         mnuView_InfoPanel.Checked = Not spltInfoPanel.Panel2Collapsed
     End Sub
-    Private Sub ToggleInfoPanel(d As Object, e As EventArgs) Handles mnuView_InfoPanel.Click
+    Private Sub ToggleInfoPanel(sender As Object, e As EventArgs) Handles mnuView_InfoPanel.Click
         spltInfoPanel.Panel2Collapsed = Not spltInfoPanel.Panel2Collapsed
     End Sub
-    Private Sub ShowEventsTable(d As Object, e As EventArgs) Handles mnuModifyEvents.Click
+    Private Sub ShowEventsTable(sender As Object, e As EventArgs) Handles mnuModifyEvents.Click
 
         AppState.ErrorHandler.Message(StringTable.fv(28906), MessageTypeEnum.StatusUpdate)
         ' Refreshed before showing so the table reflects events recorded since it was last open.
@@ -67,7 +67,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowPhasesTable(d As Object, e As EventArgs) Handles mnuModifyPhases.Click
+    Private Sub ShowPhasesTable(sender As Object, e As EventArgs) Handles mnuModifyPhases.Click
 
         AppState.ErrorHandler.Message(StringTable.fv(39902), MessageTypeEnum.StatusUpdate)
         AppState.Data.Phases.SortByTime()
@@ -87,16 +87,16 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowBoatDayConfig(d As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
+    Private Sub ShowBoatDayConfig(sender As Object, e As EventArgs) Handles mnuBoatDayConfig.Click
 
         Dim iAns As Boolean = EditBoatDaySettings()
 
     End Sub
-    Private Sub ExitApplication(d As Object, e As EventArgs) Handles mnuClose.Click
+    Private Sub ExitApplication(sender As Object, e As EventArgs) Handles mnuClose.Click
         AppState.ErrorHandler.Message(StringTable.fv(39945), MessageTypeEnum.StatusUpdate)
         Me.Close()
     End Sub
-    Private Sub OpenNotepadFile(d As Object, e As EventArgs) Handles mnuViewApplicationLog.Click
+    Private Sub OpenNotepadFile(sender As Object, e As EventArgs) Handles mnuViewApplicationLog.Click
         Try
             ' Any failure to open the log is ignored, and no message is shown.
             OpenNotepad(AppState.LogFilePath)
@@ -104,11 +104,11 @@ Partial Public Class frmMain
 
         End Try
     End Sub
-    Private Sub WriteEventsFile(d As Object, e As EventArgs) Handles mnuWriteXML.Click
+    Private Sub WriteEventsFile(sender As Object, e As EventArgs) Handles mnuWriteXML.Click
         AppState.ErrorHandler.Message(StringTable.fv(39974), MessageTypeEnum.StatusUpdate)
         AppState.bWriteDataToXML(Me, True)
     End Sub
-    Private Sub ShowAboutBox(d As Object, e As EventArgs) Handles mnuAbout.Click
+    Private Sub ShowAboutBox(sender As Object, e As EventArgs) Handles mnuAbout.Click
         Dim f As New CommonFilesUtil.frmAboutBox
 
         Dim sProgramName As String = StringTable.fv(34139)
@@ -156,7 +156,7 @@ Partial Public Class frmMain
         d1 = f.ShowDialog
         f.Dispose()
     End Sub
-    Private Sub StartNewEventFile(d As Object, e As EventArgs) Handles mnuNewBtDCfg.Click
+    Private Sub StartNewEventFile(sender As Object, e As EventArgs) Handles mnuNewBtDCfg.Click
 
         AppState.ErrorHandler.Message(StringTable.fv(40121), MessageTypeEnum.StatusUpdate)
         Dim sName As String = Path.GetFileName(AppState.Data.EventsFilePath)
@@ -310,32 +310,32 @@ Partial Public Class frmMain
 
 
     End Sub
-    Private Sub ToggleAlwaysShowManualEntry(d As Object, e As EventArgs) Handles mnuAlwaysShowManualEntry.Click
+    Private Sub ToggleAlwaysShowManualEntry(sender As Object, e As EventArgs) Handles mnuAlwaysShowManualEntry.Click
         ' The menu check is toggled in code, and the matching checkbox follows it, so both always
         ' hold the same value.
         mnuAlwaysShowManualEntry.Checked = Not mnuAlwaysShowManualEntry.Checked
         chkAlwaysShowPerf.Checked = mnuAlwaysShowManualEntry.Checked
     End Sub
-    Private Sub ToggleAlwaysShowManualCalib(d As Object, e As EventArgs) Handles mnuAlwaysShowManualCalib.Click
+    Private Sub ToggleAlwaysShowManualCalib(sender As Object, e As EventArgs) Handles mnuAlwaysShowManualCalib.Click
         mnuAlwaysShowManualCalib.Checked = Not mnuAlwaysShowManualCalib.Checked
         chkAlwaysShowCalib.Checked = mnuAlwaysShowManualCalib.Checked
     End Sub
-    Private Sub ToggleStartNewEventFileOnDateChange(d As Object, e As EventArgs) Handles mnuStartNewEventFileOnDateChange.Click
+    Private Sub ToggleStartNewEventFileOnDateChange(sender As Object, e As EventArgs) Handles mnuStartNewEventFileOnDateChange.Click
         mnuStartNewEventFileOnDateChange.Checked = Not mnuStartNewEventFileOnDateChange.Checked
         chkStartNewEventFileOnDateChange.Checked = mnuStartNewEventFileOnDateChange.Checked
     End Sub
-    Private Sub ShowUdpSvForm(d As Object, e As EventArgs) Handles mnuSailVisionSettings.Click
+    Private Sub ShowUdpSvForm(sender As Object, e As EventArgs) Handles mnuSailVisionSettings.Click
         ' Each feed form is shown only if it was created; otherwise the menu click does nothing.
         If Not IsNothing(AppState.frmUDP_SV) Then
             AppState.frmUDP_SV.Show()
         End If
     End Sub
-    Private Sub ShowUdpVspForm(d As Object, e As EventArgs) Handles mnuVSparsSettings.Click
+    Private Sub ShowUdpVspForm(sender As Object, e As EventArgs) Handles mnuVSparsSettings.Click
         If Not IsNothing(AppState.frmUDP_VSP) Then
             AppState.frmUDP_VSP.Show()
         End If
     End Sub
-    Private Sub ShowUdpSailsUpForm(d As Object, e As EventArgs) Handles mnuSailsFromUDP.Click
+    Private Sub ShowUdpSailsUpForm(sender As Object, e As EventArgs) Handles mnuSailsFromUDP.Click
         If Not IsNothing(AppState.frmUDP_SailsUp) Then
 
             ' Current sails are passed only when sails-up events exist, so the form is never given
@@ -349,12 +349,12 @@ Partial Public Class frmMain
             AppState.frmUDP_SailsUp.Show()
         End If
     End Sub
-    Private Sub ShowUdpIDataNetForm(d As Object, e As EventArgs) Handles mnuiDataNetSettings.Click
+    Private Sub ShowUdpIDataNetForm(sender As Object, e As EventArgs) Handles mnuiDataNetSettings.Click
         If Not IsNothing(AppState.frmUDP_iDataNet) Then
             AppState.frmUDP_iDataNet.Show()
         End If
     End Sub
-    Private Sub ShowAdrenaForm(d As Object, e As EventArgs) Handles mnuAdrenaSettings.Click
+    Private Sub ShowAdrenaForm(sender As Object, e As EventArgs) Handles mnuAdrenaSettings.Click
         If Not AppState.AdrenaEnabled Then
             Exit Sub
         End If
@@ -373,7 +373,7 @@ Partial Public Class frmMain
             End If
         End If
     End Sub
-    Private Sub ShowBravoForm(d As Object, e As EventArgs) Handles mnuBravoSettings.Click
+    Private Sub ShowBravoForm(sender As Object, e As EventArgs) Handles mnuBravoSettings.Click
         If IsNothing(AppState.frmUDP_BRAVO) Then
 
             Try
@@ -419,7 +419,7 @@ Partial Public Class frmMain
         AppState.frmUDP_BRAVO.Show(Me)
 
     End Sub
-    Private Sub ShowExpeditionForm(d As Object, e As EventArgs) Handles mnuExpeditionSettings.Click
+    Private Sub ShowExpeditionForm(sender As Object, e As EventArgs) Handles mnuExpeditionSettings.Click
         If Not AppState.ExpRunning Then
             Exit Sub
         End If
@@ -435,7 +435,7 @@ Partial Public Class frmMain
             End If
         End If
     End Sub
-    Private Sub ShowFileBackupForm(d As Object, e As EventArgs) Handles mnuAutoFileBackup.Click
+    Private Sub ShowFileBackupForm(sender As Object, e As EventArgs) Handles mnuAutoFileBackup.Click
         If Not IsNothing(frmFileBckup) Then
             frmFileBckup.StartPosition = FormStartPosition.CenterScreen
 
@@ -449,7 +449,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowWtpTableChangeForm(d As Object, e As EventArgs) Handles mnuWTPCorrection.Click
+    Private Sub ShowWtpTableChangeForm(sender As Object, e As EventArgs) Handles mnuWTPCorrection.Click
 
         If Not AppState.AisEnabled Then
             Exit Sub
@@ -474,7 +474,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub OpenEventsFolder(d As Object, e As EventArgs) Handles mnuOpenEventFileFolder.Click
+    Private Sub OpenEventsFolder(sender As Object, e As EventArgs) Handles mnuOpenEventFileFolder.Click
         Try
             Dim ans As Boolean = OpenExplorer(Path.GetDirectoryName(AppState.Data.EventsFilePath))
         Catch ex As Exception
@@ -483,7 +483,7 @@ Partial Public Class frmMain
 
         End Try
     End Sub
-    Private Sub ManageSails(d As Object, e As EventArgs) Handles mnuManageSails.Click
+    Private Sub ManageSails(sender As Object, e As EventArgs) Handles mnuManageSails.Click
 
         Dim frmMngSails As New frmManageSails
 
@@ -564,7 +564,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ToggleKetchReefNumbering(d As Object, e As EventArgs) Handles mnuKetchReefNumbering.Click
+    Private Sub ToggleKetchReefNumbering(sender As Object, e As EventArgs) Handles mnuKetchReefNumbering.Click
         mnuKetchReefNumbering.Checked = Not mnuKetchReefNumbering.Checked
         chkKetchReefNumbering.Checked = mnuKetchReefNumbering.Checked
         ' The sails-up form may not exist yet; the reef numbering setting is then kept only in the
@@ -573,7 +573,7 @@ Partial Public Class frmMain
             frmSailsUpEv.DoubleDigitReef = mnuKetchReefNumbering.Checked
         End If
     End Sub
-    Private Sub ExportEventsToText(d As Object, e As EventArgs) Handles mnuExportEventsAndPhasesToText.Click
+    Private Sub ExportEventsToText(sender As Object, e As EventArgs) Handles mnuExportEventsAndPhasesToText.Click
         Try
             Dim MyOutput As String = ""
             Dim OutputFile As String

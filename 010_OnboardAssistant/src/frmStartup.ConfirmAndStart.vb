@@ -13,7 +13,7 @@ Partial Public Class frmStartup
     ''' Checks run in order and each failure exits, leaving this dialog open with the error shown;
     ''' only a full pass saves the day and opens the main window.
     ''' </summary>
-    Private Sub ConfirmAndStart(ByVal e As Object, ByVal o As EventArgs) Handles btnDone.Click
+    Private Sub ConfirmAndStart(ByVal sender As Object, ByVal e As EventArgs) Handles btnDone.Click
 
         ' Clears marks from an earlier attempt before the checks run again.
         epErrorProvider.Clear()
