@@ -167,7 +167,7 @@ Public Class frmUDPtoIDataNet
     End Get
   End Property
 
-  Private Sub frmTimer1Hz_FormClosing(sender As Object, e As FormClosingEventArgs) _
+  Private Sub frmUDPtoIDataNet_FormClosing(sender As Object, e As FormClosingEventArgs) _
      Handles Me.FormClosing
     ' Allows exit only if Locked is false
     If Locked Then

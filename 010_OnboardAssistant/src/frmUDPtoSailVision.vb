@@ -119,7 +119,7 @@ Public Class frmUDPtoSailVision
 
 	End Sub
 
-	Private Sub frmGenericUDP_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+	Private Sub frmUDPtoSailVision_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
     ' While Locked, closing only hides the form, so the connection and log stay alive. Only an
     ' unlocked close shuts the link and saves the settings.
     If Locked Then

@@ -451,7 +451,7 @@ Partial Public Class frmUDPtoVSpars
         Me.Close()
     End Sub
 
-    Private Sub UDPtoVS_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcTabControl.SelectedIndexChanged
+    Private Sub tbcTabControl_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcTabControl.SelectedIndexChanged
         If _autoRefresh Then Exit Sub
 
         btnApplyChanges.BackColor = System.Drawing.SystemColors.Control
@@ -794,7 +794,7 @@ Partial Public Class frmUDPtoVSpars
     ''' Rebuilds the default mapping for the selected format, then runs the normal apply so it is
     ''' validated and saved.
     ''' </summary>
-    Private Sub btbResetMapping_Click(sender As Object, e As EventArgs) Handles btnResetMapping.Click
+    Private Sub btnResetMapping_Click(sender As Object, e As EventArgs) Handles btnResetMapping.Click
         '--------------------------------------------------------------------
         'Description: Reset the DfW or Exp variable mapping
         '--------------------------------------------------------------------
