@@ -125,7 +125,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub AddPhase(ByVal d As Form, ByVal e As clPhase)
 
-        Dim Lunch As String
+        Dim shortComment As String
 
         AppState.ErrorHandler.Message("Edit phase start handler", MessageTypeEnum.Debug)
 
@@ -138,9 +138,9 @@ Partial Public Class frmMain
         ' comment gives 18 characters. It is taken before the quote replacement, so the preview
         ' keeps any double quotes.
         If e.Comments.Length > 15 Then
-            Lunch = Mid(e.Comments, 1, 15) & "..."
+            shortComment = Mid(e.Comments, 1, 15) & "..."
         Else
-            Lunch = e.Comments
+            shortComment = e.Comments
         End If
 
         e.Comments = e.Comments.Replace("""", "+")
@@ -188,7 +188,7 @@ Partial Public Class frmMain
         AppState.bWriteDataToXML(Me, False)
 
         AppState.ErrorHandler.Message("Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " at " & Format(e.StartTime, gDateTimeFormat) & _
-                " - " & Lunch, MessageTypeEnum.Notification)
+                " - " & shortComment, MessageTypeEnum.Notification)
 
         AppState.bWriteDataToXML(d, "Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " from " & Format(e.StartTime, gDateTimeFormat) & _
                 ", " & e.PhaseName)
@@ -205,7 +205,7 @@ Partial Public Class frmMain
 
         AppState.ErrorHandler.Message("Modify phase start handler", MessageTypeEnum.Debug)
 
-        Dim Lunch As String
+        Dim shortComment As String
 
         'remove and add event then sort because the key may be changed:
         'date time or name or comment
@@ -225,9 +225,9 @@ Partial Public Class frmMain
 
         ' The preview is taken before quote replacement, as in AddPhase.
         If o.Comments.Length > 15 Then
-            Lunch = Mid(o.Comments, 1, 15) & "..."
+            shortComment = Mid(o.Comments, 1, 15) & "..."
         Else
-            Lunch = o.Comments
+            shortComment = o.Comments
         End If
         o.Comments = o.Comments.Replace("""", "+")
 
@@ -245,7 +245,7 @@ Partial Public Class frmMain
         AppState.bWriteDataToXML(Me, False)
 
         AppState.ErrorHandler.Message(CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified: " & Format(o.StartTime, gDateTimeFormat) & _
-                " - " & Lunch, MessageTypeEnum.Notification)
+                " - " & shortComment, MessageTypeEnum.Notification)
 
         AppState.bWriteDataToXML(d, CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified at " & Format(o.StartTime, gDateTimeFormat) & _
                 ", " & o.PhaseName)
