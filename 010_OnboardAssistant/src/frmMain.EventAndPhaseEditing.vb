@@ -100,7 +100,7 @@ Partial Public Class frmMain
         frmEvTable.UpdateEventsTable_ThreadSafe()
         AppState.bWriteDataToXML(Me, False)
 
-        AppState.bWriteDataToXML(d, "Edited: " & Format(o.DateTime, gDateTimeFormat) & _
+        AppState.ShowFormMessage(d, "Edited: " & Format(o.DateTime, gDateTimeFormat) & _
                     ", " & o.Name & _
                     ", " & o.Attribute & vbCrLf & o.Comments)
 
@@ -149,7 +149,7 @@ Partial Public Class frmMain
         Dim ok As Boolean = AppState.Data.Phases.Add(e, True)
         If ok = False Then
             AppState.ErrorHandler.Message("Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText, MessageTypeEnum.Notification)
-            AppState.bWriteDataToXML(d, "Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText)
+            AppState.ShowFormMessage(d, "Duplicate, not added: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " " & resultText)
             AppState.ErrorHandler.Message("Edit phase end handler, not added", MessageTypeEnum.Debug)
             'OK, done
             Exit Sub
@@ -190,7 +190,7 @@ Partial Public Class frmMain
         AppState.ErrorHandler.Message("Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " at " & Format(e.StartTime, gDateTimeFormat) & _
                 " - " & shortComment, MessageTypeEnum.Notification)
 
-        AppState.bWriteDataToXML(d, "Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " from " & Format(e.StartTime, gDateTimeFormat) & _
+        AppState.ShowFormMessage(d, "Edited: " & CStr(IIf(e.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " from " & Format(e.StartTime, gDateTimeFormat) & _
                 ", " & e.PhaseName)
 
         AppState.ErrorHandler.Message("Edit phase end handler", MessageTypeEnum.Debug)
@@ -235,7 +235,7 @@ Partial Public Class frmMain
         Dim ok As Boolean = AppState.Data.Phases.Add(o, True)
         If ok = False Then
             AppState.ErrorHandler.Message("Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText, MessageTypeEnum.Notification)
-            AppState.bWriteDataToXML(d, "Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText)
+            AppState.ShowFormMessage(d, "Response: " & CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " duplicates another" & resultText)
             AppState.ErrorHandler.Message("Modify phase end handler, not added", MessageTypeEnum.Debug)
         End If
 
@@ -247,7 +247,7 @@ Partial Public Class frmMain
         AppState.ErrorHandler.Message(CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified: " & Format(o.StartTime, gDateTimeFormat) & _
                 " - " & shortComment, MessageTypeEnum.Notification)
 
-        AppState.bWriteDataToXML(d, CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified at " & Format(o.StartTime, gDateTimeFormat) & _
+        AppState.ShowFormMessage(d, CStr(IIf(o.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase")) & " modified at " & Format(o.StartTime, gDateTimeFormat) & _
                 ", " & o.PhaseName)
 
         AppState.ErrorHandler.Message("Modify phase end handler", MessageTypeEnum.Debug)
@@ -523,7 +523,7 @@ Partial Public Class frmMain
             frmPhTable.UpdatePhasesTable()
             'this run resets the phase table, needed otherwise cannot find phase in delete routine above
             AppState.bWriteDataToXML(Me, False)
-            AppState.bWriteDataToXML(frmPhTable, "Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & ":" & vbCrLf & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName)
+            AppState.ShowFormMessage(frmPhTable, "Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & ":" & vbCrLf & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName)
             AppState.ErrorHandler.Message("Deleted " & IIf(d.HasPhaseType(PhaseTypeEnum.JSON), "JSON phase", "Phase") & " " & Format(d.StartTime, gDateTimeFormat) & ", " & d.PhaseName, MessageTypeEnum.Status)
             'OK, done
         End If

@@ -303,7 +303,7 @@ Partial Public Class frmMain
             ' The title shows the new boat day date and config number.
             Me.Text = StringTable.fv(37713) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(34202) & CStr(AppState.Data.BoatDay.ConfigNum)
 
-            AppState.bWriteDataToXML(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & CStr(AppState.Data.BoatDay.ConfigNum))
+            AppState.ShowFormMessage(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & CStr(AppState.Data.BoatDay.ConfigNum))
 
             AppState.ErrorHandler.Message(StringTable.fv(40331), MessageTypeEnum.StatusUpdate)
         End If

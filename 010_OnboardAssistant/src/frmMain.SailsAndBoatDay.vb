@@ -487,7 +487,7 @@ Partial Public Class frmMain
             AppState.bWriteDataToXML(Me, False)
             AppState.Data.SaveBoatDayConfigToEventFile(AppState.Data.EventsFilePath, AppState.Data.BoatDayConfig.dcBoatDayConfig, "")
             Text = StringTable.fv(37713) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(34202) & AppState.Data.BoatDay.ConfigNum
-            AppState.bWriteDataToXML(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & AppState.Data.BoatDay.ConfigNum)
+            AppState.ShowFormMessage(Me, StringTable.fv(37754) & AppState.Data.BoatDay.dtDate.ToString(StringTable.fv(19169)) & StringTable.fv(37479) & AppState.Data.BoatDay.ConfigNum)
             AppState.ErrorHandler.Message(StringTable.fv(37815), MessageType.Log)
         End If
     End Sub

@@ -240,7 +240,7 @@ Friend Module AppState
 
     ''' <summary>
     ''' Writes the events and phases of Data into the events file; with bShowMessage a note over
-    ''' the form says so; with a text in place of the flag, it shows that text.
+    ''' the form says so.
     ''' </summary>
     Public Function bWriteDataToXML(ByVal frm As Form, ByVal bShowMessage As Boolean) As Boolean
         If IsNothing(Data) OrElse String.IsNullOrEmpty(Data.EventsFilePath) Then Return False
@@ -252,9 +252,6 @@ Friend Module AppState
         End If
         Return bSaved
     End Function
-    Public Sub bWriteDataToXML(ByVal frm As Form, ByVal msg As String)
-        ShowFormMessage(frm, msg)
-    End Sub
 
     ''' <summary>
     ''' Logs the text and shows it over the form in frmMessage, which closes itself after 1.5 s.
