@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The application's information (vi: version, product name, copyright), as My.Application
-''' gives it. Only the licence prompt (frmMain.8) still reads it through vi.
+''' gives it. Only the licence prompt (frmMain.HelpAndRenraNexMenus.vb) still reads it through vi.
 ''' </summary>
 Friend Module AppServices
 
