@@ -2,7 +2,7 @@ Imports CommonFilesUtil
 Imports CrossoverChart.modRenraNexModels
 
 ''' <summary>The RenraNex wizard's sails: one made in the Add sail dialog, and a project saved and opened again.</summary>
-Public Class SailWizardMendsTests
+Public Class SailWizardSailTests
 
     <Fact>
     Public Sub AddedReachingSailKeepsItsLuffLengthAndLp()
