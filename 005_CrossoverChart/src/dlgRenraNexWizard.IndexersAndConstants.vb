@@ -94,8 +94,8 @@ Partial Public Class dlgRenraNexWizard
 
     ' File names, under the application data folder, of the calculation parameters (HandleNew) and
     ' of the crossover the wizard writes for the chart (ExportCrossover).
-    Private Const gs_CS_SETTINGS_FOLDER As String = "NSCalcParameters.xml"
-    Private Const gs_CS_DATA_FOLDER As String = "NSCrossover.xml"
+    Private Const CALC_PARAMETERS_FILE As String = "NSCalcParameters.xml"
+    Private Const CROSSOVER_FILE As String = "NSCrossover.xml"
 
     ' The calculation parameters file (HandleNew): five groups, each with a minimum and a maximum.
     ' The default limits are not in the repository; each starts at 0 for the user to edit.

@@ -83,8 +83,8 @@ Partial Public Class dlgRenraNexWizard
         _appDataFolder = appDataFolder_
         ' appDataFolder_ should not end with a backslash, because one is added here. An empty
         ' appDataFolder_ leaves both paths rooted at "\".
-        _configFilePath = _appDataFolder & "\" & gs_CS_SETTINGS_FOLDER
-        _crossoverFilePath = _appDataFolder & "\" & gs_CS_DATA_FOLDER
+        _configFilePath = _appDataFolder & "\" & CALC_PARAMETERS_FILE
+        _crossoverFilePath = _appDataFolder & "\" & CROSSOVER_FILE
         _errorHandler = eh_
 
         '---Set up the form
