@@ -41,16 +41,15 @@ Partial Public Class dlgRenraNexWizard
       For c As Integer = 0 To Me(sail).Rows.Count
         If Not IsRowChecked(sail, c) Then Continue For
 
-        Dim sails As String = CStr(Me(sail).Rows(c).Cells(Me.Main).Value)
-        Dim toppingliftSails As String = CStr(Me(sail).Rows(c).Cells(Me.Topping).Value)
-        ' Builds the display name: the topping sail on its own, or "topping/main" when the two
-        ' differ. Example: topping A2 and main MH1 give "A2/MH1". An empty topping falls back to
-        ' the main name.
-        Dim combination As String = toppingliftSails
+        Dim sailName As String = CStr(Me(sail).Rows(c).Cells(iColName).Value)
+        Dim sailAlias As String = CStr(Me(sail).Rows(c).Cells(iColAlias).Value)
+        ' Builds the display name: the alias on its own, or "alias/name" when the two differ.
+        ' Example: alias A2 and name MH1 give "A2/MH1". An empty alias falls back to the name.
+        Dim combination As String = sailAlias
         If String.IsNullOrEmpty(combination) Then
-          combination = sails
-        ElseIf (sails <> toppingliftSails) Then
-          combination += String.Format("/{0}", sails)
+          combination = sailName
+        ElseIf (sailName <> sailAlias) Then
+          combination += String.Format("/{0}", sailName)
         End If
         ' The same pair can be checked in several tables, and blank rows carry no name, so both
         ' are skipped to keep each choice listed once.
@@ -84,17 +83,17 @@ Partial Public Class dlgRenraNexWizard
       For c As Integer = 0 To Me(sail).Rows.Count
         If Not IsRowChecked(sail, c) Then Continue For
 
-        Dim sails As String = CStr(Me(sail).Rows(c).Cells(Me.Main).Value)
-        Dim toppingliftSails As String = CStr(Me(sail).Rows(c).Cells(Me.Topping).Value)
+        Dim sailName As String = CStr(Me(sail).Rows(c).Cells(iColName).Value)
+        Dim sailAlias As String = CStr(Me(sail).Rows(c).Cells(iColAlias).Value)
 
         ' A row matches if the selection equals the display name built for it in the list above.
         ' Enum order decides the winner, so a duplicate combination resolves to
         ' the first table that holds it.
-        Dim combination As String = toppingliftSails
+        Dim combination As String = sailAlias
         If String.IsNullOrEmpty(combination) Then
-          combination = sails
-        ElseIf (sails <> toppingliftSails) Then
-          combination += String.Format("/{0}", sails)
+          combination = sailName
+        ElseIf (sailName <> sailAlias) Then
+          combination += String.Format("/{0}", sailName)
         End If
         If (dlg.SelectedSingleItem = combination) Then
           sailOut = c
@@ -156,13 +155,13 @@ Partial Public Class dlgRenraNexWizard
     For c As Integer = 0 To Me(NSSailType.Reaching).Rows.Count
       If Not IsRowChecked(NSSailType.Reaching, c) Then Continue For
 
-      Dim sails As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(Me.Topping).Value)
-      Dim combination As String = toppingliftSails
+      Dim sailName As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(iColName).Value)
+      Dim sailAlias As String = CStr(Me(NSSailType.Reaching).Rows(c).Cells(iColAlias).Value)
+      Dim combination As String = sailAlias
       If String.IsNullOrEmpty(combination) Then
-        combination = sails
-      ElseIf (sails <> toppingliftSails) Then
-        combination += String.Format("/{0}", sails)
+        combination = sailName
+      ElseIf (sailName <> sailAlias) Then
+        combination += String.Format("/{0}", sailName)
       End If
       If String.IsNullOrEmpty(combination) OrElse lists.ContainsKey(combination) Then Continue For
 
@@ -172,13 +171,13 @@ Partial Public Class dlgRenraNexWizard
     For c As Integer = 0 To Me(NSSailType.Downwind).Rows.Count
       If Not IsRowChecked(NSSailType.Downwind, c) Then Continue For
 
-      Dim sails As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(Me.Topping).Value)
-      Dim combination As String = toppingliftSails
+      Dim sailName As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(iColName).Value)
+      Dim sailAlias As String = CStr(Me(NSSailType.Downwind).Rows(c).Cells(iColAlias).Value)
+      Dim combination As String = sailAlias
       If String.IsNullOrEmpty(combination) Then
-        combination = sails
-      ElseIf (sails <> toppingliftSails) Then
-        combination += String.Format("/{0}", sails)
+        combination = sailName
+      ElseIf (sailName <> sailAlias) Then
+        combination += String.Format("/{0}", sailName)
       End If
       If String.IsNullOrEmpty(combination) OrElse lists.ContainsKey(combination) Then Continue For
 
@@ -208,14 +207,14 @@ Partial Public Class dlgRenraNexWizard
     For c As Integer = 0 To Me(sailIn).Rows.Count
       If Not IsRowChecked(sailIn, c) Then Continue For
 
-      Dim sails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Main).Value)
-      Dim toppingliftSails As String = CStr(Me(sailIn).Rows(c).Cells(Me.Topping).Value)
+      Dim sailName As String = CStr(Me(sailIn).Rows(c).Cells(iColName).Value)
+      Dim sailAlias As String = CStr(Me(sailIn).Rows(c).Cells(iColAlias).Value)
 
-      Dim combination As String = toppingliftSails
+      Dim combination As String = sailAlias
       If String.IsNullOrEmpty(combination) Then
-        combination = sails
-      ElseIf (sails <> toppingliftSails) Then
-        combination += String.Format("/{0}", sails)
+        combination = sailName
+      ElseIf (sailName <> sailAlias) Then
+        combination += String.Format("/{0}", sailName)
       End If
       If (dlg.SelectedSingleItem = combination) Then
         sailOut = c
@@ -251,14 +250,14 @@ Partial Public Class dlgRenraNexWizard
       Dim rowIdx As Integer = -1
       Dim sailType As NSSailType
       Dim recFound As Boolean = False
-      ' The search stops at the first row whose main or topping name equals the series name.
+      ' The search stops at the first row whose name or alias equals the series name.
       ' Tables without a tab form are not searched.
       For Each nsType As NSSailType In NSSailTypes
         If recFound Then Exit For
         If Not Me.TypeHasCheckedRow(nsType) Then Continue For
         For r As Integer = 0 To (Me(nsType).Rows.Count - 1)
-          If (Me(nsType).Rows(r).Cells(Me.Main).Value = shapeOrLineName) _
-              Or (Me(nsType).Rows(r).Cells(Me.Topping).Value = shapeOrLineName) Then
+          If (Me(nsType).Rows(r).Cells(iColName).Value = shapeOrLineName) _
+              Or (Me(nsType).Rows(r).Cells(iColAlias).Value = shapeOrLineName) Then
             sailType = nsType
             rowIdx = r
             recFound = True
@@ -271,7 +270,7 @@ Partial Public Class dlgRenraNexWizard
       If Not recFound Then Throw New Exception(String.Format("This line series ({0}) was not found in the RenraNex spreadsheets.", shapeOrLineName))
 
       ' The colour cell mirrors the plotted line colour so the grid row and the chart line match.
-      Me(sailType).Rows(rowIdx).Cells(Me.VPPColumns).BackColor = newStyle.Colour
+      Me(sailType).Rows(rowIdx).Cells(iColSailStyle).BackColor = newStyle.Colour
 
       '....and store the xml description of the line style in the associated spreadsheet cell (invisible to user)...
       Me(sailType).Rows(rowIdx).Cells(Me.ShapeOrLineStyle).Value = newStyle.ToXml.ToString

@@ -68,11 +68,8 @@ Partial Public Class dlgRenraNexWizard
     Private Const mixed As String = "mixed"
     Private Const ILLEGAL_CHARS As String = SAILNAME_VALID_CHARS
 
-    ' The same columns under the names the chart-driven updates read them by: a sail row's name
-    ' and alias, its colour cell and its style XML, and the target AWS/AWA cells.
-    Private ReadOnly Main As String = iColName
-    Private ReadOnly Topping As String = iColAlias
-    Private ReadOnly VPPColumns As String = iColSailStyle
+    ' The same columns under the names the chart-driven updates read them by: a sail row's style
+    ' XML, and the target AWS/AWA cells.
     Private ReadOnly ShapeOrLineStyle As String = iColXmlStyle
     Private ReadOnly C_nsAws As String = iColtargAws
     Private ReadOnly C_nsAwa As String = iColtargAwa
