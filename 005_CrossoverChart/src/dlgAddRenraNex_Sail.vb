@@ -119,7 +119,7 @@ Public Class dlgAddRenraNex_Sail
 
         ' do some validations
         If txtName.Text = "" Then
-            Dim mb As MsgBoxResult = MsgBox(gText(1087), MsgBoxStyle.Exclamation)
+            MsgBox(gText(1087), MsgBoxStyle.Exclamation)
             Return
         End If
 
@@ -133,7 +133,7 @@ Public Class dlgAddRenraNex_Sail
         ' Exact, case-sensitive match; when no name list was passed in, duplicates are not
         ' checked.
         If mySails IsNot Nothing AndAlso mySails.Contains(txtName.Text) Then
-            Dim mb As MsgBoxResult = MsgBox(gText(1341), MsgBoxStyle.Exclamation)
+            MsgBox(gText(1341), MsgBoxStyle.Exclamation)
             Return
         End If
 
@@ -143,14 +143,14 @@ Public Class dlgAddRenraNex_Sail
             ' Min must be strictly below max, so equal values are rejected too, e.g. 12.0 and
             ' 12.0.
             If Not numMinSpeed.Value < numMaxSpeed.Value Then
-                Dim mb As MsgBoxResult = MsgBox(gText(1413) & IIf(bAppWind = True, gText(1428), gText(1441)) & _
+                MsgBox(gText(1413) & IIf(bAppWind = True, gText(1428), gText(1441)) & _
                                                 gText(1454) & IIf(bAppWind = True, gText(1461), gText(1474)) & gText(1487), MsgBoxStyle.Exclamation)
                 Return
             End If
         End If
 
         If Not numMinAngle.Value < numMaxAngle.Value Then
-            Dim mb As MsgBoxResult = MsgBox(gText(1413) & IIf(bAppWind = True, gText(1490), gText(1503)) & _
+            MsgBox(gText(1413) & IIf(bAppWind = True, gText(1490), gText(1503)) & _
                  gText(1454) & IIf(bAppWind = True, gText(1516), gText(1529)) & gText(1487), MsgBoxStyle.Exclamation)
             Return
         End If

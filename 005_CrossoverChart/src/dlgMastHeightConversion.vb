@@ -57,7 +57,7 @@ Public Class dlgMastHeightConversion
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OK_Button.Click
         DialogResult = Windows.Forms.DialogResult.OK
         ' Saves the current control values under XMLTag, after DialogResult is already OK.
-        Dim isOK As Boolean = WriteFormControlsToXML(InitFilePath, myControlsHash, XMLTag, "")
+        WriteFormControlsToXML(InitFilePath, myControlsHash, XMLTag, "")
         Me.Close()
     End Sub
 

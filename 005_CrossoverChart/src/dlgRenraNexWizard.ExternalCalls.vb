@@ -120,7 +120,7 @@ Partial Public Class dlgRenraNexWizard
       ' and AWA together. Fonts are refreshed afterwards.
       Call Me.UpdateRowEditState(sailIn, sailOut)
 
-      Dim ret As Boolean = Me.ValidateRow(sailIn, sailOut, Nothing)
+      Me.ValidateRow(sailIn, sailOut, Nothing)
 
       Call Me.UpdateRowFonts(sailIn, sailOut)
 

@@ -85,7 +85,7 @@ Partial Public Class dlgRenraNexWizard
 
         Me(tabIndex).SortObject.Clear()
 
-        Dim oitem As iGSortItem = Me(tabIndex).SortObject.Add(Me(tabIndex).Cols(ResourceHolder.sk(5522)).Key)
+        Me(tabIndex).SortObject.Add(Me(tabIndex).Cols(ResourceHolder.sk(5522)).Key)
         Me(tabIndex).Sort()
 
         ' Sorting moves rows, so error storage indexed by row is reallocated to the new size and

@@ -370,7 +370,7 @@ Partial Public Class frmMain
                 NewRecentMenuItem.Text = "&" & CType((i + 1), String) & " " & ShortFilePath(Recents(i), 50)
                 NewRecentMenuItem.Tag = Recents(i)
                 AddHandler NewRecentMenuItem.Click, AddressOf HandleOpenClick
-                Dim test As Integer = mnuFile_Recent.MenuItems.Add(NewRecentMenuItem)
+                mnuFile_Recent.MenuItems.Add(NewRecentMenuItem)
                 NewNumberOfRecentFilesToList = NewNumberOfRecentFilesToList + 1 'Increase nb of recent files to write to recent list
 
             Next
@@ -390,7 +390,7 @@ Partial Public Class frmMain
 
     Private Sub ActivateMainWindow()
         Me.BringToFront()
-        Dim test = Me.Focus()
+        Me.Focus()
     End Sub
 
     Private Sub SetUserCursorMenuChecked(ByVal show As Boolean)
@@ -577,7 +577,7 @@ Partial Public Class frmMain
         Dim bSuccess As Boolean = ExportSailsWorkbook(ExcelPath, sReason)
         ' On failure no file is opened, and only a warning is logged.
         If bSuccess Then
-            Dim test As Boolean = OpenExcel(ExcelPath)
+            OpenExcel(ExcelPath)
         Else
             _errorHandler.Message("Excel file creation failed: " & sReason, clErrorHandling.MessageTypeEnum.Warning)
         End If

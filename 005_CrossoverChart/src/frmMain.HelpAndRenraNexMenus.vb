@@ -37,7 +37,7 @@ Partial Public Class frmMain
             AboutBox.Initialize(Title, Copyright, Version, LicenseOwner, False, 0, LicenseExpiry, GC.gc_websitelink, IconImage)
         End If
 
-        Dim Result As DialogResult = AboutBox.ShowDialog()
+        AboutBox.ShowDialog()
         AboutBox.Dispose()
     End Sub
     Private Sub ActivateLicense(sender As Object, e As EventArgs) Handles mnuHelp_EnterNewLicense.Click
@@ -157,7 +157,7 @@ Partial Public Class frmMain
 
         Try
             ' The release-notes URL is opened by the shell, normally in the default browser.
-            Dim proc As Process = Process.Start(gc.gc_urlnotesreleases)
+            Process.Start(gc.gc_urlnotesreleases)
         Catch ex As Exception
             MsgBox("Error opening web page: " & ex.Message, MsgBoxStyle.Critical, gc.gc_errorinternetnotavailabletitle)
         End Try

@@ -261,7 +261,7 @@ Partial Public Class frmMain
 				System.IO.Directory.Move(oldFolder, _projectFilePath)
 			End If
 			If (System.IO.Directory.Exists(_projectFilePath) = False) Then
-				Dim workFolder As System.IO.DirectoryInfo = System.IO.Directory.CreateDirectory(_projectFilePath)
+				System.IO.Directory.CreateDirectory(_projectFilePath)
 			End If
 		Catch ex As Exception
 		End Try

@@ -865,7 +865,7 @@ Public Module modRenraNexModels
                     ' target AWA or else the midpoint of the AWA range. For example, minAwa 80 and
                     ' maxAwa 110 with no target give a reference of 95.
                     Dim interp As clLinearInterpolation = New clLinearInterpolation
-                    Dim bln As Boolean = interp.XYData(ReachDown_Awa_Miter2D_points, False, False)
+                    interp.XYData(ReachDown_Awa_Miter2D_points, False, False)
                     If Double.IsNaN(minAwa) Then Throw New Exception("minAwa required for this calc")
                     If Double.IsNaN(maxAwa) Then Throw New Exception("maxAwa required for this calc")
                     Dim refval As Double
