@@ -223,7 +223,7 @@ Partial Public Class dlgRenraNexWizard
             ElseIf e.ColIndex = Me(_currentSailType).Cols(ResourceHolder.GetString(3468)).Index Then
                 'Command Button
                 _pendingRowIndex = e.RowIndex
-                CheckCurrentRow(Nothing, Nothing)
+                RecomputeCurrentRowMeasurements(Nothing, Nothing)
             End If
         Catch ex As Exception
 
@@ -335,7 +335,7 @@ Partial Public Class dlgRenraNexWizard
         End Select
     End Sub
 
-    Private Sub HandleSaveAsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
+    Private Sub HandleCloseProjectClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuClose.Click
         If Not HasSelectedRows Then Exit Sub
         ' A warning is shown if the chart has elements or the project has unsaved changes, because
         ' both are discarded.

@@ -150,7 +150,7 @@ Partial Public Class dlgRenraNexWizard
    ''' Deletes the sails picked from a list of all project sail names. Each affected sail type is
    ''' sorted once, after all removals.
    ''' </summary>
-   Private Sub ChooseAndApplySails(sender As Object, e As EventArgs) Handles mnuTools_DeleteSail.Click
+   Private Sub DeleteChosenSails(sender As Object, e As EventArgs) Handles mnuTools_DeleteSail.Click
       Dim lProject As clNSProject = Me.Project()
       Dim lSailNames As New List(Of String)
       lSailNames.AddRange(lProject.Sails.Select(Function(x) x.name).ToArray())
@@ -309,7 +309,7 @@ Partial Public Class dlgRenraNexWizard
    End Sub
 
 
-   Private Sub OpenPolarInNotepad(sender As Object, e As EventArgs) Handles mnuTools_EditCalcParams.Click
+   Private Sub OpenCalcParametersInNotepad(sender As Object, e As EventArgs) Handles mnuTools_EditCalcParams.Click
       ' The parameters file is written first when it is missing, so Notepad opens a file that
       ' exists.
       If Not IO.File.Exists(_configFilePath) Then HandleNew()
@@ -378,7 +378,7 @@ Partial Public Class dlgRenraNexWizard
 
    End Sub
 
-   Private Sub CheckCurrentRow(sender As Object, e As EventArgs) Handles mnuRow_RecomputeMeasurements.Click
+   Private Sub RecomputeCurrentRowMeasurements(sender As Object, e As EventArgs) Handles mnuRow_RecomputeMeasurements.Click
       Dim vLocalSailTypeIndex As Integer = _pendingRowIndex
       _pendingRowIndex = -1
 
@@ -471,7 +471,7 @@ Partial Public Class dlgRenraNexWizard
       RaiseEvent RequestLoadPolar()
    End Sub
 
-   Private Sub RefreshSelectedRows(sender As Object, e As EventArgs) Handles btnApply.Click
+   Private Sub ApplyToChart(sender As Object, e As EventArgs) Handles btnApply.Click
       If Not Me.HasSelectedRows Then Return
 
       ExportCrossover(True)
@@ -496,7 +496,7 @@ Partial Public Class dlgRenraNexWizard
       RaiseEvent DEBUG_TEST()
    End Sub
 
-   Private Sub ApplyUpwindToAll(sender As Object, e As EventArgs) Handles rdbHull_Tri.CheckedChanged, rdbHull_Cat.CheckedChanged, rdbHull_MonoCantKeel.CheckedChanged, rdbHull_Mono.CheckedChanged
+   Private Sub OnHullTypeChanged(sender As Object, e As EventArgs) Handles rdbHull_Tri.CheckedChanged, rdbHull_Cat.CheckedChanged, rdbHull_MonoCantKeel.CheckedChanged, rdbHull_Mono.CheckedChanged
       ' Hull buttons set by code during initialization or loading must not restyle rows.
       If _isInitializing Or _isLoadingData Then Return
 

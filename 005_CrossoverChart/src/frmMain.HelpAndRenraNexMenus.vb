@@ -149,7 +149,7 @@ Partial Public Class frmMain
             Dim result As MsgBoxResult = MsgBox(Gc.gc_errornointernetconnection, MsgBoxStyle.Exclamation)
         End Try
     End Sub
-    Private Sub OpenWebsite(sender As Object, e As EventArgs) Handles mnuHelp_WhatsNew.Click
+    Private Sub OpenReleaseNotes(sender As Object, e As EventArgs) Handles mnuHelp_WhatsNew.Click
         If Not InternetAvailable() Then
             Dim result As MsgBoxResult = MsgBox(gc.gc_errorinternetnotavailable, MsgBoxStyle.Critical, gc.gc_errorinternetnotavailabletitle)
             Exit Sub
