@@ -81,7 +81,7 @@ Partial Public Class frmMain
     Private Sub CheckForUpdates(sender As Object, e As EventArgs) Handles mnuCheckForUpdates.Click
         ' Before doing anything make sure Internet is available
         If Not InternetAvailable() Then
-            Dim result As MsgBoxResult = MsgBox(GC.gc_errorinternetnotavailable, MsgBoxStyle.Critical, GC.gc_errorinternetnotavailabletitle)
+            MsgBox(GC.gc_errorinternetnotavailable, MsgBoxStyle.Critical, GC.gc_errorinternetnotavailabletitle)
             Exit Sub
         End If
 
@@ -122,7 +122,7 @@ Partial Public Class frmMain
                     Or (arr_Int(0) = My.Application.Info.Version.Major And arr_Int(1) = My.Application.Info.Version.Minor And arr_Int(2) <= My.Application.Info.Version.Build) Then
                     ' Online version number is LOWER THAN OR EQUAL TO the Current version number
                     ' Return a message
-                    Dim result As MsgBoxResult = MsgBox(GC.gc_textnonewversion, MsgBoxStyle.Information)
+                    MsgBox(GC.gc_textnonewversion, MsgBoxStyle.Information)
                 Else
                     ' Online version number is HIGHER than the Current version number
                     ' Return a message
@@ -146,12 +146,12 @@ Partial Public Class frmMain
             Cursor = Cursors.Default
             _errorHandler.Clear(clErrorHandling.MessageTypeEnum.ViaLogOnly)
             ' Any exception in the check is reported as a missing internet connection.
-            Dim result As MsgBoxResult = MsgBox(Gc.gc_errornointernetconnection, MsgBoxStyle.Exclamation)
+            MsgBox(Gc.gc_errornointernetconnection, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     Private Sub OpenReleaseNotes(sender As Object, e As EventArgs) Handles mnuHelp_WhatsNew.Click
         If Not InternetAvailable() Then
-            Dim result As MsgBoxResult = MsgBox(gc.gc_errorinternetnotavailable, MsgBoxStyle.Critical, gc.gc_errorinternetnotavailabletitle)
+            MsgBox(gc.gc_errorinternetnotavailable, MsgBoxStyle.Critical, gc.gc_errorinternetnotavailabletitle)
             Exit Sub
         End If
 
