@@ -1,4 +1,4 @@
-' The members of a point (DataPoint, declared in clDataPoints.9.vb) that the other pieces of clDataPoints
+' The members of a point (DataPoint, declared in clDataPoints.FromPhases.vb) that the other pieces of clDataPoints
 ' use and that DataPoint lacks.
 Partial Public Class clDataPoints
     Partial Private Class DataPoint
