@@ -66,7 +66,7 @@ Public Class clMarkRoundings
     ''' <summary>
     ''' Working record for one candidate crossing. Indices are into PTS, and -1 means not found.
     ''' </summary>
-    Private Class er
+    Private Class RoundingCandidate
         Public iroundingApprox As Integer = -1
         Public IsTopMark As Boolean = True
         Public dtApprox As Date
@@ -110,7 +110,7 @@ Public Class clMarkRoundings
         If Not PTS.HasDataPoints Then Exit Sub
 
         ' Create a temporary list (erl) with the approximate markroundings found (TWA ~= 90deg)
-        Dim erl As New List(Of er)
+        Dim erl As New List(Of RoundingCandidate)
         Dim twa1 As Double = Math.Abs(PTS.TWA(0))
         Dim dt1 As Date = PTS.DateTime(0)
         If dtFrom = Nothing Then dtFrom = PTS.DateTime(0)
@@ -142,7 +142,7 @@ Public Class clMarkRoundings
                     twa2 = Math.Abs(PTS.TWA(i))
                     If Not (Double.IsNaN(twa1) Or Double.IsNaN(twa2)) AndAlso
                         (twa2 = 90 Or (twa1 <= 90 And twa2 >= 90) Or (twa1 >= 90 And twa2 <= 90)) Then
-                        erl.Add(New er With {.iroundingApprox = i, .IsTopMark = twa1 <= twa2, .dtApprox = PTS.DateTime(i)})
+                        erl.Add(New RoundingCandidate With {.iroundingApprox = i, .IsTopMark = twa1 <= twa2, .dtApprox = PTS.DateTime(i)})
 
                         dtReject = PTS.DateTime(i).AddSeconds(intDedupTime)
                     End If
@@ -161,12 +161,12 @@ Public Class clMarkRoundings
         ' Iterate through the temporary detected markroundings list
         '   to detect complete ones (i.e. with data before & after them).
         Dim minPtsThresh As Integer = 0.8 * intAvgTime / intRawDataFreq
-        Dim erBad As New List(Of er)        ' Collect bad roundings in this list in order to delete them afterwards
+        Dim erBad As New List(Of RoundingCandidate)        ' Collect bad roundings in this list in order to delete them afterwards
         For Each r In erl
             Dim intTimeBefore As Integer = IIf(r.IsTopMark, intTimeBeforeTop, intTimeBeforeBot)
             Dim intTimeAfter As Integer = IIf(r.IsTopMark, intTimeAfterTop, intTimeAfterBot)
 
-            ' Update the er struct with the exact MR indexes & time before and after it.
+            ' Update the RoundingCandidate with the exact MR indexes & time before and after it.
             '   Remove any MR that does not have data within the before & after window of it
             '   or if there are less than 80% of the required useable datapoints within the AvgTime. 
             r.iroundingExactBefore = PTS.GetClosestPointIndexAfter(r.dtApprox.AddSeconds(0 - intTimeBefore - intAvgTime))
