@@ -180,7 +180,7 @@ Partial Public Class clDataPoints
         'Save all values to the output array
         If varName = CType(enumPerformanceVariable.GPS_E, String) Then
             ' GPS_E and GPS_N are handled before the HasPerfVar check, so they return values even
-            ' when they are not entries in bvq.
+            ' when they are not entries in dcPerfVars.
             For I = 0 To NumDataPoints - 1
                 aryDbl(I) = GPS_E(I)
             Next

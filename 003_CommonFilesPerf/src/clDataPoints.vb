@@ -181,7 +181,7 @@ Partial Public Class clDataPoints
                 If Not dcTimeKeyToIndex.ContainsKey(key) Then
                     Dim idx As Integer = n0 + s
                     ' Unlike LoadDatapointsFromOtherSource, the source element is assigned
-                    ' directly without calling ebv.
+                    ' directly without calling Copy.
                     arrPoints(idx) = newPts.arrPoints(s)
                     dcTimeKeyToIndex.Add(key, idx)
                 End If
