@@ -91,7 +91,7 @@ Partial Public Class clDataPoints
         If iStartIndex = -1 Or iStopIndex = -1 Or iStopIndex < iStartIndex Then Return Nothing
 
         'Redim the output array
-        ReDim aryIndices(CInt(iStopIndex) - CInt(iStartIndex))
+        ReDim aryIndices(iStopIndex - iStartIndex)
 
         'Save all indices in the array
         For I = iStartIndex To iStopIndex
@@ -178,13 +178,13 @@ Partial Public Class clDataPoints
         ReDim aryDbl(Me.NumDataPoints - 1)
 
         'Save all values to the output array
-        If varName = CType(enumPerformanceVariable.GPS_E, String) Then
+        If varName = enumPerformanceVariable.GPS_E Then
             ' GPS_E and GPS_N are handled before the HasPerfVar check, so they return values even
             ' when they are not entries in dcPerfVars.
             For I = 0 To NumDataPoints - 1
                 aryDbl(I) = GPS_E(I)
             Next
-        ElseIf varName = CType(enumPerformanceVariable.GPS_N, String) Then
+        ElseIf varName = enumPerformanceVariable.GPS_N Then
             For I = 0 To NumDataPoints - 1
                 aryDbl(I) = GPS_N(I)
             Next
@@ -222,11 +222,11 @@ Partial Public Class clDataPoints
         If NumDataPoints = 0 Then Return aryDbl
 
         'Save all values to the output array
-        If varName = CType(enumPerformanceVariable.GPS_E, String) Then
+        If varName = enumPerformanceVariable.GPS_E Then
             For I = 0 To NumDataPoints - 1
                 aryDbl.Add(GPS_E(I))
             Next
-        ElseIf varName = CType(enumPerformanceVariable.GPS_N, String) Then
+        ElseIf varName = enumPerformanceVariable.GPS_N Then
             For I = 0 To NumDataPoints - 1
                 aryDbl.Add(GPS_N(I))
             Next

@@ -410,7 +410,7 @@ Public Class clDailyComments
         Try
             ' The root may be the daily comments element itself, or a host element holding it as a
             ' direct child.
-            If CStr(rRoot.Name.ToString).ToLower <> g_DailyCommentsSchema.DailyCommentsElementName Then
+            If rRoot.Name.ToString.ToLower <> g_DailyCommentsSchema.DailyCommentsElementName Then
                 Try
                     rRoot = xDoc.Root.Element(g_DailyCommentsSchema.DailyCommentsElementName)
                 Catch ex As Exception

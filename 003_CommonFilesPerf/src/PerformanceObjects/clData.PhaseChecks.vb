@@ -58,7 +58,7 @@ Partial Public Class clData
                 For Each m As String In dcManualEntry.Keys
                     ' A manual-entry event gets one report line for each manual-entry variable it
                     ' lacks or holds as Nothing.
-                    If Not o.ManualEntryVars.HasVariable(CType(m, String)) OrElse IsNothing(o.ManualEntryVars(CType(m, String))) Then
+                    If Not o.ManualEntryVars.HasVariable(m) OrElse IsNothing(o.ManualEntryVars(m)) Then
                         ' Note that "Not HasVariable" is new, I'm not sure it should be there.
                         s = s & strManualEntry1 & o.DateTimeStr & strManualEntry2 & o.Name & strManualEntry3 & m & vbCrLf
                     End If
