@@ -1,7 +1,7 @@
 Imports System.Threading.Thread
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic
-Imports At = CommonFilesPerf.PerformanceObjects
+Imports PerfObjects = CommonFilesPerf.PerformanceObjects
 
 Partial Public Class clDataPoints
 
@@ -13,7 +13,7 @@ Partial Public Class clDataPoints
     Private _dcPhaseNameToIndx_reverseLookup As Dictionary(Of String, Integer)
     Private _iPhaseIndx As Integer
     Private _dcPhaseCount As Dictionary(Of String, Integer)
-    Private _dcSailUpIntToValue As Dictionary(Of Integer, At.clSailsUp)
+    Private _dcSailUpIntToValue As Dictionary(Of Integer, PerfObjects.clSailsUp)
 
     Private _dcSourceIntegerToString As Dictionary(Of Integer, String)
     Private _dcSourceStringToInteger As Dictionary(Of String, Integer)
@@ -35,9 +35,9 @@ Partial Public Class clDataPoints
     ''' Labels every point with race number, leg number and dog-leg flag by walking the time-sorted
     ''' race events. Points outside any race get -1. Without race events, every point is set to -1.
     ''' </summary>
-    Public Sub MarkDatapointRaceLegNum(ByVal evs As At.clEvents, ByVal prestartDurationMinutes As Integer)
-        Dim raceEvs As At.clEvents = Nothing
-        Dim newEv As At.clEvent
+    Public Sub MarkDatapointRaceLegNum(ByVal evs As PerfObjects.clEvents, ByVal prestartDurationMinutes As Integer)
+        Dim raceEvs As PerfObjects.clEvents = Nothing
+        Dim newEv As PerfObjects.clEvent
         Dim bStartsAtFirstPoint As Boolean
         Dim raceNum As Integer, legNum As Integer
         Dim bDogLeg As Boolean
@@ -47,7 +47,7 @@ Partial Public Class clDataPoints
 
         If Not IsNothing(evs) Then
             If evs.HasEvents Then
-                raceEvs = New At.clEvents
+                raceEvs = New PerfObjects.clEvents
                 raceEvs.Add(evs.GetRaceEvents())
                 ' A prestart outside 1..10 minutes falls back to 1 minute.
                 If prestartDurationMinutes <= 0 Or prestartDurationMinutes > 10 Then prestartDurationMinutes = 1
@@ -67,9 +67,9 @@ Partial Public Class clDataPoints
 
         bStartsAtFirstPoint = False
         For k = 0 To UBound(raceEvs.Ev)
-            If raceEvs.Ev(k).EventType = At.EventTypeEnum.RaceStartGun Then
-                newEv = New At.clEvent
-                newEv.EventType = At.EventTypeEnum.MiscEvent
+            If raceEvs.Ev(k).EventType = PerfObjects.EventTypeEnum.RaceStartGun Then
+                newEv = New PerfObjects.clEvent
+                newEv.EventType = PerfObjects.EventTypeEnum.MiscEvent
                 ' Adds a synthetic MiscEvent with an empty Attribute a prestart span before each
                 ' start gun. Its Comments carry the race number, which is read back below.
                 newEv.DateTime = raceEvs.Ev(k).DateTime.AddMinutes(-prestartDurationMinutes)
@@ -88,8 +88,8 @@ Partial Public Class clDataPoints
         ' If no prestart marker sits on the first point, a RaceFinish at the first timestamp is
         ' added. Points before the first real event then get race and leg -1.
         If Not bStartsAtFirstPoint Then
-            newEv = New At.clEvent
-            newEv.EventType = At.EventTypeEnum.RaceFinish
+            newEv = New PerfObjects.clEvent
+            newEv.EventType = PerfObjects.EventTypeEnum.RaceFinish
             newEv.Attribute = ""
             newEv.DateTime = arrPoints(0).Utc
             raceEvs.Add(newEv)
@@ -120,7 +120,7 @@ Partial Public Class clDataPoints
                     iEnd = GetClosestPointIndexBefore(raceEvs.Ev(k + 1).DateTime)
                 End If
 
-                If raceEvs.Ev(k).EventType = At.EventTypeEnum.MiscEvent And raceEvs.Ev(k).Attribute = "" Then
+                If raceEvs.Ev(k).EventType = PerfObjects.EventTypeEnum.MiscEvent And raceEvs.Ev(k).Attribute = "" Then
                     Try
                         ' If Comments does not parse, raceNum keeps its previous value while the
                         ' leg resets to 0 (prestart).
@@ -129,11 +129,11 @@ Partial Public Class clDataPoints
                     End Try
                     legNum = 0
                     bDogLeg = False
-                ElseIf raceEvs.Ev(k).EventType = At.EventTypeEnum.RaceStartGun Then
+                ElseIf raceEvs.Ev(k).EventType = PerfObjects.EventTypeEnum.RaceStartGun Then
                     raceNum = raceEvs.Ev(k).RaceOrMarkNum
                     legNum = 1
                     bDogLeg = False
-                ElseIf raceEvs.Ev(k).EventType = At.EventTypeEnum.RaceMark Then
+                ElseIf raceEvs.Ev(k).EventType = PerfObjects.EventTypeEnum.RaceMark Then
                     ' The leg after mark n is numbered n + 1.
                     legNum = raceEvs.Ev(k).RaceOrMarkNum + 1
                     bDogLeg = False
@@ -145,7 +145,7 @@ Partial Public Class clDataPoints
                             bDogLeg = True
                         End If
                     End If
-                ElseIf raceEvs.Ev(k).EventType = At.EventTypeEnum.RaceFinish Then
+                ElseIf raceEvs.Ev(k).EventType = PerfObjects.EventTypeEnum.RaceFinish Then
                     raceNum = -1
                     bDogLeg = False
                     legNum = -1
@@ -183,7 +183,7 @@ Partial Public Class clDataPoints
                                      ByVal w1 As Double,
                                      ByVal int2 As Integer,
                                      ByVal w2 As Double,
-                                     ByVal dcLogPerfVar As Dictionary(Of String, At.clPerfVariable),
+                                     ByVal dcLogPerfVar As Dictionary(Of String, PerfObjects.clPerfVariable),
                                      ByRef err As String) As Boolean
         Dim bResult As Boolean = False
         err = ""
@@ -214,7 +214,7 @@ Partial Public Class clDataPoints
             End If
 
             If dcLogPerfVar.Count > 0 Then
-                For Each pv As At.clPerfVariable In dcLogPerfVar.Values
+                For Each pv As PerfObjects.clPerfVariable In dcLogPerfVar.Values
                     If pv.IsNumeric() Then
                         Try
                             ' If either source value is NaN, the target value is left unchanged.
@@ -222,9 +222,9 @@ Partial Public Class clDataPoints
                                 If Not Double.IsNaN(CDbl(Value(int2, pv.Name))) Then
                                     ' Angle variables use the angle averaging helpers instead of
                                     ' the plain weighted mean.
-                                    If pv.VariableType = At.PerfVarTypeEnum.Angle180 Then
+                                    If pv.VariableType = PerfObjects.PerfVarTypeEnum.Angle180 Then
                                         Value(indx, pv.Name) = CommonFilesUtil.JalneRel.Angles.Angle180Avg(CDbl(Value(int1, pv.Name)), w1, CDbl(Value(int2, pv.Name)), w2)
-                                    ElseIf pv.VariableType = At.PerfVarTypeEnum.Angle360 Then
+                                    ElseIf pv.VariableType = PerfObjects.PerfVarTypeEnum.Angle360 Then
                                         Value(indx, pv.Name) = CommonFilesUtil.JalneRel.Angles.Angle360Avg(CDbl(Value(int1, pv.Name)), w1, CDbl(Value(int2, pv.Name)), w2)
                                     Else
                                         Value(indx, pv.Name) = (w1 * Value(int1, pv.Name) + w2 * Value(int2, pv.Name)) / (w1 + w2)
@@ -272,7 +272,7 @@ Partial Public Class clDataPoints
 
     Public Function GetAsSubset() As clDatapointsSubset
         ' Covers all points, both tacks and all sailing modes.
-        Return New clDatapointsSubset(Me, 0, NumDataPoints - 1, At.TackEnum.Both, At.SailingModeEnum.All, False)
+        Return New clDatapointsSubset(Me, 0, NumDataPoints - 1, PerfObjects.TackEnum.Both, PerfObjects.SailingModeEnum.All, False)
     End Function
 
     Public Function Clone(ByVal dtStart As Date, ByVal dtEnd As Date) As clDataPoints
@@ -312,7 +312,7 @@ Partial Public Class clDataPoints
         Return CloneIndexRanges(iStart, iEnd, dcPerfVars)
     End Function
 
-    Public Function Clone(ByVal dtStart As Date, ByVal dtEnd As Date, ByVal dcPerfVars_ As Dictionary(Of String, At.clPerfVariable)) As clDataPoints
+    Public Function Clone(ByVal dtStart As Date, ByVal dtEnd As Date, ByVal dcPerfVars_ As Dictionary(Of String, PerfObjects.clPerfVariable)) As clDataPoints
         Dim cl As clDataPoints
         Dim iStart() As Integer = Nothing
         Dim iEnd() As Integer = Nothing
@@ -332,7 +332,7 @@ Partial Public Class clDataPoints
         Return cl
     End Function
 
-    Private Function CloneIndexRanges(ByVal iStart() As Integer, ByVal iEnd() As Integer, ByVal dcPerfVars_ As Dictionary(Of String, At.clPerfVariable)) As clDataPoints
+    Private Function CloneIndexRanges(ByVal iStart() As Integer, ByVal iEnd() As Integer, ByVal dcPerfVars_ As Dictionary(Of String, PerfObjects.clPerfVariable)) As clDataPoints
         iStart = CommonFilesUtil.modUtilities.IntegerArray_Reorder2(iStart, iEnd)
         CommonFilesUtil.modUtilities.RemoveIndexOverlap(iStart, iEnd)
         Dim idx() As Integer = Nothing
@@ -360,12 +360,12 @@ Partial Public Class clDataPoints
         Return Clone(idx, dcPerfVars_)
     End Function
 
-    Public Function Clone(ByVal iIndex() As Integer, ByVal dcPerfVars_ As Dictionary(Of String, At.clPerfVariable)) As clDataPoints
+    Public Function Clone(ByVal iIndex() As Integer, ByVal dcPerfVars_ As Dictionary(Of String, PerfObjects.clPerfVariable)) As clDataPoints
         ' Sorting and removing duplicates keeps the clone in time-index order with no point copied
         ' twice.
         Array.Sort(iIndex)
         iIndex = CommonFilesUtil.modUtilities.ArrayRemoveDuplicates(iIndex)
-        Dim dcVars As New Dictionary(Of String, At.clPerfVariable)
+        Dim dcVars As New Dictionary(Of String, PerfObjects.clPerfVariable)
         Dim cl As clDataPoints
         Dim n As Integer
         Dim k As Integer
@@ -575,7 +575,7 @@ Partial Public Class clDataPoints
         _dcPhaseNameToIndx_reverseLookup = New Dictionary(Of String, Integer)
         _iPhaseIndx = 0
         _dcPhaseCount = New Dictionary(Of String, Integer)
-        _dcSailUpIntToValue = New Dictionary(Of Integer, At.clSailsUp)
+        _dcSailUpIntToValue = New Dictionary(Of Integer, PerfObjects.clSailsUp)
         _dcSourceIntegerToString = New Dictionary(Of Integer, String)
         _dcSourceStringToInteger = New Dictionary(Of String, Integer)
     End Sub
@@ -643,7 +643,7 @@ Partial Public Class clDataPoints
     End Sub
 
     Public Function ReadDatapointsFromFile(ByVal LogFilePath As String,
-                                           ByVal PerfVarSettings As At.clPerfVarSettings,
+                                           ByVal PerfVarSettings As PerfObjects.clPerfVarSettings,
                                            ByVal ComputeCalculatedVariables As Boolean,
                                            ByVal DayStart As Date,
                                            ByVal DayStop_ As Date,
@@ -654,11 +654,11 @@ Partial Public Class clDataPoints
                                            ByRef arrMissingPerfVars As List(Of String),
                                            ByVal TimeStampShiftSeconds As Integer,
                                            ByVal dtExcludeStart() As Date, ByVal dtExcludeStop() As Date,
-                                           ByVal df() As At.clDataFilter,
+                                           ByVal df() As PerfObjects.clDataFilter,
                                            ByVal bInterpolateMissingLines_ As Boolean,
                                            ByVal intInterpolateMissingLinesSeconds_ As Integer,
                                            ByVal intRawDataFreq_ As Integer,
-                                           ByVal Calibration As At.clCalibration,
+                                           ByVal Calibration As PerfObjects.clCalibration,
                                            ByVal FilterForBoatVarFromExpeditionLogs As Boolean,
                                            ByRef err As String) As Boolean
 
