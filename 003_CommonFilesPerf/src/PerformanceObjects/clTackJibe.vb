@@ -826,7 +826,7 @@ Namespace PerformanceObjects
                         If Math.Abs(vmgAfter) > 0 Then Me.TimeLostHDGSeconds += vmgParal / vmgAfter 'Time lost variation is different because boat moves forward or backwards
                     Next np
 
-                    Me.DistanceLostHDG_m = Misc.MathRound(Me.DistanceLostHDG_m * 1852, 1)
+                    Me.DistanceLostHDG_m = Misc.MathRound(Me.DistanceLostHDG_m * NM_TO_METERS, 1)
                     Me.TimeLostHDGSeconds = Misc.MathRound(Me.TimeLostHDGSeconds * 3600, 1)
                 End If
 
@@ -875,7 +875,7 @@ Namespace PerformanceObjects
                         If Math.Abs(vmgAft) > 0 Then Me.TimeLostSeconds += vmgParal / vmgAft 'Time lost variation is different because boat moves forward or backwards
                     Next np
 
-                    Me.DistanceLost_m = Misc.MathRound(Me.DistanceLost_m * 1852, 1)
+                    Me.DistanceLost_m = Misc.MathRound(Me.DistanceLost_m * NM_TO_METERS, 1)
                     Me.TimeLostSeconds = Misc.MathRound(Me.TimeLostSeconds * 3600, 1)
                 End If
 
@@ -919,7 +919,7 @@ Namespace PerformanceObjects
                         End If
                     Next np
 
-                    Me.DistanceLostGPS_m = Misc.MathRound(Me.DistanceLostGPS_m * 1852, 1)
+                    Me.DistanceLostGPS_m = Misc.MathRound(Me.DistanceLostGPS_m * NM_TO_METERS, 1)
                     Me.TimeLostGPSSeconds = Misc.MathRound(Me.TimeLostGPSSeconds * 3600, 1)
                 End If
 

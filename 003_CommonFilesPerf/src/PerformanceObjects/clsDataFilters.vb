@@ -501,7 +501,7 @@ Namespace PerformanceObjects
                     If BoatPropertiesElem.Attribute("LengthUnit") IsNot Nothing AndAlso
                         BoatPropertiesElem.Attribute("LengthUnit").Value = "m" Then
                         'the default is FT so convert the one from the previous version
-                        BoatLengthFt = BoatLengthFt * 3.28084
+                        BoatLengthFt = BoatLengthFt * METERS_TO_FT
                     End If
                 End If
                 Return True
