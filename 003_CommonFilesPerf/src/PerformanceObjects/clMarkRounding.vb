@@ -379,7 +379,7 @@ Public Class clMarkRounding
 
             ' The reaching checks above leave a code in ErrCode, so a rounding that failed them is
             ' never marked Valid, even though it reaches this point.
-            If ErrCode = 0 Then ErrCode = MarkRoundingErrorEnum.Valid 'if we got there: mark rounding is valid
+            If ErrCode = MarkRoundingErrorEnum.NotDefined Then ErrCode = MarkRoundingErrorEnum.Valid 'if we got there: mark rounding is valid
             ' The average of the before and after values is rounded to 1 decimal, e.g. (12.4 +
             ' 13.0) / 2 = 12.7.
             AvgBeforeAfterTWS = Misc.MathRound((ValueBefore("TWS") + ValueAfter("TWS")) / 2, 1)
@@ -1013,9 +1013,9 @@ Public Class clMarkRounding
         Get
             Dim s As String = ""
             ' Empty when no code was added.
-            If ErrCode = 0 Then Return ""
+            If ErrCode = MarkRoundingErrorEnum.NotDefined Then Return ""
             For Each ec As MarkRoundingErrorEnum In [Enum].GetValues(GetType(MarkRoundingErrorEnum))
-                If ec <> 0 And (HasErrCode(ec)) Then s &= ec.ToString & ", "
+                If ec <> MarkRoundingErrorEnum.NotDefined And (HasErrCode(ec)) Then s &= ec.ToString & ", "
             Next
             If s.Length > 2 Then s = Mid(s, 1, s.Length - 2)
             Return s

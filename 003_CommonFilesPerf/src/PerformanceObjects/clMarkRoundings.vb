@@ -519,7 +519,7 @@ Public Class clMarkRoundings
                     rounding.ErrMsg = IIf(rounding.SailsUpAfter.Mainsail = "", "No MS up after! ", "No HS up after! ") & IIf(rounding.ErrMsg = "", "", " | " + rounding.ErrMsg)
                 End If
 
-                If rounding.ErrCode = 0 Then rounding.ErrCode = MarkRoundingErrorEnum.Valid
+                If rounding.ErrCode = MarkRoundingErrorEnum.NotDefined Then rounding.ErrCode = MarkRoundingErrorEnum.Valid
 
             Catch ex As Exception
             End Try

@@ -768,14 +768,14 @@ Public Class clPhase
     Public Property HasPhaseType(ByVal pt As PhaseTypeEnum) As Boolean
         Get
             ' pt = 0 asks whether any type is set at all.
-            If pt = 0 Then Return phType <> 0
+            If pt = PhaseTypeEnum.NotSet Then Return phType <> PhaseTypeEnum.NotSet
             Return (pt And phType) > 0
         End Get
         Set(ByVal value As Boolean)
             ' pt is meant to be a single flag, since += and -= act as bit set and clear only then.
             ' Setting Antiphase replaces all other flags. Adding a flag already present, or
             ' clearing one that is absent, does nothing.
-            If pt = 0 Then Exit Property
+            If pt = PhaseTypeEnum.NotSet Then Exit Property
             If value Then
                 If (pt And PhaseTypeEnum.Antiphase) > 0 Then
                     phType = PhaseTypeEnum.Antiphase
@@ -807,7 +807,7 @@ Public Class clPhase
 
     Public Shared Function PhaseTypeToString(ByVal pt_ As PhaseTypeEnum) As String
 
-        If pt_ = 0 Then
+        If pt_ = PhaseTypeEnum.NotSet Then
             Return A.j.gc(7599)
         End If
 
@@ -815,7 +815,7 @@ Public Class clPhase
         ' Every enum member sharing a bit with pt_ is listed, so composite members appear
         ' alongside single flags.
         For Each enm As PhaseTypeEnum In [Enum].GetValues(GetType(PhaseTypeEnum))
-            If enm <> 0 Then
+            If enm <> PhaseTypeEnum.NotSet Then
                 If (pt_ And enm) > 0 Then s = s & enm.ToString & A.j.gc(7612)
             End If
         Next
@@ -1469,7 +1469,7 @@ Public Class clPhase
                     If bNaNInput Then Continue For
 
                     ' TableType 0 is a one-dimensional table and reads only the first input.
-                    If pvTbl.TableType = 0 Then
+                    If pvTbl.TableType = clPerfVarFromTable.TableTypeEnum.Table1D Then
                         Me.Average(pv.Name) = pvTbl.Eval1D(InputVals(0))
                     ElseIf pvTbl.TableType = clPerfVarFromTable.TableTypeEnum.Table2D Then
                         Me.Average(pv.Name) = pvTbl.Eval2D(InputVals(0), InputVals(1))

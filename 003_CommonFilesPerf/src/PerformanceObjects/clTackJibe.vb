@@ -670,7 +670,7 @@ Namespace PerformanceObjects
 
                 ' Valid is set only when no error bit has been added so far. Bits added later are
                 ' combined with it.
-                If Me.ErrCode = 0 Then Me.ErrCode = TackJibeErrorEnum.Valid
+                If Me.ErrCode = TackJibeErrorEnum.NotDefined Then Me.ErrCode = TackJibeErrorEnum.Valid
                 Me.AvgBeforeAfterTWS = Misc.MathRound((Me.ValueBefore(PerfConstants.TWS) + Me.ValueAfter(PerfConstants.TWS)) / 2, 1)
                 ' The bin comes from the mean of the before and after TWS, rounded to 0.1.
                 Me.TWS_Bin = GetBin(Me.AvgBeforeAfterTWS, TWS_BIN, GetTWSBinBounds(TWS_BIN))
