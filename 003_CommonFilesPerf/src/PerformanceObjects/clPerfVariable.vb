@@ -301,8 +301,7 @@ Namespace PerformanceObjects
                     If IsNothing(fields) Then
                         ' The placeholder ensures fields(0) exists when the formula yields no
                         ' list.
-                        Dim sTmp As String() = {"INVALID Calculation Formula"}
-                        fields = sTmp
+                        fields = {"INVALID Calculation Formula"}
                     End If
                     For i As Integer = 0 To UBound(fields)
                         fields(i) = modUtilities.RemoveIllegalCharacters(fields(i), "")
@@ -598,8 +597,7 @@ ContinueTmpFields:
                 If VariableType = PerfVarTypeEnum.FromList Then
                     Dim sFields() As String = TextFields()
                     If IsNothing(sFields) Then
-                        Dim sTmp As String() = {"INVALID Calculation Formula"}
-                        sFields = sTmp
+                        sFields = {"INVALID Calculation Formula"}
                     End If
                     For i As Integer = 0 To UBound(sFields)
                         sFields(i) = modUtilities.RemoveIllegalCharacters(sFields(i), "")
