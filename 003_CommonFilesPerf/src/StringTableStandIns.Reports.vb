@@ -1,5 +1,5 @@
 ' Stands in for the string tables the Excel reports read their texts from (LngR.gc in
-' clExcelPerfReport.9, gcTranslation.gc in clExcelPerfReport.21); the tables are not in the
+' clExcelPerfReport.CellColours, gcTranslation.gc in clExcelPerfReport.PhaseReportVariables); the tables are not in the
 ' repository. Every accessor gives a token made from its key alone, "s" & key, the same on every
 ' call (POLICY.md, hidden strings).
 

@@ -1,4 +1,4 @@
-' Stands in for the string holders clExcelPerfReport.17 reads its texts from (sys, AZ1 ... AZ99,
+' Stands in for the string holders clExcelPerfReport.PrqTackJibeReport reads its texts from (sys, AZ1 ... AZ99,
 ' each read with GetStr()); the table behind them is not in the repository. Each holder gives a
 ' token made from its own name alone, "s" & name, the same on every call (POLICY.md, hidden strings).
 Friend NotInheritable Class StringHolder

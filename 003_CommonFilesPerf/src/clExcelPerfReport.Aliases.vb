@@ -1,5 +1,5 @@
 ' The report pieces call the same members under names of their own: the column number/letter
-' conversion of modExcelUtilities and the tack colour of clExcelPerfReport.9. These names hand on
+' conversion of modExcelUtilities and the tack colour of clExcelPerfReport.CellColours. These names hand on
 ' to them.
 Imports CommonFilesPerf.PerformanceObjects
 Imports CommonFilesUtil
@@ -66,7 +66,7 @@ Partial Public Class clExcelPerfReport
         Return GetTackColor(tack)
     End Function
 
-    ' clExcelPerfReport.17 names the report's error handler so.
+    ' clExcelPerfReport.PrqTackJibeReport names the report's error handler so.
     Private ReadOnly Property ErrHandler As clErrorHandling
         Get
             Return eh
@@ -88,7 +88,7 @@ Partial Public Class clExcelPerfReport
     End Function
 
     Partial Public Class clCreatePhasesReport_Thread
-        ' clExcelPerfReport.21 names the thread's error handler so.
+        ' clExcelPerfReport.PhaseReportVariables names the thread's error handler so.
         Private ReadOnly Property gErrorHandler As clErrorHandling
             Get
                 Return eh

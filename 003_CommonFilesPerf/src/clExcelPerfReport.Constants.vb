@@ -3,7 +3,7 @@ Partial Public Class clExcelPerfReport
     ' Excel number format that shows a cell as text.
     Private Const NumberFormatText As String = "@"
 
-    ' Keys of the built-in columns of the phase table (clExcelPerfReport.2); each key is its own name.
+    ' Keys of the built-in columns of the phase table (clExcelPerfReport.PerformanceTable); each key is its own name.
     Private Const RACE_LEG_NAME_KEY As String = "RACE_LEG_NAME_KEY"
     Private Const PORT_TACK_KEY As String = "PORT_TACK_KEY"
     Private Const SAILING_MODE_KEY As String = "SAILING_MODE_KEY"
@@ -23,7 +23,7 @@ Partial Public Class clExcelPerfReport
     Private Const TWA_TWS_DSPL_KEY As String = "TWA_TWS_DSPL_KEY"
     Private Const TWS_BIN_KEY As String = "TWS_BIN_KEY"
 
-    ' Special variables of clPhaseReportOptions (clExcelPerfReport.19) and their units.
+    ' Special variables of clPhaseReportOptions (clExcelPerfReport.ManualEntryCloseUpAndOptions) and their units.
     Private Const AverageDepthOfBoard As String = "AverageDepthOfBoard"
     Private Const DepthOfLeeboardRudder As String = "DepthOfLeeboardRudder"
     Private Const APWA_deg As String = "APWA_deg"
@@ -50,7 +50,7 @@ Partial Public Class clExcelPerfReport
         Public Const HeelPerManeuver_deg As String = "Heel"
     End Class
 
-    ' Names and labels of the phase-report summary (clExcelPerfReport.22).
+    ' Names and labels of the phase-report summary (clExcelPerfReport.SummaryStats).
     Private Const gccMsCultureString As String = "en-US"
     Private Const gccTWA As String = "TWA"
     Private Const gccTWAbyMaxVMG As String = "TWAbyMaxVMG"
