@@ -1,6 +1,6 @@
 Imports CommonFilesPerf.PerformanceObjects
 
-' Members that frmConfigFileManager.8 (loading a configuration file into the form) uses and that no
+' Members that frmConfigFileManager.LoadConfigFile (loading a configuration file into the form) uses and that no
 ' piece holds: the sections it reads, the names of the known-variable rows and grid columns, the
 ' grids' tables and the helpers that fill them. Each one is written from the name its caller uses.
 Partial Public Class frmConfigFileManager

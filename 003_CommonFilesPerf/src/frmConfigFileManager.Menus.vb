@@ -5,8 +5,8 @@ Imports CommonFilesUtil.modUtilities
 Imports CommonFilesPerf.PerformanceObjects
 
 ' The handlers of the form's menus and buttons that only pieces out of the build hold. Those of the
-' obfuscated .14 are written from their names and steps through the form's load and save members;
-' those of .15, .16 and frmConfigFileManager_bak.vb are brought in, their other names pointed at
+' obfuscated .FormAndMenuEvents are written from their names and steps through the form's load and save members;
+' those of .Handlers, .OtherVarsGrid and frmConfigFileManager_bak.vb are brought in, their other names pointed at
 ' the form's declared ones: EH, errHandler, moErrorHandling -> myErrorHandler; jtr.GetJetString ->
 ' A.j.gc; sLocalConfigFilePath, logFilePath -> sLogFileName; bBeingOpened -> bFormBeingInitialized;
 ' the grids' c_*/ms* column names -> KV_* (c_OtherVars_Name, the log column, -> KV_LabelInLog);
@@ -24,7 +24,7 @@ Partial Public Class frmConfigFileManager
     ''' </summary>
     Private bCancelled As Boolean = True
 
-#Region "File menu and closing (.14)"
+#Region "File menu and closing (.FormAndMenuEvents)"
     ' The file dialog of the menus that read another configuration file; False on Cancel.
     Private Function AskConfigFile() As Boolean
         ofdOpenFile.FileName = txtConfigFileName.Text
@@ -102,7 +102,7 @@ Partial Public Class frmConfigFileManager
     End Sub
 #End Region
 
-#Region "Imports (.14)"
+#Region "Imports (.FormAndMenuEvents)"
     ''' <summary>
     ''' Adds the sails of a spreadsheet read through OLE DB (the file filter, extension, connection
     ''' string, query and name column are hidden strings); names already listed are skipped.
@@ -206,7 +206,7 @@ Partial Public Class frmConfigFileManager
     End Sub
 #End Region
 
-#Region "Buttons and views (.15)"
+#Region "Buttons and views (.Handlers)"
     ' The export's lists: all four (no control chooses them).
     Private bPrintKnownVars As Boolean = True
     Private bPrintPerfVars As Boolean = True
@@ -586,7 +586,7 @@ Partial Public Class frmConfigFileManager
     End Sub
 #End Region
 
-#Region "Other-variables grid (.16)"
+#Region "Other-variables grid (.OtherVarsGrid)"
     ''' <summary>
     ''' The other-variables row the row menus act on: the grid's current row, -1 for none.
     ''' </summary>

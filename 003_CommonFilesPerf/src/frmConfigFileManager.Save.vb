@@ -1,7 +1,7 @@
 Imports CommonFilesUtil
 Imports CommonFilesPerf.PerformanceObjects
 
-' Members that frmConfigFileManager.13 (saving the form to a configuration file) and .17 (sails,
+' Members that frmConfigFileManager.SaveConfigFile (saving the form to a configuration file) and .SailsBoatDayAndBins (sails,
 ' boat-day properties, bins, data filters) use and that no piece in the build holds. Each one is
 ' written from the name its caller uses; the Get* builders turn what the form shows (see
 ' frmConfigFileManager.Load.vb) back into settings.
