@@ -75,7 +75,7 @@ Partial Public Class clExcelPerfReport
         ' red.
         Dim bShowOneStatistic As Boolean = False
         If Not IsNothing(options.arrVariables) Then
-            For j = 0 To CInt(options.arrVariables.Count) - 1
+            For j = 0 To options.arrVariables.Count - 1
                 If (options.ShowMin(options.arrVariables.Item(j))) OrElse (options.ShowMax(options.arrVariables.Item(j))) OrElse (options.ShowStdDev(options.arrVariables.Item(j))) Then
                     bShowOneStatistic = True
                     Exit For
@@ -267,7 +267,7 @@ Partial Public Class clExcelPerfReport
         Dim arrBuiltInLabels() As String = {gc("CAL built-in label 1"), gc("CAL built-in label 2"), gc("CAL built-in label 3"), gc("CAL LAT/LON")}
         Dim arrBuiltInUnits() As String = {gc("CAL built-in units 1"), gc("CAL built-in units 1"), gc("CAL built-in units 3"), gc("CAL built-in units 4")}
 
-        For j = 0 To CInt(options.arrVariables.Count) - 1
+        For j = 0 To options.arrVariables.Count - 1
             If arrBuiltInNames.Contains(options.arrVariables.Item(j)) Then
                 ' The label is found by position, so arrBuiltInNames and arrBuiltInLabels must
                 ' stay in the same order.

@@ -872,7 +872,7 @@ Public Class dlgBoatDaySettings
                 If (strPreviousSelection <> cEMPTY_BOAT_DAY_PROPERTY) Then
                     If cboLocation.Items.Count > 1 Then
                         For i As Integer = 1 To cboLocation.Items.Count
-                            If CStr(strPreviousSelection) = cboLocation.Items(i) Then
+                            If strPreviousSelection = cboLocation.Items(i) Then
                                 cboLocation.SelectedIndex = i
                                 Exit For
                             End If
@@ -1069,7 +1069,7 @@ Public Class dlgBoatDaySettings
                 If (strCurFieldSelected <> cEMPTY_BOAT_DAY_PROPERTY) Then
                     If Me.PropertyListBox(Index).Items.Count > 1 Then
                         For i As Integer = 1 To Me.PropertyListBox(Index).Items.Count
-                            If CStr(strCurFieldSelected) = Me.PropertyListBox(Index).Items(i) Then
+                            If strCurFieldSelected = Me.PropertyListBox(Index).Items(i) Then
                                 Me.PropertyListBox(Index).SetSelected(i, True)
                                 Exit For
                             End If
