@@ -43,16 +43,14 @@ Partial Class dlgAddSail
         '
         Me.TableLayoutPanel1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.TableLayoutPanel1.ColumnCount = 2
-        Dim columnStyle1 As System.Windows.Forms.ColumnStyle = New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!)
-        Me.TableLayoutPanel1.ColumnStyles.Add(columnStyle1)
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(220, 231)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         Me.TableLayoutPanel1.RowCount = 1
-        Dim rowStyle1 As System.Windows.Forms.RowStyle = New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!)
-        Me.TableLayoutPanel1.RowStyles.Add(rowStyle1)
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.Size = New System.Drawing.Size(187, 43)
         Me.TableLayoutPanel1.TabIndex = 0
         '

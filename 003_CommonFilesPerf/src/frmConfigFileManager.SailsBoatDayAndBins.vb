@@ -515,8 +515,7 @@ GetName:
     End Sub
 
     Private Sub btnO_DefaultBins_Click(sender As Object, e As EventArgs) Handles btnO_DefaultBins.Click
-        Dim str As String = String.Join(DELIMITER_COMMA, PerfConstants.TWA_DEFAULT_BINS)
-        txtTWABin.Text = str
+        txtTWABin.Text = String.Join(DELIMITER_COMMA, PerfConstants.TWA_DEFAULT_BINS)
         m_SuppressMessages = False
 
     End Sub
