@@ -311,7 +311,7 @@ GetName:
     Private Sub chkVS_Stripe_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Stripe controls are indexed 1 to 6. Each stripe's number box is enabled only while its
         ' checkbox is ticked, and this runs even while refresh is suppressed.
-        For I = 1 To 6
+        For I = 1 To mVSparsStripeCount
             numVS_MnStripe(I).Enabled = chkVS_MnStripe(I).Checked
             numVS_JbStripe(I).Enabled = chkVS_JbStripe(I).Checked
             numVS_SpStripe(I).Enabled = chkVS_SpStripe(I).Checked

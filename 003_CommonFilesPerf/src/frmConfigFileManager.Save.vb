@@ -402,7 +402,7 @@ Partial Public Class frmConfigFileManager
 
     Private ReadOnly Property HasVSparsStripes As Boolean
         Get
-            For i As Integer = 1 To 6
+            For i As Integer = 1 To mVSparsStripeCount
                 If chkVS_MnStripe(i).Checked OrElse chkVS_JbStripe(i).Checked OrElse chkVS_SpStripe(i).Checked Then Return True
             Next
             Return False

@@ -467,7 +467,7 @@ Partial Public Class frmConfigFileManager
             ' stays Nothing and is saved as such. Entries are ordered by stripe number, then main,
             ' jib and spin. Example: main 1, main 3 and jib 1 checked gives main 1, jib 1, main 3.
             Dim ile As Integer = -1
-            For s As Integer = 1 To 6
+            For s As Integer = 1 To mVSparsStripeCount
                 '// 1. Main Sail
                 If Me.chkVS_MnStripe(s).Checked Then
                     ile += 1
