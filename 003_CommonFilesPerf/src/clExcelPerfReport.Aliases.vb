@@ -6,10 +6,6 @@ Imports CommonFilesUtil
 
 Partial Public Class clExcelPerfReport
 
-    Private Function AlphabetOnly(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
     Private Function colIndexToColumn(i As Integer) As String
         Return XLNumberToLetter(i)
     End Function

@@ -156,7 +156,7 @@ Partial Public Class clExcelPerfReport
             arrSelectedVariable(i) = IIf(options.bMultiDays, START_LOCAL_DATE_TIME_KEY, START_LOCAL_TIME_KEY)
             i += 1
             ' After the increment, i is the 1-based column number of the Start column, which suits
-            ' AlphabetOnly directly. If End is also shown, it overwrites this, so only one of the
+            ' XLNumberToLetter directly. If End is also shown, it overwrites this, so only one of the
             ' two columns gets the date/time format.
             iEndTimeCol = i
         End If
@@ -207,7 +207,7 @@ Partial Public Class clExcelPerfReport
             arrSelectedVariable(i) = gc("CAL Comments")
             i += 1
             ' Unlike the other column indices, iCommentsCol is stored after the increment, so it
-            ' is 1-based. That is why it is used without + 1 in AlphabetOnly and ws.Column. It is
+            ' is 1-based. That is why it is used without + 1 in XLNumberToLetter and ws.Column. It is
             ' -1 when comments are not shown, which the later iCommentsCol > 0 checks depend on.
             iCommentsCol = i
         End If
@@ -390,7 +390,7 @@ Partial Public Class clExcelPerfReport
                 For i = 0 To CInt(UBound(arrHead))
                     ' Header writes have their own Try. A failure leaves the remaining headings
                     ' blank but does not stop the table.
-                    ws.Cells(AlphabetOnly(1 + i) & CStr(TableStartRow + 1)).Value = (arrHead(i))
+                    ws.Cells(XLNumberToLetter(1 + i) & CStr(TableStartRow + 1)).Value = (arrHead(i))
                 Next
             Catch ex As Exception
 
@@ -400,12 +400,12 @@ Partial Public Class clExcelPerfReport
             'And set cell colour and font colour for target variables
             For x = 0 To CInt(UBound(arrHead))
                 'set cell colour
-                ws.Cells(AlphabetOnly(x + 1) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                ws.Cells(AlphabetOnly(x + 1) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
+                ws.Cells(XLNumberToLetter(x + 1) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                ws.Cells(XLNumberToLetter(x + 1) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
 
                 'set colour of target variables
                 If arrIsTarget(x) Then
-                    ws.Cells(AlphabetOnly(x + 1) & CStr(RowOffset)).Style.Font.Color.SetColor(Color.Red)
+                    ws.Cells(XLNumberToLetter(x + 1) & CStr(RowOffset)).Style.Font.Color.SetColor(Color.Red)
                 End If
             Next
 
@@ -420,11 +420,11 @@ Partial Public Class clExcelPerfReport
             ' heading, and still counts as success.
             If IsNothing(clPhaseArray) Then
                 ws.Cells("A" & RowOffset).Value = gc("CAL No phases in leg")
-                ws.Cells(AlphabetOnly(1) & TableStartRow).Value = strHeading
+                ws.Cells(XLNumberToLetter(1) & TableStartRow).Value = strHeading
 
                 'set font properties of Pfm Periods
-                ws.Cells(AlphabetOnly(1) & TableStartRow).Style.Font.Size = 12
-                ws.Cells(AlphabetOnly(1) & TableStartRow).Style.Font.Bold = True
+                ws.Cells(XLNumberToLetter(1) & TableStartRow).Style.Font.Size = 12
+                ws.Cells(XLNumberToLetter(1) & TableStartRow).Style.Font.Bold = True
                 RowOffset = RowOffset + 2
 
                 WritePerformanceReportTable = True
@@ -605,11 +605,11 @@ Partial Public Class clExcelPerfReport
                     If Not barrPhaseConsidered.Contains(tmp) Then
                         barrPhaseConsidered.Add(tmp)
                     Else
-                        If DurationCol <> -1 Then ws.Cells(AlphabetOnly(DurationCol + 1) & RowOffset).Value = ""
-                        If TackJibesCol <> -1 Then ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Value = ""
+                        If DurationCol <> -1 Then ws.Cells(XLNumberToLetter(DurationCol + 1) & RowOffset).Value = ""
+                        If TackJibesCol <> -1 Then ws.Cells(XLNumberToLetter(TackJibesCol + 1) & RowOffset).Value = ""
                     End If
 
-                    If TackJibesCol <> -1 Then ws.Cells(AlphabetOnly(TackJibesCol + 1) & RowOffset).Style.Numberformat.Format = "[<10]0.00;0.00" 'format(s00.00) for when value is less than 10
+                    If TackJibesCol <> -1 Then ws.Cells(XLNumberToLetter(TackJibesCol + 1) & RowOffset).Style.Numberformat.Format = "[<10]0.00;0.00" 'format(s00.00) for when value is less than 10
                 End If
 
                 'Populate Comments column, if applicable
@@ -624,14 +624,14 @@ Partial Public Class clExcelPerfReport
                                 'this leaves blank cells next to the comments and this is ugly
                                 Dim iColWidth As Integer = astrComments(0).Length
                                 ' The loop below appends to this cell, so it is cleared first.
-                                ws.Cells(AlphabetOnly(iCommentsCol) & RowOffset).Value = ""
+                                ws.Cells(XLNumberToLetter(iCommentsCol) & RowOffset).Value = ""
 
                                 For j1 As Integer = 0 To UBound(astrComments) 'Reminder: j1 starts at zero
                                     If astrComments(j1).Length > iColWidth Then
                                         iColWidth = astrComments(j1).Length
                                     End If
 
-                                    ws.Cells(AlphabetOnly(iCommentsCol) & RowOffset).Value = ws.Cells(AlphabetOnly(iCommentsCol) & RowOffset).Value & IIf(j1 > 0, gc("CAL Linefeed"), "") & astrComments(j1)
+                                    ws.Cells(XLNumberToLetter(iCommentsCol) & RowOffset).Value = ws.Cells(XLNumberToLetter(iCommentsCol) & RowOffset).Value & IIf(j1 > 0, gc("CAL Linefeed"), "") & astrComments(j1)
 
                                 Next j1
 
@@ -646,7 +646,7 @@ Partial Public Class clExcelPerfReport
                                 ws.Column(iCommentsCol).Style.WrapText = True
 
                             Else
-                                ws.Cells(AlphabetOnly(iCommentsCol) & RowOffset).Value = clPhaseArray(l).Comments
+                                ws.Cells(XLNumberToLetter(iCommentsCol) & RowOffset).Value = clPhaseArray(l).Comments
                                 If clPhaseArray(l).Comments.Length > ws.Column(iCommentsCol).Width Then
                                     ws.Column(iCommentsCol).Width = clPhaseArray(l).Comments.Length
                                 End If
@@ -670,12 +670,12 @@ Partial Public Class clExcelPerfReport
 
                     sSail = clPhaseArray(l).SailsUp.Label(options.ShowMainsail, options.ShowReef, options.ShowStaysail)
 
-                    ws.Cells(AlphabetOnly(iSailsColTemp + 1) & RowOffset).Value = sSail
+                    ws.Cells(XLNumberToLetter(iSailsColTemp + 1) & RowOffset).Value = sSail
                 End If
 
                 'Add bottom border to cells
 
-                ws.Cells(AlphabetOnly(1) & RowOffset & ":" & AlphabetOnly(arrHead.Length) & RowOffset).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
+                ws.Cells(XLNumberToLetter(1) & RowOffset & ":" & XLNumberToLetter(arrHead.Length) & RowOffset).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
 
                 RowOffset = RowOffset + 1
             Next l
@@ -686,18 +686,18 @@ Partial Public Class clExcelPerfReport
                 ' Min, Max or StDv labels get no border, so they stay grouped with their
                 ' variable's average column.
                 If arrHead(i - 1) <> gc("CAL Min") And arrHead(i - 1) <> gc("CAL Max") And arrHead(i - 1) <> gc("CAL StDv") Then
-                    ws.Cells(AlphabetOnly(i) & CStr(TableStartRow + 1) & ":" & AlphabetOnly(i) & CStr(RowOffset - 1)).Style.Border.Left.Style = ExcelBorderStyle.Medium
-                    strBoldBorderCol = AlphabetOnly(i)
+                    ws.Cells(XLNumberToLetter(i) & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(i) & CStr(RowOffset - 1)).Style.Border.Left.Style = ExcelBorderStyle.Medium
+                    strBoldBorderCol = XLNumberToLetter(i)
                 End If
             Next i
-            strBoldBorderCol = AlphabetOnly(arrHead.Length + 1)
+            strBoldBorderCol = XLNumberToLetter(arrHead.Length + 1)
             ws.Cells(strBoldBorderCol & CStr(TableStartRow + 1) & ":" & strBoldBorderCol & CStr(RowOffset - 2)).Style.Border.Left.Style = ExcelBorderStyle.Medium
 
             'add border aroud phase numbers section
 
-            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & AlphabetOnly(arrHead.Length) & CStr(RowOffset - 1)).Style.Border.BorderAround(ExcelBorderStyle.Medium)
-            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & AlphabetOnly(arrHead.Length) & CStr(RowOffset - 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & AlphabetOnly(arrHead.Length) & CStr(RowOffset - 1)).Style.VerticalAlignment = ExcelVerticalAlignment.Center
+            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(arrHead.Length) & CStr(RowOffset - 1)).Style.Border.BorderAround(ExcelBorderStyle.Medium)
+            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(arrHead.Length) & CStr(RowOffset - 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+            ws.Cells("A" & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(arrHead.Length) & CStr(RowOffset - 1)).Style.VerticalAlignment = ExcelVerticalAlignment.Center
 
             'Set columns to Widths autofit
             For i = 3 To arrHead.Length + 8
@@ -709,8 +709,8 @@ Partial Public Class clExcelPerfReport
                         ' Statistic columns, and headings with the StDv or N/A endings, are drawn
                         ' in 9pt italic.
                         If (CInt(arrStatsType(i)) <> 0) OrElse (arrHead(i).EndsWith(gc("CAL StDv ending"))) OrElse (arrHead(i).EndsWith(gc("CAL N/A"))) Then
-                            ws.Cells(AlphabetOnly(i + 1) & CStr(TableStartRow + 1) & ":" & AlphabetOnly(i + 1) & CStr(RowOffset - 1)).Style.Font.Size = 9
-                            ws.Cells(AlphabetOnly(i + 1) & CStr(TableStartRow + 1) & ":" & AlphabetOnly(i + 1) & CStr(RowOffset - 1)).Style.Font.Italic = True
+                            ws.Cells(XLNumberToLetter(i + 1) & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(i + 1) & CStr(RowOffset - 1)).Style.Font.Size = 9
+                            ws.Cells(XLNumberToLetter(i + 1) & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(i + 1) & CStr(RowOffset - 1)).Style.Font.Italic = True
                         End If
                     End If
 
@@ -756,17 +756,17 @@ Partial Public Class clExcelPerfReport
 
                 If RowNumber <> -1 Then
 
-                    ' RowNumber is a 0-based column index, so AlphabetOnly(RowNumber) is the
+                    ' RowNumber is a 0-based column index, so XLNumberToLetter(RowNumber) is the
                     ' column just left of the first statistics column. For example, RowNumber = 3
                     ' puts the label in column C and the first formula in column D. When RowNumber
                     ' is 0 there is no column to the left, so no label is written.
                     If RowNumber > 0 Then
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Value = gc("CAL Statistics")
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Left
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Style.Font.Bold = True
-                        ws.Cells(AlphabetOnly(RowNumber) & CStr(RowOffset)).Style.Border.BorderAround(ExcelBorderStyle.Medium)
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Value = gc("CAL Statistics")
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Left
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Style.Font.Bold = True
+                        ws.Cells(XLNumberToLetter(RowNumber) & CStr(RowOffset)).Style.Border.BorderAround(ExcelBorderStyle.Medium)
                     End If
 
 
@@ -810,43 +810,43 @@ Partial Public Class clExcelPerfReport
                         ' The range covers only the phase rows. For example, with TableStartRow =
                         ' 5 and three phases, the phases sit in rows 7 to 9, RowOffset is 10, and
                         ' the range for column C is C7:C9.
-                        Dim rngCol As String = AlphabetOnly(iCol + 1) & CStr(TableStartRow + 2) & ":" & AlphabetOnly(iCol + 1) & CStr(RowOffset - 1)
+                        Dim rngCol As String = XLNumberToLetter(iCol + 1) & CStr(TableStartRow + 2) & ":" & XLNumberToLetter(iCol + 1) & CStr(RowOffset - 1)
 
                         Select Case arrStatsType(iCol)
                             Case StatsTypeEnum.Min
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -min(-") & rngCol & gc("CAL -stats suffix-")
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Min")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -min(-") & rngCol & gc("CAL -stats suffix-")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Min")
                             Case StatsTypeEnum.Max
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -max(-") & rngCol & gc("CAL -stats suffix-")
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Max")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -max(-") & rngCol & gc("CAL -stats suffix-")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Max")
                             Case Else
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -average(-") & rngCol & gc("CAL -stats suffix-")
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.Numberformat.Format = modExcelUtilities.DecimalsToNumberFormat(dec)
-                                ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Average label")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Value = gc("CAL -stats prefix-") & rngCol & gc("CAL -average(-") & rngCol & gc("CAL -stats suffix-")
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.Numberformat.Format = modExcelUtilities.DecimalsToNumberFormat(dec)
+                                ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Value = gc("CAL Average label")
 
                         End Select
 
                         'And add special formatting to statistics area
 
                         'add shading
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightPink)
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Bold = True
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                        ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.Fill.BackgroundColor.SetColor(Color.LightPink)
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Bold = True
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                        ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
 
                         'point formatting to min/max/stdev cells too
 
                         If (CInt(arrStatsType(iCol)) <> 0) OrElse (arrHead(iCol).EndsWith(gc("CAL StDv ending"))) OrElse (arrHead(iCol).EndsWith(gc("CAL N/A"))) Then
 
                             'Stat data
-                            ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.Font.Size = 9
-                            ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset)).Style.Font.Italic = True
+                            ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.Font.Size = 9
+                            ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset)).Style.Font.Italic = True
                             'Stat title
-                            ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Size = 9
-                            ws.Cells(AlphabetOnly(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Italic = True
+                            ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Size = 9
+                            ws.Cells(XLNumberToLetter(iCol + 1) & CStr(RowOffset + 1)).Style.Font.Italic = True
                         End If
 
                         ws.Cells(RowOffset, iCol + 1, RowOffset + 1, iCol + 1).Style.Border.Bottom.Style = ExcelBorderStyle.Medium
@@ -875,14 +875,14 @@ Partial Public Class clExcelPerfReport
 
                 ' The format covers the header row and every phase and statistics row of the
                 ' Start/End column.
-                ws.Cells(AlphabetOnly(iEndTimeCol) & CStr(TableStartRow + 1) & ":" & AlphabetOnly(iEndTimeCol) & CStr(RowOffset - 1)).Style.Numberformat.Format = IIf(options.bMultiDays, gc("CAL datetime number format"), gc("CAL time number format"))
+                ws.Cells(XLNumberToLetter(iEndTimeCol) & CStr(TableStartRow + 1) & ":" & XLNumberToLetter(iEndTimeCol) & CStr(RowOffset - 1)).Style.Numberformat.Format = IIf(options.bMultiDays, gc("CAL datetime number format"), gc("CAL time number format"))
             End If
 
-            ws.Cells(AlphabetOnly(1) & CStr(TableStartRow)).Value = strHeading
+            ws.Cells(XLNumberToLetter(1) & CStr(TableStartRow)).Value = strHeading
 
             'set font properties of Pfm Periods
-            ws.Cells(AlphabetOnly(1) & CStr(TableStartRow)).Style.Font.Size = 12
-            ws.Cells(AlphabetOnly(1) & CStr(TableStartRow)).Style.Font.Bold = True
+            ws.Cells(XLNumberToLetter(1) & CStr(TableStartRow)).Style.Font.Size = 12
+            ws.Cells(XLNumberToLetter(1) & CStr(TableStartRow)).Style.Font.Bold = True
 
             If options.ExcelSheetLabel <> "" Then
                 Try
