@@ -46,10 +46,6 @@ Partial Public Class clExcelPerfReport
         Return XLNumberToLetter(i)
     End Function
 
-    Private Shared Function AToZ(i As Integer) As String
-        Return XLNumberToLetter(i)
-    End Function
-
     Private Shared Function GetColumnName(i As Integer) As String
         Return XLNumberToLetter(i)
     End Function

@@ -121,7 +121,7 @@ Partial Public Class clExcelPerfReport
                 iNextFreeCol += 1
 
                 ' This is taken after the increment, so iColTimeStamp is the 1-based sheet column
-                ' of the start time, used with AToZ without + 1. For example, index 2 gives column
+                ' of the start time, used with XLNumberToLetter without + 1. For example, index 2 gives column
                 ' 3. If end time is also shown it overwrites this, so only the last of the two
                 ' gets the time format.
                 iColTimeStamp = iNextFreeCol
@@ -175,7 +175,7 @@ Partial Public Class clExcelPerfReport
                 iNextFreeCol += 1
 
                 ' This is taken after the increment, so iColNumberForComments is the 1-based sheet
-                ' column of the comments, used directly with AToZ and oSheet.Column. A value above
+                ' column of the comments, used directly with XLNumberToLetter and oSheet.Column. A value above
                 ' 0 means the comments column exists.
                 iColNumberForComments = iNextFreeCol
             End If
@@ -464,25 +464,25 @@ Partial Public Class clExcelPerfReport
                 ' Write variable names as column headers
                 Try
                     For iCol = 0 To UBound(arrData)
-                        ' AToZ takes a 1-based column number, so 0-based index iCol maps to iCol +
+                        ' XLNumberToLetter takes a 1-based column number, so 0-based index iCol maps to iCol +
                         ' 1.
-                        oSheet.Cells(AToZ(1 + iCol) & CStr(iRow + 1)).Value = arrData(iCol)
+                        oSheet.Cells(XLNumberToLetter(1 + iCol) & CStr(iRow + 1)).Value = arrData(iCol)
                     Next
                 Catch ex As Exception
 
                 End Try
 
                 ' Draw frame around column headings
-                oSheet.Cells(AToZ(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iRow + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                oSheet.Cells(AToZ(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iRow + 1)).Style.Fill.BackgroundColor.SetColor(LightGray)
-                oSheet.Cells(AToZ(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iRow + 1)).Style.Font.Bold = True
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iRow + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iRow + 1)).Style.Fill.BackgroundColor.SetColor(LightGray)
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iRow + 1)).Style.Font.Bold = True
                 For iCol = 0 To UBound(arrData)
                     If arrIsTarget(iCol) Then
-                        oSheet.Cells(AToZ(iCol + 1) & CStr(iRow + 1)).Style.Font.Color.SetColor(Red)
+                        oSheet.Cells(XLNumberToLetter(iCol + 1) & CStr(iRow + 1)).Style.Font.Color.SetColor(Red)
                     End If
                 Next
-                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iRow + 1)).Style.Border.BorderAround(ExcelBorderStyle.Thick)
-                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iRow + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iRow + 1)).Style.Border.BorderAround(ExcelBorderStyle.Thick)
+                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iRow + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
 
                 ' Data rows start directly under the header row.
                 iNextFreeRow = iRow + 2
@@ -493,9 +493,9 @@ Partial Public Class clExcelPerfReport
 
                     oSheet.Cells(gcTranslation.gc(175735) & CStr(iNextFreeRow)).Value = gcTranslation.gc(176577)
 
-                    oSheet.Cells(AToZ(1) & CStr(iRow)).Value = sSheetTitle
-                    oSheet.Cells(AToZ(1) & CStr(iRow)).Style.Font.Size = 12
-                    oSheet.Cells(AToZ(1) & CStr(iRow)).Style.Font.Bold = True
+                    oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Value = sSheetTitle
+                    oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Style.Font.Size = 12
+                    oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Style.Font.Bold = True
 
                     iNextFreeRow += 2
 
@@ -691,12 +691,12 @@ Partial Public Class clExcelPerfReport
                             dcLegs.Add(sLegLabel)
                         Else
                             'Empty duration and numtackjibe cells
-                            If opts.ShowDuration Then oSheet.Cells(AToZ(iColDuration + 1) & CStr(iNextFreeRow)).Value = ""
-                            If opts.ShowNumTackJibes Then oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Value = ""
+                            If opts.ShowDuration Then oSheet.Cells(XLNumberToLetter(iColDuration + 1) & CStr(iNextFreeRow)).Value = ""
+                            If opts.ShowNumTackJibes Then oSheet.Cells(XLNumberToLetter(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Value = ""
                         End If
                         ' The tack/jibe count number format is applied on every row of a leg
                         ' report, including blanked ones.
-                        If opts.ShowNumTackJibes Then oSheet.Cells(AToZ(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = gcTranslation.gc(30389)
+                        If opts.ShowNumTackJibes Then oSheet.Cells(XLNumberToLetter(iColNumTackJibes + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = gcTranslation.gc(30389)
                     End If
 
                     ' Report Options - Comments cell height fix
@@ -713,13 +713,13 @@ Partial Public Class clExcelPerfReport
 
                                 ' The cell is cleared first because the loop below appends to its
                                 ' current value.
-                                oSheet.Cells(AToZ(iColNumberForComments) & CStr(iNextFreeRow)).Value = ""
+                                oSheet.Cells(XLNumberToLetter(iColNumberForComments) & CStr(iNextFreeRow)).Value = ""
                                 For indx = 0 To UBound(arrstr)
                                     If arrstr(indx).Length > nsize Then
                                         nsize = arrstr(indx).Length
                                     End If
-                                    oSheet.Cells(AToZ(iColNumberForComments) & CStr(iNextFreeRow)).Value =
-                                                 oSheet.Cells(AToZ(iColNumberForComments) & CStr(iNextFreeRow)).Value &
+                                    oSheet.Cells(XLNumberToLetter(iColNumberForComments) & CStr(iNextFreeRow)).Value =
+                                                 oSheet.Cells(XLNumberToLetter(iColNumberForComments) & CStr(iNextFreeRow)).Value &
                                                  (IIf(indx > 0, gcTranslation.gc(12160), "") & arrstr(indx))
                                 Next
 
@@ -730,7 +730,7 @@ Partial Public Class clExcelPerfReport
                                 oSheet.Column(iColNumberForComments).Style.VerticalAlignment = ExcelVerticalAlignment.Center
                                 oSheet.Column(iColNumberForComments).Style.WrapText = True
                             Else
-                                oSheet.Cells(AToZ(iColNumberForComments) & CStr(iNextFreeRow)).Value = phases(lRow).Comments
+                                oSheet.Cells(XLNumberToLetter(iColNumberForComments) & CStr(iNextFreeRow)).Value = phases(lRow).Comments
 
                                 ' For single-piece comments the column widens to the full comment
                                 ' length, and it is never narrowed.
@@ -753,11 +753,11 @@ Partial Public Class clExcelPerfReport
 
                         sSailsUpLabel = phases(lRow).SailsUp.Label(opts.ShowMainsail, opts.ShowReef, opts.ShowStaysail)
 
-                        oSheet.Cells(AToZ(iColNumber_SailsUp + 1) & CStr(iNextFreeRow)).Value = sSailsUpLabel
+                        oSheet.Cells(XLNumberToLetter(iColNumber_SailsUp + 1) & CStr(iNextFreeRow)).Value = sSailsUpLabel
                     End If
 
                     ' Line at bottom of each phase
-                    oSheet.Cells(AToZ(1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iNextFreeRow)).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
+                    oSheet.Cells(XLNumberToLetter(1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iNextFreeRow)).Style.Border.Bottom.Style = ExcelBorderStyle.Thin
 
                     iNextFreeRow += 1
                 Next
@@ -767,19 +767,19 @@ Partial Public Class clExcelPerfReport
                     If arrData(c - 1) <> gcTranslation.gc(64282) And
                             arrData(c - 1) <> gcTranslation.gc(64289) And
                             arrData(c - 1) <> gcTranslation.gc(176566) Then
-                        oSheet.Cells(AToZ(c) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(c) & CStr(iNextFreeRow - 1)).Style.Border.Left.Style = ExcelBorderStyle.Thick
+                        oSheet.Cells(XLNumberToLetter(c) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(c) & CStr(iNextFreeRow - 1)).Style.Border.Left.Style = ExcelBorderStyle.Thick
                     End If
                 Next
-                Dim sLastCol As String = AToZ(arrData.Length + 1)
+                Dim sLastCol As String = XLNumberToLetter(arrData.Length + 1)
                 ' This closes the right side of the block with a border on the next column. It
                 ' runs from the header row down to the last data row.
-                oSheet.Cells(AToZ(arrData.Length + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & sLastCol & CStr(iNextFreeRow - 2)).Style.Border.Left.Style = ExcelBorderStyle.Thick
+                oSheet.Cells(XLNumberToLetter(arrData.Length + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & sLastCol & CStr(iNextFreeRow - 2)).Style.Border.Left.Style = ExcelBorderStyle.Thick
                 '   Draw box around the data
                 DrawXLFrame(oSheet, iRow + 1, 1, iNextFreeRow - 1, arrData.Length, ExcelBorderStyle.Thick, Black)
 
                 ' Center and vertically set alignment of the header row for all column cells 
-                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iNextFreeRow - 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(arrData.Length) & CStr(iNextFreeRow - 1)).Style.VerticalAlignment = ExcelVerticalAlignment.Center
+                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iNextFreeRow - 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                oSheet.Cells(gcTranslation.gc(175735) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(arrData.Length) & CStr(iNextFreeRow - 1)).Style.VerticalAlignment = ExcelVerticalAlignment.Center
 
                 ' The first three columns are never auto-fitted, and the comments column is
                 ' skipped so the width set from its text stays. Indexes past the last column raise
@@ -795,8 +795,8 @@ Partial Public Class clExcelPerfReport
                             ' suffixes, get a smaller italic font from the header down.
                             If Not arrStatsType(c) = StatsTypeEnum.Value OrElse (arrData(c).EndsWith(gcTranslation.gc(176619)) OrElse arrData(c).EndsWith(gcTranslation.gc(176630))) Then
                                 'Smaller reg font, non-bold, italic
-                                oSheet.Cells(AToZ(c + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow - 1)).Style.Font.Size = 9
-                                oSheet.Cells(AToZ(c + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow - 1)).Style.Font.Italic = True
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow - 1)).Style.Font.Size = 9
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow - 1)).Style.Font.Italic = True
                             End If
                         End If
                     Catch ex As Exception
@@ -839,11 +839,11 @@ Partial Public Class clExcelPerfReport
                         ' column to the left, so no label is written.
                         If iFirstStatCol > 0 Then
 
-                            oSheet.Cells(AToZ(iFirstStatCol) & CStr(iNextFreeRow)).Value = gcTranslation.gc(176641)
-                            oSheet.Cells(AToZ(iFirstStatCol) & CStr(iNextFreeRow)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                            oSheet.Cells(AToZ(iFirstStatCol) & CStr(iNextFreeRow)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
-                            oSheet.Cells(AToZ(iFirstStatCol) & CStr(iNextFreeRow)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Left
-                            oSheet.Cells(AToZ(iFirstStatCol) & CStr(iNextFreeRow)).Style.Font.Bold = True
+                            oSheet.Cells(XLNumberToLetter(iFirstStatCol) & CStr(iNextFreeRow)).Value = gcTranslation.gc(176641)
+                            oSheet.Cells(XLNumberToLetter(iFirstStatCol) & CStr(iNextFreeRow)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                            oSheet.Cells(XLNumberToLetter(iFirstStatCol) & CStr(iNextFreeRow)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
+                            oSheet.Cells(XLNumberToLetter(iFirstStatCol) & CStr(iNextFreeRow)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Left
+                            oSheet.Cells(XLNumberToLetter(iFirstStatCol) & CStr(iNextFreeRow)).Style.Font.Bold = True
                             DrawXLFrame(oSheet, iNextFreeRow, iFirstStatCol, iNextFreeRow, iFirstStatCol, ExcelBorderStyle.Thick, Black)
                         End If
 
@@ -879,53 +879,53 @@ Partial Public Class clExcelPerfReport
                             ' The range covers the data rows only, from iRow + 2 to the last phase
                             ' row, so the header is excluded. For example, iRow 3 with five phases
                             ' gives rows 5..9.
-                            strCell = AToZ(c + 1) & CStr(iRow + 2) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow - 1)
+                            strCell = XLNumberToLetter(c + 1) & CStr(iRow + 2) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow - 1)
 
                             ' Min and Max columns each get their own formula. All other columns
                             ' get a third formula plus a number format from the variable's
                             ' decimals. In every case the label goes in the row below.
                             Select Case arrStatsType(c)
                                 Case StatsTypeEnum.Min
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176675) & strCell & gcTranslation.gc(176688)
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(64282)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176675) & strCell & gcTranslation.gc(176688)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(64282)
                                 Case StatsTypeEnum.Max
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176699) & strCell & gcTranslation.gc(176688)
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(64289)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176699) & strCell & gcTranslation.gc(176688)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(64289)
                                 Case Else
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176712) & strCell & gcTranslation.gc(176688)
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = DecimalsToNumberFormat(iDecimals)
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(176733)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Formula = gcTranslation.gc(176654) & strCell & gcTranslation.gc(176712) & strCell & gcTranslation.gc(176688)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.Numberformat.Format = DecimalsToNumberFormat(iDecimals)
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Value = gcTranslation.gc(176733)
                             End Select
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.Fill.BackgroundColor.SetColor(Color.LightPink)
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Bold = True
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.Fill.BackgroundColor.SetColor(Color.LightPink)
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.HorizontalAlignment = ExcelHorizontalAlignment.Center
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Bold = True
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Fill.PatternType = ExcelFillStyle.Solid
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Fill.BackgroundColor.SetColor(Color.LightGray)
 
                             ' Stat columns and suffixed columns use the same small italic font in
                             ' the statistics rows as in the data rows above.
                             If arrStatsType(c) <> StatsTypeEnum.Value OrElse arrData(c).EndsWith(gcTranslation.gc(176619)) OrElse arrData(c).EndsWith(gcTranslation.gc(176630)) Then
                                 'Smaller reg font, non-bold, italic
-                                oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.Font.Size = 9
-                                oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow)).Style.Font.Italic = True
-                                oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Size = 9
-                                oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Italic = True
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.Font.Size = 9
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow)).Style.Font.Italic = True
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Size = 9
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Font.Italic = True
                             End If
 
-                            oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Bottom.Style = ExcelBorderStyle.Thick
+                            oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Bottom.Style = ExcelBorderStyle.Thick
 
                             ' Thick left borders only start a Value column. A right border is
                             ' drawn when the next column starts a new group.
                             If arrStatsType(c) = StatsTypeEnum.Value Then
-                                oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Left.Style = ExcelBorderStyle.Thick
+                                oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Left.Style = ExcelBorderStyle.Thick
                                 If arrStatsType(c + 1) = StatsTypeEnum.Value Then
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Right.Style = ExcelBorderStyle.Thick
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Right.Style = ExcelBorderStyle.Thick
                                 End If
                             Else
                                 If arrStatsType(c + 1) = StatsTypeEnum.Value Then
-                                    oSheet.Cells(AToZ(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & AToZ(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Right.Style = ExcelBorderStyle.Thick
+                                    oSheet.Cells(XLNumberToLetter(c + 1) & CStr(iNextFreeRow) & gcTranslation.gc(70629) & XLNumberToLetter(c + 1) & CStr(iNextFreeRow + 1)).Style.Border.Right.Style = ExcelBorderStyle.Thick
                                 End If
                             End If
                         Next
@@ -940,16 +940,16 @@ Partial Public Class clExcelPerfReport
                 If iColTimeStamp >= 0 Then
                     ' The time format covers the timestamp column from the header row down to the
                     ' last row written, including any statistics rows.
-                    oSheet.Cells(AToZ(iColTimeStamp) & CStr(iRow + 1) & gcTranslation.gc(70629) & AToZ(iColTimeStamp) & CStr(iNextFreeRow - 1)).Style.Numberformat.Format =
+                    oSheet.Cells(XLNumberToLetter(iColTimeStamp) & CStr(iRow + 1) & gcTranslation.gc(70629) & XLNumberToLetter(iColTimeStamp) & CStr(iNextFreeRow - 1)).Style.Numberformat.Format =
                         IIf(opts.bMultiDays,
                             gcTranslation.gc(176740),
                             gcTranslation.gc(176779))
                 End If
 
                 ' Report title
-                oSheet.Cells(AToZ(1) & CStr(iRow)).Value = sSheetTitle
-                oSheet.Cells(AToZ(1) & CStr(iRow)).Style.Font.Size = 12
-                oSheet.Cells(AToZ(1) & CStr(iRow)).Style.Font.Bold = True
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Value = sSheetTitle
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Style.Font.Size = 12
+                oSheet.Cells(XLNumberToLetter(1) & CStr(iRow)).Style.Font.Bold = True
 
                 '   If tab label is defined - use it to set tab label
                 If opts.ExcelSheetLabel <> "" Then
