@@ -50,10 +50,6 @@ Partial Public Class clExcelPerfReport
         Return XLNumberToLetter(i)
     End Function
 
-    Private Function dcCol(s As String) As Integer
-        Return XLLetterToNumber(s)
-    End Function
-
     Private Function AdrX(tack As TackEnum) As Color
         Return GetTackColor(tack)
     End Function

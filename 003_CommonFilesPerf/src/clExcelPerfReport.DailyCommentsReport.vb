@@ -35,7 +35,7 @@ Partial Public Class clExcelPerfReport
         ' picture.
         Try
           Dim g As OfficeOpenXml.Drawing.ExcelPicture = wsInfo.Drawings.AddPicture(gc(176935), imgScreenShot)
-          g.SetPosition(2, 0, dcCol(gc(176956)), 0)
+          g.SetPosition(2, 0, XLLetterToNumber(gc(176956)), 0)
           g.SetSize(100, 100)
         Catch ex As Exception
         End Try
