@@ -5,7 +5,7 @@ Public Class dlgMultilinTextFileConfig
 #Region "Class Globals: "
     Dim mbLoading As Boolean = True
     Dim mbOK As Boolean = False
-    Private _System_Data_DataTable_Data As DataTable
+    Private _FileTable As DataTable
     Private mclUserMade As PerformanceObjects.clPerfVarFromTable
     ''' <summary>
     ''' The designer also caps numCountPredictiveVar at 5, so change both values together.
@@ -358,13 +358,13 @@ Public Class dlgMultilinTextFileConfig
                 If Not IsNothing(aWords) Then
                     If Not IsNothing(aWords(0)) AndAlso aWords(0) <> "" Then
                         Try
-                            Dim newrowTmp As DataRow = _System_Data_DataTable_Data.NewRow()
+                            Dim newrowTmp As DataRow = _FileTable.NewRow()
                             For j As Integer = 1 To Math.Min(aWords.Length, iLongestRowLen)
                                 ' Column names are tFile_ColN plus a 1-based index, the same names
                                 ' GridFileTable creates.
                                 newrowTmp(CStr(fMessageStrings.tFile_ColN) + j.ToString()) = aWords(j - 1)
                             Next
-                            _System_Data_DataTable_Data.Rows.Add(newrowTmp)
+                            _FileTable.Rows.Add(newrowTmp)
                         Catch ex As Exception
                             Stop
                         End Try
@@ -390,15 +390,15 @@ Public Class dlgMultilinTextFileConfig
     Private Sub GridFileTable(ByVal iLastCol As Integer)
 
         'clear out any prev datatable
-        If (Not IsNothing(_System_Data_DataTable_Data)) Then
-            _System_Data_DataTable_Data.Rows.Clear()
+        If (Not IsNothing(_FileTable)) Then
+            _FileTable.Rows.Clear()
         End If
-        _System_Data_DataTable_Data = New DataTable
+        _FileTable = New DataTable
         'dynamically add columns and set datagrid DS:
         For i As Integer = 1 To iLastCol
-            _System_Data_DataTable_Data.Columns.Add(CStr(fMessageStrings.tFile_ColN) & i, Type.GetType(CStr(fMessageStrings.tSystemSingle)))
+            _FileTable.Columns.Add(CStr(fMessageStrings.tFile_ColN) & i, Type.GetType(CStr(fMessageStrings.tSystemSingle)))
         Next
-        Me.dgFile.DataSource = _System_Data_DataTable_Data
+        Me.dgFile.DataSource = _FileTable
 
         For i As Integer = 1 To iLastCol
             Me.dgFile.Columns(CStr(fMessageStrings.tFile_ColN) & i).HeaderText = i
@@ -458,7 +458,7 @@ Public Class dlgMultilinTextFileConfig
     End Sub
 
     Private Sub btnLabels_sel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnLabels_sel4.Click, btnLabels_sel3.Click, btnLabels_sel2.Click, btnLabels_sel1.Click, btnLabels_sel0.Click, btnLabels_OutputVar_sel.Click
-        If Not IsNothing(_System_Data_DataTable_Data) AndAlso _System_Data_DataTable_Data.Rows.Count <> 0 Then
+        If Not IsNothing(_FileTable) AndAlso _FileTable.Rows.Count <> 0 Then
             If IsNothing(Me.dgFile.SelectedCells) OrElse
 dgFile.SelectedCells.Count = 0 Then
                 Dim msgTmp As MsgBoxResult = MsgBox("Select a table column in the Grid File",
@@ -559,7 +559,7 @@ MsgBoxStyle.Exclamation, "Cannot set column from which to read label from file")
     End Property
     Public ReadOnly Property PredictiveVariableNames() As String()
         Get
-            If IsNothing(_System_Data_DataTable_Data) OrElse Me.dgFile.RowCount = 0 Then
+            If IsNothing(_FileTable) OrElse Me.dgFile.RowCount = 0 Then
                 Return Nothing
             Else
                 Return New String(0 To Me.dgFile.ColumnCount) {} 'index from 1
