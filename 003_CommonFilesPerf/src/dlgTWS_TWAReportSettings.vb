@@ -771,12 +771,12 @@ Public Class dlgTWS_TWAReportSettings
                 ' Each event label is built from the values of the last manual entry before it.
                 ' The copy is taken after the label is added, so a manual entry's own label still
                 ' uses the earlier values.
-                Dim dlgDummy As PerformanceObjects.clManualEntryValues = Nothing
+                Dim lastManualEntryVars As PerformanceObjects.clManualEntryValues = Nothing
                 For i As Integer = 0 To UBound(elEvents.Ev)
-                    cboBetweenEvent1.Items.Add(elEvents.Ev(i).LabelWithAttr(dlgDummy))
-                    Dim j As Integer = cboBetweenEvent2.Items.Add(elEvents.Ev(i).LabelWithAttr(dlgDummy))
+                    cboBetweenEvent1.Items.Add(elEvents.Ev(i).LabelWithAttr(lastManualEntryVars))
+                    Dim j As Integer = cboBetweenEvent2.Items.Add(elEvents.Ev(i).LabelWithAttr(lastManualEntryVars))
                     If elEvents.Ev(i).EventType = PerformanceObjects.EventTypeEnum.ManualEntry Then
-                        dlgDummy = elEvents.Ev(i).ManualEntryVars.Copy
+                        lastManualEntryVars = elEvents.Ev(i).ManualEntryVars.Copy
                     End If
                 Next
                 ' The default event range runs from the first event to the last, and the time
