@@ -130,8 +130,8 @@ Partial Public Class clExcelPerfReport
 								' Their order and count must match the order of the data cells
 								' written by the icol loop below, or the headers will drift off
 								' their columns.
-								Dim TJGhost As New List(Of String)
-								TJGhost.AddRange({AZ24.GetStr(), AZ26.GetStr(), AZ27.GetStr(), AZ28.GetStr(),
+								Dim TJHeaders As New List(Of String)
+								TJHeaders.AddRange({AZ24.GetStr(), AZ26.GetStr(), AZ27.GetStr(), AZ28.GetStr(),
 									AZ29.GetStr(), AZ30.GetStr(), AZ5.GetStr(), AZ32.GetStr(), AZ33.GetStr(), AZ52.GetStr(),
 									AZ35.GetStr(), AZ36.GetStr(), AZ37.GetStr(), AZ38.GetStr(),
 									AZ39.GetStr(), AZ40.GetStr(), AZ39.GetStr(), AZ40.GetStr(), AZ39.GetStr(), AZ40.GetStr(),
@@ -191,22 +191,22 @@ Partial Public Class clExcelPerfReport
 								ws.Cells(r, c, r + i + 1, c).Style.Border.Left.Style = ExcelBorderStyle.Thick
 								ws.Cells(ColLetter(c) & r - 1).Value = AZ61.GetStr()
 								ws.Cells(ColLetter(c + 1) & r - 1).Value = AZ62.GetStr()
-								TJGhost.Add(AZ63.GetStr())
-								TJGhost.Add(AZ64.GetStr())
+								TJHeaders.Add(AZ63.GetStr())
+								TJHeaders.Add(AZ64.GetStr())
 								c += 2
 								ws.Cells(r, c, r + i + 1, c).Style.Border.Left.Style = ExcelBorderStyle.Thick
 								ws.Cells(ColLetter(c) & r - 1).Value = sys.GetStr()
 								ws.Cells(ColLetter(c + 1) & r - 1).Value = AZ62.GetStr()
-								TJGhost.Add(AZ67.GetStr())
-								TJGhost.Add(AZ64.GetStr())
+								TJHeaders.Add(AZ67.GetStr())
+								TJHeaders.Add(AZ64.GetStr())
 								c += 2
 								ws.Cells(r, c, r + i + 1, c).Style.Border.Left.Style = ExcelBorderStyle.Thick
-								TJGhost.Add(AZ69.GetStr())
+								TJHeaders.Add(AZ69.GetStr())
 								ws.Cells(ColLetter(c) & r).Value = AZ69.GetStr()
 								Dim rSt As Integer = r
 
-								For i_st = 0 To TJGhost.Count - 1
-									ws.Cells(ColLetter(1 + i_st) & rSt).Value = TJGhost(i_st)
+								For i_st = 0 To TJHeaders.Count - 1
+									ws.Cells(ColLetter(1 + i_st) & rSt).Value = TJHeaders(i_st)
 								Next
 
 								'on saute une ligne pour faire bloc
