@@ -402,7 +402,7 @@ Partial Public Class clExcelPerfReport
                 ' in the loop above.
                 If opt.bShowGroupStatistics And opt.bShowOverallStatistics Then
                     Try
-                        Dim exCrap5 As Integer = SummaryStats_2x2(ws, intRowGroupStats, intRowStart, opt.arrGroupLabels, lsPhaseCount, opt)
+                        SummaryStats_2x2(ws, intRowGroupStats, intRowStart, opt.arrGroupLabels, lsPhaseCount, opt)
                     Catch ex As Exception
 
                     End Try
