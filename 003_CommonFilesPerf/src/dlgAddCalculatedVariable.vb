@@ -474,7 +474,7 @@ Public Class dlgAddCalculatedVariable
         txtCalc_Formula.Text = txtCalc_Formula.Text & "_" & cboCalc_AddVariable.Text
     End Sub
 
-    Private Sub HandlerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCalc_AddFormula.Click
+    Private Sub HandlerAddFormula(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCalc_AddFormula.Click
         Dim sFunction As String = cboCalc_AddFormula.Text
         If sFunction.Contains(PerfConstants.C_VARIABLEHOLDER) Then
             ' The placeholder is replaced by C_MATH_FXCOMMAVARNAME followed by the variable
@@ -525,7 +525,7 @@ Public Class dlgAddCalculatedVariable
         End With
     End Sub
 
-    Private Sub HandlerClick1(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExplaniFormula.Click
+    Private Sub HandlerExplainFormula(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExplaniFormula.Click
         If cboCalc_AddFormula.Text = "" Then Exit Sub
 
         Dim eval As New CommonFilesUtil.JalneRel.clMathFunctionParser.clEvalFunctions
