@@ -2,7 +2,7 @@
 ''' clExcelPerfReport's reports and their table helper on plain input, the workbook read back with
 ''' EPPlus.
 ''' </summary>
-Public Class ExcelPerfReportMendsTests
+Public Class ExcelPerfReportPlainInputTests
     ''' <summary>
     ''' A phase table cell with a black background and a white font keeps its white font.
     ''' </summary>

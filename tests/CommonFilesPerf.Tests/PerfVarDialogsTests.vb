@@ -3,7 +3,7 @@
 ''' V-Spars filter), and a discretized variable as its dialog hands it on and the data points
 ''' read it back.
 ''' </summary>
-Public Class PerfVarDialogsMendsTests
+Public Class PerfVarDialogsTests
     Private Shared Function InCulture(Of T)(name As String, f As Func(Of T)) As T
         Dim saved = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo(name)

@@ -1,4 +1,4 @@
-Public Class CrossoverDialogsMendsTests
+Public Class CrossoverDialogsTests
     ''' <summary>
     ''' A bin lying wholly inside a sail, as the crossover table measures it, is covered 100%.
     ''' </summary>

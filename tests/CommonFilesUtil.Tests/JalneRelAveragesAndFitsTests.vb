@@ -1,4 +1,4 @@
-Public Class JalneRelMendsTests
+Public Class JalneRelAveragesAndFitsTests
     <Fact>
     Public Sub WeightedAnglesAverageAcrossNorth()
         ' 10° three times and 350° once lie 5° east of north, whichever comes first.

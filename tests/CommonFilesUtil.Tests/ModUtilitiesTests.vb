@@ -1,4 +1,4 @@
-Public Class UtilitiesMendsTests
+Public Class ModUtilitiesTests
     <Fact>
     Public Sub SettingsSavedAgainWithoutTagComeBackAsLastSaved()
         Dim settings As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString & ".xml")
