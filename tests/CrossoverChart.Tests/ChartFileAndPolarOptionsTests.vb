@@ -31,7 +31,7 @@ Public Class ChartFileAndPolarOptionsTests
             w.Form.mnuNew.PerformClick()
             Assert.False(w.Chart.HasElements)
             w.Form.mnuFile_Recent.MenuItems(0).PerformClick()
-            Dim elements = DirectCast(w.ChartField("seriesByName"), IDictionary)
+            Dim elements = DirectCast(w.ChartField("elementsByName"), IDictionary)
             For i As Integer = 0 To 2
                 Dim el = DirectCast(elements(Names(i)), CrossoverChartUC.clCrossoverElementGr)
                 Assert.Equal(Colours(i).ToArgb, el.pltBezierPlot_T.LineColor.ToArgb)
@@ -58,7 +58,7 @@ Public Class ChartFileAndPolarOptionsTests
             For Each bad In {w.InFolder("bad.xo"), w.InFolder("noname.xo"), w.InFolder("notchart.xo"), w.InFolder("appwind.xo")}
                 ' What File > Open does with the file picked.
                 w.Chart.OpenAddCrossover({bad}, True, True)
-                Assert.Equal(3, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
+                Assert.Equal(3, DirectCast(w.ChartField("elementsByName"), IDictionary).Count)
                 Assert.Equal(plots, Drawn())
                 Assert.Equal(path, w.Chart.CurrentXMLFilePath)
                 Assert.Equal(title, w.Form.Text)
@@ -70,7 +70,7 @@ Public Class ChartFileAndPolarOptionsTests
             other.Root.Element("crossoverobjects").Elements("savedelement").Skip(1).Remove()
             other.Save(otherPath)
             w.Chart.OpenAddCrossover({w.InFolder("notchart.xo"), otherPath}, True, True)
-            Assert.Equal(1, DirectCast(w.ChartField("seriesByName"), IDictionary).Count)
+            Assert.Equal(1, DirectCast(w.ChartField("elementsByName"), IDictionary).Count)
             Assert.Equal(otherPath, w.Chart.CurrentXMLFilePath)
             Assert.EndsWith("other.xo", w.Form.Text)
         End Using
@@ -79,7 +79,7 @@ Public Class ChartFileAndPolarOptionsTests
     <Fact>
     Public Sub ChartWithNoFileIsSavedWhereTheUserPicksBeforeAnotherOpens()
         Using w As New MainWindow
-            Dim elements = DirectCast(w.ChartField("seriesByName"), IDictionary), path As String = SavedChart(w)
+            Dim elements = DirectCast(w.ChartField("elementsByName"), IDictionary), path As String = SavedChart(w)
             w.Form.mnuNew.PerformClick()
             w.DrawElement(New Point(120, 250), New Point(170, 150), New Point(230, 230), New Point(170, 320))
             ' File > Close Project, then File > Recent: Save the changes? Yes, then Cancel at the picker: nothing saved, closed or opened.

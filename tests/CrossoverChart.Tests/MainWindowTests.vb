@@ -75,7 +75,7 @@ Public Class MainWindowTests
             IO.File.WriteAllLines(path, {ElementName & ";0;128;255", "unknown;255;0;0"})
             MainWindow.AnswerFileDialog(w.ChartField("_ofdOpenFile"), path)
             w.Form.mnuImportColourSchemes.PerformClick()
-            Dim element = DirectCast(DirectCast(w.ChartField("seriesByName"), IDictionary)(ElementName), CommonFilesUtil.clCrossoverElement)
+            Dim element = DirectCast(DirectCast(w.ChartField("elementsByName"), IDictionary)(ElementName), CommonFilesUtil.clCrossoverElement)
             Assert.Equal(Color.FromArgb(0, 128, 255).ToArgb, element.Colour.ToArgb)
         End Using
     End Sub

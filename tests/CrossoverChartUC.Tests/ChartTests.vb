@@ -209,7 +209,7 @@ Public Class ChartTests
                 Assert.All(pts, Sub(d) Assert.True(Math.Abs(d(0)) <= 0.5 AndAlso Math.Abs(d(1)) <= 1, String.Join(" ", d)))
             Next
         Next
-        Dim elements = DirectCast(GetType(ucCrossoverChart).GetField("seriesByName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), IDictionary)
+        Dim elements = DirectCast(GetType(ucCrossoverChart).GetField("elementsByName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), IDictionary)
         Assert.Equal(Color.Green.ToArgb, DirectCast(elements("A2"), clCrossoverElementGr).pltBezierPlot_T.LineColor.ToArgb)
     End Sub
     <Fact>

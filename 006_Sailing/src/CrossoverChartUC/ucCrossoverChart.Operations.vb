@@ -11,11 +11,11 @@ Partial Public Class ucCrossoverChart
 
 #Region "Members the constructor sets"
     ''' <summary>The elements (closed shapes) of the chart by name, and its lines by name.</summary>
-    Private seriesByName As Dictionary(Of String, clCrossoverElementGr)
-    Private polarMarkers As Dictionary(Of String, clCrossoverLineGr)
+    Private elementsByName As Dictionary(Of String, clCrossoverElementGr)
+    Private linesByName As Dictionary(Of String, clCrossoverLineGr)
     Private trueWindMarkers, markersByKey, markerLookup As Dictionary(Of String, clCrossoverLineGr)
     ''' <summary>The notes of the chart by id.</summary>
-    Private markerByName As Dictionary(Of String, clCrossoverNote)
+    Private notesById As Dictionary(Of String, clCrossoverNote)
     Private elementCache() As CommonFilesNI.clCustomCursor
     Private windSource, selectionHandler, lastSample, lastPoint, lastMark, currentSeries, hoverElement, polarSource As Object
 #End Region
@@ -225,10 +225,10 @@ Partial Public Class ucCrossoverChart
         cBSPPolar = pol
         strPolarFilePath = FilePath
         tpPolarType = PolarType_
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.Polar = cBSPPolar
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.Polar = cBSPPolar
         Next
         RefreshPolarLinesAndLabels()
@@ -252,10 +252,10 @@ Partial Public Class ucCrossoverChart
         cBSPPolar = Nothing
         strPolarFilePath = ""
         tpPolarType = PolarFileFormatEnum.Invalid
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.Polar = Nothing
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.Polar = Nothing
         Next
         igPolarNumbers.Rows.Clear()
@@ -266,10 +266,10 @@ Partial Public Class ucCrossoverChart
     ''' <summary>Redraws the apparent-wind curves of every shape from the current polar.</summary>
     Public Sub RefreshPolarLinesAndLabels()
         If Not HasPolar Then Exit Sub
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.RedrawBezierApparent()
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.RedrawBezierApparent()
         Next
         UpdatePolarNumbersTable()
@@ -414,12 +414,12 @@ Partial Public Class ucCrossoverChart
 #Region "Elements and lines"
     Public ReadOnly Property HasElements As Boolean
         Get
-            Return seriesByName.Count > 0
+            Return elementsByName.Count > 0
         End Get
     End Property
     Public ReadOnly Property HasLines As Boolean
         Get
-            Return polarMarkers.Count > 0
+            Return linesByName.Count > 0
         End Get
     End Property
     Public Property NeedsSaving As Boolean
@@ -504,7 +504,7 @@ Partial Public Class ucCrossoverChart
 
     Private Function UniqueName(name As String) As String
         Dim res As String = name, i As Integer = 1
-        Do While seriesByName.ContainsKey(res) OrElse polarMarkers.ContainsKey(res)
+        Do While elementsByName.ContainsKey(res) OrElse linesByName.ContainsKey(res)
             i += 1
             res = name & i
         Loop
@@ -607,7 +607,7 @@ Partial Public Class ucCrossoverChart
     End Function
 
     Private Sub RegisterElement(el As clCrossoverElementGr)
-        seriesByName(el.ElementName) = el
+        elementsByName(el.ElementName) = el
         AddHandler el.NeedsSaving, AddressOf Shape_NeedsSaving
         AddHandler el.AddToUndoActionStack, AddressOf Shape_AddToUndoActionStack
         AddHandler el.RequestDelete, AddressOf Element_RequestDelete
@@ -621,7 +621,7 @@ Partial Public Class ucCrossoverChart
     End Sub
 
     Private Sub RegisterLine(ln As clCrossoverLineGr)
-        polarMarkers(ln.LineName) = ln
+        linesByName(ln.LineName) = ln
         AddHandler ln.NeedsSaving, AddressOf Shape_NeedsSaving
         AddHandler ln.AddToUndoActionStack, AddressOf Shape_AddToUndoActionStack
         AddHandler ln.RequestDelete, AddressOf Line_RequestDelete
@@ -661,7 +661,7 @@ Partial Public Class ucCrossoverChart
     End Sub
     Private Sub RemoveElement(el As clCrossoverElementGr)
         el.Delete()
-        seriesByName.Remove(el.ElementName)
+        elementsByName.Remove(el.ElementName)
         RemoveTreeNode(tvElements, el.ElementName)
         HasPendingChanges = True
     End Sub
@@ -671,26 +671,26 @@ Partial Public Class ucCrossoverChart
     End Sub
     Private Sub RemoveLine(ln As clCrossoverLineGr)
         ln.Delete()
-        polarMarkers.Remove(ln.LineName)
+        linesByName.Remove(ln.LineName)
         RemoveTreeNode(tvLines, ln.LineName)
         HasPendingChanges = True
     End Sub
     Private Sub Element_RequestRename(sender As clCrossoverElementGr)
         Dim newName As String = InputBox("New name", "Rename", sender.ElementName)
-        If newName = "" OrElse seriesByName.ContainsKey(newName) Then Exit Sub
-        seriesByName.Remove(sender.ElementName)
+        If newName = "" OrElse elementsByName.ContainsKey(newName) Then Exit Sub
+        elementsByName.Remove(sender.ElementName)
         RemoveTreeNode(tvElements, sender.ElementName)
         sender.RenameElement(newName)
-        seriesByName(newName) = sender
+        elementsByName(newName) = sender
         AddTreeNode(tvElements, sender.GroupName, newName, sender.Visible)
     End Sub
     Private Sub Line_RequestRename(sender As clCrossoverLineGr)
         Dim newName As String = InputBox("New name", "Rename", sender.LineName)
-        If newName = "" OrElse polarMarkers.ContainsKey(newName) Then Exit Sub
-        polarMarkers.Remove(sender.LineName)
+        If newName = "" OrElse linesByName.ContainsKey(newName) Then Exit Sub
+        linesByName.Remove(sender.LineName)
         RemoveTreeNode(tvLines, sender.LineName)
         sender.RenameLine(newName)
-        polarMarkers(newName) = sender
+        linesByName(newName) = sender
         AddTreeNode(tvLines, sender.GroupName, newName, sender.Visible)
     End Sub
     Private Sub Element_RequestDuplicate(sender As clCrossoverElementGr)
@@ -704,42 +704,42 @@ Partial Public Class ucCrossoverChart
 
     Private Sub tvElements_AfterCheck(sender As Object, e As TreeViewEventArgs) Handles tvElements.AfterCheck
         If e.Action = TreeViewAction.Unknown Then Exit Sub
-        If seriesByName.ContainsKey(e.Node.Name) AndAlso IsNothing(e.Node.Nodes.Count = 0) = False Then seriesByName(e.Node.Name).Visible = e.Node.Checked
+        If elementsByName.ContainsKey(e.Node.Name) AndAlso IsNothing(e.Node.Nodes.Count = 0) = False Then elementsByName(e.Node.Name).Visible = e.Node.Checked
     End Sub
     Private Sub tvLines_AfterCheck(sender As Object, e As TreeViewEventArgs) Handles tvLines.AfterCheck
         If e.Action = TreeViewAction.Unknown Then Exit Sub
-        If polarMarkers.ContainsKey(e.Node.Name) Then polarMarkers(e.Node.Name).Visible = e.Node.Checked
+        If linesByName.ContainsKey(e.Node.Name) Then linesByName(e.Node.Name).Visible = e.Node.Checked
     End Sub
 
     ''' <summary>The control points of the element named name (or whose alias it is), as (TWS, TWA); Nothing when none.</summary>
     Public Function GetElementControlPoints(ByVal name As String) As List(Of PointF)
-        Dim el As clCrossoverElementGr = seriesByName.Values.FirstOrDefault(Function(x) x.ElementName = name OrElse x.HasAlias(name))
+        Dim el As clCrossoverElementGr = elementsByName.Values.FirstOrDefault(Function(x) x.ElementName = name OrElse x.HasAlias(name))
         If IsNothing(el) OrElse IsNothing(el.CtrlPt_tws) Then Return Nothing
         Return el.CtrlPt_tws.Select(Function(tws, i) New PointF(CSng(tws), CSng(el.CtrlPt_twa(i)))).ToList()
     End Function
 
     Public Sub ShowHideAllControlPoints(ByVal bShow As Boolean)
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.BezierControlPointsVisible = bShow
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.BezierControlPointsVisible = bShow
         Next
     End Sub
     Public Sub ResetAllLabelPositions()
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.ResetLabelPosition()
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.ResetLabelPosition()
         Next
     End Sub
     ''' <summary>Divides the TWS of every control point by coeff (mast-height correction).</summary>
     Public Sub ApplyTwsCorrection(ByVal coeff As Double)
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             el.ApplyTwsCorrection(coeff)
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             ln.ApplyTwsCorrection(coeff)
         Next
         HasPendingChanges = True
@@ -756,9 +756,9 @@ Partial Public Class ucCrossoverChart
         Dim f() As String = cur.Tag.ToString.Split(";"c)
         If f.Length < 3 Then Return Nothing
         Select Case f(0)
-            Case "Element" : If seriesByName.ContainsKey(f(2)) Then Return seriesByName(f(2))
-            Case "Line" : If polarMarkers.ContainsKey(f(2)) Then Return polarMarkers(f(2))
-            Case "Note" : If markerByName.ContainsKey(f(2)) Then Return markerByName(f(2))
+            Case "Element" : If elementsByName.ContainsKey(f(2)) Then Return elementsByName(f(2))
+            Case "Line" : If linesByName.ContainsKey(f(2)) Then Return linesByName(f(2))
+            Case "Note" : If notesById.ContainsKey(f(2)) Then Return notesById(f(2))
         End Select
         Return Nothing
     End Function
@@ -968,28 +968,28 @@ Partial Public Class ucCrossoverChart
         Try
             Dim current As clCrossoverObjectState = Nothing
             If st.IsElement Then
-                If seriesByName.ContainsKey(st.Name) Then current = seriesByName(st.Name).GetState()
+                If elementsByName.ContainsKey(st.Name) Then current = elementsByName(st.Name).GetState()
                 If IsNothing(st.State) Then
-                    RemoveElement(seriesByName(st.Name))
+                    RemoveElement(elementsByName(st.Name))
                 ElseIf IsNothing(current) Then
                     Dim el = CreateElement(st.Name, "", ElementOrLineType.NewElement, st.State.colour, False, "")
                     el.CreateNewElement(st.State.BezierTWS, st.State.BezierTWA)
                     RegisterElement(el)
                     el.ApplyState(st.State)
                 Else
-                    seriesByName(st.Name).ApplyState(st.State)
+                    elementsByName(st.Name).ApplyState(st.State)
                 End If
             Else
-                If polarMarkers.ContainsKey(st.Name) Then current = polarMarkers(st.Name).GetState()
+                If linesByName.ContainsKey(st.Name) Then current = linesByName(st.Name).GetState()
                 If IsNothing(st.State) Then
-                    RemoveLine(polarMarkers(st.Name))
+                    RemoveLine(linesByName(st.Name))
                 ElseIf IsNothing(current) Then
                     Dim ln = CreateLine(st.Name, "", ElementOrLineType.NewLine, st.State.colour, False, "")
                     ln.CreateNewLine(st.State.BezierTWS, st.State.BezierTWA)
                     RegisterLine(ln)
                     ln.ApplyState(st.State)
                 Else
-                    polarMarkers(st.Name).ApplyState(st.State)
+                    linesByName(st.Name).ApplyState(st.State)
                 End If
             End If
             HasPendingChanges = True
@@ -1004,9 +1004,9 @@ Partial Public Class ucCrossoverChart
     ''' <summary>The whole chart as XML: its elements, lines and notes.</summary>
     Friend Function GetChartXML() As XDocument
         Dim root As New XElement("crossoverchart")
-        root.Add(New XElement("crossoverobjects", seriesByName.Values.Select(Function(el) el.ToXml())))
-        root.Add(New XElement("lines", polarMarkers.Values.Select(Function(ln) ln.GetXMLElement())))
-        root.Add(New XElement("notes", markerByName.Values.Select(Function(n) n.GetXMLElement())))
+        root.Add(New XElement("crossoverobjects", elementsByName.Values.Select(Function(el) el.ToXml())))
+        root.Add(New XElement("lines", linesByName.Values.Select(Function(ln) ln.GetXMLElement())))
+        root.Add(New XElement("notes", notesById.Values.Select(Function(n) n.GetXMLElement())))
         Return New XDocument(root)
     End Function
 
@@ -1021,7 +1021,7 @@ Partial Public Class ucCrossoverChart
             End If
             If File.Exists(FilePath) AndAlso Not bOverwrite Then Return False
             GetChartXML().Save(FilePath)
-            For Each el In seriesByName.Values
+            For Each el In elementsByName.Values
                 el.XMLFilePath = FilePath
             Next
             CurrentXMLFilePath = FilePath
@@ -1083,7 +1083,7 @@ Partial Public Class ucCrossoverChart
                 If UniqueName(el.ElementName) = el.ElementName Then RegisterElement(el) Else el.Delete()
             Next
             For Each ln In lns
-                If polarMarkers.ContainsKey(ln.LineName) Then ln.Delete() Else RegisterLine(ln)
+                If linesByName.ContainsKey(ln.LineName) Then ln.Delete() Else RegisterLine(ln)
             Next
             If root.Elements("notes").Any Then
                 For Each x In root.Element("notes").Elements("note")
@@ -1119,18 +1119,18 @@ Partial Public Class ucCrossoverChart
                 Case MsgBoxResult.Yes : If Not SaveAll_XMLFile(CurrentXMLFilePath, True) Then Exit Sub
             End Select
         End If
-        For Each el In seriesByName.Values.ToList
+        For Each el In elementsByName.Values.ToList
             el.Delete()
         Next
-        For Each ln In polarMarkers.Values.ToList
+        For Each ln In linesByName.Values.ToList
             ln.Delete()
         Next
-        For Each n In markerByName.Values.ToList
+        For Each n In notesById.Values.ToList
             n.RemoveCursors()
         Next
-        seriesByName.Clear()
-        polarMarkers.Clear()
-        markerByName.Clear()
+        elementsByName.Clear()
+        linesByName.Clear()
+        notesById.Clear()
         lvNotes.Items.Clear()
         tvElements.Nodes.Clear()
         tvLines.Nodes.Clear()
@@ -1146,10 +1146,10 @@ Partial Public Class ucCrossoverChart
             If Not HasPolar Then err = "No polar loaded." : Return False
             Dim root As New XElement("crossoverchart")
             ' The reader takes an element's properties from its savedelement, its points and styles from its element.
-            Dim els = seriesByName.Values.Select(Function(el) el.GetXMLElement_AppWind(cBSPPolar)).ToList
+            Dim els = elementsByName.Values.Select(Function(el) el.GetXMLElement_AppWind(cBSPPolar)).ToList
             root.Add(New XElement("crossoverobjects", els))
             root.Add(New XElement("elements", els.Select(Function(x) New XElement("element", x.Attributes, x.Elements))))
-            root.Add(New XElement("lines", polarMarkers.Values.Select(Function(ln) ln.GetXMLElement_AppWind(cBSPPolar))))
+            root.Add(New XElement("lines", linesByName.Values.Select(Function(ln) ln.GetXMLElement_AppWind(cBSPPolar))))
             root.Save(FilePath)
             Return True
         Catch ex As Exception
@@ -1182,14 +1182,14 @@ Partial Public Class ucCrossoverChart
             If Not interp.XYZData(aws.ToArray, awa.ToArray, bsp.ToArray, err) Then Return False
             For Each x In root.Element("elements").Elements("element")
                 Dim name As String = x.Attribute("name").Value
-                If seriesByName.ContainsKey(name) Then Continue For
+                If elementsByName.ContainsKey(name) Then Continue For
                 Dim el = CreateElement(name, "", ElementOrLineType.Sail, Color.Black, False, FilePath)
                 ' As a chart file's: the colour read is drawn once set through Colour.
                 If el.ReadElementFromApparentWindXMLFile(name, FilePath, interp) Then el.Colour = el.Colour : RegisterElement(el) Else el.Delete()
             Next
             For Each x In root.Elements("lines").Elements("line")
                 Dim name As String = x.Attribute("name").Value
-                If polarMarkers.ContainsKey(name) Then Continue For
+                If linesByName.ContainsKey(name) Then Continue For
                 Dim ln = CreateLine(name, "", ElementOrLineType.NewLine, Color.Black, False, FilePath)
                 If ln.ReadLineFromApparentWindXMLFile(name, FilePath, interp) Then ln.Colour = ln.Colour : RegisterLine(ln) Else ln.Delete()
             Next
@@ -1208,7 +1208,7 @@ Partial Public Class ucCrossoverChart
         nextNoteId += 1
         n.Polar = cBSPPolar
         n.AddToGraphs(grTrueWind, grPolar, grAppWind, bXisTWA)
-        markerByName(CStr(n.idNote)) = n
+        notesById(CStr(n.idNote)) = n
         lvNotes.Items.Add(n.ListViewItem)
         AddHandler n.RequestDelete, AddressOf Note_RequestDelete
         AddHandler n.RequestProperties, AddressOf Note_RequestProperties
@@ -1216,7 +1216,7 @@ Partial Public Class ucCrossoverChart
     End Sub
     Private Sub Note_RequestDelete(sender As clCrossoverNote)
         sender.RemoveCursors()
-        markerByName.Remove(CStr(sender.idNote))
+        notesById.Remove(CStr(sender.idNote))
         lvNotes.Items.Remove(sender.ListViewItem)
         HasPendingChanges = True
     End Sub
@@ -1260,16 +1260,16 @@ Partial Public Class ucCrossoverChart
     ''' <summary>The tick of a note in the notes list shows or hides it.</summary>
     Private Sub lvNotes_ItemChecked(sender As Object, e As ItemCheckedEventArgs) Handles lvNotes.ItemChecked
         Dim key As String = CStr(e.Item.Tag)
-        If markerByName.ContainsKey(key) AndAlso markerByName(key).Visible <> e.Item.Checked Then markerByName(key).Visible = e.Item.Checked
+        If notesById.ContainsKey(key) AndAlso notesById(key).Visible <> e.Item.Checked Then notesById(key).Visible = e.Item.Checked
     End Sub
 
     Public Sub ShowAllNotes()
-        For Each n In markerByName.Values
+        For Each n In notesById.Values
             n.Visible = True
         Next
     End Sub
     Public Sub HideAllNotes()
-        For Each n In markerByName.Values
+        For Each n In notesById.Values
             n.Visible = False
         Next
     End Sub
@@ -1535,7 +1535,7 @@ Partial Public Class ucCrossoverChart
         If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
         For Each ln In File.ReadAllLines(ofdOpenFile.FileName)
             Dim f() As String = ln.Split(";"c, ","c, vbTab(0))
-            If f.Length >= 4 AndAlso seriesByName.ContainsKey(f(0)) Then seriesByName(f(0)).Colour = Color.FromArgb(CInt(f(1)), CInt(f(2)), CInt(f(3)))
+            If f.Length >= 4 AndAlso elementsByName.ContainsKey(f(0)) Then elementsByName(f(0)).Colour = Color.FromArgb(CInt(f(1)), CInt(f(2)), CInt(f(3)))
         Next
     End Sub
     ''' <summary>Reads "name;alias1;alias2..." lines and adds the aliases to the named elements.</summary>
@@ -1544,18 +1544,18 @@ Partial Public Class ucCrossoverChart
         If ofdOpenFile.ShowDialog() <> DialogResult.OK Then Exit Sub
         For Each ln In File.ReadAllLines(ofdOpenFile.FileName)
             Dim f() As String = ln.Split(";"c, ","c, vbTab(0))
-            If f.Length >= 2 AndAlso seriesByName.ContainsKey(f(0)) Then seriesByName(f(0)).AddAliasNamesString(String.Join(chDelimeter2, f.Skip(1)))
+            If f.Length >= 2 AndAlso elementsByName.ContainsKey(f(0)) Then elementsByName(f(0)).AddAliasNamesString(String.Join(chDelimeter2, f.Skip(1)))
         Next
     End Sub
     ''' <summary>The control points of every element and line, one "name;tws;twa" row each.</summary>
     Private Function ControlPointsTable(separator As String) As List(Of String)
         Dim rows As New List(Of String) From {"name" & separator & "tws" & separator & "twa"}
-        For Each el In seriesByName.Values
+        For Each el In elementsByName.Values
             For i As Integer = 0 To el.CtrlPt_tws.Length - 1
                 rows.Add(el.ElementName & separator & el.CtrlPt_tws(i) & separator & el.CtrlPt_twa(i))
             Next
         Next
-        For Each ln In polarMarkers.Values
+        For Each ln In linesByName.Values
             For i As Integer = 0 To ln.CtrlPt_tws.Length - 1
                 rows.Add(ln.LineName & separator & ln.CtrlPt_tws(i) & separator & ln.CtrlPt_twa(i))
             Next
@@ -1572,7 +1572,7 @@ Partial Public Class ucCrossoverChart
         Dim res(twsBins.Length - 1, twaBins.Length - 1) As List(Of clCrossoverElementGr)
         For i As Integer = 0 To twsBins.Length - 1
             For j As Integer = 0 To twaBins.Length - 1
-                Dim shares = seriesByName.Values.Where(Function(el) el.Visible).
+                Dim shares = elementsByName.Values.Where(Function(el) el.Visible).
                     Select(Function(el) New With {.el = el, .pct = el.GetAreaPctgInRange(twsB(i), twsB(i + 1), twaB(j), twaB(j + 1), NUM_PTS_IN_CURVE)}).
                     Where(Function(x) x.pct >= minPct).OrderByDescending(Function(x) x.pct).Select(Function(x) x.el)
                 res(i, j) = If(bAllowCrossover, shares.ToList(), shares.Take(1).ToList())
@@ -1651,7 +1651,7 @@ Partial Public Class ucCrossoverChart
                     If r = 0 OrElse c = 0 OrElse cellText = "" OrElse Not dlg.GetDisplayColourChecked() Then Continue For
                     Dim first As String = cellText.Split({dlg.GetSailsSeparator()}, StringSplitOptions.None)(0)
                     xl.Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
-                    xl.Style.Fill.BackgroundColor.SetColor(seriesByName(first).Colour)
+                    xl.Style.Fill.BackgroundColor.SetColor(elementsByName(first).Colour)
                 Next
             Next
             If dlg.GetAddNoteChecked() AndAlso HasPolar AndAlso Not IsNothing(cBSPPolar.UpTWATarget) Then
@@ -1663,7 +1663,7 @@ Partial Public Class ucCrossoverChart
             Dim col As Integer = rows(0).Length + 2
             If dlg.GetDisplayLegendChecked() AndAlso dlg.GetDisplayColourChecked() Then
                 Dim r As Integer = 1
-                For Each el In seriesByName.Values
+                For Each el In elementsByName.Values
                     ws.Cells(r, col).Value = el.ElementName
                     ws.Cells(r, col).Style.Fill.PatternType = OfficeOpenXml.Style.ExcelFillStyle.Solid
                     ws.Cells(r, col).Style.Fill.BackgroundColor.SetColor(el.Colour)

@@ -97,10 +97,10 @@ Partial Public Class ucCrossoverChart
 
     Public Property HasPendingChanges() As Boolean
         Get
-            ' Uses And, not AndAlso, so seriesByName and polarMarkers must both be non-Nothing
+            ' Uses And, not AndAlso, so elementsByName and linesByName must both be non-Nothing
             ' whenever this is read. The flag counts only while something is loaded: with the flag
             ' True but 0 series and 0 markers this returns False.
-            Return _hasUnsavedChanges And (seriesByName.Count + polarMarkers.Count) > 0
+            Return _hasUnsavedChanges And (elementsByName.Count + linesByName.Count) > 0
         End Get
         Set(ByVal value As Boolean)
             ' Stores only the flag, so reading it back can still give False when no series or
@@ -211,7 +211,7 @@ Partial Public Class ucCrossoverChart
     Public ReadOnly Property HasQueuedItems() As Boolean
         Get
             ' A Nothing series map counts as an empty queue rather than raising an error.
-            If (IsNothing(seriesByName)) Then Return False Else Return (seriesByName.Count > 0)
+            If (IsNothing(elementsByName)) Then Return False Else Return (elementsByName.Count > 0)
         End Get
     End Property
 

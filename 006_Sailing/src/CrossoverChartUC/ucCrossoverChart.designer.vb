@@ -29,8 +29,8 @@ Partial Class ucCrossoverChart
         linesCollection = New Collection()
         elementsCollection = New Collection()
         activeGroup = Nothing
-        seriesByName = New Dictionary(Of String, clCrossoverElementGr)()
-        polarMarkers = New Dictionary(Of String, clCrossoverLineGr)()
+        elementsByName = New Dictionary(Of String, clCrossoverElementGr)()
+        linesByName = New Dictionary(Of String, clCrossoverLineGr)()
         trueWindMarkers = New Dictionary(Of String, clCrossoverLineGr)()
         polarValues = New Dictionary(Of String, Double)()
         markersByKey = New Dictionary(Of String, clCrossoverLineGr)()
@@ -78,7 +78,7 @@ Partial Class ucCrossoverChart
         isOverlayVisible = False
         isGridVisible = False
         seriesNames = New String() {ResourceLoader.GetString(14429), ResourceLoader.GetString(14442), ResourceLoader.GetString(14548), ResourceLoader.GetString(14468), ResourceLoader.GetString(20391), ResourceLoader.GetString(37331)}
-        markerByName = New Dictionary(Of String, clCrossoverNote)()
+        notesById = New Dictionary(Of String, clCrossoverNote)()
         isHighlighted = False
         pointsCollection = New Collection()
         hoverElement = Nothing
