@@ -107,7 +107,7 @@ Partial Public Class clCrossoverElementGr
 
     Private Sub BezierPointAfterMove(ByVal sender As Object, ByVal e As AfterMoveXYCursorEventArgs)
         ' A cancelled drag leaves the points unchanged.
-        If (CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel) Then Exit Sub
+        If (e.Action = NationalInstruments.UI.Action.Cancel) Then Exit Sub
         If IsNothing(CtrlPt_tws) Then Exit Sub
         If IsNothing(curCtrlPt_T) Then Exit Sub
         Dim curCP As clCustomCursor
@@ -124,11 +124,11 @@ Partial Public Class clCrossoverElementGr
 
         ' When bXisTWA is set, X is TWA and Y is TWS; otherwise the axes are swapped.
         If (bXisTWA = True) Then
-            CtrlPt_twa(y) = CType(curCP, XYCursor).XPosition
-            CtrlPt_tws(y) = CType(curCP, XYCursor).YPosition
+            CtrlPt_twa(y) = curCP.XPosition
+            CtrlPt_tws(y) = curCP.YPosition
         Else
-            CtrlPt_tws(y) = CType(curCP, XYCursor).XPosition
-            CtrlPt_twa(y) = CType(curCP, XYCursor).YPosition
+            CtrlPt_tws(y) = curCP.XPosition
+            CtrlPt_twa(y) = curCP.YPosition
         End If
         y += 1
 
@@ -242,11 +242,11 @@ Partial Public Class clCrossoverElementGr
 
             If Not curCP Is curSelectedCtrlPt Then
                 If bXisTWA = True Then
-                    CtrlPt_twa(y) = CType(curCP, XYCursor).XPosition
-                    CtrlPt_tws(y) = CType(curCP, XYCursor).YPosition
+                    CtrlPt_twa(y) = curCP.XPosition
+                    CtrlPt_tws(y) = curCP.YPosition
                 Else
-                    CtrlPt_tws(y) = CType(curCP, XYCursor).XPosition
-                    CtrlPt_twa(y) = CType(curCP, XYCursor).YPosition
+                    CtrlPt_tws(y) = curCP.XPosition
+                    CtrlPt_twa(y) = curCP.YPosition
                 End If
                 y += 1
             End If
@@ -347,7 +347,7 @@ Partial Public Class clCrossoverElementGr
 
     Private Sub curLabel_AfterMove(ByVal sender As Object, ByVal e As NationalInstruments.UI.AfterMoveXYCursorEventArgs) Handles curLabel_T.AfterMove
         ' Also exits when grPolar is not set, even though this is the true-wind label.
-        If CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
+        If e.Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
 
         If bXisTWA = True Then
             ' SetLabelPosition takes TWA first, then TWS, whichever way the axes run.
@@ -367,7 +367,7 @@ Partial Public Class clCrossoverElementGr
     End Sub
 
     Private Sub curLabel_P_AfterMove(ByVal sender As Object, ByVal e As NationalInstruments.UI.AfterMoveXYCursorEventArgs) Handles curLabel_P.AfterMove
-        If CType(e, ActionEventArgs).Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
+        If e.Action = NationalInstruments.UI.Action.Cancel OrElse IsNothing(grPolar) Then Exit Sub
         Dim dGrPos As PointF
 
         dGrPos = PolarToTWS_TWA(curLabel_P.XPosition, curLabel_P.YPosition)

@@ -79,7 +79,7 @@ Partial Public Class clCrossoverElementGr
 
                 xeChild = New XElement("labelfont")
                 xe.Add(xeChild)
-                xeAtt = New XAttribute("size", CSng(curLabel_T.LabelFont.SizeInPoints))
+                xeAtt = New XAttribute("size", curLabel_T.LabelFont.SizeInPoints)
                 xeChild.Add(xeAtt)
                 xeAtt = New XAttribute("bold", curLabel_T.LabelFont.Bold.ToString)
                 xeChild.Add(xeAtt)
@@ -444,7 +444,7 @@ Partial Public Class clCrossoverElementGr
 
             xeChild = New XElement("labelfont")
             xe.Add(xeChild)
-            xeAtt = New XAttribute("size", CSng(curLabel_T.LabelFont.SizeInPoints))
+            xeAtt = New XAttribute("size", curLabel_T.LabelFont.SizeInPoints)
             xeChild.Add(xeAtt)
             xeAtt = New XAttribute("bold", curLabel_T.LabelFont.Bold.ToString)
             xeChild.Add(xeAtt)

@@ -153,15 +153,15 @@ Namespace CrossoverChartUC
                             ' are widened from it, and un-highlighting restores them all to it. If
                             ' that plot is missing, the previously saved width is used.
                             linewidth_ = pltBezierPlot_T.LineWidth
-                            pltBezierPlot_T.LineWidth = CSng(linewidth_ + 2)
+                            pltBezierPlot_T.LineWidth = linewidth_ + 2
                             pltBezierPlot_T.LineColor = Color.Black
                         End If
                         If Not IsNothing(pltBezierPlot_P) Then
-                            pltBezierPlot_P.LineWidth = CSng(linewidth_ + 2)
+                            pltBezierPlot_P.LineWidth = linewidth_ + 2
                             pltBezierPlot_P.LineColor = Color.Black
                         End If
                         If Not IsNothing(pltBezierPlot_A) Then
-                            pltBezierPlot_A.LineWidth = CSng(linewidth_ + 2)
+                            pltBezierPlot_A.LineWidth = linewidth_ + 2
                             pltBezierPlot_A.LineColor = Color.Black
                         End If
                         If Not IsNothing(curLabel_T) Then curLabel_T.Highlighted = True
@@ -469,7 +469,7 @@ Namespace CrossoverChartUC
             ' need to move the label
             Dim idx0 As Integer = curLabel_T.GetCurrentIndex
             If idx0 < 0 Then idx0 = 0
-            Dim dim_ As Integer = CInt(pltBezierPlot_T.GetXData.Length)
+            Dim dim_ As Integer = pltBezierPlot_T.GetXData.Length
             Dim tws_data() As Double = CType(IIf(bXisTWA, pltBezierPlot_T.GetYData, pltBezierPlot_T.GetXData), Double())
             Dim twa_data() As Double = CType(IIf(bXisTWA, pltBezierPlot_T.GetXData, pltBezierPlot_T.GetYData), Double())
             Try

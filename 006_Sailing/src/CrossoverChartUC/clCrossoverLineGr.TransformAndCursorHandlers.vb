@@ -22,7 +22,7 @@ Partial Friend Class clCrossoverLineGr
         'Create bezier label cursors
         curLabel_T = New clCustomCursor
         curLabel_T.Label = strLineName
-        curLabel_T.PointStyle = CType(PointStyle.Plus, PointStyle)
+        curLabel_T.PointStyle = PointStyle.Plus
         curLabel_T.LabelAlignment = PointAlignment.TopCenter
         curLabel_T.Color = Color.Black
         curLabel_T.LabelFont = New Drawing.Font(grTrueWind.Font.FontFamily, grTrueWind.Font.SizeInPoints, FontStyle.Regular, GraphicsUnit.Point)
@@ -39,7 +39,7 @@ Partial Friend Class clCrossoverLineGr
 
         curLabel_P = New clCustomCursor
         curLabel_P.Label = strLineName
-        curLabel_P.PointStyle = CType(PointStyle.Plus, PointStyle)
+        curLabel_P.PointStyle = PointStyle.Plus
         curLabel_P.Color = Color.Black
         curLabel_P.LabelFont = New Drawing.Font(grTrueWind.Font.FontFamily, grTrueWind.Font.SizeInPoints, FontStyle.Regular, GraphicsUnit.Point)
         curLabel_P.LabelFontHighlight = New Drawing.Font(grTrueWind.Font.FontFamily, CSng(grTrueWind.Font.SizeInPoints + 3.5), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
@@ -57,7 +57,7 @@ Partial Friend Class clCrossoverLineGr
         If Not IsApparentWindLine() Then
             curLabel_A = New clCustomCursor
             curLabel_A.Label = strLineName
-            curLabel_A.PointStyle = CType(PointStyle.Plus, PointStyle)
+            curLabel_A.PointStyle = PointStyle.Plus
             curLabel_A.Color = Color.Black
             curLabel_A.LabelFont = New Drawing.Font(grTrueWind.Font.FontFamily, grTrueWind.Font.SizeInPoints, FontStyle.Regular, GraphicsUnit.Point)
             curLabel_A.LabelFontHighlight = New Drawing.Font(grTrueWind.Font.FontFamily, CSng(grTrueWind.Font.SizeInPoints + 3.5), FontStyle.Bold Or FontStyle.Italic, GraphicsUnit.Point)
