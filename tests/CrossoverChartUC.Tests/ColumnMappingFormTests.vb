@@ -8,9 +8,9 @@ Public Class ColumnMappingFormTests
         IO.File.WriteAllLines(map, {"txtDataFilePath=" & data, "numTWScol=3", "numTWAcol=4", "numPerfCol=5", "chkHasSailCombo=True", "numSailNameCol=2"})
         Using form As New ColumnMappingForm(map, "", False)
             Dim opts = form.BuildSettings()
-            Assert.Equal(data, opts.Prefix)
-            Assert.Equal({3, 4, 5, 2}, {opts.DefaultPrecision, opts.DefaultScale, opts.DefaultLimit, opts.DefaultDepth})
-            Assert.True(opts.AutoSave)
+            Assert.Equal(data, opts.DataFilePath)
+            Assert.Equal({3, 4, 5, 2}, {opts.TwsColumn, opts.TwaColumn, opts.PerfColumn, opts.SailNameColumn})
+            Assert.True(opts.HasSailCombo)
         End Using
         IO.File.Delete(data) : IO.File.Delete(map)
     End Sub

@@ -1,13 +1,13 @@
 Namespace CrossoverChartUC
 Public Class ColumnMappingForm
-    Private mbInitComplete As Boolean = True
+    Private mbInitializing As Boolean = True
     Private mbUseDefault As Boolean = False
-    Private mVTFilename As String
+    Private mMapFilePath As String
     Private mSelectedSheetName As String
-    Private mDataHT As New Hashtable
-    Private moTempDir As String
+    Private mControlsByName As New Hashtable
+    Private mMapFolder As String
 
-    Public Sub New(ByVal pDataFilePath As String,
+    Public Sub New(ByVal pMapFilePath As String,
                    ByVal sheetName As String,
                    ByVal bUseDefault As Boolean)
 
@@ -21,30 +21,30 @@ Public Class ColumnMappingForm
 
         ' The loader finds controls by their Name in this table, so the names must stay unique or
         ' Add throws.
-        mDataHT.Add(numTWScol.Name, numTWScol)
-        mDataHT.Add(numTWAcol.Name, numTWAcol)
-        mDataHT.Add(numPerfCol.Name, numPerfCol)
-        mDataHT.Add(numSailNameCol.Name, numSailNameCol)
-        mDataHT.Add(chkHasSailCombo.Name, chkHasSailCombo)
+        mControlsByName.Add(numTWScol.Name, numTWScol)
+        mControlsByName.Add(numTWAcol.Name, numTWAcol)
+        mControlsByName.Add(numPerfCol.Name, numPerfCol)
+        mControlsByName.Add(numSailNameCol.Name, numSailNameCol)
+        mControlsByName.Add(chkHasSailCombo.Name, chkHasSailCombo)
         ' The path box only gets its value from the loaded file when default mappings are off.
         If (Not mbUseDefault) Then
-            mDataHT.Add(txtDataFilePath.Name, txtDataFilePath)
+            mControlsByName.Add(txtDataFilePath.Name, txtDataFilePath)
         End If
 
-        moTempDir = IO.Path.GetDirectoryName(pDataFilePath)
+        mMapFolder = IO.Path.GetDirectoryName(pMapFilePath)
 
         If (mbUseDefault) Then
             gpVarMapping.Enabled = False
             btnBrowseDataFile.Enabled = False
             txtDataFilePath.Text = "Using default set of mappings as outlined in the AlviNor.xlsx data spreadsheet."
         Else
-            Me.mVTFilename = pDataFilePath
+            Me.mMapFilePath = pMapFilePath
             Me.mSelectedSheetName = sheetName
-            If (IO.File.Exists(Me.mVTFilename)) Then
+            If (IO.File.Exists(Me.mMapFilePath)) Then
                 ' If loading fails, the controls keep their designer values.
                 Try
                     Dim message As String = ""
-                    Dim bLoadedOK As Boolean = ColumnMapLoader.LoadTextFileDataHT(Me.mVTFilename, mDataHT, Me.mSelectedSheetName, message)
+                    Dim bLoadedOK As Boolean = ColumnMapLoader.LoadTextFileDataHT(Me.mMapFilePath, mControlsByName, Me.mSelectedSheetName, message)
                     If (Not bLoadedOK) Then
                         MessageBox.Show("The column mappings could not be fully loaded." & Environment.NewLine & message,
                                         "Column Mapping", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -58,13 +58,13 @@ Public Class ColumnMappingForm
 
         ' The sail name column can only be edited when the file has a sail name column.
         numSailNameCol.Enabled = chkHasSailCombo.Checked
-        mbInitComplete = False
+        mbInitializing = False
 
         ' Handlers are attached only after the loaded mappings are in place, so filling the
         ' controls above does not fire ValueChanged or CheckedChanged.
         AddHandler btnCancel.Click, AddressOf Cancel_Click
         AddHandler btnOk.Click, AddressOf OK_Button_Click
-        AddHandler btnBrowseDataFile.Click, AddressOf CommandButton1_Click
+        AddHandler btnBrowseDataFile.Click, AddressOf btnBrowseDataFile_Click
         AddHandler numTWScol.ValueChanged, AddressOf numValue_ValueChanged
         AddHandler numPerfCol.ValueChanged, AddressOf numValue_ValueChanged
         AddHandler numSailNameCol.ValueChanged, AddressOf numValue_ValueChanged
@@ -76,16 +76,15 @@ Public Class ColumnMappingForm
     Public Function BuildSettings() As WeightConversion.ReportOptions
         Dim propObj As New WeightConversion.ReportOptions
         If (Me.mbUseDefault) Then
-            propObj.Prefix = "Using default set of mappings as outlined in the AlviNor.xlsx data spreadsheet."
+            propObj.DataFilePath = "Using default set of mappings as outlined in the AlviNor.xlsx data spreadsheet."
         Else
-            propObj.Prefix = Me.txtDataFilePath.Text
+            propObj.DataFilePath = Me.txtDataFilePath.Text
         End If
-        ' Each column number is stored in a ReportOptions field whose name does not match it.
-        propObj.DefaultPrecision = CInt(Me.numTWScol.Value)
-        propObj.DefaultScale = CInt(Me.numTWAcol.Value)
-        propObj.AutoSave = Me.chkHasSailCombo.Checked
-        propObj.DefaultDepth = CInt(Me.numSailNameCol.Value)
-        propObj.DefaultLimit = CInt(Me.numPerfCol.Value)
+        propObj.TwsColumn = CInt(Me.numTWScol.Value)
+        propObj.TwaColumn = CInt(Me.numTWAcol.Value)
+        propObj.HasSailCombo = Me.chkHasSailCombo.Checked
+        propObj.SailNameColumn = CInt(Me.numSailNameCol.Value)
+        propObj.PerfColumn = CInt(Me.numPerfCol.Value)
         Return propObj
     End Function
 
@@ -102,14 +101,14 @@ Public Class ColumnMappingForm
         Me.Close()
     End Sub
 
-    Private Sub CommandButton1_Click(sender As Object, e As EventArgs)
+    Private Sub btnBrowseDataFile_Click(sender As Object, e As EventArgs)
         ofdOpenFile.FileName = ""
-        If IO.Directory.Exists(moTempDir) Then ofdOpenFile.InitialDirectory = moTempDir
+        If IO.Directory.Exists(mMapFolder) Then ofdOpenFile.InitialDirectory = mMapFolder
         If ofdOpenFile.ShowDialog() = DialogResult.OK Then txtDataFilePath.Text = ofdOpenFile.FileName
     End Sub
 
     Private Sub numValue_ValueChanged(sender As Object, e As EventArgs)
-        If mbInitComplete Then Exit Sub
+        If mbInitializing Then Exit Sub
         CheckColumns()
     End Sub
 

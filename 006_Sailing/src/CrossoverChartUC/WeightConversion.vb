@@ -77,12 +77,12 @@ Public Module WeightConversion
     End Class
 
     Public Class ReportOptions
-        Public Prefix As String = ""
-        Public DefaultPrecision As Integer = 1
-        Public DefaultScale As Integer = 2
-        Public AutoSave As Boolean = True
-        Public DefaultDepth As Integer = 3
-        Public DefaultLimit As Integer = 4
+        Public DataFilePath As String = ""
+        Public TwsColumn As Integer = 1
+        Public TwaColumn As Integer = 2
+        Public HasSailCombo As Boolean = True
+        Public SailNameColumn As Integer = 3
+        Public PerfColumn As Integer = 4
         ''' <summary>
         ''' Header and footer text are fetched once, when each instance is built.
         ''' </summary>
