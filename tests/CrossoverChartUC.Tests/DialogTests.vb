@@ -122,8 +122,8 @@ Public Class DialogTests
         Assert.Equal("J1", names(chart.CrossoverTable(tws, twa, 30, False)(2, 1)))
 
         Using dlg As New WindBinsForm
-            dlg.BinValues = tws
-            dlg.BinLimits = twa
+            dlg.TwsBinValues = tws
+            dlg.TwaBinValues = twa
             Dim path As String = IO.Path.Combine(folder, "table.xlsx")
             chart.WriteCrossoverWorkbook(path, dlg)
             Using pck As New OfficeOpenXml.ExcelPackage(New IO.FileInfo(path))

@@ -57,19 +57,19 @@ Partial Public Class BinSettingsForm
         End Select
     End Function
 
-    Public Function GetBinTolerance() As Double
+    Public Function GetBinPercentage() As Double
         Try
             ' The combo text holds a tolerance such as "90 %". The result is the minimum bin
             ' percentage, 100 minus it, so "90 %" gives 10.
-            GetBinTolerance = 100 - CDbl(cboBinTolerance.Text.Replace(" %", ""))
+            GetBinPercentage = 100 - CDbl(cboBinTolerance.Text.Replace(" %", ""))
 
             ' A tolerance of "100 %" would give 0, so it is raised to 0.1 to keep the minimum
             ' above zero.
-            If GetBinTolerance = 0 Then GetBinTolerance = 0.1
+            If GetBinPercentage = 0 Then GetBinPercentage = 0.1
 
         Catch ex As Exception
             ' Any text that does not parse as a number, including an empty box, falls back to 50.
-            GetBinTolerance = 50
+            GetBinPercentage = 50
         End Try
     End Function
 

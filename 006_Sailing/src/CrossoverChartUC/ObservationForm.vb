@@ -25,9 +25,9 @@ Partial Public Class ObservationForm
     End Sub
 
     ''' <summary>
-    ''' Returns the picked image ID, not a count; it stays 0 until a selection sets it.
+    ''' Returns the picked image ID; it stays 0 until a selection sets it.
     ''' </summary>
-    Public Function GetEntryCount() As Integer
+    Public Function GetSelectedImageID() As Integer
         Return intSelectedImageID
     End Function
 

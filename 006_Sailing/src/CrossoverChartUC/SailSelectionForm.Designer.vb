@@ -22,7 +22,7 @@ Partial Class SailSelectionForm
     Private Sub InitializeComponent()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.lsbMain = New System.Windows.Forms.ListBox()
-        Me.JibList = New System.Windows.Forms.ListBox()
+        Me.lsbJib = New System.Windows.Forms.ListBox()
         Me.lsbKite = New System.Windows.Forms.ListBox()
         Me.lsbSailConfig = New System.Windows.Forms.ListBox()
         Me.lsbDaggerboard = New System.Windows.Forms.ListBox()
@@ -62,7 +62,7 @@ Partial Class SailSelectionForm
         'One list per sail or configuration kind, side by side, each allowing several choices
         '
         Dim labels() As System.Windows.Forms.Label = {Me.Label1, Me.Label2, Me.Label3, Me.Label4, Me.Label5, Me.Label6, Me.Label7, Me.Label8, Me.Label9}
-        Dim lists() As System.Windows.Forms.ListBox = {Me.lsbMain, Me.JibList, Me.lsbKite, Me.lsbSailConfig, Me.lsbDaggerboard, Me.lsbBallast,
+        Dim lists() As System.Windows.Forms.ListBox = {Me.lsbMain, Me.lsbJib, Me.lsbKite, Me.lsbSailConfig, Me.lsbDaggerboard, Me.lsbBallast,
             Me.lsbFoil, Me.lsbKeel, Me.lsbOther}
         Dim captions() As String = {"Main", "Jib", "Kite", "Sail config", "Daggerboard", "Ballast", "Foil", "Keel", "Other"}
         For i As Integer = 0 To 8
@@ -100,7 +100,7 @@ Partial Class SailSelectionForm
     Friend WithEvents OK_Button As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button
     Friend WithEvents lsbMain As System.Windows.Forms.ListBox
-    Friend WithEvents JibList As System.Windows.Forms.ListBox
+    Friend WithEvents lsbJib As System.Windows.Forms.ListBox
     Friend WithEvents lsbKite As System.Windows.Forms.ListBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label

@@ -22,7 +22,7 @@ Public Class SailSelectionForm
         End If
 
         'Transform the listboxes into an array to make it easier to use.
-        listBoxes = {lsbMain, JibList, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
+        listBoxes = {lsbMain, lsbJib, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
 
         Dim lastListBox As Integer = UBound(listBoxes)
 
@@ -53,10 +53,10 @@ Public Class SailSelectionForm
 
         'JIB 
         If (False = IsNothing(allOptions)) AndAlso (False = IsNothing(selectedJib)) Then
-            Dim lastIndex As Integer = JibList.Items.Count - 1
+            Dim lastIndex As Integer = lsbJib.Items.Count - 1
             For index As Integer = 0 To lastIndex
-                If True = selectedJib.Contains(JibList.Items(index)) Then
-                    JibList.SetSelected(index, True)
+                If True = selectedJib.Contains(lsbJib.Items(index)) Then
+                    lsbJib.SetSelected(index, True)
                 End If
             Next
         End If
@@ -135,7 +135,7 @@ Public Class SailSelectionForm
     End Sub
 
     Private Sub btnUnselectAll_Click(sender As Object, e As EventArgs) Handles btnUnselectAll.Click
-        For Each lb As ListBox In {lsbMain, JibList, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
+        For Each lb As ListBox In {lsbMain, lsbJib, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
             lb.ClearSelected()
         Next
     End Sub

@@ -91,8 +91,8 @@ Partial Public Class WindBinsForm
         txtComments.Text = value
     End Sub
 
-    Public BinValues As Double()
-    Public BinLimits As Double()
+    Public TwsBinValues As Double()
+    Public TwaBinValues As Double()
 
     Public Sub New()
         InitializeComponent()
@@ -139,22 +139,22 @@ Partial Public Class WindBinsForm
         Me.Close()
     End Sub
 
-    ''' <summary>The caller's bins (BinValues for TWS, BinLimits for TWA), when it gave any.</summary>
+    ''' <summary>The caller's bins (TwsBinValues, TwaBinValues), when it gave any.</summary>
     Private Sub btnAutoGenerateBins_Click(sender As Object, e As EventArgs)
-        If Not IsNothing(BinValues) Then txtTWSBin.Text = BinsText(BinValues)
-        If Not IsNothing(BinLimits) Then txtTWABin.Text = BinsText(BinLimits)
+        If Not IsNothing(TwsBinValues) Then txtTWSBin.Text = BinsText(TwsBinValues)
+        If Not IsNothing(TwaBinValues) Then txtTWABin.Text = BinsText(TwaBinValues)
     End Sub
 
     Private Sub rdbDisplay_CheckedChanged(sender As Object, e As EventArgs)
         chkDisplayLegend.Enabled = GetDisplayColourChecked()
     End Sub
 
-    ''' <summary>Closes with the bins read into BinValues (TWS) and BinLimits (TWA); stays open on a bad bin.</summary>
+    ''' <summary>Closes with the bins read into TwsBinValues and TwaBinValues; stays open on a bad bin.</summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim tws() As Double = ParseBins(txtTWSBin, epErrorProvider), twa() As Double = ParseBins(txtTWABin, epErrorProvider)
         If IsNothing(tws) OrElse IsNothing(twa) Then Exit Sub
-        BinValues = tws
-        BinLimits = twa
+        TwsBinValues = tws
+        TwaBinValues = twa
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

@@ -1247,7 +1247,7 @@ Partial Public Class ucCrossoverChart
             n.DateCreated = dlg.GetDate()
             n.TWS = dlg.GetWindSpeed()
             n.TWA = dlg.GetWindAngle()
-            n.ImageIndex = dlg.GetEntryCount()
+            n.ImageIndex = dlg.GetSelectedImageID()
             Return True
         End Using
     End Function
@@ -1612,7 +1612,7 @@ Partial Public Class ucCrossoverChart
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             sfdSaveFile.Filter = "Text file (*.txt)|*.txt|CSV file (*.csv)|*.csv"
             If sfdSaveFile.ShowDialog() <> DialogResult.OK Then Exit Sub
-            Dim table = CrossoverTable(dlg._twsBinValues, dlg._twaBinValues, dlg.GetBinTolerance(), dlg.chkAllowCrossover.Checked)
+            Dim table = CrossoverTable(dlg._twsBinValues, dlg._twaBinValues, dlg.GetBinPercentage(), dlg.chkAllowCrossover.Checked)
             Dim rows = CrossoverTableRows(dlg._twsBinValues, dlg._twaBinValues, table, dlg.GetFirstRowTwa(), dlg.GetTwsAsc(), dlg.GetTwaAsc(), dlg.GetSailsSeparator())
             File.WriteAllLines(sfdSaveFile.FileName, rows.Select(Function(r) String.Join(dlg.GetFieldSeparator(), r)))
             If dlg.chkOpenFile.Checked Then OpenNotepad(sfdSaveFile.FileName)
@@ -1626,8 +1626,8 @@ Partial Public Class ucCrossoverChart
     Public Sub ExportAsExcelFile()
         Using dlg As New WindBinsForm
             If HasPolar Then
-                dlg.BinValues = cBSPPolar.TWS
-                dlg.BinLimits = cBSPPolar.TWAi(0)
+                dlg.TwsBinValues = cBSPPolar.TWS
+                dlg.TwaBinValues = cBSPPolar.TWAi(0)
             End If
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
             sfdSaveFile.Filter = "Excel workbook (*.xlsx)|*.xlsx"
@@ -1638,7 +1638,7 @@ Partial Public Class ucCrossoverChart
     End Sub
 
     Friend Sub WriteCrossoverWorkbook(ByVal FilePath As String, ByVal dlg As WindBinsForm)
-        Dim tws() As Double = dlg.BinValues, twa() As Double = dlg.BinLimits
+        Dim tws() As Double = dlg.TwsBinValues, twa() As Double = dlg.TwaBinValues
         Dim table = CrossoverTable(tws, twa, dlg.GetBinPercentage(), dlg.GetAllowCrossoverChecked())
         Dim rows = CrossoverTableRows(tws, twa, table, dlg.GetFirstRowTwaChecked(), dlg.GetTwsAscChecked(), dlg.GetTwaAscChecked(), dlg.GetSailsSeparator())
         Using pck As New OfficeOpenXml.ExcelPackage()
