@@ -12,12 +12,9 @@ Public Class SailSelectionForm
         ' This call is required by the designer.
         InitializeComponent()
 
-        Dim _
-            noOptions As Boolean = IsNothing(allOptions)
-
         ' With no options the form opens with empty boxes, every selected array is ignored, and
         ' listBoxes stays Nothing.
-        If True = noOptions Then
+        If True = IsNothing(allOptions) Then
             Exit Sub
         End If
 
@@ -33,7 +30,7 @@ Public Class SailSelectionForm
             For optionIndex As Integer = 0 To lastOption
                 ' Duplicate entries in allOptions are added twice, and both copies get selected
                 ' when the value is chosen.
-                Dim addedIndex As Integer = listBoxes(boxIndex).Items.Add(allOptions(optionIndex))
+                listBoxes(boxIndex).Items.Add(allOptions(optionIndex))
             Next
         Next
 

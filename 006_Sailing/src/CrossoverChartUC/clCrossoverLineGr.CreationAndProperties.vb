@@ -155,9 +155,8 @@ Partial Friend Class clCrossoverLineGr
         Next
         ' This version of the MenuItem constructor takes a caption and 
         ' an array of MenuItems to be added as a submenu
-        Dim item As MenuItem = destination.MenuItems.Add(caption, menuItems)
         ' Returns the new parent item, not destination.
-        AddMenuItem = item
+        AddMenuItem = destination.MenuItems.Add(caption, menuItems)
     End Function
 #End Region
 

@@ -127,9 +127,7 @@ Partial Public Class ucCrossoverChart
         Get
             With dckElements
                 ' Any situation other than None, docked or otherwise, counts as visible.
-                Dim cntNone As Int32 = CInt(DockSituation.None)
-                Dim cntCurSituation As Int32 = .DockSituation
-                Return (cntCurSituation <> cntNone)
+                Return (.DockSituation <> DockSituation.None)
             End With
         End Get
         Set(ByVal value As Boolean)
@@ -149,9 +147,7 @@ Partial Public Class ucCrossoverChart
         Get
             With dckInfoPanel
                 ' Any situation other than None, docked or otherwise, counts as visible.
-                Dim cntNone As Int32 = CInt(DockSituation.None)
-                Dim cntCurSituation As Int32 = .DockSituation
-                Return (cntCurSituation <> cntNone)
+                Return (.DockSituation <> DockSituation.None)
             End With
         End Get
         Set(ByVal value As Boolean)
@@ -160,7 +156,7 @@ Partial Public Class ucCrossoverChart
                     ShowDockIfHidden(dckInfoPanel)
                     .Show()
                 Else
-                    Dim cbClosed As Boolean = dckInfoPanel.Close()
+                    dckInfoPanel.Close()
                 End If
             End With
         End Set
@@ -170,9 +166,7 @@ Partial Public Class ucCrossoverChart
         Get
             With dckLines
                 ' Any situation other than None, docked or otherwise, counts as visible.
-                Dim cntNone As Int32 = CInt(DockSituation.None)
-                Dim cntCurSituation As Int32 = .DockSituation
-                Return (cntCurSituation <> cntNone)
+                Return (.DockSituation <> DockSituation.None)
             End With
         End Get
         Set(ByVal value As Boolean)
@@ -181,7 +175,7 @@ Partial Public Class ucCrossoverChart
                     ShowDockIfHidden(dckLines)
                     .Show()
                 Else
-                    Dim cbClosed As Boolean = dckLines.Close()
+                    dckLines.Close()
                 End If
             End With
         End Set
@@ -191,9 +185,7 @@ Partial Public Class ucCrossoverChart
         Get
             With dckNotes
                 ' Any situation other than None, docked or otherwise, counts as visible.
-                Dim cntNone As Int32 = CInt(DockSituation.None)
-                Dim cntCurSituation As Int32 = .DockSituation
-                Return (cntCurSituation <> cntNone)
+                Return (.DockSituation <> DockSituation.None)
             End With
         End Get
         Set(ByVal value As Boolean)
