@@ -167,16 +167,16 @@ Namespace CrossoverChartUC
 
             ' Maps the pointer's X across the whole width onto the range. For example, with a
             ' Width of 200, a range of 0 to 100 and X at 50, this gives 25.
-            Dim val1 As Object = CInt(e.Location.X / Width * (Maximum - Minimum))
-            Dim val2 As Object = Minimum + val1
+            Dim offset As Object = CInt(e.Location.X / Width * (Maximum - Minimum))
+            Dim pointedValue As Object = Minimum + offset
 
             If lowerThumbPressed Then 'Min thumb
-                If IsValidValue(val2) Then
-                    Value = val2
+                If IsValidValue(pointedValue) Then
+                    Value = pointedValue
                 End If
             ElseIf upperThumbPressed Then 'Max thumb
-                If IsValidUpperValue(val2) Then
-                    UpperValue = val2
+                If IsValidUpperValue(pointedValue) Then
+                    UpperValue = pointedValue
                 End If
             End If
 

@@ -11,11 +11,11 @@ Public Module WeightConversion
         Private sortDirection As SortOrder
 
         ''' <summary>
-        ''' e is the column index and o the sort direction used by every comparison.
+        ''' column is the column index and order the sort direction used by every comparison.
         ''' </summary>
-        Public Sub New(ByVal e As Integer, ByVal o As SortOrder)
-            columnIndex = e
-            sortDirection = o
+        Public Sub New(ByVal column As Integer, ByVal order As SortOrder)
+            columnIndex = column
+            sortDirection = order
         End Sub
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
