@@ -27,7 +27,7 @@ Partial Public Class PointsEntryForm
         pts = New DataTable("Table")
 
         '' Define its columns
-        Dim colPC = pts.Columns.Add(Global.My.Resources.PASTEPTS_XCOL, GetType(System.String))
+        pts.Columns.Add(Global.My.Resources.PASTEPTS_XCOL, GetType(System.String))
         pts.Columns.Add(Global.My.Resources.PASTEPTS_YCOL, GetType(System.String))
 
         '' Fill in the default values
