@@ -23,7 +23,7 @@ Namespace CommonFilesNI
     ''' and low colour, the last gives the maximum and high colour, and any points between go into
     ''' ColorMap. Colours are read as opaque RGB. Throws if the points element is missing or empty.
     ''' </summary>
-    Private Sub cp(e As XElement)
+    Private Sub FromXMLOlderLayout(e As XElement)
         Dim arrVal() As Double ' allow a bit of validation here....
         Dim arrCol() As Color
         Enabled = CBool(e.Attribute(A.h.db(699)).Value)
@@ -69,7 +69,7 @@ Namespace CommonFilesNI
         Try
             ' check if it's the older version....
             If xEl.Attributes(A.h.db(748)).Any Then
-                cp(xEl)
+                FromXMLOlderLayout(xEl)
                 Return
             End If
             Name = xEl.Attribute(A.h.db(714)).Value
@@ -196,11 +196,11 @@ Namespace CommonFilesNI
             ' Fewer than two mappings cannot supply both range ends, so the scale is left
             ' unchanged.
             If IsNothing(j.mapping) OrElse j.mapping.Count < 2 Then Exit Sub
-            Name = CStr(j.name)
+            Name = j.name
             Enabled = False
             If j.enabled.HasValue Then Enabled = j.enabled.Value
-            VariableName = CStr(j.variable)
-            Filename = CStr(j.filename)
+            VariableName = j.variable
+            Filename = j.filename
             ' we're trusting the names in this case!
             ' sort - just in case--for some reason the order is wrong.
             j.mapping = j.mapping.OrderBy(Function(F) F.value).ToList

@@ -670,7 +670,7 @@ Namespace PerformanceObjects
 
                 ' Valid is set only when no error bit has been added so far. Bits added later are
                 ' combined with it.
-                If Me.ErrCode = 0 Then Me.ErrCode = TackJibeErrorEnum.Valid
+                If Me.ErrCode = TackJibeErrorEnum.NotDefined Then Me.ErrCode = TackJibeErrorEnum.Valid
                 Me.AvgBeforeAfterTWS = Misc.MathRound((Me.ValueBefore(PerfConstants.TWS) + Me.ValueAfter(PerfConstants.TWS)) / 2, 1)
                 ' The bin comes from the mean of the before and after TWS, rounded to 0.1.
                 Me.TWS_Bin = GetBin(Me.AvgBeforeAfterTWS, TWS_BIN, GetTWSBinBounds(TWS_BIN))
@@ -826,7 +826,7 @@ Namespace PerformanceObjects
                         If Math.Abs(vmgAfter) > 0 Then Me.TimeLostHDGSeconds += vmgParal / vmgAfter 'Time lost variation is different because boat moves forward or backwards
                     Next np
 
-                    Me.DistanceLostHDG_m = Misc.MathRound(Me.DistanceLostHDG_m * 1852, 1)
+                    Me.DistanceLostHDG_m = Misc.MathRound(Me.DistanceLostHDG_m * NM_TO_METERS, 1)
                     Me.TimeLostHDGSeconds = Misc.MathRound(Me.TimeLostHDGSeconds * 3600, 1)
                 End If
 
@@ -875,7 +875,7 @@ Namespace PerformanceObjects
                         If Math.Abs(vmgAft) > 0 Then Me.TimeLostSeconds += vmgParal / vmgAft 'Time lost variation is different because boat moves forward or backwards
                     Next np
 
-                    Me.DistanceLost_m = Misc.MathRound(Me.DistanceLost_m * 1852, 1)
+                    Me.DistanceLost_m = Misc.MathRound(Me.DistanceLost_m * NM_TO_METERS, 1)
                     Me.TimeLostSeconds = Misc.MathRound(Me.TimeLostSeconds * 3600, 1)
                 End If
 
@@ -919,7 +919,7 @@ Namespace PerformanceObjects
                         End If
                     Next np
 
-                    Me.DistanceLostGPS_m = Misc.MathRound(Me.DistanceLostGPS_m * 1852, 1)
+                    Me.DistanceLostGPS_m = Misc.MathRound(Me.DistanceLostGPS_m * NM_TO_METERS, 1)
                     Me.TimeLostGPSSeconds = Misc.MathRound(Me.TimeLostGPSSeconds * 3600, 1)
                 End If
 

@@ -12,17 +12,14 @@ Public Class SailSelectionForm
         ' This call is required by the designer.
         InitializeComponent()
 
-        Dim _
-            noOptions As Boolean = IsNothing(allOptions)
-
         ' With no options the form opens with empty boxes, every selected array is ignored, and
         ' listBoxes stays Nothing.
-        If True = noOptions Then
+        If True = IsNothing(allOptions) Then
             Exit Sub
         End If
 
         'Transform the listboxes into an array to make it easier to use.
-        listBoxes = {lsbMain, JibList, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
+        listBoxes = {lsbMain, lsbJib, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
 
         Dim lastListBox As Integer = UBound(listBoxes)
 
@@ -33,7 +30,7 @@ Public Class SailSelectionForm
             For optionIndex As Integer = 0 To lastOption
                 ' Duplicate entries in allOptions are added twice, and both copies get selected
                 ' when the value is chosen.
-                Dim addedIndex As Integer = listBoxes(boxIndex).Items.Add(allOptions(optionIndex))
+                listBoxes(boxIndex).Items.Add(allOptions(optionIndex))
             Next
         Next
 
@@ -53,10 +50,10 @@ Public Class SailSelectionForm
 
         'JIB 
         If (False = IsNothing(allOptions)) AndAlso (False = IsNothing(selectedJib)) Then
-            Dim lastIndex As Integer = JibList.Items.Count - 1
+            Dim lastIndex As Integer = lsbJib.Items.Count - 1
             For index As Integer = 0 To lastIndex
-                If True = selectedJib.Contains(JibList.Items(index)) Then
-                    JibList.SetSelected(index, True)
+                If True = selectedJib.Contains(lsbJib.Items(index)) Then
+                    lsbJib.SetSelected(index, True)
                 End If
             Next
         End If
@@ -135,7 +132,7 @@ Public Class SailSelectionForm
     End Sub
 
     Private Sub btnUnselectAll_Click(sender As Object, e As EventArgs) Handles btnUnselectAll.Click
-        For Each lb As ListBox In {lsbMain, JibList, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
+        For Each lb As ListBox In {lsbMain, lsbJib, lsbKite, lsbSailConfig, lsbDaggerboard, lsbBallast, lsbFoil, lsbKeel, lsbOther}
             lb.ClearSelected()
         Next
     End Sub

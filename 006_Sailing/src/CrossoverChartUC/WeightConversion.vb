@@ -11,11 +11,11 @@ Public Module WeightConversion
         Private sortDirection As SortOrder
 
         ''' <summary>
-        ''' e is the column index and o the sort direction used by every comparison.
+        ''' column is the column index and order the sort direction used by every comparison.
         ''' </summary>
-        Public Sub New(ByVal e As Integer, ByVal o As SortOrder)
-            columnIndex = e
-            sortDirection = o
+        Public Sub New(ByVal column As Integer, ByVal order As SortOrder)
+            columnIndex = column
+            sortDirection = order
         End Sub
 
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
@@ -77,12 +77,12 @@ Public Module WeightConversion
     End Class
 
     Public Class ReportOptions
-        Public Prefix As String = ""
-        Public DefaultPrecision As Integer = 1
-        Public DefaultScale As Integer = 2
-        Public AutoSave As Boolean = True
-        Public DefaultDepth As Integer = 3
-        Public DefaultLimit As Integer = 4
+        Public DataFilePath As String = ""
+        Public TwsColumn As Integer = 1
+        Public TwaColumn As Integer = 2
+        Public HasSailCombo As Boolean = True
+        Public SailNameColumn As Integer = 3
+        Public PerfColumn As Integer = 4
         ''' <summary>
         ''' Header and footer text are fetched once, when each instance is built.
         ''' </summary>
