@@ -38,9 +38,10 @@ Partial Public Module modUtilities
             Dim errMsg As String = ""
             Dim succ = CopyFolderRecursive(srcDir, appDataDir, errMsg)
             ' On a failed copy it returns before the source is deleted, so the only copy of the
-            ' data is kept.
+            ' data is kept. The user folder made above goes again, so the next call copies anew.
             If Not (succ) Then
                 err.Add(t.ex(38372) & errMsg)
+                DeleteDirectoryRecursive(appDataDir, errMsg)
                 Return appDataDir
             End If
 
