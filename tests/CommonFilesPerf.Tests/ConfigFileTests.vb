@@ -194,6 +194,17 @@ Public Class ConfigFileTests
     End Sub
 
     ''' <summary>
+    ''' Whether another boat's track is filtered follows its boat-filter flag.
+    ''' </summary>
+    <Fact>
+    Public Sub OtherBoatTrackFilterFollowsBoatFilterFlag()
+        Dim s As New clOtherBoatTrackSettings
+        Assert.False(s.FilterByVariable)
+        s.HasExpeditionBoatFilter = True
+        Assert.True(s.FilterByVariable)
+    End Sub
+
+    ''' <summary>
     ''' A mainsail VSpars stripe is read back from the XML it writes.
     ''' </summary>
     <Fact>

@@ -112,7 +112,7 @@ Public Class clOtherBoatTrackSettings
 
     Public ReadOnly Property FilterByVariable As Boolean
         Get
-            Return If(HasExpeditionBoatFilter <> "", varLabels.ContainsKey(HasExpeditionBoatFilter), False)
+            Return HasExpeditionBoatFilter
 
         End Get
     End Property
