@@ -205,6 +205,21 @@ Public Class ConfigFileTests
     End Sub
 
     ''' <summary>
+    ''' A sail type renamed on a clone leaves the original's type as it was, and the edit shows as a
+    ''' difference between the two sails.
+    ''' </summary>
+    <Fact>
+    Public Sub SailTypeRenamedOnCloneIsSeparate()
+        Dim s As New clSail With {.SailName = "J2", .SailType = New clSailType With {.Name = "Jib", .Group = SailGroupEnum.Headsail}}
+        Dim c = s.Clone()
+        c.Value("SailType") = "Staysail"
+        Assert.Equal("Jib", s.SailType.Name)
+        Assert.Equal(SailGroupEnum.Headsail, c.SailType.Group)
+        Assert.True(s.IsDifferent(c))
+        Assert.Equal("SailTypeName: Jib,Staysail", s.Difference(c))
+    End Sub
+
+    ''' <summary>
     ''' A mainsail VSpars stripe is read back from the XML it writes.
     ''' </summary>
     <Fact>

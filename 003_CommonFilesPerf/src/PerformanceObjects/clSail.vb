@@ -110,9 +110,9 @@ Namespace PerformanceObjects
             X.idSail = Me.idSail
             X.SailName = Me.SailName
             X.Version = Me.Version
-            ' Only the reference is copied, so the clone and this sail share one clSailType, and
-            ' setting SailType.Name through either sail changes both.
-            X.SailType = Me.SailType
+            ' The clone gets its own clSailType, so setting SailType.Name through either sail
+            ' leaves the other as it was.
+            X.SailType = If(IsNothing(Me.SailType), Nothing, New clSailType With {.idSailType = Me.SailType.idSailType, .Name = Me.SailType.Name, .Group = Me.SailType.Group, .IsStaysail = Me.SailType.IsStaysail, .ColourCode = Me.SailType.ColourCode})
             X.IsCurrent = Me.IsCurrent
             X.Location = Me.Location
             X.DateVersionCreated = Me.DateVersionCreated
@@ -369,7 +369,7 @@ Namespace PerformanceObjects
                     Case "Version".ToUpper : Me.Version = Value
                     Case "IsCurrent".ToUpper : Me.IsCurrent = Value
                     Case "Location".ToUpper : Me.Location = Value
-                    ' This writes into the clSailType object, which a clone may share.
+                    ' This writes into the clSailType object.
                     Case "SailType".ToUpper : Me.SailType.Name = Value
                     ' Converting a String to an enum goes through its numeric value, so this
                     ' expects digits such as "2". A member name as text throws
