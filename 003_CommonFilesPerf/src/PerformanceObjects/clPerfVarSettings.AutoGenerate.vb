@@ -522,7 +522,7 @@ skipGPStoDefault:
                         v.Comments = ""
                     Case "Current"
                         v.CalculationType = CalculatedPerfVarType.Formula
-                        v.CalculationFormula = "Sqrt(Pow(Sog,2)+Pow(Stw,2)-2*Sqrt(Pow(Sog,2)+Pow(Stw,2)-2*Sqrt(Sog)*Stw*Cos(DegToRad(Sog-Stw))))"
+                        v.CalculationFormula = "Sqrt(Pow(Sog,2)+Pow(Stw,2)-2*Sog*Stw*Cos(DegToRad(Cog-Hdg)))"
                         ' Order 3 places this after Sog and Stw, which are read from the log at
                         ' order 0.
                         v.CalculationOrder = 3
