@@ -125,7 +125,7 @@ Public Class frmAIS_Sat
                 For i = 0 To UBound(lines)
                     'add imei data to selected boat items.
                     If lines(i).ToLower.StartsWith("imei:") Then
-                        IMEIs.Add(Split(lines(i), ":")(0))
+                        IMEIs.Add(lines(i))
                     End If
                 Next
                 If IMEIs.Count = 0 Then
@@ -163,7 +163,7 @@ Public Class frmAIS_Sat
                         Try
                             For i = 0 To UBound(lines)
                                 If String.IsNullOrWhiteSpace(lines(i)) Then Continue For
-                                Dim parts() As String = Split(lines(i), ":")
+                                Dim parts() As String = Split(lines(i), ":", 2)
                                 If parts.Length < 0 Then Continue For
                                 Dim key As String = parts(0).ToLower
                                 Select Case key
