@@ -359,15 +359,15 @@ Partial Public Class frmAutoFileBackup
         If idx < 0 Or idx > 9 Then Return -1
         ' The count comes from the combo text through RemoveIllegalCharacters with a digit list,
         ' then is scaled by the unit word found in the text. Hours are checked before days and
-        ' weeks, and text with no unit keeps the bare number. Example: 3 with TimeHours gives 180,
-        ' with TimeDays 10800, with TimeWeeks 259200.
+        ' weeks, and text with no unit keeps the bare number. Example: 3 with TimeHours gives 10800,
+        ' with TimeDays 259200, with TimeWeeks 1814400.
         Dim iRetVal As Integer = RemoveIllegalCharacters(IntervalCombo(idx).Text, "0123456789")
         If IntervalCombo(idx).Text.Contains(TimeHours) Then
-            iRetVal = iRetVal * 60
-        ElseIf IntervalCombo(idx).Text.Contains(TimeDays) Then
             iRetVal = iRetVal * 60 * 60
-        ElseIf IntervalCombo(idx).Text.Contains(TimeWeeks) Then
+        ElseIf IntervalCombo(idx).Text.Contains(TimeDays) Then
             iRetVal = iRetVal * 60 * 60 * 24
+        ElseIf IntervalCombo(idx).Text.Contains(TimeWeeks) Then
+            iRetVal = iRetVal * 60 * 60 * 24 * 7
         End If
         Return iRetVal
     End Function

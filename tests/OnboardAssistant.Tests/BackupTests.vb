@@ -29,6 +29,19 @@ Public Class BackupTests
             Assert.Equal(source, second.txtFilePath0.Text)
             Assert.True(OnboardDay.WaitFor(Function() File.Exists(Path.Combine(target, "log.csv")), 5000))
             Assert.Equal(File.ReadAllText(source), File.ReadAllText(Path.Combine(target, "log.csv")))
+
+            ' An interval in hours, days or weeks puts the next backup that far ahead; the slot's
+            ' label counts down to it as h:mm:ss. The list's own entries come from the string
+            ' table; these hold a count and a unit word as they do.
+            For Each interval In {("2 hours", 2 * 3600), ("3 days", 3 * 86400), ("1 week", 7 * 86400)}
+                second.cboFreq0.SelectedIndex = second.cboFreq0.Items.Add(interval.Item1)
+                Assert.True(OnboardDay.WaitFor(Function()
+                                                   Dim hms As String() = Split(second.lblNextBackup0.Text, ":")
+                                                   If hms.Length <> 3 Then Return False
+                                                   Dim left As Integer = CInt(hms(0)) * 3600 + CInt(hms(1)) * 60 + CInt(hms(2))
+                                                   Return left > interval.Item2 - 5 AndAlso left <= interval.Item2
+                                               End Function, 5000), interval.Item1 & ": " & second.lblNextBackup0.Text)
+            Next
             second.Dispose()
         End Using
     End Sub
