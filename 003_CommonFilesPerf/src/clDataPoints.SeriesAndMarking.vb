@@ -746,8 +746,8 @@ Partial Public Class clDataPoints
 
         'Declarations
         Dim eventEmpty As New clEvents
-        ' Holds only the manual entry events between dtFrom and dtTo. Events logged before dtFrom
-        ' are not considered for any point.
+        ' Holds the manual entry events up to dtTo, so one logged before dtFrom still gives its
+        ' values to the points after dtFrom until a later one replaces them.
         Dim ptManEntVals As clManualEntryValues
         Dim dfltManEntVals As clManualEntryValues
         Dim I, ct, ctE As Integer
@@ -761,12 +761,11 @@ Partial Public Class clDataPoints
             'Get the total number of events
             ctE = UBound(Events.Ev)
 
-            'Save all manual entry events between the summation dates
+            'Save all manual entry events up to the end date
             For I = 0 To ctE
 
-                'Store the event if it is within the time range and is a manual entry event
-                If Events.Ev(I).DateTime >= dtFrom AndAlso
-                    Events.Ev(I).DateTime <= dtTo AndAlso
+                'Store the event if it is not after the end time and is a manual entry event
+                If Events.Ev(I).DateTime <= dtTo AndAlso
                     Events.Ev(I).EventType = EventTypeEnum.ManualEntry Then
 
                     'Save the event

@@ -125,4 +125,19 @@ Public Class DataPointsTests
         Assert.Equal("", mr.Rotation_Calculations(dp))
         Assert.Equal({-5, 5}, {mr.TimeStartRotation, mr.TimeEndRotation})
     End Sub
+
+    ''' <summary>
+    ''' A manual entry logged before the updated range still holds in it until the next entry.
+    ''' </summary>
+    <Fact>
+    Public Sub ManualEntryLoggedBeforeTheRangeHoldsInIt()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
+        Dim man As New Dictionary(Of String, clPerfVariable) From {{"TWS", New clPerfVariable With {.Name = "TWS", .VariableType = PerfVarTypeEnum.Scalar, .CalculationType = CalculatedPerfVarType.ManualEntry, .DefaultValue = "0"}}}
+        Dim evs As New clEvents
+        evs.Add({New clEvent With {.DateTime = #6/15/2024 9:55:00 AM#, .EventType = EventTypeEnum.ManualEntry, .Attribute = "TWS:15,"},
+                 New clEvent With {.DateTime = #6/15/2024 10:15:00 AM#, .EventType = EventTypeEnum.ManualEntry, .Attribute = "TWS:18,"}})
+        dp.UpdateManualEntryValues(evs, #6/15/2024 10:05:00 AM#, #6/15/2024 10:20:00 AM#, man)
+        Assert.Equal({10.0, 15.0, 18.0}, Enumerable.Range(0, 3).Select(Function(i) CDbl(dp.Value(i, "TWS"))).ToArray)
+    End Sub
 End Class
