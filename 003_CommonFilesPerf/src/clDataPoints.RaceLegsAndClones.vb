@@ -363,8 +363,10 @@ Partial Public Class clDataPoints
     Public Function Clone(ByVal iIndex() As Integer, ByVal dcPerfVars_ As Dictionary(Of String, PerfObjects.clPerfVariable)) As clDataPoints
         ' Sorting and removing duplicates keeps the clone in time-index order with no point copied
         ' twice.
-        Array.Sort(iIndex)
+        If Not IsNothing(iIndex) Then Array.Sort(iIndex)
         iIndex = CommonFilesUtil.modUtilities.ArrayRemoveDuplicates(iIndex)
+        ' No index (a reversed range or one without points) gives an empty set.
+        If IsNothing(iIndex) Then iIndex = New Integer() {}
         Dim dcVars As New Dictionary(Of String, PerfObjects.clPerfVariable)
         Dim cl As clDataPoints
         Dim n As Integer

@@ -140,4 +140,15 @@ Public Class DataPointsTests
         dp.UpdateManualEntryValues(evs, #6/15/2024 10:05:00 AM#, #6/15/2024 10:20:00 AM#, man)
         Assert.Equal({10.0, 15.0, 18.0}, Enumerable.Range(0, 3).Select(Function(i) CDbl(dp.Value(i, "TWS"))).ToArray)
     End Sub
+
+    ''' <summary>
+    ''' A reversed time range, or one without points, clones to an empty set.
+    ''' </summary>
+    <Fact>
+    Public Sub CloneOfNoPointsIsEmpty()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
+        Assert.Equal(0, dp.Clone(#6/15/2024 10:20:00 AM#, #6/15/2024 10:00:00 AM#).NumDataPoints)
+        Assert.Equal(0, dp.Clone(#6/15/2024 11:00:00 AM#, #6/15/2024 11:10:00 AM#, pvs).NumDataPoints)
+    End Sub
 End Class
