@@ -68,7 +68,7 @@ Partial Public Class clDataPoints
                             If (objAcCaTrackDict.ContainsKey(pointAzim)) Then
                                 dblTrkCorr = objAcCaTrackDict(pointAzim)
                             Else
-                                dblTrkCorr = interpSlope.Eval(pointAzim)
+                                dblTrkCorr = interpElev.Eval(pointAzim)
                                 ' An infinite table result is stored and cached as NaN, so the NaN
                                 ' checks further down catch it.
                                 If Double.IsInfinity(dblTrkCorr) Then
@@ -109,7 +109,7 @@ Partial Public Class clDataPoints
                             If (objAcCaSlopeDict.ContainsKey(pointAzim)) Then
                                 dblTrkSlope = objAcCaSlopeDict(pointAzim)
                             Else
-                                dblTrkSlope = interpElev.Eval(pointAzim)
+                                dblTrkSlope = interpSlope.Eval(pointAzim)
                                 If Double.IsInfinity(dblTrkSlope) Then
                                     dblTrkSlope = Double.NaN
                                 Else

@@ -151,4 +151,31 @@ Public Class DataPointsTests
         Assert.Equal(0, dp.Clone(#6/15/2024 10:20:00 AM#, #6/15/2024 10:00:00 AM#).NumDataPoints)
         Assert.Equal(0, dp.Clone(#6/15/2024 11:00:00 AM#, #6/15/2024 11:10:00 AM#, pvs).NumDataPoints)
     End Sub
+
+    ''' <summary>
+    ''' Below 90 degrees elevation the tracking correction comes from the elevation table and its
+    ''' slope from the slope table: 45.3 deg elevation against a correction of 45.1 leaves 0.2.
+    ''' </summary>
+    <Fact>
+    Public Sub TrackingCorrectionFromElevationTableAndSlopeFromSlopeTable()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"ElevAngl", "Azimuth", "MeasAddAtt", "AcTrkCorr", "AcTrkUncert", "AcTrkCorrSlope", "AcTrkSlUncer", "MeasEdgeclRad", "MeasEdgeclRdUn",
+                       "CorrEdgeclRad", "AcTrkEdgeRef", "CorrEdgeclRdUn", "BackCorr", "BackCorrUn", "UncorrFrBackRad", "UncorrFrBackUn", "CorrFrBackRad", "CorrFrBackUn"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2, .CalculationType = If(n = "UncorrFrBackRad", CalculatedPerfVarType.ReadInLog, CalculatedPerfVarType.Formula)})
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        dp.InitializeDatapoints(1)
+        dp.InitializeDatapoint(0, #6/15/2024 10:00:00 AM#)
+        dp.Value(0, "ElevAngl") = 45.3
+        dp.Value(0, "Azimuth") = 10.0
+        dp.Value(0, "MeasAddAtt") = 2.5
+        dp.Value(0, "UncorrFrBackRad") = 2.0
+        Dim elev As New CommonFilesUtil.JalneRel.clInterpLine(CommonFilesUtil.JalneRel.InterpolationTypeEnum.Linear)
+        elev.XYData({0.0, 360.0}, {45.1, 45.1})
+        Dim slope As New CommonFilesUtil.JalneRel.clInterpLine(CommonFilesUtil.JalneRel.InterpolationTypeEnum.Linear)
+        slope.XYData({0.0, 360.0}, {2.0, 2.0})
+        Dim calc = GetType(CommonFilesPerf.clDataPoints).GetMethod("CalcCorrectedRatios", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(0, calc.Invoke(dp, {Nothing, elev, slope, elev, slope, 0.0, 0.0}))
+        Assert.Equal({45.1, 0.2, 2.0, 125.0}, {"AcTrkCorr", "AcTrkUncert", "AcTrkCorrSlope", "MeasEdgeclRad"}.Select(Function(n) CDbl(dp.Value(0, n))).ToArray)
+    End Sub
 End Class
