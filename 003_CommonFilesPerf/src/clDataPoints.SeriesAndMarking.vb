@@ -609,10 +609,10 @@ Partial Public Class clDataPoints
 
             'Add an arbitrary event at that on the last data point.
             ary(UBound(ary)) = New clEvent
-            ' Appends an empty sails-up event at the last point's time when the last logged event
-            ' is earlier.
+            ' Appends a sails-up event at the last point's time, with the sails of the last logged
+            ' event, when that event is earlier.
             ary(UBound(ary)).EventType = EventTypeEnum.SailsUp
-            ary(UBound(ary)).SailsUp = New clSailsUp
+            ary(UBound(ary)).SailsUp = ary(UBound(ary) - 1).SailsUp
             ary(UBound(ary)).DateTime = arrPoints(UBound(arrPoints)).Utc
 
         End If

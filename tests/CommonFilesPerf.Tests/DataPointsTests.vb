@@ -178,4 +178,16 @@ Public Class DataPointsTests
         Assert.Equal(0, calc.Invoke(dp, {Nothing, elev, slope, elev, slope, 0.0, 0.0}))
         Assert.Equal({45.1, 0.2, 2.0, 125.0}, {"AcTrkCorr", "AcTrkUncert", "AcTrkCorrSlope", "MeasEdgeclRad"}.Select(Function(n) CDbl(dp.Value(0, n))).ToArray)
     End Sub
+    ''' <summary>
+    ''' The sails hoisted before the last point are still up at it.
+    ''' </summary>
+    <Fact>
+    Public Sub SailsUpHoldToTheLastPoint()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim dp = ThreePoints(pvs)
+        Dim evs As New clEvents
+        evs.Add(New clEvent With {.DateTime = #6/15/2024 10:05:00 AM#, .EventType = EventTypeEnum.SailsUp, .Attribute = "M1,J2,,"})
+        dp.UpdateSails(evs, #6/15/2024 10:00:00 AM#, #6/15/2024 10:20:00 AM#)
+        Assert.Equal({"", "J2", "J2"}, Enumerable.Range(0, 3).Select(Function(i) dp.SailsUp(i).Headsail).ToArray)
+    End Sub
 End Class
