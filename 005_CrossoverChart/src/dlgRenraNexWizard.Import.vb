@@ -77,6 +77,8 @@ Partial Public Class dlgRenraNexWizard
 
         Dim fails = New List(Of String)
         For Each sail In importProject.Sails
+            ' A failed conversion returns Nothing, so its report takes the name read here.
+            Dim sailName As String = sail.name
             ' Sails are converted only when the two projects use different wind modes. The current
             ' polar supplies the factors.
             If importProject.WindMode <> WindMode Then
@@ -86,14 +88,14 @@ Partial Public Class dlgRenraNexWizard
                     ' A failed conversion is recorded and skipped, and the remaining sails are
                     ' still imported. All failures are reported together at the end.
                     If IsNothing(sail) OrElse message <> "" Then
-                        fails.Add(Localization.ResourceHolder.sk(11682) & sail.name & Localization.ResourceHolder.sk(11695) & message)
+                        fails.Add(Localization.ResourceHolder.sk(11682) & sailName & Localization.ResourceHolder.sk(11695) & message)
                         Continue For
                     End If
                 Else
                     'The import project is apparent wind mode, calculate true wind factors from the current polar
                     sail = SaveSailVPDAwaRow(sail, message)
                     If IsNothing(sail) OrElse message <> "" Then
-                        fails.Add(Localization.ResourceHolder.sk(11682) & sail.name & Localization.ResourceHolder.sk(11695) & message)
+                        fails.Add(Localization.ResourceHolder.sk(11682) & sailName & Localization.ResourceHolder.sk(11695) & message)
                         Continue For
                     End If
                 End If
