@@ -220,12 +220,16 @@ Partial Public Class frmMain
     ''' startup continues.
     ''' </summary>
     Private Sub RegisterFileAssociation()
+        ' ".xo" names this program identifier. Its key describes the file type and holds the
+        ' command that opens a file in this program.
+        Const sXoProgId As String = "CrossoverChart.xo"
+        Dim sXoOpenCommand As String = """" & Application.ExecutablePath & """ ""%1"""
 
         Try
             'Check if ".xo" filetype is registered in Windows and linked to this app or not
             Dim Existing_xo_key As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey(".xo")
             If Not IsNothing(Existing_xo_key) Then Existing_xo_key.Close()
-            If Not IsNothing(Existing_xo_key) AndAlso Not IsNothing(My.Computer.Registry.ClassesRoot.GetValue(".xo")) Then
+            If Not IsNothing(Existing_xo_key) AndAlso sXoProgId.Equals(My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\.xo", "", Nothing)) AndAlso sXoOpenCommand.Equals(My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT\" & sXoProgId & "\shell\open\command", "", Nothing)) Then
                 My.Computer.Registry.ClassesRoot.Close()
             Else        'Register ".xo" file type is not found in Windows' registry
                 ' OpenSubKey without the writable flag only tests whether the key exists. The
@@ -236,8 +240,10 @@ Partial Public Class frmMain
                 CurrentUser_xo_key = My.Computer.Registry.ClassesRoot.OpenSubKey(".xo", True)
 
                 ' Empty name: this sets the key's default value.
-                CurrentUser_xo_key.SetValue("", Application.StartupPath & " Display and Simulation Configuration file", Microsoft.Win32.RegistryValueKind.[String])
+                CurrentUser_xo_key.SetValue("", sXoProgId, Microsoft.Win32.RegistryValueKind.[String])
                 CurrentUser_xo_key.Close()
+                My.Computer.Registry.SetValue("HKEY_CLASSES_ROOT\" & sXoProgId, "", "Display and Simulation Configuration file")
+                My.Computer.Registry.SetValue("HKEY_CLASSES_ROOT\" & sXoProgId & "\shell\open\command", "", sXoOpenCommand)
                 My.Computer.Registry.ClassesRoot.Close()
             End If
         Catch ex As Exception

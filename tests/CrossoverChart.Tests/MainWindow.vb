@@ -12,6 +12,16 @@ Public NotInheritable Class MainWindow
     Public ReadOnly Form As New CrossoverChart.frmMain
     Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "xo" & Guid.NewGuid.ToString("N"))
 
+    ''' <summary>
+    ''' Startup registers the chart file type under HKEY_CLASSES_ROOT, which Mono keeps in a folder
+    ''' of the whole machine: the tests keep it in the user's own registry folder instead.
+    ''' </summary>
+    Shared Sub New()
+        If Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH") Is Nothing Then
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "registry"))
+        End If
+    End Sub
+
     Public Sub New()
         IO.Directory.CreateDirectory(Folder)
         RemoveHandler Form.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), Form, Method("HandleFormLoad")), EventHandler)

@@ -81,6 +81,22 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub StartupAssociatesChartFilesWithTheProgram()
+        Dim progId As String
+        Using w As New MainWindow
+            ' .xo names a program identifier whose open command starts this program with the file.
+            progId = CStr(Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\.xo", "", Nothing))
+            Assert.Equal("""" & Application.ExecutablePath & """ ""%1""", Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\" & progId & "\shell\open\command", "", Nothing))
+            ' The user renames the file type.
+            Microsoft.Win32.Registry.SetValue("HKEY_CLASSES_ROOT\" & progId, "", "Chart")
+        End Using
+        ' Registered already: the next start leaves the keys as they are.
+        Using w As New MainWindow
+            Assert.Equal("Chart", Microsoft.Win32.Registry.GetValue("HKEY_CLASSES_ROOT\" & progId, "", Nothing))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DrawsAnElementAndUndoesIt()
         Using w As New MainWindow
             w.Form.Show()
