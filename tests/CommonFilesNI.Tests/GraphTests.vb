@@ -160,6 +160,13 @@ Public Class PlotTests
     End Sub
 
     <Fact>
+    Public Sub LineStylesReadBackAsSaved()
+        For Each style As LineStyle In {LineStyle.None, LineStyle.Solid, LineStyle.Dash, LineStyle.DashDot, LineStyle.DashDotDot, LineStyle.Dot}
+            Assert.Same(style, modNIUtils.NILineStyleFromString(modNIUtils.NILineStyleToString(style)))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub PointsBeyondTheLabelsStillDraw()
         Dim graph As New ScatterGraph With {.Size = New Size(300, 200)}
         graph.XAxes(0).Range = New Range(0, 10)

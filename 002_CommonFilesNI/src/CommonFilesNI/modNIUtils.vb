@@ -252,8 +252,9 @@ Namespace CommonFilesNI
                     Return LineStyle.DashDotDot
                 Case "Dot"
                     Return LineStyle.Dot
-                ' "None", as written by NILineStyleToString, is not matched here and reads back as
-                ' Solid. Matching is case-sensitive.
+                Case "None"
+                    Return LineStyle.None
+                ' Matching is case-sensitive.
                 Case Else
                     Return LineStyle.Solid
             End Select
