@@ -138,6 +138,14 @@ Public Class ChartTests
         Dim grAppWind = CType(GetType(ucCrossoverChart).GetProperty("grAppWind", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), NationalInstruments.UI.WindowsForms.ScatterGraph)
         Assert.Equal(33.0, grAppWind.YAxes(0).Range.Maximum)
     End Sub
+
+    <Fact>
+    Public Sub AutoLoadPolarOptionReadsBackAsSet()
+        For Each stored As Boolean In {True, False}
+            chart.Options.AutoLoadPolar = stored
+            Assert.Equal(stored, chart.Options.AutoLoadPolar)
+        Next
+    End Sub
     <Fact>
     Public Sub LoadsAPolarAndTurnsApparentWindBack()
         Dim path As String = IO.Path.Combine(folder, "boat.txt")

@@ -553,7 +553,7 @@ Partial Public Class frmOptions
             Return chkP_AutoLoadPolar.Checked
         End Get
         Set(value As Boolean)
-            chkP_AutoLoadPolar.Checked = Not value
+            chkP_AutoLoadPolar.Checked = value
         End Set
     End Property
     Public Property ShowBSPlabels As Boolean
