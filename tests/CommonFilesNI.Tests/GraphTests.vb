@@ -182,4 +182,46 @@ Public Class PlotTests
             graph.DrawToBitmap(bmp, New Rectangle(0, 0, 300, 200))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub PerPointValuesStayWithTheirPointsWhenOneLiesLeftOfTheAxis()
+        Dim graph As New DraggableGraph With {.Size = New Size(300, 200)}
+        graph.XAxes(0).Range = New Range(0, 10)
+        graph.YAxes(0).Range = New Range(0, 10)
+        Dim cloud As New clCustomPointCloud With {.PointStyle = PointStyle.SolidCircle, .PointSize = New Size(9, 9)}
+        Dim track As New clCustomScatterPlotTrackColour With {.LineWidth = 5}
+        Dim weighted As New clCustomScatterPointsWeightPlot With {.PointStyle = PointStyle.SolidCircle, .PointSize = New Size(9, 9), .PointColor = Color.Magenta}
+        For Each p As ScatterPlot In {cloud, track, weighted}
+            graph.Plots.Add(p)
+        Next
+        ' The first point of each plot lies at x = -5, left of the visible range.
+        cloud.PlotXY(New Double() {-5, 2, 8}, New Double() {8, 8, 8})
+        cloud.PointColoursArray = {Color.Red, Color.Lime, Color.Blue}
+        Dim scale As New clNICustomColourScale With {.Name = "Leg", .Enabled = True}
+        scale.Range = New Range(0, 2)
+        scale.LowColor = Color.Red
+        scale.HighColor = Color.Blue
+        scale.InterpolateColor = False
+        scale.ColorMap.Add(1, Color.Lime)
+        track.PlotXY(New Double() {-5, 2, 5, 8}, New Double() {5, 5, 5, 5})
+        track.CustomColor = scale
+        track.ValuesArray = {0, 0, 1, 2}
+        weighted.PlotXY(New Double() {-5, 2, 8}, New Double() {2, 2, 2})
+        weighted.Weight = {5, 1, 5}
+        weighted.maxWeight = 2
+        Using bmp As New Bitmap(300, 200)
+            graph.DrawToBitmap(bmp, New Rectangle(0, 0, 300, 200))
+            Dim colourAt = Function(x As Double, y As Double)
+                               Dim p = graph.PixelOf(x, y)
+                               Return bmp.GetPixel(p.X, p.Y).ToArgb
+                           End Function
+            Assert.Equal(Color.Lime.ToArgb, colourAt(2, 8))
+            Assert.Equal(Color.Blue.ToArgb, colourAt(8, 8))
+            ' The segment ending at point n takes value n.
+            Assert.Equal(Color.Lime.ToArgb, colourAt(3.5, 5))
+            Assert.Equal(Color.Blue.ToArgb, colourAt(6.5, 5))
+            Assert.Equal(Color.Magenta.ToArgb, colourAt(2, 2))
+            Assert.NotEqual(Color.Magenta.ToArgb, colourAt(8, 2))
+        End Using
+    End Sub
 End Class

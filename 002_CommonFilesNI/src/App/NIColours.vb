@@ -156,9 +156,8 @@ Namespace App
 				MyBase.OnBeforeDraw(e)
 			Else
 				Dim plot As XYPlot = e.Plot
-				Dim xData As Double() = Nothing
-				Dim yData As Double() = Nothing
-				plot.ClipDataPoints(xData, yData)
+				Dim xData As Double() = MyBase.GetXData
+				Dim yData As Double() = MyBase.GetYData
 				' When there are no points to draw, drawing goes back to the base renderer.
 				If IsNothing(xData) OrElse xData.Length = 0 Then
 					MyBase.OnBeforeDraw(e)
@@ -184,6 +183,7 @@ Namespace App
 						' NaN coordinates leave a gap instead of a marker.
 						If Double.IsNaN(Graphx) OrElse Double.IsNaN(Graphy) Then br.Dispose() : Continue For
 						Dim mappedPoint As PointF = plot.[MapDataPoint](e.Bounds, Graphx, Graphy)
+						If Not (mappedPoint.X >= e.Bounds.Left AndAlso mappedPoint.X <= e.Bounds.Right AndAlso mappedPoint.Y >= e.Bounds.Top AndAlso mappedPoint.Y <= e.Bounds.Bottom) Then br.Dispose() : Continue For
 						If (highlightOnMouseOverValue AndAlso highlightEnableValue) Or highlightedValue Then
 							' When highlighted, the marker grows by 2. A black ellipse 2 larger
 							' again is filled first, so it shows as a ring around the marker. For
@@ -486,9 +486,8 @@ Namespace App
 				' use regular line render if not enabled
 			Else
 				Dim plot As XYPlot = e.Plot
-				Dim xData As Double() = Nothing
-				Dim yData As Double() = Nothing
-				plot.ClipDataPoints(xData, yData)
+				Dim xData As Double() = MyBase.GetXData
+				Dim yData As Double() = MyBase.GetYData
 				If IsNothing(xData) OrElse xData.Length = 0 Then
 					MyBase.OnBeforeDraw(e)
 					Exit Sub

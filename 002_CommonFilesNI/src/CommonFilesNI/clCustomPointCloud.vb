@@ -142,7 +142,7 @@ Public Class clCustomPointCloud
     End Property
 
     ''' <summary>
-    ''' Entry n colours point n of the clipped, visible data. If the array is shorter, the last
+    ''' Entry n colours data point n. If the array is shorter, the last
     ''' colour is repeated.
     ''' </summary>
     Public Property PointColoursArray() As Color()
@@ -166,10 +166,9 @@ Public Class clCustomPointCloud
 
         Dim plotUs As XYPlot = e.Plot
 
-        'get the cartesian data the user added, clipped at the visible axis ranges
-        Dim xCartesianData() As Double = Nothing
-        Dim yCartesianData() As Double = Nothing
-        plotUs.ClipDataPoints(xCartesianData, yCartesianData)
+        'get the cartesian data the user added; points outside the plot area are skipped below
+        Dim xCartesianData() As Double = GetXData()
+        Dim yCartesianData() As Double = GetYData()
 
         'only proceed if there is some data to plot
         If IsNothing(xCartesianData) OrElse xCartesianData.Length = 0 Then GoTo PlotAsUsual
@@ -198,6 +197,7 @@ Public Class clCustomPointCloud
             If Double.IsNaN(xCartesianPoint) OrElse Double.IsNaN(yCartesianPoint) Then cBrush.Dispose() : Continue For
 
             Dim cListLoc As PointF = plotUs.MapDataPoint(e.Bounds, (xCartesianPoint), (yCartesianPoint))
+            If cListLoc.X < e.Bounds.Left OrElse cListLoc.X > e.Bounds.Right OrElse cListLoc.Y < e.Bounds.Top OrElse cListLoc.Y > e.Bounds.Bottom Then cBrush.Dispose() : Continue For
 
             'this highlights point when the mouse hovers over it these lines do this....
             If (pblnHighlightOnMouseOver And pblnMouseOver) Or pblnHighlight Then

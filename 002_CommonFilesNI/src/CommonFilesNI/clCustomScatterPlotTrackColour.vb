@@ -70,15 +70,14 @@ Public Class clCustomScatterPlotTrackColour
         If Not pmyCustomColor.Enabled Then GoTo PlotAsUsual
 
         Dim plotUs As XYPlot = e.Plot
-        'get the cartesian data the user added, clipped at the visible axis ranges
-        Dim xCartesianData() As Double = Nothing
-        Dim yCartesianData() As Double = Nothing
-        plotUs.ClipDataPoints(xCartesianData, yCartesianData)
+        'get the cartesian data the user added; the plot area clips the segments
+        Dim xCartesianData() As Double = GetXData()
+        Dim yCartesianData() As Double = GetYData()
 
         'only proceed if there is some data to plot
         If IsNothing(xCartesianData) OrElse xCartesianData.Length = 0 Then GoTo PlotAsUsual
 
-        ' Cancelled only once there is visible data. With none, the base draws as usual.
+        ' Cancelled only once there is data. With none, the base draws as usual.
         e.Cancel = True 'stop the standard plotting
 
         Dim intAlpha As Integer = CInt(pintOpacity * 255 / 100)
@@ -99,7 +98,7 @@ Public Class clCustomScatterPlotTrackColour
             Dim c As Color = MyBase.LineColor
             ' Segment intN-1 to intN takes value intN, and past the end the last value. E.g. 5
             ' points and 3 values give values 1,2,2,2 for the four segments. Indexed against the
-            ' clipped data, and the array must not be empty.
+            ' plot's data, and the array must not be empty.
             If UBound(pdblValuesArray) < intN Then
                 dblT = pdblValuesArray(UBound(pdblValuesArray))
             Else
