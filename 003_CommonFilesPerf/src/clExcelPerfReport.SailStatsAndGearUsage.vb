@@ -166,7 +166,7 @@ Partial Public Class clExcelPerfReport
                                 ' DateTime, so a sail with no recorded hoist leaves this cell
                                 ' blank while the column counter still advances.
                                 If dtSails(i).Stats.LastTimeUp <> #12:00:00 AM# Then
-                                    ws.Cells(GetColChar(c) & r).Value = dtSails(i).Stats.LastTimeUp.ToString("yyyy-MM-dd hh:mm")
+                                    ws.Cells(GetColChar(c) & r).Value = dtSails(i).Stats.LastTimeUp.ToString("yyyy-MM-dd HH:mm")
                                 End If
                                 c = c + 1
 

@@ -125,4 +125,28 @@ Public Class ExcelReportCellsTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The sail usage report writes a sail's last hoist in 24-hour time.
+    ''' </summary>
+    <Fact>
+    Public Sub SailStatsReportWritesAfternoonHoistIn24HourTime()
+        Dim jibs As New clSailType With {.Name = "Jibs", .Group = SailGroupEnum.Headsail}
+        Dim sails As New clSailList
+        sails.AddSail(New clSail With {.SailName = "J1", .SailType = jibs})
+        Dim stats As New clSailStats With {.SailName = "J1", .TotalFlightHours = 2, .FromDateTime = #6/15/2024 12:30:00 PM#, .ToDateTime = #6/15/2024 2:30:00 PM#}
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateSailStatsReport("Boat1", #6/15/2024#, #6/15/2024#, {stats}, sails, {jibs}, False, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets(1)
+                Dim col = Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(4, c).Value) = "Last Hoist time")
+                Assert.Equal("J1", ws.Cells(5, 1).Value)
+                Assert.Equal("2024-06-15 14:30", ws.Cells(5, col).Value)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
 End Class
