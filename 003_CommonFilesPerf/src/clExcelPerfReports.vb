@@ -401,12 +401,12 @@ Partial Public Class clExcelPerfReport
                     lstCol = iCol
                     If validTJs(j).IsTack Then
                         ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = _
-                            JalneRel.Misc.MathRound(Math.Abs(validTJs(j).ValueBefore(AllPerfColumns.AWS_kts)) + _
-                                       Math.Abs(validTJs(j).ValueAfter(AllPerfColumns.AWS_kts)), 1)
+                            JalneRel.Misc.MathRound(Math.Abs(validTJs(j).ValueBefore(AllPerfColumns.TWAAvg_deg)) + _
+                                       Math.Abs(validTJs(j).ValueAfter(AllPerfColumns.TWAAvg_deg)), 1)
                     Else
                         ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = _
-                             JalneRel.Misc.MathRound(360 - Math.Abs(validTJs(j).ValueBefore(AllPerfColumns.AWS_kts)) - _
-                                        Math.Abs(validTJs(j).ValueAfter(AllPerfColumns.AWS_kts)), 1)
+                             JalneRel.Misc.MathRound(360 - Math.Abs(validTJs(j).ValueBefore(AllPerfColumns.TWAAvg_deg)) - _
+                                        Math.Abs(validTJs(j).ValueAfter(AllPerfColumns.TWAAvg_deg)), 1)
                     End If
                     lstCol += 1
                     ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).TJAngleRangeHDG

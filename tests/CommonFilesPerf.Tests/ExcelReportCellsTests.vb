@@ -127,6 +127,36 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The tack/jibe report's angle range is the turn through the true wind: |TWA before| +
+    ''' |TWA after| for a tack, 360 less both for a jibe.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportTakesAngleRangeFromTwa()
+        Dim tjs As New clTackJibes
+        For Each m In {(True, -42.0, 44.0), (False, 150.0, -160.0)}
+            Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:30:00 AM#, .IsTack = m.Item1, .IsValidCalib = True}
+            tj.dcPerfVars = New Dictionary(Of String, clPerfVariable)
+            tj.ValueBefore("TWA") = m.Item2
+            tj.ValueAfter("TWA") = m.Item3
+            tj.ValueBefore("AWS") = 15
+            tj.ValueAfter("AWS") = 14
+            tjs.Add(tj)
+        Next
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1"}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Dim ranges = Enumerable.Range(1, 20).SelectMany(Function(r) Enumerable.Range(1, 80).Where(Function(c) CStr(ws.Cells(r, c).Value) Like "* Angle Range").Select(Function(c) CDbl(ws.Cells(r + 2, c).Value))).ToArray
+                Assert.Equal({86.0, 50.0}, ranges)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The sail usage report writes a sail's last hoist in 24-hour time.
     ''' </summary>
     <Fact>
