@@ -328,7 +328,7 @@ skp2:
                     ' subtracts BspOut from VMG on that same row.
                     rowData.Add("=" & XLNumberToLetter(vmgCol) & rowNo & "-" & XLNumberToLetter(bspOutCol) & rowNo)
                     colNo = colNo + 1
-                    rowData.Add("=" & XLNumberToLetter(vmgCol) & rowNo & "\" & XLNumberToLetter(bspOutCol) & rowNo)
+                    rowData.Add("=" & XLNumberToLetter(vmgCol) & rowNo & "/" & XLNumberToLetter(bspOutCol) & rowNo)
                     If Double.IsNaN(ph.Average("Hdg")) = False Then
                         val1 = JalneRel.Angles.Angle360(JalneRel.Misc.MathRound(ph.Average("Hdg"), 1))
                         ' The heading is written as the tack's reference plus JalneRel's wrapped
@@ -490,11 +490,9 @@ skp2:
                 colNo = colNo + 1
                 ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
                 colNo = colNo + 1
-                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
-                colNo = colNo + 1
                 ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=" & XLNumberToLetter(colNo - 2) & summaryRow.ToString & "-" & XLNumberToLetter(colNo - 1) & summaryRow.ToString & ""
                 colNo = colNo + 1
-                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=" & XLNumberToLetter(colNo - 3) & summaryRow.ToString & "\" & XLNumberToLetter(colNo - 2) & summaryRow.ToString & ""
+                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=" & XLNumberToLetter(colNo - 3) & summaryRow.ToString & "/" & XLNumberToLetter(colNo - 2) & summaryRow.ToString & ""
                 ws.Cells(XLNumberToLetter(colNo) & summaryRow).Style.Numberformat.Format = "0.0"
                 colNo = colNo + 1
                 ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"

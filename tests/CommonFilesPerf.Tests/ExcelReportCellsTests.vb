@@ -179,4 +179,48 @@ Public Class ExcelReportCellsTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Each summary row of the calibration sheet averages the detail column under its own header
+    ''' and works out the VMG less BspOut and VMG over BspOut columns from its averages.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationSheetSummaryAveragesEachColumnUnderItsHeader()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Heel"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phases(8)() As List(Of clPhase)
+        For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
+            phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
+        Next
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = New List(Of String) From {"Heel"}}
+        For Each v In {New Double() {40, 12, 5, 6, 350, 355, 10}, New Double() {42, 14, 5.5, 6.6, 10, 14, 21}}
+            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
+            For i = 0 To 6
+                ph.Average(pvs.Keys(i)) = v(i)
+            Next
+            phases(SailingModeEnum.Upwind)(TackEnum.Port).Add(ph)
+            opts.PHs.Add(ph)
+        Next
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Calibration")
+            GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
+            ' EPPlus's own calculation reads a formula without its leading "=".
+            For Each c In ws.Cells(ws.Dimension.Address).Where(Function(x) x.Formula.StartsWith("="))
+                c.Formula = c.Formula.Substring(1)
+            Next
+            ws.Calculate()
+            Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
+            Dim rows = Enumerable.Range(3, 20).Where(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port").ToArray
+            Assert.Equal(2, rows.Length)
+            For Each h In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Leeway"}
+                Assert.Equal(rows.Average(Function(r) CDbl(ws.Cells(r, col(h)).Value)), CDbl(ws.Cells(2, col(h)).Value), 6)
+            Next
+            Dim vmg = CDbl(ws.Cells(2, col("VMG")).Value), bspOut = CDbl(ws.Cells(2, col("BspOut")).Value)
+            Assert.Equal(vmg - bspOut, CDbl(ws.Cells(2, col("Gross angle error (start-end)")).Value), 6)
+            Assert.Equal(vmg / bspOut, CDbl(ws.Cells(2, col("Vmg out")).Value), 6)
+            Assert.Equal(5.0 / 6.0, CDbl(ws.Cells(rows(0), col("Vmg out")).Value), 6)
+        End Using
+    End Sub
 End Class
