@@ -508,10 +508,10 @@ skp2:
                         Try
                             perfVar = opts.dcPerfVar(opts.ExtraBSPCalibVars(varIdx))
                             If perfVar.IsTextValue = False Then
-                                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
+                                ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=ROUND(AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")," & perfVar.Decimals & ")"
                                 If perfVar.SignDependsOnTack = True Or perfVar.InvertSign = True Then
                                     colNo = colNo + 1
-                                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ",""" & perfVar.Decimals & """)"
+                                    ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=ROUND(AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")," & perfVar.Decimals & ")"
                                 End If
                             End If
                         Catch ex As Exception

@@ -181,8 +181,9 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
-    ''' Each summary row of the calibration sheet averages the detail column under its own header
-    ''' and works out the VMG less BspOut and VMG over BspOut columns from its averages.
+    ''' Each summary row of the calibration sheet averages the detail column under its own header,
+    ''' an extra variable's rounded to its decimals, and works out the VMG less BspOut and VMG over
+    ''' BspOut columns from its averages.
     ''' </summary>
     <Fact>
     Public Sub CalibrationSheetSummaryAveragesEachColumnUnderItsHeader()
@@ -214,7 +215,7 @@ Public Class ExcelReportCellsTests
             Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
             Dim rows = Enumerable.Range(3, 20).Where(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port").ToArray
             Assert.Equal(2, rows.Length)
-            For Each h In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Leeway"}
+            For Each h In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Leeway", "Heel"}
                 Assert.Equal(rows.Average(Function(r) CDbl(ws.Cells(r, col(h)).Value)), CDbl(ws.Cells(2, col(h)).Value), 6)
             Next
             Dim vmg = CDbl(ws.Cells(2, col("VMG")).Value), bspOut = CDbl(ws.Cells(2, col("BspOut")).Value)
