@@ -195,16 +195,16 @@ Public Class cCheckLatLonFormat_Thread
                 ' Integer part before the dot, sign dropped, e.g. "-47.2765" gives 47.
                 Dim part1lat As Double = System.Math.Abs(CDbl(Split(strlat, ".")(0)))
                 Dim part1lon As Double = System.Math.Abs(CDbl(Split(strlon, ".")(0)))
-                ' Latitude integer part 85 or more, or longitude integer part over 180, gives DD.
-                ' Anything else gives DMS, e.g. -47.2765 and -61.7557 give 47 and 61, hence DMS.
+                ' Latitude integer part 85 or more, or longitude integer part over 180, gives DMS (packed, e.g. 4716.59).
+                ' Anything else gives DD, e.g. -47.2765 and -61.7557 give 47 and 61, hence DD.
                 If part1lat >= 85 Then
-                    mGPSFormat = "Decimal Degrees (DD)" : Exit For
+                    mGPSFormat = "Degrees Minutes Seconds (DMS)" : Exit For
                 End If
                 If part1lon > 180 Then
-                    mGPSFormat = "Decimal Degrees (DD)" : Exit For
+                    mGPSFormat = "Degrees Minutes Seconds (DMS)" : Exit For
                 End If
                 ' The decision rests on the first usable line only. The loop ends here either way.
-                mGPSFormat = "Degrees Minutes Seconds (DMS)"
+                mGPSFormat = "Decimal Degrees (DD)"
                 Exit For
             Catch
                 ' Short lines and failed conversions are counted as corrupted, and the scan moves

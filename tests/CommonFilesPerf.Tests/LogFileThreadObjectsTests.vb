@@ -1,0 +1,37 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports CommonFilesUtil
+Imports CommonFilesPerf.PerformanceObjects
+Imports CommonFilesPerf.LogFileThreadObjects
+
+''' <summary>
+''' The background workers over log files: the GPS format check and the log writer.
+''' </summary>
+Public Class LogFileThreadObjectsTests
+    Private Shared Function TempFile(name As String) As String
+        Dim p = Path.Combine(Path.GetTempPath(), "CommonFilesPerfTests_" & name)
+        If File.Exists(p) Then File.Delete(p)
+        Return p
+    End Function
+
+    ''' <summary>
+    ''' Positions in decimal degrees are reported as DD, packed degrees and minutes as DMS.
+    ''' (The labels line is found through hidden-string character sets; its Temp3 column makes
+    ''' the stand-ins take it.)
+    ''' </summary>
+    <Theory>
+    <InlineData("-47.2765;-61.7557", "Decimal Degrees (DD)")>
+    <InlineData("4716.5900;06145.3420", "Degrees Minutes Seconds (DMS)")>
+    Public Sub GpsFormatCheckTellsDecimalDegreesFromPackedMinutes(position As String, expected As String)
+        Dim log = TempFile("latlon.csv")
+        File.WriteAllLines(log, {"Lat;Lon;Sats;Bsp;Tws;Aws;Temp3", position & ";9;6.68;15.17;20.2;17.5"})
+        Dim stt As New clPerfVarSettings
+        stt.bGPSLatLonInSameField = False
+        stt.pvGPSLat.LabelInLog = "Lat"
+        stt.pvGPSLon.LabelInLog = "Lon"
+        Dim chk As New cCheckLatLonFormat_Thread(log, ";", stt, 0, New clErrorHandling)
+        chk.StartThread()
+        chk.th.Join()
+        Assert.Equal(expected, chk.DetectedGpsFormat)
+    End Sub
+End Class
