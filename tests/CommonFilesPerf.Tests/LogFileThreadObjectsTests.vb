@@ -34,4 +34,30 @@ Public Class LogFileThreadObjectsTests
         chk.th.Join()
         Assert.Equal(expected, chk.DetectedGpsFormat)
     End Sub
+
+    ''' <summary>
+    ''' The header row names each variable by its label in the log when labels are asked for, and
+    ''' by its name otherwise.
+    ''' </summary>
+    <Theory>
+    <InlineData(True, "HEEL_DEG")>
+    <InlineData(False, "Heel")>
+    Public Sub LogWriterHeaderUsesLabelsWhenAsked(useLabels As Boolean, expected As String)
+        Dim stt As New clPerfVarSettings
+        stt.FieldSeparator = ";"
+        stt.dcPerfVars.Add("Heel", New clPerfVariable With {.Name = "Heel", .LabelInLog = "HEEL_DEG", .VariableType = PerfVarTypeEnum.Scalar})
+        Dim eh As New clErrorHandling
+        Dim dp As New CommonFilesPerf.clDataPoints(stt.dcPerfVars, eh)
+        Dim p = TempFile("written.csv")
+        Dim w As New cWriteLogFile_Thread(p, dp, stt, False, False, useLabels, Date.MinValue, Date.MinValue, eh)
+        w.StartThread()
+        ' The writer reports the header row in a message box, closed here.
+        Do Until w.th.Join(100)
+            For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.IsHandleCreated).ToArray
+                f.BeginInvoke(New Action(AddressOf f.Close))
+            Next
+        Loop
+        Assert.Equal("", w.ThreadError)
+        Assert.Equal(expected, File.ReadAllLines(p)(0).Split(";"c).Last)
+    End Sub
 End Class

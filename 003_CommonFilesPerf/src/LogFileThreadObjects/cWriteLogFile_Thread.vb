@@ -27,7 +27,7 @@ Namespace LogFileThreadObjects
             bDisploayUnits = bDisplayUnits_
             DateTimeStart = dtStart_
             DateTimeStop = dtStop_
-            ' When UseNames is True the header uses LabelInLog, otherwise Name.
+            ' When UseNames is True the header uses Name, otherwise LabelInLog.
             UseNames = Not bUseLabelsFromRRP_
 
         End Sub
@@ -101,7 +101,7 @@ Namespace LogFileThreadObjects
                 ' Rows add this column under the same bSailsUp test.
                 If bSailsUp Then str &= ConfigSettings.FieldSeparator & "Sails Up"
                 For i = 0 To UBound(strPVNames)
-                    If UseNames Then
+                    If Not UseNames Then
                         str &= ConfigSettings.FieldSeparator & ConfigSettings.dcPerfVars(strPVNames(i)).LabelInLog
                     Else
                         str &= ConfigSettings.FieldSeparator & ConfigSettings.dcPerfVars(strPVNames(i)).Name
