@@ -280,7 +280,6 @@ Public Class clCommonPerfFunctions
 								p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, TWABins, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 								If IsNothing(p) Then
 									eh.Message("Bin (" & TWSBins(i) & "/" & TWABins(j) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
-									Stop
 								Else
 									' add BSPBin
 									Try
@@ -534,7 +533,6 @@ Public Class clCommonPerfFunctions
 							p = phA.GetAvgPhase(phA.Ph, dcPerfVars, TackEnum.Both, TWSBins, New Double() {30, 60, 90, 120, 150}, Polar, False, bAverageFromListVar, strCriteriaName, False, err)
 							If IsNothing(p) Then
 								eh.Message("TWS Bin (" & TWSBins(i) & ") " & strGroupBy & "=" & strGroup & " " & err, clErrorHandling.MessageTypeEnum.WarningMessage)
-								Stop
 							Else
 								' add BSPBin
 								Try
