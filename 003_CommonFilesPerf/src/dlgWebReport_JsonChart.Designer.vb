@@ -5,7 +5,7 @@ Partial Class dlgWebReport_JsonChart
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
-    Private Sub InitializeComponent() Handles Me.FormClosing, btnClose.Click
+    Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(dlgWebReport_JsonChart))
         Me.btnClose = New System.Windows.Forms.Button()
