@@ -40,7 +40,7 @@ Partial Public Class frmConfigFileManager
         If m_SuppressRefresh Or e.RowIndex = dgSailInventory.NewRowIndex Then Exit Sub
         ' The Remove column is checked before the header test, so its header cell gets the same
         ' tooltip.
-        If dgSailInventory.Columns(e.ColumnIndex).Name = "dgSailInventory_Remove" Then
+        If e.ColumnIndex >= 0 AndAlso dgSailInventory.Columns(e.ColumnIndex).Name = "dgSailInventory_Remove" Then
             e.ToolTipText = "Remove this Sail Type."
             Exit Sub
         End If

@@ -318,4 +318,24 @@ Partial Public Class ConfigScreensTests
             Assert.Empty(HistogramValues)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The mouse over a sail's row header shows that row's message, as over its cells.
+    ''' </summary>
+    <Fact>
+    Public Sub SailRowHeaderShowsTheRowsTooltip()
+        Dim p = NewConfigFile("sailtip.xml")
+        Dim err As String = ""
+        Assert.True(New clConfigFile().SaveSailInventoryToConfigFile(p, {New clSail With {.SailName = "J3", .SailType = New clSailType With {.Name = "Jib"}}}, err), err)
+        Using d As New DialogDriver, f = ManagerOn(p)
+            Dim grid = Ctl(Of DataGridView)(f, "dgSailInventory")
+            grid.Rows(0).Tag = "J3 has no weight"
+            ' The header cell of row 0: column index -1.
+            Dim ctor = GetType(DataGridViewCellToolTipTextNeededEventArgs).GetConstructors(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Single
+            Dim e = DirectCast(ctor.Invoke(ctor.GetParameters.Select(Function(x) If(x.Name = "columnIndex", CObj(-1), If(x.Name = "rowIndex", CObj(0), CObj("")))).ToArray), DataGridViewCellToolTipTextNeededEventArgs)
+            GetType(DataGridView).GetMethod("OnCellToolTipTextNeeded", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {e})
+            Assert.Equal("J3 has no weight", e.ToolTipText)
+            f.Close()
+        End Using
+    End Sub
 End Class
