@@ -125,4 +125,103 @@ Public Class ExcelReportCellsTests
             IO.File.Delete(file)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The tack/jibe report's angle range is the turn through the true wind: |TWA before| +
+    ''' |TWA after| for a tack, 360 less both for a jibe.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportTakesAngleRangeFromTwa()
+        Dim tjs As New clTackJibes
+        For Each m In {(True, -42.0, 44.0), (False, 150.0, -160.0)}
+            Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:30:00 AM#, .IsTack = m.Item1, .IsValidCalib = True}
+            tj.dcPerfVars = New Dictionary(Of String, clPerfVariable)
+            tj.ValueBefore("TWA") = m.Item2
+            tj.ValueAfter("TWA") = m.Item3
+            tj.ValueBefore("AWS") = 15
+            tj.ValueAfter("AWS") = 14
+            tjs.Add(tj)
+        Next
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1"}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Dim ranges = Enumerable.Range(1, 20).SelectMany(Function(r) Enumerable.Range(1, 80).Where(Function(c) CStr(ws.Cells(r, c).Value) Like "* Angle Range").Select(Function(c) CDbl(ws.Cells(r + 2, c).Value))).ToArray
+                Assert.Equal({86.0, 50.0}, ranges)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The sail usage report writes a sail's last hoist in 24-hour time.
+    ''' </summary>
+    <Fact>
+    Public Sub SailStatsReportWritesAfternoonHoistIn24HourTime()
+        Dim jibs As New clSailType With {.Name = "Jibs", .Group = SailGroupEnum.Headsail}
+        Dim sails As New clSailList
+        sails.AddSail(New clSail With {.SailName = "J1", .SailType = jibs})
+        Dim stats As New clSailStats With {.SailName = "J1", .TotalFlightHours = 2, .FromDateTime = #6/15/2024 12:30:00 PM#, .ToDateTime = #6/15/2024 2:30:00 PM#}
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateSailStatsReport("Boat1", #6/15/2024#, #6/15/2024#, {stats}, sails, {jibs}, False, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets(1)
+                Dim col = Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(4, c).Value) = "Last Hoist time")
+                Assert.Equal("J1", ws.Cells(5, 1).Value)
+                Assert.Equal("2024-06-15 14:30", ws.Cells(5, col).Value)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Each summary row of the calibration sheet averages the detail column under its own header,
+    ''' an extra variable's rounded to its decimals, and works out the VMG less BspOut and VMG over
+    ''' BspOut columns from its averages.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationSheetSummaryAveragesEachColumnUnderItsHeader()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Heel"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phases(8)() As List(Of clPhase)
+        For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
+            phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
+        Next
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = New List(Of String) From {"Heel"}}
+        For Each v In {New Double() {40, 12, 5, 6, 350, 355, 10}, New Double() {42, 14, 5.5, 6.6, 10, 14, 21}}
+            Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
+            For i = 0 To 6
+                ph.Average(pvs.Keys(i)) = v(i)
+            Next
+            phases(SailingModeEnum.Upwind)(TackEnum.Port).Add(ph)
+            opts.PHs.Add(ph)
+        Next
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Calibration")
+            GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
+            ' EPPlus's own calculation reads a formula without its leading "=".
+            For Each c In ws.Cells(ws.Dimension.Address).Where(Function(x) x.Formula.StartsWith("="))
+                c.Formula = c.Formula.Substring(1)
+            Next
+            ws.Calculate()
+            Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
+            Dim rows = Enumerable.Range(3, 20).Where(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port").ToArray
+            Assert.Equal(2, rows.Length)
+            For Each h In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG", "Leeway", "Heel"}
+                Assert.Equal(rows.Average(Function(r) CDbl(ws.Cells(r, col(h)).Value)), CDbl(ws.Cells(2, col(h)).Value), 6)
+            Next
+            Dim vmg = CDbl(ws.Cells(2, col("VMG")).Value), bspOut = CDbl(ws.Cells(2, col("BspOut")).Value)
+            Assert.Equal(vmg - bspOut, CDbl(ws.Cells(2, col("Gross angle error (start-end)")).Value), 6)
+            Assert.Equal(vmg / bspOut, CDbl(ws.Cells(2, col("Vmg out")).Value), 6)
+            Assert.Equal(5.0 / 6.0, CDbl(ws.Cells(rows(0), col("Vmg out")).Value), 6)
+        End Using
+    End Sub
 End Class
