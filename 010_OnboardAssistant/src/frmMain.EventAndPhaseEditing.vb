@@ -508,7 +508,8 @@ Partial Public Class frmMain
                     ".", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel, Nothing) = MsgBoxResult.Cancel Then
             frmPhTable.BringToFront()
             Dim result As Boolean = frmPhTable.Focus()
-            'the phase is deleted in any case
+            'OK, done: the phase is kept
+            Exit Sub
         End If
         ' Matching is by start time and duration, and DeleteSinglePhase is used for the same
         ' reason as in ReplacePhase.

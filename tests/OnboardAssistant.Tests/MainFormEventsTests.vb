@@ -226,6 +226,18 @@ Public Class MainFormEventsTests
     End Sub
 
     <Fact>
+    Public Sub CancelInTheDeletePhaseQuestionKeepsThePhase()
+        Using day As New OnboardDay()
+            AppState.Data.Phases.Add(New clPhase(Now.AddMinutes(-10), Now.AddMinutes(-5), Nothing))
+            ' Delete in the phases table hands the phase to the main form, which asks; the user presses Cancel.
+            Using WhenShown(Of Form)(Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+                GetType(frmMain).GetMethod("DeletePhase", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {AppState.Data.Phases.Ph(0)})
+            End Using
+            Assert.True(AppState.Data.Phases.HasPhases)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
         Using day As New OnboardDay()
             Dim strType As String = Nothing
