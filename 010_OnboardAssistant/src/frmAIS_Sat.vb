@@ -145,11 +145,11 @@ Public Class frmAIS_Sat
                     ds = ds.Replace("\n", ":")
 
                     lines = Split(ds, ",")
-                    Dim imei As Integer = -1
+                    Dim imei As Long = -1
                     Dim ok As Boolean
                     For i = 0 To UBound(lines)
                         If Not lines(i).ToLower.StartsWith("imei") Then Continue For
-                        ok = Integer.TryParse(Split(lines(i), ":")(1), imei)
+                        ok = Long.TryParse(Split(lines(i), ":")(1), imei)
                         Exit For
                     Next
                     If Not ok Then Continue For

@@ -101,11 +101,13 @@ Public Class LinkTests
             Dim reply As String = Path.Combine(day.Folder, "latestposition.txt")
             File.WriteAllText(reply,
                 "IMEI:               123456,MOMSN:              4,Transmit Time:      2023-05-21 18:06:39,IridiumLatitude:    -12.5,IridiumLongitude:   7.25," & vbLf &
-                "IMEI:               234567,MOMSN:              9,Transmit Time:      2023-05-21 18:10:02,IridiumLatitude:    43.25,IridiumLongitude:   -1.5," & vbLf)
+                "IMEI:               234567,MOMSN:              9,Transmit Time:      2023-05-21 18:10:02,IridiumLatitude:    43.25,IridiumLongitude:   -1.5," & vbLf &
+                "IMEI:               300234010753370,MOMSN:              2,Transmit Time:      2023-05-21 18:12:00,IridiumLatitude:    50.5,IridiumLongitude:   1.25," & vbLf)
             Directory.CreateDirectory(Path.Combine(day.Folder, "__AIS_wip_64bit"))
             Dim boats As New List(Of modModels.PosReportBoat) From {
                 New modModels.PosReportBoat With {.MMSI = "123456", .BoatName = "Alpha", .AdrenaId = "A1"},
-                New modModels.PosReportBoat With {.MMSI = "234567", .BoatName = "Bravo", .AdrenaId = "B2"}}
+                New modModels.PosReportBoat With {.MMSI = "234567", .BoatName = "Bravo", .AdrenaId = "B2"},
+                New modModels.PosReportBoat With {.MMSI = "300234010753370", .BoatName = "Charlie", .AdrenaId = "C3"}}
 
             Using ais As New frmAIS_Sat(boats, New Uri(reply).AbsoluteUri, AppState.LastSentMessage, False, 10)
                 Dim fetch As Task(Of modModels.Result) = ais.GetBoatData(False)
@@ -114,6 +116,8 @@ Public Class LinkTests
                 Dim report As String = File.ReadAllText(fetch.Result.Message)
                 Assert.Contains("Designator=A1, ObjectType=2, ObjectSubType=81,123000,S,0071500,E,ReportTime=2023-05-21T18:06:39Z", report)
                 Assert.Contains("Designator=B2, ObjectType=2, ObjectSubType=81,431500,N,0013000,W,ReportTime=2023-05-21T18:10:02Z", report)
+                ' A tracker ID as the service gives it, fifteen digits, is matched too.
+                Assert.Contains("Designator=C3, ObjectType=2, ObjectSubType=81,503000,N,0011500,E,ReportTime=2023-05-21T18:12:00Z", report)
             End Using
         End Using
     End Sub
