@@ -573,6 +573,9 @@ Partial Public Class frmAutoFileBackup
         _isUpdating = True
         ResetSlot(idx)
         RefreshSlot(idx)
+        ' An interval chosen before the folder was taken as -1; the slot can be scheduled now.
+        _intervalSeconds(idx) = ParseIntervalSeconds(idx)
+        UpdateTimer()
         _isUpdating = False
         WriteFormControlsToXML(_settingsFilePath, _savedControls, NameOf(frmAutoFileBackup), "")
     End Sub

@@ -46,4 +46,35 @@ Public Class BackupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AFolderChosenAfterTheFileAndTheIntervalIsBackedUpWhenDue()
+        Using day As New OnboardDay()
+            Dim source As String = Path.Combine(day.Folder, "log.csv")
+            File.WriteAllText(source, "time,bsp")
+            Dim target As String = Path.Combine(day.Folder, "backup")
+            Directory.CreateDirectory(target)
+            Dim frm As New frmAutoFileBackup
+            frm.InitializeForm(AppState.LastSentMessage & gstrOBA_FormControlsConfig_FileName)
+            ' The file dialog is given the file's path; the folder dialog is left on the folder it
+            ' opens in, the last one used.
+            Dim answer As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler answer.Tick, Sub()
+                                        Dim dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso f.Visible)
+                                        If IsNothing(dlg) Then Exit Sub
+                                        Dim name As ComboBox = dlg.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                        If Not IsNothing(name) Then name.Text = source
+                                        dlg.Controls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "OK").PerformClick()
+                                    End Sub
+            SailingDayTests.Click(frm.btnBrowseFile0)
+            frm.cboFreq0.SelectedIndex = frm.cboFreq0.Items.Add("2 hours")
+            frm.txtLastDir.Text = target
+            SailingDayTests.Click(frm.btnBrowseDir0)
+            answer.Dispose()
+            Assert.Equal(target, frm.txtToDir0.Text)
+            ' The slot is backed up at once, and next in two hours.
+            Assert.True(OnboardDay.WaitFor(Function() File.Exists(Path.Combine(target, "log.csv")) AndAlso frm.lblNextBackup0.Text.StartsWith("01:59:"), 5000), frm.lblNextBackup0.Text)
+            frm.Dispose()
+        End Using
+    End Sub
+
 End Class
