@@ -36,8 +36,8 @@ Partial Public Class frmUDPtoVSpars
             If Not (IsNothing(_scaledValues)) AndAlso UBound(_scaledValues) >= i AndAlso Not Double.IsNaN(_scaledValues(i)) = True AndAlso Not (rdbData_UDP.Checked = True AndAlso _scaledValues(_errorCount) = -1) Then
                 BuildSailsMessage &= StringTable.GetString(19329)
                 ' Math.Round uses round-half-to-even. 12.345 gives 12.3 and 2.25 gives 2.2.
-                ' The & operator then formats the number with the current culture.
-                BuildSailsMessage &= Math.Round(_scaledValues(i), 1)
+                ' The number is then written with a point for decimals, whatever the culture.
+                BuildSailsMessage &= Math.Round(_scaledValues(i), 1).ToString(Globalization.CultureInfo.InvariantCulture)
             Else
                 BuildSailsMessage &= StringTable.GetString(19329)
             End If
@@ -78,7 +78,7 @@ Partial Public Class frmUDPtoVSpars
             Else
                 If Not IsNothing(_scaledValues) AndAlso UBound(_scaledValues) >= i AndAlso Not Double.IsNaN(_scaledValues(i)) = True Then
                     BuildSailsMessage &= StringTable.GetString(19329)
-                    BuildSailsMessage &= Math.Round(_scaledValues(i), 1)
+                    BuildSailsMessage &= Math.Round(_scaledValues(i), 1).ToString(Globalization.CultureInfo.InvariantCulture)
                 Else
                     BuildSailsMessage &= StringTable.GetString(19329)
                 End If
@@ -92,11 +92,11 @@ Partial Public Class frmUDPtoVSpars
 
         'check if the rake is entered manually
         If chkEnterRakeManually.Checked Then
-            BuildSailsMessage &= StringTable.GetString(19329) & numSailingRake.Value
+            BuildSailsMessage &= StringTable.GetString(19329) & numSailingRake.Value.ToString(Globalization.CultureInfo.InvariantCulture)
         Else
             ' Rake is rounded to two decimals: 3.456 gives 3.46. The manual branch above sends
             ' the control's Value unrounded.
-            BuildSailsMessage &= StringTable.GetString(19329) & Math.Round(_scaledValues(_dataIndex), 2)
+            BuildSailsMessage &= StringTable.GetString(19329) & Math.Round(_scaledValues(_dataIndex), 2).ToString(Globalization.CultureInfo.InvariantCulture)
         End If
 
         'add source info
@@ -117,7 +117,7 @@ Partial Public Class frmUDPtoVSpars
                     'value is available
                 Else
                     BuildSailsMessage &= StringTable.GetString(19329)
-                    BuildSailsMessage &= Math.Round(_scaledValues(i), 1)
+                    BuildSailsMessage &= Math.Round(_scaledValues(i), 1).ToString(Globalization.CultureInfo.InvariantCulture)
                 End If
             End If
 

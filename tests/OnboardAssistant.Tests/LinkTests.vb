@@ -122,4 +122,30 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheVSparsStreamWritesDecimalsWithAPointUnderACommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Using day As New OnboardDay(), peer As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0)), vsp As New frmUDPtoVSpars
+            ' InitializeForm stops here at the string table's stand-in, which names the mapping
+            ' grid's columns; the form gets the column that Start reads. The stream sends a rake
+            ' of 2.5 entered by hand.
+            vsp.dgVarMapping.Columns.Add(StringTable.GetString(82854), "")
+            vsp.txtSendIP.Text = "127.0.0.1"
+            vsp.numSendPort.Value = CType(peer.Client.LocalEndPoint, Net.IPEndPoint).Port
+            vsp.rdbSendNMEA_VSPARS.Checked = True
+            vsp.numSailingRake.Value = 2.5D
+            Dim got As Task(Of Net.Sockets.UdpReceiveResult) = peer.ReceiveAsync()
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                SailingDayTests.Click(vsp.btnStartStream)
+                Assert.True(OnboardDay.WaitFor(Function() got.IsCompleted, 5000))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+                SailingDayTests.Click(vsp.btnStopStream)
+            End Try
+            Dim sep As String = StringTable.GetString(19329)
+            Assert.Contains(sep & "2.5" & sep, Text.Encoding.ASCII.GetString(got.Result.Buffer))
+        End Using
+    End Sub
+
 End Class
