@@ -278,11 +278,11 @@ Public Class frmAIS_Sat
                     ' Only boats with all three values and numeric coordinates get a record. A
                     ' timestamp DateTime.Parse cannot read throws and fails the whole file, not
                     ' just that boat.
-                    If String.IsNullOrEmpty(boat.lat) OrElse Not IsNumeric(boat.lat) OrElse String.IsNullOrEmpty(boat.lon) OrElse Not IsNumeric(boat.lon) OrElse String.IsNullOrEmpty(boat.timestamp) Then Continue For
+                    If String.IsNullOrEmpty(boat.lat) OrElse Not Double.TryParse(boat.lat, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing) OrElse String.IsNullOrEmpty(boat.lon) OrElse Not Double.TryParse(boat.lon, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, Nothing) OrElse String.IsNullOrEmpty(boat.timestamp) Then Continue For
                     ' ObjectID counts written records from 1, so skipped boats leave no gaps.
                     i += 1
 
-                    Dim lat As Double = Double.Parse(boat.lat)
+                    Dim lat As Double = Double.Parse(boat.lat, Globalization.CultureInfo.InvariantCulture)
                     Dim latDir As String = IIf(lat >= 0, "N", "S")
                     lat = Math.Abs(lat)
                     Dim latDeg As Integer = Math.Floor(lat)
@@ -293,7 +293,7 @@ Public Class frmAIS_Sat
                     Dim latMinS As String = latMin
                     While latMinS.Length < 4 : latMinS = "0" & latMinS : End While
 
-                    Dim lon As Double = Double.Parse(boat.lon)
+                    Dim lon As Double = Double.Parse(boat.lon, Globalization.CultureInfo.InvariantCulture)
                     Dim lonDir As String = IIf(lon >= 0, "E", "W")
                     lon = Math.Abs(lon)
                     Dim lonDeg As Integer = Math.Floor(lon)

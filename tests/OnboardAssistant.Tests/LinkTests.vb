@@ -123,6 +123,29 @@ Public Class LinkTests
     End Sub
 
     <Fact>
+    Public Sub TheTrackerLinkReadsThePositionsUnderACommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Using day As New OnboardDay()
+            Dim reply As String = Path.Combine(day.Folder, "latestposition.txt")
+            File.WriteAllText(reply, "IMEI:               123456,Transmit Time:      2023-05-21 18:06:39,IridiumLatitude:    -12.5,IridiumLongitude:   7.25," & vbLf)
+            Directory.CreateDirectory(Path.Combine(day.Folder, "__AIS_wip_64bit"))
+            Dim boats As New List(Of modModels.PosReportBoat) From {New modModels.PosReportBoat With {.MMSI = "123456", .AdrenaId = "A1"}}
+            Using ais As New frmAIS_Sat(boats, New Uri(reply).AbsoluteUri, AppState.LastSentMessage, False, 10)
+                For Each name In {"de-DE", "fr-FR"}
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+                    Try
+                        Dim fetch As Task(Of modModels.Result) = ais.GetBoatData(False)
+                        Assert.True(OnboardDay.WaitFor(Function() fetch.IsCompleted, 5000))
+                        Assert.Contains("Designator=A1, ObjectType=2, ObjectSubType=81,123000,S,0071500,E,", File.ReadAllText(fetch.Result.Message))
+                    Finally
+                        Threading.Thread.CurrentThread.CurrentCulture = culture
+                    End Try
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheVSparsStreamWritesDecimalsWithAPointUnderACommaCulture()
         Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Using day As New OnboardDay(), peer As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0)), vsp As New frmUDPtoVSpars
