@@ -44,6 +44,16 @@ Public Class ColourScaleTests
     End Sub
 
     <Fact>
+    Public Sub ListScaleTrimmedToTheUsedFieldsHoldsOnlyTheirColours()
+        Dim cs = Scale(0, 4, Color.Blue, Color.Red, False, 1.0, Color.Lime, 2.0, Color.Gold, 3.0, Color.Teal)
+        Dim flds() As String = {"Jib", "Genoa", "Code0", "A2", "A4"}
+        OptimizeColourSchemeLegendForVisibleFromListValues(cs, flds, New List(Of String) From {"Jib", "Code0", "A2", "A4"})
+        Assert.Equal(New String() {"Jib", "Code0", "A2", "A4"}, flds)
+        Assert.Equal(New Double() {1, 2}, cs.ColorMap.Select(Function(e) e.Value).ToArray)
+        Assert.Equal(New Integer() {Color.Gold.ToArgb, Color.Teal.ToArgb}, cs.ColorMap.Select(Function(e) e.Color.ToArgb).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub SymmetricScaleGivesItsPositiveHalf()
         Dim cs = Scale(-10, 10, Color.Red, Color.Red, False, -5.0, Color.Yellow, 0.0, Color.Green, 5.0, Color.Red)
         Assert.False(cs.IsSymmetric)

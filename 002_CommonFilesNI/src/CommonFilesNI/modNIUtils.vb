@@ -323,6 +323,7 @@ Namespace CommonFilesNI
                 colS.Range = New Range(0.1, Math.Max(N - 0.1, 0.2))
                 colS.LowColor = uCls(0)
                 colS.HighColor = uCls(N)
+                colS.ColorMap.Clear()
                 If N > 1 Then
                     For i = 1 To N - 1
                         colS.ColorMap.Add(i, uCls(i))
