@@ -231,4 +231,21 @@ Public Class ConfigFileTests
         Assert.Equal(2, r.StripeNum)
         Assert.Equal(37.5, r.HeightPctg)
     End Sub
+
+    ''' <summary>
+    ''' Saving the known variables into an existing file, without the calculated ones, keeps a known
+    ''' variable that is derived from GPS.
+    ''' </summary>
+    <Fact>
+    Public Sub KnownGpsVariableKeptWhenSavingKnownVariables()
+        Dim s As New clPerfVarSettings
+        s.pvDate.LabelInLog = "Date" : s.pvTime.LabelInLog = "Time"
+        s.dcPerfVars.Add("COG", New clPerfVariable With {.Name = "COG", .VariableType = PerfVarTypeEnum.Angle360, .CalculationType = CalculatedPerfVarType.FromGPS})
+        Dim p = TempFile("knowngps.xml")
+        s.SavePerfVarSettingsConfigFile(p, True, True, True, True, False, True, True, False, False, True)
+        s.SavePerfVarSettingsConfigFile(p, True, True, True, True, False, True, False, False, False, False)
+        Dim r As New clPerfVarSettings, warn As String = "", err As String = ""
+        Assert.True(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err), err)
+        Assert.Equal(CalculatedPerfVarType.FromGPS, r.dcPerfVars("COG").CalculationType)
+    End Sub
 End Class

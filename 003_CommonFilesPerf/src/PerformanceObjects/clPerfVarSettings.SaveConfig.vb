@@ -338,8 +338,8 @@ Partial Public Class clPerfVarSettings
                     ElseIf pv.CalculationType = CalculatedPerfVarType.Derivative And bSaveCalcVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.Discretize And bSaveDiscretizedVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.FromTable And bSaveCalcVars = False Then
-                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromGPS And bSaveCalcVars = False Then
-                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromPolar And bSaveCalcVars = False Then
+                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromGPS And bSaveCalcVars = False And Not (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
+                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromPolar And bSaveCalcVars = False And Not (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ReadInLog And bSavePerfVars = False And bSaveKnownVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ManualEntry And bSaveManualEntryVars = False Then
                     Else
