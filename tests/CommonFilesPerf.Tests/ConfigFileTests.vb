@@ -248,4 +248,24 @@ Public Class ConfigFileTests
         Assert.True(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err), err)
         Assert.Equal(CalculatedPerfVarType.FromGPS, r.dcPerfVars("COG").CalculationType)
     End Sub
+
+    ''' <summary>
+    ''' Saving the calculated variables again into the same file replaces a GPS-derived variable, so
+    ''' its change is read back.
+    ''' </summary>
+    <Fact>
+    Public Sub GpsVariableReplacedWhenSavingCalculatedVariablesAgain()
+        Dim s As New clPerfVarSettings
+        s.pvDate.LabelInLog = "Date" : s.pvTime.LabelInLog = "Time"
+        Dim v As New clPerfVariable With {.Name = "GpsSpeed", .VariableType = PerfVarTypeEnum.Scalar, .CalculationType = CalculatedPerfVarType.FromGPS, .Decimals = 1}
+        s.dcPerfVars.Add(v.Name, v)
+        Dim p = TempFile("gpsvar.xml")
+        s.SavePerfVarSettingsConfigFile(p, True, True, True, True, True, True, True, True, True, True)
+        v.Decimals = 2
+        s.SavePerfVarSettingsConfigFile(p, True, True, True, True, True, True, True, True, True, False)
+        Dim r As New clPerfVarSettings, warn As String = "", err As String = ""
+        Assert.True(r.ReadPerfVarSettingsFromConfigFile(p, True, True, True, False, False, warn, err), err)
+        Assert.Equal("", warn)
+        Assert.Equal(2, r.dcPerfVars("GpsSpeed").Decimals)
+    End Sub
 End Class

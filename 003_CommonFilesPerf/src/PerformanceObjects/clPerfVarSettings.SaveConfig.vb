@@ -295,10 +295,10 @@ Partial Public Class clPerfVarSettings
                         pv.FromXElement(el, "")
                         Select Case pv.CalculationType
                             Case CalculatedPerfVarType.FromGPS, CalculatedPerfVarType.FromPolar
-                                ' GPS- and polar-derived entries are removed only when they are
-                                ' known variables. Other such entries stay and are not re-added
-                                ' below.
-                                If bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name) Then
+                                ' GPS- and polar-derived entries are removed with the calculated
+                                ' variables, and known ones also with the known variables, as they
+                                ' are re-added below.
+                                If bSaveCalcVars Or (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
                                     lOthers.Add(el)
                                 End If
                             Case CalculatedPerfVarType.Formula, CalculatedPerfVarType.Average, CalculatedPerfVarType.Derivative, CalculatedPerfVarType.FromTable
