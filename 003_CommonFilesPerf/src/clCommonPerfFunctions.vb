@@ -576,7 +576,7 @@ Public Class clCommonPerfFunctions
 																If Double.IsNaN(p.Value(.PredictVarNames(k))) Then
 																	' kluge: I added this because it was too complicated to create 2 tables to interpolate because TWAabs had to be abs(TWA) and not PredictVarNames because the table contains positive and negative TWA...
 																	p.Average(pv.Name) = Double.NaN
-																	Continue For
+																	Exit Try
 																End If
 																If .PredictVarNames(k) = kEtmsc_TWS Then
 																	x(k) = p.TWS_Bin

@@ -367,4 +367,27 @@ Public Class EventsFileTests
     Public Sub SailsLabelOfAMainsailAloneHasNoSeparator()
         Assert.Equal("M1", New clSailsUp With {.Mainsail = "M1"}.Label(True, True, False))
     End Sub
+
+    ''' <summary>
+    ''' In the upwind VMG bins, a table variable whose second predictor has no average in a group
+    ''' stays without a value instead of being looked up at zero.
+    ''' </summary>
+    <Fact>
+    Public Sub VmgBinTableVariableWithoutPredictorStaysEmpty()
+        Dim t As New clPerfVarFromTable With {.TableType = clPerfVarFromTable.TableTypeEnum.Table2D, .PredictVarNames = {"TWS", "Heel"}, .PredictVarAbs = {False, False},
+                                              .Table2D = {New Double() {1, 2}, New Double() {3, 4}}}
+        t.PredictVarValues2D = {New Double() {8, 16}, New Double() {0, 30}}
+        Dim err As String = ""
+        Assert.True(t.InitializeInterpolation(err), err)
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"TWS", "TWA", "TWAbs", "BSP", "Heel"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2})
+        Next
+        pvs.Add("HeelTarget", New clPerfVariable With {.Name = "HeelTarget", .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 2, .CalculationType = CalculatedPerfVarType.FromTable, .PerfVarFromTable = t})
+        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.SailingMode = SailingModeEnum.Upwind, .PhaseTack = TackEnum.Port, .TWS_Bin = 12}
+        ph.Average("TWS") = 12.0 : ph.Average("TWA") = 40.0 : ph.Average("TWAbs") = 40.0 : ph.Average("BSP") = 7.0 : ph.Average("Heel") = Double.NaN
+        Dim res = New clCommonPerfFunctions(New clErrorHandling).GetGroupedAndBinnedVmgPhases({ph}, True, {8.0, 12.0, 16.0}, Nothing, PerfConstants.PerfCriteriaEnum.BSP, pvs,
+                                                                                            False, "", False, False, False, 0, 1, 0, 0, False, Nothing, False, err)
+        Assert.Equal(Double.NaN, CDbl(res(1)(0).Average("HeelTarget")))
+    End Sub
 End Class
