@@ -403,17 +403,17 @@ Partial Public Class clDataPoints
 
             Dim strG As String = strValues(pvGPSLat.PositionInLog)
             Dim intNS As Double
-            ' The hemisphere comes only from an S (or W for longitude) anywhere in the field, in
-            ' either case. The character filter below removes any minus sign, so "-12.5" without a
-            ' letter becomes +12.5.
+            ' The hemisphere comes from an S (or W for longitude) anywhere in the field, in either
+            ' case, or from a minus sign, which the character filter below keeps, so "-12.5"
+            ' without a letter stays -12.5.
             If InStr(strValues(pvGPSLat.PositionInLog).ToUpper, "S") > 0 Then
                 intNS = -1
             Else
                 intNS = 1
             End If
-            ' Only digits and dots are kept. In DDMM mode the remaining number is converted by
-            ' GPSPosToDeg before the sign is applied.
-            strG = RemoveIllegalCharacters(strG, "0123456789.")
+            ' Only digits, dots and minus signs are kept. In DDMM mode the remaining number is
+            ' converted by GPSPosToDeg before the letter's sign is applied.
+            strG = RemoveIllegalCharacters(strG, "-0123456789.")
             If Not CommonFilesUtil.modUtilities.IsNumeric(strG) Then
                 err = "Could not identify GPS latitude values."
                 Return Nothing
@@ -428,7 +428,7 @@ Partial Public Class clDataPoints
             Else
                 intNS = 1
             End If
-            strG = RemoveIllegalCharacters(strG, "0123456789.")
+            strG = RemoveIllegalCharacters(strG, "-0123456789.")
             If Not CommonFilesUtil.modUtilities.IsNumeric(strG) Then
                 err = "Could not identify GPS longitude values."
                 Return Nothing

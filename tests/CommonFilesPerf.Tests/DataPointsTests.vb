@@ -190,4 +190,16 @@ Public Class DataPointsTests
         dp.UpdateSails(evs, #6/15/2024 10:00:00 AM#, #6/15/2024 10:20:00 AM#)
         Assert.Equal({"", "J2", "J2"}, Enumerable.Range(0, 3).Select(Function(i) dp.SailsUp(i).Headsail).ToArray)
     End Sub
+    ''' <summary>
+    ''' Separate latitude and longitude fields in signed decimal degrees, without hemisphere
+    ''' letters: a southern and western position keeps its signs.
+    ''' </summary>
+    <Fact>
+    Public Sub SignedDecimalLatLonFieldsKeepTheirSigns()
+        Dim dp As New CommonFilesPerf.clDataPoints(New Dictionary(Of String, clPerfVariable), New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Dim gps = dp.GetGPSFromArray({"10:00:00", "-33.5", "-70.25"}, False, False, Nothing, New clPerfVariable With {.PositionInLog = 1}, New clPerfVariable With {.PositionInLog = 2}, err)
+        Assert.Equal("", err)
+        Assert.Equal({-33.5, -70.25}, {gps.Lat, gps.Lon})
+    End Sub
 End Class
