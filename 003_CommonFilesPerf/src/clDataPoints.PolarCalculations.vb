@@ -383,10 +383,10 @@ Partial Public Class clDataPoints
           Else
             ' The angle is 0–90 from the absolute ratio and is then placed by sign. For example, y
             ' = -1, x = -1 gives 45, and y = 1, x = 1 gives 225. When y > 0 and x = 0 exactly, the
-            ' value stays at this angle.
+            ' first branch gives 180.
             BearingRef = Math.Atan(Math.Abs(xComponent / yComponent)) * 180 / Math.PI
 
-            If yComponent > 0 And xComponent < 0 Then
+            If yComponent > 0 And xComponent <= 0 Then
               BearingRef = 180 - BearingRef
             ElseIf yComponent < 0 Then
               If xComponent > 0 Then BearingRef = 360 - BearingRef Else BearingRef = BearingRef

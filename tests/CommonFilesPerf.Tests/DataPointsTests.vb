@@ -202,4 +202,24 @@ Public Class DataPointsTests
         Assert.Equal("", err)
         Assert.Equal({-33.5, -70.25}, {gps.Lat, gps.Lon})
     End Sub
+    ''' <summary>
+    ''' The reference bearing of the over-ground minus the through-water velocity (speeds and
+    ''' bearings as s15667/s70744 and s15707/s77660) points away from that difference, as in the
+    ''' neighbouring quadrants: 6 kn over ground and 5 kn through the water, both at 0 deg, give 180.
+    ''' </summary>
+    <Theory>
+    <InlineData(6.0, 0.0, 5.0, 0.0, 180.0)>
+    Public Sub BearingRefPointsAwayFromTheDifferenceVector(sog As Double, cog As Double, stw As Double, hdg As Double, expected As Double)
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"s15707", "s77660", "s15667", "s70744", "s78695", "s80274"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        dp.InitializeDatapoints(1)
+        dp.InitializeDatapoint(0, #6/15/2024 10:00:00 AM#)
+        dp.Value(0, "s15667") = sog : dp.Value(0, "s70744") = cog : dp.Value(0, "s15707") = stw : dp.Value(0, "s77660") = hdg
+        Dim calc = GetType(CommonFilesPerf.clDataPoints).GetMethod("CalcBearingRefVariables", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(0, calc.Invoke(dp, {True, False}))
+        Assert.Equal(expected, CDbl(dp.Value(0, "s78695")))
+    End Sub
 End Class
