@@ -372,10 +372,10 @@ Partial Public Class clDataPoints
         If CalcBearingRef = True Then
 
           Dim BearingRef As Double
-          ' A near-zero y avoids dividing by it. The result is fixed at 90 when x > 0, and at 270
+          ' A near-zero y avoids dividing by it. The result is fixed at 90 when x < 0, and at 270
           ' otherwise, which includes a zero vector.
           If Math.Abs(yComponent) < 0.00001 Then
-            If xComponent > 0 Then
+            If xComponent < 0 Then
               BearingRef = 90
             Else
               BearingRef = 270

@@ -204,12 +204,14 @@ Public Class DataPointsTests
     End Sub
     ''' <summary>
     ''' The reference bearing of the over-ground minus the through-water velocity (speeds and
-    ''' bearings as s15667/s70744 and s15707/s77660) points away from that difference, as in the
-    ''' neighbouring quadrants: 6 kn over ground and 5 kn through the water, both at 0 deg, give 180.
+    ''' bearings as s15667/s70744 and s15707/s77660) lies opposite that difference, as in the
+    ''' neighbouring quadrants: 6 kn over ground and 5 kn through the water, both at 0 deg, give 180;
+    ''' 1 kn over ground at 90 deg with no speed through the water gives 270.
     ''' </summary>
     <Theory>
     <InlineData(6.0, 0.0, 5.0, 0.0, 180.0)>
-    Public Sub BearingRefPointsAwayFromTheDifferenceVector(sog As Double, cog As Double, stw As Double, hdg As Double, expected As Double)
+    <InlineData(1.0, 90.0, 0.0, 0.0, 270.0)>
+    Public Sub BearingRefLiesOppositeTheDifferenceVector(sog As Double, cog As Double, stw As Double, hdg As Double, expected As Double)
         Dim pvs As New Dictionary(Of String, clPerfVariable)
         For Each n In {"s15707", "s77660", "s15667", "s70744", "s78695", "s80274"}
             pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
