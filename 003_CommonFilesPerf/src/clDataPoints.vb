@@ -176,7 +176,11 @@ Partial Public Class clDataPoints
             RedimDatapoints(n0 - 1 + newPts.NumDataPoints)
             For s As Integer = 0 To newPts.NumDataPoints - 1
                 ' Source times are rekeyed against this set's anchor, not newPts' own. A second
-                ' already present is skipped and its slot n0+s is not written here.
+                ' already present is skipped and its slot n0+s is not written here. If this set has
+                ' no anchor yet, the first source point supplies it.
+                If dtFirstPoint = Date.MinValue Then
+                    dtFirstPoint = newPts.DateTime(s)
+                End If
                 Dim key As Long = DateDiff(DateInterval.Second, dtFirstPoint, newPts.DateTime(s))
                 If Not dcTimeKeyToIndex.ContainsKey(key) Then
                     Dim idx As Integer = n0 + s

@@ -224,4 +224,17 @@ Public Class DataPointsTests
         Assert.Equal(0, calc.Invoke(dp, {True, False}))
         Assert.Equal(expected, CDbl(dp.Value(0, "s78695")))
     End Sub
+
+    ''' <summary>
+    ''' Points appended to an empty set are found by their time.
+    ''' </summary>
+    <Fact>
+    Public Sub PointsAppendedToAnEmptySetAreFoundByTime()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim src = ThreePoints(pvs)
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.AppendNewDatapoints(src, err), err)
+        Assert.Equal(1, dp.GetPtIndexFromDateTime(#6/15/2024 10:10:00 AM#))
+    End Sub
 End Class
