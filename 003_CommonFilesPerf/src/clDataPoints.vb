@@ -184,9 +184,10 @@ Partial Public Class clDataPoints
                 Dim key As Long = DateDiff(DateInterval.Second, dtFirstPoint, newPts.DateTime(s))
                 If Not dcTimeKeyToIndex.ContainsKey(key) Then
                     Dim idx As Integer = n0 + s
-                    ' Unlike LoadDatapointsFromOtherSource, the source element is assigned
-                    ' directly without calling Copy.
-                    arrPoints(idx) = newPts.arrPoints(s)
+                    ' As in LoadDatapointsFromOtherSource, the point is a copy, and it takes its
+                    ' position in this set.
+                    arrPoints(idx) = newPts.arrPoints(s).Copy()
+                    arrPoints(idx).PointNumber = idx
                     dcTimeKeyToIndex.Add(key, idx)
                 End If
             Next
@@ -226,6 +227,7 @@ Partial Public Class clDataPoints
                     ' entries still use up a slot.
                     Dim idx As Integer = n0 + s
                     arrPoints(idx) = sourcePts.arrPoints(srcIdx).Copy()
+                    arrPoints(idx).PointNumber = idx
                     dcTimeKeyToIndex.Add(key, idx)
                 End If
             Next

@@ -237,4 +237,21 @@ Public Class DataPointsTests
         Assert.True(dp.AppendNewDatapoints(src, err), err)
         Assert.Equal(1, dp.GetPtIndexFromDateTime(#6/15/2024 10:10:00 AM#))
     End Sub
+
+    ''' <summary>
+    ''' Appended points take their own positions and values, and leave the source's as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub AppendedPointsHaveTheirOwnPositionAndValues()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim src = ThreePoints(pvs)
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        dp.InitializeDatapoints(1)
+        dp.InitializeDatapoint(0, #6/15/2024 9:00:00 AM#)
+        Dim err As String = ""
+        Assert.True(dp.AppendNewDatapoints(src, err), err)
+        dp.Value(1, "TWS") = 20.0
+        Assert.Equal({1, 2, 3}, Enumerable.Range(1, 3).Select(Function(i) dp.Index(i)).ToArray)
+        Assert.Equal({0, 10.0}, {src.Index(0), CDbl(src.Value(0, "TWS"))})
+    End Sub
 End Class
