@@ -571,6 +571,9 @@ Partial Public Class clDataPoints
             arrPoints = Nothing
         End If
         _arrStartEvent = Nothing
+        _dcGPS_MeanDT = Nothing
+        _dcGPS_MaxDT = Nothing
+        _dcGPS_MinDT = Nothing
         _dcDatapoints_DateTimeMap = New Dictionary(Of Long, Integer)
         _iLengthDataSeries = 0
         _dcPhaseNameToIndx = New Dictionary(Of Integer, String)
@@ -636,11 +639,29 @@ Partial Public Class clDataPoints
         End If
 
         Dim dp(UBound(i)) As DataPoint
+        Dim se(UBound(i)) As String
         Dim k As Integer
         For k = 0 To UBound(i)
             dp(k) = arrPoints(i(k))
+            If Not IsNothing(_arrStartEvent) AndAlso i(k) <= UBound(_arrStartEvent) Then se(k) = _arrStartEvent(i(k))
         Next
         arrPoints = dp
+        ' The start events and GPS timing lists are indexed by point position, so they keep the
+        ' same points.
+        If Not IsNothing(_arrStartEvent) Then _arrStartEvent = se
+        If Not IsNothing(_dcGPS_MeanDT) Then
+            For Each key As String In _dcGPS_MeanDT.Keys.ToList
+                Dim lMean As New List(Of Double), lMax As New List(Of Double), lMin As New List(Of Double)
+                For k = 0 To UBound(i)
+                    lMean.Add(_dcGPS_MeanDT(key)(i(k)))
+                    lMax.Add(_dcGPS_MaxDT(key)(i(k)))
+                    lMin.Add(_dcGPS_MinDT(key)(i(k)))
+                Next k
+                _dcGPS_MeanDT(key) = lMean
+                _dcGPS_MaxDT(key) = lMax
+                _dcGPS_MinDT(key) = lMin
+            Next
+        End If
         MapDataPointsToTimestamps()
     End Sub
 
