@@ -292,6 +292,8 @@ skp2:
                     If opts.dcPerfVar.ContainsKey("CBSP") Then
                         If Double.IsNaN(ph.Average("CBSP")) = False Then
                             rowData.Add(JalneRel.Misc.MathRound(ph.Average("CBSP"), 1))
+                        Else
+                            rowData.Add("")
                         End If
                         colNo = colNo + 1
                         If opts.dcPerfVar("CBSP").SignDependsOnTack = True Or opts.dcPerfVar("CBSP").InvertSign = True Then
@@ -304,6 +306,8 @@ skp2:
                                 If opts.dcPerfVar("CBSP").SignDependsOnTack And ph.PhaseTack = TackEnum.Port Then val1 = -val1
                                 If opts.dcPerfVar("CBSP").InvertSign Then val1 = -val1
                                 rowData.Add(JalneRel.Misc.MathRound(val1, 1))
+                            Else
+                                rowData.Add("")
                             End If
                             colNo = colNo + 1
                         End If

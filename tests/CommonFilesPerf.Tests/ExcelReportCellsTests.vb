@@ -224,4 +224,37 @@ Public Class ExcelReportCellsTests
             Assert.Equal(5.0 / 6.0, CDbl(ws.Cells(rows(0), col("Vmg out")).Value), 6)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A phase with no average for a variable leaves its cells blank, and each later value of the
+    ''' phase's detail row stays under its own header.
+    ''' </summary>
+    <Theory>
+    <InlineData("CBSP")>
+    Public Sub CalibrationSheetKeepsLaterColumnsPastANaNAverage(nanVar As String)
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Twa", "Tws", "CBSP", "VMG", "BspOut", "Hdg", "CoG", "Heel", "Trim"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1, .SignDependsOnTack = (n = "CBSP" Or n = "Heel")})
+        Next
+        Dim phases(8)() As List(Of clPhase)
+        For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
+            phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
+        Next
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = New List(Of String) From {"Heel", "Trim"}}
+        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
+        For i = 0 To 8
+            ph.Average(pvs.Keys(i)) = If(pvs.Keys(i) = nanVar, Double.NaN, 10 + i)
+        Next
+        phases(SailingModeEnum.Upwind)(TackEnum.Port).Add(ph)
+        opts.PHs.Add(ph)
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Calibration")
+            GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
+            Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
+            Dim row = Enumerable.Range(3, 20).First(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port")
+            For Each h In {"VMG", "BspOut", "CoG", "Trim"}
+                Assert.Equal(CDbl(ph.Average(h)), CDbl(ws.Cells(row, col(h)).Value))
+            Next
+        End Using
+    End Sub
 End Class
