@@ -339,12 +339,16 @@ skp2:
                         ' difference from that reference.
                         val1 = refAverages("Hdg") + JalneRel.Angles.Angle360Diff(refAverages("Hdg"), val1)
                         rowData.Add(Math.Round(val1, 1))
+                    Else
+                        rowData.Add("")
                     End If
                     colNo = colNo + 1
                     If Double.IsNaN(ph.Average("CoG")) = False Then
                         val2 = JalneRel.Angles.Angle360(ph.Average("CoG"))
                         val2 = refAverages("CoG") + JalneRel.Angles.Angle360Diff(refAverages("CoG"), val2)
                         rowData.Add(Math.Round(val2, 1))
+                    Else
+                        rowData.Add("")
                     End If
                     colNo = colNo + 1
                     lastCol = colNo

@@ -231,6 +231,7 @@ Public Class ExcelReportCellsTests
     ''' </summary>
     <Theory>
     <InlineData("CBSP")>
+    <InlineData("Hdg")>
     Public Sub CalibrationSheetKeepsLaterColumnsPastANaNAverage(nanVar As String)
         Dim pvs As New Dictionary(Of String, clPerfVariable)
         For Each n In {"Twa", "Tws", "CBSP", "VMG", "BspOut", "Hdg", "CoG", "Heel", "Trim"}
