@@ -378,6 +378,8 @@ skp2:
                                             If opts.dcPerfVar(perfVar.Name).SignDependsOnTack And ph.PhaseTack = TackEnum.Port Then val2 = -val2
                                             If opts.dcPerfVar(perfVar.Name).InvertSign Then val2 = -val2
                                             rowData.Add(JalneRel.Misc.MathRound(val2, perfVar.Decimals))
+                                        Else
+                                            rowData.Add("n/a")
                                         End If
                                     End If
                                 End If

@@ -232,6 +232,7 @@ Public Class ExcelReportCellsTests
     <Theory>
     <InlineData("CBSP")>
     <InlineData("Hdg")>
+    <InlineData("Heel")>
     Public Sub CalibrationSheetKeepsLaterColumnsPastANaNAverage(nanVar As String)
         Dim pvs As New Dictionary(Of String, clPerfVariable)
         For Each n In {"Twa", "Tws", "CBSP", "VMG", "BspOut", "Hdg", "CoG", "Heel", "Trim"}
