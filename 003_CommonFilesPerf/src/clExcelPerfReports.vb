@@ -446,9 +446,10 @@ Partial Public Class clExcelPerfReport
                     lstCol += 1
                     ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).TimeEndRotation
                     lstCol += 1
-                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).TWAEndOfRotation
+                    ' Taken in Long: an unset rotation time holds Integer.MinValue, which would overflow an Integer.
+                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = CLng(validTJs(j).TimeEndRotation) - validTJs(j).TimeStartRotation
                     lstCol += 1
-                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).ValueBefore(AllPerfColumns.TWAAvg_deg)
+                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).TWAEndOfRotation
                     lstCol += 1
                     ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = Math.Abs(validTJs(j).Rotation_Max)
                     lstCol += 1

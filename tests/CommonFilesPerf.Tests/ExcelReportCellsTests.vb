@@ -157,6 +157,30 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The tack/jibe report's rotation section writes the rotation's timespan and the TWA at its end
+    ''' under their headers.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportWritesRotationTimespanAndEndTwa()
+        Dim tjs As New clTackJibes
+        Dim tj As New clTackJibe With {.DateTime = #6/15/2024 10:30:00 AM#, .IsTack = True, .IsValidCalib = True, .TimeStartRotation = -3, .TimeEndRotation = 4, .TWAEndOfRotation = 38}
+        tj.dcPerfVars = New Dictionary(Of String, clPerfVariable)
+        tjs.Add(tj)
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1"}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Dim c = Enumerable.Range(1, 80).First(Function(x) CStr(ws.Cells(3, x).Value) = "Rotation")
+                Assert.Equal({"Timespan", "TWA end", "7", "38"}, {"4", "5"}.SelectMany(Function(r) {2, 3}.Select(Function(k) CStr(ws.Cells(CInt(r), c + k).Value))).ToArray)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The sail usage report writes a sail's last hoist in 24-hour time.
     ''' </summary>
     <Fact>
