@@ -344,7 +344,7 @@ Partial Public Class clExcelPerfReport
 
     End Function
 
-    Public Function CreateDataStatsReport(ByVal CS() As clDataStats, ByVal err As String) As String
+    Public Function CreateDataStatsReport(ByVal CS() As clDataStats, ByRef err As String) As String
 
         Dim p As ExcelPackage = Nothing
         Dim prevCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture

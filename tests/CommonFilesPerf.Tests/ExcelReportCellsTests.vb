@@ -181,6 +181,16 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The data-stats report with no charting data returns no path and tells the caller why.
+    ''' </summary>
+    <Fact>
+    Public Sub DataStatsReportWithoutDataGivesItsError()
+        Dim err As String = ""
+        Assert.Equal("", New clExcelPerfReport(Nothing).CreateDataStatsReport(Nothing, err))
+        Assert.NotEqual("", err)
+    End Sub
+
+    ''' <summary>
     ''' The sail usage report writes a sail's last hoist in 24-hour time.
     ''' </summary>
     <Fact>
