@@ -5,7 +5,7 @@ Imports CommonFilesPerf.PerformanceObjects
 Imports CommonFilesPerf.LogFileThreadObjects
 
 ''' <summary>
-''' The background workers over log files: the GPS format check and the log writer.
+''' The background workers over log files: the GPS format check, the log check and the log writer.
 ''' </summary>
 Public Class LogFileThreadObjectsTests
     Private Shared Function TempFile(name As String) As String
@@ -33,6 +33,27 @@ Public Class LogFileThreadObjectsTests
         chk.StartThread()
         chk.th.Join()
         Assert.Equal(expected, chk.DetectedGpsFormat)
+    End Sub
+
+    ''' <summary>
+    ''' The log check passes a plain log: no fatal error and nothing for the error log. (T377 and
+    ''' T337 make the stand-ins take the labels line.)
+    ''' </summary>
+    <Theory>
+    <InlineData(True)>
+    Public Sub LogCheckPassesAPlainLog(withGps As Boolean)
+        Dim log = TempFile("check.csv")
+        File.WriteAllLines(log, {"Date;Time;Lat;Lon;T377;T337", "2024-06-15;10:00:01;47.2765;61.7557;1;2", "2024-06-15;10:00:02;47.2765;61.7557;1;2"})
+        Dim stt As New clPerfVarSettings With {.FieldSeparator = ";", .bDateTimeInSameField = False, .bGPSLatLonInSameField = False, .HasGPS = withGps}
+        stt.pvDate.LabelInLog = "Date" : stt.pvTime.LabelInLog = "Time"
+        stt.pvGPSLat.LabelInLog = "Lat" : stt.pvGPSLon.LabelInLog = "Lon"
+        Dim chk As New cTestLogFile_Thread(log, stt, Nothing, Nothing, Nothing)
+        chk.StartThread()
+        chk.th.Join()
+        Dim fatal, viewLog As Boolean, err As String = Nothing, vars As Dictionary(Of String, clPerfVariable) = Nothing
+        chk.GetResults(fatal, err, viewLog, vars)
+        Assert.False(fatal, err)
+        Assert.False(viewLog)
     End Sub
 
     ''' <summary>

@@ -150,14 +150,14 @@ Public Class cTestLogFile_Thread
         'If field delimiter isn't tab, will remove only if tab at end.
         If cLogConfig.FieldSeparator <> ControlChars.Tab Then strLabelsInLog = strLabelsInLog.TrimEnd(ControlChars.Tab)
 
-        strLabelsInLog = RemoveIllegalCharacters(strLabelsInLog, "", "Labels")
+        strLabelsInLog = RemoveIllegalCharacters(strLabelsInLog, "")
 
         ' Any data line containing these first 20 label characters is taken to be a repeated
         ' header and is dropped while parsing.
         Dim strFirst20Chars As String = Mid(strLabelsInLog, 1, 20)
 
-        ' This is checked after illegal characters are removed, so a label line made only of such
-        ' characters also counts as empty.
+        ' This is checked after trailing spaces and tabs are removed, so a label line made only of
+        ' them also counts as empty.
         If strLabelsInLog = "" Then
             strErrorMessage = "Nothing in first line of log file " & strErrMsg & ".  Is log empty?"
             GoTo ExitPoint
