@@ -36,11 +36,13 @@ Public Class LogFileThreadObjectsTests
     End Sub
 
     ''' <summary>
-    ''' The log check passes a plain log: no fatal error and nothing for the error log. (T377 and
-    ''' T337 make the stand-ins take the labels line.)
+    ''' The log check passes a plain log, with GPS or without it (then its position columns are
+    ''' not mapped): no fatal error and nothing for the error log. (T377 and T337 make the
+    ''' stand-ins take the labels line.)
     ''' </summary>
     <Theory>
     <InlineData(True)>
+    <InlineData(False)>
     Public Sub LogCheckPassesAPlainLog(withGps As Boolean)
         Dim log = TempFile("check.csv")
         File.WriteAllLines(log, {"Date;Time;Lat;Lon;T377;T337", "2024-06-15;10:00:01;47.2765;61.7557;1;2", "2024-06-15;10:00:02;47.2765;61.7557;1;2"})

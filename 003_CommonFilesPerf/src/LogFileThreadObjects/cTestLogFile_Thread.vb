@@ -427,9 +427,9 @@ Public Class cTestLogFile_Thread
 
             strErrMsg = ""
 
-            If cLogConfig.bGPSLatLonInSameField Then
+            If cLogConfig.HasGPS AndAlso cLogConfig.bGPSLatLonInSameField Then
                 If canSonCutArray(cLogConfig.pvGPSPos.PositionInLog) = "" Then NoGPSPoint = NoGPSPoint + 1 : Continue For
-            Else
+            ElseIf cLogConfig.HasGPS Then
                 If canSonCutArray(cLogConfig.pvGPSLat.PositionInLog) = "" Or canSonCutArray(cLogConfig.pvGPSLon.PositionInLog) = "" Then NoGPSPoint = NoGPSPoint + 1 : Continue For
             End If
 
@@ -459,8 +459,9 @@ Public Class cTestLogFile_Thread
             End If
 
             ' A point with both latitude and longitude under 1 degree is treated as having no fix.
-            ' It is counted and skipped without becoming the previous point.
-            If Math.Abs(ptGPS.lon) < 1 And Math.Abs(ptGPS.lat) < 1 Then
+            ' It is counted and skipped without becoming the previous point. Without GPS no line
+            ' is skipped here.
+            If cLogConfig.HasGPS And Math.Abs(ptGPS.lon) < 1 And Math.Abs(ptGPS.lat) < 1 Then
                 NoGPSLatLon = NoGPSLatLon + 1 'Anytime lat and lon are both 0 line is bypassed and does not error, or process for load.
             Else
 
