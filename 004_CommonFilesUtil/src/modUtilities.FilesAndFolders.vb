@@ -399,11 +399,13 @@ Partial Public Module modUtilities
     Public Function GetAbsoluteFilePath(ByVal RelativeFilePath As String, ByVal RelativeToDir As String) As String
         ' Computes a file path from the relative path to RelativeToDir
         Try
-            If RelativeFilePath.Contains("\") Then Return RelativeFilePath
+            ' A path with a drive letter, a UNC path and one without a backslash (an absolute path
+            ' under Mono) are not relative: they come back as given.
+            If Mid(RelativeFilePath, 2, 1) = ":" OrElse RelativeFilePath.StartsWith("\\") OrElse Not RelativeFilePath.Contains("\") Then Return RelativeFilePath
 
             ' Separates file name from path, and last folder
-            Dim FileName As String = Split(RelativeFilePath, "\..")(UBound(Split(RelativeFilePath, "\..")))
-            Dim RelDirName As String = RelativeFilePath.Replace("\.." & FileName, "")
+            Dim FileName As String = Split(RelativeFilePath, "\")(UBound(Split(RelativeFilePath, "\")))
+            Dim RelDirName As String = Mid(RelativeFilePath, 1, RelativeFilePath.Length - FileName.Length - 1)
             Return GetAbsoluteDirectoryPath(RelDirName, RelativeToDir) & "\" & FileName
         Catch ex As Exception
         End Try
@@ -427,7 +429,7 @@ Partial Public Module modUtilities
         End If
 
         Dim str() As String = Split(RelativeToDir, "\")
-        Dim str2() As String = Split(RelativeDirPath, "\..")
+        Dim str2() As String = Split(RelativeDirPath, "\")
         Dim str3() As String = Split(RelativeToDir, "\")
         Dim idx As Integer = UBound(str)
 

@@ -78,4 +78,14 @@ Public Class ModUtilitiesTests
         Assert.Equal("", err)
         Assert.Equal(New Date(2018, 1, 1, 20, 30, 15), d)
     End Sub
+
+    <Theory>
+    <InlineData("..\..\f.pol", "C:\a\b\c", "C:\a\f.pol")>
+    <InlineData("..\b\f.pol", "C:\a\b\c\", "C:\a\b\b\f.pol")>
+    <InlineData("\f.pol", "C:\a", "C:\a\f.pol")>
+    <InlineData("D:\p\f.pol", "C:\a", "D:\p\f.pol")>
+    <InlineData("/home/u/f.pol", "/home/r", "/home/u/f.pol")>
+    Public Sub ARelativeFilePathIsResolvedAgainstItsRootAndAnAbsoluteOneKept(path As String, root As String, expected As String)
+        Assert.Equal(expected, CommonFilesUtil.modUtilities.GetAbsoluteFilePath(path, root))
+    End Sub
 End Class
