@@ -543,10 +543,10 @@ Partial Public Class frmMain
                         ws.Cells(String.Format("B{0}", rowNum)).Value = IIf(s.alias = "", s.name, s.alias)
                         ws.Cells(String.Format("C{0}", rowNum)).Value = IIf(Double.IsNaN(s.sailArea), "n/a", Math.Round(s.sailArea, 2))
 
-                        ' D and E both get the min/max midpoint. Example: 10 and 16 give 13.0. If
-                        ' either value is NaN, both cells get "n/a".
+                        ' D gets the minimum and E the min/max midpoint. Example: 10 and 16 give
+                        ' 10.0 and 13.0. If either value is NaN, both cells get "n/a".
                         If Not (Double.IsNaN(s.minAws) Or Double.IsNaN(s.maxAws)) Then
-                            ws.Cells(String.Format("D{0}", rowNum)).Value = Math.Round(((s.minAws + s.maxAws) / 2), 1)
+                            ws.Cells(String.Format("D{0}", rowNum)).Value = Math.Round(s.minAws, 1)
                         Else
                             ws.Cells(String.Format("D{0}", rowNum)).Value = "n/a"
                         End If
