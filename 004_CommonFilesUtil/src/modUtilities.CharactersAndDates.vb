@@ -235,9 +235,9 @@ Partial Public Module modUtilities
         Try
             strDate = CleanupDate(strDate)
             Dim dateOK = True
-            Dim dateStr As String
+            Dim dateStr As String = strDate
             ' The part after "·" is the time and is checked alone. The part before it is kept as
-            ' the date.
+            ' the date. A string without "·" that holds a ":" is checked whole as a time.
             If strDate.Contains("·") Then ' contains both date and time so check each
                 dateStr = Split(strDate, "·", , CompareMethod.Binary)(1)
                 If Not IsDate(dateStr) Then Return False

@@ -79,6 +79,11 @@ Public Class ModUtilitiesTests
         Assert.Equal(New Date(2018, 1, 1, 20, 30, 15), d)
     End Sub
 
+    <Fact>
+    Public Sub ATimeWithoutADateIsValid()
+        Assert.True(CommonFilesUtil.modUtilities.IsValidDate("10:30:15", "yyyy-mm-dd"))
+    End Sub
+
     <Theory>
     <InlineData("..\..\f.pol", "C:\a\b\c", "C:\a\f.pol")>
     <InlineData("..\b\f.pol", "C:\a\b\c\", "C:\a\b\b\f.pol")>
