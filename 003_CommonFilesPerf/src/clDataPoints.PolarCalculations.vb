@@ -372,10 +372,10 @@ Partial Public Class clDataPoints
         If CalcBearingRef = True Then
 
           Dim BearingRef As Double
-          ' A near-zero y avoids dividing by it. The result is fixed at 90 when x > 0, and at 270
+          ' A near-zero y avoids dividing by it. The result is fixed at 90 when x < 0, and at 270
           ' otherwise, which includes a zero vector.
           If Math.Abs(yComponent) < 0.00001 Then
-            If xComponent > 0 Then
+            If xComponent < 0 Then
               BearingRef = 90
             Else
               BearingRef = 270
@@ -383,10 +383,10 @@ Partial Public Class clDataPoints
           Else
             ' The angle is 0–90 from the absolute ratio and is then placed by sign. For example, y
             ' = -1, x = -1 gives 45, and y = 1, x = 1 gives 225. When y > 0 and x = 0 exactly, the
-            ' value stays at this angle.
+            ' first branch gives 180.
             BearingRef = Math.Atan(Math.Abs(xComponent / yComponent)) * 180 / Math.PI
 
-            If yComponent > 0 And xComponent < 0 Then
+            If yComponent > 0 And xComponent <= 0 Then
               BearingRef = 180 - BearingRef
             ElseIf yComponent < 0 Then
               If xComponent > 0 Then BearingRef = 360 - BearingRef Else BearingRef = BearingRef

@@ -292,6 +292,8 @@ skp2:
                     If opts.dcPerfVar.ContainsKey("CBSP") Then
                         If Double.IsNaN(ph.Average("CBSP")) = False Then
                             rowData.Add(JalneRel.Misc.MathRound(ph.Average("CBSP"), 1))
+                        Else
+                            rowData.Add("")
                         End If
                         colNo = colNo + 1
                         If opts.dcPerfVar("CBSP").SignDependsOnTack = True Or opts.dcPerfVar("CBSP").InvertSign = True Then
@@ -304,6 +306,8 @@ skp2:
                                 If opts.dcPerfVar("CBSP").SignDependsOnTack And ph.PhaseTack = TackEnum.Port Then val1 = -val1
                                 If opts.dcPerfVar("CBSP").InvertSign Then val1 = -val1
                                 rowData.Add(JalneRel.Misc.MathRound(val1, 1))
+                            Else
+                                rowData.Add("")
                             End If
                             colNo = colNo + 1
                         End If
@@ -335,12 +339,16 @@ skp2:
                         ' difference from that reference.
                         val1 = refAverages("Hdg") + JalneRel.Angles.Angle360Diff(refAverages("Hdg"), val1)
                         rowData.Add(Math.Round(val1, 1))
+                    Else
+                        rowData.Add("")
                     End If
                     colNo = colNo + 1
                     If Double.IsNaN(ph.Average("CoG")) = False Then
                         val2 = JalneRel.Angles.Angle360(ph.Average("CoG"))
                         val2 = refAverages("CoG") + JalneRel.Angles.Angle360Diff(refAverages("CoG"), val2)
                         rowData.Add(Math.Round(val2, 1))
+                    Else
+                        rowData.Add("")
                     End If
                     colNo = colNo + 1
                     lastCol = colNo
@@ -370,6 +378,8 @@ skp2:
                                             If opts.dcPerfVar(perfVar.Name).SignDependsOnTack And ph.PhaseTack = TackEnum.Port Then val2 = -val2
                                             If opts.dcPerfVar(perfVar.Name).InvertSign Then val2 = -val2
                                             rowData.Add(JalneRel.Misc.MathRound(val2, perfVar.Decimals))
+                                        Else
+                                            rowData.Add("n/a")
                                         End If
                                     End If
                                 End If

@@ -190,4 +190,68 @@ Public Class DataPointsTests
         dp.UpdateSails(evs, #6/15/2024 10:00:00 AM#, #6/15/2024 10:20:00 AM#)
         Assert.Equal({"", "J2", "J2"}, Enumerable.Range(0, 3).Select(Function(i) dp.SailsUp(i).Headsail).ToArray)
     End Sub
+    ''' <summary>
+    ''' Separate latitude and longitude fields in signed decimal degrees, without hemisphere
+    ''' letters: a southern and western position keeps its signs.
+    ''' </summary>
+    <Fact>
+    Public Sub SignedDecimalLatLonFieldsKeepTheirSigns()
+        Dim dp As New CommonFilesPerf.clDataPoints(New Dictionary(Of String, clPerfVariable), New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Dim gps = dp.GetGPSFromArray({"10:00:00", "-33.5", "-70.25"}, False, False, Nothing, New clPerfVariable With {.PositionInLog = 1}, New clPerfVariable With {.PositionInLog = 2}, err)
+        Assert.Equal("", err)
+        Assert.Equal({-33.5, -70.25}, {gps.Lat, gps.Lon})
+    End Sub
+    ''' <summary>
+    ''' The reference bearing of the over-ground minus the through-water velocity (speeds and
+    ''' bearings as s15667/s70744 and s15707/s77660) lies opposite that difference, as in the
+    ''' neighbouring quadrants: 6 kn over ground and 5 kn through the water, both at 0 deg, give 180;
+    ''' 1 kn over ground at 90 deg with no speed through the water gives 270.
+    ''' </summary>
+    <Theory>
+    <InlineData(6.0, 0.0, 5.0, 0.0, 180.0)>
+    <InlineData(1.0, 90.0, 0.0, 0.0, 270.0)>
+    Public Sub BearingRefLiesOppositeTheDifferenceVector(sog As Double, cog As Double, stw As Double, hdg As Double, expected As Double)
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"s15707", "s77660", "s15667", "s70744", "s78695", "s80274"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        dp.InitializeDatapoints(1)
+        dp.InitializeDatapoint(0, #6/15/2024 10:00:00 AM#)
+        dp.Value(0, "s15667") = sog : dp.Value(0, "s70744") = cog : dp.Value(0, "s15707") = stw : dp.Value(0, "s77660") = hdg
+        Dim calc = GetType(CommonFilesPerf.clDataPoints).GetMethod("CalcBearingRefVariables", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Assert.Equal(0, calc.Invoke(dp, {True, False}))
+        Assert.Equal(expected, CDbl(dp.Value(0, "s78695")))
+    End Sub
+
+    ''' <summary>
+    ''' Points appended to an empty set are found by their time.
+    ''' </summary>
+    <Fact>
+    Public Sub PointsAppendedToAnEmptySetAreFoundByTime()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim src = ThreePoints(pvs)
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        Dim err As String = ""
+        Assert.True(dp.AppendNewDatapoints(src, err), err)
+        Assert.Equal(1, dp.GetPtIndexFromDateTime(#6/15/2024 10:10:00 AM#))
+    End Sub
+
+    ''' <summary>
+    ''' Appended points take their own positions and values, and leave the source's as they were.
+    ''' </summary>
+    <Fact>
+    Public Sub AppendedPointsHaveTheirOwnPositionAndValues()
+        Dim pvs As Dictionary(Of String, clPerfVariable) = Nothing
+        Dim src = ThreePoints(pvs)
+        Dim dp As New CommonFilesPerf.clDataPoints(pvs, New CommonFilesUtil.clErrorHandling)
+        dp.InitializeDatapoints(1)
+        dp.InitializeDatapoint(0, #6/15/2024 9:00:00 AM#)
+        Dim err As String = ""
+        Assert.True(dp.AppendNewDatapoints(src, err), err)
+        dp.Value(1, "TWS") = 20.0
+        Assert.Equal({1, 2, 3}, Enumerable.Range(1, 3).Select(Function(i) dp.Index(i)).ToArray)
+        Assert.Equal({0, 10.0}, {src.Index(0), CDbl(src.Value(0, "TWS"))})
+    End Sub
 End Class

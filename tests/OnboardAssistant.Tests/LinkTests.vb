@@ -101,11 +101,13 @@ Public Class LinkTests
             Dim reply As String = Path.Combine(day.Folder, "latestposition.txt")
             File.WriteAllText(reply,
                 "IMEI:               123456,MOMSN:              4,Transmit Time:      2023-05-21 18:06:39,IridiumLatitude:    -12.5,IridiumLongitude:   7.25," & vbLf &
-                "IMEI:               234567,MOMSN:              9,Transmit Time:      2023-05-21 18:10:02,IridiumLatitude:    43.25,IridiumLongitude:   -1.5," & vbLf)
+                "IMEI:               234567,MOMSN:              9,Transmit Time:      2023-05-21 18:10:02,IridiumLatitude:    43.25,IridiumLongitude:   -1.5," & vbLf &
+                "IMEI:               300234010753370,MOMSN:              2,Transmit Time:      2023-05-21 18:12:00,IridiumLatitude:    50.5,IridiumLongitude:   1.25," & vbLf)
             Directory.CreateDirectory(Path.Combine(day.Folder, "__AIS_wip_64bit"))
             Dim boats As New List(Of modModels.PosReportBoat) From {
                 New modModels.PosReportBoat With {.MMSI = "123456", .BoatName = "Alpha", .AdrenaId = "A1"},
-                New modModels.PosReportBoat With {.MMSI = "234567", .BoatName = "Bravo", .AdrenaId = "B2"}}
+                New modModels.PosReportBoat With {.MMSI = "234567", .BoatName = "Bravo", .AdrenaId = "B2"},
+                New modModels.PosReportBoat With {.MMSI = "300234010753370", .BoatName = "Charlie", .AdrenaId = "C3"}}
 
             Using ais As New frmAIS_Sat(boats, New Uri(reply).AbsoluteUri, AppState.LastSentMessage, False, 10)
                 Dim fetch As Task(Of modModels.Result) = ais.GetBoatData(False)
@@ -114,7 +116,58 @@ Public Class LinkTests
                 Dim report As String = File.ReadAllText(fetch.Result.Message)
                 Assert.Contains("Designator=A1, ObjectType=2, ObjectSubType=81,123000,S,0071500,E,ReportTime=2023-05-21T18:06:39Z", report)
                 Assert.Contains("Designator=B2, ObjectType=2, ObjectSubType=81,431500,N,0013000,W,ReportTime=2023-05-21T18:10:02Z", report)
+                ' A tracker ID as the service gives it, fifteen digits, is matched too.
+                Assert.Contains("Designator=C3, ObjectType=2, ObjectSubType=81,503000,N,0011500,E,ReportTime=2023-05-21T18:12:00Z", report)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheTrackerLinkReadsThePositionsUnderACommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Using day As New OnboardDay()
+            Dim reply As String = Path.Combine(day.Folder, "latestposition.txt")
+            File.WriteAllText(reply, "IMEI:               123456,Transmit Time:      2023-05-21 18:06:39,IridiumLatitude:    -12.5,IridiumLongitude:   7.25," & vbLf)
+            Directory.CreateDirectory(Path.Combine(day.Folder, "__AIS_wip_64bit"))
+            Dim boats As New List(Of modModels.PosReportBoat) From {New modModels.PosReportBoat With {.MMSI = "123456", .AdrenaId = "A1"}}
+            Using ais As New frmAIS_Sat(boats, New Uri(reply).AbsoluteUri, AppState.LastSentMessage, False, 10)
+                For Each name In {"de-DE", "fr-FR"}
+                    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+                    Try
+                        Dim fetch As Task(Of modModels.Result) = ais.GetBoatData(False)
+                        Assert.True(OnboardDay.WaitFor(Function() fetch.IsCompleted, 5000))
+                        Assert.Contains("Designator=A1, ObjectType=2, ObjectSubType=81,123000,S,0071500,E,", File.ReadAllText(fetch.Result.Message))
+                    Finally
+                        Threading.Thread.CurrentThread.CurrentCulture = culture
+                    End Try
+                Next
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheVSparsStreamWritesDecimalsWithAPointUnderACommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Using day As New OnboardDay(), peer As New Net.Sockets.UdpClient(New Net.IPEndPoint(Net.IPAddress.Loopback, 0)), vsp As New frmUDPtoVSpars
+            ' InitializeForm stops here at the string table's stand-in, which names the mapping
+            ' grid's columns; the form gets the column that Start reads. The stream sends a rake
+            ' of 2.5 entered by hand.
+            vsp.dgVarMapping.Columns.Add(StringTable.GetString(82854), "")
+            vsp.txtSendIP.Text = "127.0.0.1"
+            vsp.numSendPort.Value = CType(peer.Client.LocalEndPoint, Net.IPEndPoint).Port
+            vsp.rdbSendNMEA_VSPARS.Checked = True
+            vsp.numSailingRake.Value = 2.5D
+            Dim got As Task(Of Net.Sockets.UdpReceiveResult) = peer.ReceiveAsync()
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Try
+                SailingDayTests.Click(vsp.btnStartStream)
+                Assert.True(OnboardDay.WaitFor(Function() got.IsCompleted, 5000))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+                SailingDayTests.Click(vsp.btnStopStream)
+            End Try
+            Dim sep As String = StringTable.GetString(19329)
+            Assert.Contains(sep & "2.5" & sep, Text.Encoding.ASCII.GetString(got.Result.Buffer))
         End Using
     End Sub
 

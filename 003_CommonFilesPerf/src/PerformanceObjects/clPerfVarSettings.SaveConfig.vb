@@ -295,10 +295,10 @@ Partial Public Class clPerfVarSettings
                         pv.FromXElement(el, "")
                         Select Case pv.CalculationType
                             Case CalculatedPerfVarType.FromGPS, CalculatedPerfVarType.FromPolar
-                                ' GPS- and polar-derived entries are removed only when they are
-                                ' known variables. Other such entries stay and are not re-added
-                                ' below.
-                                If bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name) Then
+                                ' GPS- and polar-derived entries are removed with the calculated
+                                ' variables, and known ones also with the known variables, as they
+                                ' are re-added below.
+                                If bSaveCalcVars Or (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
                                     lOthers.Add(el)
                                 End If
                             Case CalculatedPerfVarType.Formula, CalculatedPerfVarType.Average, CalculatedPerfVarType.Derivative, CalculatedPerfVarType.FromTable
@@ -338,8 +338,8 @@ Partial Public Class clPerfVarSettings
                     ElseIf pv.CalculationType = CalculatedPerfVarType.Derivative And bSaveCalcVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.Discretize And bSaveDiscretizedVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.FromTable And bSaveCalcVars = False Then
-                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromGPS And bSaveCalcVars = False Then
-                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromPolar And bSaveCalcVars = False Then
+                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromGPS And bSaveCalcVars = False And Not (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
+                    ElseIf pv.CalculationType = CalculatedPerfVarType.FromPolar And bSaveCalcVars = False And Not (bSaveKnownVars And PerfConstants.KNOWN_PERF_VARS.Contains(pv.Name)) Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ReadInLog And bSavePerfVars = False And bSaveKnownVars = False Then
                     ElseIf pv.CalculationType = CalculatedPerfVarType.ManualEntry And bSaveManualEntryVars = False Then
                     Else
