@@ -355,7 +355,7 @@ skp2:
                     ' Leeway is the negated wrapped difference between average heading and average
                     ' course, rounded to 0.1.
                     rowData.Add(JalneRel.Misc.MathRound(-JalneRel.Angles.Angle360Diff(ph.Average("Hdg"), ph.Average("CoG")), 1))
-                    If opts.ExtraBSPCalibVars.Count > 0 Then
+                    If Not IsNothing(opts.ExtraBSPCalibVars) AndAlso opts.ExtraBSPCalibVars.Count > 0 Then
                         For varIdx = 0 To opts.ExtraBSPCalibVars.Count - 1
                             colNo = colNo + 1
                             Try
@@ -512,7 +512,7 @@ skp2:
                 ws.Cells(XLNumberToLetter(colNo) & summaryRow).Formula = "=AVERAGE(" & XLNumberToLetter(colNo) & firstDataRow & ":" & XLNumberToLetter(colNo) & rowNo - 1 & ")"
 
 
-                If opts.ExtraBSPCalibVars.Count > 0 Then
+                If Not IsNothing(opts.ExtraBSPCalibVars) AndAlso opts.ExtraBSPCalibVars.Count > 0 Then
                     For varIdx = 0 To opts.ExtraBSPCalibVars.Count - 1
                         colNo = colNo + 1
                         Try

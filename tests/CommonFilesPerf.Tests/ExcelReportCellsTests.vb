@@ -260,6 +260,35 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' Options with no extra-variable list give a whole calibration sheet, ending at Leeway.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationSheetIsWrittenWithoutAnExtraVariableList()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phases(8)() As List(Of clPhase)
+        For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
+            phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
+        Next
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = Nothing}
+        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
+        For i = 0 To 5
+            ph.Average(pvs.Keys(i)) = 10 + i
+        Next
+        phases(SailingModeEnum.Upwind)(TackEnum.Port).Add(ph)
+        opts.PHs.Add(ph)
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Calibration")
+            GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
+            Assert.Equal("Leeway", ws.Cells(1, 13).Value)
+            Assert.Equal(-1.0, ws.Cells(7, 13).Value)
+            Assert.Equal("=AVERAGE(M7:M7)", ws.Cells(2, 13).Formula)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A phase with no average for a variable leaves its cells blank, and each later value of the
     ''' phase's detail row stays under its own header.
     ''' </summary>
