@@ -353,8 +353,12 @@ skp2:
                     colNo = colNo + 1
                     lastCol = colNo
                     ' Leeway is the negated wrapped difference between average heading and average
-                    ' course, rounded to 0.1.
-                    rowData.Add(JalneRel.Misc.MathRound(-JalneRel.Angles.Angle360Diff(ph.Average("Hdg"), ph.Average("CoG")), 1))
+                    ' course, rounded to 0.1. It stays blank when either average is missing.
+                    If Double.IsNaN(ph.Average("Hdg")) = False And Double.IsNaN(ph.Average("CoG")) = False Then
+                        rowData.Add(JalneRel.Misc.MathRound(-JalneRel.Angles.Angle360Diff(ph.Average("Hdg"), ph.Average("CoG")), 1))
+                    Else
+                        rowData.Add("")
+                    End If
                     If Not IsNothing(opts.ExtraBSPCalibVars) AndAlso opts.ExtraBSPCalibVars.Count > 0 Then
                         For varIdx = 0 To opts.ExtraBSPCalibVars.Count - 1
                             colNo = colNo + 1

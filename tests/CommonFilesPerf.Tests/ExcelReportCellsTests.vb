@@ -289,12 +289,13 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
-    ''' A phase with no average for a variable leaves its cells blank, and each later value of the
-    ''' phase's detail row stays under its own header.
+    ''' A phase with no average for a variable leaves its cells blank (Leeway too, for Hdg or CoG),
+    ''' and each later value of the phase's detail row stays under its own header.
     ''' </summary>
     <Theory>
     <InlineData("CBSP")>
     <InlineData("Hdg")>
+    <InlineData("CoG")>
     <InlineData("Heel")>
     Public Sub CalibrationSheetKeepsLaterColumnsPastANaNAverage(nanVar As String)
         Dim pvs As New Dictionary(Of String, clPerfVariable)
@@ -317,9 +318,10 @@ Public Class ExcelReportCellsTests
             GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
             Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
             Dim row = Enumerable.Range(3, 20).First(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port")
-            For Each h In {"VMG", "BspOut", "CoG", "Trim"}
+            For Each h In {"VMG", "BspOut", "CoG", "Trim"}.Except({nanVar})
                 Assert.Equal(CDbl(ph.Average(h)), CDbl(ws.Cells(row, col(h)).Value))
             Next
+            Assert.Equal(nanVar = "Hdg" Or nanVar = "CoG", ws.Cells(row, col("Leeway")).Value Is Nothing)
         End Using
     End Sub
 End Class
