@@ -167,8 +167,8 @@ Partial Public Class clExcelPerfReport
 
                                 ' The first entry gets no separator because an unset array
                                 ' element is Nothing, and VB compares Nothing as equal to "".
-                                ' For example, two sails give "Genoa 1.25\nMain 0.5".
-                                strBin(i, o) += IIf(strBin(i, o) = "", "", "\n") & sailNme & " " & _
+                                ' For example, two sails give "Genoa 1.25" & vbLf & "Main 0.5".
+                                strBin(i, o) += IIf(strBin(i, o) = "", "", vbLf) & sailNme & " " & _
                                         CommonFilesUtil.JalneRel.Misc.MathRound(dcSailsUpToTimePerBin(sailNme), 2)
 
                                 ' pick the colour of the first 2 sails

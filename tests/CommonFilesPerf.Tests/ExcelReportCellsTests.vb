@@ -181,6 +181,27 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The per-sail report puts each sail of a bin on its own line of the bin's cell, the sail with the
+    ''' most time first.
+    ''' </summary>
+    <Fact>
+    Public Sub PerSailReportPutsEachSailOfABinOnItsOwnLine()
+        Dim stats As New Dictionary(Of String, Double(,)) From {{"J1", {{0.5}}}, {"J2", {{1.25}}}}
+        Dim colours As New Dictionary(Of String, Color) From {{"J1", Color.Red}, {"J2", Color.Blue}}
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTWSTWA_PerSail_Report({"J1", "J2"}, colours, stats, stats, stats, {10.0}, {40.0}, False, "Sails", "hours", True, True, True, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Bin Reports")
+                Assert.Contains("J2 1.25" & vbLf & "J1 0.5", ws.Cells(ws.Dimension.Address).Select(Function(c) CStr(c.Value)))
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The data-stats report with no charting data returns no path and tells the caller why.
     ''' </summary>
     <Fact>
