@@ -78,6 +78,8 @@ Partial Public Class clExcelPerfReport
                 Dim iCol As Integer = 1
                 Dim lstCol As Integer = iCol
                 ws.Cells(XLNumberToLetter(lstCol) & (startRange + 1)).Value = "Time"
+                ' A width of 18 fits the date and time of day written below, e.g. "15/06/24 10:30 AM".
+                ws.Column(lstCol).Width = 18
                 lstCol += 1
                 ws.Cells(XLNumberToLetter(lstCol) & (startRange + 1)).Value = "From Tack"
                 ws.Column(lstCol).AutoFit(5)
@@ -110,8 +112,8 @@ Partial Public Class clExcelPerfReport
 
                 For j As Integer = 0 To UBound(validTJs)
                     lstCol = iCol
-                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = Format(validTJs(j).DateTime, "Short Date")
-                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Style.Numberformat.Format = "dd/mm/yy hh:nn AM/PM"
+                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).DateTime
+                    ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Style.Numberformat.Format = "dd/mm/yy hh:mm AM/PM"
                     lstCol += 1
                     ws.Cells(XLNumberToLetter(lstCol) & (startCol + j)).Value = validTJs(j).SailsUp.Label(False, True, False)
                     lstCol += 1

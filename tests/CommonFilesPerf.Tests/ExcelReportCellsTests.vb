@@ -181,6 +181,28 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The tack/jibe report's Time column gives each manoeuvre its own time of day.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportWritesEachManoeuvresTimeOfDay()
+        Dim tjs As New clTackJibes
+        For Each t In {#6/15/2024 10:30:00 AM#, #6/15/2024 2:45:00 PM#}
+            tjs.Add(New clTackJibe With {.DateTime = t, .IsTack = True, .IsValidCalib = True, .dcPerfVars = New Dictionary(Of String, clPerfVariable)})
+        Next
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1"}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Assert.Equal({#6/15/2024 10:30:00 AM#, #6/15/2024 2:45:00 PM#}, {"A5", "A6"}.Select(Function(a) DateTime.FromOADate(CDbl(ws.Cells(a).Value))).ToArray)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The per-sail report puts each sail of a bin on its own line of the bin's cell, the sail with the
     ''' most time first.
     ''' </summary>
