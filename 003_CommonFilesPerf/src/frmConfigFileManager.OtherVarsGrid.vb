@@ -563,7 +563,7 @@ Partial Public Class frmConfigFileManager
 
                     ' The old row is found by varToEdit.Name, so a renamed variable still has
                     ' its old entry removed. The removal comes before AddCalcVarToTable, so a
-                    ' failed add leaves the table without either version.
+                    ' failed add puts the original variable back.
                     calcVarTable.AcceptChanges()
                     If calcVarTable.Rows.Count > 0 Then
                         For Each row As DataRow In calcVarTable.Rows
@@ -578,6 +578,7 @@ Partial Public Class frmConfigFileManager
                     errorMessage = ""
                     If Not AddCalcVarToTable(editedVar, errorMessage) Then
                         errHandler.Message(errorMessage, clErrorHandling.MessageTypeEnum.ExceptionTrap)
+                        AddCalcVarToTable(varToEdit, errorMessage)
                     End If
                     ' The grid is sorted ascending by type again, unless it already has an
                     ' ascending sort.
