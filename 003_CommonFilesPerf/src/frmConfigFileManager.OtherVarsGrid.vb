@@ -419,8 +419,14 @@ Partial Public Class frmConfigFileManager
             End If
             dgOtherVars.SuspendLayout()
             For n = 0 To otherVarTable.Rows.Count - 1
-                ' Every row in otherVarTable gets the value, whatever its variable type.
-                otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = newDecimal
+                ' Scalars get the value, angles three decimals; text variables keep none.
+                Select Case Convert.ToString(otherVarTable.Rows(n).Item(c_OtherVars_VariableType))
+                    Case c_VarType_Text
+                    Case c_VarType_Angle_180, c_VarType_Angle_360
+                        otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = 3
+                    Case Else
+                        otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = newDecimal
+                End Select
             Next
             dgOtherVars.ResumeLayout()
         End If
