@@ -70,6 +70,7 @@ Partial Public Class frmConfigFileManager
                     For i = 0 To dgOtherVars.RowCount - 1
                         SetOtherVariableCellsEnabled(i, preservedVariableNames)
                     Next
+                    dgOtherVars.ResumeLayout(False)
                 End If
                 manager.ResumeBinding()
                 dgOtherVars.ResumeLayout()
