@@ -390,4 +390,11 @@ Public Class EventsFileTests
                                                                                             False, "", False, False, False, 0, 1, 0, 0, False, Nothing, False, err)
         Assert.Equal(Double.NaN, CDbl(res(1)(0).Average("HeelTarget")))
     End Sub
+
+    <Fact>
+    Public Sub RaceCoursePolygonIsAClosedOuterRing()
+        Dim c As New clKmlRaceCourse With {.dblLatBot = 50.1, .dblLonBot = -1.2, .dblLatTop = 50.2, .dblLonTop = -1.1}
+        Dim ring = c.ToXml_PlaceMark().Element("MultiGeometry").Element("Polygon").Element("outerBoundaryIs").Element("LinearRing")
+        Assert.Equal("-1.2,50.1,0 -1.1,50.1,0 -1.1,50.2,0 -1.2,50.2,0 -1.2,50.1,0", ring.Element("coordinates").Value.Trim())
+    End Sub
 End Class

@@ -76,11 +76,12 @@ Namespace PerformanceObjects
             xElinner.Add(xEl2)
 
             xEl2 = New XElement("coordinates")
-            ' Each point is written as longitude,latitude,altitude and points are separated by
-            ' spaces. With bottom lat 50.1, lon -1.2 and top lat 50.2, lon -1.1 this gives
-            ' "-1.2,50.1,0 -1.1,50.2,0 ".
-            xEl2.SetValue(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},0 {2},{3},0 ", Me.dblLonBot, Me.dblLatBot, Me.dblLonTop, Me.dblLatTop))
-            xElinner.Add(xEl2)
+            ' The outer ring is the box with the bottom and top points as opposite corners, closed on
+            ' its first point. Each point is written as longitude,latitude,altitude and points are
+            ' separated by spaces. With bottom lat 50.1, lon -1.2 and top lat 50.2, lon -1.1 this gives
+            ' "-1.2,50.1,0 -1.1,50.1,0 -1.1,50.2,0 -1.2,50.2,0 -1.2,50.1,0 ".
+            xEl2.SetValue(String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},0 {2},{1},0 {2},{3},0 {0},{3},0 {0},{1},0 ", Me.dblLonBot, Me.dblLatBot, Me.dblLonTop, Me.dblLatTop))
+            xElinner.Add(New XElement("outerBoundaryIs", New XElement("LinearRing", xEl2)))
 
 
             xElinner = New XElement("LineString")
