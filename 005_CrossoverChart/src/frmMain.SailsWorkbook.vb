@@ -689,7 +689,7 @@ Partial Public Class frmMain
 
                 ws.Cells("A1").Value = "Hull DataSets"
                 ws.Cells("B1").Value = ResourceHolder.sk(4661)
-                ws.Cells("P83").Value = 1
+                ws.Cells("B2").Value = 1
                 ws.Cells("C1").Value = ResourceHolder.sk(21598)
                 ws.Cells("C2").Value = 1.15
                 ws.Cells("D1").Value = ResourceHolder.sk(21631)
