@@ -711,7 +711,7 @@ Partial Public Class frmMain
                 ' label key.
                 ws.Cells("S1").Value = 9.99
                 ws.Cells("S2").Value = 1.0
-                ws.Cells("B9").Value = 0.074
+                ws.Cells("S3").Value = 0.074
                 ws.Cells("S4").Value = 1.16
                 ws.Cells(ResourceHolder.sk(25227)).Value = ResourceHolder.sk(25232)
 
