@@ -719,7 +719,7 @@ Partial Public Class frmMain
                 ws.Cells(ResourceHolder.sk(25254)).Value = 2.0
                 ws.Cells(ResourceHolder.sk(25259)).Value = 0.096
                 ws.Cells(ResourceHolder.sk(25264)).Value = 1.04
-                ws.Cells("B37").Value = ResourceHolder.sk(25232)
+                ws.Cells("S10").Value = ResourceHolder.sk(25232)
 
                 ws.Cells(ResourceHolder.sk(25269)).Value = 19.99
                 ws.Cells(ResourceHolder.sk(25276)).Value = 3.0
@@ -787,7 +787,7 @@ Partial Public Class frmMain
                 ws.Cells(ResourceHolder.sk(25657)).Value = 0.493
                 ws.Cells(ResourceHolder.sk(25664)).Value = ResourceHolder.sk(25479)
 
-                ws.Cells("P37").Value = 100.0
+                ws.Cells("S66").Value = 100.0
                 ws.Cells(ResourceHolder.sk(25671)).Value = 14.0
                 ws.Cells(ResourceHolder.sk(25678)).Value = 0.655
                 ws.Cells(ResourceHolder.sk(25685)).Value = 0.404
