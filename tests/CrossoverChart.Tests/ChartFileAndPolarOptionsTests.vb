@@ -177,4 +177,22 @@ Public Class ChartFileAndPolarOptionsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AdrenaMaxSeaPolarTypeIsTakenOnOK()
+        Using w As New MainWindow
+            w.Form.Show()
+            ' A TWS x TWA table (its reader's separators are hidden strings here: only the OK is checked).
+            Dim polarPath As String = w.InFolder("polar.pol")
+            IO.File.WriteAllLines(polarPath, {"TWA\TWS" & vbTab & "6" & vbTab & "10", "40" & vbTab & "4.5" & vbTab & "6.0"})
+            Dim opts = w.Chart.Options
+            Dim OptionsField = Function(name As String) GetType(CrossoverChartUC.frmOptions).GetField("_" & name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(opts)
+            w.Form.mnuPolarDisplayOptions.PerformClick()
+            DirectCast(OptionsField("txtP_PolarFilePath"), TextBox).Text = polarPath
+            DirectCast(OptionsField("txtP_PolarFileType"), TextBox).Text = "AdrenaMaxSea"
+            opts.HasPolar = True
+            DirectCast(OptionsField("OK_Button"), Button).PerformClick()
+            Assert.False(opts.Visible)
+        End Using
+    End Sub
+
 End Class

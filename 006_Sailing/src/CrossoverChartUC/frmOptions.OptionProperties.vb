@@ -140,7 +140,7 @@ Partial Public Class frmOptions
                 bValid = False
             End If
 
-            Dim validPolarFileTypes() As String = {"DECKMAN", "EXPEDITION", "ADRENA", "SAILINGPERFORMANCE", "CSV"}
+            Dim validPolarFileTypes() As String = {"DECKMAN", "EXPEDITION", "ADRENA", "ADRENAMAXSEA", "SAILINGPERFORMANCE", "CSV"}
             If Not validPolarFileTypes.Contains(txtP_PolarFileType.Text.ToUpper) Then
                 ' A "PolarManager" type is accepted and rewritten in the text box as
                 ' "SailingPerformance". This check therefore changes the form as well as
