@@ -229,13 +229,15 @@ Public Class frmAIS_Sat
                         ' the next <BR> is read. A reply without <PRE> throws here; the Catch logs
                         ' it and only this boat is skipped.
                         res = Split(res, "<BR>")(0)
-                        res = res.Replace("  ", ",")
+                        ' The padding after a key's colon is dropped first, so only the two spaces
+                        ' that part fields become a comma and each value stays with its key.
+                        res = System.Text.RegularExpressions.Regex.Replace(res, ":\s+", ":").Replace("  ", ",")
                         Dim lines() As String = Split(res, ",")
                         For i = 0 To UBound(lines)
                             If Not lines(i).Contains(":") Then Continue For
                             Dim parts() As String = Split(lines(i), ":", 2)
                             If parts.Length < 0 Then Continue For
-                            Dim key As String = parts(0).ToLower
+                            Dim key As String = parts(0).Trim.ToLower
                             Select Case key
                                 Case "iridiumlatitude"
                                     boat.lat = parts(1).Replace(vbLf, "")

@@ -122,6 +122,26 @@ Public Class LinkTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("2023-05-21 18:06:39")>
+    Public Sub TheTrackerLinkReadsAPerBoatReplyInTheServicesForm(time As String)
+        Using day As New OnboardDay()
+            ' Any other base URL gets each boat by itself, "&imei=<id>" appended: a record in a <PRE>
+            ' block, a field a line, its value padded off its key.
+            Dim reply As String = Path.Combine(day.Folder, "position")
+            File.WriteAllText(reply & "&imei=123456", "<PRE>IMEI:               123456," & vbLf & "Transmit Time:      " & time & "," & vbLf &
+                "IridiumLatitude:    -12.5," & vbLf & "IridiumLongitude:   7.25," & vbLf & "<BR><PRE>")
+            Directory.CreateDirectory(Path.Combine(day.Folder, "__AIS_wip_64bit"))
+            Dim boats As New List(Of modModels.PosReportBoat) From {New modModels.PosReportBoat With {.MMSI = "123456", .AdrenaId = "A1"}}
+            Using ais As New frmAIS_Sat(boats, New Uri(reply).AbsoluteUri, AppState.LastSentMessage, False, 10)
+                Dim fetch As Task(Of modModels.Result) = ais.GetBoatData(False)
+                Assert.True(OnboardDay.WaitFor(Function() fetch.IsCompleted, 5000))
+                Assert.True(fetch.Result.Success, fetch.Result.Message)
+                Assert.Contains("Designator=A1, ObjectType=2, ObjectSubType=81,123000,S,0071500,E,ReportTime=2023-05-21T18:06:39Z", File.ReadAllText(fetch.Result.Message))
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub TheTrackerLinkReadsThePositionsUnderACommaCulture()
         Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
