@@ -303,7 +303,10 @@ Public Class frmAIS_Sat
                     Dim lonMinS As String = lonMin
                     While lonMinS.Length < 4 : lonMinS = "0" & lonMinS : End While
 
-                    Dim dt As DateTime = DateTime.Parse(boat.timestamp)
+                    ' The service writes its transmit time as "yy-MM-dd HH:mm:ss UTC", which
+                    ' DateTime.Parse reads in no culture; other forms still go to DateTime.Parse.
+                    Dim dt As DateTime
+                    If Not DateTime.TryParseExact(boat.timestamp.Trim, "yy-MM-dd HH:mm:ss 'UTC'", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) Then dt = DateTime.Parse(boat.timestamp)
 
                     ' With lat -12.5 and lon 7.25 the record holds "123000,S,0071500,E"; degrees
                     ' are padded to two and three digits. Each record starts with a line feed, so

@@ -124,6 +124,7 @@ Public Class LinkTests
 
     <Theory>
     <InlineData("2023-05-21 18:06:39")>
+    <InlineData("23-05-21 18:06:39 UTC")>
     Public Sub TheTrackerLinkReadsAPerBoatReplyInTheServicesForm(time As String)
         Using day As New OnboardDay()
             ' Any other base URL gets each boat by itself, "&imei=<id>" appended: a record in a <PRE>
