@@ -464,13 +464,13 @@ Partial Public Class frmAutoFileBackup
             End Select
             strCopyPath = strToFolderPath & IO.Path.DirectorySeparatorChar & strLastname
 
-            ' The write time and size are recorded before the copy, so they are updated even when
-            ' the copy or delete below throws.
+            IO.File.Copy(strFromFilePath, strCopyPath, True)
+
+            ' The write time and size are recorded once the copy is made, and before the delete
+            ' below, so a failed copy leaves the file counted as changed and it is tried again.
             GetDateTextBox(idx).Text = IO.File.GetLastWriteTime(strFromFilePath).ToString(DateFormatFileSave)
             Dim fi As New FileInfo(strFromFilePath)
             GetSizeTextBox(idx).Text = fi.Length
-
-            IO.File.Copy(strFromFilePath, strCopyPath, True)
 
             ' Index 0 is the empty entry, and any other choice turns the copy into a move. The
             ' delete runs only if the copy did not throw.

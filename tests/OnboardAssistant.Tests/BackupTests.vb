@@ -47,6 +47,29 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub AFailedCopyLeavesTheFileToBeBackedUpAgain()
+        Using day As New OnboardDay()
+            ' The copy of a file named "full" to /dev is written to /dev/full, a disk that is full.
+            Dim source As String = Path.Combine(day.Folder, "full")
+            File.WriteAllText(source, "time,bsp")
+            Dim settings As String = AppState.LastSentMessage & gstrOBA_FormControlsConfig_FileName
+            Dim first As New frmAutoFileBackup
+            first.InitializeForm(settings)
+            first.txtFilePath0.Text = source
+            first.txtToDir0.Text = "/dev"
+            first.cboFreq0.SelectedIndex = 1
+            first.Close()
+            first.Dispose()
+            Dim second As New frmAutoFileBackup
+            second.InitializeForm(settings)
+            Assert.True(OnboardDay.WaitFor(Function() second.lblNextBackup0.Text <> "full", 5000))
+            ' The stored size is not the file's, so the file still counts as changed.
+            Assert.Equal("0", second.txtLastFileSize0.Text)
+            second.Dispose()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AFolderChosenAfterTheFileAndTheIntervalIsBackedUpWhenDue()
         Using day As New OnboardDay()
             Dim source As String = Path.Combine(day.Folder, "log.csv")
