@@ -398,7 +398,7 @@ Partial Public Class frmMain
                     newEvent = frmTechProbEv.GetEvent
                 End If
 
-                If Not AppState.TechnicalProblemTypes.Contains(newEvent.Attribute) Then
+                If IsNothing(AppState.TechnicalProblemTypes) OrElse Not AppState.TechnicalProblemTypes.Contains(newEvent.Attribute) Then
                     If IsNothing(AppState.TechnicalProblemTypes) Then
                         ReDim AppState.TechnicalProblemTypes(0)
                     Else

@@ -260,4 +260,24 @@ Public Class MainFormEventsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ATechnicalProblemIsEditedWhenTheConfigurationHasNoTypes()
+        Dim types As String() = AppState.TechnicalProblemTypes
+        Using day As New OnboardDay()
+            AppState.TechnicalProblemTypes = Nothing
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now, .EventType = EventTypeEnum.TechnicalProblem, .Attribute = "Network"})
+            Try
+                Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                            f.txtComments.Text = "router"
+                                                            SailingDayTests.Click(f.btnOk)
+                                                        End Sub)
+                    EditEvent(day.Main, AppState.Data.Events.Ev(0))
+                End Using
+            Finally
+                AppState.TechnicalProblemTypes = types
+            End Try
+            Assert.Equal("router", ReadBack().Single().Comments)
+        End Using
+    End Sub
+
 End Class
