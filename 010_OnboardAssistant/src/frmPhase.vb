@@ -234,6 +234,9 @@ Public Class frmPhase
 
         dtpDuration.Value = CDate(Now.ToString("d") &
                                        "       " & SecondsToHourMinuteSecondsString(oldPh.Duration))
+        ' The edited phase's start and duration are the base that AdjustDuration shifts.
+        mintSecondsElapsed = oldPh.Duration
+        mdtLastValueForStartDateTimePicker = oldPh.StartTime
 
         txtComments.Text = oldPh.Comments
 

@@ -238,6 +238,26 @@ Public Class MainFormEventsTests
     End Sub
 
     <Fact>
+    Public Sub APhaseEditedToStartAMinuteEarlierKeepsItsEnd()
+        Using day As New OnboardDay()
+            Dim t0 As Date = Today.AddHours(10)
+            AppState.Data.Phases.Add(New clPhase(t0, t0.AddMinutes(5), Nothing))
+            ' The phases table hands the phase to the main form; the user sets the start a minute earlier and saves.
+            Using WhenShown(Of frmPhase)(Sub(f)
+                                             f.dtpStartDateTime.Focus()
+                                             f.dtpStartDateTime.Value = t0.AddMinutes(-1)
+                                             GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dtpStartDateTime, New Object() {New KeyEventArgs(Keys.Down)})
+                                             SailingDayTests.Click(f.btnSave)
+                                         End Sub)
+                GetType(frmMain).GetMethod("EditPhase", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {AppState.Data.Phases.Ph(0)})
+            End Using
+            Assert.Equal(t0.AddMinutes(5), AppState.Data.Phases.Ph(0).StopTime)
+            ' The note shown over the phase form closes itself.
+            OnboardDay.WaitFor(Function() Not Application.OpenForms.OfType(Of frmMessage)().Any(), 3000)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
         Using day As New OnboardDay()
             Dim strType As String = Nothing
