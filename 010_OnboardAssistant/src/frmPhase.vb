@@ -567,6 +567,7 @@ Public Class frmPhase
         ' saved start and the tags agree.
         mdtStartPhaseTime = Now()
         dtpStartDateTime.Value = mdtStartPhaseTime
+        mdtLastValueForStartDateTimePicker = mdtStartPhaseTime
         lblStart.Text = mdtStartPhaseTime.ToString("G")
 
         lblDuration.Text = "00:00:00"

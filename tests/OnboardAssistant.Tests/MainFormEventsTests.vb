@@ -258,6 +258,26 @@ Public Class MainFormEventsTests
     End Sub
 
     <Fact>
+    Public Sub AStoppedPhaseStartedAMinuteEarlierLastsAMinuteLonger()
+        Using day As New OnboardDay()
+            Dim f As frmPhase = CType(GetType(frmMain).GetProperty("PhaseForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(day.Main), frmPhase)
+            f.ResetForm(False, False, False, False, 0)
+            f.Show()
+            SailingDayTests.Click(f.btnStartPhase)
+            SailingDayTests.Click(f.btnStopPhase)
+            f.dtpStartDateTime.Focus()
+            f.dtpStartDateTime.Value = f.dtpStartDateTime.Value.AddMinutes(-1)
+            GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dtpStartDateTime, New Object() {New KeyEventArgs(Keys.Down)})
+            SailingDayTests.Click(f.btnSave)
+            ' The note shown over the phase form closes itself; then the form is closed.
+            OnboardDay.WaitFor(Function() Not Application.OpenForms.OfType(Of frmMessage)().Any(), 3000)
+            f.Locked = False
+            f.Close()
+            Assert.Equal(60, AppState.Data.Phases.Ph(0).Duration)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
         Using day As New OnboardDay()
             Dim strType As String = Nothing
