@@ -25,4 +25,15 @@ Public Class LatLonParsingTests
         Dim pt = LatLong.GPSPOSStringToLatLon(text, True)
         Assert.Equal({lat, lon}, {Math.Round(pt.Lat, 5), Math.Round(pt.Lon, 5)})
     End Sub
+
+    ' At 78 N the sun never sets at midsummer and never rises at midwinter: the day then runs
+    ' from 00:00:00 to 23:59:59, or sunset comes at its start and sunrise at its end.
+    <Theory>
+    <InlineData(6, 0, 86399)>
+    <InlineData(12, 86399, 0)>
+    Public Sub PolarDayAndNightGiveTheWholeDayOrNone(month As Integer, riseSeconds As Integer, setSeconds As Integer)
+        Dim d As New Date(2024, month, 21)
+        Assert.Equal(d.AddSeconds(riseSeconds), LatLong.GetSunriseSunsetTime(78, 15, d, True, 1))
+        Assert.Equal(d.AddSeconds(setSeconds), LatLong.GetSunriseSunsetTime(78, 15, d, False, 1))
+    End Sub
 End Class

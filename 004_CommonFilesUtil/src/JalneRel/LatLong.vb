@@ -216,6 +216,9 @@ Public Module LatLong
 
         'calculate the Sun's local hour angle
         Dim cosH As Double = (Math.Cos(zenith * D2R) - (sinDec * Math.Sin(dblLatN * D2R))) / (cosDec * Math.Cos(dblLatN * D2R))
+        ' Above 1 the sun never rises that day and below -1 it never sets. Sunrise then falls at the
+        ' day's end and sunset at its start (no daylight), or the other way round (daylight all day).
+        If Math.Abs(cosH) > 1 Then Return CDate(dtDate.ToString(global_time_format) & "," & secondsToTime(If((cosH > 1) = bSunrise, 86399, 0)))
 
         'finish calculating H and convert into hours
         Dim H As Double = 0.0F
