@@ -211,7 +211,7 @@ namespace RBSP
 		/// waiting for upper-level retrieving.
 		/// 
 		/// SV帧通过RBSPClient对象的事件直接抛至上层程序；其他帧解码后存入队列，以便主线程取用。
-		/// 发生异常时线程退出。
+		/// 连接出错时线程退出；单帧解码或事件处理出错时丢弃该帧，继续解码。
 		/// </summary>
 		private void DecoderWorker()
 		{
@@ -260,9 +260,8 @@ namespace RBSP
 				}
 				catch(Exception)
 				{
-					// Any failure, including one thrown by an SV handler, ends the loop for good;
-					// the thread is never restarted.
-					stopFlag = true;
+					// A malformed frame or a failing SV handler loses only that frame; decoding goes
+					// on with the next one.
 				}
 			}
 			threadRunning = false;

@@ -69,6 +69,25 @@ namespace RBSP.Tests
         }
 
         [Fact]
+        public void AnSVHandlerThatThrows_DoesNotStopTheLaterFrames()
+        {
+            using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(false, 0, Instruments()))
+            {
+                RBSPUdpClient client = new RBSPUdpClient(IPAddress.Loopback, (ushort)peer.Port, 2000);
+                int calls = 0;
+                client.RefreshedVarsChanged += (s, e) => { if (calls++ == 0) throw new InvalidOperationException("handler fault"); };
+                try
+                {
+                    Assert.Equal("7.25", SetUpAndWaitForValues(client).Data[5]);
+                }
+                finally
+                {
+                    client.Disconnect();
+                }
+            }
+        }
+
+        [Fact]
         public void NegativeReply_RaisesRequestFailedWithTheReason_AndTheClientStaysUsable()
         {
             using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(false, 0, Instruments()))
