@@ -225,6 +225,9 @@ namespace RBSP
 					// Blocks until a full frame arrives; stopFlag is checked only between reads,
 					// so a stop takes effect once this call returns or throws.
 					string strFrame = client.ReadFrame();
+					// Null means the peer has closed the stream, so no frame will follow.
+					if( strFrame == null)
+						break;
 					RBSPFrame frame = new RBSPFrame();
 					//读到的Frame内容复制到一个新生成的对象中，这句代码原先是扔在ReadFrame方法中的，为避免引用问题扔在这里 
 					frame.SetRawData( strFrame);

@@ -128,6 +128,27 @@ namespace RBSP.Tests
             }
         }
 
+        [Fact]
+        public void TcpPeerThatClosesTheConnection_LeavesRequestsTimingOut()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            RBSPTcpClient client = new RBSPTcpClient(IPAddress.Loopback, (ushort)((IPEndPoint)listener.LocalEndpoint).Port, 300);
+            client.Connect();
+            listener.AcceptSocket().Close();
+            listener.Stop();
+            try
+            {
+                System.Threading.Tasks.Task<RBSPClient.KeepAliveStatus> check = System.Threading.Tasks.Task.Run(() => client.KeepAlive());
+                Assert.True(check.Wait(3000), "the request hung");
+                Assert.Equal(RBSPClient.KeepAliveStatus.Ko, check.Result);
+            }
+            finally
+            {
+                client.Disconnect();
+            }
+        }
+
         /// <summary>
         /// The client never verifies the checksum of what it receives: a reply or a pushed frame
         /// with a wrong checksum is taken as it stands. The stand-in always sends correct frames,
