@@ -261,6 +261,10 @@ namespace RBSP
 				{
 					stopFlag = true;
 				}
+				catch(ObjectDisposedException)	//the client was closed by Disconnect before Stop
+				{
+					stopFlag = true;
+				}
 				catch(Exception)
 				{
 					// A malformed frame or a failing SV handler loses only that frame; decoding goes
