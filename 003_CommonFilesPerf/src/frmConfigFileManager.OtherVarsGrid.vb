@@ -70,6 +70,7 @@ Partial Public Class frmConfigFileManager
                     For i = 0 To dgOtherVars.RowCount - 1
                         SetOtherVariableCellsEnabled(i, preservedVariableNames)
                     Next
+                    dgOtherVars.ResumeLayout(False)
                 End If
                 manager.ResumeBinding()
                 dgOtherVars.ResumeLayout()
@@ -419,8 +420,14 @@ Partial Public Class frmConfigFileManager
             End If
             dgOtherVars.SuspendLayout()
             For n = 0 To otherVarTable.Rows.Count - 1
-                ' Every row in otherVarTable gets the value, whatever its variable type.
-                otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = newDecimal
+                ' Scalars get the value, angles three decimals; text variables keep none.
+                Select Case Convert.ToString(otherVarTable.Rows(n).Item(c_OtherVars_VariableType))
+                    Case c_VarType_Text
+                    Case c_VarType_Angle_180, c_VarType_Angle_360
+                        otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = 3
+                    Case Else
+                        otherVarTable.Rows(n).Item(c_OtherVars_Decimals) = newDecimal
+                End Select
             Next
             dgOtherVars.ResumeLayout()
         End If
@@ -563,7 +570,7 @@ Partial Public Class frmConfigFileManager
 
                     ' The old row is found by varToEdit.Name, so a renamed variable still has
                     ' its old entry removed. The removal comes before AddCalcVarToTable, so a
-                    ' failed add leaves the table without either version.
+                    ' failed add puts the original variable back.
                     calcVarTable.AcceptChanges()
                     If calcVarTable.Rows.Count > 0 Then
                         For Each row As DataRow In calcVarTable.Rows
@@ -578,6 +585,7 @@ Partial Public Class frmConfigFileManager
                     errorMessage = ""
                     If Not AddCalcVarToTable(editedVar, errorMessage) Then
                         errHandler.Message(errorMessage, clErrorHandling.MessageTypeEnum.ExceptionTrap)
+                        AddCalcVarToTable(varToEdit, errorMessage)
                     End If
                     ' The grid is sorted ascending by type again, unless it already has an
                     ' ascending sort.

@@ -689,7 +689,7 @@ Partial Public Class frmMain
 
                 ws.Cells("A1").Value = "Hull DataSets"
                 ws.Cells("B1").Value = ResourceHolder.sk(4661)
-                ws.Cells("P83").Value = 1
+                ws.Cells("B2").Value = 1
                 ws.Cells("C1").Value = ResourceHolder.sk(21598)
                 ws.Cells("C2").Value = 1.15
                 ws.Cells("D1").Value = ResourceHolder.sk(21631)
@@ -711,7 +711,7 @@ Partial Public Class frmMain
                 ' label key.
                 ws.Cells("S1").Value = 9.99
                 ws.Cells("S2").Value = 1.0
-                ws.Cells("B9").Value = 0.074
+                ws.Cells("S3").Value = 0.074
                 ws.Cells("S4").Value = 1.16
                 ws.Cells(ResourceHolder.sk(25227)).Value = ResourceHolder.sk(25232)
 
@@ -719,7 +719,7 @@ Partial Public Class frmMain
                 ws.Cells(ResourceHolder.sk(25254)).Value = 2.0
                 ws.Cells(ResourceHolder.sk(25259)).Value = 0.096
                 ws.Cells(ResourceHolder.sk(25264)).Value = 1.04
-                ws.Cells("B37").Value = ResourceHolder.sk(25232)
+                ws.Cells("S10").Value = ResourceHolder.sk(25232)
 
                 ws.Cells(ResourceHolder.sk(25269)).Value = 19.99
                 ws.Cells(ResourceHolder.sk(25276)).Value = 3.0
@@ -787,7 +787,7 @@ Partial Public Class frmMain
                 ws.Cells(ResourceHolder.sk(25657)).Value = 0.493
                 ws.Cells(ResourceHolder.sk(25664)).Value = ResourceHolder.sk(25479)
 
-                ws.Cells("P37").Value = 100.0
+                ws.Cells("S66").Value = 100.0
                 ws.Cells(ResourceHolder.sk(25671)).Value = 14.0
                 ws.Cells(ResourceHolder.sk(25678)).Value = 0.655
                 ws.Cells(ResourceHolder.sk(25685)).Value = 0.404

@@ -211,7 +211,7 @@ namespace RBSP
 		/// waiting for upper-level retrieving.
 		/// 
 		/// SV帧通过RBSPClient对象的事件直接抛至上层程序；其他帧解码后存入队列，以便主线程取用。
-		/// 发生异常时线程退出。
+		/// 连接出错时线程退出；单帧解码或事件处理出错时丢弃该帧，继续解码。
 		/// </summary>
 		private void DecoderWorker()
 		{
@@ -225,6 +225,9 @@ namespace RBSP
 					// Blocks until a full frame arrives; stopFlag is checked only between reads,
 					// so a stop takes effect once this call returns or throws.
 					string strFrame = client.ReadFrame();
+					// Null means the peer has closed the stream, so no frame will follow.
+					if( strFrame == null)
+						break;
 					RBSPFrame frame = new RBSPFrame();
 					//读到的Frame内容复制到一个新生成的对象中，这句代码原先是扔在ReadFrame方法中的，为避免引用问题扔在这里 
 					frame.SetRawData( strFrame);
@@ -258,11 +261,14 @@ namespace RBSP
 				{
 					stopFlag = true;
 				}
+				catch(ObjectDisposedException)	//the client was closed by Disconnect before Stop
+				{
+					stopFlag = true;
+				}
 				catch(Exception)
 				{
-					// Any failure, including one thrown by an SV handler, ends the loop for good;
-					// the thread is never restarted.
-					stopFlag = true;
+					// A malformed frame or a failing SV handler loses only that frame; decoding goes
+					// on with the next one.
 				}
 			}
 			threadRunning = false;

@@ -229,13 +229,15 @@ Public Class frmAIS_Sat
                         ' the next <BR> is read. A reply without <PRE> throws here; the Catch logs
                         ' it and only this boat is skipped.
                         res = Split(res, "<BR>")(0)
-                        res = res.Replace("  ", ",")
+                        ' The padding after a key's colon is dropped first, so only the two spaces
+                        ' that part fields become a comma and each value stays with its key.
+                        res = System.Text.RegularExpressions.Regex.Replace(res, ":\s+", ":").Replace("  ", ",")
                         Dim lines() As String = Split(res, ",")
                         For i = 0 To UBound(lines)
                             If Not lines(i).Contains(":") Then Continue For
                             Dim parts() As String = Split(lines(i), ":", 2)
                             If parts.Length < 0 Then Continue For
-                            Dim key As String = parts(0).ToLower
+                            Dim key As String = parts(0).Trim.ToLower
                             Select Case key
                                 Case "iridiumlatitude"
                                     boat.lat = parts(1).Replace(vbLf, "")
@@ -301,7 +303,10 @@ Public Class frmAIS_Sat
                     Dim lonMinS As String = lonMin
                     While lonMinS.Length < 4 : lonMinS = "0" & lonMinS : End While
 
-                    Dim dt As DateTime = DateTime.Parse(boat.timestamp)
+                    ' The service writes its transmit time as "yy-MM-dd HH:mm:ss UTC", which
+                    ' DateTime.Parse reads in no culture; other forms still go to DateTime.Parse.
+                    Dim dt As DateTime
+                    If Not DateTime.TryParseExact(boat.timestamp.Trim, "yy-MM-dd HH:mm:ss 'UTC'", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) Then dt = DateTime.Parse(boat.timestamp)
 
                     ' With lat -12.5 and lon 7.25 the record holds "123000,S,0071500,E"; degrees
                     ' are padded to two and three digits. Each record starts with a line feed, so

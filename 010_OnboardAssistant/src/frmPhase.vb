@@ -234,6 +234,9 @@ Public Class frmPhase
 
         dtpDuration.Value = CDate(Now.ToString("d") &
                                        "       " & SecondsToHourMinuteSecondsString(oldPh.Duration))
+        ' The edited phase's start and duration are the base that AdjustDuration shifts.
+        mintSecondsElapsed = oldPh.Duration
+        mdtLastValueForStartDateTimePicker = oldPh.StartTime
 
         txtComments.Text = oldPh.Comments
 
@@ -564,6 +567,7 @@ Public Class frmPhase
         ' saved start and the tags agree.
         mdtStartPhaseTime = Now()
         dtpStartDateTime.Value = mdtStartPhaseTime
+        mdtLastValueForStartDateTimePicker = mdtStartPhaseTime
         lblStart.Text = mdtStartPhaseTime.ToString("G")
 
         lblDuration.Text = "00:00:00"

@@ -181,6 +181,49 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
+    ''' The tack/jibe report's Time column gives each manoeuvre its own time of day.
+    ''' </summary>
+    <Fact>
+    Public Sub TackJibeReportWritesEachManoeuvresTimeOfDay()
+        Dim tjs As New clTackJibes
+        For Each t In {#6/15/2024 10:30:00 AM#, #6/15/2024 2:45:00 PM#}
+            tjs.Add(New clTackJibe With {.DateTime = t, .IsTack = True, .IsValidCalib = True, .dcPerfVars = New Dictionary(Of String, clPerfVariable)})
+        Next
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTackJibesReport(New clBoatDay With {.BoatName = "Boat1"}, tjs, modUtilities.DistanceUnitsEnum.m, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Tacks-Jibes")
+                Assert.Equal({#6/15/2024 10:30:00 AM#, #6/15/2024 2:45:00 PM#}, {"A5", "A6"}.Select(Function(a) DateTime.FromOADate(CDbl(ws.Cells(a).Value))).ToArray)
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The per-sail report puts each sail of a bin on its own line of the bin's cell, the sail with the
+    ''' most time first.
+    ''' </summary>
+    <Fact>
+    Public Sub PerSailReportPutsEachSailOfABinOnItsOwnLine()
+        Dim stats As New Dictionary(Of String, Double(,)) From {{"J1", {{0.5}}}, {"J2", {{1.25}}}}
+        Dim colours As New Dictionary(Of String, Color) From {{"J1", Color.Red}, {"J2", Color.Blue}}
+        Dim err As String = ""
+        Dim file = New clExcelPerfReport(Nothing).CreateTWSTWA_PerSail_Report({"J1", "J2"}, colours, stats, stats, stats, {10.0}, {40.0}, False, "Sails", "hours", True, True, True, err)
+        Assert.True(file <> "", err)
+        Try
+            Using pkg As New ExcelPackage(New FileInfo(file))
+                Dim ws = pkg.Workbook.Worksheets("Bin Reports")
+                Assert.Contains("J2 1.25" & vbLf & "J1 0.5", ws.Cells(ws.Dimension.Address).Select(Function(c) CStr(c.Value)))
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The data-stats report with no charting data returns no path and tells the caller why.
     ''' </summary>
     <Fact>
@@ -260,12 +303,42 @@ Public Class ExcelReportCellsTests
     End Sub
 
     ''' <summary>
-    ''' A phase with no average for a variable leaves its cells blank, and each later value of the
-    ''' phase's detail row stays under its own header.
+    ''' Options with no extra-variable list give a whole calibration sheet, ending at Leeway.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationSheetIsWrittenWithoutAnExtraVariableList()
+        Dim pvs As New Dictionary(Of String, clPerfVariable)
+        For Each n In {"Twa", "Tws", "VMG", "BspOut", "Hdg", "CoG"}
+            pvs.Add(n, New clPerfVariable With {.Name = n, .VariableType = PerfVarTypeEnum.Scalar, .Decimals = 1})
+        Next
+        Dim phases(8)() As List(Of clPhase)
+        For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
+            phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
+        Next
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = Nothing}
+        Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
+        For i = 0 To 5
+            ph.Average(pvs.Keys(i)) = 10 + i
+        Next
+        phases(SailingModeEnum.Upwind)(TackEnum.Port).Add(ph)
+        opts.PHs.Add(ph)
+        Using pkg As New ExcelPackage()
+            Dim ws = pkg.Workbook.Worksheets.Add("Calibration")
+            GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
+            Assert.Equal("Leeway", ws.Cells(1, 13).Value)
+            Assert.Equal(-1.0, ws.Cells(7, 13).Value)
+            Assert.Equal("=AVERAGE(M7:M7)", ws.Cells(2, 13).Formula)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A phase with no average for a variable leaves its cells blank (Leeway too, for Hdg or CoG),
+    ''' and each later value of the phase's detail row stays under its own header.
     ''' </summary>
     <Theory>
     <InlineData("CBSP")>
     <InlineData("Hdg")>
+    <InlineData("CoG")>
     <InlineData("Heel")>
     Public Sub CalibrationSheetKeepsLaterColumnsPastANaNAverage(nanVar As String)
         Dim pvs As New Dictionary(Of String, clPerfVariable)
@@ -288,9 +361,10 @@ Public Class ExcelReportCellsTests
             GetType(clExcelPerfReport).GetMethod("WriteCalibrationSheet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New clExcelPerfReport(Nothing), {ws, phases, opts, New List(Of String)})
             Dim col = Function(h As String) Enumerable.Range(1, 20).First(Function(c) CStr(ws.Cells(1, c).Value) = h)
             Dim row = Enumerable.Range(3, 20).First(Function(r) CStr(ws.Cells(r, col("Angle out")).Value) = "Port")
-            For Each h In {"VMG", "BspOut", "CoG", "Trim"}
+            For Each h In {"VMG", "BspOut", "CoG", "Trim"}.Except({nanVar})
                 Assert.Equal(CDbl(ph.Average(h)), CDbl(ws.Cells(row, col(h)).Value))
             Next
+            Assert.Equal(nanVar = "Hdg" Or nanVar = "CoG", ws.Cells(row, col("Leeway")).Value Is Nothing)
         End Using
     End Sub
 End Class

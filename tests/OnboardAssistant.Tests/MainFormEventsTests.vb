@@ -238,6 +238,46 @@ Public Class MainFormEventsTests
     End Sub
 
     <Fact>
+    Public Sub APhaseEditedToStartAMinuteEarlierKeepsItsEnd()
+        Using day As New OnboardDay()
+            Dim t0 As Date = Today.AddHours(10)
+            AppState.Data.Phases.Add(New clPhase(t0, t0.AddMinutes(5), Nothing))
+            ' The phases table hands the phase to the main form; the user sets the start a minute earlier and saves.
+            Using WhenShown(Of frmPhase)(Sub(f)
+                                             f.dtpStartDateTime.Focus()
+                                             f.dtpStartDateTime.Value = t0.AddMinutes(-1)
+                                             GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dtpStartDateTime, New Object() {New KeyEventArgs(Keys.Down)})
+                                             SailingDayTests.Click(f.btnSave)
+                                         End Sub)
+                GetType(frmMain).GetMethod("EditPhase", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(day.Main, New Object() {AppState.Data.Phases.Ph(0)})
+            End Using
+            Assert.Equal(t0.AddMinutes(5), AppState.Data.Phases.Ph(0).StopTime)
+            ' The note shown over the phase form closes itself.
+            OnboardDay.WaitFor(Function() Not Application.OpenForms.OfType(Of frmMessage)().Any(), 3000)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AStoppedPhaseStartedAMinuteEarlierLastsAMinuteLonger()
+        Using day As New OnboardDay()
+            Dim f As frmPhase = CType(GetType(frmMain).GetProperty("PhaseForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(day.Main), frmPhase)
+            f.ResetForm(False, False, False, False, 0)
+            f.Show()
+            SailingDayTests.Click(f.btnStartPhase)
+            SailingDayTests.Click(f.btnStopPhase)
+            f.dtpStartDateTime.Focus()
+            f.dtpStartDateTime.Value = f.dtpStartDateTime.Value.AddMinutes(-1)
+            GetType(Control).GetMethod("OnKeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dtpStartDateTime, New Object() {New KeyEventArgs(Keys.Down)})
+            SailingDayTests.Click(f.btnSave)
+            ' The note shown over the phase form closes itself; then the form is closed.
+            OnboardDay.WaitFor(Function() Not Application.OpenForms.OfType(Of frmMessage)().Any(), 3000)
+            f.Locked = False
+            f.Close()
+            Assert.Equal(60, AppState.Data.Phases.Ph(0).Duration)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ATechnicalProblemEditedTwiceKeepsItsType()
         Using day As New OnboardDay()
             Dim strType As String = Nothing
@@ -257,6 +297,26 @@ Public Class MainFormEventsTests
                 End Using
             Next
             Assert.Equal(strType, ReadBack().Single().Attribute)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ATechnicalProblemIsEditedWhenTheConfigurationHasNoTypes()
+        Dim types As String() = AppState.TechnicalProblemTypes
+        Using day As New OnboardDay()
+            AppState.TechnicalProblemTypes = Nothing
+            AppState.Data.Events.Add(New clEvent With {.DateTime = Now, .EventType = EventTypeEnum.TechnicalProblem, .Attribute = "Network"})
+            Try
+                Using WhenShown(Of frmTechnicalProblem)(Sub(f)
+                                                            f.txtComments.Text = "router"
+                                                            SailingDayTests.Click(f.btnOk)
+                                                        End Sub)
+                    EditEvent(day.Main, AppState.Data.Events.Ev(0))
+                End Using
+            Finally
+                AppState.TechnicalProblemTypes = types
+            End Try
+            Assert.Equal("router", ReadBack().Single().Comments)
         End Using
     End Sub
 

@@ -69,6 +69,25 @@ namespace RBSP.Tests
         }
 
         [Fact]
+        public void AnSVHandlerThatThrows_DoesNotStopTheLaterFrames()
+        {
+            using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(false, 0, Instruments()))
+            {
+                RBSPUdpClient client = new RBSPUdpClient(IPAddress.Loopback, (ushort)peer.Port, 2000);
+                int calls = 0;
+                client.RefreshedVarsChanged += (s, e) => { if (calls++ == 0) throw new InvalidOperationException("handler fault"); };
+                try
+                {
+                    Assert.Equal("7.25", SetUpAndWaitForValues(client).Data[5]);
+                }
+                finally
+                {
+                    client.Disconnect();
+                }
+            }
+        }
+
+        [Fact]
         public void NegativeReply_RaisesRequestFailedWithTheReason_AndTheClientStaysUsable()
         {
             using (BravoPeer.BravoPeer peer = new BravoPeer.BravoPeer(false, 0, Instruments()))
@@ -106,6 +125,27 @@ namespace RBSP.Tests
                 {
                     client.Disconnect();
                 }
+            }
+        }
+
+        [Fact]
+        public void TcpPeerThatClosesTheConnection_LeavesRequestsTimingOut()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            RBSPTcpClient client = new RBSPTcpClient(IPAddress.Loopback, (ushort)((IPEndPoint)listener.LocalEndpoint).Port, 300);
+            client.Connect();
+            listener.AcceptSocket().Close();
+            listener.Stop();
+            try
+            {
+                System.Threading.Tasks.Task<RBSPClient.KeepAliveStatus> check = System.Threading.Tasks.Task.Run(() => client.KeepAlive());
+                Assert.True(check.Wait(3000), "the request hung");
+                Assert.Equal(RBSPClient.KeepAliveStatus.Ko, check.Result);
+            }
+            finally
+            {
+                client.Disconnect();
             }
         }
 
