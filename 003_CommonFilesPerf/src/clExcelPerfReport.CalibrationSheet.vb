@@ -388,7 +388,9 @@ skp2:
                                     End If
                                 End If
                             Catch ex As Exception
-                                '?all ok, exception thrown if perf variable does not exist
+                                ' A variable missing from the dictionary keeps its header's column
+                                ' blank, so later values stay under their own headers.
+                                rowData.Add("")
                             End Try
                         Next varIdx
                     End If

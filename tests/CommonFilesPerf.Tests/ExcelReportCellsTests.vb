@@ -333,7 +333,8 @@ Public Class ExcelReportCellsTests
 
     ''' <summary>
     ''' A phase with no average for a variable leaves its cells blank (Leeway too, for Hdg or CoG),
-    ''' and each later value of the phase's detail row stays under its own header.
+    ''' as does an extra variable that is not defined, and each later value of the phase's detail
+    ''' row stays under its own header.
     ''' </summary>
     <Theory>
     <InlineData("CBSP")>
@@ -349,7 +350,7 @@ Public Class ExcelReportCellsTests
         For Each m In {SailingModeEnum.Upwind, SailingModeEnum.Reaching, SailingModeEnum.BroadReaching, SailingModeEnum.Downwind}
             phases(m) = {New List(Of clPhase), New List(Of clPhase), New List(Of clPhase)}
         Next
-        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = New List(Of String) From {"Heel", "Trim"}}
+        Dim opts As New clCalibrationReportOptions With {.PHs = New clPhases(pvs), .ShowRaceLeg = False, .dcPerfVar = pvs, .ExtraBSPCalibVars = New List(Of String) From {"Heel", "Gone", "Trim"}}
         Dim ph As New clPhase(#6/15/2024 10:00:00 AM#, #6/15/2024 10:02:00 AM#, pvs) With {.PhaseTack = TackEnum.Port}
         For i = 0 To 8
             ph.Average(pvs.Keys(i)) = If(pvs.Keys(i) = nanVar, Double.NaN, 10 + i)
